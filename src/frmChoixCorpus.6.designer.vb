@@ -1,0 +1,4 @@
+Partial Class frmChoixCorpus
+    Inherits System.Windows.Forms.Form
+
+End Class

@@ -1,0 +1,54 @@
+Partial Class frmDonnees
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents dgvVue As System.Windows.Forms.DataGridView
+    Friend WithEvents rtfDonnees As System.Windows.Forms.RichTextBox
+    Friend WithEvents rtfRequete As System.Windows.Forms.RichTextBox
+    Friend WithEvents cboVersions As System.Windows.Forms.ComboBox
+    Friend WithEvents cboCorpus As System.Windows.Forms.ComboBox
+    Friend WithEvents txtLivres As System.Windows.Forms.TextBox
+    Friend WithEvents Label1 As System.Windows.Forms.Label
+    Friend WithEvents Label2 As System.Windows.Forms.Label
+    Friend WithEvents Label3 As System.Windows.Forms.Label
+    Friend WithEvents txtExclure As System.Windows.Forms.TextBox
+    Friend WithEvents btnRechercher As System.Windows.Forms.Button
+    Friend WithEvents Label4 As System.Windows.Forms.Label
+    Friend WithEvents Label5 As System.Windows.Forms.Label
+    Friend WithEvents txtMot As System.Windows.Forms.TextBox
+    Friend WithEvents lblMorpho As System.Windows.Forms.Label
+    Friend WithEvents txtMorfo As System.Windows.Forms.TextBox
+    Friend WithEvents btnAdd As System.Windows.Forms.Button
+    Friend WithEvents btnRemove As System.Windows.Forms.Button
+    Friend WithEvents btnListeLivres As System.Windows.Forms.Button
+    Friend WithEvents btnMorpho As System.Windows.Forms.Button
+    Friend WithEvents btnAND As System.Windows.Forms.Button
+    Friend WithEvents btnOR As System.Windows.Forms.Button
+    Friend WithEvents btnPO As System.Windows.Forms.Button
+    Friend WithEvents Button2 As System.Windows.Forms.Button
+    Friend WithEvents Label6 As System.Windows.Forms.Label
+    Friend WithEvents btnBetween As System.Windows.Forms.Button
+    Friend WithEvents btnAjoutLivre As System.Windows.Forms.Button
+    Friend WithEvents Label7 As System.Windows.Forms.Label
+    Friend WithEvents txtLivre As System.Windows.Forms.TextBox
+    Friend WithEvents btnAjoutChapitre As System.Windows.Forms.Button
+    Friend WithEvents Label8 As System.Windows.Forms.Label
+    Friend WithEvents txtChapitre As System.Windows.Forms.TextBox
+    Friend WithEvents btnAjoutVerset As System.Windows.Forms.Button
+    Friend WithEvents Label9 As System.Windows.Forms.Label
+    Friend WithEvents txtVerset As System.Windows.Forms.TextBox
+    Friend WithEvents btnInferieur As System.Windows.Forms.Button
+    Friend WithEvents btnNOT As System.Windows.Forms.Button
+    Friend WithEvents btnSuperieur As System.Windows.Forms.Button
+    Friend WithEvents sbInfo As System.Windows.Forms.StatusStrip
+    Friend WithEvents lblInfo As System.Windows.Forms.ToolStripStatusLabel
+    Friend WithEvents chkCasse As System.Windows.Forms.CheckBox
+    Friend WithEvents lblHebreu As System.Windows.Forms.Label
+    Friend WithEvents btnEgal As System.Windows.Forms.Button
+    Friend WithEvents btnDifferent As System.Windows.Forms.Button
+    Friend WithEvents lblGrec As System.Windows.Forms.Label
+    Friend WithEvents btnStats As System.Windows.Forms.Button
+    Friend WithEvents btnClipboard As System.Windows.Forms.Button
+    Friend WithEvents btnHisto As System.Windows.Forms.Button
+    Friend WithEvents btnSave As System.Windows.Forms.Button
+    Friend WithEvents ContextMenuStrip1 As System.Windows.Forms.ContextMenuStrip
+End Class

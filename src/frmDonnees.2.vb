@@ -1,0 +1,189 @@
+Option Compare Text
+
+Imports System.Threading
+Imports System.Runtime.InteropServices
+
+Imports System.IO
+
+Partial Public Class frmDonnees
+    Inherits System.Windows.Forms.Form
+
+    Public Sub frmDonnees_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
+        ' Any failing statement is skipped and the next one runs. If the modules folder is
+        ' missing, FolderNames stays ";" and every test below removes its version.
+        On Error Resume Next
+        Show()
+        frmMain.Show()
+        frmMain.Focus()
+
+        ShowDialog()
+
+        ' Several codes share one entry. For example, BHS, WLC and SHO all select the BHS entry.
+        ' An unlisted code leaves the box text unchanged.
+        Select Case frmMain.txtVersion.Text
+            Case "LSG"
+                Me.cboVersions.Text = "Louis Segond avec numéros Strong (LGS)"
+            Case "NA27"
+                Me.cboVersions.Text = "Nestle-Aland, 27e ed. (NA27)"
+            Case "LXX"
+                Me.cboVersions.Text = "Septante (LXX)"
+            Case "BHS", "WLC", "SHO"
+                Me.cboVersions.Text = "Biblia Hebraica Stuttgartensia (BHS)"
+            Case "TM", "TOV", "ALE"
+                Me.cboVersions.Text = "BHS non vocalisée (TM)"
+            Case "APF"
+                Me.cboVersions.Text = "Pères apostoliques grecs (APF)"
+            Case "JOS", "JOM", "JOF"
+                Me.cboVersions.Text = "Flavius Josèphe (JOS)"
+            Case "PHI"
+                Me.cboVersions.Text = "Philon d'Alexandrie (PHI)"
+            Case "OTP"
+                Me.cboVersions.Text = "Pseudépigraphes grecs de l'AT (OTP)"
+            Case "VUL", "NOV", "VLA"
+                Me.cboVersions.Text = "Vulgate (VUL)"
+            Case "TMN"
+                Me.cboVersions.Text = "Traduction du Monde Nouveau (TMN)"
+            Case "JER"
+                Me.cboVersions.Text = "Bible de Jérusalem (JER)"
+            Case "TOB"
+                Me.cboVersions.Text = "Traduction OEcuménique de la Bible (TOB)"
+            Case "NBS"
+                Me.cboVersions.Text = "Nouvelle Bible Segond (NBS)"
+        End Select
+
+        ' SendKeys goes to the focused control, so the query box must have focus first. END puts
+        ' the caret after any existing text.
+        Me.rtfRequete.Focus()
+        SendKeys.Send("{END}")
+
+
+        ' The main window's database loading runs on its own thread so that this form keeps
+        ' responding while the databases open.
+        Dim _th As New Thread(Sub() frmMain.OuvertureOptimisee_DB_Versions())
+        Dim FilePathAndName As String = ""
+        Call fctNavigationGenerale.EmplacementDuFichier(619, FilePathAndName)
+
+        ' A background thread does not keep the process alive once the forms close. This must be
+        ' set before Start.
+        _th.IsBackground = True
+
+
+        _th.Start()
+
+
+        With lblMorpho
+            .ForeColor = Drawing.Color.Gray
+        End With
+
+        ' These buttons start disabled, along with the stats button of the main window.
+        btnMorpho.Enabled = False
+        btnRechercher.Enabled = False
+        frmMain.btnStats.Enabled = False
+        btnStats.Enabled = False
+        btnClipboard.Enabled = False
+
+        btnOR.FlatAppearance.BorderColor = Color.White
+
+        lblGrec.Visible = False
+        lblHebreu.Visible = False
+
+        Dim ToolTip1 As New ToolTip
+        ToolTip1.SetToolTip(btnHisto, "Historique et Requêtes enregistrées")
+        ToolTip1.SetToolTip(btnSave, "Enregistrer cette requête")
+
+
+        'Récupération des données sur le disque.
+        Dim FolderPath As String
+        Dim FolderNames As String = ""
+
+        FolderPath = My.Application.Info.DirectoryPath & "\modules\"
+
+        ' Each full path is wrapped in ";" separators. For example, C:\App\modules\[LSG] gives
+        ' ";C:\App\modules\[LSG];".
+        FolderNames = ";"
+        Dim FolderNamesList() As String
+        FolderNamesList = System.IO.Directory.GetDirectories(FolderPath)
+        For Each s As String In FolderNamesList
+            FolderNames += s.ToString + ";"
+        Next
+        FolderNames = FolderNames
+
+
+        ' The test is a case-insensitive substring match on the bracketed folder name anywhere in
+        ' the joined paths. Removing an item that is not in the list does nothing.
+        If InStr(FolderNames, "[TMN]", CompareMethod.Text) = 0 Then
+            cboVersions.Items.Remove("TMN")
+        End If
+
+        If InStr(FolderNames, "[LXX]", CompareMethod.Text) = 0 Then
+            cboVersions.Items.Remove("LXX")
+        End If
+
+        ' One folder can govern several entries. The [LXX] folder controls LXX, LXU and LXM,
+        ' [NA27] controls NTT and NAU, and [LSG] controls LSG, SAT and SNT.
+        If InStr(FolderNames, "[LXX]", CompareMethod.Text) = 0 Then
+            cboVersions.Items.Remove("LXU")
+        End If
+
+        If InStr(FolderNames, "[NA27]", CompareMethod.Text) = 0 Then
+            cboVersions.Items.Remove("NTT")
+        End If
+
+        If InStr(FolderNames, "[NA27]", CompareMethod.Text) = 0 Then
+            cboVersions.Items.Remove("NAU")
+        End If
+
+        If InStr(FolderNames, "[BHS]", CompareMethod.Text) = 0 Then
+            cboVersions.Items.Remove("BHS")
+        End If
+
+        If InStr(FolderNames, "[WLC]", CompareMethod.Text) = 0 Then
+            cboVersions.Items.Remove("WLC")
+        End If
+
+        If InStr(FolderNames, "[BHS]", CompareMethod.Text) = 0 Then
+            cboVersions.Items.Remove("TM")
+        End If
+
+        If InStr(FolderNames, "[LSG]", CompareMethod.Text) = 0 Then
+            cboVersions.Items.Remove("LSG")
+        End If
+
+        If InStr(FolderNames, "[LSG]", CompareMethod.Text) = 0 Then
+            cboVersions.Items.Remove("SAT")
+        End If
+
+        If InStr(FolderNames, "[LSG]", CompareMethod.Text) = 0 Then
+            cboVersions.Items.Remove("SNT")
+        End If
+
+        If InStr(FolderNames, "[JER]", CompareMethod.Text) = 0 Then
+            cboVersions.Items.Remove("JER")
+        End If
+
+        If InStr(FolderNames, "[TOB]", CompareMethod.Text) = 0 Then
+            cboVersions.Items.Remove("TOB")
+        End If
+
+        If InStr(FolderNames, "[NBS]", CompareMethod.Text) = 0 Then
+            cboVersions.Items.Remove("NBS")
+        End If
+
+        If InStr(FolderNames, "[LXX]", CompareMethod.Text) = 0 Then
+            cboVersions.Items.Remove("LXM")
+        End If
+
+        If InStr(FolderNames, "[APF]", CompareMethod.Text) = 0 Then
+            cboVersions.Items.Remove("APM")
+        End If
+
+        If InStr(FolderNames, "[JOS]", CompareMethod.Text) = 0 Then
+            cboVersions.Items.Remove("JOS")
+        End If
+
+        If InStr(FolderNames, "[PHI]", CompareMethod.Text) = 0 Then
+            cboVersions.Items.Remove("PHI")
+        End If
+    End Sub
+
+End Class

@@ -1,0 +1,52 @@
+<Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
+Partial Class frmExegese
+    Inherits System.Windows.Forms.Form
+
+    'Form remplace la méthode Dispose pour nettoyer la liste des composants.
+    <System.Diagnostics.DebuggerNonUserCode()> _
+    Protected Overrides Sub Dispose(ByVal disposing As Boolean)
+        Try
+            If disposing AndAlso components IsNot Nothing Then
+                components.Dispose()
+            End If
+        Finally
+            MyBase.Dispose(disposing)
+        End Try
+    End Sub
+
+    'Requise par le Concepteur Windows Form
+
+    'REMARQUE : la procédure suivante est requise par le Concepteur Windows Form
+    'Elle peut être modifiée à l'aide du Concepteur Windows Form.  
+    'Ne la modifiez pas à l'aide de l'éditeur de code.
+    <System.Diagnostics.DebuggerStepThrough()> _
+    Private Sub InitializeComponent()
+        Me.components = New System.ComponentModel.Container()
+        Me.ctlWeb = New System.Windows.Forms.WebBrowser()
+        Me.timer_Exegese = New System.Windows.Forms.Timer(Me.components)
+        Me.SuspendLayout()
+        '
+        'ctlWeb
+        '
+        Me.ctlWeb.Dock = System.Windows.Forms.DockStyle.Fill
+        Me.ctlWeb.Location = New System.Drawing.Point(0, 0)
+        Me.ctlWeb.MinimumSize = New System.Drawing.Size(20, 20)
+        Me.ctlWeb.Name = "ctlWeb"
+        Me.ctlWeb.Size = New System.Drawing.Size(284, 262)
+        Me.ctlWeb.TabIndex = 0
+        '
+        'timer_Exegese
+        '
+        Me.timer_Exegese.Interval = 1
+        '
+        'frmExegese
+        '
+        Me.AutoScaleDimensions = New System.Drawing.SizeF(6.0!, 13.0!)
+        Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Font
+        Me.ClientSize = New System.Drawing.Size(284, 262)
+        Me.Controls.Add(Me.ctlWeb)
+        Me.Name = "frmExegese"
+        Me.ResumeLayout(False)
+
+    End Sub
+End Class

@@ -1,0 +1,14 @@
+Public Class frmPersonnages
+
+
+    ''' <summary>
+    ''' Hiding instead of closing keeps the form for reuse; focus returns to frmMain.
+    ''' </summary>
+    Private Sub frmPersonnages_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles Me.KeyDown
+        If e.KeyCode = Keys.Escape Then
+            Me.Visible = False
+            frmMain.Focus()
+        End If
+    End Sub
+
+End Class
