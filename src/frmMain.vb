@@ -5,7 +5,6 @@ Imports System.ComponentModel
 Imports System.ComponentModel.Design
 Imports WMPLib
 
-<Microsoft.VisualBasic.CompilerServices.DesignerGenerated()>
 Partial Public Class frmMain
     Inherits System.Windows.Forms.Form
 
@@ -79,12 +78,6 @@ Partial Public Class frmMain
     Friend WithEvents VersetsSimilairesToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents btnAudio As System.Windows.Forms.ToolStripButton
     Friend WithEvents ListerLesFichiersDunRépertoireEtDeSesSousrépertoiresToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
-    ''' <summary>
-    ''' This is a public mutable field, readable and writable from outside the assembly. It is
-    ''' Nothing until its first assignment, so reads must allow for Nothing as well as an empty
-    ''' string.
-    ''' </summary>
-    Public leversetencours As String
     ''' <summary>
     ''' This defaults to False until it is set.
     ''' </summary>
