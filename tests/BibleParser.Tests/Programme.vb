@@ -30,6 +30,28 @@ Public Module Programme
         Loop While Date.Now < fin
     End Sub
 
+    ''' <summary>Runs what opens a modal window (a dialog or a message box); while it is open,
+    ''' hands it to 'pendant' (may be Nothing), then closes it.</summary>
+    Public Sub AvecDialogue(ouvrir As Action, pendant As Action(Of Form))
+        Dim erreur As Exception = Nothing
+        Dim t As New Timer With {.Interval = 200}
+        AddHandler t.Tick, Sub()
+                               Dim d = Application.OpenForms.Cast(Of Form)().LastOrDefault(Function(x) x.Modal)
+                               If d Is Nothing Then Exit Sub
+                               t.Stop()
+                               Try
+                                   If pendant IsNot Nothing Then pendant(d)
+                               Catch ex As Exception
+                                   erreur = ex
+                               End Try
+                               d.Close()
+                           End Sub
+        t.Start()
+        ouvrir()
+        t.Stop()
+        If erreur IsNot Nothing Then Throw New Exception("Dans le dialogue : " & erreur.Message, erreur)
+    End Sub
+
     Public Function FenetreBible(f As frmMain, titre As String) As frmRTF
         Return f.MdiChildren.OfType(Of frmRTF)().FirstOrDefault(Function(x) x.Text.StartsWith(titre))
     End Function
