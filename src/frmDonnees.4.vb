@@ -2,6 +2,7 @@ Option Compare Text
 
 Imports System.Data.SqlClient
 Imports System.Windows.Forms.DataVisualization.Charting
+Imports CompareMethod = Microsoft.VisualBasic.CompareMethod
 Imports System.Threading
 Imports System.Math
 
