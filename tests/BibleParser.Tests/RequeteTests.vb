@@ -1,0 +1,109 @@
+' Tests of the query builder (jobs F1-F4): frmDonnees and its helpers, opened from frmMain.
+Public Class RequeteTests
+
+    ' Files that the query builder writes beside the exe; each test puts them back.
+    Private Shared ReadOnly Ecrits As String() = {"tools/sql/queries/historique_requetes.log", "tools/sql/queries/requetes_enregistrees.log",
+                                                  "tools/tmp/requete_resultats.txt", "tools/tmp/stats_recherche.txt", "tools/tmp/versets_trouves.txt"}
+
+    ''' <summary>Opens the query builder as btnRequete does, hands it to 'pendant', closes it and
+    ''' restores the files it wrote.</summary>
+    Private Shared Sub AvecRequeteur(pendant As Action(Of frmDonnees))
+        Dim copies = Ecrits.ToDictionary(Function(f) f, Function(f) File.ReadAllText(Path.Combine(Dossier, f)))
+        Try
+            Dim f = Principal()
+            AvecDialogue(Sub() f.btnRequete.PerformClick(), Sub(d) pendant(CType(d, frmDonnees)))
+        Finally
+            For Each kv In copies
+                File.WriteAllText(Path.Combine(Dossier, kv.Key), kv.Value)
+            Next
+        End Try
+    End Sub
+
+    Private Shared Sub Ajouter(d As frmDonnees, version As String, mot As String)
+        d.cboVersions.Text = version
+        d.txtMot.Text = mot
+        d.btnAdd.PerformClick()
+    End Sub
+
+    <Fact>
+    Public Sub F1_UnMotDansLSG_DonneSesVersetsSurlignesComptesEtCopies()
+        AvecRequeteur(Sub(d)
+                          Ajouter(d, "Louis Segond (LSG)", "lumière")
+                          d.txtLivre.Text = "Jn"
+                          d.btnAjoutLivre.PerformClick()
+                          Assert.Equal("SELECT * FROM LSG WHERE Passage LIKE '%lumière%' Livre = 'Jn'", d.rtfRequete.Text)
+                          d.btnRechercher.PerformClick()
+                          Assert.Equal("Jn 1:4- En elle était la vie, et la vie était la lumière des hommes." & vbLf &
+                                       "Jn 1:5- La lumière luit dans les ténèbres, et les ténèbres ne l'ont point reçue.", d.rtfDonnees.Text)
+                          Assert.StartsWith("2 résultats", d.lblInfo.Text)
+                          d.rtfDonnees.Select(d.rtfDonnees.Text.IndexOf("lumière"), 1)
+                          Assert.Equal(Color.Red.ToArgb, d.rtfDonnees.SelectionColor.ToArgb)
+                          Assert.Contains("Jean,2", File.ReadAllText(Path.Combine(Dossier, "tools/tmp/stats_recherche.txt")))
+                          d.btnClipboard.PerformClick()
+                          Assert.Contains("Jn 1:5", d.rtfDonnees.Text)
+                      End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub F1_UnMotVide_NAjouteRien()
+        AvecRequeteur(Sub(d)
+                          Ajouter(d, "Vulgate (VUL)", "")
+                          Assert.Equal("SELECT * FROM VUL WHERE", d.rtfRequete.Text)
+                      End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub F1_RespecterLaCasse_DistingueMajuscules()
+        AvecRequeteur(Sub(d)
+                          d.chkCasse.Checked = True
+                          Ajouter(d, "Vulgate (VUL)", "verbum")
+                          d.btnRechercher.PerformClick()
+                          Assert.Equal("Pas de résultat", d.rtfDonnees.Text)
+                      End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub F3_ExpressionReguliere_FiltreLesLignes()
+        AvecRequeteur(Sub(d)
+                          Ajouter(d, "Louis Segond (LSG)", "lumière")
+                          frmRegEx.txtExpression.Text = "lumière (fut|luit)"
+                          frmRegEx.btnValidationExpression_Click(Nothing, Nothing)
+                          Assert.EndsWith(" AND REGEXP 'lumière (fut|luit)'", d.rtfRequete.Text)
+                          d.btnRechercher.PerformClick()
+                          Assert.Equal("Gen 1:3- Dieu dit: Que la lumière soit! Et la lumière fut." & vbLf &
+                                       "Jn 1:5- La lumière luit dans les ténèbres, et les ténèbres ne l'ont point reçue.", d.rtfDonnees.Text)
+                      End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub F2_ChoisirMG_AjouteMotEtCode()
+        AvecRequeteur(Sub(d)
+                          d.cboVersions.Text = "Nestle-Aland, 27e ed. (NA27)"
+                          frmChoisirMG.lblMot.Text = "lo/goj"
+                          frmChoisirMG.lblTypeDeMot.Text = "n"
+                          AvecDialogue(Sub() frmChoisirMG.ShowDialog(), Sub(m)
+                                                                          Dim c = CType(m, frmChoisirMG)
+                                                                          c.cbo1.SelectedItem = "Nominatif (N)"
+                                                                          c.cbo2.SelectedItem = "Singulier (S)"
+                                                                          c.btnRechercher.PerformClick()
+                                                                      End Sub)
+                          Assert.Equal("SELECT * FROM NTM WHERE Passage LIKE '%lo/goj@nNS_%'", d.rtfRequete.Text)
+                      End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub F4_EnregistrerPuisOuvrirUneRequete()
+        AvecRequeteur(Sub(d)
+                          Ajouter(d, "Vulgate (VUL)", "lux")
+                          AvecDialogue(Sub() d.btnSave.PerformClick(), Sub(s)
+                                                                           CType(s, frmSaveRequest).txtMot.Text = "Lux"
+                                                                           AvecDialogue(Sub() CType(s, frmSaveRequest).btnSave.PerformClick(), Nothing)
+                                                                       End Sub)
+                          Assert.StartsWith("Lux;SELECT * FROM VUL WHERE Passage LIKE '%lux%'", File.ReadAllText(Path.Combine(Dossier, "tools/sql/queries/requetes_enregistrees.log")))
+                          AvecDialogue(Sub() d.OuvrirToolStripMenuItem.PerformClick(), Sub(o) CType(o, frmOuvrirRequest).lst_Requete.SelectedItem = "La lumière")
+                          Assert.Equal("SELECT * FROM LSG WHERE Passage LIKE '%lumière%'", d.rtfRequete.Text)
+                          Assert.Equal("LSG", d.cboVersions.Text)
+                      End Sub)
+    End Sub
+
+End Class
