@@ -241,7 +241,7 @@ Public Class frmConcordanceGrec
 
     End Sub
 
-    Private Sub txtMot_KeyUp_1(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs)
+    Private Sub txtMot_KeyUp_1(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles txtMot.KeyUp
 
         If e.KeyCode = System.Windows.Forms.Keys.Escape Then
             Me.Close()

@@ -109,7 +109,7 @@ Partial Public Class frmRTF
                 ' Keeps the text after the first space. With no space InStr returns 0 and the
                 ' whole text is kept.
                 Mot_A_Chercher_FR = Mid(Mot_A_Chercher_FR, InStr(Mot_A_Chercher_FR, " ") + 1, Mot_A_Chercher_FR.Length)
-                Mot_A_Chercher_FR = Trim(Mot_A_Chercher_FR)
+                Mot_A_Chercher_FR = VB.Trim(Mot_A_Chercher_FR)
 
                 'Find Bible in Greek
                 fctAnalyseMorphologique.BetaSansAccent_Depuis_MotUni(Mot_A_Chercher_FR, mot_hébreu, Strong)
@@ -130,7 +130,7 @@ Partial Public Class frmRTF
                 ' Keeps only the text up to the first space, the first word. With no space InStr
                 ' returns 0 and the result is empty.
                 Mot_A_Chercher_FR = Mid(Mot_A_Chercher_FR, 1, InStr(Mot_A_Chercher_FR, " "))
-                Mot_A_Chercher_FR = Trim(Mot_A_Chercher_FR)
+                Mot_A_Chercher_FR = VB.Trim(Mot_A_Chercher_FR)
 
                 If Strong = "" Then Strong = Emplois.ToolTipText.ToString()
                 If Strong.Length > 1 Then
@@ -173,7 +173,7 @@ Partial Public Class frmRTF
             'exemple phrase : "Mot pour déf: ainsi, mais; - Exemp: Judas, mais enseigneras;"
             'Take before exemple
             Mot_A_Chercher_FR = Mid(Mot_A_Chercher_FR, InStr(Mot_A_Chercher_FR, " ") + 1, Mot_A_Chercher_FR.Length)
-            Mot_A_Chercher_FR = Trim(Mot_A_Chercher_FR)
+            Mot_A_Chercher_FR = VB.Trim(Mot_A_Chercher_FR)
 
             'Find Bible in Greek
             fctAnalyseMorphologique.BetaSansAccent_Depuis_MotUni(Mot_A_Chercher_FR, mot_hébreu, Strong)
@@ -239,7 +239,7 @@ Partial Public Class frmRTF
             ' As in the hébreu/grec branch, only the first word is kept, or nothing when there is
             ' no space.
             Mot_A_Chercher_FR = Mid(Mot_A_Chercher_FR, 1, InStr(Mot_A_Chercher_FR, " "))
-            Mot_A_Chercher_FR = Trim(Mot_A_Chercher_FR)
+            Mot_A_Chercher_FR = VB.Trim(Mot_A_Chercher_FR)
 
             ' Falls back on the Emplois tooltip when the Definir tooltip gave nothing.
             If Strong = "" Then Strong = Emplois.ToolTipText.ToString()
@@ -290,7 +290,7 @@ Partial Public Class frmRTF
                     ' dialog.
                     frmMain.ShowDialog()
                     Strong = Mid(Strong, 2, Strong.Length)
-                    frmReferences.Lancer_Definition_Linguistique_Grec(Trim(Strong))
+                    frmReferences.Lancer_Definition_Linguistique_Grec(VB.Trim(Strong))
                 End If
             ElseIf Strong = "" Then
                 MessageBox.Show("Pas de définition pour ce mot français", "Strong = " & Strong & "; Mot = " & Mot_A_Chercher_FR, MessageBoxButtons.OK)

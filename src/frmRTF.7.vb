@@ -411,8 +411,8 @@ Partial Public Class frmRTF
             If Curseur > 0 Then  ' #is-within-text?
                 For i = Curseur To 1 Step -1  ' #search up to beginning of line
                     Select Case Mid(szWrap, i, 1)
-                        Case Chr$(32), Chr$(13)  ' #space or ENTER
-                            If Mid(szWrap, i, 1) = Chr$(13) Then ' s'il s’agit d’un Enter
+                        Case Chr(32), Chr(13)  ' #space or ENTER
+                            If Mid(szWrap, i, 1) = Chr(13) Then ' s'il s’agit d’un Enter
                                 ' After a CR the word starts two characters further on, past the
                                 ' line break.
                                 WordStart = i + 2
@@ -431,7 +431,7 @@ Partial Public Class frmRTF
                 Dim WordEnd As Integer
                 For i = Curseur To TextLen  ' #search forward to end of line
                     Select Case Mid(szWrap, i, 1)
-                        Case Chr$(32), Chr$(13)  ' #space or ENTER
+                        Case Chr(32), Chr(13)  ' #space or ENTER
                             ' The end is one past the space, so WordEnd - WordStart is the span
                             ' length and includes that space.
                             WordEnd = i + 1  ' #keep the space at end.
