@@ -256,7 +256,7 @@ Partial Public Class frmDicoGR
 
                     Strong_To_Uni("hébreu", mot_suggere, mot_suggere_uni)
 
-                    Definition_Strong_Simplifiee("hébreu", mot_suggere, "", lien_def)
+                    Definition_Strong_Simplifiee("hébreu", mot_suggere, "", lien_def, False)
 
                     ' Entries are wrapped as ", x, " so that one value cannot match inside
                     ' another.
@@ -377,7 +377,7 @@ Partial Public Class frmDicoGR
 
                 strong = liste_a_frequence(o)
 
-                Definition_Strong_Simplifiee("grec", Trim(strong), strong_uni, strong_fr)
+                Definition_Strong_Simplifiee("grec", Trim(strong), strong_uni, strong_fr, False)
                 ' strong_fr goes inside a single-quoted title attribute.
                 strong_fr = Replace(strong_fr, "'", "`")
 

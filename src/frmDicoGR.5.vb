@@ -19,7 +19,7 @@ Partial Public Class frmDicoGR
         ' A mot containing "f:" skips the dictionary files. The first two characters are dropped
         ' before the French-to-Greek suggestion call, and chMotRecherche2 is then written as the
         ' page.
-        If InStr(mot, "f:", 1) Then
+        If InStr(mot, "f:", CompareMethod.Text) Then
             mot = Mid(mot, 3)
             Suggestions_FrancaisGrec_Bailly(mot, chMotRecherche2)
             GoTo FinProcedure
@@ -38,7 +38,7 @@ Partial Public Class frmDicoGR
                     ' held mot. Example: ";abc;xyz;" matched on "xyz" drops the first character,
                     ' cuts at the next ";" and gives "abc".
                     chMotAbouti = Mid(chLigneDeFichier, 2, chLigneDeFichier.Length)
-                    chMotAbouti = Mid(chMotAbouti, 1, InStr(chMotAbouti, ";", 1) - 1)
+                    chMotAbouti = Mid(chMotAbouti, 1, InStr(chMotAbouti, ";", CompareMethod.Text) - 1)
                     Exit While
                 End If
             End While
@@ -68,8 +68,8 @@ Partial Public Class frmDicoGR
                 ' starts with headword; or headword,". Example: headword "logos" gives a
                 ' 6-character prefix compared with "logos;".
                 If chLigneDeFichier <> "" Then chLigneLue = Mid(chLigneDeFichier, 1, chMotAbouti.Length + 1)
-                If InStr(chLigneLue.ToLower, chMotAbouti.ToLower & ";", 1) <> 0 Or
-                    InStr(chLigneLue.ToLower, chMotAbouti.ToLower & ",", 1) <> 0 Then
+                If InStr(chLigneLue.ToLower, chMotAbouti.ToLower & ";", CompareMethod.Text) <> 0 Or
+                    InStr(chLigneLue.ToLower, chMotAbouti.ToLower & ",", CompareMethod.Text) <> 0 Then
                     chDefinition = "<b>" & chLigneDeFichier
                     ' The compare value 1 makes Replace do a text comparison, and the default
                     ' count replaces every ";". The field separators become spaces in the
@@ -142,7 +142,7 @@ FinProcedure:
                 chLigneDeFichier = sr.ReadLine()
                 If chLigneDeFichier.ToLower.Contains(";" & mot & ";") Or chLigneDeFichier.ToLower.Contains(";" & mot & " ;") Then
                     chMotAbouti = Mid(chLigneDeFichier, 2, chLigneDeFichier.Length)
-                    chMotAbouti = Mid(chMotAbouti, 1, InStr(chMotAbouti, ";", 1) - 1)
+                    chMotAbouti = Mid(chMotAbouti, 1, InStr(chMotAbouti, ";", CompareMethod.Text) - 1)
                     Exit While
                 End If
             End While
@@ -158,8 +158,8 @@ FinProcedure:
             While (sr.Peek <> -1)
                 chLigneDeFichier = sr.ReadLine()
                 If chLigneDeFichier <> "" Then chLigneLue = Mid(chLigneDeFichier, 1, chMotAbouti.Length + 1)
-                If InStr(chLigneLue.ToLower, chMotAbouti.ToLower & ";", 1) <> 0 Or
-                    InStr(chLigneLue.ToLower, chMotAbouti.ToLower & ",", 1) <> 0 Then
+                If InStr(chLigneLue.ToLower, chMotAbouti.ToLower & ";", CompareMethod.Text) <> 0 Or
+                    InStr(chLigneLue.ToLower, chMotAbouti.ToLower & ",", CompareMethod.Text) <> 0 Then
                     If chDefinition = "" Then
                         chDefinition = "<b>" & chLigneDeFichier
                     Else
@@ -214,7 +214,7 @@ FinProcedure:
                 If chLigneDeFichier.ToLower.Contains(";" & mot & ";") Or chLigneDeFichier.ToLower.Contains(";" & mot & " ;") Then
                     booTrouve = True
                     chMotAbouti = Mid(chLigneDeFichier, 2, chLigneDeFichier.Length)
-                    chMotAbouti = Mid(chMotAbouti, 1, InStr(chMotAbouti, ";", 1) - 1)
+                    chMotAbouti = Mid(chMotAbouti, 1, InStr(chMotAbouti, ";", CompareMethod.Text) - 1)
                     Exit While
                 End If
             End While
@@ -245,8 +245,8 @@ FinProcedure:
                 ' may start at position 1 or 2. Example: headword "logos" gives a 7-character
                 ' prefix tested for "logos " or "logos,".
                 chLigneLue = Mid(chLigneDeFichier, 1, chMotAbouti.Length + 2)
-                If InStr(chLigneLue, chMotAbouti & " ", 1) <> 0 Or
-                    InStr(chLigneLue, chMotAbouti & ",", 1) <> 0 Then
+                If InStr(chLigneLue, chMotAbouti & " ", CompareMethod.Text) <> 0 Or
+                    InStr(chLigneLue, chMotAbouti & ",", CompareMethod.Text) <> 0 Then
                     chDefinition = "<b>" & chLigneDeFichier
                     'Je cherche les lignes suivantes en vérifiant que ce sont de nouveaux paragraphes
                     Dim chDebutDeLigne As String
@@ -261,7 +261,7 @@ FinProcedure:
                         ' entry. If the set read from 808 is empty, InStr returns 0 and only the
                         ' first line is kept. The loop also ends at end of file, when ReadLine
                         ' returns Nothing.
-                        If chLigneDeFichier Is Nothing OrElse InStr(chTousLesCarMinuscules, chDebutDeLigne, 1) = 0 Then Exit While
+                        If chLigneDeFichier Is Nothing OrElse InStr(chTousLesCarMinuscules, chDebutDeLigne, CompareMethod.Text) = 0 Then Exit While
                         chDefinition = chDefinition & vbCrLf & chLigneDeFichier
                     End While
                     Exit While
@@ -317,7 +317,7 @@ FinProcedure:
                 If chLigneDeFichier.ToLower.Contains(";" & chMot_Bailly & ";") Or chLigneDeFichier.ToLower.Contains(";" & chMot_Bailly & " ;") Then
                     booTrouve = True
                     chMotAbouti = Mid(chLigneDeFichier, 2, chLigneDeFichier.Length)
-                    chMotAbouti = Mid(chMotAbouti, 1, InStr(chMotAbouti, ";", 1) - 1)
+                    chMotAbouti = Mid(chMotAbouti, 1, InStr(chMotAbouti, ";", CompareMethod.Text) - 1)
                     Exit While
                 End If
             End While
@@ -343,14 +343,14 @@ FinProcedure:
             While (sr.Peek <> -1)
                 chLigneDeFichier = sr.ReadLine()
                 chLigneLue = Mid(chLigneDeFichier, 1, chMotAbouti.Length + 2)
-                If InStr(chLigneLue, chMotAbouti & " ", 1) <> 0 Or InStr(chLigneLue, chMotAbouti & ",", 1) <> 0 Then
+                If InStr(chLigneLue, chMotAbouti & " ", CompareMethod.Text) <> 0 Or InStr(chLigneLue, chMotAbouti & ",", CompareMethod.Text) <> 0 Then
                     chDefinition = "<b>" & chLigneDeFichier
                     'Je cherche les lignes suivantes en vérifiant que ce sont de nouveaux paragraphes
                     Dim chDebutDeLigne As String
                     While True
                         chLigneDeFichier = sr.ReadLine()
                         chDebutDeLigne = Mid(chLigneDeFichier, 1, 1)
-                        If chLigneDeFichier Is Nothing OrElse InStr(chTousLesCarMinuscules, chDebutDeLigne, 1) = 0 Then Exit While
+                        If chLigneDeFichier Is Nothing OrElse InStr(chTousLesCarMinuscules, chDebutDeLigne, CompareMethod.Text) = 0 Then Exit While
                         chDefinition = chDefinition & vbCrLf & chLigneDeFichier
                     End While
                     Exit While
@@ -396,7 +396,7 @@ FinProcedure:
                 If chLigneDeFichier.ToLower.Contains(";" & mot & ";") Or chLigneDeFichier.ToLower.Contains(";" & mot & " ;") Then
                     booTrouve = True
                     chMotAbouti = Mid(chLigneDeFichier, 2, chLigneDeFichier.Length)
-                    chMotAbouti = Mid(chMotAbouti, 1, InStr(chMotAbouti, ";", 1) - 1)
+                    chMotAbouti = Mid(chMotAbouti, 1, InStr(chMotAbouti, ";", CompareMethod.Text) - 1)
                     Exit While
                 End If
             End While
@@ -420,8 +420,8 @@ FinProcedure:
             While (sr.Peek <> -1)
                 chLigneDeFichier = sr.ReadLine()
                 If chLigneDeFichier <> "" Then chLigneLue = Mid(chLigneDeFichier, 1, chMotAbouti.Length + 1)
-                If InStr(chLigneLue.ToLower, chMotAbouti.ToLower & ";", 1) <> 0 Or
-                    InStr(chLigneLue.ToLower, chMotAbouti.ToLower & ",", 1) <> 0 Then
+                If InStr(chLigneLue.ToLower, chMotAbouti.ToLower & ";", CompareMethod.Text) <> 0 Or
+                    InStr(chLigneLue.ToLower, chMotAbouti.ToLower & ",", CompareMethod.Text) <> 0 Then
                     ' LSJ entries get no "<b>" and no "||" or "<br>" handling, unlike the Bailly
                     ' entries.
                     chDefinition = chLigneDeFichier
@@ -475,7 +475,7 @@ FinProcedure:
                 If chLigneDeFichier.ToLower.Contains(";" & mot & ";") Or chLigneDeFichier.ToLower.Contains(";" & mot & " ;") Then
                     booTrouve = True
                     chMotAbouti = Mid(chLigneDeFichier, 2, chLigneDeFichier.Length)
-                    chMotAbouti = Mid(chMotAbouti, 1, InStr(chMotAbouti, ";", 1) - 1)
+                    chMotAbouti = Mid(chMotAbouti, 1, InStr(chMotAbouti, ";", CompareMethod.Text) - 1)
                     Exit While
                 End If
             End While
@@ -493,8 +493,8 @@ FinProcedure:
             While (sr.Peek <> -1)
                 chLigneDeFichier = sr.ReadLine()
                 If chLigneDeFichier <> "" Then chLigneLue = Mid(chLigneDeFichier, 1, chMotAbouti.Length + 1)
-                If InStr(chLigneLue.ToLower, chMotAbouti.ToLower & ";", 1) <> 0 Or
-                    InStr(chLigneLue.ToLower, chMotAbouti.ToLower & ",", 1) <> 0 Then
+                If InStr(chLigneLue.ToLower, chMotAbouti.ToLower & ";", CompareMethod.Text) <> 0 Or
+                    InStr(chLigneLue.ToLower, chMotAbouti.ToLower & ",", CompareMethod.Text) <> 0 Then
                     booTrouve = True
                     chDefinition = chLigneDeFichier
                     chDefinition = Replace(chDefinition, ";", " ", 1, , 1)
@@ -544,7 +544,7 @@ FinProcedure:
                 If chLigneDeFichier.ToLower.Contains(";" & mot & ";") Or chLigneDeFichier.ToLower.Contains(";" & mot & " ;") Then
                     booTrouve = True
                     chMotAbouti = Mid(chLigneDeFichier, 2, chLigneDeFichier.Length)
-                    chMotAbouti = Mid(chMotAbouti, 1, InStr(chMotAbouti, ";", 1) - 1)
+                    chMotAbouti = Mid(chMotAbouti, 1, InStr(chMotAbouti, ";", CompareMethod.Text) - 1)
                     Exit While
                 End If
             End While
@@ -568,8 +568,8 @@ FinProcedure:
             While (sr.Peek <> -1)
                 chLigneDeFichier = sr.ReadLine()
                 If chLigneDeFichier <> "" Then chLigneLue = Mid(chLigneDeFichier, 1, chMotAbouti.Length + 1)
-                If InStr(chLigneLue.ToLower, chMotAbouti.ToLower & ";", 1) <> 0 Or
-                    InStr(chLigneLue.ToLower, chMotAbouti.ToLower & ",", 1) <> 0 Then
+                If InStr(chLigneLue.ToLower, chMotAbouti.ToLower & ";", CompareMethod.Text) <> 0 Or
+                    InStr(chLigneLue.ToLower, chMotAbouti.ToLower & ",", CompareMethod.Text) <> 0 Then
                     chDefinition = chLigneDeFichier
                     chDefinition = Replace(chDefinition, ";", " ", 1, , 1)
                     Exit While

@@ -19,7 +19,7 @@ Partial Public Class frmDonnees
 
         Dim Conn = New OleDb.OleDbConnection
 
-        If InStr(lblInfo.Text, "résultats", 1) <> 0 Then
+        If InStr(lblInfo.Text, "résultats", CompareMethod.Text) <> 0 Then
             lblInfo.Text = "Opérateur : ET"
         Else
         End If
@@ -29,7 +29,7 @@ Partial Public Class frmDonnees
         Dim tip = New ToolTip
         tip.SetToolTip(Me.rtfRequete, "Double-cliquer pour effacer.")
 
-        If InStr(cboVersions.Text, "non voc", 1) <> 0 Or InStr(cboVersions.Text, "BHS", 1) <> 0 Then
+        If InStr(cboVersions.Text, "non voc", CompareMethod.Text) <> 0 Or InStr(cboVersions.Text, "BHS", CompareMethod.Text) <> 0 Then
             rtfDonnees.RightToLeft = RightToLeft.Yes
         Else
             rtfDonnees.RightToLeft = RightToLeft.No
@@ -44,8 +44,8 @@ Partial Public Class frmDonnees
         Try
             ' Keeps only the text inside the brackets. For example, "Nouveau Testament (NA27)"
             ' gives "NA27". Labels without "(" are used whole.
-            If InStr(Version, "(", 1) <> 0 Then
-                Version = Mid(Version, InStr(Version, "(", 1) + 1, Version.Length)
+            If InStr(Version, "(", CompareMethod.Text) <> 0 Then
+                Version = Mid(Version, InStr(Version, "(", CompareMethod.Text) + 1, Version.Length)
                 Version = Trim(Replace(Version, ")", "", 1, -1, 1))
             Else
             End If
@@ -77,7 +77,7 @@ Partial Public Class frmDonnees
                 ' The "#RBO#" font preference forces left-to-right even for the Hebrew bases.
                 If myFontAppliquee = "#RBO#" Then
                     rtfDonnees.RightToLeft = RightToLeft.No
-                ElseIf InStr(cboVersions.Text, "non voc", 1) = 0 Then
+                ElseIf InStr(cboVersions.Text, "non voc", CompareMethod.Text) = 0 Then
                     rtfDonnees.RightToLeft = RightToLeft.Yes
 
                 End If
@@ -88,19 +88,19 @@ Partial Public Class frmDonnees
         End Select
 
         ' Every lexical label maps to the same LGS table.
-        If InStr(rtfRequete.Text, "Dérivés grecs", 1) <> 0 Then
+        If InStr(rtfRequete.Text, "Dérivés grecs", CompareMethod.Text) <> 0 Then
             rtfRequete.Text = Replace(rtfRequete.Text, "Dérivés grecs", "LGS")
         End If
-        If InStr(rtfRequete.Text, "Dérivés hébreux", 1) <> 0 Then
+        If InStr(rtfRequete.Text, "Dérivés hébreux", CompareMethod.Text) <> 0 Then
             rtfRequete.Text = Replace(rtfRequete.Text, "Dérivés hébreux", "LGS")
         End If
-        If InStr(rtfRequete.Text, "Synonymes grecs", 1) <> 0 Then
+        If InStr(rtfRequete.Text, "Synonymes grecs", CompareMethod.Text) <> 0 Then
             rtfRequete.Text = Replace(rtfRequete.Text, "Synonymes grecs", "LGS")
         End If
-        If InStr(rtfRequete.Text, "Champs sémantiques grecs", 1) <> 0 Then
+        If InStr(rtfRequete.Text, "Champs sémantiques grecs", CompareMethod.Text) <> 0 Then
             rtfRequete.Text = Replace(rtfRequete.Text, "Champs sémantiques grecs", "LGS")
         End If
-        If InStr(rtfRequete.Text, "Champs sémantiques hébreux", 1) <> 0 Then
+        If InStr(rtfRequete.Text, "Champs sémantiques hébreux", CompareMethod.Text) <> 0 Then
             rtfRequete.Text = Replace(rtfRequete.Text, "Champs sémantiques hébreux", "LGS")
         End If
 
@@ -226,10 +226,10 @@ Partial Public Class frmDonnees
         ' last character of the query is assumed to be the closing quote. For example, "... AND
         ' REGEXP 'λογ.*'" gives "λογ.*". The clause is then cut from the SQL and applied in code,
         ' row by row.
-        If InStr(myFichierPourFiltre, "AND REGEXP '", 1) <> 0 Then
+        If InStr(myFichierPourFiltre, "AND REGEXP '", CompareMethod.Text) <> 0 Then
 
-            myFichierPourFiltre = Mid(myFichierPourFiltre, InStr(myFichierPourFiltre, "AND REGEXP '", 1))
-            myFichierPourFiltre = Mid(myFichierPourFiltre, InStr(myFichierPourFiltre, "'", 1) + 1)
+            myFichierPourFiltre = Mid(myFichierPourFiltre, InStr(myFichierPourFiltre, "AND REGEXP '", CompareMethod.Text))
+            myFichierPourFiltre = Mid(myFichierPourFiltre, InStr(myFichierPourFiltre, "'", CompareMethod.Text) + 1)
             myFichierPourFiltre = Mid(myFichierPourFiltre, 1, myFichierPourFiltre.Length - 1)
 
             my_request_txt_tmp = Replace(my_request_txt_tmp, "AND REGEXP '" & myFichierPourFiltre & "'", "")
@@ -268,48 +268,48 @@ Partial Public Class frmDonnees
 
             ' A table is detected only when its name is followed by a space. Several flags can be
             ' set at once, and each matching routine then runs on the same line in turn.
-            If InStr(rtfRequete.Text, "NTM ", 1) <> 0 Then
+            If InStr(rtfRequete.Text, "NTM ", CompareMethod.Text) <> 0 Then
                 BaseDeDonneesNTM = True
             End If
 
-            If InStr(rtfRequete.Text, "LXM ", 1) <> 0 Then
+            If InStr(rtfRequete.Text, "LXM ", CompareMethod.Text) <> 0 Then
                 BaseDeDonneesWLC = True
             End If
 
-            If InStr(rtfRequete.Text, "APM ", 1) <> 0 Then
+            If InStr(rtfRequete.Text, "APM ", CompareMethod.Text) <> 0 Then
                 BaseDeDonneesAPM = True
             End If
 
-            If InStr(rtfRequete.Text, "JOM ", 1) <> 0 Then
+            If InStr(rtfRequete.Text, "JOM ", CompareMethod.Text) <> 0 Then
                 BaseDeDonneesJOM = True
             End If
 
-            If InStr(rtfRequete.Text, "PHM ", 1) <> 0 Then
+            If InStr(rtfRequete.Text, "PHM ", CompareMethod.Text) <> 0 Then
                 BaseDeDonneesPHM = True
             End If
 
-            If InStr(rtfRequete.Text, "OTM ", 1) <> 0 Then
+            If InStr(rtfRequete.Text, "OTM ", CompareMethod.Text) <> 0 Then
                 BaseDeDonneesOTM = True
             End If
 
-            If InStr(rtfRequete.Text, "BHS ", 1) <> 0 Then
+            If InStr(rtfRequete.Text, "BHS ", CompareMethod.Text) <> 0 Then
                 BaseDeDonneesBHS = True
             End If
 
             ' LGS processing applies only to the lexical labels, not to a plain LGS query.
-            If InStr(rtfRequete.Text, "LGS ", 1) <> 0 And cboVersions.Text = "Dérivés grecs" Then
+            If InStr(rtfRequete.Text, "LGS ", CompareMethod.Text) <> 0 And cboVersions.Text = "Dérivés grecs" Then
                 BaseDeDonneesLGS = True
             End If
-            If InStr(rtfRequete.Text, "LGS ", 1) <> 0 And cboVersions.Text = "Synonymes grecs" Then
+            If InStr(rtfRequete.Text, "LGS ", CompareMethod.Text) <> 0 And cboVersions.Text = "Synonymes grecs" Then
                 BaseDeDonneesLGS = True
             End If
-            If InStr(rtfRequete.Text, "LGS ", 1) <> 0 And cboVersions.Text = "Champs sémantiques grecs" Then
+            If InStr(rtfRequete.Text, "LGS ", CompareMethod.Text) <> 0 And cboVersions.Text = "Champs sémantiques grecs" Then
                 BaseDeDonneesLGS = True
             End If
-            If InStr(rtfRequete.Text, "LGS ", 1) <> 0 And cboVersions.Text = "Champs sémantiques hébreux" Then
+            If InStr(rtfRequete.Text, "LGS ", CompareMethod.Text) <> 0 And cboVersions.Text = "Champs sémantiques hébreux" Then
                 BaseDeDonneesLGS = True
             End If
-            If InStr(rtfRequete.Text, "LGS ", 1) <> 0 And cboVersions.Text = "Dérivés hébreux" Then
+            If InStr(rtfRequete.Text, "LGS ", CompareMethod.Text) <> 0 And cboVersions.Text = "Dérivés hébreux" Then
                 BaseDeDonneesLGS = True
             End If
 
@@ -558,7 +558,7 @@ Partial Public Class frmDonnees
 
                 ' The check is text-compare, so matches that differ only in case are kept once.
                 ' For example, "|Logos|" blocks a later "logos".
-                If InStr(lst_matches, "|" & match.ToString & "|", 1) = 0 Then
+                If InStr(lst_matches, "|" & match.ToString & "|", CompareMethod.Text) = 0 Then
 
                     lst_matches = lst_matches & "|" & match.ToString & "|"
                 End If
@@ -576,7 +576,7 @@ Partial Public Class frmDonnees
     ''' again.
     ''' </summary>
     Private Sub rtfRequete_TextChanged(sender As Object, e As EventArgs) Handles rtfRequete.TextChanged
-        If InStr(rtfRequete.Text, "SELECT * FROM ", 1) <> 0 Then
+        If InStr(rtfRequete.Text, "SELECT * FROM ", CompareMethod.Text) <> 0 Then
             btnRechercher.Enabled = True
         End If
     End Sub

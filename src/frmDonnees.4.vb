@@ -1,7 +1,6 @@
 Option Compare Text
 
 Imports System.Data.SqlClient
-Imports System.Windows.Forms.DataVisualization.Charting
 Imports System.Threading
 Imports System.Math
 
