@@ -88,7 +88,7 @@ Partial Public Class frmChoixCorpus
     Private Sub Label6_Click(sender As Object, e As System.EventArgs) Handles Label6.Click
         Me.Hide()
     End Sub
-    Private Sub frmChoixCorpus_KeyUp(sender As Object, e As System.Windows.Forms.KeyEventArgs)
+    Private Sub frmChoixCorpus_KeyUp(sender As Object, e As System.Windows.Forms.KeyEventArgs) Handles Me.KeyUp
         If e.KeyCode = Keys.Escape Then
             Me.Dispose()
             frmMain.Visible = True

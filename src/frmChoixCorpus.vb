@@ -7,7 +7,7 @@ Partial Public Class frmChoixCorpus
     ''' Hides the button of every version whose module folder is missing, then shows the module
     ''' count on the main window.
     ''' </summary>
-    Private Sub frmChoixCorpus_Load(sender As Object, e As EventArgs)
+    Private Sub frmChoixCorpus_Load(sender As Object, e As EventArgs) Handles Me.Load
         Top = 86
         Left = 79
         ' These labels are cleared again whenever a tab is hovered.

@@ -17,7 +17,7 @@ Public Class frmMsg
             frmMain.Info.Text = "Non"
         End If
     End Sub
-    Private Sub txtMsg_TextChanged(sender As Object, e As EventArgs)
+    Private Sub txtMsg_TextChanged(sender As Object, e As EventArgs) Handles txtMsg.TextChanged
         If Me.txtMsg.Text.Length > 125 Then
             Me.txtMsg.ScrollBars = RichTextBoxScrollBars.Vertical
         End If

@@ -367,7 +367,7 @@ Public Class frmOptions
         EnregistreLesPreferences_Options(prefs, pasok)
     End Sub
 
-    Private Sub chkAtlas_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub chkAtlas_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles chkAtlas.Click
         Dim prefs As String = ""
         Dim pasok As String = ""
         If chkAtlas.Checked = True Then
@@ -380,7 +380,7 @@ Public Class frmOptions
         EnregistreLesPreferences_Options(prefs, pasok)
     End Sub
 
-    Private Sub chkPersonnages_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub chkPersonnages_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles chkPersonnages.Click
         Dim prefs As String = ""
         Dim pasok As String = ""
         If chkPersonnages.Checked = True Then
@@ -441,10 +441,10 @@ Public Class frmOptions
         EnregistreLesPreferences_Options(prefs, pasok)
     End Sub
 
-    Private Sub chkTSKEe_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub chkTSKEe_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles chkTSKe.Click
         Dim prefs As String = ""
         Dim pasok As String = ""
-        If chkSplash.Checked = True Then
+        If chkTSKe.Checked = True Then
             prefs = "Ne pas afficher TSKe"
             pasok = "Afficher TSKe"
         Else
