@@ -19,6 +19,13 @@ Public Class RequeteTests
         End Try
     End Sub
 
+    ' The program's default form instances, as its own code reaches them.
+    Private Shared ReadOnly Property Formes As Bible_Parser.My.MyProject.MyForms
+        Get
+            Return Bible_Parser.My.MyProject.Forms
+        End Get
+    End Property
+
     Private Shared Sub Ajouter(d As frmDonnees, version As String, mot As String)
         d.cboVersions.Text = version
         d.txtMot.Text = mot
@@ -37,7 +44,7 @@ Public Class RequeteTests
                                        "Jn 1:5- La lumière luit dans les ténèbres, et les ténèbres ne l'ont point reçue.", d.rtfDonnees.Text)
                           Assert.StartsWith("2 résultats", d.lblInfo.Text)
                           d.rtfDonnees.Select(d.rtfDonnees.Text.IndexOf("lumière"), 1)
-                          Assert.Equal(Color.Red.ToArgb, d.rtfDonnees.SelectionColor.ToArgb)
+                          Assert.Equal(Drawing.Color.Red.ToArgb, d.rtfDonnees.SelectionColor.ToArgb)
                           Assert.Contains("Jean,2", File.ReadAllText(Path.Combine(Dossier, "tools/tmp/stats_recherche.txt")))
                           d.btnClipboard.PerformClick()
                           Assert.Contains("Jn 1:5", d.rtfDonnees.Text)
@@ -66,8 +73,8 @@ Public Class RequeteTests
     Public Sub F3_ExpressionReguliere_FiltreLesLignes()
         AvecRequeteur(Sub(d)
                           Ajouter(d, "Louis Segond (LSG)", "lumière")
-                          frmRegEx.txtExpression.Text = "lumière (fut|luit)"
-                          frmRegEx.btnValidationExpression_Click(Nothing, Nothing)
+                          Formes.frmRegEx.txtExpression.Text = "lumière (fut|luit)"
+                          Formes.frmRegEx.btnValidationExpression_Click(Nothing, Nothing)
                           Assert.EndsWith(" AND REGEXP 'lumière (fut|luit)'", d.rtfRequete.Text)
                           d.btnRechercher.PerformClick()
                           Assert.Equal("Gen 1:3- Dieu dit: Que la lumière soit! Et la lumière fut." & vbLf &
@@ -79,9 +86,9 @@ Public Class RequeteTests
     Public Sub F2_ChoisirMG_AjouteMotEtCode()
         AvecRequeteur(Sub(d)
                           d.cboVersions.Text = "Nestle-Aland, 27e ed. (NA27)"
-                          frmChoisirMG.lblMot.Text = "lo/goj"
-                          frmChoisirMG.lblTypeDeMot.Text = "n"
-                          AvecDialogue(Sub() frmChoisirMG.ShowDialog(), Sub(m)
+                          Formes.frmChoisirMG.lblMot.Text = "lo/goj"
+                          Formes.frmChoisirMG.lblTypeDeMot.Text = "n"
+                          AvecDialogue(Sub() Formes.frmChoisirMG.ShowDialog(), Sub(m)
                                                                           Dim c = CType(m, frmChoisirMG)
                                                                           c.cbo1.SelectedItem = "Nominatif (N)"
                                                                           c.cbo2.SelectedItem = "Singulier (S)"
