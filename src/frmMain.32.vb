@@ -50,7 +50,7 @@ Partial Public Class frmMain
             ' Each source has its own Try, so one failing source is logged and the remaining
             ' sources still run. The page is still built from whatever files exist.
             Try
-                Exegese_Morphologie(TitreExegese)
+                Exegese_Morphologie_Threading(TitreExegese)
             Catch ex As Exception
                 BP_Log("frmMain.Afficher_Exegese / Analyse morphologique : " & ex.Message & vbCrLf & ex.StackTrace)
             End Try
