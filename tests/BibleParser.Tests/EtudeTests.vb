@@ -7,6 +7,7 @@ Public Class EtudeTests
         f.txtChapitre.Text = chapitre
         f.txtVerset.Text = verset
         f.Info.Text = ""
+        f.leversetencours = ""
         Return f
     End Function
 
