@@ -140,7 +140,7 @@ Partial Public Class frmMain
         ' backslash, drop up to the first dot, reverse back. Example: "C:\modules\LSG.bpf" gives
         ' "LSG", and "a.b.bpf" gives "a.b". A name with no dot is kept whole.
         DeuxiemeEmplacement = StrReverse(ofd.FileName)
-        DeuxiemeEmplacement = Mid(DeuxiemeEmplacement, 1, InStr(DeuxiemeEmplacement, "\") - 1)
+        DeuxiemeEmplacement = Mid(DeuxiemeEmplacement, 1, InStr(DeuxiemeEmplacement, IO.Path.DirectorySeparatorChar) - 1)
         DeuxiemeEmplacement = DeuxiemeEmplacement
         DeuxiemeEmplacement = Mid(DeuxiemeEmplacement, InStr(DeuxiemeEmplacement, ".") + 1, DeuxiemeEmplacement.Length)
         DeuxiemeEmplacement = StrReverse(DeuxiemeEmplacement)

@@ -349,7 +349,7 @@ Partial Public Class frmMain
         ' "fpb.GSL\m\:C", is cut at "\" to "fpb.GSL", drops the part up to the first dot to give
         ' "GSL", and reverses back to "LSG". "a.b.txt" gives "a.b".
         Titre = StrReverse(fichierOuvert.FileName)
-        Titre = Mid(Titre, 1, InStr(Titre, "\") - 1)
+        Titre = Mid(Titre, 1, InStr(Titre, IO.Path.DirectorySeparatorChar) - 1)
         Dim Texte As String = Titre
         Texte = Mid(Texte, InStr(Texte, ".") + 1, Texte.Length)
         Titre = StrReverse(Texte)
@@ -460,7 +460,7 @@ L1:
 
         Dim Titre As String = ""
         Titre = StrReverse(fichierOuvert.FileName)
-        Titre = Mid(Titre, 1, InStr(Titre, "\") - 1)
+        Titre = Mid(Titre, 1, InStr(Titre, IO.Path.DirectorySeparatorChar) - 1)
         Dim Texte As String = Titre
         Texte = Mid(Texte, InStr(Texte, ".") + 1, Texte.Length)
         Titre = StrReverse(Texte)

@@ -1,0 +1,252 @@
+Imports System.Reflection
+
+' Tests of the programming tools (jobs H1-H3): the hidden menu Outils > Modules Programmation,
+' shown by typing "mnuProg" in the concordance box, and the converters and tools it holds. Each
+' converter is run from its menu item; its file dialog is filled as a user fills it.
+Public Class ProgrammationTests
+
+    ''' <summary>A copy, in the temp folder, of the test input 'nom' (tests/BibleParser.Tests/data).</summary>
+    Private Shared Function Entree(nom As String) As String
+        Dim copie = Path.Combine(Path.GetTempPath(), "bp_prog_" & nom)
+        File.Copy(Path.Combine(Dossier, "..", "..", "..", "data", nom), copie, True)
+        Return copie
+    End Function
+
+    ''' <summary>The path of the data file for key 'cle'.</summary>
+    Private Shared Function Cle(numero As String) As String
+        Dim chemin As String = ""
+        Bible_Parser.fctNavigationGenerale.EmplacementDuFichier(numero, chemin)
+        Return chemin
+    End Function
+
+    Private Shared Iterator Function Tous(c As Control) As IEnumerable(Of Control)
+        For Each k As Control In c.Controls
+            Yield k
+            For Each x In Tous(k)
+                Yield x
+            Next
+        Next
+    End Function
+
+    ''' <summary>Runs 'ouvrir' and answers each modal window it opens, in turn: a path fills the
+    ''' file dialog and presses Open; "Yes", "No", "OK" or "Cancel" presses that button. Returns
+    ''' the title|message of each window answered.</summary>
+    Private Shared Function Repondre(ouvrir As Action, ParamArray reponses() As String) As List(Of String)
+        Dim vus As New List(Of String)
+        Dim traitees As New List(Of Form)
+        Dim t As New Timer With {.Interval = 100}
+        AddHandler t.Tick,
+            Sub()
+                Dim d = Application.OpenForms.Cast(Of Form)().LastOrDefault(Function(x) x.Modal AndAlso x.Visible AndAlso Not traitees.Contains(x))
+                If d Is Nothing Then Exit Sub
+                traitees.Add(d)
+                Dim reponse = If(vus.Count < reponses.Length, reponses(vus.Count), "")
+                Dim message = d.GetType().GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance)
+                vus.Add(d.Text & "|" & If(message Is Nothing, "", CStr(message.GetValue(d))))
+                If reponse.StartsWith("/") Then
+                    Tous(d).OfType(Of ComboBox)().First(Function(c) c.GetType() Is GetType(ComboBox) AndAlso c.DropDownStyle = ComboBoxStyle.DropDown).Text = reponse
+                    reponse = "Open"
+                End If
+                Dim b = Tous(d).OfType(Of Button)().FirstOrDefault(Function(x) x.Text.Replace("&", "") = reponse)
+                If b IsNot Nothing Then b.PerformClick() Else d.Close()
+            End Sub
+        t.Start()
+        Try
+            ouvrir()
+        Finally
+            t.Stop()
+        End Try
+        Return vus
+    End Function
+
+    ''' <summary>Process.Start of a file needs a program that opens it, which this machine lacks:
+    ''' the job has written its file when that call fails.</summary>
+    Private Shared Sub SansVisionneuse(action As Action)
+        Try
+            action()
+        Catch ex As ComponentModel.Win32Exception
+        End Try
+    End Sub
+
+    Private Shared Function OutilsProg() As frmMain
+        Dim f = Principal()
+        If Not f.mnuProgTools.Available Then
+            f.txtConcordance.Text = "mnuProg"
+            f.btnConcordance.PerformClick()
+        End If
+        Return f
+    End Function
+
+    <Fact>
+    Public Sub H0_mnuProg_AfficheEtMasqueLeMenu()
+        Dim f = OutilsProg()
+        Assert.True(f.mnuProgTools.Available)
+        f.txtConcordance.Text = "mnuProg"
+        f.btnConcordance.PerformClick()
+        Assert.False(f.mnuProgTools.Available)
+        f.txtConcordance.Text = ""
+    End Sub
+
+    <Fact>
+    Public Sub H1_VersionEnCSV_TXT_SQL()
+        Dim f = OutilsProg()
+        Dim entree = Entree("version.bpf")
+        Dim sortie = Path.Combine(Dossier, "tools", "sql", "bp_prog_version")
+        Try
+            Repondre(Sub() f.ConvertirUneVersionEnCSVToolStripMenuItem1.PerformClick(), entree, "OK")
+            Assert.Equal("Gen 1:1;Gen;1;1;""Au commencement, Dieu créa les cieux et la terre."";1" & vbCr &
+                         "Gen 1:2;Gen;1;2;""La terre était informe et vide% l`Esprit de Dieu se mouvait."";2" & vbCr &
+                         "Exo 1:1;Exo;1;1;""Voici les noms des fils d'Israël."";3" & vbCr, File.ReadAllText(sortie & ".csv"))
+
+            Repondre(Sub() f.ConvertirUneVersionEnTXTTabuléToolStripMenuItem1.PerformClick(), entree, "OK")
+            Dim txt = File.ReadAllText(sortie & ".txt").Split(vbCr)
+            Assert.Equal("VerseID" & vbTab & "Reference" & vbTab & "Livre" & vbTab & "Chapitre" & vbTab & "Verset" & vbTab & "Corpus" & vbTab & "Passage", txt(0))
+            Assert.Equal("1" & vbTab & "Gen 1:1" & vbTab & "Genèse" & vbTab & "1" & vbTab & "1" & vbTab & "Pentateuque" & vbTab & "Au commencement, Dieu créa les cieux et la terre.", txt(1))
+            Assert.Equal(5, txt.Length)
+
+            Repondre(Sub() f.ConvertirUneVersionEnSQLToolStripMenuItem1.PerformClick(), entree, "OK")
+            Dim sql = File.ReadAllText(sortie & ".sql")
+            Assert.Contains("CREATE TABLE IF NOT EXISTS `bp_prog_version`", sql)
+            Assert.Contains(" ('1','Gen 1:1','Gen',1,1,'Au commencement, Dieu créa les cieux et la terre.')," & vbCr, sql)
+            Assert.Contains(" ('3','Exo 1:1','Exo',1,1,'Voici les noms des fils d""Israël.');", sql)
+        Finally
+            For Each ext In {".csv", ".txt", ".sql"}
+                File.Delete(sortie & ext)
+            Next
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub H1_ZefaniaMorphologie_MotsEtStrongParVerset()
+        Dim f = OutilsProg()
+        Repondre(Sub() f.ConvertirMorphologieZefaniaToolStripMenuItem1.PerformClick(), Entree("zefania_morph.xml"), "OK")
+        Assert.Equal(vbCrLf & "Joh 1:1 = Ἐν_G1722 | ἀρχῇ_G746" & vbCrLf & "Joh 1:2 = οὗτος_G3778", File.ReadAllText(Cle("23")))
+    End Sub
+
+    <Fact>
+    Public Sub H1_UnboundEtZefaniaXML_ConvertisSurPlace()
+        Dim f = OutilsProg()
+        Dim unbound = Entree("unbound.txt")
+        Repondre(Sub() f.ConvertirUnModuleUnboundToolStripMenuItem1.PerformClick(), "OK", unbound, "OK")
+        Dim lignes = File.ReadAllLines(unbound)
+        Assert.Equal("#name" & vbTab & "Test Unbound", lignes(1))
+        Assert.Equal("Gen 1:1 In the beginning God created the heaven and the earth.", lignes(3))
+        Assert.Equal("Gen 1:2 And the earth was without form, and void.", lignes(4))
+
+        Dim zefania = Entree("zefania.xml")
+        Repondre(Sub() f.ConvertirUnModuleZefaniaXMLToolStripMenuItem.PerformClick(), "OK", zefania, "OK")
+        Assert.Equal(vbCrLf & "Gen 1:1 Au commencement, Dieu créa les cieux et la terre." & vbCrLf & "Gen 1:2 La terre était informe et vide.", File.ReadAllText(zefania))
+    End Sub
+
+    <Fact>
+    Public Sub H1_TheWord_LivresRenommesDansLePressePapier()
+        Dim f = OutilsProg()
+        Dim vus = Repondre(Sub() f.ConvertirUnModuleTheWordToolStripMenuItem1.PerformClick(), Entree("theword.bpf"), "OK")
+        Assert.Equal(vbCrLf & "Gen 1:1 Au commencement Dieu créa les cieux et la terre." & vbCrLf & "Act 2:4 Ils furent tous remplis du Saint-Esprit.", Clipboard.GetText())
+        Assert.Equal(2, vus.Count)
+    End Sub
+
+    <Fact>
+    Public Sub H1_BetaCodeVersUnicodeEtRetour()
+        Dim f = OutilsProg()
+        SansVisionneuse(Sub() Repondre(Sub() f.ConvertirUnModuleBetaCodeEnUnicodeToolStripMenuItem1.PerformClick(), Entree("grec_beta.bpf"), "OK"))
+        Dim uni = File.ReadAllText(Cle("23"))
+        Assert.StartsWith(vbCrLf & "Joh 1:1 ", uni)
+        Assert.Contains("λογος", uni)
+
+        Repondre(Sub() f.ConvertirUnModuleUnicodeEnBetaCodeToolStripMenuItem1.PerformClick(), Entree("grec_uni.bpf"), "Yes", "No", "OK")
+        Dim beta = File.ReadAllText(Cle("23"))
+        Assert.StartsWith(vbCrLf & "Joh 1:1 ", beta)
+        Assert.Contains("logos", beta)
+    End Sub
+
+    <Fact>
+    Public Sub H1_TamponsDeReferences_TitresEtRefs()
+        Dim f = OutilsProg()
+        Dim entree = Entree("version.bpf")
+        Repondre(Sub() f.CréerUnTamponDeRéférencestitresToolStripMenuItem1.PerformClick(), entree, "OK")
+        Assert.Equal(vbCrLf & "Genèse" & vbCrLf & "Exode", Clipboard.GetText())
+        Repondre(Sub() f.CréerUnFichierTamponDeRéférencesrefsToolStripMenuItem.PerformClick(), entree, "OK")
+        Assert.Equal(vbCrLf & "Gen 1:1" & vbCrLf & "Gen 1:2" & vbCrLf & "Exo 1:1", Clipboard.GetText())
+    End Sub
+
+    <Fact>
+    Public Sub H1_ReferencesRegExThemes_SectionEtReference()
+        Dim f = OutilsProg()
+        Repondre(Sub() f.CréerFichierRéférencesRegExThèmesBibliquesToolStripMenuItem.PerformClick(), "OK")
+        Assert.Equal(vbCrLf & "<br />La création|Gen1:1" & vbCrLf & "<br />La création|Jn1:3" & vbCrLf & "<br />L'amour de Dieu|Jn3:16", Clipboard.GetText())
+    End Sub
+
+    <Fact>
+    Public Sub H1_DialogueAnnule_RienNEstEcrit()
+        Dim f = OutilsProg()
+        Dim sortie = Cle("23")
+        File.WriteAllText(sortie, "avant")
+        Dim vus = Repondre(Sub() f.ConvertirMorphologieZefaniaToolStripMenuItem1.PerformClick(), "Cancel")
+        Assert.Equal(1, vus.Count)
+        Assert.Equal("avant", File.ReadAllText(sortie))
+    End Sub
+
+    <Fact>
+    Public Sub H2_ConcepteurDB_FusionneSuggereAjouteEtEnregistre()
+        Dim f = OutilsProg()
+        Dim base = Cle("64")
+        Dim avant = File.ReadAllText(base)
+        f.txtConcordance.Text = "Mat"
+        Try
+            SansVisionneuse(Sub() AvecDialogue(Sub() f.ConcepteurDeBaseDeDonnéesToolStripMenuItem1.PerformClick(),
+                Sub(d)
+                    Dim c = CType(d, frmConcepteurDB)
+                    Dim fusion = File.ReadAllText(Cle("23"))
+                    Assert.Contains("Livre de la genèse de Jésus-Christ", fusion)
+                    Assert.Contains("Voici de quelle manière", fusion)
+                    Assert.DoesNotContain("Table des matières", fusion)
+                    c.txtMot.Text = "λό"
+                    Assert.Equal({"logos"}, c.lstSuggest.Items.Cast(Of String)().ToArray())
+                    c.lstSuggest.SelectedIndex = 0
+                    GetType(Control).GetMethod("OnClick", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(c.lstSuggest, {EventArgs.Empty})
+                    c.btnSave.PerformClick()
+                End Sub))
+            Assert.Contains(vbNewLine & "@logos,λόγος|", File.ReadAllText(base))
+        Finally
+            File.WriteAllText(base, avant)
+            f.txtConcordance.Text = ""
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub H3_ExpressionsIdiomatiques_VersetsDesStrong()
+        Dim f = Principal()
+        f.cboLivres.Text = "Genèse"
+        Repondre(Sub() f.GénérerLesExpressionsIdiomatiquesGrecquesOuHébraïquesToolStripMenuItem.PerformClick(), "OK")
+        Dim lignes = Clipboard.GetText().Split({vbCrLf}, StringSplitOptions.RemoveEmptyEntries)
+        Assert.Equal("1;אֱלֹהִים+ בָּרָא;Dieu créa|Gen 1:1|Gen 1:27|", lignes(0))
+        Assert.Equal(2, lignes.Length)
+    End Sub
+
+    <Fact>
+    Public Sub H3_ListerFichiers_FonctionPersonnalisee_VersetsSimilaires()
+        Dim f = OutilsProg()
+        Repondre(Sub() f.ListerLesFichiersDunRépertoireEtDeSesSousrépertoiresToolStripMenuItem.PerformClick(), "OK")
+        Dim fichiers = Clipboard.GetText()
+        Assert.Contains("abba.htm", fichiers)
+        Assert.Contains("agape.htm", fichiers)
+
+        f.FonctionPersonnaliséeToolStripMenuItem.PerformClick()
+        Assert.Equal(vbCrLf & "Genèse;" & vbCrLf & "Exode;", Clipboard.GetText())
+
+        f.VersetsSimilairesToolStripMenuItem.PerformClick()
+        Assert.Equal(vbCrLf & "Rom 5:8 But God commendeth his love", Clipboard.GetText())
+    End Sub
+
+    <Fact>
+    Public Sub H3_ExporterUnModule_PageHTML()
+        Dim f = Principal()
+        SansVisionneuse(Sub() Repondre(Sub() f.ExporterUnModuleVersLogosToolStripMenuItem.PerformClick(), Entree("version.bpf"), "No", "Yes", "OK"))
+        Dim page = File.ReadAllText(Cle("3"))
+        Assert.Contains("<h1>Gen&egrave;se</h1>", page)
+        Assert.Contains("<br>[[@Bible:Gen 1:2]]<b>2</b> La terre", page)
+        Assert.Contains("<h2>Chapitre 1</h2>", page)
+    End Sub
+
+End Class
