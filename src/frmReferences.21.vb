@@ -192,7 +192,7 @@ Partial Public Class frmReferences
                         ' The line must start with "N. " or "N.] ", where N is the verse. With
                         ' verset "1", "1. text" and "1.] text" pass but "11. text" does not. A
                         ' line that doesn't match moves on to the next line of the chapter.
-                        If Left(Ligne, verset.Length + 2) <> verset & ". " And Left(Ligne, verset.Length + 3) <> verset & ".] " Then GoTo suivant
+                        If Strings.Left(Ligne, verset.Length + 2) <> verset & ". " And Strings.Left(Ligne, verset.Length + 3) <> verset & ".] " Then GoTo suivant
                         If InStr(Ligne, "]") <> 0 Then Ligne = "<font color = 'green'><b>" & Ligne
                         Ligne = Replace(Ligne, "]", "]</b><font color = 'black'>")
                         ' Each match restarts ALF, so only the last matching note in the chapter
@@ -203,7 +203,7 @@ Partial Public Class frmReferences
                             ' A line starting with a digit is the next note. The body stops there
                             ' and scanning resumes with the line after it, so that digit line is
                             ' never tested itself.
-                            If IsNumeric(Left(Ligne, 1)) Then GoTo suivant
+                            If IsNumeric(Strings.Left(Ligne, 1)) Then GoTo suivant
                             If InStr(Ligne, "]") <> 0 Then Ligne = "<font color = 'green'><b>" & Ligne
                             Ligne = Replace(Ligne, "]", "]</b><font color = 'black'>")
                             ALF = ALF & vbNewLine & Ligne
@@ -372,14 +372,14 @@ suivant:
                     Do
                         Ligne = FReferences.ReadLine
                         If InStr(Ligne, "@") <> 0 Then Exit Do
-                        If Left(Ligne, verset.Length + 2) <> verset & ". " And Left(Ligne, verset.Length + 3) <> verset & ".] " Then GoTo suivant '1. is a reference to 11. A mettre avant "1.]"
+                        If Strings.Left(Ligne, verset.Length + 2) <> verset & ". " And Strings.Left(Ligne, verset.Length + 3) <> verset & ".] " Then GoTo suivant '1. is a reference to 11. A mettre avant "1.]"
 
                         If InStr(Ligne, "]") <> 0 Then Ligne = "<font color = 'green'><b>" & Ligne
                         Ligne = Replace(Ligne, "]", "]</b><font color = 'black'>")
                         ICCNT = Ligne
                         Do
                             Ligne = FReferences.ReadLine
-                            If IsNumeric(Left(Ligne, 1)) Then
+                            If IsNumeric(Strings.Left(Ligne, 1)) Then
                                 GoTo suivant
                             ElseIf Ligne = vbNullString Then
                                 ' This jump leaves every loop and the Try at once, so no note

@@ -31,7 +31,7 @@ Partial Public Class frmReferences
                 psLigneEnCours = Trim(psLigneEnCours) 'on chasse les blancs
                 ' Only the start of the trimmed line is compared, so anything after the key on the
                 ' heading line is ignored.
-                If Left(psLigneEnCours, psMotAChercher.Length) = psMotAChercher Then
+                If Strings.Left(psLigneEnCours, psMotAChercher.Length) = psMotAChercher Then
                     'mot trouvé , traitement
                     bInverseStyle = True
                     Do Until srLectureFichier.Peek = -1
@@ -130,7 +130,7 @@ Sortie2:
             Do Until srLectureFichier.Peek = -1
                 psLigneEnCours = srLectureFichier.ReadLine 'lecture ligne
                 psLigneEnCours = Trim(psLigneEnCours) 'on chasse les blancs
-                If Left(psLigneEnCours, psMotAChercher.Length) = psMotAChercher Then
+                If Strings.Left(psLigneEnCours, psMotAChercher.Length) = psMotAChercher Then
                     'mot trouvé , traitement
                     Do Until srLectureFichier.Peek = -1
                         psLigneEnCours = srLectureFichier.ReadLine 'lecture ligne
@@ -218,7 +218,7 @@ Sortie2:
         Try
             Do Until srLectureFichier.Peek = -1
                 psLigneEnCours = srLectureFichier.ReadLine 'lecture ligne
-                If Left(psLigneEnCours, psMotAChercher.Length) = psMotAChercher Then
+                If Strings.Left(psLigneEnCours, psMotAChercher.Length) = psMotAChercher Then
                     'mot trouvé , traitement
                     prResultatTraitementBDB = psLigneEnCours
                     GoTo Sortie2

@@ -134,13 +134,13 @@ Partial Public Class frmReferences
                 ' Keeps the last five characters of the line's first token and strips leading
                 ' zeros. Six checks cover all five characters, so "00042" becomes "42" and "00000"
                 ' becomes empty.
-                ligne_themesFR = Right(ligne_themesFR, 5)
-                If Left(ligne_themesFR, 1) = "0" Then ligne_themesFR = Mid(ligne_themesFR, 2, ligne_themesFR.Length)
-                If Left(ligne_themesFR, 1) = "0" Then ligne_themesFR = Mid(ligne_themesFR, 2, ligne_themesFR.Length)
-                If Left(ligne_themesFR, 1) = "0" Then ligne_themesFR = Mid(ligne_themesFR, 2, ligne_themesFR.Length)
-                If Left(ligne_themesFR, 1) = "0" Then ligne_themesFR = Mid(ligne_themesFR, 2, ligne_themesFR.Length)
-                If Left(ligne_themesFR, 1) = "0" Then ligne_themesFR = Mid(ligne_themesFR, 2, ligne_themesFR.Length)
-                If Left(ligne_themesFR, 1) = "0" Then ligne_themesFR = Mid(ligne_themesFR, 2, ligne_themesFR.Length)
+                ligne_themesFR = Strings.Right(ligne_themesFR, 5)
+                If Strings.Left(ligne_themesFR, 1) = "0" Then ligne_themesFR = Mid(ligne_themesFR, 2, ligne_themesFR.Length)
+                If Strings.Left(ligne_themesFR, 1) = "0" Then ligne_themesFR = Mid(ligne_themesFR, 2, ligne_themesFR.Length)
+                If Strings.Left(ligne_themesFR, 1) = "0" Then ligne_themesFR = Mid(ligne_themesFR, 2, ligne_themesFR.Length)
+                If Strings.Left(ligne_themesFR, 1) = "0" Then ligne_themesFR = Mid(ligne_themesFR, 2, ligne_themesFR.Length)
+                If Strings.Left(ligne_themesFR, 1) = "0" Then ligne_themesFR = Mid(ligne_themesFR, 2, ligne_themesFR.Length)
+                If Strings.Left(ligne_themesFR, 1) = "0" Then ligne_themesFR = Mid(ligne_themesFR, 2, ligne_themesFR.Length)
                 ' Cross-reference numbers are joined with "," and no space, while thesaurus
                 ' entries use ", ". The split below is on "," and each entry is trimmed.
                 nouveauxthemesFR = nouveauxthemesFR & "," & ligne_themesFR
@@ -176,13 +176,13 @@ Partial Public Class frmReferences
                     If InStr(ligne_themesFR.ToLower, ref.ToLower) <> 0 Then
                         ligne_themesFR = Mid(ligne_themesFR, 1, InStr(ligne_themesFR, " ") - 1)
 
-                        ligne_themesFR = Right(ligne_themesFR, 5)
-                        If Left(ligne_themesFR, 1) = "0" Then ligne_themesFR = Mid(ligne_themesFR, 2, ligne_themesFR.Length)
-                        If Left(ligne_themesFR, 1) = "0" Then ligne_themesFR = Mid(ligne_themesFR, 2, ligne_themesFR.Length)
-                        If Left(ligne_themesFR, 1) = "0" Then ligne_themesFR = Mid(ligne_themesFR, 2, ligne_themesFR.Length)
-                        If Left(ligne_themesFR, 1) = "0" Then ligne_themesFR = Mid(ligne_themesFR, 2, ligne_themesFR.Length)
-                        If Left(ligne_themesFR, 1) = "0" Then ligne_themesFR = Mid(ligne_themesFR, 2, ligne_themesFR.Length)
-                        If Left(ligne_themesFR, 1) = "0" Then ligne_themesFR = Mid(ligne_themesFR, 2, ligne_themesFR.Length)
+                        ligne_themesFR = Strings.Right(ligne_themesFR, 5)
+                        If Strings.Left(ligne_themesFR, 1) = "0" Then ligne_themesFR = Mid(ligne_themesFR, 2, ligne_themesFR.Length)
+                        If Strings.Left(ligne_themesFR, 1) = "0" Then ligne_themesFR = Mid(ligne_themesFR, 2, ligne_themesFR.Length)
+                        If Strings.Left(ligne_themesFR, 1) = "0" Then ligne_themesFR = Mid(ligne_themesFR, 2, ligne_themesFR.Length)
+                        If Strings.Left(ligne_themesFR, 1) = "0" Then ligne_themesFR = Mid(ligne_themesFR, 2, ligne_themesFR.Length)
+                        If Strings.Left(ligne_themesFR, 1) = "0" Then ligne_themesFR = Mid(ligne_themesFR, 2, ligne_themesFR.Length)
+                        If Strings.Left(ligne_themesFR, 1) = "0" Then ligne_themesFR = Mid(ligne_themesFR, 2, ligne_themesFR.Length)
                         ' Only this per-word pass skips numbers already listed. The final list is
                         ' deduplicated again when the HTML is built.
                         If InStr(nouveauxthemesFR, "," & ligne_themesFR) = 0 Then

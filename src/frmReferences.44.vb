@@ -26,7 +26,7 @@ Partial Public Class frmReferences
 
         If ATouNT <> "NT" Then
 
-        Grammaire_Touzard(livre, chapitre, verset, grammaire_touzard)
+        Me.Grammaire_Touzard(livre, chapitre, verset, grammaire_touzard)
 
 
         Dim touzard_pdf As String = "" 'pagination pdf de Touzard en fonction du livre biblique concerné
@@ -250,7 +250,7 @@ Partial Public Class frmReferences
 
         'Grammaire bdf
 
-        Grammaire_BDF(livre, chapitre, verset, grammaire_bdf)
+        Me.Grammaire_BDF(livre, chapitre, verset, grammaire_bdf)
 
         fctNavigationGenerale.EmplacementDuFichier(Locator.GrammaireBDF, mon_image)
         affichage = "<td width = ''><a href = '#*BIBLI_BDF.pdf' title = 'Blass-Debrunner-Funk : " & grammaire_bdf & "'><img src='" & mon_image & "' width='58' height='77' border = '0' /></a></td>"
