@@ -151,6 +151,30 @@ Partial Public Class frmReferences
 
         End Try
     End Sub
+    Private Sub Visuel_Bible_Click(ByVal sender As Object, ByVal e As System.EventArgs)
+        'Ouvrir la page des péricopes trouvées
+        Afficher_PageReferences(FichierPericopes, "Péricopes")
+    End Sub
+    ''' <summary>
+    ''' Ouvre dans une nouvelle fenêtre frmWeb la page qu'un Ajouter_* a enregistrée sous la clé
+    ''' onglet, quand on clique sur l'icône de cette source dans flow.
+    ''' </summary>
+    Private Sub Afficher_PageReferences(ByVal onglet As String, ByVal titre As String)
+        Try
+            Dim emplacement As String = ""
+            EmplacementDuFichier(onglet, emplacement)
+            Dim frmPage As New frmWeb
+            frmPage.ctlWeb.Navigate(emplacement)
+            frmPage.MdiParent = frmMain
+            Dim imageicon As New Icon(My.Application.Info.DirectoryPath & "\tools\pics\icopng\references.ico")
+            frmPage.Icon = imageicon
+            frmPage.Text = "Références Françaises : " & titre
+            frmPage.Show()
+            frmMain.LayoutMdi(MdiLayout.TileVertical)
+        Catch ex As Exception
+            BP_Log("frmReferences.Afficher_PageReferences : " & ex.Message & vbCrLf & ex.StackTrace)
+        End Try
+    End Sub
     Private Sub lblFermer_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles lblFermer.Click
         ' Hidden, not closed, so the form and its icons stay alive for the next use.
         Me.Visible = False
@@ -302,6 +326,10 @@ Partial Public Class frmReferences
         Dim mot As String = sender.name.ToString
         txtInfo.Text = "Thème FR :  " & mot
     End Sub
+    Private Sub ThemesFR_Bible_Click(ByVal sender As Object, ByVal e As System.EventArgs)
+        'Ouvrir la page des thèmes bibliques trouvés
+        Afficher_PageReferences(Onglet_ThemesBibliques, "Thèmes bibliques")
+    End Sub
 
     ''' <summary>
     ''' Parcourir un éventuel thème biblique dans la base de données (PDB)
@@ -421,6 +449,10 @@ Partial Public Class frmReferences
         Dim mot As String = sender.name.ToString
         txtInfo.Text = "Petit Dictionnaire Biblique : " & mot
     End Sub
+    Private Sub PDB_Bible_Click(ByVal sender As Object, ByVal e As System.EventArgs)
+        'Ouvrir la page du Petit Dictionnaire Biblique
+        Afficher_PageReferences(Onglet_PDB, "Petit Dictionnaire Biblique")
+    End Sub
 
     ''' <summary>
     ''' Parcourir un éventuel thème biblique dans la base de données (Bible.DEB)
@@ -503,6 +535,7 @@ Partial Public Class frmReferences
             objetDynamique.Cursor = Cursors.Hand
             flow.Controls.Add(objetDynamique)
 
+            objetDynamique.Tag = Onglet_DEB
             AddHandler objetDynamique.Click, AddressOf DEB_Bible_Click
             AddHandler objetDynamique.MouseHover, AddressOf DEB_Bible_SurvolSouris
 
@@ -610,6 +643,7 @@ Partial Public Class frmReferences
             objetDynamique.Cursor = Cursors.Hand
             flow.Controls.Add(objetDynamique)
 
+            objetDynamique.Tag = OngletExcelsisGrandDictionnaireBible
             AddHandler objetDynamique.Click, AddressOf DEB_Bible_Click
             AddHandler objetDynamique.MouseHover, AddressOf DEB_Bible_SurvolSouris
 

@@ -75,6 +75,7 @@ Partial Public Class frmReferences
             PictureBox.Cursor = Cursors.Hand
             flow.Controls.Add(PictureBox)
             ' The NDB and BPT icons share the DEB_Bible handlers.
+            PictureBox.Tag = DEB_NAVIGATION_html
             AddHandler PictureBox.Click, AddressOf DEB_Bible_Click
             AddHandler PictureBox.MouseHover, AddressOf DEB_Bible_SurvolSouris
         End If
@@ -151,6 +152,7 @@ Partial Public Class frmReferences
             PictureBox.Name = ListeMOTS
             PictureBox.Cursor = Cursors.Hand
             flow.Controls.Add(PictureBox)
+            PictureBox.Tag = BPT_NAVIGATION_html
             AddHandler PictureBox.Click, AddressOf DEB_Bible_Click
             AddHandler PictureBox.MouseHover, AddressOf DEB_Bible_SurvolSouris
         End If
@@ -180,6 +182,13 @@ Partial Public Class frmReferences
     Private Sub DEB_Bible_SurvolSouris(sender As Object, e As EventArgs)
         Dim nomdupv As String = sender.name.ToString
         txtInfo.Text = "Westphal : " & nomdupv
+    End Sub
+    ''' <summary>
+    ''' Les icônes Westphal, GDB, NDB et BPT partagent ce clic : Tag porte la clé de la page que
+    ''' leur Ajouter_* a enregistrée.
+    ''' </summary>
+    Private Sub DEB_Bible_Click(sender As Object, e As EventArgs)
+        Afficher_PageReferences(sender.Tag, "Dictionnaires bibliques")
     End Sub
     ''' <summary>
     ''' Calmet version: the search word loses its accents first, and every match is written whether
@@ -264,6 +273,9 @@ Partial Public Class frmReferences
         Dim nomdupv As String = sender.name.ToString
         txtInfo.Text = "Calmet : " & nomdupv
     End Sub
+    Private Sub Calmet_Click(sender As Object, e As EventArgs)
+        Afficher_PageReferences(Calmet_html, "Calmet, Encyclopédie théologique")
+    End Sub
     ''' <summary>
     ''' Bost version: same flow as Calmet but without accent removal. Its page also opens with a
     ''' justified paragraph.
@@ -337,6 +349,9 @@ Partial Public Class frmReferences
         Dim nomdupv As String = sender.name.ToString
         txtInfo.Text = "Bost : " & nomdupv
     End Sub
+    Private Sub Bost_Click(sender As Object, e As EventArgs)
+        Afficher_PageReferences(Bost_html, "Bost, Dictionnaire de la Bible")
+    End Sub
     ''' <summary>
     ''' DBC version: every match is written, and the definition is appended as returned, without the
     ''' table wrapper.
@@ -409,6 +424,9 @@ Partial Public Class frmReferences
     Private Sub DBC_SurvolSouris(sender As Object, e As EventArgs)
         Dim nomdupv As String = sender.name.ToString
         txtInfo.Text = "Dictionnaire Biblique Catholique : " & nomdupv
+    End Sub
+    Private Sub DBC_Click(sender As Object, e As EventArgs)
+        Afficher_PageReferences(DBC_html, "Dictionnaire Biblique Catholique")
     End Sub
     ''' <summary>
     ''' EP version: there is no definition lookup, and each match becomes a link built from its own
@@ -497,6 +515,9 @@ Partial Public Class frmReferences
             Exit Sub
         End Try
 
+    End Sub
+    Private Sub EP_Click(sender As Object, e As EventArgs)
+        Afficher_PageReferences(EP_html, "Etude Perpicace des Ecritures")
     End Sub
 
 End Class

@@ -161,6 +161,128 @@ Partial Public Class frmReferences
     End Sub
 
     ''' <summary>
+    ''' Builds the New Testament (Greek) critical apparatus section: SBL/GNT apparatus, Willker,
+    ''' papyri, Von Soden and the great uncials (Sinaiticus, Alexandrinus, Vaticanus, Bezae,
+    ''' Washingtonianus). Each source is caught on its own, so one missing file only drops that
+    ''' source. The section is saved to location 453 under the icon of location 447, with the
+    ''' anchor 'ACG' that frmMain.Afficher_Exegese links to.
+    ''' </summary>
+    Public Sub Apparat_ACG(ByVal livre As String, ByVal chapitre As String, ByVal verset As String)
+
+        Dim apparatNT As String = ""
+        Dim titre As String = ""
+        Dim flechebas As String = ""
+        fctNavigationGenerale.EmplacementDuFichier(383, flechebas)
+        Dim cheminPuce As String = flechebas
+        flechebas = "<img src = '" & flechebas & "' /> "
+
+        Try
+            frmMain.Ajouter_BibliParCategorie("#Apparats critiques / NT")
+        Catch ex As Exception : fctGestionDesErreurs.BP_Log("frmReferences.Apparat_ACG / Bibliothèque : " & ex.Message & vbCrLf & ex.StackTrace)
+        End Try
+
+        'SBL / GNT
+        Try
+            Dim txtApparatSBL As String = ""
+            Dim ligneSBL As String = ""
+            Apparat_SBL(livre, chapitre, verset, txtApparatSBL, ligneSBL)
+            If txtApparatSBL <> "" Then apparatNT = apparatNT & flechebas & " <b><a title = 'Holmes, Greek New Testament (Society of Biblical Literature)'>Apparat SBL/GNT : </a></b>" & txtApparatSBL & "<br>"
+        Catch ex As Exception : fctGestionDesErreurs.BP_Log("frmReferences.Apparat_ACG / SBL : " & ex.Message & vbCrLf & ex.StackTrace)
+        End Try
+
+        'Willker
+        Try
+            Dim txtApparatWillker As String = ""
+            Apparat_Willker(livre, chapitre, verset, txtApparatWillker)
+            If txtApparatWillker <> "" Then
+                ' The commentary is in English: it is put into French before it is added.
+                MiseEnForme_ACG(txtApparatWillker)
+                apparatNT = apparatNT & "<br>" & flechebas & " <b><a title = 'Willker, A Textual Commentary on the Greek Gospels'>Willker : </a></b>" & txtApparatWillker & "<br>"
+            End If
+        Catch ex As Exception : fctGestionDesErreurs.BP_Log("frmReferences.Apparat_ACG / Willker : " & ex.Message & vbCrLf & ex.StackTrace)
+        End Try
+
+        'Papyri du NT
+        Try
+            Dim txtApparatPapyri As String = ""
+            Apparat_PapyriNT(livre, chapitre, verset, txtApparatPapyri)
+            If txtApparatPapyri <> "" Then apparatNT = apparatNT & "<br><img src='" & cheminPuce & "' border='0' /><b>Papyri du Nouveau Testament</b><br><br>" & txtApparatPapyri & "<br>"
+        Catch ex As Exception : fctGestionDesErreurs.BP_Log("frmReferences.Apparat_ACG / Papyri : " & ex.Message & vbCrLf & ex.StackTrace)
+        End Try
+
+        'Von Soden
+        Try
+            Dim txtApparatVST As String = ""
+            titre = ""
+            Apparat_VonSoden(livre, chapitre, verset, txtApparatVST, titre)
+            If txtApparatVST <> "" Then apparatNT = apparatNT & "<br><img src='" & cheminPuce & "' border='0' /><b>Von Soden</b><br>" & txtApparatVST & "<br>"
+        Catch ex As Exception : fctGestionDesErreurs.BP_Log("frmReferences.Apparat_ACG / Von Soden : " & ex.Message & vbCrLf & ex.StackTrace)
+        End Try
+
+        'Codex Sinaiticus
+        Try
+            Dim txtApparatSINAIT As String = ""
+            Dim lienSinaiticus As String = ""
+            titre = ""
+            Apparat_Sinaiticus_NT(livre, chapitre, verset, txtApparatSINAIT, titre, lienSinaiticus)
+            If txtApparatSINAIT <> "" Then
+                If lienSinaiticus = "" Then lienSinaiticus = "http://www.codexsinaiticus.org/en/manuscript.aspx"
+                apparatNT = apparatNT & "<br><img src='" & cheminPuce & "' border='0' /><b><a title = 'Consulter en ligne' href = '#*HTTP_" & lienSinaiticus & "'>Codex Sinaiticus*</a></b><br>" & txtApparatSINAIT & "<br>"
+            End If
+        Catch ex As Exception : fctGestionDesErreurs.BP_Log("frmReferences.Apparat_ACG / Sinaiticus : " & ex.Message & vbCrLf & ex.StackTrace)
+        End Try
+
+        'Codex Alexandrinus
+        Try
+            Dim txtApparatALEX As String = ""
+            titre = ""
+            Apparat_Alexandrinus(livre, chapitre, verset, txtApparatALEX, titre)
+            If txtApparatALEX <> "" Then apparatNT = apparatNT & "<br><img src='" & cheminPuce & "' border='0' /><b>Codex Alexandrinus</b><br>" & txtApparatALEX & "<br>"
+        Catch ex As Exception : fctGestionDesErreurs.BP_Log("frmReferences.Apparat_ACG / Alexandrinus : " & ex.Message & vbCrLf & ex.StackTrace)
+        End Try
+
+        'Codex Vaticanus
+        Try
+            Dim txtApparatVAT As String = ""
+            titre = ""
+            Apparat_Vaticanus(livre, chapitre, verset, txtApparatVAT, titre)
+            If txtApparatVAT <> "" Then apparatNT = apparatNT & "<br><img src='" & cheminPuce & "' border='0' /><b>Codex Vaticanus</b><br>" & txtApparatVAT & "<br>"
+        Catch ex As Exception : fctGestionDesErreurs.BP_Log("frmReferences.Apparat_ACG / Vaticanus : " & ex.Message & vbCrLf & ex.StackTrace)
+        End Try
+
+        'Codex Bezae
+        Try
+            Dim txtApparatBEZ As String = ""
+            titre = ""
+            Apparat_Bezae(livre, chapitre, verset, txtApparatBEZ, titre)
+            If Trim(txtApparatBEZ) <> "" Then apparatNT = apparatNT & "<br><img src='" & cheminPuce & "' border='0' /><b>Codex Bezae</b><br>" & txtApparatBEZ & "<br>"
+        Catch ex As Exception : fctGestionDesErreurs.BP_Log("frmReferences.Apparat_ACG / Bezae : " & ex.Message & vbCrLf & ex.StackTrace)
+        End Try
+
+        'Codex Washingtonianus
+        Try
+            Dim txtApparatWAS As String = ""
+            titre = ""
+            Apparat_Washingtonianus(livre, chapitre, verset, txtApparatWAS, titre)
+            If txtApparatWAS <> "" Then apparatNT = apparatNT & "<br><img src='" & cheminPuce & "' border='0' /><b>Codex Washingtonianus</b><br>" & txtApparatWAS & "<br>"
+        Catch ex As Exception : fctGestionDesErreurs.BP_Log("frmReferences.Apparat_ACG / Washingtonianus : " & ex.Message & vbCrLf & ex.StackTrace)
+        End Try
+
+        Try
+            Dim chemin As String = ""
+            fctNavigationGenerale.EmplacementDuFichier(447, chemin)
+            ' The anchor 'ACG' and the '#menu' link tie this header to the page menu.
+            Dim entete As String = "<a name = 'ACG'><a href = '#menu'><img alt = 'Apparat critique grec' src='" & chemin & "' width='38' height='57' border = '0' /></a><b><font size = '4'>  Apparat critique grec</font><font face = 'Gentium' size = '3'></b> "
+            If apparatNT = "" Then apparatNT = "<br>Aucune entrée."
+            apparatNT = entete & "<br><font face= 'Gentium' size = '3'>" & apparatNT & "</b><font color = 'black'><font face = 'Gentium' size = '3'>"
+            Dim pathApparatCritique As String = ""
+            fctNavigationGenerale.EmplacementDuFichier(453, pathApparatCritique)
+            fctNavigationGenerale.EnregistreCeDocument(apparatNT, pathApparatCritique)
+        Catch ex As Exception : fctGestionDesErreurs.BP_Log("frmReferences.Apparat_ACG : " & ex.Message & vbCrLf & ex.StackTrace)
+        End Try
+    End Sub
+
+    ''' <summary>
     ''' Builds the specialised commentaries section and saves it to location 517.
     ''' </summary>
     Public Sub Ajouter_CommentairesSpecialises(ByVal livre As String)
