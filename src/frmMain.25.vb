@@ -58,7 +58,7 @@ Partial Public Class frmMain
                         ' A line ending in a digit and containing ":" is read as another verse
                         ' reference. It ends the entry, and because MaLigne still holds it, it is
                         ' tested as a possible range header just below.
-                        If IsNumeric(Right(MaLigne, 1)) And InStr(MaLigne, ":") <> 0 And MaLigne <> "" Then Exit Do
+                        If IsNumeric(Strings.Right(MaLigne, 1)) And InStr(MaLigne, ":") <> 0 And MaLigne <> "" Then Exit Do
                         MaLigne = Trim(MaLigne)
                         If MaLigne <> "" Then
                             res = res & vbNewLine & MaLigne
@@ -173,7 +173,7 @@ L0:
                     Do
                         MaLigne = MonStreamReader.ReadLine()
                         If InStr(MaLigne, "@") Then GoTo L0
-                        If IsNumeric(Right(MaLigne, 1)) And InStr(MaLigne, ":") <> 0 And MaLigne <> "" Then Exit Do
+                        If IsNumeric(Strings.Right(MaLigne, 1)) And InStr(MaLigne, ":") <> 0 And MaLigne <> "" Then Exit Do
                         MaLigne = Trim(MaLigne)
                         If MaLigne <> "" Then
                             res = res & vbNewLine & MaLigne

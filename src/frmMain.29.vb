@@ -12,7 +12,7 @@ Partial Public Class frmMain
             Dim Existe As String = ""
             ' A reference ending in ":" has no verse, so the verse currently displayed is used
             ' instead.
-            If Right(rech_exacte, 1) = ":" Then
+            If Strings.Right(rech_exacte, 1) = ":" Then
                 rech_exacte = leversetencours
             End If
             Dim txt As String = ""
@@ -331,23 +331,23 @@ gfin:
         ligne = Replace(ligne, LlgLivre, persineo)
         ' At most one trailing a, b and c are removed, in that order. After them come a trailing
         ' ":" and up to two "s", so the ":" must go before the colon tests below.
-        If Right(ligne, 1) = "a" Then
+        If Strings.Right(ligne, 1) = "a" Then
             ligne = Mid(ligne, 1, ligne.Length - 1)
         End If
-        If Right(ligne, 1) = "b" Then
+        If Strings.Right(ligne, 1) = "b" Then
             ligne = Mid(ligne, 1, ligne.Length - 1)
         End If
-        If Right(ligne, 1) = "c" Then
+        If Strings.Right(ligne, 1) = "c" Then
             ligne = Mid(ligne, 1, ligne.Length - 1)
         End If
 
-        If Right(ligne, 1) = ":" Then
+        If Strings.Right(ligne, 1) = ":" Then
             ligne = Mid(ligne, 1, ligne.Length - 1)
         End If
-        If Right(ligne, 1) = "s" Then
+        If Strings.Right(ligne, 1) = "s" Then
             ligne = Mid(ligne, 1, ligne.Length - 1)
         End If
-        If Right(ligne, 1) = "s" Then
+        If Strings.Right(ligne, 1) = "s" Then
             ligne = Mid(ligne, 1, ligne.Length - 1)
         End If
 
@@ -356,10 +356,10 @@ gfin:
         ' A reference ending in a digit and holding no ":" is read as whole chapters. "Gen 3"
         ' becomes "Gen 3:1-99" and "Gen 3–5" (en dash) becomes "Gen 3:1-5:99". Commas were turned
         ' into hyphens above, so here only the en dash marks a chapter range.
-        If IsNumeric(Right(ligne, 1)) And InStr(ligne, "–") = 0 And InStr(ligne, ":") = 0 Then
+        If IsNumeric(Strings.Right(ligne, 1)) And InStr(ligne, "–") = 0 And InStr(ligne, ":") = 0 Then
             ligne = ligne & ":1-99"
         End If
-        If IsNumeric(Right(ligne, 1)) And InStr(ligne, "–") <> 0 And InStr(ligne, ":") = 0 Then
+        If IsNumeric(Strings.Right(ligne, 1)) And InStr(ligne, "–") <> 0 And InStr(ligne, ":") = 0 Then
             ligne = Replace(ligne, "–", ":1-")
             ligne = ligne & ":99"
         End If

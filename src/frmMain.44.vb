@@ -155,7 +155,7 @@ Partial Public Class frmMain
                     If InStr(NOTRDA, FOS_GB) = 0 Then
                         ' This avoids a blank line when the previous block already ended
                         ' NOTRDA with a line break.
-                        If Right(NOTRDA, 2) = vbNewLine Then
+                        If Strings.Right(NOTRDA, 2) = vbNewLine Then
                             NOTRDA = NOTRDA & FOS_GB
                         Else
                             NOTRDA = NOTRDA & vbNewLine & FOS_GB
@@ -287,7 +287,7 @@ Partial Public Class frmMain
                 ' The trailing space in Verss stops "Matthieu 5:1" from matching a line for
                 ' "Matthieu 5:12". The Contains branch needs two spaces after a reference
                 ' found inside a line. Only the first matching line is kept.
-                If Left(Contenu, Verss.Length) = Verss Or Contenu.Contains(Verss & " ") = True Then
+                If Strings.Left(Contenu, Verss.Length) = Verss Or Contenu.Contains(Verss & " ") = True Then
                     sbl = Contenu
                     Exit Do
                 End If

@@ -64,7 +64,7 @@ Partial Public Class frmMain
 
 #Region "Appels de fonctions : LireBible_BW_Threading"
 
-    Private Sub LireBible_BW_Threading(ByVal livre As String, ByVal chapitre As String, ByVal verset As String, ByVal vversion As String, ByRef maligneverset As String, ByRef txtpassage As String, ByVal afficher As Boolean)
+    Private Sub LireBible_BW_Threading(ByVal livre As String, ByVal chapitre As String, ByVal verset As String, ByVal vversion As String, ByRef maligneverset As String, Optional ByRef txtpassage As String = "", Optional ByVal afficher As Boolean = False)
         Dim nomfichier As String = ""
         Dim bimt As Boolean = False
         Dim o As Boolean = False

@@ -25,7 +25,7 @@ Partial Public Class frmMain
 
         Dim fermertout As String = ""
         LectureDesPreferences(7, fermertout)
-        If fermertout = "#RVO#" Then FermerTout()
+        If fermertout = "#RVO#" Then fctNavigationGenerale.FermerTout()
 
         Dim lest_bw As Boolean = True
         ' A "@W_" prefix keeps PAR from refreshing the morphology cache. Everything up to the

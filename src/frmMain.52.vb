@@ -35,12 +35,12 @@ Partial Public Class frmMain
                 ' Lines for another chapter are skipped at once. A chapitreNorme line (verse 0)
                 ' applies to every verse of the chapter.
                 If InStr(Ligne, chapitreverset) <> 0 Then
-                    If Left(Ligne, chapitreNorme.Length) = chapitreNorme Then
+                    If Strings.Left(Ligne, chapitreNorme.Length) = chapitreNorme Then
                         ' Appends to whatever the caller passed in danielrops; the leading ","
                         ' leaves an empty first item, which the Trim test below skips.
                         danielrops = danielrops & "," & Mid(Ligne, InStr(Ligne, ";") + 1, Ligne.Length)
                     Else
-                        If Left(Ligne, versetNorme.Length) = versetNorme Then
+                        If Strings.Left(Ligne, versetNorme.Length) = versetNorme Then
                             danielrops = danielrops & "," & Mid(Ligne, InStr(Ligne, ";") + 1, Ligne.Length)
                         Else
                             If InStr(Ligne, "-") <> 0 And InStr(Ligne, chapitreverset) <> 0 Then
@@ -184,13 +184,13 @@ Partial Public Class frmMain
                 Ligne = lecteur.ReadLine
 
                 If InStr(Ligne, chapitreverset) <> 0 Then
-                    If Left(Ligne, chapitreNorme.Length) = chapitreNorme Then
+                    If Strings.Left(Ligne, chapitreNorme.Length) = chapitreNorme Then
                         ' Assigns rather than appends, so a chapter or exact verse line starts the
                         ' list afresh; only lines read by the inner loop below are appended.
                         justin = "," & Mid(Ligne, InStr(Ligne, ";") + 1, Ligne.Length)
                     End If
 
-                    If Left(Ligne, versetNorme.Length) = versetNorme Then
+                    If Strings.Left(Ligne, versetNorme.Length) = versetNorme Then
                         justin = "," & Mid(Ligne, InStr(Ligne, ";") + 1, Ligne.Length)
                     End If
 
@@ -203,7 +203,7 @@ Partial Public Class frmMain
                         Ligne = lecteur.ReadLine
                         If InStr(Ligne, chapitreverset) = 0 Then Exit While
 
-                        If Left(Ligne, versetNorme.Length) = versetNorme Then
+                        If Strings.Left(Ligne, versetNorme.Length) = versetNorme Then
                             justin = justin & "," & Mid(Ligne, InStr(Ligne, ";") + 1, Ligne.Length)
                         End If
 
@@ -234,7 +234,7 @@ Partial Public Class frmMain
         If justin = "" Then Exit Sub
 
 
-        If Left(justin, 1) = "," Then
+        If Strings.Left(justin, 1) = "," Then
             justin = Mid(justin, 2, justin.Length)
         End If
 
@@ -340,7 +340,7 @@ Partial Public Class frmMain
             While lecteur.Peek <> -1
                 Ligne = lecteur.ReadLine
 
-                If Right(Ligne, versetNorme.Length) = versetNorme Then
+                If Strings.Right(Ligne, versetNorme.Length) = versetNorme Then
                     ' An exact match replaces whatever earlier lines added.
                     philon = "," & Mid(Ligne, 1, InStr(Ligne, ";") - 1)
                 Else
@@ -367,7 +367,7 @@ Partial Public Class frmMain
 
         If philon <> "" Then
 
-            If Left(philon, 1) = "," Then
+            If Strings.Left(philon, 1) = "," Then
                 philon = Mid(philon, 2)
             End If
 
@@ -446,7 +446,7 @@ Partial Public Class frmMain
                 Ligne = lecteur.ReadLine
                 ' Also matches a reference followed by ";" inside the line; the added ";" keeps
                 ' verse 1 from matching verse 10 or 11.
-                If Right(Ligne, versetNorme.Length) = versetNorme Or InStr(Ligne, versetNorme & ";") <> 0 Then
+                If Strings.Right(Ligne, versetNorme.Length) = versetNorme Or InStr(Ligne, versetNorme & ";") <> 0 Then
                     apf = "," & Mid(Ligne, 1, InStr(Ligne, ";") - 1)
                 Else
                     If InStr(Ligne, chapitreverset) <> 0 And InStr(Ligne, "-") <> 0 Then
@@ -471,7 +471,7 @@ Partial Public Class frmMain
 
         If apf <> "" Then
 
-            If Left(apf, 1) = "," Then
+            If Strings.Left(apf, 1) = "," Then
                 apf = Mid(apf, 2, apf.Length)
             End If
 

@@ -117,7 +117,7 @@ Partial Public Class frmMain
                             ' with no chapter) counts as a match for every verse of that book.
                             ' This first file is not padded, so the line must literally end with
                             ' that space.
-                            If Right(mytxt, param_tot4.Length + 1) = "|" & param_tot4 Then yathemes_NDB = True
+                            If Strings.Right(mytxt, param_tot4.Length + 1) = "|" & param_tot4 Then yathemes_NDB = True
                             If InStr(mytxt, "|" & abrev & " ") <> 0 And (InStr(mytxt, ";" & chapitre & ":" & verset & " ") <> 0 Or InStr(mytxt, "," & chapitre & ":" & verset & " ") <> 0) Then yathemes_NDB = True
 
                             ' The fallback is tried only when no direct pattern hit and the line
@@ -191,7 +191,7 @@ Partial Public Class frmMain
                             If InStr(mytxt, abrev & " ") <> 0 And InStr(mytxt, "," & chapitre & ":" & verset & " ") <> 0 Then avecThemeEnPlus = True '***
                             If InStr(mytxt, param_tot2) <> 0 And InStr(mytxt, param_tot3) <> 0 Then avecThemeEnPlus = True
                             If InStr(mytxt, param_tot4) <> 0 And (InStr(mytxt, param_tot5) <> 0 Or InStr(mytxt, param_tot6) <> 0) Then avecThemeEnPlus = True
-                            If Right(mytxt, param_tot4.Length + 1) = "|" & param_tot4 Then avecThemeEnPlus = True
+                            If Strings.Right(mytxt, param_tot4.Length + 1) = "|" & param_tot4 Then avecThemeEnPlus = True
                             If InStr(mytxt, "|" & abrev & " ") <> 0 And (InStr(mytxt, ";" & chapitre & ":" & verset & " ") <> 0 Or InStr(mytxt, "," & chapitre & ":" & verset & " ") <> 0) Then avecThemeEnPlus = True
 
                             If avecThemeEnPlus = False And InStr(mytxt, "|" & abrev & " " & chapitre) <> 0 Then
@@ -240,7 +240,7 @@ Partial Public Class frmMain
                             If InStr(mytxt, abrev & " ") <> 0 And InStr(mytxt, "," & chapitre & ":" & verset & " ") <> 0 Then avecThemeEnPlus2 = True '***
                             If InStr(mytxt, param_tot2) <> 0 And InStr(mytxt, param_tot3) <> 0 Then avecThemeEnPlus2 = True
                             If InStr(mytxt, param_tot4) <> 0 And (InStr(mytxt, param_tot5) <> 0 Or InStr(mytxt, param_tot6) <> 0) Then avecThemeEnPlus2 = True
-                            If Right(mytxt, param_tot4.Length + 1) = "|" & param_tot4 Then avecThemeEnPlus2 = True
+                            If Strings.Right(mytxt, param_tot4.Length + 1) = "|" & param_tot4 Then avecThemeEnPlus2 = True
                             If InStr(mytxt, "|" & abrev & " ") <> 0 And (InStr(mytxt, ";" & chapitre & ":" & verset & " ") <> 0 Or InStr(mytxt, "," & chapitre & ":" & verset & " ") <> 0) Then avecThemeEnPlus2 = True
 
                             If avecThemeEnPlus2 = False And InStr(mytxt, "|" & abrev & " " & chapitre) <> 0 Then
