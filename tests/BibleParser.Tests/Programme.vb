@@ -1,0 +1,59 @@
+' Helpers shared by the tests: the program is started once, as My.Application starts it
+' (its default frmMain), on fresh copies of the files it writes.
+<Assembly: CollectionBehavior(DisableTestParallelization:=True)>
+
+Public Module Programme
+
+    Public ReadOnly Property Dossier As String
+        Get
+            Return My.Application.Info.DirectoryPath
+        End Get
+    End Property
+
+    ''' <summary>The main window, opened once through the program's own default instance.</summary>
+    Public Function Principal() As frmMain
+        Dim f As frmMain = Bible_Parser.My.MyProject.Forms.frmMain
+        If Not f.Visible Then
+            File.WriteAllText(Path.Combine(Dossier, "tools", "tmp", "session.bpf"), "")
+            f.Show()
+            Attendre()
+        End If
+        Return f
+    End Function
+
+    ''' <summary>Lets the window process its pending messages and background workers.</summary>
+    Public Sub Attendre(Optional millisecondes As Integer = 300)
+        Dim fin = Date.Now.AddMilliseconds(millisecondes)
+        Do
+            Application.DoEvents()
+            Threading.Thread.Sleep(10)
+        Loop While Date.Now < fin
+    End Sub
+
+    ''' <summary>Runs what opens a modal window (a dialog or a message box); while it is open,
+    ''' hands it to 'pendant' (may be Nothing), then closes it.</summary>
+    Public Sub AvecDialogue(ouvrir As Action, pendant As Action(Of Form))
+        Dim erreur As Exception = Nothing
+        Dim t As New Timer With {.Interval = 200}
+        AddHandler t.Tick, Sub()
+                               Dim d = Application.OpenForms.Cast(Of Form)().LastOrDefault(Function(x) x.Modal)
+                               If d Is Nothing Then Exit Sub
+                               t.Stop()
+                               Try
+                                   If pendant IsNot Nothing Then pendant(d)
+                               Catch ex As Exception
+                                   erreur = ex
+                               End Try
+                               d.Close()
+                           End Sub
+        t.Start()
+        ouvrir()
+        t.Stop()
+        If erreur IsNot Nothing Then Throw New Exception("Dans le dialogue : " & erreur.Message, erreur)
+    End Sub
+
+    Public Function FenetreBible(f As frmMain, titre As String) As frmRTF
+        Return f.MdiChildren.OfType(Of frmRTF)().FirstOrDefault(Function(x) x.Text.StartsWith(titre))
+    End Function
+
+End Module
