@@ -398,6 +398,34 @@ Partial Public Class frmMain
             End If
         End If
     End Sub
+    ' Police, taille et testament retenus par DeterminerMethodeLecture pour la version lue.
+    Public vversit As String = "Gentium"
+    Public TAILLE_DE_LA_POLICE As Integer = 18
+    Public typeatnt As String = ""
+    Public auNT As Boolean = False
+    Public tab_attributs_polidef() As String
+    Public tab_valeurs_polidef() As String
+
+    ''' <summary>
+    ''' Lit dans le fichier XML des préférences d'affichage (fichier 1028) la valeur de
+    ''' l'élément cle placé sous l'élément section, par exemple
+    ''' &lt;interface&gt;&lt;standard&gt;Gentium,16&lt;/standard&gt;&lt;/interface&gt;. valeur reste vide si le fichier
+    ''' ou l'élément manque.
+    ''' </summary>
+    Sub LectureDeXML(ByVal section As String, ByVal cle As String, ByRef valeur As String)
+        Dim fichierxml As String = ""
+        valeur = ""
+        EmplacementDuFichier(1028, fichierxml)
+        If Not File.Exists(fichierxml) Then Exit Sub
+        Try
+            Dim docxml As New XPathDocument(fichierxml)
+            Dim noeud As XPathNavigator = docxml.CreateNavigator.SelectSingleNode("//" & section & "/" & cle)
+            If noeud IsNot Nothing Then valeur = Trim(noeud.Value)
+        Catch ex As Exception
+            BP_Log("frmMain_LectureDeXML : " & ex.Message & vbCrLf & ex.StackTrace)
+        End Try
+    End Sub
+
     Sub DeterminerMethodeLecture(ByVal version As String, ByRef droiteagauche As Boolean, ByRef viaunbound As Boolean, ByRef path_url As String)
         ' Any failing statement is skipped. A non-numeric typeinterface leaves 2, and a failed
         ' size conversion leaves the previous size.
@@ -468,7 +496,7 @@ Partial Public Class frmMain
             vversit = "SBL Hebrew" : droiteagauche = True
         End If
 
-        ATouNT2(version, , auNT)
+        ATouNT2(cboLivres.Text, "", auNT)
 
         Select Case version
             Case "BHS", "WLC", "TBE", "TBA", "TYE", "TBY", "MIH", "MIE", "TOS", "TOE", "SKG"
@@ -495,7 +523,7 @@ L0:
                     EmplacementDuFichier(954, lechemin)
                     If path_url = "" Then path_url = "file:///" & lechemin
                     nomdefichier = version & "_Novum_Testamentum.html"
-                    EmplacementDuFichier(file:=nomdefichier, chemin:=lechemin)
+                    EmplacementDuFichier(nomdefichier, lechemin)
                     typeatnt = "NT"
                     droiteagauche = True
                     vversit = "SBL Greek"
@@ -503,7 +531,7 @@ L0:
                     EmplacementDuFichier(954, lechemin)
                     If path_url = "" Then path_url = "file:///" & lechemin
                     nomdefichier = version & ".html"
-                    EmplacementDuFichier(file:=nomdefichier, chemin:=lechemin)
+                    EmplacementDuFichier(nomdefichier, lechemin)
                     typeatnt = "NT"
                     droiteagauche = True
                     vversit = "SBL Greek"
@@ -513,13 +541,13 @@ L0:
                     EmplacementDuFichier(954, lechemin)
                     If path_url = "" Then path_url = "file:///" & lechemin
                     nomdefichier = version & ".html"
-                    EmplacementDuFichier(file:=nomdefichier, chemin:=lechemin)
+                    EmplacementDuFichier(nomdefichier, lechemin)
                     typeatnt = "OT"
                     droiteagauche = True
                     vversit = "SBL Hebrew"
                 Case Else
                     nomdefichier = version & "_Novum_Testamentum.html"
-                    EmplacementDuFichier(file:=nomdefichier, chemin:=lechemin)
+                    EmplacementDuFichier(nomdefichier, lechemin)
                     typeatnt = "NT"
             End Select
         End If

@@ -427,6 +427,28 @@ Partial Public Class frmMain
     End Sub
 
     ''' <summary>
+    ''' Shows in the btnInfoContextuelles tooltip the notes that InformationsContextuelles_New_Threading
+    ''' saved in file 935 for the reference of file 934, without their leading line breaks.
+    ''' </summary>
+    Private Sub Affiche_InfosContextuelles_AsyncFini()
+        Dim AT2OUNT As String = ""
+        LectureDesPreferences(20, AT2OUNT)
+        ' With "#ICN#" the worker gathered nothing, so file 935 still holds an older verse.
+        If AT2OUNT = "#ICN#" Then Exit Sub
+        Try
+            Dim fichierEspionne As String = ""
+            EmplacementDuFichier("935", fichierEspionne)
+            Dim NOTRDA As String = My.Computer.FileSystem.ReadAllText(fichierEspionne)
+            Do While Mid(NOTRDA, 1, 2) = vbNewLine
+                NOTRDA = Mid(NOTRDA, 3)
+            Loop
+            btnInfoContextuelles.ToolTipText = NOTRDA
+        Catch ex As Exception
+            BP_Log("frmMain.Affiche_InfosContextuelles_AsyncFini : " & ex.Message & vbCrLf & ex.StackTrace)
+        End Try
+    End Sub
+
+    ''' <summary>
     ''' Reads the reference saved in file 934 and checks whether its commentary window is already
     ''' open. Only if it is not does it start loading the commentaries.
     ''' </summary>
