@@ -45,7 +45,7 @@ Partial Public Class frmChoixCorpus
                 frmNavigationVerset.lstLivres.MultiColumn = True
                 frmMain.Info.Text = "Consultation de " & sender.name.ToString
         End Select
-        AfficherRefDST = False ' Revient au mode de lecture normale
+        frmMain.AfficherRefDST = False ' Revient au mode de lecture normale
         frmMain.Refresh()
         ' ShowDialog blocks until the navigation dialog closes, and only then is this form closed
         ' and disposed.

@@ -380,6 +380,170 @@ Partial Public Class frmMain
 
 
     ''' <summary>
+    ''' Concordance simple : lists the verses of the current version's module (txtVersion) that
+    ''' hold the text of the search box, compared the way preference 6 asks ("Concordance simple :
+    ''' RegEx", "Like" or "InStr"; InStr when none). As the lemmatic concordances do, the page is
+    ''' written to file 3 and opened in a new frmWeb, the counts by book go to file 58 and the list
+    ''' of references to file 71 and the clipboard.
+    ''' </summary>
+    Private Sub LancementConcordanceSimple(ByVal sender As System.Object, ByVal e As System.EventArgs)
+        Dim mot As String = Trim(txtConcordance.Text)
+        ' Quotes only mark the expression: it is searched as typed between them.
+        If mot.Length > 2 And Mid(mot, 1, 1) = Chr(34) And Strings.Right(mot, 1) = Chr(34) Then mot = Mid(mot, 2, mot.Length - 2)
+        If mot = "" Then Exit Sub
+
+        Dim methode As String = ""
+        LectureDesPreferences(6, methode)
+        Dim ConcordanceOptions As String = ""
+        LectureDesPreferences(3, ConcordanceOptions)
+        If ConcordanceOptions = "#RFO#" Then CloseAllToolStripMenuItem_Click(Nothing, Nothing)
+
+        Dim version As String = txtVersion.Text
+        Dim nomcomplet As String = "", droiteagauche As Boolean = False, betacode As Boolean = False
+        Dim canon As String = "", police As String = "", langue As String = "", chemin As String = ""
+        Infos_Versions(version, nomcomplet, droiteagauche, betacode, canon, police, langue, chemin)
+        chemin = My.Application.Info.DirectoryPath & chemin
+        If Not File.Exists(chemin) Then
+            BP_Log("frmMain.LancementConcordanceSimple : le fichier " & chemin & " n'existe pas.")
+            MessageBox.Show("Le module de " & version & " est introuvable.", "Concordance", MessageBoxButtons.OK, MessageBoxIcon.Information)
+            Exit Sub
+        End If
+
+        Dim expression As Regex = Nothing
+        If InStr(methode, "RegEx") <> 0 Then
+            Try
+                expression = New Regex(mot, RegexOptions.IgnoreCase)
+            Catch ex As ArgumentException
+                MessageBox.Show("Expression régulière incorrecte : " & ex.Message, "Concordance", MessageBoxButtons.OK, MessageBoxIcon.Information)
+                Exit Sub
+            End Try
+        End If
+
+        Info.Text = "Recherche de '" & mot & "' dans " & version & " en cours..."
+        Me.Refresh()
+
+        Dim rep As String = "", ligne As String = "", texte As String = "", reference As String = ""
+        Dim abrev As String = "", abrevPrecedente As String = "", livre As String = ""
+        Dim trouve As Boolean = False
+        Dim CompteurDeVersets As Integer = 0, NumDeVerset As Integer = 0
+        Dim Datas As String = "", NumDeLivre As String = "", ListeBook As String = "", Clrtf As String = ""
+        Dim sr As New StreamReader(chemin)
+        Try
+            Do While sr.Peek <> -1
+                ligne = sr.ReadLine
+                ' Module lines read "Abrev chapitre:verset texte".
+                If InStr(ligne, ":") = 0 Or InStr(ligne, " ") = 0 Then Continue Do
+                texte = Mid(ligne, InStr(InStr(ligne, ":"), ligne & " ", " ") + 1)
+                If expression IsNot Nothing Then
+                    trouve = expression.IsMatch(texte)
+                ElseIf InStr(methode, "Like") <> 0 Then
+                    trouve = LCase(texte) Like "*" & LCase(mot) & "*"
+                Else
+                    trouve = InStr(texte, mot, CompareMethod.Text) <> 0
+                End If
+                If trouve Then
+                    abrev = Mid(ligne, 1, InStr(ligne, " ") - 1)
+                    ' The book name is looked up once for each run of verses of the same book.
+                    If abrev <> abrevPrecedente Then
+                        livre = ""
+                        DecodeAbrev(livre, abrev)
+                        If livre = "" Then livre = abrev
+                        abrevPrecedente = abrev
+                        Info.Text = "Recherche dans " & livre
+                        Me.Refresh()
+                    End If
+                    reference = livre & " " & Trim(Mid(ligne, abrev.Length + 1, ligne.Length - texte.Length - abrev.Length))
+                    rep = rep & vbCrLf & "<b><a href = '#*" & version & "_" & reference & "'>" & reference & "</a></b> " & texte & "<br>"
+                    CompteurDeVersets = CompteurDeVersets + 1
+                    frmRTF.IncrementationStats(ligne, Datas, NumDeLivre, NumDeVerset, ListeBook)
+                    frmRTF.ConstitutionListeVersetsTrouves(ligne, Datas, NumDeLivre, Clrtf)
+                End If
+            Loop
+        Catch ex As Exception
+            BP_Log("frmMain.LancementConcordanceSimple : " & ex.Message & vbCrLf & ex.StackTrace)
+        Finally
+            sr.Close()
+        End Try
+
+        If CompteurDeVersets = 0 Then
+            Info.Text = ""
+            MessageBox.Show("Aucun verset de " & version & " ne contient " & mot & ".", "Concordance", MessageBoxButtons.OK, MessageBoxIcon.Information)
+            Exit Sub
+        End If
+
+        Dim titre As String = "[" & mot & "] " & CompteurDeVersets.ToString & " versets dans " & version
+        Dim direction As String = ""
+        If droiteagauche Then direction = " dir = 'rtl'"
+        Dim Css As String = "<style>A:link {text-decoration:none; color:black} A:visited {text-decoration:none; color:black } A:hover {text-decoration:none; color:red}</style>" & vbCrLf
+        Dim EmplacDuFichier As String = ""
+        EmplacementDuFichier(3, EmplacDuFichier)
+        EnregistreCeDocument("<div" & direction & "><font face = '" & police & "' size = '4'>" & Css & "<b>" & titre & "</b><br><br>" & rep & "</font></div>", EmplacDuFichier)
+        Dim fen As New frmWeb()
+        fen.MdiParent = Me
+        Try
+            fen.Icon = New Icon(My.Application.Info.DirectoryPath & "\tools\pics\searchp.ico")
+        Catch ex As Exception
+            BP_Log("frmMain.LancementConcordanceSimple : " & ex.Message)
+        End Try
+        fen.ctlWeb.Navigate(EmplacDuFichier)
+        fen.Text = titre
+        fen.Show()
+        Me.LayoutMdi(MdiLayout.TileVertical)
+
+        EmplacementDuFichier("58", EmplacDuFichier)
+        EnregistreCeDocument(ListeBook & vbCrLf & "Toto,0", EmplacDuFichier)
+        frmRTF.TraitementStats(EmplacDuFichier)
+        ' Drops the ", " in front of the list of references.
+        Clrtf = Mid(Clrtf, InStr(Clrtf, " ") + 1)
+        EmplacementDuFichier("71", EmplacDuFichier)
+        EnregistreCeDocument(Clrtf, EmplacDuFichier)
+        If Clrtf <> "" Then
+            btnInfoContextuelles.Enabled = True
+            Clipboard.Clear()
+            Clipboard.SetText(Clrtf)
+            btnInfoContextuelles.ToolTipText = btnInfoContextuelles.ToolTipText & vbCrLf & "La liste des " & CompteurDeVersets.ToString & " résultats a été copiée dans le Presse-Papier (clic droit pour afficher)."
+        End If
+        btnStats.Enabled = True
+        btnStats.ToolTipText = titre
+        Info.Text = "Recherche terminée."
+        Me.Refresh()
+    End Sub
+
+    ''' <summary>
+    ''' Finds in the Greek word list of file 37 (lines "betacode sans accents, mot unicode,
+    ''' strong") the Unicode word of a Greek word typed without accents, in Greek letters or in
+    ''' BetaCode, and its Strong number (codeFamille). Both are left as passed when no line
+    ''' matches.
+    ''' </summary>
+    Private Sub MotGrecSansAccent_NT_Vers_MotUni(ByVal motsansaccent As String, ByRef motuni As String, ByRef codeFamille As String)
+        Dim prima As String = Trim(motsansaccent)
+        If prima = "" Then Exit Sub
+        ' Greek letters are first turned into BetaCode without accents, the form of the first field.
+        If AscW(prima.Chars(0)) >= &H370 Then GrecUni_BetaSansAccents(prima)
+        prima = prima.ToLower & ","
+
+        Dim path As String = ""
+        EmplacementDuFichier(37, path)
+        Dim sr As New StreamReader(path)
+        Dim aux As String = ""
+        Try
+            Do While sr.Peek <> -1
+                aux = sr.ReadLine()
+                If Strings.Left(aux, prima.Length).ToLower = prima Then
+                    Dim champs() As String = aux.Split(","c)
+                    If champs.Length > 1 Then motuni = Trim(champs(1))
+                    If champs.Length > 2 Then codeFamille = Trim(champs(2))
+                    Exit Do
+                End If
+            Loop
+        Catch ex As Exception
+            BP_Log("frmMain.MotGrecSansAccent_NT_Vers_MotUni : " & ex.Message & vbCrLf & ex.StackTrace)
+        Finally
+            sr.Close()
+        End Try
+    End Sub
+
+    ''' <summary>
     ''' Collects h1, h2, h3 and title texts from the dictionary file, one per line followed by
     ''' "&lt;br /&gt;", without duplicates, and puts them on the clipboard.
     ''' </summary>

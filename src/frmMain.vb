@@ -83,6 +83,11 @@ Partial Public Class frmMain
     ''' </summary>
     Public systeme_poetique As Boolean
     ''' <summary>
+    ''' Reading mode of the references: False is the normal reading mode, to which frmChoixCorpus
+    ''' returns when a version is chosen.
+    ''' </summary>
+    Public AfficherRefDST As Boolean
+    ''' <summary>
     ''' This starts at 0 for each new instance of the form and is not shared between instances.
     ''' </summary>
     Private m_ChildFormNumber As Integer
