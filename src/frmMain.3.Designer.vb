@@ -8,6 +8,7 @@ Partial Class frmMain
     Friend WithEvents txtInfosLangue As System.Windows.Forms.ToolStripTextBox
     Friend WithEvents RootToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents mnuProgTools As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuOptionAfficherLesVariantesDuPentateuqueSamaritain As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents GrecAncienGrecBibliqueToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents LatinToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents FrançaisToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem

@@ -382,9 +382,9 @@ Partial Public Class frmMain
     ''' <summary>
     ''' Concordance simple : lists the verses of the current version's module (txtVersion) that
     ''' hold the text of the search box, compared the way preference 6 asks ("Concordance simple :
-    ''' RegEx", "Like" or "InStr"; InStr when none). As the lemmatic concordances do, the page is
-    ''' written to file 3 and opened in a new frmWeb, the counts by book go to file 58 and the list
-    ''' of references to file 71 and the clipboard.
+    ''' RegEx" through ElaborerPatterneExpressionReguliere, "Like" or "InStr"; InStr when none).
+    ''' As the lemmatic concordances do, the page is written to file 3 and opened in a new frmWeb,
+    ''' the counts by book go to file 58 and the list of references to file 71 and the clipboard.
     ''' </summary>
     Private Sub LancementConcordanceSimple(ByVal sender As System.Object, ByVal e As System.EventArgs)
         Dim mot As String = Trim(txtConcordance.Text)
@@ -411,8 +411,12 @@ Partial Public Class frmMain
 
         Dim expression As Regex = Nothing
         If InStr(methode, "RegEx") <> 0 Then
+            ' The words become one pattern: each word whole ("*" for any letters), in this order,
+            ' with up to 100 words between them.
+            Dim pattern As String = "", mots As String = mot
+            ElaborerPatterneExpressionReguliere(mots, pattern, "")
             Try
-                expression = New Regex(mot, RegexOptions.IgnoreCase)
+                expression = New Regex(pattern, RegexOptions.IgnoreCase)
             Catch ex As ArgumentException
                 MessageBox.Show("Expression régulière incorrecte : " & ex.Message, "Concordance", MessageBoxButtons.OK, MessageBoxIcon.Information)
                 Exit Sub

@@ -17,6 +17,8 @@ Partial Public Class frmMain
     ''' </summary>
     Public Sub New()
         InitializeComponent()
+        ' Le lecteur audio du bouton btnAudio ("Lire le chapitre en cours").
+        player = New WMPLib.WindowsMediaPlayer
     End Sub
 
     'Form remplace la méthode Dispose pour nettoyer la liste des composants.

@@ -378,6 +378,12 @@ Partial Class frmMain
         Me.mnuProgTools.Text = "Modules Programmation ou Temporaires"
         Me.mnuProgTools.Visible = False
         '
+        'mnuOptionAfficherLesVariantesDuPentateuqueSamaritain
+        '
+        Me.mnuOptionAfficherLesVariantesDuPentateuqueSamaritain = New System.Windows.Forms.ToolStripMenuItem
+        Me.mnuOptionAfficherLesVariantesDuPentateuqueSamaritain.Name = "mnuOptionAfficherLesVariantesDuPentateuqueSamaritain"
+        Me.mnuOptionAfficherLesVariantesDuPentateuqueSamaritain.Text = "Afficher les variantes du Pentateuque Samaritain"
+        '
         'CréerFichierRéférencesRegExThèmesBibliquesToolStripMenuItem
         '
         Me.CréerFichierRéférencesRegExThèmesBibliquesToolStripMenuItem.Name = "CréerFichierRéférencesRegExThèmesBibliquesToolStripMenuItem"
