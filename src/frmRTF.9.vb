@@ -40,7 +40,7 @@ Partial Public Class frmRTF
                             ' Try leaves both loops at once, keeping only one entry's analyses.
                             Exit Try
                         End If
-                    Loop
+                    Loop Until leStreamReader.EndOfStream
                 End If
             Loop
         Catch ex As Exception
@@ -80,7 +80,7 @@ Partial Public Class frmRTF
                         Do
                             aline = leStreamReader.ReadLine
                             aline = Trim(aline)
-                        Loop Until Strings.Left(aline, numeronouveaumot.Length + 1) = numeronouveaumot.ToString & "."
+                        Loop Until Strings.Left(aline, numeronouveaumot.Length + 1) = numeronouveaumot.ToString & "." Or leStreamReader.EndOfStream
 
                         Do
                             aline = leStreamReader.ReadLine
@@ -90,7 +90,7 @@ Partial Public Class frmRTF
                             Else
                                 Exit Try
                             End If
-                        Loop
+                        Loop Until leStreamReader.EndOfStream
 
                     End If
                 Loop
