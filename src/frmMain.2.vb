@@ -147,6 +147,44 @@ Partial Public Class frmMain
 
     End Sub
 
+    ''' <summary>
+    ''' Enregistrer sous... : saves the text of the active window to a file the user picks, as RTF
+    ''' (read back by OpenFile) or as plain UTF-8 text.
+    ''' </summary>
+    Private Sub SaveFile(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles SaveToolStripMenuItem.Click, SaveToolStripButton.Click
+
+        Dim theForm As Form = Me.ActiveMdiChild
+        Dim textBox As RichTextBox = Nothing
+        If Not theForm Is Nothing Then
+            textBox = TryCast(theForm.ActiveControl, RichTextBox)
+            If textBox Is Nothing And TypeOf theForm Is frmRTF Then textBox = CType(theForm, frmRTF).RTF
+        End If
+        If textBox Is Nothing Then
+            MessageBox.Show("Aucune fenêtre de texte à enregistrer.", "Enregistrer sous", MessageBoxButtons.OK, MessageBoxIcon.Information)
+            Exit Sub
+        End If
+
+        Dim sfd As New SaveFileDialog()
+        sfd.InitialDirectory = My.Computer.FileSystem.SpecialDirectories.MyDocuments
+
+        sfd.Filter = "Fichiers RTF (*.rtf)|*.rtf|Fichiers texte (*.txt)|*.txt|Tous les fichiers (*.*)|*.*"
+
+        If sfd.ShowDialog(Me) = Windows.Forms.DialogResult.OK Then
+            Try
+                If sfd.FilterIndex = 2 Then
+                    My.Computer.FileSystem.WriteAllText(sfd.FileName, textBox.Text, False)
+                Else
+                    textBox.SaveFile(sfd.FileName, RichTextBoxStreamType.RichText)
+                End If
+                Info.Text = "Fichier enregistré."
+            Catch ex As Exception
+                Info.Text = "Erreur lors de l'enregistrement."
+                fctGestionDesErreurs.BP_Log(ex.Message & ex.StackTrace.ToString)
+            End Try
+        End If
+
+    End Sub
+
     Public Sub ExitToolsStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ExitToolStripMenuItem.Click
         Me.Close()
     End Sub

@@ -530,6 +530,19 @@ Partial Public Class frmMain
 
     End Sub
 
+    ''' <summary>
+    ''' With the "Péricope" search method, typing more than 4 characters in the concordance box
+    ''' suggests the pericopes that hold them (RemplirSuggestionsPericopes), as frmNavigationVerset
+    ''' does in its own box.
+    ''' </summary>
+    Private Sub txtConcordance_KeyUp(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles txtConcordance.KeyUp
+        If btnMethodeConcordance.ToolTipText <> "Péricope : passage, événément" Then Exit Sub
+        If txtConcordance.Text.Length > 4 Then
+            Dim nbre As Integer = 0
+            RemplirSuggestionsPericopes(txtConcordance.Text, nbre)
+        End If
+    End Sub
+
     ' 20130411
     Private Sub ToolStripButton1_Click_1(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ToolStripButton1.Click
 

@@ -7,6 +7,37 @@ Partial Public Class frmMain
     Inherits Form
 
 #Region "Ouverture des dictionnaires dans le cadre des Info contextuelles"
+    ''' <summary>
+    ''' Outils > Dictionnaires itself opens the Greek dictionary (frmDictionnaireGrec); its items
+    ''' open the dictionaries of each language.
+    ''' </summary>
+    Private Sub DictionnaireDeGrecBibliqueToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles DictionnaireDeGrecBibliqueToolStripMenuItem.Click
+        frmDictionnaireGrec.Show()
+        frmDictionnaireGrec.BringToFront()
+    End Sub
+
+    ''' <summary>
+    ''' Convertisseur Unicode : the BetaCode typed in the concordance box (or, when the box is
+    ''' empty, the text on the clipboard) is converted into Unicode Greek, shown in the box and
+    ''' copied to the clipboard.
+    ''' </summary>
+    Private Sub ConvertisseurUnicodeToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles ConvertisseurUnicodeToolStripMenuItem.Click
+        Dim beta As String = Trim(txtConcordance.Text)
+        If beta = "" Then beta = Trim(My.Computer.Clipboard.GetText)
+        If beta = "" Then
+            MessageBox.Show("Saisissez dans la case de concordance le texte en BetaCode à convertir en Unicode.", "Convertisseur Unicode", MessageBoxButtons.OK, MessageBoxIcon.Information)
+            Exit Sub
+        End If
+        Dim uni As String = ""
+        fctNavigationGenerale.UniHTMLtoUniRTF2(beta, uni)
+        txtConcordance.Font = New Font("SBL Greek", 14)
+        txtConcordance.Text = uni
+        If uni <> "" Then
+            My.Computer.Clipboard.SetText(uni)
+            Info.Text = "Conversion Unicode copiée dans le Presse-Papier : " & uni
+        End If
+    End Sub
+
     Private Sub GrecAncienGrecBibliqueToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles GrecAncienGrecBibliqueToolStripMenuItem.Click
         Dim strCheminDictionnaires = ""
         Call fctNavigationGenerale.EmplacementDuFichier(811, strCheminDictionnaires)

@@ -11,6 +11,10 @@ Partial Public Class frmMain
         Process.Start("http://help-site.example/hlp/documentation/Bible%20Parser%202015.html")
     End Sub
 
+    Private Sub AboutToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles AboutToolStripMenuItem.Click
+        frmAbout.ShowDialog()
+    End Sub
+
     Private Sub CréerUnTamponDeRéférencestitresToolStripMenuItem1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CréerUnTamponDeRéférencestitresToolStripMenuItem1.Click
         '======================================================================
         'Permet de copier sur la clipboard tous les titres de livres d'une version

@@ -298,7 +298,7 @@ ConcordanceExecute:
 
 #Region "Options utilisateur"
 
-    Private Sub btnOptions_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnOptions.Click
+    Private Sub btnOptions_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnOptions.Click, OptionsToolStripMenuItem.Click
         frmOptions.ShowDialog()
     End Sub
 
