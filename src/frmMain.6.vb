@@ -457,7 +457,8 @@ Partial Public Class frmMain
                         Me.Refresh()
                     End If
                     reference = livre & " " & Trim(Mid(ligne, abrev.Length + 1, ligne.Length - texte.Length - abrev.Length))
-                    rep = rep & vbCrLf & "<b><a href = '#*" & version & "_" & reference & "'>" & reference & "</a></b> " & texte & "<br>"
+                    ' The reference links to the verse as the other result pages do ("#*LSG_").
+                    rep = rep & vbCrLf & "<b><a href = '#*LSG_" & reference & "'>" & reference & "</a></b> " & texte & "<br>"
                     CompteurDeVersets = CompteurDeVersets + 1
                     frmRTF.IncrementationStats(ligne, Datas, NumDeLivre, NumDeVerset, ListeBook)
                     frmRTF.ConstitutionListeVersetsTrouves(ligne, Datas, NumDeLivre, Clrtf)
