@@ -701,13 +701,6 @@ Partial Public Class frmMain
         End Try
     End Sub
 
-    ''' <summary>
-    ''' Analyse morphologique du passage (fiche 443 de l'exégèse), depuis Afficher_Exegese.
-    ''' </summary>
-    Private Sub Exegese_Morphologie(ByVal passage As String)
-        Exegese_Morphologie_Threading(passage)
-    End Sub
-
 	Private Sub Exegese_Morphologie_Threading(ByVal passage As String)
 		
 		Dim LigneFichier As String = ""
