@@ -268,12 +268,12 @@ Partial Public Class frmMain
                         Exit Sub
                     End If
 
-                    ' The first true Case wins, so a leading "?" is handled before the
-                    ' French-version check.
+                    ' A leading "?" asks for the lemmatic concordance of a French version;
+                    ' any other text is searched by the method chosen in frmChoixMethodeBLR.
                     Select Case True
 
                         ' Concordance lemmatique NT grec
-                        Case Mid(txtConcordance.Text, 1, 1) = "?"
+                        Case Mid(txtConcordance.Text, 1, 1) <> "?"
                             ' On ne veut pas des racines grecques à cet emplacement du code CP 5.1
 
                             Dim strVersion As String = txtVersion.Text
@@ -365,7 +365,7 @@ Partial Public Class frmMain
                             Exit Sub
                     End Select
 
-                    ' Reached only from the "?" case when no method branch exited: an unmatched
+                    ' Reached only from the first case when no method branch exited: an unmatched
                     ' tooltip text, or a version outside the lemmatic list, falls back to a simple
                     ' concordance.
                     LancementConcordanceSimple(sender, e)
