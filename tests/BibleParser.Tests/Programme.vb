@@ -14,6 +14,8 @@ Public Module Programme
     Public Function Principal() As frmMain
         Dim f As frmMain = Bible_Parser.My.MyProject.Forms.frmMain
         If Not f.Visible Then
+            ' The pointer stays off the text windows: a hovered word starts its analysis.
+            Cursor.Position = New Drawing.Point(0, 0)
             File.WriteAllText(Path.Combine(Dossier, "tools", "tmp", "session.bpf"), "")
             f.Show()
             Attendre()
