@@ -323,7 +323,7 @@ Partial Module fctNavigationGenerale
             resultat = Mid(text, 1, InStr(text, recherche))
             resultat = StrReverse(resultat)
 
-            resultat = Mid(resultat, InStr(resultat, ";") + 1, resultat.Length)
+            resultat = Mid(resultat, InStr(resultat, ";") + 1, Len(resultat))
             resultat = Mid(resultat, 1, InStr(resultat, vbLf))
             carte = carte & " " & Trim(StrReverse(resultat))
 
@@ -337,7 +337,7 @@ Partial Module fctNavigationGenerale
         emplacement = ""
 
         tableau = Nothing
-        tableau = carte.Split(" "c)
+        tableau = Split(carte, " ")
 
         Try
 
@@ -355,7 +355,7 @@ Partial Module fctNavigationGenerale
                     With ville
                         .Width = 100
                         .Height = 100
-                        .Image = Drawing.Image.FromFile(emplacement)
+                        .Image = Drawing.Image.FromFile(emplacement.Replace("\"c, IO.Path.DirectorySeparatorChar))
                         .Visible = True
                         .SizeMode = PictureBoxSizeMode.StretchImage
                     End With
@@ -376,7 +376,7 @@ Partial Module fctNavigationGenerale
         End Try
 
         If premiere <> "" Then
-            frmAtlas.PictureBox1.Image = Drawing.Image.FromFile(premiere)
+            frmAtlas.PictureBox1.Image = Drawing.Image.FromFile(premiere.Replace("\"c, IO.Path.DirectorySeparatorChar))
         End If
 
         If nb_cartes > 0 Then

@@ -256,7 +256,7 @@ Module fctVisuels
                     With pictureBox
                         .Width = 100
                         .Height = 100
-                        .Image = Image.FromFile(emp)
+                        .Image = Image.FromFile(emp.Replace("\"c, IO.Path.DirectorySeparatorChar))
                     End With
                     pictureBox.Visible = True
                     pictureBox.SizeMode = PictureBoxSizeMode.StretchImage
@@ -277,7 +277,7 @@ Module fctVisuels
 
 
             If IO.File.Exists(derniereImage) Then
-                frmVisuels.PictureBox1.Image = Image.FromFile(derniereImage)
+                frmVisuels.PictureBox1.Image = Image.FromFile(derniereImage.Replace("\"c, IO.Path.DirectorySeparatorChar))
                 frmVisuels.ShowDialog()
             Else
                 ' Only reached when names were found but none of their files exist; when no line

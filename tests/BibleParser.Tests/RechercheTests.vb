@@ -1,0 +1,87 @@
+' Tests of the search jobs (C1-C7): the concordance box of frmMain and the forms it opens.
+Public Class RechercheTests
+
+    Private Shared Function Lire(cle As Integer) As String
+        Dim chemin As String = ""
+        EmplacementDuFichier(cle, chemin)
+        Return File.ReadAllText(chemin)
+    End Function
+
+    ''' <summary>Picks a method in frmChoixMethodeBLR as btnMethodeConcordance opens it, types the
+    ''' text in the concordance box and presses OK; 'pendant' gets the modal window it opens.
+    ''' The method and version are put back afterwards and the result windows closed.</summary>
+    Private Shared Sub Chercher(bouton As String, mot As String, pendant As Action(Of Form))
+        Cursor.Position = New Drawing.Point(5, 5)
+        Dim f = Principal()
+        Dim version = f.txtVersion.Text
+        Dim fenetres = f.MdiChildren
+        Try
+            f.txtVersion.Text = "LSG"
+            AvecDialogue(Sub() f.btnMethodeConcordance.PerformClick(),
+                         Sub(d) CType(d.Controls.Find(bouton, True)(0), Button).PerformClick())
+            f.txtConcordance.Text = mot
+            AvecDialogue(Sub() f.btnConcordance.PerformClick(), pendant)
+        Finally
+            f.btnMethodeConcordance.ToolTipText = "Concordance Simple : RegEx, InStr, Like"
+            f.txtVersion.Text = version
+            For Each c In f.MdiChildren.Except(fenetres)
+                c.Close()
+            Next
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub C1_UnMotDonneSesVersetsDansLSG_UnMotAbsentUnMessage()
+        Dim titre As String = ""
+        Chercher("btnC3", "lumière", Nothing)
+        Assert.Contains("<a href = '#*LSG_Genèse 1:3'>Genèse 1:3</a></b> Dieu dit: Que la lumière soit!", Lire(3))
+        Assert.DoesNotContain("Genèse 1:1", Lire(3))
+        Assert.Equal("[lumière] 1 versets dans LSG", Principal().btnStats.ToolTipText)
+        Chercher("btnC3", "Babylone", Sub(d) titre = d.Text)
+        Assert.Equal("Concordance", titre)
+    End Sub
+
+    <Fact>
+    Public Sub C2_AtlasMontreLesCartesDuLieu_UnLieuAbsentUnMessage()
+        Dim cartes As String = "", titre As String = ""
+        Chercher("btnAtlas", "Nazareth Bethléem", Sub(d) cartes = String.Join(" ", CType(d, frmAtlas).flow.Controls.Cast(Of Control).Select(Function(c) c.Name)))
+        Bible_Parser.My.MyProject.Forms.frmAtlas.flow.Controls.Clear()
+        Assert.Equal("nazareth bethleem", cartes)
+        Chercher("btnAtlas", "Rome", Sub(d) titre = d.Text)
+        Assert.Equal("Atlas", titre)
+    End Sub
+
+    <Fact>
+    Public Sub C2_PericopesMontreLesVisuelsDuMot()
+        Dim visuels As String = ""
+        Chercher("btnPericopes", "lumière", Sub(d) visuels = String.Join(" ", CType(d, frmVisuels).flow.Controls.Cast(Of Control).Select(Function(c) c.Name)))
+        Assert.Equal("lumiere", visuels)
+    End Sub
+
+    <Fact>
+    Public Sub C2_BibliothequeListeLesOuvragesDuMot()
+        Chercher("btnPB", "lumière", Nothing)
+        Assert.Contains("#*BIBLI_\ref\bibli\carnet_lumiere.htm", Lire(171))
+        Assert.DoesNotContain("notes_creation", Lire(171))
+    End Sub
+
+    <Fact>
+    Public Sub C6_StatistiquesDeLaDerniereRecherche_ClicDroitLaListe()
+        Dim f = Principal()
+        Chercher("btnC3", "Dieu", Nothing)
+        Dim image = Path.Combine(Dossier, "tools", "tmp", "stats.bmp")
+        File.Delete(image)
+        Dim graphique As Control = Nothing
+        AvecDialogue(Sub() f.btnStats.PerformClick(), Sub(d) graphique = d.Controls.OfType(Of DataVisualization.Charting.Chart).Last)
+        Assert.Equal("Genèse,5", String.Join(" ", CType(graphique, DataVisualization.Charting.Chart).Series(0).Points.Select(Function(p) p.AxisLabel & "," & p.YValue)).Split(" "c)(0))
+        Assert.True(File.Exists(image))
+        Dim fenetres = f.MdiChildren
+        GetType(frmMain).GetMethod("btnStats_MouseDown", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).
+            Invoke(f, {f.btnStats, New MouseEventArgs(MouseButtons.Right, 1, 0, 0, 0)})
+        Dim liste = f.MdiChildren.Except(fenetres).Single
+        Assert.Equal("Liste des versets", liste.Text)
+        liste.Close()
+        Assert.Contains("2:3", Lire(3))
+    End Sub
+
+End Class
