@@ -934,7 +934,7 @@ Module fctEncyclopedies
                             If Right(ligne_zone, 3) = "; v" Then ligne_zone = Replace(ligne_zone, "; v", "; <font color = 'red'>verbe<font color = 'black'> ")
                             If Not ligne_zone = "" Then txt_strong = txt_strong & " " & Trim(ligne_zone)
                         End If
-                    Loop
+                    Loop Until strong_complet.Peek() = -1
                 End If
             Loop
         Catch ex As Exception
