@@ -14,6 +14,48 @@ Public Class DictionnairesTests
         AvecDialogue(Sub() item.PerformClick(), Sub(d) pendant(CType(d, frmDicoGR)))
     End Sub
 
+    ''' <summary>Follows a '#*' link of the page as the timer does when it reads the browser's Url
+    ''' (Mono's WebBrowser keeps no Url), then closes the Bible window the link opened.</summary>
+    Private Shared Sub SuivreLien(d As frmDicoGR, cle As String, lien As String, titre As String)
+        Dim chemin As String = ""
+        Bible_Parser.fctNavigationGenerale.EmplacementDuFichier(cle, chemin)
+        d.GetType().GetMethod("MenuContextuel_frmDicoGR", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(d, {chemin & lien})
+        Dim fenetre = FenetreBible(Principal(), titre)
+        Assert.NotNull(fenetre)
+        fenetre.Close()
+    End Sub
+
+    <Fact>
+    Public Sub D1_GrecEtHebreu_DefinitionsInconnuEtLienDeVerset()
+        Dim f = Principal()
+        AvecDico(f.GrecAncienGrecBibliqueToolStripMenuItem,
+                 Sub(d)
+                     Assert.Equal({"θεός", "λόγος", "φῶς"}, d.lstMots.Items.Cast(Of String)().ToArray())
+                     d.txtMot.Text = "logos "
+                     Dim html = Page("3")
+                     Assert.Contains("<b>λόγος</b>", html)
+                     Assert.Contains("S3056", html)
+                     Assert.Contains("la Parole de Dieu", html)
+                     Assert.Contains("<a href = '#*NA27_Joh_1:1'><b>Jean</b> 1:1</a>", html)
+                     d.txtMot.Text = "logeion "
+                     Assert.Contains("Mot absent du NT", Page("3"))
+                     Dim message As String = ""
+                     AvecDialogue(Sub() d.txtMot.Text = "zzzz ", Sub(m) message = m.Text)
+                     Assert.Contains("zzzz", message)
+                 End Sub)
+        AvecDico(f.HébreuToolStripMenuItem,
+                 Sub(d)
+                     d.lstMots.SelectedIndex = 0
+                     Dim html = Page("3")
+                     Assert.Contains("<b>אֱלֹהִים</b>", html)
+                     Assert.Contains("S430", html)
+                     Assert.Contains("<a href = '#*BKK_Gen_1:2'>1:2</a>", html)
+                     d.txtMot.Text = "br) "
+                     Assert.Contains("href = '#*HEB_בָּרָא'", Page("3"))
+                     SuivreLien(d, "3", "#*BKK_Gen_1:2", "BHS - Genèse 1:2")
+                 End Sub)
+    End Sub
+
     <Fact>
     Public Sub D1_Latin_ListeEtDefinitionDeJeanneau()
         Dim f = Principal()
@@ -65,7 +107,31 @@ Public Class DictionnairesTests
                      Dim html = Page("163")
                      Assert.Contains("<b>ADAM</b>", html)
                      Assert.Contains("<a href = '#*LSG_Gen 1:27'>Gen 1:27</a>", html)
+                     SuivreLien(d, "163", "#*LSG_Gen 1:27", "LSG - Genèse 1:27")
                  End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub D3_DictionnaireGrecEtConvertisseurUnicode()
+        Dim f = Principal()
+        f.DictionnaireDeGrecBibliqueToolStripMenuItem.PerformClick()
+        Dim d = Bible_Parser.My.MyProject.Forms.frmDictionnaireGrec
+        d.txtMot.Text = "log"
+        Assert.Equal({"λογος", "λογιζομαι", "διαλογισμος"}, d.lstSuggest.Items.Cast(Of String)().ToArray())
+        d.lstSuggest.SelectedIndex = 0
+        d.lstSuggest_Click(Nothing, Nothing)
+        Dim def = d.RTF_DefinitionFR.Text
+        d.Close()
+        Assert.Equal("λόγος", d.txtMot.Text)
+        Assert.StartsWith("λόγος ; logos ; parole", def)
+        For Each source In {"VG :", "Bailly : logoj", "AMGL : parole", "LSJ : word"}
+            Assert.Contains(source, def)
+        Next
+        f.txtConcordance.Text = ""
+        Clipboard.SetText("qeo/j")
+        f.ConvertisseurUnicodeToolStripMenuItem.PerformClick()
+        Assert.Equal("θεός", f.txtConcordance.Text)
+        f.txtConcordance.Text = ""
     End Sub
 
     <Fact>
