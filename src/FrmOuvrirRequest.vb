@@ -34,8 +34,8 @@ Public Class frmOuvrirRequest
     End Sub
 
     Private Sub Label1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Label1.Click
-        MyBase.Dispose()
         Me.Close()
+        MyBase.Dispose()
     End Sub
 
     Private Sub lst_Requete_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles lst_Requete.SelectedIndexChanged
@@ -92,8 +92,8 @@ Public Class frmOuvrirRequest
             .btnRechercher.Focus()
         End With
 
-        MyBase.Dispose()
         Me.Close()
+        MyBase.Dispose()
     End Sub
 
 

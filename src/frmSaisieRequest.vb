@@ -556,8 +556,8 @@ Public Class frmSaisieRequest
                 mot = Mid(mot, InStr(mot, "@") + 2)
                 ligne_à_ajouter_apres_recomposition = " AND Passage LIKE '%H" & mot & ">%'"
                 frmDonnees.rtfRequete.Text &= ligne_à_ajouter_apres_recomposition
-                MyBase.Dispose()
                 Me.Close()
+                MyBase.Dispose()
                 Exit Sub
 
             End If

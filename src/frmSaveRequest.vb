@@ -68,8 +68,8 @@ Public Class frmSaveRequest
         MessageBox.Show("Votre requête a été enregistrée dans : tools > sql > queries > requetes_enregistrees.log", "", _
                         MessageBoxButtons.OK, MessageBoxIcon.Information)
 
-        MyBase.Dispose()
         Me.Close()
+        MyBase.Dispose()
     End Sub
 
     ''' <summary>
@@ -81,8 +81,8 @@ Public Class frmSaveRequest
         End If
 
         If e.KeyCode = Keys.Escape Then
-            MyBase.Dispose()
             Me.Close()
+            MyBase.Dispose()
         End If
     End Sub
 End Class

@@ -3,5 +3,5 @@
 CREATE TABLE LGS (VerseID INTEGER PRIMARY KEY, Livre TEXT, Chapitre INTEGER, Verset INTEGER, Corpus TEXT, Reference TEXT, Passage TEXT);
 INSERT INTO LGS VALUES (1, 'Gen', 1, 1, 'Pentateuque', 'Gen 1:1', 'Au commencement<H7225>, Dieu<H430> créa<H1254> les cieux<H8064> et la terre<H776>.');
 INSERT INTO LGS VALUES (2, 'Gen', 1, 3, 'Pentateuque', 'Gen 1:3', 'Dieu<H430> dit<H559>: Que la lumière<H216> soit<H1961>! Et la lumière<H216> fut<H1961>.');
-INSERT INTO LGS VALUES (3, 'Jn', 1, 4, 'Évangiles', 'Jn 1:4', 'En elle était la vie<G2222>, et la vie<G2222> était la lumière<G5457> des hommes<G444>.');
-INSERT INTO LGS VALUES (4, 'Jn', 1, 5, 'Évangiles', 'Jn 1:5', 'La lumière<G5457> luit<G5316> dans les ténèbres<G4653>, et les ténèbres<G4653> ne l''ont point reçue<G2638>.');
+INSERT INTO LGS VALUES (3, 'Joh', 1, 4, 'Évangiles', 'Joh 1:4', 'En elle était la vie<G2222>, et la vie<G2222> était la lumière<G5457> des hommes<G444>.');
+INSERT INTO LGS VALUES (4, 'Joh', 1, 5, 'Évangiles', 'Joh 1:5', 'La lumière<G5457> luit<G5316> dans les ténèbres<G4653>, et les ténèbres<G4653> ne l''ont point reçue<G2638>.');

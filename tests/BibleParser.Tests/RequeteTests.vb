@@ -10,6 +10,8 @@ Public Class RequeteTests
     Private Shared Sub AvecRequeteur(pendant As Action(Of frmDonnees))
         Dim copies = Ecrits.ToDictionary(Function(f) f, Function(f) File.ReadAllText(Path.Combine(Dossier, f)))
         Try
+            ' The pointer is kept off the Bible windows: hovering them runs the hover analysis.
+            Cursor.Position = New Drawing.Point(0, 0)
             Dim f = Principal()
             AvecDialogue(Sub() f.btnRequete.PerformClick(), Sub(d) pendant(CType(d, frmDonnees)))
         Finally
@@ -36,18 +38,18 @@ Public Class RequeteTests
     Public Sub F1_UnMotDansLSG_DonneSesVersetsSurlignesComptesEtCopies()
         AvecRequeteur(Sub(d)
                           Ajouter(d, "Louis Segond (LSG)", "lumière")
-                          d.txtLivre.Text = "Jn"
+                          d.txtLivre.Text = "Joh"
                           d.btnAjoutLivre.PerformClick()
-                          Assert.Equal("SELECT * FROM LSG WHERE Passage LIKE '%lumière%' Livre = 'Jn'", d.rtfRequete.Text)
+                          Assert.Equal("SELECT * FROM LSG WHERE Passage LIKE '%lumière%' Livre = 'Joh'", d.rtfRequete.Text)
                           d.btnRechercher.PerformClick()
-                          Assert.Equal("Jn 1:4- En elle était la vie, et la vie était la lumière des hommes." & vbLf &
-                                       "Jn 1:5- La lumière luit dans les ténèbres, et les ténèbres ne l'ont point reçue.", d.rtfDonnees.Text)
+                          Assert.Equal("Joh 1:4- En elle était la vie, et la vie était la lumière des hommes." & vbLf &
+                                       "Joh 1:5- La lumière luit dans les ténèbres, et les ténèbres ne l'ont point reçue.", d.rtfDonnees.Text.Replace(vbCr, ""))
                           Assert.StartsWith("2 résultats", d.lblInfo.Text)
                           d.rtfDonnees.Select(d.rtfDonnees.Text.IndexOf("lumière"), 1)
                           Assert.Equal(Drawing.Color.Red.ToArgb, d.rtfDonnees.SelectionColor.ToArgb)
                           Assert.Contains("Jean,2", File.ReadAllText(Path.Combine(Dossier, "tools/tmp/stats_recherche.txt")))
                           d.btnClipboard.PerformClick()
-                          Assert.Contains("Jn 1:5", d.rtfDonnees.Text)
+                          Assert.Equal("Jean 1:4-, 1:5-", d.rtfDonnees.Text)
                       End Sub)
     End Sub
 
@@ -65,7 +67,7 @@ Public Class RequeteTests
                           d.chkCasse.Checked = True
                           Ajouter(d, "Vulgate (VUL)", "verbum")
                           d.btnRechercher.PerformClick()
-                          Assert.Equal("Pas de résultat", d.rtfDonnees.Text)
+                          Assert.Equal("Pas de résultat", d.rtfDonnees.Text.Replace(vbCr, ""))
                       End Sub)
     End Sub
 
@@ -78,7 +80,7 @@ Public Class RequeteTests
                           Assert.EndsWith(" AND REGEXP 'lumière (fut|luit)'", d.rtfRequete.Text)
                           d.btnRechercher.PerformClick()
                           Assert.Equal("Gen 1:3- Dieu dit: Que la lumière soit! Et la lumière fut." & vbLf &
-                                       "Jn 1:5- La lumière luit dans les ténèbres, et les ténèbres ne l'ont point reçue.", d.rtfDonnees.Text)
+                                       "Joh 1:5- La lumière luit dans les ténèbres, et les ténèbres ne l'ont point reçue.", d.rtfDonnees.Text.Replace(vbCr, ""))
                       End Sub)
     End Sub
 
@@ -102,6 +104,7 @@ Public Class RequeteTests
     Public Sub F4_EnregistrerPuisOuvrirUneRequete()
         AvecRequeteur(Sub(d)
                           Ajouter(d, "Vulgate (VUL)", "lux")
+                          d.btnRechercher.PerformClick()
                           AvecDialogue(Sub() d.btnSave.PerformClick(), Sub(s)
                                                                            CType(s, frmSaveRequest).txtMot.Text = "Lux"
                                                                            AvecDialogue(Sub() CType(s, frmSaveRequest).btnSave.PerformClick(), Nothing)
