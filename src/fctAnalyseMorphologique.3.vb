@@ -152,7 +152,7 @@ NEM:
         If rep = "" Then
 
             Call UniHTMLtoUniRTF(Lemmes_Corr2, Lemmes_Corr2)
-            MessageBox.Show("Pas de résultats. Causes possibles : " & vbCrLf & vbCrLf & "1) Saisie incorrecte. Vérifiez l'orthographe de votre saisie (saisir de préférence une forme fléchie), en vous aidant de la complétion automatique, " & vbCrLf & vbCrLf & "2) Aucun résultat pour cette recherche." & vbCrLf & vbCrLf & "Lemme(s) rechercherché(s) : " & Lemmes_Corr2.ToString & " (" & Trim(Formes_Corr2.ToString) & ")", "", MessageBoxButtons.OK, MessageBoxIcon.Information)
+            MessageBox.Show("Pas de résultats. Causes possibles : " & vbCrLf & vbCrLf & "1) Saisie incorrecte. Vérifiez l'orthographe de votre saisie (saisir de préférence une forme fléchie), en vous aidant de la complétion automatique, " & vbCrLf & vbCrLf & "2) Aucun résultat pour cette recherche." & vbCrLf & vbCrLf & "Lemme(s) rechercherché(s) : " & Lemmes_Corr2 & " (" & Trim(Formes_Corr2.ToString) & ")", "", MessageBoxButtons.OK, MessageBoxIcon.Information)
         Else
 
             tempFormes_Dérivées = Trim(tempFormes_Dérivées)
@@ -300,7 +300,7 @@ NEM:
         If rep = "" Then
 
             Call UniHTMLtoUniRTF(Lemmes_Corr2, Lemmes_Corr2)
-            MessageBox.Show("Pas de résultats. Causes possibles : " & vbCrLf & vbCrLf & "1) Saisie incorrecte. Vérifiez l'orthographe de votre saisie (saisir de préférence une forme fléchie), en vous aidant de la complétion automatique, " & vbCrLf & vbCrLf & "2) Aucun résultat pour cette recherche." & vbCrLf & vbCrLf & "Lemme(s) rechercherché(s) : " & Lemmes_Corr2.ToString & " (" & Trim(Formes_Corr2.ToString) & ")", "", MessageBoxButtons.OK, MessageBoxIcon.Information)
+            MessageBox.Show("Pas de résultats. Causes possibles : " & vbCrLf & vbCrLf & "1) Saisie incorrecte. Vérifiez l'orthographe de votre saisie (saisir de préférence une forme fléchie), en vous aidant de la complétion automatique, " & vbCrLf & vbCrLf & "2) Aucun résultat pour cette recherche." & vbCrLf & vbCrLf & "Lemme(s) rechercherché(s) : " & Lemmes_Corr2 & " (" & Trim(Formes_Corr2.ToString) & ")", "", MessageBoxButtons.OK, MessageBoxIcon.Information)
 
         Else
 

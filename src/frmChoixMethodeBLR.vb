@@ -172,7 +172,23 @@ Public Class frmChoixMethodeBLR
         Dim file As IO.StreamReader = Nothing
         Dim sncFormes As New AutoCompleteStringCollection
         Dim ligneFormes As String = ""
+        Dim fichier As String = ""
 
+        ' Les formes du NT sans accents (fichier 83, "biblos;976;nnsf") sont proposées à la saisie.
+        EmplacementDuFichier("83", fichier)
+        If IO.File.Exists(fichier) = True Then
+            file = IO.File.OpenText(fichier)
+            Do While file.EndOfStream = False
+                ligneFormes = file.ReadLine
+                ligneFormes = Trim(Split(ligneFormes, ";")(0))
+                If ligneFormes <> "" Then sncFormes.Add(ligneFormes)
+            Loop
+            file.Close()
+        End If
+
+        frmMain.txtConcordance.AutoCompleteCustomSource = sncFormes
+        frmMain.txtConcordance.AutoCompleteMode = AutoCompleteMode.SuggestAppend
+        frmMain.txtConcordance.AutoCompleteSource = AutoCompleteSource.CustomSource
     End Sub
 
     Private Sub btn_CC_Close_Click(sender As Object, e As EventArgs) Handles btn_CC_Close.Click
