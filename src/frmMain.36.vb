@@ -540,6 +540,7 @@ Partial Public Class frmMain
         If txtConcordance.Text.Length > 4 Then
             Dim nbre As Integer = 0
             RemplirSuggestionsPericopes(txtConcordance.Text, nbre)
+            txtConcordance.AutoCompleteSource = AutoCompleteSource.CustomSource
         End If
     End Sub
 

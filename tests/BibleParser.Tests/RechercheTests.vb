@@ -10,13 +10,13 @@ Public Class RechercheTests
     ''' <summary>Picks a method in frmChoixMethodeBLR as btnMethodeConcordance opens it, types the
     ''' text in the concordance box and presses OK; 'pendant' gets the modal window it opens.
     ''' The method and version are put back afterwards and the result windows closed.</summary>
-    Private Shared Sub Chercher(bouton As String, mot As String, pendant As Action(Of Form))
+    Private Shared Sub Chercher(bouton As String, mot As String, pendant As Action(Of Form), Optional laVersion As String = "LSG")
         Cursor.Position = New Drawing.Point(5, 5)
         Dim f = Principal()
         Dim version = f.txtVersion.Text
         Dim fenetres = f.MdiChildren
         Try
-            f.txtVersion.Text = "LSG"
+            f.txtVersion.Text = laVersion
             AvecDialogue(Sub() f.btnMethodeConcordance.PerformClick(),
                          Sub(d) CType(d.Controls.Find(bouton, True)(0), Button).PerformClick())
             f.txtConcordance.Text = mot
@@ -82,6 +82,90 @@ Public Class RechercheTests
         Assert.Equal("Liste des versets", liste.Text)
         liste.Close()
         Assert.Contains("2:3", Lire(3))
+    End Sub
+
+    <Fact>
+    Public Sub C2_LemmatiqueNA27_LesVersetsDuLemme_UnMotSansLemmeUnMessage()
+        Dim vu As Boolean = False
+        Chercher("btnStrong", "ἐγέννησεν", Nothing, "NA27")
+        Assert.Contains("'#*NA27_Mat 1:3'>Matthieu 1:3</a></b> Ἰούδας δὲ <b><font color = 'red'>ἐγέννησεν</b>", Lire(3))
+        Assert.DoesNotContain("Mat 1:1", Lire(3))
+        Assert.Equal("2 résultats dans 2 versets pour √γεννάω dans NA27", Principal().btnStats.ToolTipText)
+        Chercher("btnStrong", "logos", Sub(d) vu = True, "NA27")
+        Assert.True(vu)
+    End Sub
+
+    <Fact>
+    Public Sub C3_LemmatiqueFrancaise_LesVersetsDesStrongDesMots()
+        Dim titre As String = Nothing
+        Dim d = Bible_Parser.My.MyProject.Forms.frmDonnees
+        Chercher("btnC3", "?Dieu créa", Nothing)
+        Assert.Equal("SELECT * FROM LGS WHERE (Passage LIKE '%H1254>%') AND (Passage LIKE '%H430>%')", d.rtfRequete.Text)
+        Assert.Equal("Gen 1:1- Au commencement, Dieu créa les cieux et la terre.", d.rtfDonnees.Text.Trim)
+        Assert.StartsWith("1 résultats pour", Principal().btnStats.ToolTipText)
+        d.Hide()
+        Chercher("btnC3", "?Babylone", Sub(m) titre = m.Text)
+        Assert.Equal("", titre)
+    End Sub
+
+    <Fact>
+    Public Sub C3_ClicDroitSurRechercher_ConcordanceLemmatiqueGrecque()
+        Dim f = Principal()
+        Dim version = f.txtVersion.Text
+        Dim fenetres = f.MdiChildren
+        f.txtVersion.Text = "NA27"
+        f.btnSearchConcordance.ToolTipText = "Rechercher : ἐγέννησεν" & vbCrLf & "Clic droit pour une recherche lemmatique de la sélection (NA27/LXX)"
+        GetType(frmMain).GetMethod("btnSearchConcordance_MouseDown", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).
+            Invoke(f, {f.btnSearchConcordance, New MouseEventArgs(MouseButtons.Right, 1, 0, 0, 0)})
+        Dim resultat = f.MdiChildren.Except(fenetres).Single
+        Assert.Equal("2 résultats dans 2 versets pour √γεννάω dans NA27", resultat.Text)
+        resultat.Close()
+        f.txtVersion.Text = version
+    End Sub
+
+    <Fact>
+    Public Sub C4_RechercherLeMotSelectionne_UnMotAbsentUnMessage()
+        Cursor.Position = New Drawing.Point(5, 5)
+        Dim f = Principal()
+        Dim fenetres = f.MdiChildren
+        Dim message As Boolean = False
+        f.txtVersion.Text = "LSG" : f.cboLivres.Text = "Genèse" : f.txtChapitre.Text = "1" : f.txtVerset.Text = "1"
+        f.btnGo.PerformClick()
+        Attendre()
+        Dim bible = f.MdiChildren.Except(fenetres).Single
+        Try
+            ' Comme frmRTF le fait quand un mot est sélectionné.
+            f.btnSearchConcordance.ToolTipText = "Rechercher : lumière" & vbCrLf & "Clic droit pour une recherche lemmatique de la sélection (LSG)"
+            f.btnSearchConcordance.PerformClick()
+            Dim resultat = CType(f.MdiChildren.Except(fenetres).Except({bible}).Single, frmRTF)
+            Assert.Contains("1 résultats (français) pour lumière dans LSG", resultat.Text)
+            Assert.Contains("Genèse 1:3 Dieu dit: Que la lumière soit!", resultat.RTF.Text)
+            resultat.Close()
+            bible.Activate()
+            f.btnSearchConcordance.ToolTipText = "Rechercher : Babylone"
+            AvecDialogue(Sub() f.btnSearchConcordance.PerformClick(), Sub(d) message = True)
+            Assert.True(message)
+        Finally
+            For Each c In f.MdiChildren.Except(fenetres)
+                c.Close()
+            Next
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub C7_MethodePericope_LaSaisieProposeLesPericopes()
+        Dim f = Principal()
+        Try
+            AvecDialogue(Sub() f.btnMethodeConcordance.PerformClick(), Sub(d) CType(d.Controls.Find("btnPericopes", True)(0), Button).PerformClick())
+            f.txtConcordance.Text = "création"
+            GetType(frmMain).GetMethod("txtConcordance_KeyUp", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).
+                Invoke(f, {f.txtConcordance, New KeyEventArgs(Keys.N)})
+            Assert.Equal({"Gen 1:1 La création"}, f.txtConcordance.AutoCompleteCustomSource.Cast(Of String).ToArray)
+            Assert.Equal(AutoCompleteSource.CustomSource, f.txtConcordance.AutoCompleteSource)
+        Finally
+            f.btnMethodeConcordance.ToolTipText = "Concordance Simple : RegEx, InStr, Like"
+            f.txtConcordance.Text = ""
+        End Try
     End Sub
 
 End Class
