@@ -99,6 +99,8 @@ Public Class RechercheTests
     Public Sub C3_LemmatiqueFrancaise_LesVersetsDesStrongDesMots()
         Dim titre As String = Nothing
         Dim d = Bible_Parser.My.MyProject.Forms.frmDonnees
+        ' Les Strong sont hébreux (H) pour un passage de l'Ancien Testament.
+        Principal().cboLivres.Text = "Genèse"
         Chercher("btnC3", "?Dieu créa", Nothing)
         Assert.Equal("SELECT * FROM LGS WHERE (Passage LIKE '%H1254>%') AND (Passage LIKE '%H430>%')", d.rtfRequete.Text)
         Assert.Equal("Gen 1:1- Au commencement, Dieu créa les cieux et la terre.", d.rtfDonnees.Text.Trim)
