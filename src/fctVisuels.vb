@@ -99,7 +99,7 @@ Module fctVisuels
                         With pictureBox
                             .Width = 100
                             .Height = 100
-                            .Image = Image.FromFile(emp)
+                            .Image = Image.FromFile(emp.Replace("\"c, IO.Path.DirectorySeparatorChar))
                         End With
                         pictureBox.Visible = True
                         pictureBox.SizeMode = PictureBoxSizeMode.StretchImage
@@ -116,7 +116,7 @@ Module fctVisuels
                 ' If no listed file exists, tmp2 stays empty, so neither the large picture nor the
                 ' button is changed.
                 If IO.File.Exists(tmp2) Then
-                    frmVisuels.PictureBox1.Image = Image.FromFile(tmp2)
+                    frmVisuels.PictureBox1.Image = Image.FromFile(tmp2.Replace("\"c, IO.Path.DirectorySeparatorChar))
                     frmMain.btnVisuels.Enabled = True
                     ' Counts every name in the index, including names whose file was not found.
                     Dim i_nv As Integer = tabl_visuels.Count
@@ -166,7 +166,7 @@ Module fctVisuels
         toolTip1.SetToolTip(frmVisuels.PictureBox1, "")
 
         If IO.File.Exists(emp) Then
-            frmVisuels.PictureBox1.Image = Image.FromFile(emp)
+            frmVisuels.PictureBox1.Image = Image.FromFile(emp.Replace("\"c, IO.Path.DirectorySeparatorChar))
             Visuels_NomDuFichier_Vers_Contenu(v1, contenu_fichier)
 
             toolTip1.RemoveAll()

@@ -468,7 +468,7 @@ lsg:
         End If
 sautbhs:
         If IO.File.Exists(My.Application.Info.DirectoryPath & "\ref\DVD_Audio\" & path & "\" & nom) = False Then
-            btnAudio.Image = Image.FromFile(My.Application.Info.DirectoryPath & "\tools\pics\icopng\dwn.png")
+            btnAudio.Image = Image.FromFile((My.Application.Info.DirectoryPath & "\tools\pics\icopng\dwn.png").Replace("\"c, IO.Path.DirectorySeparatorChar))
             Info.Text = "Téléchargement du fichier en cours..."
             Try
                 ' This is reached only when the local file is missing, so verse recordings are
@@ -492,7 +492,7 @@ sautbhs:
         If player.playState = WMPLib.WMPPlayState.wmppsPlaying Then
             player.controls.pause()
             btnAudio.ToolTipText = "Lecture en pause : chapitre " & chap
-            btnAudio.Image = Image.FromFile(My.Application.Info.DirectoryPath & "\tools\pics\icopng\logopause.jpg")
+            btnAudio.Image = Image.FromFile((My.Application.Info.DirectoryPath & "\tools\pics\icopng\logopause.jpg").Replace("\"c, IO.Path.DirectorySeparatorChar))
         Else
             ' Once URL is set, later clicks resume that same file even if the passage has changed;
             ' only an empty URL loads the new path.
@@ -503,7 +503,7 @@ sautbhs:
             End If
             player.controls.play()
             btnAudio.ToolTipText = "Lecture en cours : chapitre " & chap
-            btnAudio.Image = Image.FromFile(My.Application.Info.DirectoryPath & "\tools\pics\icopng\logoplayactive.jpg")
+            btnAudio.Image = Image.FromFile((My.Application.Info.DirectoryPath & "\tools\pics\icopng\logoplayactive.jpg").Replace("\"c, IO.Path.DirectorySeparatorChar))
         End If
     End Sub
 

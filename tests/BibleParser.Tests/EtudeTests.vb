@@ -85,4 +85,27 @@ Public Class EtudeTests
         f.MdiChildren.Last().Close()
     End Sub
 
+    <Fact>
+    Public Sub Audio_LitPuisMetEnPause()
+        Dim f = Aller("Genèse", "1", "1")
+        f.player.URL = ""
+        f.btnAudio.PerformClick()
+        Assert.Equal(WMPLib.WMPPlayState.wmppsPlaying, f.player.playState)
+        Assert.EndsWith("01.001.bereshit.1.mp3", f.player.URL)
+        f.btnAudio.PerformClick()
+        Assert.Equal(WMPLib.WMPPlayState.wmppsPaused, f.player.playState)
+        f.player.URL = ""
+    End Sub
+
+    <Fact>
+    Public Sub Visuels_ClicDroit_ReferenceExacte()
+        Dim f = Aller("Genèse", "1", "2")
+        f.GetType().GetMethod("btnVisuels_MouseDown", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).
+            Invoke(f, {f.btnVisuels, New MouseEventArgs(MouseButtons.Right, 1, 0, 0, 0)})
+        Dim titre = ""
+        AvecDialogue(Sub() f.btnVisuels.PerformClick(), Sub(d) titre = d.Text)
+        Assert.Contains("recherche exacte", titre)
+        Assert.Equal("1 visuel : Genèse 1:2 (false)", f.btnVisuels.ToolTipText)
+    End Sub
+
 End Class
