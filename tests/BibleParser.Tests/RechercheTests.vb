@@ -101,6 +101,8 @@ Public Class RechercheTests
         Dim d = Bible_Parser.My.MyProject.Forms.frmDonnees
         ' Les Strong sont hébreux (H) pour un passage de l'Ancien Testament.
         Principal().cboLivres.Text = "Genèse"
+        ' Les mots du verset lu et leurs Strong, comme le survol du texte les enregistre.
+        EnregistrerLesStrongsDuVerset("Genèse", "1", "1")
         Chercher("btnC3", "?Dieu créa", Nothing)
         Assert.Equal("SELECT * FROM LGS WHERE (Passage LIKE '%H1254>%') AND (Passage LIKE '%H430>%')", d.rtfRequete.Text)
         Assert.Equal("Gen 1:1- Au commencement, Dieu créa les cieux et la terre.", d.rtfDonnees.Text.Trim)
