@@ -191,7 +191,7 @@ Partial Public Class frmRTF
         fctAnalyseMorphologique.AnalyseMotGrec_Strong_New(mot, "", "", strong, mot_beta, "", definition_en, formeMorpho)
         ' The passed analyse is replaced by the form from the lookup.
         analyse = formeMorpho
-        fctAnalyseMorphologique.Strong_To_Uni("grec", strong, lemme_unicode)
+        If strong <> "" Then fctAnalyseMorphologique.Strong_To_Uni("grec", strong, lemme_unicode)
         ' When no Strong number comes back for the form, it is looked up again from the beta code.
         If strong = "-" Then fctNavigationGenerale.Strong_Depuis_Livre_BaseTauberBeta(mot_beta, out_mot, strong, definition_en)
         Dim definition_en_sauvegarde As String = definition_en

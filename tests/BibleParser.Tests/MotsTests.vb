@@ -1,4 +1,5 @@
 ' Job G1: hovering a word of a passage window shows its gloss and morphology in the main window.
+' Job G2: double-clicking a word opens the analysis pop-up; G3: the word's context menu.
 Public Class MotsTests
 
     Private Shared Function Ouvrir(version As String, livre As String) As frmRTF
@@ -23,9 +24,20 @@ Public Class MotsTests
         Return Principal().txtMotSurvole.Text
     End Function
 
+    ''' <summary>Selects 'mot' as a double click does, runs the handler and returns the pop-up's text.</summary>
+    Private Shared Function DoubleClic(version As String, livre As String, mot As String) As String
+        Dim w = Ouvrir(version, livre)
+        w.Activate()
+        w.RTF.Select(w.RTF.Text.IndexOf(mot, StringComparison.Ordinal), mot.Length)
+        Dim texte As String = Nothing
+        AvecDialogue(Sub() w.RTF_DoubleClick(w.RTF, EventArgs.Empty), Sub(d) texte = CType(d, frmAnalyseMorphologique_Grec).RTF.Text)
+        w.Close()
+        Return texte
+    End Function
+
     <Fact>
     Public Sub G1_Grec_GlosseLemmeEtStrong()
-        Assert.Equal("βίβλος :  livre (βίβλος 976)", Survol("NA27", "Matthieu", "Βίβλος"))
+        Assert.Equal("βίβλος : livre (βίβλος 976)", Survol("NA27", "Matthieu", "Βίβλος"))
         Assert.Contains("nnsf", Principal().Info.Text)
     End Sub
 
@@ -42,6 +54,15 @@ Public Class MotsTests
     <Fact>
     Public Sub G1_MotAbsentDuLexique_LeMotSeul()
         Assert.Equal("Ἰησοῦ", Survol("NA27", "Matthieu", "Ἰησοῦ"))
+    End Sub
+
+    <Fact>
+    Public Sub G2_DoubleClic_AnalyseGrecqueEtHebraique()
+        Assert.Equal("Βίβλος" & vbCrLf & "Lemme : βίβλος" & vbCrLf & "Strong : 976" & vbCrLf & "Analyse : nnsf" & vbCrLf & "Définition : livre",
+                     DoubleClic("NA27", "Matthieu", "Βίβλος"))
+        Assert.Contains("Analyse : verbe qal accompli 3ème personne masculin singulier", DoubleClic("BHS", "Genèse", "בָּרָא"))
+        ' A word no lexicon holds: the pop-up shows the word with empty fields, not another word's lemma.
+        Assert.StartsWith("Ἰησοῦ" & vbCrLf & "Lemme : " & vbCrLf & "Strong : " & vbCrLf, DoubleClic("NA27", "Matthieu", "Ἰησοῦ"))
     End Sub
 
 End Class
