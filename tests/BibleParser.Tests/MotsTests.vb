@@ -65,4 +65,28 @@ Public Class MotsTests
         Assert.StartsWith("Ἰησοῦ" & vbCrLf & "Lemme : " & vbCrLf & "Strong : " & vbCrLf, DoubleClic("NA27", "Matthieu", "Ἰησοῦ"))
     End Sub
 
+    <Fact>
+    Public Sub G3_Trouver_LemmeEtForme_ConcordanceDansUneFenetre()
+        Dim f = Principal()
+        For Each item In {"Lemme", "Forme"}
+            Dim w = Ouvrir("NA27", "Matthieu")
+            w.Activate()
+            ' A right click on the word sets it, as the menu's opening would.
+            Dim p = w.RTF.GetPositionFromCharIndex(w.RTF.Text.IndexOf("ἐγέννησεν", StringComparison.Ordinal) + 2)
+            GetType(frmRTF).GetMethod("RTF_MouseDown", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).
+                Invoke(w, {w.RTF, New MouseEventArgs(MouseButtons.Right, 1, p.X + 1, p.Y + 2, 0)})
+            Dim avant = f.MdiChildren.ToList()
+            w.Trouver.DropDownItems.Cast(Of ToolStripItem)().First(Function(i) i.Text.StartsWith(item)).PerformClick()
+            Attendre(500)
+            Dim resultat = f.MdiChildren.Except(avant).OfType(Of frmWeb)().Single()
+            Dim page = File.ReadAllText(Path.Combine(Dossier, "tools", "tmp", "modele_html_temporaire.htm"))
+            resultat.Close()
+            w.Close()
+            Assert.Contains(" 2 versets pour ", resultat.Text)
+            Assert.Contains("Mat 1:2'", page)
+            Assert.Contains("Mat 1:3'", page)
+            Assert.DoesNotContain("Mat 1:1'", page)
+        Next
+    End Sub
+
 End Class
