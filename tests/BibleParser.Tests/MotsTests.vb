@@ -69,12 +69,7 @@ Public Class MotsTests
     Public Sub G3_Trouver_LemmeEtForme_ConcordanceDansUneFenetre()
         Dim f = Principal()
         For Each item In {"Lemme", "Forme"}
-            Dim w = Ouvrir("NA27", "Matthieu")
-            w.Activate()
-            ' A right click on the word sets it, as the menu's opening would.
-            Dim p = w.RTF.GetPositionFromCharIndex(w.RTF.Text.IndexOf("ἐγέννησεν", StringComparison.Ordinal) + 2)
-            GetType(frmRTF).GetMethod("RTF_MouseDown", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).
-                Invoke(w, {w.RTF, New MouseEventArgs(MouseButtons.Right, 1, p.X + 1, p.Y + 2, 0)})
+            Dim w = ClicDroit("NA27", "Matthieu", "ἐγέννησεν")
             Dim avant = f.MdiChildren.ToList()
             w.Trouver.DropDownItems.Cast(Of ToolStripItem)().First(Function(i) i.Text.StartsWith(item)).PerformClick()
             Attendre(500)
@@ -87,6 +82,40 @@ Public Class MotsTests
             Assert.Contains("Mat 1:3'", page)
             Assert.DoesNotContain("Mat 1:1'", page)
         Next
+    End Sub
+
+    ''' <summary>Right-clicks 'mot' in a new window as the menu's opening does and returns the window.</summary>
+    Private Shared Function ClicDroit(version As String, livre As String, mot As String) As frmRTF
+        Dim w = Ouvrir(version, livre)
+        w.Activate()
+        Dim p = w.RTF.GetPositionFromCharIndex(w.RTF.Text.IndexOf(mot, StringComparison.Ordinal) + 2)
+        GetType(frmRTF).GetMethod("RTF_MouseDown", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).
+            Invoke(w, {w.RTF, New MouseEventArgs(MouseButtons.Right, 1, p.X + 1, p.Y + 2, 0)})
+        Return w
+    End Function
+
+    <Fact>
+    Public Sub G3_Emplois_StatistiquesDuStrong()
+        Dim prefs = Path.Combine(Dossier, "tools", "lst", "lst_Preferences.bpf")
+        Dim lignes = File.ReadAllLines(prefs)
+        ' Preference 12 puts the semantic functions (Emplois, Dérivés, Famille) into the menu.
+        File.WriteAllLines(prefs, lignes.Select(Function(l, i) If(i = 11, "Inclure les fonctions sémantiques au Menu Contextuel", l)))
+        Try
+            Dim w = ClicDroit("LSG", "Genèse", "commencement")
+            Assert.Equal("H7225", w.Emplois.ToolTipText)
+            w.Emplois.PerformClick()
+            Attendre()
+            Dim stats = Application.OpenForms.OfType(Of frmStats)().Single()
+            Assert.EndsWith(": emplois de commencement dans LSG", stats.Text)
+            Dim emplois = File.ReadAllText(Path.Combine(Dossier, "tools", "tmp", "stats_resultats.txt"))
+            stats.Close()
+            w.Close()
+            Assert.Contains("commencement, 18", emplois)
+            Assert.Contains("prémices, 9", emplois)
+            Assert.DoesNotContain("créer", emplois)
+        Finally
+            File.WriteAllLines(prefs, lignes)
+        End Try
     End Sub
 
 End Class
