@@ -94,13 +94,23 @@ Public Class MotsTests
         Return w
     End Function
 
-    <Fact>
-    Public Sub G3_Emplois_StatistiquesDuStrong()
+    ''' <summary>Runs 'test' with preference 12 set so that the menu offers the semantic functions
+    ''' (Emplois, Dérivés, Famille, Equivalents), then restores the preferences.</summary>
+    Private Shared Sub AvecFonctionsSemantiques(test As Action)
         Dim prefs = Path.Combine(Dossier, "tools", "lst", "lst_Preferences.bpf")
         Dim lignes = File.ReadAllLines(prefs)
-        ' Preference 12 puts the semantic functions (Emplois, Dérivés, Famille) into the menu.
         File.WriteAllLines(prefs, lignes.Select(Function(l, i) If(i = 11, "Inclure les fonctions sémantiques au Menu Contextuel", l)))
         Try
+            test()
+        Finally
+            File.WriteAllLines(prefs, lignes)
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub G3_Emplois_StatistiquesDuStrong()
+        AvecFonctionsSemantiques(
+            Sub()
             Dim w = ClicDroit("LSG", "Genèse", "commencement")
             Assert.Equal("H7225", w.Emplois.ToolTipText)
             w.Emplois.PerformClick()
@@ -113,9 +123,35 @@ Public Class MotsTests
             Assert.Contains("commencement, 18", emplois)
             Assert.Contains("prémices, 9", emplois)
             Assert.DoesNotContain("créer", emplois)
-        Finally
-            File.WriteAllLines(prefs, lignes)
-        End Try
+            End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub G3_Derives_Famille_Equivalents()
+        AvecFonctionsSemantiques(
+            Sub()
+                Dim f = Principal()
+                Dim w = ClicDroit("NA27", "Matthieu", "ἐγέννησεν")
+                ' Dérivés: the root's words, then the concordance of all of them.
+                Assert.Equal({"gen", "genesij", "gennaw", "Rechercher les 3 mots"}, w.Derives.DropDownItems.Cast(Of ToolStripItem)().Select(Function(i) i.Text))
+                Dim avant = f.MdiChildren.ToList()
+                w.Derives.DropDownItems(3).PerformClick()
+                Dim concordance = f.MdiChildren.Except(avant).OfType(Of frmWeb)().Single()
+                Assert.StartsWith("2 résultats dans 2 versets", concordance.Text)
+                concordance.Close()
+                ' Famille: the word's semantic domain goes to the request builder.
+                w.LN.DropDownItems.Cast(Of ToolStripItem)().Single(Function(i) i.Text = "Processus physiologiques (23.1-23.200)").PerformClick()
+                Dim saisie = Application.OpenForms.OfType(Of frmSaisieRequest)().Single()
+                Assert.Equal("*23.1 ", saisie.txtMot.Text)
+                saisie.Close()
+                ' Equivalents: the Hebrew word of the same meaning.
+                Dim equivalent = w.EquivalentsHG.DropDownItems.Cast(Of ToolStripItem)().Single()
+                Assert.Equal("יָלַד", equivalent.Text)
+                Dim message As String = Nothing
+                AvecDialogue(Sub() equivalent.PerformClick(), Sub(d) message = d.Text & " " & CType(d, frmMsg).txtMsg.Text)
+                Assert.Equal("Equivalents en hébreu 3205", message)
+                w.Close()
+            End Sub)
     End Sub
 
 End Class
