@@ -88,6 +88,7 @@ Public Class EtudeTests
     <Fact>
     Public Sub Audio_LitPuisMetEnPause()
         Dim f = Aller("Genèse", "1", "1")
+        f.txtVersion.Text = "BHS"
         f.player.URL = ""
         f.btnAudio.PerformClick()
         Assert.Equal(WMPLib.WMPPlayState.wmppsPlaying, f.player.playState)
