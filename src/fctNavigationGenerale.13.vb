@@ -211,7 +211,7 @@ Partial Module fctNavigationGenerale
         End If
         ' FromFile throws if the icon is missing. This call is outside the Try, so the exception
         ' reaches the caller.
-        frmMain.btnAudio.Image = System.Drawing.Image.FromFile(My.Application.Info.DirectoryPath & "\tools\pics\icopng\logoplay.jpg")
+        frmMain.btnAudio.Image = System.Drawing.Image.FromFile((My.Application.Info.DirectoryPath & "\tools\pics\icopng\logoplay.jpg").Replace("\"c, IO.Path.DirectorySeparatorChar))
 
         '*****************************
         'Informations supplémentaires sur la version sélectionnée

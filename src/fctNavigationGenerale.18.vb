@@ -84,7 +84,7 @@ Partial Module fctNavigationGenerale
                             With ville
                                 .Width = 100
                                 .Height = 100
-                                .Image = Drawing.Image.FromFile(emplacement)
+                                .Image = Drawing.Image.FromFile(emplacement.Replace("\"c, IO.Path.DirectorySeparatorChar))
                                 .Visible = True
                                 .SizeMode = PictureBoxSizeMode.StretchImage
                             End With
@@ -118,7 +118,7 @@ Partial Module fctNavigationGenerale
                 ' With no map found image_atlas is "", so the button and main picture are left as
                 ' they were.
                 If IO.File.Exists(image_atlas) = True Then
-                    frmAtlas.PictureBox1.Image = Drawing.Image.FromFile(image_atlas)
+                    frmAtlas.PictureBox1.Image = Drawing.Image.FromFile(image_atlas.Replace("\"c, IO.Path.DirectorySeparatorChar))
                     frmMain.btnAtlas.Enabled = True
 
                     retour_carte = Trim(retour_carte)
@@ -163,7 +163,7 @@ Partial Module fctNavigationGenerale
         ' Name holds the .jpg base name given when the thumbnail was built.
         emplacement = emplacement & "\" & sender.name.ToString & ".jpg"
         frmAtlas.Text = "  Atlas géographique : " & sender.name.ToString
-        frmAtlas.PictureBox1.Image = Drawing.Image.FromFile(emplacement)
+        frmAtlas.PictureBox1.Image = Drawing.Image.FromFile(emplacement.Replace("\"c, IO.Path.DirectorySeparatorChar))
     End Sub
 
     Public Sub LieuxBibliques_Strong(livre As String, lieux_strong() As String, ByRef tabl_villesfr() As String, ByRef lst_villesfr As String)

@@ -186,7 +186,7 @@ Module fctPersonnages
                             If personnage_email = "" Then personnage_email = emplacementDuFichierPris
                             ' Image.FromFile keeps the file locked for as long as the image
                             ' exists.
-                            Dim vignette As New System.Windows.Forms.PictureBox With {.Width = 100, .Height = 100, .Image = Image.FromFile(emplacementDuFichierPris)}
+                            Dim vignette As New System.Windows.Forms.PictureBox With {.Width = 100, .Height = 100, .Image = Image.FromFile(emplacementDuFichierPris.Replace("\"c, IO.Path.DirectorySeparatorChar))}
                             vignette.Visible = True
                             vignette.SizeMode = PictureBoxSizeMode.StretchImage
                             vignette.Name = tabl_personnages(now).ToString
@@ -224,11 +224,11 @@ Module fctPersonnages
                 s_temp = emplacementduvisuel1
                 If InStr(s_temp, "_") <> 0 Then s_temp = Mid(s_temp, 1, InStr(s_temp, "_") - 1)
                 ' A thumbnail is added only when its base name is not already a substring of
-                ' laliste or stock.
-                If InStr(laliste, s_temp) = 0 And InStr(stock, s_temp) = 0 Then
+                ' laliste or of the names already shown, which are formatted the same way.
+                If InStr(laliste, s_temp) = 0 And InStr(stockpersonnages, s_temp) = 0 Then
                     stockpersonnages &= ", " & emplacementduvisuel1
                     laliste &= "," & emplacementduvisuel1
-                    Dim vignette As New System.Windows.Forms.PictureBox With {.Width = 100, .Height = 100, .Image = Image.FromFile(emplacementDuFichierPris)}
+                    Dim vignette As New System.Windows.Forms.PictureBox With {.Width = 100, .Height = 100, .Image = Image.FromFile(emplacementDuFichierPris.Replace("\"c, IO.Path.DirectorySeparatorChar))}
                     vignette.Visible = True
                     vignette.SizeMode = PictureBoxSizeMode.StretchImage
                     vignette.Name = tabl_personnages(now).ToString
@@ -241,7 +241,7 @@ Module fctPersonnages
 
         End Try
 2:
-        If File.Exists(personnage_email) Then frmPersonnages.PictureBox1.Image = Image.FromFile(personnage_email)
+        If File.Exists(personnage_email) Then frmPersonnages.PictureBox1.Image = Image.FromFile(personnage_email.Replace("\"c, IO.Path.DirectorySeparatorChar))
         If Mid(stockpersonnages, 1, 1) = "," Then stockpersonnages = Mid(stockpersonnages, 2)
         If stockpersonnages <> "" Then
             Dim aaa() As String = stockpersonnages.Split(",")
@@ -346,7 +346,7 @@ Module fctPersonnages
                     If InStr(emplacementDuFichierPris, "Inconnu") = 0 Then lecontenudufichier &= " " & emplacementDuFichierPris & " "
                     stockpersonnages &= ", " & emplacementduvisuel1
                     If personnage_email = "" Then personnage_email = emplacementDuFichierPris
-                    Dim vignette As New System.Windows.Forms.PictureBox With {.Width = 100, .Height = 100, .Image = Image.FromFile(emplacementDuFichierPris)}
+                    Dim vignette As New System.Windows.Forms.PictureBox With {.Width = 100, .Height = 100, .Image = Image.FromFile(emplacementDuFichierPris.Replace("\"c, IO.Path.DirectorySeparatorChar))}
                     vignette.Visible = True
                     vignette.SizeMode = PictureBoxSizeMode.StretchImage
                     vignette.Name = tabl_personnages(now).ToString
@@ -359,7 +359,7 @@ Module fctPersonnages
 
         End Try
 
-        If File.Exists(personnage_email) Then frmPersonnages.PictureBox1.Image = Image.FromFile(personnage_email)
+        If File.Exists(personnage_email) Then frmPersonnages.PictureBox1.Image = Image.FromFile(personnage_email.Replace("\"c, IO.Path.DirectorySeparatorChar))
         stockpersonnages = laliste
         If Mid(stockpersonnages, 1, 1) = "," Then stockpersonnages = Mid(stockpersonnages, 2)
         If stockpersonnages <> "" Then
@@ -411,13 +411,13 @@ Module fctPersonnages
             ' Same order as when the thumbnails are built: the exact name, then the base name,
             ' then the default image.
             If File.Exists(emplacement_default) Then
-                frmPersonnages.PictureBox1.Image = Image.FromFile(emplacement_default)
+                frmPersonnages.PictureBox1.Image = Image.FromFile(emplacement_default.Replace("\"c, IO.Path.DirectorySeparatorChar))
             Else
                 emplacement_default = Replace(emplacement_default, "_1", "")
                 If Not File.Exists(emplacement_default2) Then
-                    frmPersonnages.PictureBox1.Image = Image.FromFile(personnage_email)
+                    frmPersonnages.PictureBox1.Image = Image.FromFile(personnage_email.Replace("\"c, IO.Path.DirectorySeparatorChar))
                 Else
-                    frmPersonnages.PictureBox1.Image = Image.FromFile(emplacement_default2)
+                    frmPersonnages.PictureBox1.Image = Image.FromFile(emplacement_default2.Replace("\"c, IO.Path.DirectorySeparatorChar))
                 End If
             End If
         Catch ex As Exception

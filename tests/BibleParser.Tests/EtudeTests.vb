@@ -108,4 +108,53 @@ Public Class EtudeTests
         Assert.Equal("1 visuel : Genèse 1:2 (false)", f.btnVisuels.ToolTipText)
     End Sub
 
+    ''' <summary>Goes to the verse as navigation does (its buttons and galleries emptied), then runs its exegesis.</summary>
+    Private Shared Function Exegese(livre As String, chapitre As String, verset As String) As frmMain
+        Dim f = Aller(livre, chapitre, verset)
+        ReinitialiserLesBoutonsContextuels()
+        f.btnInfoContextuelles.PerformClick()
+        Fenetre(f, "Exégèse : " & livre & " " & chapitre & ":" & verset)
+        Return f
+    End Function
+
+    Private Shared Sub Cliquer(c As Control)
+        GetType(Control).GetMethod("OnClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(c, {EventArgs.Empty})
+    End Sub
+
+    <Fact>
+    Public Sub Atlas_DepuisExegese_VignetteOuvreLaCarte()
+        Dim f = Exegese("Exode", "1", "1")
+        Assert.True(f.btnAtlas.Enabled)
+        Assert.Equal("1 carte : Egypte", f.btnAtlas.ToolTipText)
+        Assert.Contains("egypte.jpg", Page(191))
+        AvecDialogue(Sub() f.btnAtlas.PerformClick(),
+                     Sub(d)
+                         Dim atlas = DirectCast(d, frmAtlas)
+                         Assert.Equal({"egypte"}, atlas.flow.Controls.Cast(Of Control).Select(Function(c) c.Name))
+                         Cliquer(atlas.flow.Controls(0))
+                         Assert.Equal("  Atlas géographique : egypte", atlas.Text)
+                         Assert.NotNull(atlas.PictureBox1.Image)
+                     End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub Personnages_DepuisExegese_VignetteOuvreLePortrait()
+        Dim f = Exegese("Exode", "1", "2")
+        Assert.True(f.btnPersonnages.Enabled)
+        Assert.Equal("4 personnages : Ruben, Simeon, Levi, Juda", f.btnPersonnages.ToolTipText)
+        Assert.Contains("Simeon.jpg", Page(427))
+        AvecDialogue(Sub() f.btnPersonnages.PerformClick(),
+                     Sub(d)
+                         Dim p = DirectCast(d, frmPersonnages)
+                         Assert.Equal(4, p.flow.Controls.Count)
+                         Cliquer(p.flow.Controls(1))
+                         Assert.Equal("  Personnages bibliques : Siméon", p.Text)
+                         Assert.Equal(40, p.PictureBox1.Image.Height)
+                     End Sub)
+        ' Genèse 1:1 names nobody and no place: both buttons stay off.
+        f = Exegese("Genèse", "1", "1")
+        Assert.False(f.btnPersonnages.Enabled)
+        Assert.False(f.btnAtlas.Enabled)
+    End Sub
+
 End Class
