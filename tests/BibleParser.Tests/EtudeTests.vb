@@ -157,4 +157,15 @@ Public Class EtudeTests
         Assert.False(f.btnAtlas.Enabled)
     End Sub
 
+    <Fact>
+    Public Sub VersionsAnciennes_DuVerset()
+        Dim f = Aller("Genèse", "1", "3")
+        f.btnVersionsAnciennes.PerformClick()
+        Fenetre(f, "VGH - Versions anciennes : Genèse 1:3")
+        Dim html = Page(579)
+        Assert.Contains("LXX</a> : </b><font face = 'Gentium' size = ''> καὶ εἶπεν ὁ θεός Γενηθήτω φῶς", html)
+        Assert.Contains("וַיֹּאמֶר אֱלֹהִים", html)
+        Assert.DoesNotContain("ἀρχῇ", html)
+    End Sub
+
 End Class
