@@ -88,6 +88,8 @@ Public Class EtudeTests
     <Fact>
     Public Sub Audio_LitPuisMetEnPause()
         Dim f = Aller("Genèse", "1", "1")
+        Dim version = f.txtVersion.Text
+        f.txtVersion.Text = "BHS"
         f.player.URL = ""
         f.btnAudio.PerformClick()
         Assert.Equal(WMPLib.WMPPlayState.wmppsPlaying, f.player.playState)
@@ -95,6 +97,7 @@ Public Class EtudeTests
         f.btnAudio.PerformClick()
         Assert.Equal(WMPLib.WMPPlayState.wmppsPaused, f.player.playState)
         f.player.URL = ""
+        f.txtVersion.Text = version
     End Sub
 
     <Fact>
