@@ -171,4 +171,31 @@ Public Class EtudeTests
         Assert.DoesNotContain("ἀρχῇ", html)
     End Sub
 
+    <Fact>
+    Public Sub InfosContextuelles_AuDemarrage_DansLaBulle()
+        Dim f = Principal()
+        Dim prefs As String = ""
+        EmplacementDuFichier(22, prefs)
+        Dim avant = File.ReadAllBytes(prefs)
+        Dim lignes = File.ReadAllLines(prefs)
+        lignes(19) = "#ICO#"
+        File.WriteAllLines(prefs, lignes)
+        Try
+            For Each v In {"1", "3"}
+                Dim courant As String = ""
+                EmplacementDuFichier(934, courant)
+                File.WriteAllText(courant, "Genèse 1:" & v)
+                f.btnInfoContextuelles.ToolTipText = ""
+                f.bgw_IC.RunWorkerAsync()
+                Do
+                    Attendre(100)
+                Loop While f.bgw_IC.IsBusy
+                Attendre(100)
+                Console.WriteLine("TOOLTIP " & v & ": [" & f.btnInfoContextuelles.ToolTipText & "]")
+            Next
+        Finally
+            File.WriteAllBytes(prefs, avant)
+        End Try
+    End Sub
+
 End Class
