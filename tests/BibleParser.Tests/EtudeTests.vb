@@ -171,8 +171,21 @@ Public Class EtudeTests
         Assert.DoesNotContain("ἀρχῇ", html)
     End Sub
 
+    ''' <summary>Runs bgw_IC for the verse of file 934 (as the start does) and returns the tooltip.</summary>
+    Private Shared Function InfosContextuelles(f As frmMain, reference As String) As String
+        Dim courant As String = ""
+        EmplacementDuFichier(934, courant)
+        File.WriteAllText(courant, reference)
+        f.bgw_IC.RunWorkerAsync()
+        Do
+            Attendre(100)
+        Loop While f.bgw_IC.IsBusy
+        Attendre(100)
+        Return f.btnInfoContextuelles.ToolTipText
+    End Function
+
     <Fact>
-    Public Sub InfosContextuelles_AuDemarrage_DansLaBulle()
+    Public Sub InfosContextuelles_PreferenceActive_BulleDuVerset()
         Dim f = Principal()
         Dim prefs As String = ""
         EmplacementDuFichier(22, prefs)
@@ -181,18 +194,12 @@ Public Class EtudeTests
         lignes(19) = "#ICO#"
         File.WriteAllLines(prefs, lignes)
         Try
-            For Each v In {"1", "3"}
-                Dim courant As String = ""
-                EmplacementDuFichier(934, courant)
-                File.WriteAllText(courant, "Genèse 1:" & v)
-                f.btnInfoContextuelles.ToolTipText = ""
-                f.bgw_IC.RunWorkerAsync()
-                Do
-                    Attendre(100)
-                Loop While f.bgw_IC.IsBusy
-                Attendre(100)
-                Console.WriteLine("TOOLTIP " & v & ": [" & f.btnInfoContextuelles.ToolTipText & "]")
-            Next
+            Dim bulle = InfosContextuelles(f, "Genèse 1:1")
+            Assert.Contains("Philon d'Alexeandrie (-25-50 AD) : Opif 26", bulle)
+            Assert.Contains("Flavius Josèphe (37 - 100 AD) : Ant 1.27", bulle)
+            Assert.DoesNotContain("Opif 29", bulle)
+            ' No source covers Genèse 1:3: the tooltip is emptied.
+            Assert.Equal("", InfosContextuelles(f, "Genèse 1:3"))
         Finally
             File.WriteAllBytes(prefs, avant)
         End Try
