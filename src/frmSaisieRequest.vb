@@ -453,7 +453,6 @@ Public Class frmSaisieRequest
                 ' This dialog is closed before frmChoisirMG is shown modally, so the two are never
                 ' open together.
                 Me.Close()
-                MyBase.Dispose()
                 frmChoisirMG.lblMot.Font = New Font("Gentium", "12")
                 frmChoisirMG.ShowDialog()
                 Exit Sub
@@ -557,7 +556,6 @@ Public Class frmSaisieRequest
                 ligne_à_ajouter_apres_recomposition = " AND Passage LIKE '%H" & mot & ">%'"
                 frmDonnees.rtfRequete.Text &= ligne_à_ajouter_apres_recomposition
                 Me.Close()
-                MyBase.Dispose()
                 Exit Sub
 
             End If
@@ -696,7 +694,6 @@ Public Class frmSaisieRequest
             frmDonnees.btnAdd_Click(Nothing, Nothing)
             lstStrong.Items.Clear()
             Me.Close()
-            MyBase.Dispose()
         Catch ex As Exception
             BP_Log("frmSaisieRequest.timer_Tick : " & ex.Message & vbCrLf & ex.StackTrace)
         End Try

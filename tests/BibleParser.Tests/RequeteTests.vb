@@ -116,4 +116,26 @@ Public Class RequeteTests
                       End Sub)
     End Sub
 
+    <Fact>
+    Public Sub F2_SaisieFrancais_UnClicAjouteSonStrong()
+        AvecRequeteur(Sub(d)
+                          d.cboVersions.Text = "Louis Segond avec numéros Strong (LGS)"
+                          AvecDialogue(Sub() d.txtMot_MouseClick(Nothing, Nothing), Sub(s)
+                                                                                         Dim r = CType(s, frmSaisieRequest)
+                                                                                         r.txtMot.Text = "lumière "
+                                                                                         Dim page = Path.Combine(Dossier, "tools", "tmp", "modele_html_temporaire.htm")
+                                                                                         Assert.Contains("href = '#*Request_φῶς@G5457'", File.ReadAllText(page))
+                                                                                         Cliquer(r.ctlWeb, "file://" & page & "#*Request_φῶς@G5457")
+                                                                                         r.timer.Enabled = True
+                                                                                         Attendre()
+                                                                                     End Sub)
+                          Assert.Equal("SELECT * FROM LGS WHERE ( Passage LIKE '%G5457>%')", d.rtfRequete.Text)
+                      End Sub)
+    End Sub
+
+    ''' <summary>A click on a link of the page: Mono's WebBrowser keeps its address in its field 'url'.</summary>
+    Private Shared Sub Cliquer(w As WebBrowser, adresse As String)
+        GetType(WebBrowser).GetField("url", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).SetValue(w, adresse)
+    End Sub
+
 End Class
