@@ -133,6 +133,35 @@ Public Class RequeteTests
                       End Sub)
     End Sub
 
+    <Fact>
+    Public Sub F3_LemmeGrec_AjouteALExpression()
+        AvecRequeteur(Sub(d)
+                          Ajouter(d, "Nestle-Aland, 27e ed. (NA27)", "lo/goj")
+                          d.btnRegex.PerformClick()
+                          ' The designer hides this button and no code shows it: the test shows it to click it.
+                          Formes.frmRegEx.btnLemmeGrec.Visible = True
+                          Formes.frmRegEx.btnLemmeGrec.PerformClick()
+                          Formes.frmRegex_LemmeGrec.lstMots.SelectedItem = "lo/goj"
+                          Assert.Equal("λόγος", Formes.frmRegex_LemmeGrec.lstMotsUni.Text)
+                          Formes.frmRegex_LemmeGrec.btnAdd.PerformClick()
+                          Formes.frmRegEx.btnValidationExpression_Click(Nothing, Nothing)
+                          Assert.EndsWith(" AND REGEXP 'lo.goj@.'", d.rtfRequete.Text)
+                      End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub F4_Historique_RechargeLaRequeteChoisie()
+        AvecRequeteur(Sub(d)
+                          d.btnHisto.PerformClick()
+                          Dim items = d.HistoriqueRécentToolStripMenuItem.DropDownItems
+                          Assert.Equal(2, items.Count)
+                          items(1).PerformClick()
+                          d.ContextMenuStrip1.Close()
+                          Assert.Equal("SELECT * FROM VUL WHERE Passage LIKE '%lux%'", d.rtfRequete.Text)
+                          Assert.Equal("VUL", d.cboVersions.Text)
+                      End Sub)
+    End Sub
+
     ''' <summary>A click on a link of the page: Mono's WebBrowser keeps its address in its field 'url'.</summary>
     Private Shared Sub Cliquer(w As WebBrowser, adresse As String)
         GetType(WebBrowser).GetField("url", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).SetValue(w, adresse)
