@@ -324,7 +324,7 @@ Partial Public Class frmReferences
             contenumenu = contenumenu & mystat
         End If
         'Ajouter westphal
-        EmplacementDuFichier(163, i21)
+        EmplacementDuFichier(Onglet_DEB, i21)
         Dim mytest14 As New IO.StreamReader(i21)
         mystat = mytest14.ReadToEnd
         mytest14.Close()
