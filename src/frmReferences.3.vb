@@ -98,7 +98,7 @@ Partial Public Class frmReferences
                 ' Image.FromFile throws on a missing icon outside any Try, so the page for this
                 ' source is then not saved. The loaded image keeps the icon file locked while it
                 ' is held.
-                .Image = Drawing.Image.FromFile(emp)
+                .Image = Drawing.Image.FromFile(emp.Replace("\"c, IO.Path.DirectorySeparatorChar))
             End With
 
             objetDynamique.Visible = True
@@ -279,7 +279,7 @@ Partial Public Class frmReferences
             With objetDynamique
                 .Width = 50
                 .Height = 80
-                .Image = Drawing.Image.FromFile(emp)
+                .Image = Drawing.Image.FromFile(emp.Replace("\"c, IO.Path.DirectorySeparatorChar))
             End With
 
             objetDynamique.Visible = True
@@ -403,7 +403,7 @@ Partial Public Class frmReferences
             With objetDynamique
                 .Width = 50
                 .Height = 80
-                .Image = Drawing.Image.FromFile(emp)
+                .Image = Drawing.Image.FromFile(emp.Replace("\"c, IO.Path.DirectorySeparatorChar))
             End With
 
             objetDynamique.Visible = True
@@ -526,7 +526,7 @@ Partial Public Class frmReferences
             With objetDynamique
                 .Width = 50
                 .Height = 80
-                .Image = Drawing.Image.FromFile(emp)
+                .Image = Drawing.Image.FromFile(emp.Replace("\"c, IO.Path.DirectorySeparatorChar))
             End With
 
             objetDynamique.Visible = True
@@ -634,7 +634,7 @@ Partial Public Class frmReferences
             With objetDynamique
                 .Width = 50
                 .Height = 80
-                .Image = Drawing.Image.FromFile(emp)
+                .Image = Drawing.Image.FromFile(emp.Replace("\"c, IO.Path.DirectorySeparatorChar))
             End With
 
             objetDynamique.Visible = True

@@ -66,7 +66,7 @@ Partial Public Class frmReferences
             ' This block is outside any Try, so a missing or unreadable icon raises to the caller
             ' and the page is not written. Image.FromFile keeps the icon file locked while the
             ' image lives.
-            PictureBox.Image = Image.FromFile(emp_icone)
+            PictureBox.Image = Image.FromFile(emp_icone.Replace("\"c, IO.Path.DirectorySeparatorChar))
             PictureBox.Visible = True
             PictureBox.SizeMode = PictureBoxSizeMode.StretchImage
             ' Name carries the matched lines, and the hover handlers read it back through
@@ -146,7 +146,7 @@ Partial Public Class frmReferences
             PictureBox = New PictureBox
             PictureBox.Width = 50
             PictureBox.Height = 80
-            PictureBox.Image = Image.FromFile(emp_icone)
+            PictureBox.Image = Image.FromFile(emp_icone.Replace("\"c, IO.Path.DirectorySeparatorChar))
             PictureBox.Visible = True
             PictureBox.SizeMode = PictureBoxSizeMode.StretchImage
             PictureBox.Name = ListeMOTS
@@ -239,7 +239,7 @@ Partial Public Class frmReferences
             PictureBox = New PictureBox
             PictureBox.Width = 50
             PictureBox.Height = 80
-            PictureBox.Image = Image.FromFile(emp_icone)
+            PictureBox.Image = Image.FromFile(emp_icone.Replace("\"c, IO.Path.DirectorySeparatorChar))
             PictureBox.Visible = True
             PictureBox.SizeMode = PictureBoxSizeMode.StretchImage
             PictureBox.Name = ListeMOTS
@@ -319,7 +319,7 @@ Partial Public Class frmReferences
             PictureBox = New PictureBox
             PictureBox.Width = 50
             PictureBox.Height = 80
-            PictureBox.Image = Image.FromFile(emp_icone)
+            PictureBox.Image = Image.FromFile(emp_icone.Replace("\"c, IO.Path.DirectorySeparatorChar))
             PictureBox.Visible = True
             PictureBox.SizeMode = PictureBoxSizeMode.StretchImage
             PictureBox.Name = ListeMOTS
@@ -393,7 +393,7 @@ Partial Public Class frmReferences
             PictureBox = New PictureBox
             PictureBox.Width = 50
             PictureBox.Height = 80
-            PictureBox.Image = Image.FromFile(emp_icone)
+            PictureBox.Image = Image.FromFile(emp_icone.Replace("\"c, IO.Path.DirectorySeparatorChar))
             PictureBox.Visible = True
             PictureBox.SizeMode = PictureBoxSizeMode.StretchImage
             PictureBox.Name = ListeMOTS
@@ -488,7 +488,7 @@ Partial Public Class frmReferences
             PictureBox = New PictureBox
             PictureBox.Width = 50
             PictureBox.Height = 80
-            PictureBox.Image = Image.FromFile(emp_icone)
+            PictureBox.Image = Image.FromFile(emp_icone.Replace("\"c, IO.Path.DirectorySeparatorChar))
             PictureBox.Visible = True
             PictureBox.SizeMode = PictureBoxSizeMode.StretchImage
             PictureBox.Name = ListeMOTS
