@@ -1,0 +1,80 @@
+' Jobs E8 (frmSynopse) and E10 (frmBibliotheque, frmBibliAjout), run from the main window's menus.
+Public Class SynopseBibliothequeTests
+
+    Private Shared Function Page(cle As Integer) As String
+        Dim chemin As String = ""
+        EmplacementDuFichier(cle, chemin)
+        Return File.ReadAllText(chemin)
+    End Function
+
+    <Fact>
+    Public Sub Synopse_PericopeCoteACote()
+        Dim f = Principal()
+        AvecDialogue(Sub() f.SynopseToolStripMenuItem.PerformClick(),
+                     Sub(d)
+                         Dim s = CType(d, frmSynopse)
+                         Assert.Equal(3, s.lstPericopes.Items.Count)
+                         s.lstPericopes.Text = "3. Prédication de Jean-Baptiste"
+                         Dim textes = s.flow.Controls.OfType(Of RichTextBox)().Select(Function(r) r.Text).ToList()
+                         Assert.Equal(4, textes.Count)
+                         Assert.StartsWith("Mar 1:2-3", textes(0))
+                         Assert.Contains("voix de celui qui crie", textes(2))
+                     End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub Bibliotheque_CatalogueRechercheEtFiltre()
+        Dim f = Principal()
+        f.BibliothèqueToolStripMenuItem.PerformClick()
+        Dim b = Bible_Parser.My.MyProject.Forms.frmBibliotheque
+        Try
+            Dim html = Page(922)
+            Assert.Contains("<b>4</b> ouvrages", html)
+            Assert.Contains("#*BIBLI_Westphal_Dictionnaire.pdf", html)
+            b.chkOption.Checked = True
+            html = Page(922)
+            Assert.Contains("#*BIBLI_Calmet_Dictionnaire.pdf", html)
+            Assert.DoesNotContain("Westphal", html)
+            b.chkOption.Checked = False
+            b.txtMot.Text = "josèphe "
+            html = Page(922)
+            Assert.Contains("<b>1</b> ouvrages", html)
+            Assert.Contains("#*BIBLI_Josephe_Histoire.pdf", html)
+        Finally
+            b.Close()
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub BibliAjout_AjouteUnTitreMaisPasSansTitre()
+        Dim f = Principal()
+        f.BibliothèqueToolStripMenuItem.PerformClick()
+        Dim b = Bible_Parser.My.MyProject.Forms.frmBibliotheque
+        Dim perso As String = "" : EmplacementDuFichier(923, perso)
+        Dim avant = File.ReadAllText(perso)
+        Try
+            AvecDialogue(Sub() b.btnNew.PerformClick(),
+                         Sub(d)
+                             Dim a = CType(d, frmBibliAjout)
+                             a.txtEmplacement.Text = "\ref\bibli\livres\Calmet_Dictionnaire.pdf"
+                             a.btnSave.PerformClick()
+                         End Sub)
+            Assert.Equal(avant, File.ReadAllText(perso))
+            AvecDialogue(Sub() b.btnNew.PerformClick(),
+                         Sub(d)
+                             Dim a = CType(d, frmBibliAjout)
+                             a.txtTitre.Text = "Calmet, second exemplaire"
+                             a.txtEmplacement.Text = "\ref\bibli\livres\Calmet_Dictionnaire.pdf"
+                             a.btnSave.Enabled = True
+                             AvecDialogue(Sub() a.btnSave.PerformClick(), Nothing)
+                         End Sub)
+            Assert.EndsWith("Calmet, second exemplaire" & vbCrLf & "\ref\bibli\livres\Calmet_Dictionnaire.pdf", File.ReadAllText(perso))
+            Assert.Contains("Calmet, second exemplaire", Page(922))
+        Finally
+            File.WriteAllText(perso, avant)
+            b.InitialiserLaBibliotheque()
+            b.Close()
+        End Try
+    End Sub
+
+End Class
