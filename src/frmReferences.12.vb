@@ -213,7 +213,7 @@ Partial Public Class frmReferences
         End If
 
         'Synthèse Biblique
-        EmplacementDuFichier(195, BibliJ)
+        EmplacementDuFichier(Visuels_Definition, BibliJ)
         Dim SynthBibli As New System.IO.StreamReader(BibliJ)
         Dim K As String = SynthBibli.ReadToEnd
         SynthBibli.Close()

@@ -488,7 +488,7 @@ Partial Public Class frmReferences
         End If
 
         ' A missing file raises FileNotFoundException and stops the whole page build.
-        EmplacementDuFichier(195, Fichier)
+        EmplacementDuFichier(Visuels_Definition, Fichier)
 
         Dim LesVisuels As New StreamReader(Fichier)
         Dim DefinitionVisuels As String = LesVisuels.ReadToEnd
