@@ -21,7 +21,7 @@ Partial Public Class frmReferences
         Dim NbDomaine As String = ""
         Dim LXX_Equiv As String = ""
         Dim MotrechercheU As String = ""
-        Dim Freq As Integer = 0
+        Dim Freq As String = ""
         Dim cpt_AT As String = ""
         ' Keeps the caller's Strong number so it can be restored after the calls below.
         Dim strong_reel As String = strong
