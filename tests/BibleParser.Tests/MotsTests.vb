@@ -154,4 +154,57 @@ Public Class MotsTests
             End Sub)
     End Sub
 
+    ''' <summary>The page the definitions and references write (key 198 / 168).</summary>
+    Private Shared Function PageEcrite(cle As Integer) As String
+        Dim chemin As String = ""
+        EmplacementDuFichier(cle, chemin)
+        Return File.ReadAllText(chemin)
+    End Function
+
+    <Fact>
+    Public Sub G3_Definir_GrecEtHebreu_EtMotSansStrong()
+        AvecFonctionsSemantiques(
+            Sub()
+                Dim f = Principal()
+                For Each cas In {({"NA27", "Matthieu", "Βίβλος", "Dictionnaire de Grec Biblique : βίβλος", "du papyrus ; livre", "γεννάω, engendrer"}),
+                                 ({"BHS", "Genèse", "בָּרָא", "Dictionnaire d'Hébreu Biblique : בָּרָא", "Dieu seul est le sujet du verbe", "Le début, les prémices"})}
+                    Dim w = ClicDroit(cas(0), cas(1), cas(2))
+                    Dim avant = Application.OpenForms.Cast(Of Form)().ToList()
+                    w.Definir.PerformClick()
+                    Attendre()
+                    Dim definition = Application.OpenForms.Cast(Of Form)().Except(avant).Single()
+                    Dim page = PageEcrite(198)
+                    definition.Close()
+                    w.Close()
+                    Assert.Equal(cas(3), definition.Text)
+                    Assert.Contains(cas(4), page)
+                    Assert.DoesNotContain(cas(5), page)
+                Next
+                ' A word with no Strong number opens no definition.
+                Dim sans = ClicDroit("NA27", "Matthieu", "Ἰησοῦ")
+                Dim fenetres = Application.OpenForms.Count
+                sans.Definir.PerformClick()
+                Attendre()
+                Assert.Equal(fenetres, Application.OpenForms.Count)
+                sans.Close()
+            End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub G3_References_RapportDuMot()
+        Dim f = Principal()
+        Dim w = ClicDroit("LSG", "Genèse", "commencement")
+        Assert.Equal("Références", w.Analyser.Text)
+        Dim avant = f.MdiChildren.ToList()
+        w.Analyser.PerformClick()
+        Attendre()
+        Dim rapport = f.MdiChildren.Except(avant).Single()
+        Dim page = PageEcrite(168)
+        rapport.Close()
+        w.Close()
+        Assert.Equal("Références Françaises : commencement", rapport.Text)
+        Assert.Contains(">Commencement<", page)
+        Assert.DoesNotContain(">Lumière<", page)
+    End Sub
+
 End Class
