@@ -154,8 +154,8 @@ Public Class RequeteTests
         AvecRequeteur(Sub(d)
                           d.btnHisto.PerformClick()
                           Dim items = d.HistoriqueRécentToolStripMenuItem.DropDownItems
-                          Assert.Equal(2, items.Count)
-                          items(1).PerformClick()
+                          Assert.Equal("SansTitre [02/03/2024 11:00:00]", items(items.Count - 2).Text)
+                          items(items.Count - 1).PerformClick()
                           d.ContextMenuStrip1.Close()
                           Assert.Equal("SELECT * FROM VUL WHERE Passage LIKE '%lux%'", d.rtfRequete.Text)
                           Assert.Equal("VUL", d.cboVersions.Text)
