@@ -298,6 +298,7 @@ Partial Public Class frmMain
                     ' Find returns -1 when the text is absent. Setting SelectionStart to -1
                     ' throws, the empty Catch absorbs it, and the window is then shown without a
                     ' highlight.
+                    F.Show()
                     icolecteur = F.RTF.Find(maligneverset)
                     Try
                         With F.RTF
@@ -313,7 +314,6 @@ Partial Public Class frmMain
                     Catch ee As Exception
 
                     End Try
-                    F.Show()
                 End If
             End If
         End If
