@@ -1,12 +1,221 @@
+Imports System.Reflection
+
+' Tests of the start and of reading (jobs A1-A7): the main window, its navigation bar, the version
+' chooser (frmChoixCorpus, frmNavigationVerset), the concordance box, the history (frmPericopes)
+' and the session.
 Public Class DemarrageTests
 
-    <Fact>
-    Public Sub Demarrage_AfficheGenese1DansUneFenetreFille()
+    ''' <summary>Opens a passage from the navigation bar, as a user does with OK.</summary>
+    Friend Shared Function Aller(version As String, livre As String, chapitre As String, verset As String) As frmMain
         Dim f = Principal()
+        f.txtVersion.Text = version : f.cboLivres.Text = livre : f.txtChapitre.Text = chapitre : f.txtVerset.Text = verset
+        f.btnGo.PerformClick()
+        Attendre()
+        Return f
+    End Function
+
+    ''' <summary>The colour of the text 'morceau' in the window.</summary>
+    Private Shared Function Couleur(rtf As frmRTF, morceau As String) As Drawing.Color
+        rtf.RTF.Select(rtf.RTF.Text.IndexOf(morceau), morceau.Length)
+        Return rtf.RTF.SelectionColor
+    End Function
+
+    ''' <summary>Raises a mouse or key event of a control as Windows Forms does.</summary>
+    Friend Shared Sub Evenement(c As Control, nom As String, e As EventArgs)
+        GetType(Control).GetMethod(nom, BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(c, {e})
+    End Sub
+
+    ''' <summary>Runs 'ouvrir' and answers each modal window it opens, in turn: a String presses the
+    ''' button of that text (a path fills a file dialog and presses Open), an Action(Of Form) acts in
+    ''' the window (the window is closed after it if still open). Returns title|message of each.</summary>
+    Friend Shared Function Repondre(ouvrir As Action, ParamArray reponses() As Object) As List(Of String)
+        Dim vus As New List(Of String)
+        Dim traitees As New List(Of Form)
+        Dim erreur As Exception = Nothing
+        Dim t As New Timer With {.Interval = 100}
+        AddHandler t.Tick,
+            Sub()
+                Dim d = Application.OpenForms.Cast(Of Form)().LastOrDefault(Function(x) x.Modal AndAlso x.Visible AndAlso Not traitees.Contains(x))
+                If d Is Nothing Then Exit Sub
+                traitees.Add(d)
+                Dim reponse = If(vus.Count < reponses.Length, reponses(vus.Count), "")
+                Dim message = d.GetType().GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance)
+                vus.Add(d.Text & "|" & If(message Is Nothing, "", CStr(message.GetValue(d))))
+                Try
+                    If TypeOf reponse Is Action(Of Form) Then
+                        CType(reponse, Action(Of Form))(d)
+                        If d.Visible Then d.Close()
+                        Exit Sub
+                    End If
+                    If CStr(reponse).StartsWith("/") Then
+                        Tous(d).OfType(Of ComboBox)().First(Function(c) c.GetType() Is GetType(ComboBox) AndAlso c.DropDownStyle = ComboBoxStyle.DropDown).Text = reponse
+                        reponse = "Open"
+                    End If
+                    Dim b = Tous(d).OfType(Of Button)().FirstOrDefault(Function(x) x.Text.Replace("&", "") = CStr(reponse))
+                    If b IsNot Nothing Then b.PerformClick() Else d.Close()
+                Catch ex As Exception
+                    erreur = ex
+                    d.Close()
+                End Try
+            End Sub
+        t.Start()
+        Try
+            ouvrir()
+        Finally
+            t.Stop()
+        End Try
+        If erreur IsNot Nothing Then Throw New Exception("Dans le dialogue : " & erreur.Message, erreur)
+        Return vus
+    End Function
+
+    Friend Shared Iterator Function Tous(c As Control) As IEnumerable(Of Control)
+        For Each k As Control In c.Controls
+            Yield k
+            For Each x In Tous(k)
+                Yield x
+            Next
+        Next
+    End Function
+
+    ''' <summary>Picks an item of a list box as a click does.</summary>
+    Private Shared Sub Choisir(l As ListBox, texte As String)
+        l.SelectedItem = texte
+        Evenement(l, "OnClick", EventArgs.Empty)
+    End Sub
+
+    <Fact>
+    Public Sub A1_Demarrage_AfficheGenese1DansUneFenetreFille_VersetEnBleu()
+        Dim f = Principal()
+        If FenetreBible(f, "BHS - Genèse 1:1") Is Nothing Then
+            ' Other tests ran first: the start is run again on an empty session.
+            f.btnFermerFenetres.PerformClick()
+            File.WriteAllText(Path.Combine(Dossier, "tools", "tmp", "session.bpf"), "")
+            f.frmMain_Load(f, EventArgs.Empty)
+            Attendre()
+        End If
+        Assert.True(f.Visible)
         Dim rtf = FenetreBible(f, "BHS - Genèse 1:1")
         Assert.NotNull(rtf)
         Assert.StartsWith("1 ", rtf.RTF.Text)
         Assert.Contains(vbLf & "2 ", rtf.RTF.Text)
+        Assert.Equal(Drawing.Color.Blue, Couleur(rtf, "בְּרֵאשִׁית"))
+        Assert.NotEqual(Drawing.Color.Blue, Couleur(rtf, "וְהָאָרֶץ הָיְתָה"))
+    End Sub
+
+    <Fact>
+    Public Sub A2_BarreDeNavigation_OuvreLePassage()
+        Dim f = Aller("LSG", "Exode", "1", "2")
+        Dim rtf = FenetreBible(f, "LSG - Exode 1:2")
+        Assert.NotNull(rtf)
+        Assert.Equal(Drawing.Color.Blue, Couleur(rtf, "Ruben, Siméon"))
+        Assert.NotEqual(Drawing.Color.Blue, Couleur(rtf, "Issacar"))
+    End Sub
+
+    <Fact>
+    Public Sub A2_ChapitreAbsentDuModule_VersetNonTrouve()
+        Dim f = Aller("LSG", "Exode", "9", "1")
+        Assert.Equal("Verset non trouvé !", f.Info.Text)
+        Assert.Null(FenetreBible(f, "LSG - Exode 9:1"))
+    End Sub
+
+    <Fact>
+    Public Sub A2_LivreAbsentDeLaVersion_ProposeUneAutreVersion()
+        Dim f = Principal()
+        f.txtVersion.Text = "BHS" : f.cboLivres.Text = "Matthieu" : f.txtChapitre.Text = "1" : f.txtVerset.Text = "2"
+        Dim vus = Repondre(Sub() f.btnGo.PerformClick(), "Yes")
+        Attendre()
+        Assert.Contains("Matthieu ne fait pas partie de BHS", vus(0))
+        Assert.NotNull(FenetreBible(f, "LSG - Matthieu 1:2"))
+    End Sub
+
+    <Fact>
+    Public Sub A3_VersetSuivantPuisPrecedent()
+        Dim f = Aller("LSG", "Genèse", "1", "2")
+        f.btnVersetSuivant.PerformClick()
+        Attendre()
+        Assert.NotNull(FenetreBible(f, "LSG - Genèse 1:3"))
+        Assert.Null(FenetreBible(f, "LSG - Genèse 1:2"))
+        f.btnVersetPrecedent.PerformClick()
+        Attendre()
+        Assert.NotNull(FenetreBible(f, "LSG - Genèse 1:2"))
+        Assert.Equal("2", f.txtVerset.Text)
+    End Sub
+
+    <Fact>
+    Public Sub A4_ChoixDuCorpus_VersionsAbsentesCachees_ClicGaucheNavigue()
+        Dim f = Principal()
+        Evenement(f.pctVersion, "OnClick", EventArgs.Empty)
+        Dim cc = Bible_Parser.My.MyProject.Forms.frmChoixCorpus
+        Assert.True(cc.Visible)
+        Assert.True(cc.LSG.Visible)
+        Assert.False(cc.TOB.Visible)
+        Repondre(Sub() Evenement(cc.LSG, "OnClick", EventArgs.Empty),
+                 New Action(Of Form)(Sub(d)
+                                         Dim nv = CType(d, frmNavigationVerset)
+                                         Choisir(nv.lstLivres, "Exode")
+                                         Choisir(nv.lstChapitres, "1")
+                                         Assert.Equal({"1", "2", "3"}, nv.lstVersets.Items.Cast(Of String)())
+                                         Choisir(nv.lstVersets, "3")
+                                     End Sub))
+        Attendre()
+        Assert.NotNull(FenetreBible(f, "LSG - Exode 1:3"))
+    End Sub
+
+    <Fact>
+    Public Sub A4_ChoixDuCorpus_ClicDroitOuvreLePassageDansCetteVersion()
+        Dim f = Aller("LSG", "Genèse", "2", "1")
+        Evenement(f.pctVersion, "OnClick", EventArgs.Empty)
+        Dim cc = Bible_Parser.My.MyProject.Forms.frmChoixCorpus
+        Evenement(cc.BHS, "OnMouseDown", New MouseEventArgs(MouseButtons.Right, 1, 5, 5, 0))
+        Attendre()
+        Assert.False(cc.Visible)
+        Assert.NotNull(FenetreBible(f, "BHS - Genèse 2:1"))
+    End Sub
+
+    <Fact>
+    Public Sub A5_ReferenceTapeeDansLaConcordance()
+        Dim f = Aller("LSG", "Genèse", "1", "1")
+        f.txtConcordance.Text = "Exo 1:3"
+        Evenement(f.txtConcordance.TextBox, "OnKeyDown", New KeyEventArgs(Keys.Enter))
+        Attendre()
+        Assert.NotNull(FenetreBible(f, "LSG - Exode 1:3"))
+    End Sub
+
+    <Fact>
+    Public Sub A6_Historique_ListeEtRouvreUnPassage()
+        Dim f = Aller("LSG", "Genèse", "2", "3")
+        Aller("LSG", "Exode", "1", "1")
+        Repondre(Sub() f.ToolStripButton1.PerformClick(),
+                 New Action(Of Form)(Sub(d)
+                                         Dim p = CType(d, frmPericopes)
+                                         Assert.Equal("LSG - Exode 1:1", p.lstPericopes.Items(0))
+                                         p.lstPericopes.SelectedItem = "LSG - Genèse 2:3"
+                                     End Sub))
+        Attendre()
+        Assert.NotNull(FenetreBible(f, "LSG - Genèse 2:3"))
+        Assert.Equal("Genèse", f.cboLivres.Text)
+    End Sub
+
+    <Fact>
+    Public Sub A7_Session_EnregistreeALaFermeture_RouverteAuDemarrage()
+        Dim f = Principal()
+        Dim session = Path.Combine(Dossier, "tools", "tmp", "session.bpf")
+        f.btnFermerFenetres.PerformClick()
+        Aller("LSG", "Exode", "1", "2")
+        Aller("BHS", "Genèse", "2", "1")
+        f.EnregistreLaSession_New()
+        Dim lignes = File.ReadAllLines(session)
+        Assert.Contains(lignes, Function(l) l.StartsWith("LSG - Exode 1:2"))
+        Assert.Contains(lignes, Function(l) l.StartsWith("BHS - Genèse 2:1"))
+        Try
+            f.btnFermerFenetres.PerformClick()
+            f.frmMain_Load(f, EventArgs.Empty)
+            Attendre(1500)
+            Assert.NotNull(FenetreBible(f, "LSG - Exode 1:2"))
+            Assert.NotNull(FenetreBible(f, "BHS - Genèse 2:1"))
+        Finally
+            File.WriteAllText(session, "")
+        End Try
     End Sub
 
 End Class
