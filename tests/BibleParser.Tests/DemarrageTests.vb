@@ -121,6 +121,7 @@ Public Class DemarrageTests
     <Fact>
     Public Sub A2_LivreAbsentDeLaVersion_ProposeUneAutreVersion()
         Dim f = Principal()
+        f.btnFermerFenetres.PerformClick()
         f.txtVersion.Text = "BHS" : f.cboLivres.Text = "Matthieu" : f.txtChapitre.Text = "1" : f.txtVerset.Text = "2"
         Dim vus = Repondre(Sub() f.btnGo.PerformClick(), "Yes")
         Attendre()
@@ -130,6 +131,7 @@ Public Class DemarrageTests
 
     <Fact>
     Public Sub A3_VersetSuivantPuisPrecedent()
+        Principal().btnFermerFenetres.PerformClick()
         Dim f = Aller("LSG", "Genèse", "1", "2")
         f.btnVersetSuivant.PerformClick()
         Attendre()
@@ -172,23 +174,52 @@ Public Class DemarrageTests
         Assert.NotNull(FenetreBible(f, "BHS - Genèse 2:1"))
     End Sub
 
+    ''' <summary>Runs 'action' with line 'n' of the preferences (#22) set to 'valeur', then puts the file back.</summary>
+    Friend Shared Sub AvecPreference(n As Integer, valeur As String, action As Action)
+        Dim fichier = Path.Combine(Dossier, "tools", "lst", "lst_Preferences.bpf")
+        Dim avant = File.ReadAllBytes(fichier)
+        Dim lignes = File.ReadAllLines(fichier)
+        lignes(n - 1) = valeur
+        File.WriteAllLines(fichier, lignes)
+        Try
+            action()
+        Finally
+            File.WriteAllBytes(fichier, avant)
+        End Try
+    End Sub
+
     <Fact>
     Public Sub A5_ReferenceTapeeDansLaConcordance()
         Dim f = Aller("LSG", "Genèse", "1", "1")
         f.txtConcordance.Text = "Exo 1:3"
-        Evenement(f.txtConcordance.TextBox, "OnKeyDown", New KeyEventArgs(Keys.Enter))
+        AvecPreference(6, "Concordance simple : InStr",
+                       Sub() Evenement(f.txtConcordance.TextBox, "OnKeyDown", New KeyEventArgs(Keys.Enter)))
         Attendre()
         Assert.NotNull(FenetreBible(f, "LSG - Exode 1:3"))
+        Assert.Equal("", f.txtConcordance.Text)
+    End Sub
+
+    <Fact>
+    Public Sub A5_MethodeRegExPreferee_LaReferenceNOuvrePasDePassage()
+        Dim f = Aller("LSG", "Genèse", "1", "1")
+        f.txtConcordance.Text = "Exo 1:2"
+        AvecPreference(6, "Concordance simple : RegEx",
+                       Sub() Evenement(f.txtConcordance.TextBox, "OnKeyDown", New KeyEventArgs(Keys.Enter)))
+        Attendre()
+        Assert.Null(FenetreBible(f, "LSG - Exode 1:2"))
+        f.txtConcordance.Text = ""
     End Sub
 
     <Fact>
     Public Sub A6_Historique_ListeEtRouvreUnPassage()
-        Dim f = Aller("LSG", "Genèse", "2", "3")
-        Aller("LSG", "Exode", "1", "1")
+        Dim f = Principal()
+        f.btnFermerFenetres.PerformClick()
+        Aller("LSG", "Genèse", "2", "3")
+        Aller("BHS", "Exode", "1", "1")
         Repondre(Sub() f.ToolStripButton1.PerformClick(),
                  New Action(Of Form)(Sub(d)
                                          Dim p = CType(d, frmPericopes)
-                                         Assert.Equal("LSG - Exode 1:1", p.lstPericopes.Items(0))
+                                         Assert.Equal("BHS - Exode 1:1", p.lstPericopes.Items(0))
                                          p.lstPericopes.SelectedItem = "LSG - Genèse 2:3"
                                      End Sub))
         Attendre()
