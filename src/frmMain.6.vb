@@ -818,7 +818,7 @@ Partial Public Class frmMain
         Catch ex As Exception
             BP_Log(ex.StackTrace + ex.Message.ToString)
         End Try
-        StatusBarToolStripMenuItem.Text = "Le contenu du Presse-Papier a bien été collé."
+        Info.Text = "Le contenu du Presse-Papier a bien été collé."
 
     End Sub
 

@@ -49,7 +49,7 @@ Public Class DemarrageTests
                     End If
                     If CStr(reponse).StartsWith("/") Then
                         Tous(d).OfType(Of ComboBox)().First(Function(c) c.GetType() Is GetType(ComboBox) AndAlso c.DropDownStyle = ComboBoxStyle.DropDown).Text = reponse
-                        reponse = "Open"
+                        reponse = If(Tous(d).OfType(Of Button)().Any(Function(x) x.Text.Replace("&", "") = "Save"), "Save", "Open")
                     End If
                     Dim b = Tous(d).OfType(Of Button)().FirstOrDefault(Function(x) x.Text.Replace("&", "") = CStr(reponse))
                     If b IsNot Nothing Then b.PerformClick() Else d.Close()

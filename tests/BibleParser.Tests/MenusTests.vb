@@ -1,0 +1,129 @@
+' Tests of the main window's menus and window tools (jobs B1-B9).
+Public Class MenusTests
+
+    Private Shared Function Modale(Of T As Form)(ouvrir As Action) As String
+        Dim titre As String = ""
+        AvecDialogue(ouvrir, Sub(d)
+                                 Assert.IsType(Of T)(d)
+                                 titre = d.Text
+                             End Sub)
+        Return titre
+    End Function
+
+    <Fact>
+    Public Sub B1_Nouveau_OuvreFrmNew_EtSesChoix()
+        Dim f = Principal()
+        Modale(Of frmNew)(Sub() f.NewToolStripMenuItem.PerformClick())
+        Modale(Of frmNew)(Sub() f.NewWindowToolStripMenuItem.PerformClick())
+        DemarrageTests.Repondre(Sub() f.NewToolStripButton.PerformClick(),
+                                New Action(Of Form)(Sub(d) DemarrageTests.Evenement(CType(d, frmNew).Reference, "OnClick", EventArgs.Empty)),
+                                New Action(Of Form)(Sub(d) Assert.Equal("Recherche de Références", d.Text)))
+        DemarrageTests.Repondre(Sub() f.NewToolStripButton.PerformClick(),
+                                New Action(Of Form)(Sub(d) DemarrageTests.Evenement(CType(d, frmNew).Corpus, "OnClick", EventArgs.Empty)),
+                                New Action(Of Form)(Sub(d) Assert.IsType(Of frmConcordanceChoixCorpus)(d)))
+    End Sub
+
+    <Fact>
+    Public Sub B2_Ouvrir_UnFichierRtf_PuisAnnule()
+        Dim f = Principal()
+        Dim rtf = Path.Combine(Path.GetTempPath(), "bp_ouvrir.rtf")
+        File.WriteAllText(rtf, "{\rtf1\ansi Premier paragraphe\par Second}")
+        DemarrageTests.Repondre(Sub() f.OpenToolStripButton.PerformClick(), "/" & rtf.TrimStart("/"c))
+        Attendre()
+        Dim fen = f.MdiChildren.OfType(Of frmRTF)().First(Function(x) x.Text = rtf)
+        Assert.Contains("Second", fen.RTF.Text)
+        fen.Close()
+        Dim avant = f.MdiChildren.Length
+        DemarrageTests.Repondre(Sub() f.OpenToolStripButton.PerformClick(), "Cancel")
+        Assert.Equal(avant, f.MdiChildren.Length)
+    End Sub
+
+    <Fact>
+    Public Sub B3_EnregistrerSous_LeTexteDeLaFenetreActive()
+        Dim f = DemarrageTests.Aller("LSG", "Exode", "1", "1")
+        FenetreBible(f, "LSG - Exode 1:1").Activate()
+        Attendre()
+        Dim cible = Path.Combine(Path.GetTempPath(), "bp_enregistre.rtf")
+        File.Delete(cible)
+        DemarrageTests.Repondre(Sub() f.SaveToolStripButton.PerformClick(), "/" & cible.TrimStart("/"c))
+        Assert.Contains("Voici les noms", File.ReadAllText(cible))
+        Assert.Equal("Fichier enregistré.", f.Info.Text)
+    End Sub
+
+    <Fact>
+    Public Sub B4_Quitter_DemandeConfirmation_NonGardeLaFenetre()
+        Dim f = Principal()
+        Dim vus As New List(Of String)
+        DemarrageTests.AvecPreference(22, "#CFO#", Sub() vus = DemarrageTests.Repondre(Sub() f.btnQuitterApplication.PerformClick(), "No"))
+        Assert.Contains("quitter Bible Parser", vus(0))
+        Assert.True(f.Visible)
+    End Sub
+
+    <Fact>
+    Public Sub B5_Edition_ToutSelectionnerCopierColler()
+        Dim f = DemarrageTests.Aller("LSG", "Exode", "1", "3")
+        Dim fen = FenetreBible(f, "LSG - Exode 1:3")
+        fen.Activate() : fen.RTF.Focus()
+        Attendre()
+        f.SelectAllToolStripMenuItem.PerformClick()
+        Assert.Contains("Ruben", fen.RTF.SelectedText)
+        Clipboard.SetText("-")
+        f.CopyToolStripMenuItem.PerformClick()
+        Assert.Contains("Voici les noms", Clipboard.GetText())
+        Assert.Contains("Issacar", Clipboard.GetText())
+        Clipboard.SetText("Texte collé")
+        Dim titre = f.StatusBarToolStripMenuItem.Text
+        f.PasteToolStripMenuItem.PerformClick()
+        Assert.EndsWith("Texte collé", fen.RTF.Text)
+        Assert.Equal(titre, f.StatusBarToolStripMenuItem.Text)
+        Assert.Equal("Le contenu du Presse-Papier a bien été collé.", f.Info.Text)
+    End Sub
+
+    <Fact>
+    Public Sub B6_Fenetres_DispositionEtFermerTout()
+        Dim f = Principal()
+        DemarrageTests.Aller("LSG", "Genèse", "1", "1")
+        DemarrageTests.Aller("BHS", "Exode", "1", "1")
+        f.CascadeToolStripMenuItem.PerformClick()
+        Dim fen = f.MdiChildren.Where(Function(x) x.Visible).ToArray()
+        Assert.NotEqual(fen(0).Location, fen(1).Location)
+        f.btnTileHorizontal.PerformClick()
+        Assert.Equal(fen(0).Left, fen(1).Left)
+        f.TileVerticalToolStripMenuItem.PerformClick()
+        Assert.Equal(fen(0).Top, fen(1).Top)
+        f.ArrangeIconsToolStripMenuItem.PerformClick()
+        f.btnFermerFenetres.PerformClick()
+        Attendre()
+        Assert.Empty(f.MdiChildren.Where(Function(x) x.Visible))
+        Assert.Equal("BHS", f.txtVersion.Text)
+    End Sub
+
+    <Fact>
+    Public Sub B7_Options_MenuEtBouton_OuvrentFrmOptions()
+        Dim f = Principal()
+        Modale(Of frmOptions)(Sub() f.OptionsToolStripMenuItem.PerformClick())
+        Modale(Of frmOptions)(Sub() f.btnOptions.PerformClick())
+    End Sub
+
+    <Fact>
+    Public Sub B8_Aide_DerniereErreurJournalEtAPropos()
+        Dim f = Principal()
+        Dim journal = Path.Combine(Dossier, "tools", "log", "BP_evenements.log")
+        fctGestionDesErreurs.BP_Log("Erreur de test B8")
+        Dim vus = DemarrageTests.Repondre(Sub() f.AfficherLaDernièreErreurToolStripMenuItem.PerformClick(), "OK")
+        Assert.Contains("Erreur de test B8", vus(0))
+        f.AfficherLeFichierDévénementsToolStripMenuItem.PerformClick()
+        Attendre()
+        Assert.Contains(f.MdiChildren.OfType(Of frmRTF)(), Function(x) x.RTF.Text.Contains("Erreur de test B8"))
+        Modale(Of frmAbout)(Sub() f.AboutToolStripMenuItem.PerformClick())
+    End Sub
+
+    <Fact>
+    Public Sub B9_PagePrecedente_EnvoieAltGauche()
+        Dim f = Principal()
+        f.ToolStripButton2.PerformClick()
+        Attendre()
+        Assert.True(f.Visible)
+    End Sub
+
+End Class
