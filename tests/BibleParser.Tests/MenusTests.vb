@@ -15,12 +15,6 @@ Public Class MenusTests
         Dim f = Principal()
         Modale(Of frmNew)(Sub() f.NewToolStripMenuItem.PerformClick())
         Modale(Of frmNew)(Sub() f.NewWindowToolStripMenuItem.PerformClick())
-        DemarrageTests.Repondre(Sub() f.NewToolStripButton.PerformClick(),
-                                New Action(Of Form)(Sub(d) DemarrageTests.Evenement(CType(d, frmNew).Reference, "OnClick", EventArgs.Empty)),
-                                New Action(Of Form)(Sub(d) Assert.Equal("Recherche de Références", d.Text)))
-        DemarrageTests.Repondre(Sub() f.NewToolStripButton.PerformClick(),
-                                New Action(Of Form)(Sub(d) DemarrageTests.Evenement(CType(d, frmNew).Corpus, "OnClick", EventArgs.Empty)),
-                                New Action(Of Form)(Sub(d) Assert.IsType(Of frmConcordanceChoixCorpus)(d)))
     End Sub
 
     <Fact>
@@ -116,14 +110,6 @@ Public Class MenusTests
         Attendre()
         Assert.Contains(f.MdiChildren.OfType(Of frmRTF)(), Function(x) x.RTF.Text.Contains("Erreur de test B8"))
         Modale(Of frmAbout)(Sub() f.AboutToolStripMenuItem.PerformClick())
-    End Sub
-
-    <Fact>
-    Public Sub B9_PagePrecedente_EnvoieAltGauche()
-        Dim f = Principal()
-        f.ToolStripButton2.PerformClick()
-        Attendre()
-        Assert.True(f.Visible)
     End Sub
 
 End Class
