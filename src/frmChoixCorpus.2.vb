@@ -28,7 +28,7 @@ Partial Public Class frmChoixCorpus
         ' With no picture, the handler returns before changing the current version, and this form
         ' stays hidden.
         If IO.File.Exists(sPic) = False Then Exit Sub
-        frmMain.pctVersion.Image = Image.FromStream(IO.File.OpenRead(sPic))
+        frmMain.pctVersion.Load(sPic.Replace("\"c, IO.Path.DirectorySeparatorChar))
         frmMain.txtVersion.Text = sender.name.ToString
         frmNavigationVerset.TabControl1.SelectedTab = frmNavigationVerset.TabPage1
 

@@ -98,7 +98,7 @@ Partial Public Class frmMain
         On Error Resume Next
 
         btnAudio.ToolTipText = "Lire le chapitre en cours"
-        btnAudio.Image = Image.FromStream(IO.File.OpenRead(My.Application.Info.DirectoryPath & "\tools\pics\icopng\logoplay.jpg"))
+        btnAudio.Image = Image.FromFile((My.Application.Info.DirectoryPath & "\tools\pics\icopng\logoplay.jpg").Replace("\"c, IO.Path.DirectorySeparatorChar))
         ' Clears the media so the old chapter's audio does not keep playing. The button goes back
         ' to its play state.
         player.URL = ""
@@ -269,7 +269,7 @@ Partial Public Class frmMain
     Public Sub Aller_Au_Verset_Suivant()
 
         btnAudio.ToolTipText = "Lire le chapitre en cours"
-        btnAudio.Image = Image.FromStream(IO.File.OpenRead(My.Application.Info.DirectoryPath & "\tools\pics\icopng\logoplay.jpg"))
+        btnAudio.Image = Image.FromFile((My.Application.Info.DirectoryPath & "\tools\pics\icopng\logoplay.jpg").Replace("\"c, IO.Path.DirectorySeparatorChar))
         player.URL = ""
 
         Dim listeDesFenetres As String = ""
@@ -381,7 +381,7 @@ Partial Public Class frmMain
         On Error Resume Next
 
         btnAudio.ToolTipText = "Lire le chapitre en cours"
-        btnAudio.Image = Image.FromStream(IO.File.OpenRead(My.Application.Info.DirectoryPath & "\tools\pics\icopng\logoplay.jpg"))
+        btnAudio.Image = Image.FromFile((My.Application.Info.DirectoryPath & "\tools\pics\icopng\logoplay.jpg").Replace("\"c, IO.Path.DirectorySeparatorChar))
         player.URL = ""
 
         Dim listeDesFenetres As String = ""

@@ -122,7 +122,7 @@ Public Class frmNavigationVerset
         frmMain.txtVerset.Text = vVerset
 
         Dim vImg As String = My.Application.Info.DirectoryPath & "\tools\pics\versions\" & frmMain.txtVersion.Text & ".jpg"
-        frmMain.pctVersion.Image = Image.FromStream(IO.File.OpenRead(vImg))
+        frmMain.pctVersion.Load(vImg.Replace("\"c, IO.Path.DirectorySeparatorChar))
 
         frmMain.cboLivres.Text = Me.lstLivres.Text
         frmMain.txtChapitre.Text = Me.lstChapitres.Text
@@ -228,7 +228,7 @@ Public Class frmNavigationVerset
         ' Escape sends the fields already set to the main window, as picking a verse does.
         If e.KeyCode = Keys.Escape Then
             Dim vImg As String = My.Application.Info.DirectoryPath & "\tools\pics\versions\" & frmMain.txtVersion.Text & ".jpg"
-            frmMain.pctVersion.Image = Image.FromStream(IO.File.OpenRead(vImg))
+            frmMain.pctVersion.Load(vImg.Replace("\"c, IO.Path.DirectorySeparatorChar))
             Me.Hide()
             frmMain.ToolStripButton3_Click(sender, e)
             frmMain.Focus()
@@ -286,7 +286,7 @@ Public Class frmNavigationVerset
         If e.KeyCode = Keys.Escape Then
             Me.Hide()
             Dim vImg As String = My.Application.Info.DirectoryPath & "\tools\pics\versions\" & frmMain.txtVersion.Text & ".jpg"
-            frmMain.pctVersion.Image = Image.FromStream(IO.File.OpenRead(vImg))
+            frmMain.pctVersion.Load(vImg.Replace("\"c, IO.Path.DirectorySeparatorChar))
             frmMain.ToolStripButton3_Click(sender, e)
             frmMain.Focus()
             frmMain.Show()

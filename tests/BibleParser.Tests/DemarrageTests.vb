@@ -203,8 +203,9 @@ Public Class DemarrageTests
     Public Sub A5_MethodeRegExPreferee_LaReferenceNOuvrePasDePassage()
         Dim f = Aller("LSG", "Genèse", "1", "1")
         f.txtConcordance.Text = "Exo 1:2"
+        ' The text is searched as words instead (a result or message window may open).
         AvecPreference(6, "Concordance simple : RegEx",
-                       Sub() Evenement(f.txtConcordance.TextBox, "OnKeyDown", New KeyEventArgs(Keys.Enter)))
+                       Sub() Repondre(Sub() Evenement(f.txtConcordance.TextBox, "OnKeyDown", New KeyEventArgs(Keys.Enter)), "OK"))
         Attendre()
         Assert.Null(FenetreBible(f, "LSG - Exode 1:2"))
         f.txtConcordance.Text = ""
