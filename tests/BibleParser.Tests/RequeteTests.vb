@@ -162,6 +162,43 @@ Public Class RequeteTests
                       End Sub)
     End Sub
 
+    ''' <summary>Opens the word picker as a click in txtMot does for the chosen version, types 'mot' and
+    ''' returns the page written to key 3; 'liens' are then clicked one after the other.</summary>
+    Private Shared Function Saisir(d As frmDonnees, version As String, mot As String, ParamArray liens As String()) As String
+        Dim page = Path.Combine(Dossier, "tools", "tmp", "modele_html_temporaire.htm")
+        Dim html = ""
+        d.cboVersions.Text = version
+        AvecDialogue(Sub() d.txtMot_MouseClick(Nothing, Nothing), Sub(s)
+                                                                       Dim r = CType(s, frmSaisieRequest)
+                                                                       r.txtMot.Text = mot
+                                                                       html = File.ReadAllText(page)
+                                                                       For Each l In liens
+                                                                           Cliquer(r.ctlWeb, "file://" & page & l)
+                                                                           r.timer.Enabled = True
+                                                                           Attendre()
+                                                                       Next
+                                                                   End Sub)
+        Return html
+    End Function
+
+    <Fact>
+    Public Sub F2_SaisieGrecEtHebreu_UnClicAjouteLeMot()
+        AvecRequeteur(Sub(d)
+                          Assert.Contains("href = '#*Request_βίβλος@G976'", Saisir(d, "Nestle-Aland, 27e ed. (NA27)", "bi/blos ", "#*Request_βίβλος@G976"))
+                          Assert.Equal("SELECT * FROM NA27 WHERE ( Passage LIKE '%Βίβλος>%' OR Passage LIKE '%βίβλος>%')", d.rtfRequete.Text)
+                          Assert.Contains("href = '#*BHS_אוֹר@H216'", Saisir(d, "BHS non vocalisée (TM)", "awr ", "#*BHS_אוֹר@H216"))
+                          Assert.Equal("SELECT * FROM TM WHERE AND Passage LIKE '%H216>%'", d.rtfRequete.Text)
+                      End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub F2_ChampsSemantiquesGrecs_UnDomaineDonneSesMots()
+        AvecRequeteur(Sub(d)
+                          Assert.Contains("href = '#*LN_LN_33.1-33.489'", Saisir(d, "Champs sémantiques grecs", "*comm ", "#*LN_LN_33.1-33.489", "#*TOUT"))
+                          Assert.Equal("SELECT * FROM Champs sémantiques grecs WHERE ( Passage LIKE '%<G3056>>%' OR Passage LIKE '%<G4487>>%')", d.rtfRequete.Text)
+                      End Sub)
+    End Sub
+
     ''' <summary>A click on a link of the page: Mono's WebBrowser keeps its address in its field 'url'.</summary>
     Private Shared Sub Cliquer(w As WebBrowser, adresse As String)
         GetType(WebBrowser).GetField("url", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).SetValue(w, adresse)
