@@ -237,6 +237,9 @@ Partial Public Class frmRTF
         ' ** Erreur */
         On Error Resume Next
         ' Any error here is ignored, so a failed step does not stop the window from showing.
+        ' Mono also raises this event when the window closes; the passage is read back only
+        ' from a window being shown.
+        If Not Me.Visible Then Exit Sub
         frmMain.LayoutMdi(MdiLayout.TileVertical)
         Dim caseacocher9 As String = ""
         frmMain.LectureDesPreferences(Fenêtre.cwindowRTF, caseacocher9)

@@ -103,10 +103,12 @@ Public Class DemarrageTests
     End Sub
 
     <Fact>
-    Public Sub A2_BarreDeNavigation_OuvreLePassage()
+    Public Sub A2_BarreDeNavigation_OuvreLePassage_EnPlaceDeLaFenetreDeLaVersion()
+        Aller("LSG", "Genèse", "1", "1")
         Dim f = Aller("LSG", "Exode", "1", "2")
         Dim rtf = FenetreBible(f, "LSG - Exode 1:2")
         Assert.NotNull(rtf)
+        Assert.Null(FenetreBible(f, "LSG - Genèse"))
         Assert.Equal(Drawing.Color.Blue, Couleur(rtf, "Ruben, Siméon"))
         Assert.NotEqual(Drawing.Color.Blue, Couleur(rtf, "Issacar"))
     End Sub

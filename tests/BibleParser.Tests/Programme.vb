@@ -10,9 +10,6 @@ Public Module Programme
         End Get
     End Property
 
-    ''' <summary>Title and text of the first Bible window the start opened.</summary>
-    Public FenetreDuDemarrage As String()
-
     ''' <summary>The main window, opened once through the program's own default instance.</summary>
     Public Function Principal() As frmMain
         Dim f As frmMain = Bible_Parser.My.MyProject.Forms.frmMain
@@ -22,8 +19,6 @@ Public Module Programme
             File.WriteAllText(Path.Combine(Dossier, "tools", "tmp", "session.bpf"), "")
             f.Show()
             Attendre()
-            Dim premiere = f.MdiChildren.OfType(Of frmRTF)().FirstOrDefault()
-            If premiere IsNot Nothing Then FenetreDuDemarrage = {premiere.Text, premiere.RTF.Text}
         End If
         Return f
     End Function
