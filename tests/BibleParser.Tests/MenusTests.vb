@@ -112,4 +112,67 @@ Public Class MenusTests
         Modale(Of frmAbout)(Sub() f.AboutToolStripMenuItem.PerformClick())
     End Sub
 
+    Private Shared Function Preferences() As String()
+        Return File.ReadAllLines(Path.Combine(Dossier, "tools", "lst", "lst_Preferences.bpf"))
+    End Function
+
+    <Fact>
+    Public Sub B7_Options_UneCaseCocheeEstEnregistreeEtRelue()
+        Dim f = Principal()
+        DemarrageTests.AvecPreference(1, "Ne pas ouvrir la dernière session",
+            Sub()
+                AvecDialogue(Sub() f.OptionsToolStripMenuItem.PerformClick(),
+                             Sub(d) DemarrageTests.Evenement(CType(d, frmOptions).chkSession, "OnClick", EventArgs.Empty))
+                Assert.Equal("Ouvrir la dernière session", Preferences()(0))
+                Assert.Equal("BHS : Ne pas afficher la cantillation", Preferences()(1))
+                Dim coche As Boolean
+                AvecDialogue(Sub() f.btnOptions.PerformClick(), Sub(d) coche = CType(d, frmOptions).chkSession.Checked)
+                Assert.True(coche)
+            End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub B7_Personnaliser_UneSourceAjouteeEstEnregistreeALaFermeture()
+        Dim f = Principal()
+        Dim fichier = Path.Combine(Dossier, "tools", "lst", "lst_Exegese_Onglets.bpf")
+        Dim avant = File.ReadAllBytes(fichier)
+        Dim vues As New List(Of String)
+        Try
+            AvecDialogue(Sub() f.OptionsToolStripMenuItem.PerformClick(),
+                Sub(d) AvecDialogue(Sub()
+                                        Dim o = CType(d, frmOptions)
+                                        o.TabControl1.SelectedTab = o.TabPage3
+                                        o.btnPersExegese.PerformClick()
+                                    End Sub,
+                    Sub(p)
+                        Dim perso = CType(p, frmPersonnaliser)
+                        vues.AddRange(perso.lst_Nominale.Items.Cast(Of String))
+                        perso.lst_Nominale.SelectedItem = "Parallèles Bibliques"
+                    End Sub))
+            Assert.Contains("Analyse morphologique", vues)
+            Assert.Equal({"TSKe", "Versions françaises", "Atlas", "Personnages Bibliques", "Parallèles Bibliques"},
+                         File.ReadAllLines(fichier))
+        Finally
+            File.WriteAllBytes(fichier, avant)
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub B8_APropos_PresentationPuisLicence()
+        Dim f = Principal()
+        Dim page As String = ""
+        Dim textes As New List(Of String)
+        EmplacementDuFichier(3, page)
+        AvecDialogue(Sub() f.AboutToolStripMenuItem.PerformClick(),
+                     Sub(d)
+                         textes.Add(File.ReadAllText(page))
+                         Dim lien = CType(d, frmAbout).LinkLabel4
+                         GetType(LinkLabel).GetMethod("OnLinkClicked", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(lien, {New LinkLabelLinkClickedEventArgs(lien.Links(0))})
+                         textes.Add(File.ReadAllText(page) & lien.Text)
+                     End Sub)
+        Assert.Contains("logiciel d'étude biblique", textes(0))
+        Assert.Contains("Licence d'utilisation", textes(1))
+        Assert.EndsWith("Consulter la Présentation", textes(1))
+    End Sub
+
 End Class
