@@ -15,6 +15,16 @@ Public Class MenusTests
         Dim f = Principal()
         Modale(Of frmNew)(Sub() f.NewToolStripMenuItem.PerformClick())
         Modale(Of frmNew)(Sub() f.NewWindowToolStripMenuItem.PerformClick())
+        ' Each choice opens its own modal window over frmNew, which closes after it.
+        Dim vus As New List(Of String)
+        For Each choix In {"Reference", "Langues", "Media", "Corpus"}
+            AvecDialogue(Sub() f.NewToolStripMenuItem.PerformClick(),
+                         Sub(d) AvecDialogue(Sub() DemarrageTests.Evenement(d.Controls.Find(choix, True)(0), "OnClick", EventArgs.Empty),
+                                             Sub(r) vus.Add(r.GetType().Name & ":" & r.Text)))
+        Next
+        Assert.Equal({"frmReferences:Recherche de Références", "frmReferences:Dictionnaires linguistiques",
+                      "frmReferences:Recherche de Références Anglaises", "frmConcordanceChoixCorpus:"}, vus)
+        Assert.DoesNotContain(Application.OpenForms.Cast(Of Form)(), Function(x) TypeOf x Is frmNew)
     End Sub
 
     <Fact>
