@@ -15,6 +15,16 @@ Public Class MenusTests
         Dim f = Principal()
         Modale(Of frmNew)(Sub() f.NewToolStripMenuItem.PerformClick())
         Modale(Of frmNew)(Sub() f.NewWindowToolStripMenuItem.PerformClick())
+        ' Each choice opens its own modal window over frmNew, which closes after it.
+        Dim vus As New List(Of String)
+        For Each choix In {"Reference", "Langues", "Media", "Corpus"}
+            AvecDialogue(Sub() f.NewToolStripMenuItem.PerformClick(),
+                         Sub(d) AvecDialogue(Sub() DemarrageTests.Evenement(d.Controls.Find(choix, True)(0), "OnClick", EventArgs.Empty),
+                                             Sub(r) vus.Add(r.GetType().Name & ":" & r.Text)))
+        Next
+        Assert.Equal({"frmReferences:Recherche de Références", "frmReferences:Dictionnaires linguistiques",
+                      "frmReferences:Recherche de Références Anglaises", "frmConcordanceChoixCorpus:"}, vus)
+        Assert.DoesNotContain(Application.OpenForms.Cast(Of Form)(), Function(x) TypeOf x Is frmNew)
     End Sub
 
     <Fact>
@@ -110,6 +120,69 @@ Public Class MenusTests
         Attendre()
         Assert.Contains(f.MdiChildren.OfType(Of frmRTF)(), Function(x) x.RTF.Text.Contains("Erreur de test B8"))
         Modale(Of frmAbout)(Sub() f.AboutToolStripMenuItem.PerformClick())
+    End Sub
+
+    Private Shared Function Preferences() As String()
+        Return File.ReadAllLines(Path.Combine(Dossier, "tools", "lst", "lst_Preferences.bpf"))
+    End Function
+
+    <Fact>
+    Public Sub B7_Options_UneCaseCocheeEstEnregistreeEtRelue()
+        Dim f = Principal()
+        DemarrageTests.AvecPreference(1, "Ne pas ouvrir la dernière session",
+            Sub()
+                AvecDialogue(Sub() f.OptionsToolStripMenuItem.PerformClick(),
+                             Sub(d) DemarrageTests.Evenement(CType(d, frmOptions).chkSession, "OnClick", EventArgs.Empty))
+                Assert.Equal("Ouvrir la dernière session", Preferences()(0))
+                Assert.Equal("BHS : Ne pas afficher la cantillation", Preferences()(1))
+                Dim coche As Boolean
+                AvecDialogue(Sub() f.btnOptions.PerformClick(), Sub(d) coche = CType(d, frmOptions).chkSession.Checked)
+                Assert.True(coche)
+            End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub B7_Personnaliser_UneSourceAjouteeEstEnregistreeALaFermeture()
+        Dim f = Principal()
+        Dim fichier = Path.Combine(Dossier, "tools", "lst", "lst_Exegese_Onglets.bpf")
+        Dim avant = File.ReadAllBytes(fichier)
+        Dim vues As New List(Of String)
+        Try
+            AvecDialogue(Sub() f.OptionsToolStripMenuItem.PerformClick(),
+                Sub(d) AvecDialogue(Sub()
+                                        Dim o = CType(d, frmOptions)
+                                        o.TabControl1.SelectedTab = o.TabPage3
+                                        o.btnPersExegese.PerformClick()
+                                    End Sub,
+                    Sub(p)
+                        Dim perso = CType(p, frmPersonnaliser)
+                        vues.AddRange(perso.lst_Nominale.Items.Cast(Of String))
+                        perso.lst_Nominale.SelectedItem = "Parallèles Bibliques"
+                    End Sub))
+            Assert.Contains("Analyse morphologique", vues)
+            Assert.Equal({"TSKe", "Versions françaises", "Atlas", "Personnages Bibliques", "Parallèles Bibliques"},
+                         File.ReadAllLines(fichier))
+        Finally
+            File.WriteAllBytes(fichier, avant)
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub B8_APropos_PresentationPuisLicence()
+        Dim f = Principal()
+        Dim page As String = ""
+        Dim textes As New List(Of String)
+        EmplacementDuFichier(3, page)
+        AvecDialogue(Sub() f.AboutToolStripMenuItem.PerformClick(),
+                     Sub(d)
+                         textes.Add(File.ReadAllText(page))
+                         Dim lien = CType(d, frmAbout).LinkLabel4
+                         GetType(LinkLabel).GetMethod("OnLinkClicked", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(lien, {New LinkLabelLinkClickedEventArgs(lien.Links(0))})
+                         textes.Add(File.ReadAllText(page) & lien.Text)
+                     End Sub)
+        Assert.Contains("logiciel d'étude biblique", textes(0))
+        Assert.Contains("Licence d'utilisation", textes(1))
+        Assert.EndsWith("Consulter la Présentation", textes(1))
     End Sub
 
 End Class
