@@ -201,7 +201,11 @@ Partial Module fctNavigationGenerale
         End Select
         FermerTout()
         ' Every control opens the same help home page, after FermerTout is called.
-        Process.Start("http://help.example/hlp/Home.html")
+        Try
+            Process.Start("http://help.example/hlp/Home.html")
+        Catch ex As Exception
+            BP_Log("fctNavigationGenerale.DemandeInfo : " & ex.Message)
+        End Try
     End Sub
 
 

@@ -8,7 +8,11 @@ Partial Public Class frmMain
     End Sub
 
     Private Sub DocumentationEnLigneToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles DocumentationEnLigneToolStripMenuItem.Click
-        Process.Start("http://help-site.example/hlp/documentation/Bible%20Parser%202015.html")
+        Try
+            Process.Start("http://help-site.example/hlp/documentation/Bible%20Parser%202015.html")
+        Catch ex As Exception
+            BP_Log("frmMain.DocumentationEnLigne : " & ex.Message)
+        End Try
     End Sub
 
     Private Sub AboutToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles AboutToolStripMenuItem.Click

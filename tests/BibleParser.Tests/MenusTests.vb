@@ -185,4 +185,14 @@ Public Class MenusTests
         Assert.EndsWith("Consulter la Présentation", textes(1))
     End Sub
 
+    <Fact>
+    Public Sub B8_DocumentationEnLigne_SansReseau_EchecConsigneAuJournal()
+        Dim f = Principal()
+        Dim journal As String = ""
+        EmplacementDuFichier(eFichier.eBP_Log, journal)
+        Dim avant = File.ReadAllText(journal).Length
+        f.DocumentationEnLigneToolStripMenuItem.PerformClick()
+        Assert.Contains("frmMain.DocumentationEnLigne", File.ReadAllText(journal).Substring(avant))
+    End Sub
+
 End Class
