@@ -58,4 +58,52 @@ Public Class ReferencesTests
         Assert.Contains("Aucune entrée", Page(162))
     End Sub
 
+    ''' <summary>Hands a link to a result page as its timer does (the page address ending in the link).</summary>
+    Private Shared Sub Lien(w As frmWeb, code As String)
+        w.MenuContextuel_frmWeb("file:///tools/tmp/page.htm#*" & code)
+        Attendre(1000)
+    End Sub
+
+    <Fact>
+    Public Sub Liens_VersetDefinitionStatistiques()
+        Dim f = Principal()
+        Dim w As New frmWeb With {.MdiParent = f}
+        w.Show()
+        Try
+            Lien(w, "LSG_Gn 1:2")
+            Dim verset = FenetreBible(f, "LSG - Genèse 1:2")
+            Assert.NotNull(verset)
+            verset.Close()
+            Lien(w, "STR_G3056")
+            Dim definition = f.MdiChildren.Single(Function(x) x.Text = "Dictionnaire de Grec Biblique : λόγος")
+            definition.Close()
+            Dim points As String = ""
+            AvecDialogue(Sub() Lien(w, "STATS_abel,3|caïn,2@stats_equiv"),
+                         Sub(d)
+                             Dim serie = d.Controls.OfType(Of DataVisualization.Charting.Chart)().Single().Series(0)
+                             points = String.Join(" ", serie.Points.Select(Function(p) p.AxisLabel & "=" & p.YValue))
+                             d.DialogResult = DialogResult.Cancel
+                         End Sub)
+            Assert.Equal("abel=3 caïn=2", points)
+        Finally
+            w.Close()
+            Attendre()
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub Lien_FichierAbsent_Message()
+        Dim f = Principal()
+        Dim w As New frmWeb With {.MdiParent = f}
+        w.Show()
+        Dim avant = f.MdiChildren.Length
+        Dim message As String = ""
+        AvecDialogue(Sub() Lien(w, "HTTP_\ref\bibli\absent.pdf"),
+                     Sub(d) message = CStr(d.GetType().GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(d)))
+        Assert.Equal("Fichier inexistant : " & vbCrLf & "\ref\bibli\absent.pdf", message)
+        Assert.Equal(avant, f.MdiChildren.Length)
+        w.Close()
+        Attendre()
+    End Sub
+
 End Class
