@@ -23,6 +23,23 @@ Public Class SynopseBibliothequeTests
     End Sub
 
     <Fact>
+    Public Sub Synopse_ReferenceTrouveSaPericope()
+        Dim f = Principal()
+        AvecDialogue(Sub() f.SynopseToolStripMenuItem.PerformClick(),
+                     Sub(d)
+                         Dim s = CType(d, frmSynopse)
+                         s.txtRef.Text = "Luc 3:24"
+                         s.btnRechercher.PerformClick()
+                         Assert.Equal("Luk 3:24", s.txtRef.Text)
+                         Assert.Equal("2. Généalogie de Jésus", s.lstPericopes.Text)
+                         Assert.Equal(2, s.flow.Controls.Count)
+                         s.txtRef.Text = "Mat 5:1"
+                         s.btnRechercher.PerformClick()
+                         Assert.Equal("2. Généalogie de Jésus", s.lstPericopes.Text)
+                     End Sub)
+    End Sub
+
+    <Fact>
     Public Sub Bibliotheque_CatalogueRechercheEtFiltre()
         Dim f = Principal()
         f.BibliothèqueToolStripMenuItem.PerformClick()
