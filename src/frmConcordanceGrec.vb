@@ -517,10 +517,10 @@ Public Class frmConcordanceGrec
             Dim strb As New System.Text.StringBuilder()
 
             For Each strG In lst
-                strb.AppendLine(strG)
+                strb.Append(strG & vbCrLf)
             Next
 
-            ' AppendLine ends each form with vbCrLf, so after splitting on vbCr later pieces start
+            ' Each form ends with vbCrLf (AppendLine would end it with a bare vbLf under Mono), so after splitting on vbCr later pieces start
             ' with vbLf and the last is empty; both are handled below.
             tabArg = strb.ToString.Split(vbCr)
 
@@ -546,7 +546,7 @@ Public Class frmConcordanceGrec
                 Else
                     ' Replace compares case-sensitively here despite Option Compare Text, and also
                     ' matches inside the reference labels.
-                    ligne_complete = Replace(ligne_complete, strs, "<b><font color = '" & color & "'>" & strs & "<font color = 'black'></b>")
+                    ligne_complete = Replace(ligne_complete, strs, "<b><font color = '" & color & "'>" & strs & "<font color = 'black'></b>", , , CompareMethod.Binary)
                 End If
 
             Next
@@ -591,7 +591,7 @@ Public Class frmConcordanceGrec
 
             Call frmReferences.Remplir_Suggestions_Dict_GR(mot, "")
 
-            EmplacementDuFichier(3, ligne)
+            EmplacementDuFichier(Script_JavaScript, ligne)
 
             Dim tr As New System.IO.StreamReader(ligne)
             Dim str As String = tr.ReadToEnd
