@@ -2,7 +2,7 @@ Option Compare Text
 
 ''' <summary>
 ''' Concordance window. Chosen words collect in lstMotsSelectionnes and their verse lists are
-''' intersected. Every page it shows is written to the file at slot 3 first.
+''' intersected. Every page it shows is written to a file first: slot 3, or Script_JavaScript for suggestions.
 ''' </summary>
 Public Class frmConcordanceGrec
 
@@ -520,8 +520,8 @@ Public Class frmConcordanceGrec
                 strb.Append(strG & vbCrLf)
             Next
 
-            ' Each form ends with vbCrLf (AppendLine would end it with a bare vbLf under Mono), so after splitting on vbCr later pieces start
-            ' with vbLf and the last is empty; both are handled below.
+            ' Each form ends with vbCrLf (AppendLine ends it with vbLf alone under Mono), so after
+            ' splitting on vbCr later pieces start with vbLf and the last is empty; both are handled below.
             tabArg = strb.ToString.Split(vbCr)
 
             Dim color As String = ""
