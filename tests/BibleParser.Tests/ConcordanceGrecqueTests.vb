@@ -1,0 +1,48 @@
+Imports System.Reflection
+
+' Test of the Greek lemmatic concordance (C5): frmConcordanceGrec as Outils > Concordance lemmatique : Grec opens it.
+Public Class ConcordanceGrecqueTests
+
+    Private Shared Function Lire(cle As Integer) As String
+        Dim chemin As String = ""
+        EmplacementDuFichier(cle, chemin)
+        Return File.ReadAllText(chemin)
+    End Function
+
+    ''' <summary>Follows a link of the suggestions page: Mono's WebBrowser keeps the address it
+    ''' shows in its field 'url', which ctlWeb_Navigated reads.</summary>
+    Private Shared Sub Suivre(d As frmConcordanceGrec, lien As String)
+        Dim page As String = ""
+        EmplacementDuFichier(Script_JavaScript, page)
+        Assert.Contains("href = " & lien & ">", Lire(Script_JavaScript))
+        GetType(WebBrowser).GetField("url", BindingFlags.NonPublic Or BindingFlags.Instance).SetValue(d.ctlWeb, New Uri(page.Replace("\", "/")).AbsoluteUri & lien)
+        GetType(frmConcordanceGrec).GetMethod("ctlWeb_Navigated", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(d, {d.ctlWeb, Nothing})
+    End Sub
+
+    <Fact>
+    Public Sub C5_DeuxLemmesDonnentLeursVersetsCommuns_UnMotAbsentAucuneSuggestion()
+        Dim f = Principal()
+        Dim suggestions As String = "", liste As String = ""
+        AvecDialogue(Sub() f.ConcordanceLemmatiqueGrecToolStripMenuItem.PerformClick(),
+                     Sub(x)
+                         Dim d = CType(x, frmConcordanceGrec)
+                         d.txtMot.Text = "genna "
+                         suggestions = Lire(Script_JavaScript)
+                         Suivre(d, "#*CCG_G1080")
+                         d.txtMot.Text = "iouda "
+                         Suivre(d, "#*CCG_G2455")
+                         liste = String.Join(" ", d.lstMotsSelectionnes.Items.Cast(Of String))
+                         d.btnGo.PerformClick()
+                         d.txtMot.Text = "xyzw "
+                     End Sub)
+        Assert.Contains("γεννάω : γεννάω	(engendrer, 1080)", suggestions)
+        Assert.Equal("1080 2455", liste)
+        Dim resultat = Lire(3)
+        Assert.StartsWith("<font face = 'Gentium' size = '3'>2 résultats : <br><br><b>Matthieu 1:2</b> Ἀβραὰμ <b><font color = 'red'>ἐγέννησεν<font color = 'black'></b> τὸν", resultat)
+        Assert.Contains("<b>Matthieu 1:3</b> <b><font color = 'orange'>Ἰούδας<font color = 'black'></b> δὲ", resultat)
+        Assert.DoesNotContain("1:1", resultat)
+        Assert.Equal("<b> Pas de résultat.</b>", Lire(Script_JavaScript))
+        Assert.Equal(0, Bible_Parser.My.MyProject.Forms.frmConcordanceGrec.lstMotsSelectionnes.Items.Count)
+    End Sub
+
+End Class
