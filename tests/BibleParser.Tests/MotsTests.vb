@@ -1,4 +1,5 @@
 ' Job G1: hovering a word of a passage window shows its gloss and morphology in the main window.
+' Job G2: double-clicking a word opens the analysis pop-up; G3: the word's context menu.
 Public Class MotsTests
 
     Private Shared Function Ouvrir(version As String, livre As String) As frmRTF
@@ -23,9 +24,20 @@ Public Class MotsTests
         Return Principal().txtMotSurvole.Text
     End Function
 
+    ''' <summary>Selects 'mot' as a double click does, runs the handler and returns the pop-up's text.</summary>
+    Private Shared Function DoubleClic(version As String, livre As String, mot As String) As String
+        Dim w = Ouvrir(version, livre)
+        w.Activate()
+        w.RTF.Select(w.RTF.Text.IndexOf(mot, StringComparison.Ordinal), mot.Length)
+        Dim texte As String = Nothing
+        AvecDialogue(Sub() w.RTF_DoubleClick(w.RTF, EventArgs.Empty), Sub(d) texte = CType(d, frmAnalyseMorphologique_Grec).RTF.Text)
+        w.Close()
+        Return texte
+    End Function
+
     <Fact>
     Public Sub G1_Grec_GlosseLemmeEtStrong()
-        Assert.Equal("βίβλος :  livre (βίβλος 976)", Survol("NA27", "Matthieu", "Βίβλος"))
+        Assert.Equal("βίβλος : livre (βίβλος 976)", Survol("NA27", "Matthieu", "Βίβλος"))
         Assert.Contains("nnsf", Principal().Info.Text)
     End Sub
 
@@ -42,6 +54,104 @@ Public Class MotsTests
     <Fact>
     Public Sub G1_MotAbsentDuLexique_LeMotSeul()
         Assert.Equal("Ἰησοῦ", Survol("NA27", "Matthieu", "Ἰησοῦ"))
+    End Sub
+
+    <Fact>
+    Public Sub G2_DoubleClic_AnalyseGrecqueEtHebraique()
+        Assert.Equal("Βίβλος" & vbCrLf & "Lemme : βίβλος" & vbCrLf & "Strong : 976" & vbCrLf & "Analyse : nnsf" & vbCrLf & "Définition : livre",
+                     DoubleClic("NA27", "Matthieu", "Βίβλος"))
+        Assert.Contains("Analyse : verbe qal accompli 3ème personne masculin singulier", DoubleClic("BHS", "Genèse", "בָּרָא"))
+        ' A word no lexicon holds: the pop-up shows the word with empty fields, not another word's lemma.
+        Assert.StartsWith("Ἰησοῦ" & vbCrLf & "Lemme : " & vbCrLf & "Strong : " & vbCrLf, DoubleClic("NA27", "Matthieu", "Ἰησοῦ"))
+    End Sub
+
+    <Fact>
+    Public Sub G3_Trouver_LemmeEtForme_ConcordanceDansUneFenetre()
+        Dim f = Principal()
+        For Each item In {"Lemme", "Forme"}
+            Dim w = ClicDroit("NA27", "Matthieu", "ἐγέννησεν")
+            Dim avant = f.MdiChildren.ToList()
+            w.Trouver.DropDownItems.Cast(Of ToolStripItem)().First(Function(i) i.Text.StartsWith(item)).PerformClick()
+            Attendre(500)
+            Dim resultat = f.MdiChildren.Except(avant).OfType(Of frmWeb)().Single()
+            Dim page = File.ReadAllText(Path.Combine(Dossier, "tools", "tmp", "modele_html_temporaire.htm"))
+            resultat.Close()
+            w.Close()
+            Assert.Contains(" 2 versets pour ", resultat.Text)
+            Assert.Contains("Mat 1:2'", page)
+            Assert.Contains("Mat 1:3'", page)
+            Assert.DoesNotContain("Mat 1:1'", page)
+        Next
+    End Sub
+
+    ''' <summary>Right-clicks 'mot' in a new window as the menu's opening does and returns the window.</summary>
+    Private Shared Function ClicDroit(version As String, livre As String, mot As String) As frmRTF
+        Dim w = Ouvrir(version, livre)
+        w.Activate()
+        Dim p = w.RTF.GetPositionFromCharIndex(w.RTF.Text.IndexOf(mot, StringComparison.Ordinal) + 2)
+        GetType(frmRTF).GetMethod("RTF_MouseDown", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).
+            Invoke(w, {w.RTF, New MouseEventArgs(MouseButtons.Right, 1, p.X + 1, p.Y + 2, 0)})
+        Return w
+    End Function
+
+    ''' <summary>Runs 'test' with preference 12 set so that the menu offers the semantic functions
+    ''' (Emplois, Dérivés, Famille, Equivalents), then restores the preferences.</summary>
+    Private Shared Sub AvecFonctionsSemantiques(test As Action)
+        Dim prefs = Path.Combine(Dossier, "tools", "lst", "lst_Preferences.bpf")
+        Dim lignes = File.ReadAllLines(prefs)
+        File.WriteAllLines(prefs, lignes.Select(Function(l, i) If(i = 11, "Inclure les fonctions sémantiques au Menu Contextuel", l)))
+        Try
+            test()
+        Finally
+            File.WriteAllLines(prefs, lignes)
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub G3_Emplois_StatistiquesDuStrong()
+        AvecFonctionsSemantiques(
+            Sub()
+            Dim w = ClicDroit("LSG", "Genèse", "commencement")
+            Assert.Equal("H7225", w.Emplois.ToolTipText)
+            w.Emplois.PerformClick()
+            Attendre()
+            Dim stats = Application.OpenForms.OfType(Of frmStats)().Single()
+            Assert.EndsWith(": emplois de commencement dans LSG", stats.Text)
+            Dim emplois = File.ReadAllText(Path.Combine(Dossier, "tools", "tmp", "stats_resultats.txt"))
+            stats.Close()
+            w.Close()
+            Assert.Contains("commencement, 18", emplois)
+            Assert.Contains("prémices, 9", emplois)
+            Assert.DoesNotContain("créer", emplois)
+            End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub G3_Derives_Famille_Equivalents()
+        AvecFonctionsSemantiques(
+            Sub()
+                Dim f = Principal()
+                Dim w = ClicDroit("NA27", "Matthieu", "ἐγέννησεν")
+                ' Dérivés: the root's words, then the concordance of all of them.
+                Assert.Equal({"gen", "genesij", "gennaw", "Rechercher les 3 mots"}, w.Derives.DropDownItems.Cast(Of ToolStripItem)().Select(Function(i) i.Text))
+                Dim avant = f.MdiChildren.ToList()
+                w.Derives.DropDownItems(3).PerformClick()
+                Dim concordance = f.MdiChildren.Except(avant).OfType(Of frmWeb)().Single()
+                Assert.StartsWith("2 résultats dans 2 versets", concordance.Text)
+                concordance.Close()
+                ' Famille: the word's semantic domain goes to the request builder.
+                w.LN.DropDownItems.Cast(Of ToolStripItem)().Single(Function(i) i.Text = "Processus physiologiques (23.1-23.200)").PerformClick()
+                Dim saisie = Application.OpenForms.OfType(Of frmSaisieRequest)().Single()
+                Assert.Equal("*23.1 ", saisie.txtMot.Text)
+                saisie.Close()
+                ' Equivalents: the Hebrew word of the same meaning.
+                Dim equivalent = w.EquivalentsHG.DropDownItems.Cast(Of ToolStripItem)().Single()
+                Assert.Equal("יָלַד", equivalent.Text)
+                Dim message As String = Nothing
+                AvecDialogue(Sub() equivalent.PerformClick(), Sub(d) message = d.Text & " " & CType(d, frmMsg).txtMsg.Text)
+                Assert.Equal("Equivalents en hébreu 3205", message)
+                w.Close()
+            End Sub)
     End Sub
 
 End Class
