@@ -30,7 +30,7 @@ Public Class DictionnairesTests
         Dim f = Principal()
         AvecDico(f.GrecAncienGrecBibliqueToolStripMenuItem,
                  Sub(d)
-                     Assert.Equal({"θεός", "λόγος", "φῶς"}, d.lstMots.Items.Cast(Of String)().ToArray())
+                     Assert.Equal({"θεός", "λόγος", "φῶς", "βίβλος", "γεννάω", "Ἰούδας"}, d.lstMots.Items.Cast(Of String)().ToArray())
                      d.txtMot.Text = "logos "
                      Dim html = Page("3")
                      Assert.Contains("<b>λόγος</b>", html)
