@@ -67,6 +67,7 @@ Public Class ReferencesTests
     <Fact>
     Public Sub Liens_VersetDefinitionStatistiques()
         Dim f = Principal()
+        Dim version = f.txtVersion.Text
         Dim w As New frmWeb With {.MdiParent = f}
         w.Show()
         Try
@@ -86,6 +87,7 @@ Public Class ReferencesTests
                          End Sub)
             Assert.Equal("abel=3 caïn=2", points)
         Finally
+            f.txtVersion.Text = version
             w.Close()
             Attendre()
         End Try
