@@ -701,7 +701,7 @@ Public Class frmSynopse
         'Analyser les testaments 'Si le verset en cours est NT et que les versets parallèles sont enAT, forcer LSG (ex. Lv 18/Mc 10)
         '1 - Déterminer si les versets sont AT ou NT
         Dim AtouNT As String = ""
-        fctAnalyseMorphologique.ATouNT(elLivre, AtouNT)
+        fctAnalyseMorphologique.ATouNT(frmMain.cboLivres.Text, AtouNT)
         If AtouNT = "NT" Then
             laVersionEncours = "LSG"
         End If

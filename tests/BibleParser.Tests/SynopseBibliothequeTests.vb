@@ -39,6 +39,38 @@ Public Class SynopseBibliothequeTests
                      End Sub)
     End Sub
 
+    ''' <summary>Opens the Samuel/Chronicles/Kings mode from the menu, selects a pericope and gives the columns' text.</summary>
+    Private Shared Function Paralleles(f As frmMain, pericope As String) As List(Of String)
+        Dim textes As List(Of String) = Nothing
+        AvecDialogue(Sub() f.ParallèlesSamuelChroniquesRoisToolStripMenuItem.PerformClick(),
+                     Sub(d)
+                         CType(d, frmSynopse).lstPericopes.Text = pericope
+                         textes = CType(d, frmSynopse).flow.Controls.OfType(Of RichTextBox)().Select(Function(r) r.Text).ToList()
+                     End Sub)
+        Return textes
+    End Function
+
+    <Fact>
+    Public Sub Paralleles_SamuelChroniquesRois_TexteDesVersets()
+        Dim f = Principal()
+        Dim version = f.txtVersion.Text, livre = f.cboLivres.Text
+        Try
+            f.txtVersion.Text = "BHS" : f.cboLivres.Text = "Genèse"
+            Dim textes = Paralleles(f, "Mort de Saül et de ses fils")
+            Assert.Equal(2, textes.Count)
+            Assert.StartsWith("1Sa 31:1-2", textes(0))
+            Assert.Contains("בְּהַר הַגִּלְבֹּעַ", textes(0))
+            Assert.Contains("בְּהַר גִּלְבֹּעַ", textes(1))
+            ' From a New Testament book, the parallels are read in LSG.
+            f.txtVersion.Text = "NA27" : f.cboLivres.Text = "Matthieu"
+            textes = Paralleles(f, "David oint roi sur Israël")
+            Assert.Contains("tu seras le chef d'Israël", textes(0))
+            Assert.Contains("Tout Israël s'assembla", textes(1))
+        Finally
+            f.txtVersion.Text = version : f.cboLivres.Text = livre
+        End Try
+    End Sub
+
     <Fact>
     Public Sub Bibliotheque_CatalogueRechercheEtFiltre()
         Dim f = Principal()
