@@ -94,4 +94,35 @@ Public Class SynopseBibliothequeTests
         End Try
     End Sub
 
+    <Fact>
+    Public Sub Citations_SourceEtCitationCoteACote_RechercheParReference()
+        Dim f = Principal()
+        Dim avant = {f.txtVersion.Text, f.cboLivres.Text, f.txtChapitre.Text, f.txtVerset.Text}
+        f.txtVersion.Text = "LSG" : f.cboLivres.Text = "Esaïe" : f.txtChapitre.Text = "40" : f.txtVerset.Text = "3"
+        Try
+            AvecDialogue(Sub() f.CitationsDeLAncienTestamentDansLeNouveauTestamentToolStripMenuItem.PerformClick(),
+                         Sub(d)
+                             Dim s = CType(d, frmSynopse)
+                             Dim textes = Function() s.flow.Controls.OfType(Of RichTextBox)().Select(Function(r) r.Text).ToList()
+                             Assert.Equal({"Matthieu 3:3", "Marc 1:2"}, s.lstPericopes.Items.Cast(Of String)())
+                             Assert.Equal("Matthieu 3:3", s.lstPericopes.Text)
+                             s.lstPericopes.Text = "Marc 1:2"
+                             Assert.Equal(3, textes().Count)
+                             Assert.Matches("^Marc 1:2\r?\n2 Selon ce qui est écrit dans Esaïe", textes()(0))
+                             Assert.Matches("^Exode 23:20\r?\n20 Voici, j'envoie un ange", textes()(1))
+                             Assert.Matches("^Malachie 3:1\r?\n1 Voici, j'enverrai mon messager", textes()(2))
+                             s.txtRef.Text = "Mat 3:3"
+                             DemarrageTests.Evenement(s.txtRef, "OnKeyUp", New KeyEventArgs(Keys.Enter))
+                             Assert.Equal("Matthieu 3:3", s.lstPericopes.Text)
+                             Assert.Contains("Une voix crie: Préparez au désert", textes()(1))
+                             s.txtRef.Text = "Gen 1:1"
+                             s.btnRechercher.PerformClick()
+                             Assert.Equal("Matthieu 3:3", s.lstPericopes.SelectedItem)
+                             s.txtRef.Text = ""
+                         End Sub)
+        Finally
+            f.txtVersion.Text = avant(0) : f.cboLivres.Text = avant(1) : f.txtChapitre.Text = avant(2) : f.txtVerset.Text = avant(3)
+        End Try
+    End Sub
+
 End Class
