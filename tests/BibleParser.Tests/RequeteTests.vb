@@ -204,4 +204,38 @@ Public Class RequeteTests
         GetType(WebBrowser).GetField("url", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).SetValue(w, adresse)
     End Sub
 
+    <Fact>
+    Public Sub F2_ChampsSemantiquesHebreux_UnMotDuDomaineDonneSesVersets()
+        AvecRequeteur(Sub(d)
+                          Dim page = Path.Combine(Dossier, "tools", "tmp", "modele_html_temporaire.htm")
+                          Dim domaine = ""
+                          Dim message = ""
+                          Assert.Contains("href = '#*DSH_אֱלֹהִיםDSH_@H430'", Saisir(d, "Champs sémantiques hébreux", "alhym ", "#*DSH_אֱלֹהִיםDSH_@H430"))
+                          AvecDialogue(Sub() d.txtMot_MouseClick(Nothing, Nothing), Sub(s)
+                                                                                         Dim r = CType(s, frmSaisieRequest)
+                                                                                         r.txtMot.Text = "alhym "
+                                                                                         Cliquer(r.ctlWeb, "file://" & page & "#*DSH_אֱלֹהִיםDSH_@H430")
+                                                                                         r.timer.Enabled = True
+                                                                                         Attendre()
+                                                                                         domaine = File.ReadAllText(page)
+                                                                                         Cliquer(r.ctlWeb, "file://" & page & "#*Request_CHAMPS_SEMANTIQUES_HEBREUX_@H430")
+                                                                                         AvecDialogue(Sub()
+                                                                                                          r.timer.Enabled = True
+                                                                                                          Attendre()
+                                                                                                      End Sub, Sub(m) message = m.Text)
+                                                                                     End Sub)
+                          Assert.Contains("Entités surnaturelles (12.1-12.50)", domaine)
+                          Assert.Contains("@H433'>אֱלוֹהַּ", domaine)
+                          Assert.DoesNotContain("@H216'", domaine)
+                          Assert.Equal("Champs sémantiques hébreux", message)
+                          Assert.Equal("SELECT * FROM Champs sémantiques hébreux WHERE OR Passage LIKE '%H430>%'", d.rtfRequete.Text)
+                          d.btnRechercher.PerformClick()
+                          Assert.Equal("SELECT * FROM LGS WHERE Passage LIKE '%H430>%'", d.rtfRequete.Text)
+                          Assert.StartsWith("2 résultats", d.lblInfo.Text)
+                          Assert.Equal({"LSG : Gen 1:1", "LSG : Gen 1:3"}, d.rtfDonnees.Lines.Where(Function(l) l.StartsWith("LSG")).Select(Function(l) Strings.Left(l, 13)))
+                          d.rtfDonnees.Select(d.rtfDonnees.Text.IndexOf("אֱלֹהִים"), 1)
+                          Assert.Equal(Drawing.Color.Red.ToArgb, d.rtfDonnees.SelectionColor.ToArgb)
+                      End Sub)
+    End Sub
+
 End Class
