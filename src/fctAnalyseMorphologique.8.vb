@@ -357,6 +357,7 @@ Partial Module fctAnalyseMorphologique
             If InStr(definition, ";", CompareMethod.Text) <> 0 Then definition = Mid(definition, 1, InStr(definition, ";", CompareMethod.Text) - 1)
         End If
         If Trouve = False Then
+            EmplacementDuFichier("83", doc) : lire = New System.IO.StreamReader(doc)
             Try
                 While lire.Peek() <> -1 And Trouve = False
                     ligne = lire.ReadLine()

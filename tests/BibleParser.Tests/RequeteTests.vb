@@ -210,14 +210,16 @@ Public Class RequeteTests
                           Dim page = Path.Combine(Dossier, "tools", "tmp", "modele_html_temporaire.htm")
                           Dim domaine = ""
                           Dim message = ""
-                          Assert.Contains("href = '#*DSH_אֱלֹהִיםDSH_@H430'", Saisir(d, "Champs sémantiques hébreux", "alhym ", "#*DSH_אֱלֹהִיםDSH_@H430"))
+                          d.cboVersions.Text = "Champs sémantiques hébreux"
                           AvecDialogue(Sub() d.txtMot_MouseClick(Nothing, Nothing), Sub(s)
                                                                                          Dim r = CType(s, frmSaisieRequest)
                                                                                          r.txtMot.Text = "alhym "
+                                                                                         Assert.Contains("href = '#*DSH_אֱלֹהִיםDSH_@H430'", File.ReadAllText(page))
                                                                                          Cliquer(r.ctlWeb, "file://" & page & "#*DSH_אֱלֹהִיםDSH_@H430")
                                                                                          r.timer.Enabled = True
                                                                                          Attendre()
                                                                                          domaine = File.ReadAllText(page)
+                                                                                         ' A click on one word of the domain adds it and says so in a message box.
                                                                                          Cliquer(r.ctlWeb, "file://" & page & "#*Request_CHAMPS_SEMANTIQUES_HEBREUX_@H430")
                                                                                          AvecDialogue(Sub()
                                                                                                           r.timer.Enabled = True
@@ -235,6 +237,16 @@ Public Class RequeteTests
                           Assert.Equal({"LSG : Gen 1:1", "LSG : Gen 1:3"}, d.rtfDonnees.Lines.Where(Function(l) l.StartsWith("LSG")).Select(Function(l) Strings.Left(l, 13)))
                           d.rtfDonnees.Select(d.rtfDonnees.Text.IndexOf("אֱלֹהִים"), 1)
                           Assert.Equal(Drawing.Color.Red.ToArgb, d.rtfDonnees.SelectionColor.ToArgb)
+                      End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub F2_MorphologieGrecque_UneFormeAbsenteDe81EstLueDans83()
+        AvecRequeteur(Sub(d)
+                          d.cboVersions.Text = "Nestle-Aland, 27e ed. (NA27)"
+                          AvecDialogue(Sub() DemarrageTests.Evenement(d.txtMorfo, "OnMouseClick", New MouseEventArgs(MouseButtons.Left, 1, 0, 0, 0)),
+                                       Sub(s) CType(s, frmSaisieRequest).txtMot.Text = "egennhqh ")
+                          Assert.Contains("<a title = 'viap3s' href = '#*MORPHOLOGIE_γεννάω@G'>", File.ReadAllText(Path.Combine(Dossier, "tools", "tmp", "modele_html_temporaire.htm")))
                       End Sub)
     End Sub
 
