@@ -192,4 +192,10 @@ Public Class frmStats
     Private Sub frmStats_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
 
     End Sub
+
+    Private Sub frmStats_VisibleChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.VisibleChanged
+        ' Mono's ShowDialog disables every open form, this one too once Show() has opened it, and
+        ' a disabled form ignores Close.
+        If Me.Modal And Me.Visible Then Me.Enabled = True
+    End Sub
 End Class

@@ -162,7 +162,11 @@ Public Class frmWeb
                         MessageBox.Show("Il semble que vous ne possédiez pas cet ouvrage :" & ControlChars.NewLine & nomdufichier & ControlChars.NewLine & "Emplacement : " & path.ToString, "Bibliothèque", MessageBoxButtons.OK, MessageBoxIcon.Information)
                     End If
                 ElseIf File.Exists(path) = True Then
-                    Process.Start(path)
+                    Try
+                        Process.Start(path)
+                    Catch ex As Exception
+                        BP_Log("frmWeb.MenuContextuel_frmWeb : " & ex.Message)
+                    End Try
                 Else
                     path_sauv = path
                     path = StrReverse(path)

@@ -83,7 +83,6 @@ Public Class ReferencesTests
                          Sub(d)
                              Dim serie = d.Controls.OfType(Of DataVisualization.Charting.Chart)().Single().Series(0)
                              points = String.Join(" ", serie.Points.Select(Function(p) p.AxisLabel & "=" & p.YValue))
-                             d.DialogResult = DialogResult.Cancel
                          End Sub)
             Assert.Equal("abel=3 caïn=2", points)
         Finally
@@ -104,6 +103,73 @@ Public Class ReferencesTests
                      Sub(d) message = CStr(d.GetType().GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(d)))
         Assert.Equal("Fichier inexistant : " & vbCrLf & "\ref\bibli\absent.pdf", message)
         Assert.Equal(avant, f.MdiChildren.Length)
+        w.Close()
+        Attendre()
+    End Sub
+
+    ' Job E1 in its English mode (frmNew's Références anglaises picture), and E2 library links.
+
+    ''' <summary>Opens frmReferences in its English mode as frmNew does, types the word, then OK;
+    ''' returns the report window's title and the report (key 168).</summary>
+    Private Shared Function RechercherEN(f As frmMain, mot As String, ByRef html As String) As String
+        Dim n As New frmNew
+        Dim clic = GetType(frmNew).GetMethod("Media_Click", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
+        AvecDialogue(Sub() clic.Invoke(n, {n, EventArgs.Empty}),
+                     Sub(d)
+                         Dim r = CType(d, frmReferences)
+                         r.txtMot.Text = mot
+                         r.btnGo.PerformClick()
+                     End Sub)
+        html = Page(168)
+        Dim w = f.MdiChildren.FirstOrDefault(Function(x) x.Text.StartsWith("Références Anglaises"))
+        Assert.NotNull(w)
+        Dim titre = w.Text
+        w.Close()
+        Attendre()
+        Return titre
+    End Function
+
+    <Fact>
+    Public Sub RapportAnglais_DeuxMots()
+        Dim f = Principal()
+        Dim html As String = ""
+        Assert.Equal("Références Anglaises : Abel", RechercherEN(f, "abel", html))
+        Assert.Contains("#*NET_Genesis 4:1", html)
+        Assert.Contains("#*LSG_Gen 4:2", html)
+        Assert.Contains("Slain by his brother Cain", html)
+        Assert.Contains("Jesus speaks of the blood of Abel", html)
+        Assert.DoesNotContain("The first man, placed in the garden", html)
+        Assert.DoesNotContain("href = '#atlas'", html)
+        Assert.Equal("Références Anglaises : Adam", RechercherEN(f, "ADAM", html))
+        Assert.Contains("alt='adam'", html)
+        Assert.Contains("href = '#atlas'", html)
+        Assert.Contains("The first man, placed in the garden", html)
+        Assert.DoesNotContain("Slain by his brother Cain", html)
+    End Sub
+
+    <Fact>
+    Public Sub RapportAnglais_DUnMotQuAucuneSourceNeTient()
+        Dim f = Principal()
+        Dim html As String = ""
+        RechercherEN(f, "azazel", html)
+        Assert.Contains("Aucun résultat", html)
+        Assert.DoesNotContain("href = '#TPD'", html)
+    End Sub
+
+    <Fact>
+    Public Sub Lien_LivreDeLaBibliotheque_SansProgrammePourLOuvrir()
+        Dim f = Principal()
+        Dim w As New frmWeb With {.MdiParent = f}
+        w.Show()
+        Dim journal As String = ""
+        EmplacementDuFichier(eFichier.eBP_Log, journal)
+        Dim avant = File.ReadAllText(journal).Length
+        Lien(w, "BIBLI_Calmet_Dictionnaire.pdf")
+        Assert.Contains("frmWeb.MenuContextuel_frmWeb", File.ReadAllText(journal).Substring(avant))
+        Dim message As String = ""
+        AvecDialogue(Sub() Lien(w, "BIBLI_Absent_Livre.pdf"),
+                     Sub(d) message = CStr(d.GetType().GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(d)))
+        Assert.StartsWith("Il semble que vous ne possédiez pas cet ouvrage", message)
         w.Close()
         Attendre()
     End Sub
