@@ -342,6 +342,8 @@ FinLecture:
             frmDonnees.Activate()
             frmRegEx.Activate()
             Me.Close()
+            ' Disposed like below, so the default instance does not keep the "Regex" caption.
+            MyBase.Dispose()
             Exit Sub
         End If
 

@@ -154,6 +154,8 @@ Public Class frmRegex_LemmeGrec
 
         frmChoisirMG.Text = "Regex"
         frmChoisirMG.ShowDialog()
+        ' Closed as btnAdd does: under Mono the hidden window stays disabled after the dialog.
+        Me.Close()
     End Sub
 
     Private Sub lstMots_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles lstMots.SelectedIndexChanged

@@ -5,3 +5,8 @@ INSERT INTO LGS VALUES (1, 'Gen', 1, 1, 'Pentateuque', 'Gen 1:1', 'Au commenceme
 INSERT INTO LGS VALUES (2, 'Gen', 1, 3, 'Pentateuque', 'Gen 1:3', 'Dieu<H430> dit<H559>: Que la lumière<H216> soit<H1961>! Et la lumière<H216> fut<H1961>.');
 INSERT INTO LGS VALUES (3, 'Joh', 1, 4, 'Évangiles', 'Joh 1:4', 'En elle était la vie<G2222>, et la vie<G2222> était la lumière<G5457> des hommes<G444>.');
 INSERT INTO LGS VALUES (4, 'Joh', 1, 5, 'Évangiles', 'Joh 1:5', 'La lumière<G5457> luit<G5316> dans les ténèbres<G4653>, et les ténèbres<G4653> ne l''ont point reçue<G2638>.');
+-- NA27 morphologique (la requête "NA27" devient "NTM") : chaque mot du verset en lemme beta@code.
+CREATE TABLE NTM (VerseID INTEGER PRIMARY KEY, Livre TEXT, Chapitre INTEGER, Verset INTEGER, Corpus TEXT, Reference TEXT, Passage TEXT);
+INSERT INTO NTM VALUES (1, 'Mat', 1, 1, 'Évangiles', 'Mat 1:1', 'bi/bloj@nNSF ge/nesij@nGSF *)ihsou=j@nGSM xristo/j@nGSM ui(o/j@nGSM *daui/d@t ui(o/j@nGSM *)abraa/m@t');
+INSERT INTO NTM VALUES (2, 'Mat', 1, 2, 'Évangiles', 'Mat 1:2', '*)abraa/m@t genna/w@vAAI o(@dASM *)isaa/k@t *)isaa/k@t de/@c genna/w@vAAI o(@dASM *)iakw/b@t *)iakw/b@t de/@c genna/w@vAAI o(@dASM *)iou/daj@nASM kai/@c o(@dAPM a)delfo/j@nAPM au)to/j@rGSM');
+INSERT INTO NTM VALUES (3, 'Mat', 1, 3, 'Évangiles', 'Mat 1:3', '*)iou/daj@nNSM de/@c genna/w@vAAI o(@dASM *fare/j@t kai/@c o(@dASM *zara/@t e)k@p o(@dGSF *qama/r@t');

@@ -149,6 +149,53 @@ Public Class RequeteTests
                       End Sub)
     End Sub
 
+    ' --- Morphology: the word pickers hand a word@code to the query (jobs F2, F3).
+
+    ''' <summary>Picks Nominatif and Singulier in frmChoisirMG and builds the code.</summary>
+    Private Shared Sub NominatifSingulier(m As Form)
+        Dim c = CType(m, frmChoisirMG)
+        c.cbo1.SelectedItem = "Nominatif (N)"
+        c.cbo2.SelectedItem = "Singulier (S)"
+        c.btnRechercher.PerformClick()
+    End Sub
+
+    <Fact>
+    Public Sub F2_SaisieMorphologie_UnTypeDeMotDonneSesFormesDansLaRequete()
+        AvecRequeteur(Sub(d)
+                          d.cboVersions.Text = "Nestle-Aland, 27e ed. (NA27)"
+                          AvecDialogue(Sub() DemarrageTests.Evenement(d.txtMorfo, "OnMouseClick", New MouseEventArgs(MouseButtons.Left, 1, 5, 5, 0)),
+                                       Sub(s)
+                                           Dim r = CType(s, frmSaisieRequest)
+                                           r.txtMot.Text = "* "
+                                           AvecDialogue(Sub()
+                                                            Cliquer(r.ctlWeb, "file://" & Path.Combine(Dossier, "tools", "html", "morphologie_grecque.htm") & "#*MGTOUT_MGTOUT_n")
+                                                            r.timer.Enabled = True
+                                                            Attendre()
+                                                        End Sub, AddressOf NominatifSingulier)
+                                       End Sub)
+                          Assert.Equal("SELECT * FROM NTM WHERE Passage LIKE '%%@nNS_%'", d.rtfRequete.Text)
+                          d.btnRechercher.PerformClick()
+                          Assert.Equal("Mat 1:1 Βίβλος γενέσεως Ἰησοῦ Χριστοῦ υἱοῦ Δαυὶδ υἱοῦ Ἀβραάμ." & vbLf &
+                                       "Mat 1:3 Ἰούδας δὲ ἐγέννησεν τὸν Φαρὲς καὶ τὸν Ζάρα ἐκ τῆς Θαμάρ, Φαρὲς δὲ ἐγέννησεν τὸν Ἑσρώμ, Ἑσρὼμ δὲ ἐγέννησεν τὸν Ἀράμ,", d.rtfDonnees.Text.Replace(vbCr, ""))
+                      End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub F3_LemmeGrecMorphologie_AjouteMotEtCodeALExpression()
+        AvecRequeteur(Sub(d)
+                          Ajouter(d, "Nestle-Aland, 27e ed. (NA27)", "bi/bloj")
+                          d.btnRegex.PerformClick()
+                          Formes.frmRegEx.btnLemmeGrec.Visible = True
+                          Formes.frmRegEx.btnLemmeGrec.PerformClick()
+                          Formes.frmRegex_LemmeGrec.lstMots.SelectedItem = "bi/bloj"
+                          AvecDialogue(Sub() Formes.frmRegex_LemmeGrec.btnMorpho.PerformClick(), AddressOf NominatifSingulier)
+                          Formes.frmRegEx.btnValidationExpression_Click(Nothing, Nothing)
+                          Assert.Equal("SELECT * FROM NA27 WHERE Passage LIKE '%bi/bloj%' AND REGEXP 'bi.bloj@nNS..*'", d.rtfRequete.Text)
+                          ' The chooser's next word goes to the query again, not to the expression.
+                          Assert.Equal("Morphology Builder", Formes.frmChoisirMG.Text)
+                      End Sub)
+    End Sub
+
     <Fact>
     Public Sub F4_Historique_RechargeLaRequeteChoisie()
         AvecRequeteur(Sub(d)
