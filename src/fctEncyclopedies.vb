@@ -2526,7 +2526,7 @@ Module fctEncyclopedies
                         hebreu = Mid(ligne, 1, 1)
 
                         ' Blank lines neither end the entry nor are added. The first line for
-                        ' which the check sets trouve to False ends it.
+                        ' which the check sets trouve to False, or the end of the file, ends it.
                         If Not hebreu = "" Then
                             'Vérifier s'il s'agit d'une information hébreue ou grecque, ou d'une ligne d'anglais.
                             frmReferences.Verifier_Si_Mot_NonUnicodeHebreuOuGrec(hebreu, trouve)
@@ -2534,7 +2534,7 @@ Module fctEncyclopedies
                             If trouve = True Then zone_txt = zone_txt & vbCrLf & ligne
                             If trouve = False Then Exit Do
                         End If
-                    Loop
+                    Loop While bdba.Peek() <> -1
                     Exit Do
                 End If
             Loop

@@ -153,6 +153,21 @@ Partial Public Class frmReferences
 
         fctNavigationGenerale.EmplacementDuFichier(247, vt_emplacement_fichier)
 
+        ' Each line of the word file becomes one suggestion; without the file the list stays empty.
+        If File.Exists(vt_emplacement_fichier) Then
+            fluxDeDonnees = New StreamReader(vt_emplacement_fichier)
+            Do While fluxDeDonnees.Peek <> -1
+                mot = fluxDeDonnees.ReadLine
+                Automplet.Add(mot)
+            Loop
+            fluxDeDonnees.Close()
+        End If
+
+        Me.txtMot.AutoCompleteCustomSource = Automplet
+
+        frmMain.Info.Text = "Dictionnaires linguistiques."
+        frmMain.Refresh()
+
     End Sub
 
 

@@ -58,6 +58,49 @@ Public Class ReferencesTests
         Assert.Contains("Aucune entrée", Page(162))
     End Sub
 
+    ' --- Mode "Dictionnaires linguistiques" (frmNew > Langues) ---
+
+    ''' <summary>Opens frmReferences as frmNew's Langues picture does and hands it to 'pendant'.</summary>
+    Private Shared Sub Dictionnaires(pendant As Action(Of frmReferences))
+        Dim n As New frmNew
+        Dim clic = GetType(frmNew).GetMethod("Langues_Click", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
+        AvecDialogue(Sub() clic.Invoke(n, {n, EventArgs.Empty}), Sub(d) pendant(CType(d, frmReferences)))
+    End Sub
+
+    <Fact>
+    Public Sub Dictionnaires_SuggestionsEtRapport()
+        Dim f = Principal()
+        Dim auto As String = "", fr As String = "", vide As String = ""
+        Dictionnaires(Sub(r)
+                          auto = String.Join("|", r.txtMot.AutoCompleteCustomSource.Cast(Of String)())
+                          r.txtMot.Text = "f:lumière "
+                          fr = Page(3)
+                          r.txtMot.Text = "f:xylophone "
+                          vide = Page(3)
+                          r.txtMot.Text = "lumière"
+                          r.btnGo.PerformClick()
+                      End Sub)
+        Assert.Equal(")lhym, אֱלֹהִים|)wr, אוֹר", auto)
+        Assert.Contains("<a href = #*STR_H216>", fr)
+        Assert.Contains("<a href = #*STR_G5457>", fr)
+        Assert.Contains("Pas de résultat", vide)
+        f.MdiChildren.Single(Function(x) x.Text = "Références Françaises : lumière").Close()
+        Attendre()
+        Assert.Contains("#*STR_G5457", Page(168))
+    End Sub
+
+    <Fact>
+    Public Sub Dictionnaires_MotSuggere_OuvreSaDefinition()
+        Dim f = Principal()
+        ' The last entry of the BDBA lexicon is read up to the end of the file.
+        Dictionnaires(Sub(r) r.txtMot.Text = ")lhym, אֱלֹהִים ")
+        Attendre()
+        Dim w = f.MdiChildren.Single(Function(x) x.Text = "Dictionnaire d'Hébreu Biblique : אֱלֹהִים")
+        w.Close()
+        Attendre()
+        Assert.Contains("pluriel de majesté", Page(198))
+    End Sub
+
     ''' <summary>Hands a link to a result page as its timer does (the page address ending in the link).</summary>
     Private Shared Sub Lien(w As frmWeb, code As String)
         w.MenuContextuel_frmWeb("file:///tools/tmp/page.htm#*" & code)
