@@ -65,7 +65,8 @@ Partial Public Class frmReferences
             Ajouter_Visuels_References(sLanguageD)
 
 
-            ' The form is disposed here, whereas Escape only hides it.
+            ' The form is closed and disposed here, whereas Escape only hides it.
+            Me.Close()
             Me.Dispose()
         End If
 

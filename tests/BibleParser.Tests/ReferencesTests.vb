@@ -101,6 +101,26 @@ Public Class ReferencesTests
         Assert.Contains("pluriel de majesté", Page(198))
     End Sub
 
+    <Fact>
+    Public Sub Dictionnaires_Entree_UnSeulRapportFrancaisALaFois()
+        Dim f = Principal()
+        Dim entree = GetType(frmReferences).GetMethod("TextBox1_KeyDown", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
+        ' Enter runs the report and closes the window; while a French report is open, the next
+        ' Enter closes the window without a second report, and the main window takes input again.
+        For Each mot In {"abel", "adam"}
+            Dictionnaires(Sub(r)
+                              r.txtMot.Text = mot
+                              entree.Invoke(r, {r.txtMot, New KeyEventArgs(Keys.Enter)})
+                          End Sub)
+            Attendre()
+            Assert.True(f.Enabled)
+        Next
+        Dim w = f.MdiChildren.Single(Function(x) x.Text.StartsWith("Références Françaises"))
+        Assert.Equal("Références Françaises : abel", w.Text)
+        w.Close()
+        Attendre()
+    End Sub
+
     ''' <summary>Hands a link to a result page as its timer does (the page address ending in the link).</summary>
     Private Shared Sub Lien(w As frmWeb, code As String)
         w.MenuContextuel_frmWeb("file:///tools/tmp/page.htm#*" & code)
