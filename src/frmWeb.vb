@@ -257,22 +257,26 @@ Public Class frmWeb
             frmCommentaires.timer_Commentaires.Enabled = False
             frmExegese.timer_Exegese.Enabled = False
             If File.Exists(test) = True Or InStr(test, "http", CompareMethod.Text) <> 0 Or InStr(test, ".htm", CompareMethod.Text) <> 0 Then
-                Dim chemin As String = ""
-                EmplacementBibliotheque(test, chemin)
-                chemin = My.Application.Info.DirectoryPath & chemin
-                If File.Exists(chemin) = False Then
-                    chemin = StrReverse(chemin)
-                    chemin = Mid(chemin, 1, InStr(chemin, "\", CompareMethod.Text) - 1)
-                    chemin = StrReverse(chemin)
-                    Dim chemin2 As String = ""
-                    EmplacementBibliotheque(chemin, chemin2)
-                    chemin = chemin2
-                End If
-                If InStr(test, "http", CompareMethod.Text) = 0 Then
-                    Process.Start(chemin)
-                ElseIf EstAdresseWeb(test) Then
-                    Process.Start(test)
-                End If
+                Try
+                    Dim chemin As String = ""
+                    EmplacementBibliotheque(test, chemin)
+                    chemin = My.Application.Info.DirectoryPath & chemin
+                    If File.Exists(chemin) = False Then
+                        chemin = StrReverse(chemin)
+                        chemin = Mid(chemin, 1, InStr(chemin, "\", CompareMethod.Text) - 1)
+                        chemin = StrReverse(chemin)
+                        Dim chemin2 As String = ""
+                        EmplacementBibliotheque(chemin, chemin2)
+                        chemin = chemin2
+                    End If
+                    If InStr(test, "http", CompareMethod.Text) = 0 Then
+                        Process.Start(chemin)
+                    ElseIf EstAdresseWeb(test) Then
+                        Process.Start(test)
+                    End If
+                Catch ex As Exception
+                    BP_Log("frmWeb.MenuContextuel_frmWeb : " & ex.Message)
+                End Try
             Else
                 MessageBox.Show("Fichier inexistant : " & ControlChars.NewLine & test, "", MessageBoxButtons.OK, MessageBoxIcon.Information)
             End If
@@ -312,7 +316,11 @@ Public Class frmWeb
             EmplacementDuFichier(414, ressource)
             Dim dossier As String = Mid(adresse, 1, 3)
             ressource &= "::/ecf/" & dossier & "/" & adresse
-            Shell("hh.exe " & ressource, vbNormalFocus)
+            Try
+                Shell("hh.exe " & ressource, vbNormalFocus)
+            Catch ex As Exception
+                BP_Log("frmWeb.MenuContextuel_frmWeb : " & ex.Message)
+            End Try
             Me.timer_Web.Enabled = False
             frmWeb2.timer_Web2.Enabled = False
             frmExegese.timer_Exegese.Enabled = False
@@ -475,13 +483,17 @@ Public Class frmWeb
             Dim page As String = Mid(adresse, InStr(adresse, "@", CompareMethod.Text) + 1)
             EmplacementBibliotheque(pdf, pdf)
             adresse = adresse
-            Dim Path As String = CStr(My.Computer.Registry.GetValue("HKEY_CLASSES_ROOT\Applications\AcroRD32.exe\shell\Read\command", "", 0)).Split(Chr(34))(1)
-            Dim startInfo As New ProcessStartInfo
-            startInfo.Verb = "Open"
-            startInfo.WindowStyle = ProcessWindowStyle.Normal
-            startInfo.UseShellExecute = True
-            Dim arguments As String = "/A " & Chr(34) & "page=" & page & Chr(34) & " " & Chr(34) & pdf & Chr(34)
-            Process.Start(Path, arguments)
+            Try
+                Dim Path As String = CStr(My.Computer.Registry.GetValue("HKEY_CLASSES_ROOT\Applications\AcroRD32.exe\shell\Read\command", "", 0)).Split(Chr(34))(1)
+                Dim startInfo As New ProcessStartInfo
+                startInfo.Verb = "Open"
+                startInfo.WindowStyle = ProcessWindowStyle.Normal
+                startInfo.UseShellExecute = True
+                Dim arguments As String = "/A " & Chr(34) & "page=" & page & Chr(34) & " " & Chr(34) & pdf & Chr(34)
+                Process.Start(Path, arguments)
+            Catch ex As Exception
+                BP_Log("frmWeb.MenuContextuel_frmWeb : " & ex.Message)
+            End Try
             Me.timer_Web.Enabled = False
             frmWeb2.timer_Web2.Enabled = False
             frmCommentaires.timer_Commentaires.Enabled = False

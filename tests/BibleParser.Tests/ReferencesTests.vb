@@ -220,15 +220,18 @@ Public Class ReferencesTests
     End Sub
 
     <Fact>
-    Public Sub Lien_LivreDeLaBibliotheque_SansProgrammePourLOuvrir()
+    Public Sub Liens_ProgrammesExterieurs_SansProgrammePourLesOuvrir()
         Dim f = Principal()
         Dim w As New frmWeb With {.MdiParent = f}
         w.Show()
         Dim journal As String = ""
         EmplacementDuFichier(eFichier.eBP_Log, journal)
-        Dim avant = File.ReadAllText(journal).Length
-        Lien(w, "BIBLI_Calmet_Dictionnaire.pdf")
-        Assert.Contains("frmWeb.MenuContextuel_frmWeb", File.ReadAllText(journal).Substring(avant))
+        ' A book, a web page, a help file and a PDF page: each outside program fails here and is logged.
+        For Each l In {"BIBLI_Calmet_Dictionnaire.pdf", "HTTP_http://www.codexsinaiticus.org/en/manuscript.aspx", "ECF_anf01\anf01-01.htm", "PDFOPEN_DanielRops_PalestineTempsJesus.pdf@12"}
+            Dim avant = File.ReadAllText(journal).Length
+            Lien(w, l)
+            Assert.Contains("frmWeb.MenuContextuel_frmWeb", File.ReadAllText(journal).Substring(avant))
+        Next
         Dim message As String = ""
         AvecDialogue(Sub() Lien(w, "BIBLI_Absent_Livre.pdf"),
                      Sub(d) message = CStr(d.GetType().GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(d)))
