@@ -7,27 +7,36 @@ Public Class ReferencesTests
         Return File.ReadAllText(chemin)
     End Function
 
-    ''' <summary>Opens frmReferences as frmNew's Références picture does, types the word (first
-    ''' followed by a space, for the suggestions), then OK; returns the report window's title.</summary>
-    Private Shared Function Rechercher(f As frmMain, mot As String, ByRef suggestions As String) As String
-        Dim s As String = ""
+    ''' <summary>Opens frmReferences as the frmNew picture 'image' does (its Click handler) and
+    ''' hands it to 'pendant'.</summary>
+    Private Shared Sub Ouvrir(image As String, pendant As Action(Of frmReferences))
         Dim n As New frmNew
-        Dim clic = GetType(frmNew).GetMethod("Reference_Click", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
-        AvecDialogue(Sub() clic.Invoke(n, {n, EventArgs.Empty}),
-                     Sub(d)
-                         Dim r = CType(d, frmReferences)
-                         r.txtMot.Text = mot & " "
-                         s = Page(3)
-                         r.txtMot.Text = mot
-                         r.btnGo.PerformClick()
-                     End Sub)
-        suggestions = s
-        Dim w = f.MdiChildren.FirstOrDefault(Function(x) x.Text.StartsWith("Références Françaises"))
+        Dim clic = GetType(frmNew).GetMethod(image & "_Click", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
+        AvecDialogue(Sub() clic.Invoke(n, {n, EventArgs.Empty}), Sub(d) pendant(CType(d, frmReferences)))
+    End Sub
+
+    ''' <summary>Closes the report window whose title starts with 'debut'; returns its title.</summary>
+    Private Shared Function FermerRapport(f As frmMain, debut As String) As String
+        Dim w = f.MdiChildren.FirstOrDefault(Function(x) x.Text.StartsWith(debut))
         Assert.NotNull(w)
         Dim titre = w.Text
         w.Close()
         Attendre()
         Return titre
+    End Function
+
+    ''' <summary>Opens frmReferences as frmNew's Références picture does, types the word (first
+    ''' followed by a space, for the suggestions), then OK; returns the report window's title.</summary>
+    Private Shared Function Rechercher(f As frmMain, mot As String, ByRef suggestions As String) As String
+        Dim s As String = ""
+        Ouvrir("Reference", Sub(r)
+                                r.txtMot.Text = mot & " "
+                                s = Page(3)
+                                r.txtMot.Text = mot
+                                r.btnGo.PerformClick()
+                            End Sub)
+        suggestions = s
+        Return FermerRapport(f, "Références Françaises")
     End Function
 
     <Fact>
@@ -60,26 +69,19 @@ Public Class ReferencesTests
 
     ' --- Mode "Dictionnaires linguistiques" (frmNew > Langues) ---
 
-    ''' <summary>Opens frmReferences as frmNew's Langues picture does and hands it to 'pendant'.</summary>
-    Private Shared Sub Dictionnaires(pendant As Action(Of frmReferences))
-        Dim n As New frmNew
-        Dim clic = GetType(frmNew).GetMethod("Langues_Click", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
-        AvecDialogue(Sub() clic.Invoke(n, {n, EventArgs.Empty}), Sub(d) pendant(CType(d, frmReferences)))
-    End Sub
-
     <Fact>
     Public Sub Dictionnaires_SuggestionsEtRapport()
         Dim f = Principal()
         Dim auto As String = "", fr As String = "", vide As String = ""
-        Dictionnaires(Sub(r)
-                          auto = String.Join("|", r.txtMot.AutoCompleteCustomSource.Cast(Of String)())
-                          r.txtMot.Text = "f:lumière "
-                          fr = Page(3)
-                          r.txtMot.Text = "f:xylophone "
-                          vide = Page(3)
-                          r.txtMot.Text = "lumière"
-                          r.btnGo.PerformClick()
-                      End Sub)
+        Ouvrir("Langues", Sub(r)
+                              auto = String.Join("|", r.txtMot.AutoCompleteCustomSource.Cast(Of String)())
+                              r.txtMot.Text = "f:lumière "
+                              fr = Page(3)
+                              r.txtMot.Text = "f:xylophone "
+                              vide = Page(3)
+                              r.txtMot.Text = "lumière"
+                              r.btnGo.PerformClick()
+                          End Sub)
         Assert.Equal(")lhym, אֱלֹהִים|)wr, אוֹר", auto)
         Assert.Contains("<a href = #*STR_H216>", fr)
         Assert.Contains("<a href = #*STR_G5457>", fr)
@@ -93,7 +95,7 @@ Public Class ReferencesTests
     Public Sub Dictionnaires_MotSuggere_OuvreSaDefinition()
         Dim f = Principal()
         ' The last entry of the BDBA lexicon is read up to the end of the file.
-        Dictionnaires(Sub(r) r.txtMot.Text = ")lhym, אֱלֹהִים ")
+        Ouvrir("Langues", Sub(r) r.txtMot.Text = ")lhym, אֱלֹהִים ")
         Attendre()
         Dim w = f.MdiChildren.Single(Function(x) x.Text = "Dictionnaire d'Hébreu Biblique : אֱלֹהִים")
         w.Close()
@@ -108,10 +110,10 @@ Public Class ReferencesTests
         ' Enter runs the report and closes the window; while a French report is open, the next
         ' Enter closes the window without a second report, and the main window takes input again.
         For Each mot In {"abel", "adam"}
-            Dictionnaires(Sub(r)
-                              r.txtMot.Text = mot
-                              entree.Invoke(r, {r.txtMot, New KeyEventArgs(Keys.Enter)})
-                          End Sub)
+            Ouvrir("Langues", Sub(r)
+                                  r.txtMot.Text = mot
+                                  entree.Invoke(r, {r.txtMot, New KeyEventArgs(Keys.Enter)})
+                              End Sub)
             Attendre()
             Assert.True(f.Enabled)
         Next
@@ -175,21 +177,12 @@ Public Class ReferencesTests
     ''' <summary>Opens frmReferences in its English mode as frmNew does, types the word, then OK;
     ''' returns the report window's title and the report (key 168).</summary>
     Private Shared Function RechercherEN(f As frmMain, mot As String, ByRef html As String) As String
-        Dim n As New frmNew
-        Dim clic = GetType(frmNew).GetMethod("Media_Click", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
-        AvecDialogue(Sub() clic.Invoke(n, {n, EventArgs.Empty}),
-                     Sub(d)
-                         Dim r = CType(d, frmReferences)
-                         r.txtMot.Text = mot
-                         r.btnGo.PerformClick()
-                     End Sub)
+        Ouvrir("Media", Sub(r)
+                            r.txtMot.Text = mot
+                            r.btnGo.PerformClick()
+                        End Sub)
         html = Page(168)
-        Dim w = f.MdiChildren.FirstOrDefault(Function(x) x.Text.StartsWith("Références Anglaises"))
-        Assert.NotNull(w)
-        Dim titre = w.Text
-        w.Close()
-        Attendre()
-        Return titre
+        Return FermerRapport(f, "Références Anglaises")
     End Function
 
     <Fact>
