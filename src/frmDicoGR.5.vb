@@ -387,6 +387,8 @@ FinProcedure:
         Dim chMotAbouti As String = ""
         Dim chMotRecherche2 As String = ""
         Dim chDefinition As String = ""
+        ' A trailing "s" becomes "j", the final sigma as file 791 holds it.
+        If Microsoft.VisualBasic.Right(mot, 1) = "s" Then mot = Mid(mot, 1, mot.Length - 1) & "j"
 
         Try
             EmplacementDuFichier(791, chFic)
