@@ -519,7 +519,7 @@ Partial Public Class frmDicoGR
             If Derives <> "" Then
                 ' Derived words are shown at size 2, matched regardless of case.
                 Derives = Replace(Derives, "'4'", "'2'", , , vbTextCompare)
-                Derives = Replace(Derives, "BHS", "HEB'", , , vbTextCompare)
+                Derives = Replace(Derives, "BHS", "HEB", , , vbTextCompare)
                 Derives = "<br><font face = 'SBL Hebrew' size = '2'><font color = 'gray'>Dérivés : " & Derives & "</font>"
             End If
 
