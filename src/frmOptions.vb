@@ -327,7 +327,7 @@ Public Class frmOptions
     End Sub
     ''' <summary>
     ''' Reads the given file line by line, replaces cequejeremplace in each line and rejoins the
-    ''' lines with CRLF. The result overwrites tools\log\prefs.log under the application folder.
+    ''' lines with CRLF. The result overwrites the given file.
     ''' </summary>
     Public Sub RemplaceMoiCaDansCeFichier(ByVal cequejeremplace As String, ByVal parquoijeleremplace As String, ByVal dansquelfichier As String)
         On Error Resume Next
@@ -345,7 +345,7 @@ Public Class frmOptions
         largo.Close()
 
         Dim writer As StreamWriter
-        writer = My.Computer.FileSystem.OpenTextFileWriter(My.Application.Info.DirectoryPath & "\tools\log\prefs.log", False)
+        writer = My.Computer.FileSystem.OpenTextFileWriter(dansquelfichier, False)
         writer.WriteLine(AllText)
         'Forcer le stockage :
         writer.Close()
