@@ -2,8 +2,8 @@ Partial Module fctNavigationGenerale
 
     ''' <summary>
     ''' Parses the active window title, e.g. "LSG - Gn 1:3" gives version "LSG", book "Gn", chapter
-    ''' "1" and verse "3". Result, search and sequence windows take the values from the main form
-    ''' instead.
+    ''' "1" and verse "3". Result, search and sequence windows, or no active window, take the
+    ''' values from the main form instead.
     ''' </summary>
     Public Sub DeterminerPassage_FeuilleActive(ByRef livre As String, ByRef chapitre As String, ByRef verset As String, ByRef vversion As String)
         'Déterminer avec quel livre on est
@@ -30,12 +30,12 @@ Partial Module fctNavigationGenerale
         quelle_feuille_active = frmMain.ActiveMdiChild
 
         ' If the title is Nothing, livre keeps the value the caller passed in.
-        If IsNothing(quelle_feuille_active.Text) = False Then
+        If IsNothing(quelle_feuille_active) = False AndAlso IsNothing(quelle_feuille_active.Text) = False Then
             livre = quelle_feuille_active.Text
         End If
 
         'On extrait l'abréviation du livre
-        If InStr(livre, "résultats", CompareMethod.Binary) Or InStr(livre, "Recherche", CompareMethod.Binary) Or InStr(livre, "Séquence", CompareMethod.Binary) Then
+        If IsNothing(quelle_feuille_active) Or InStr(livre, "résultats", CompareMethod.Binary) Or InStr(livre, "Recherche", CompareMethod.Binary) Or InStr(livre, "Séquence", CompareMethod.Binary) Then
             livre = frmMain.cboLivres.Text
             chapitre = frmMain.txtChapitre.Text
             verset = frmMain.txtVerset.Text
