@@ -212,6 +212,8 @@ Partial Module fctNavigationGenerale
         ' FromFile throws if the icon is missing. This call is outside the Try, so the exception
         ' reaches the caller.
         frmMain.btnAudio.Image = System.Drawing.Image.FromFile(My.Application.Info.DirectoryPath & "\tools\pics\icopng\logoplay.jpg".Replace("\"c, IO.Path.DirectorySeparatorChar))
+        ' An empty URL makes btnAudio load the new passage's chapter.
+        frmMain.player.URL = ""
 
         '*****************************
         'Informations supplémentaires sur la version sélectionnée

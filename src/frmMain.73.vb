@@ -494,8 +494,8 @@ sautbhs:
             btnAudio.ToolTipText = "Lecture en pause : chapitre " & chap
             btnAudio.Image = Image.FromFile((My.Application.Info.DirectoryPath & "\tools\pics\icopng\logopause.jpg").Replace("\"c, IO.Path.DirectorySeparatorChar))
         Else
-            ' Once URL is set, later clicks resume that same file even if the passage has changed;
-            ' only an empty URL loads the new path.
+            ' Once URL is set, later clicks resume that same file; navigation empties it, and only
+            ' an empty URL loads the new path.
             If player.URL = "" Then 'sinon on garde l'URL pour reprendre la lecture où elle avait été interrompue
                 lien = My.Application.Info.DirectoryPath & "\ref\DVD_Audio\" & path & "\" & nom
                 player.URL = lien 'Affiche le nom du fichier dans chaîne  
