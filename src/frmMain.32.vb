@@ -173,6 +173,15 @@ Partial Public Class frmMain
             End Try
         End If
 
+        '=====Visuels du passage, selon la préférence 15 (#VRE#, #VPC#, #VPM#, #PDV#)
+        Dim Visuels_Preference As String = ""
+        Try
+            LectureDesPreferences(15, Visuels_Preference)
+            Visuels_ReferenceExacte(livre, chapitre, verset, Nothing, Visuels_Preference)
+        Catch ex As Exception
+            BP_Log("frmMain.Afficher_Exegese / Visuels du passage : " & ex.Message & vbCrLf & ex.StackTrace)
+        End Try
+
         '=======AuxTempsBibliques
         If InStr(Texte_General, "temps bibliques") <> 0 Then
             Info.Text = "Recherche dans : Aux temps bibliques"
