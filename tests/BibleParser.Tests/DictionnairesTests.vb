@@ -50,9 +50,23 @@ Public Class DictionnairesTests
                      Assert.Contains("<b>אֱלֹהִים</b>", html)
                      Assert.Contains("S430", html)
                      Assert.Contains("<a href = '#*BKK_Gen_1:2'>1:2</a>", html)
+                     Assert.Contains("<a href = '#*HEB_אלוה' title = 'Dieu'>", html)
                      d.txtMot.Text = "br) "
                      Assert.Contains("href = '#*HEB_בָּרָא'", Page("3"))
                      SuivreLien(d, "3", "#*BKK_Gen_1:2", "BHS - Genèse 1:2")
+                 End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub D1_LSJ_SigmaFinal_TapeEtChoisi()
+        Dim f = Principal()
+        AvecDico(f.GrecAncienGrecBibliqueToolStripMenuItem,
+                 Sub(d)
+                     d.cboDicos.Text = "Liddell Scott Jones, A Greek-English Lexicon"
+                     d.txtMot.Text = "logoj "
+                     Assert.Contains("λόγος computation, reckoning", Page("3"))
+                     d.lstMots.SelectedItem = "θεός"
+                     Assert.Contains("θεός God, the Deity.", Page("3"))
                  End Sub)
     End Sub
 

@@ -101,14 +101,26 @@ Public Class EtudeTests
     End Sub
 
     <Fact>
-    Public Sub Visuels_ClicDroit_ReferenceExacte()
-        Dim f = Aller("Genèse", "1", "2")
-        f.GetType().GetMethod("btnVisuels_MouseDown", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).
-            Invoke(f, {f.btnVisuels, New MouseEventArgs(MouseButtons.Right, 1, 0, 0, 0)})
-        Dim titre = ""
-        AvecDialogue(Sub() f.btnVisuels.PerformClick(), Sub(d) titre = d.Text)
-        Assert.Contains("recherche exacte", titre)
-        Assert.Equal("1 visuel : Genèse 1:2 (false)", f.btnVisuels.ToolTipText)
+    Public Sub Audio_ApresOK_LitLeNouveauChapitre()
+        Dim f = DemarrageTests.Aller("BHS", "Genèse", "1", "1")
+        f.btnAudio.PerformClick()
+        f.txtChapitre.Text = "2"
+        f.btnGo.PerformClick()
+        Attendre()
+        f.btnAudio.PerformClick()
+        Assert.EndsWith("01.002.bereshit.2.mp3", f.player.URL)
+        f.btnFermerFenetres.PerformClick()
+    End Sub
+
+    <Fact>
+    Public Sub Visuels_DepuisExegese_PreferenceReferenceExacte_Vignette()
+        Dim f = Exegese("Genèse", "1", "2")
+        Assert.True(f.btnVisuels.Enabled)
+        Assert.Equal("1 visuel : Genèse 1:2 (référence exacte)", f.btnVisuels.ToolTipText)
+        Dim vignettes As String() = Nothing
+        AvecDialogue(Sub() f.btnVisuels.PerformClick(),
+                     Sub(d) vignettes = DirectCast(d, frmVisuels).flow.Controls.Cast(Of Control).Select(Function(c) c.Name).ToArray())
+        Assert.Equal({"esprit_eaux"}, vignettes)
     End Sub
 
     ''' <summary>Goes to the verse as navigation does (its buttons and galleries emptied), then runs its exegesis.</summary>

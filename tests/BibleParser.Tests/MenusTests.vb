@@ -142,6 +142,17 @@ Public Class MenusTests
     End Sub
 
     <Fact>
+    Public Sub B7_Options_CorpusGrecPrefereEnregistreALaFermeture()
+        Dim f = Principal()
+        DemarrageTests.AvecPreference(11, "Préférer NA27",
+            Sub()
+                AvecDialogue(Sub() f.OptionsToolStripMenuItem.PerformClick(),
+                             Sub(d) CType(d, frmOptions).cboRP.SelectedItem = "LXX")
+                Assert.Equal("Préférer LXX", Preferences()(10))
+            End Sub)
+    End Sub
+
+    <Fact>
     Public Sub B7_Personnaliser_UneSourceAjouteeEstEnregistreeALaFermeture()
         Dim f = Principal()
         Dim fichier = Path.Combine(Dossier, "tools", "lst", "lst_Exegese_Onglets.bpf")

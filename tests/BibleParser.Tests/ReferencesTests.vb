@@ -172,6 +172,21 @@ Public Class ReferencesTests
         Attendre()
     End Sub
 
+    <Fact>
+    Public Sub Lien_Synopse_SansFenetreActive_PericopeAffichee()
+        Dim f = Principal()
+        Dim w As New frmWeb With {.MdiParent = f}
+        w.Show()
+        Lien(w, "SYNOPSEALAND")
+        Dim s = Bible_Parser.My.MyProject.Forms.frmSynopse
+        Try
+            s.lstPericopes.Text = "3. Prédication de Jean-Baptiste"
+            Assert.Equal(4, s.flow.Controls.Count)
+        Finally
+            s.Close()
+        End Try
+    End Sub
+
     ' Job E1 in its English mode (frmNew's Références anglaises picture), and E2 library links.
 
     ''' <summary>Opens frmReferences in its English mode as frmNew does, types the word, then OK;
