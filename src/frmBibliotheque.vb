@@ -172,7 +172,7 @@ Public Class frmBibliotheque
                         'conversion à la volée pour les anciennes versions
                         If InStr(strID, "http") = 0 Then
                             Try
-                                strID = StrReverse(strID)
+                                strID = StrReverse(strID.Replace("/", "\"))
                                 strID = Mid(strID, 1, InStr(strID, "\") - 1)
                                 strID = StrReverse(strID)
                             Catch
@@ -313,7 +313,7 @@ Public Class frmBibliotheque
                         'conversion à la volée pour les anciennes bilbiothèques.
                         If InStr(strID, "http") = 0 Then
                             Try
-                                strID = StrReverse(strID)
+                                strID = StrReverse(strID.Replace("/", "\"))
                                 strID = Mid(strID, 1, InStr(strID, "\") - 1)
                                 strID = StrReverse(strID)
                             Catch

@@ -101,7 +101,11 @@ Public Class frmConcepteurDB
 
             EmplacementDuFichier(23, Doc)
             EnregistreCeDocument(Anass, Doc)
-            System.Diagnostics.Process.Start(Doc)
+            Try
+                System.Diagnostics.Process.Start(Doc)
+            Catch ex As Exception
+                BP_Log("frmConcepteurDB_Load : " & ex.Message)
+            End Try
 
             ListBox1.Items.AddRange(IO.Directory.GetFiles(My.Application.Info.DirectoryPath & "\modules\[COMMENTAIRES] Commentaires\BIBLE ANNOTEE"))
         End If

@@ -101,8 +101,6 @@ Partial Public Class frmMain
             EnregistreLaSession_New()
         Catch ex As Exception
         End Try
-        Dispose()
-        Me.Close()
 
     End Sub
 

@@ -159,7 +159,7 @@ Partial Public Class frmMain
             Me.btnAudio.ToolTipText = "Lire le chapitre en cours"
             ' A missing icon file throws here, so the player and the search box below are then
             ' left as they were; the error is only logged.
-            Me.btnAudio.Image = Image.FromFile(My.Application.Info.DirectoryPath & "\tools\pics\icopng\logoplay.jpg")
+            Me.btnAudio.Image = Image.FromFile((My.Application.Info.DirectoryPath & "\tools\pics\icopng\logoplay.jpg").Replace("\"c, IO.Path.DirectorySeparatorChar))
             ' An empty URL clears the media, so playback stops.
             player.URL = ""
 

@@ -517,6 +517,7 @@ Public Class frmSaisieRequest
                 Dim m_attention_apostrophe1 As New ToolTip
                 m_attention_apostrophe1.SetToolTip(frmChoisirMG.lblMot, analyse_morphologique)
                 frmChoisirMG.lblMot.Text = mot
+                Me.Close()
                 frmChoisirMG.ShowDialog()
                 Exit Sub
             End If

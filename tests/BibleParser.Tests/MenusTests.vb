@@ -64,6 +64,24 @@ Public Class MenusTests
     End Sub
 
     <Fact>
+    Public Sub B4_Quitter_FermeLaFenetreEtEnregistreLaSession()
+        Dim f = DemarrageTests.Aller("LSG", "Exode", "1", "1")
+        Dim session = Path.Combine(Dossier, "tools", "tmp", "session.bpf")
+        Dim erreurs As New List(Of String)
+        Dim h As Threading.ThreadExceptionEventHandler = Sub(s, e) erreurs.Add(e.Exception.Message)
+        AddHandler Application.ThreadException, h
+        Try
+            f.btnQuitterApplication.PerformClick()
+            Attendre()
+        Finally
+            RemoveHandler Application.ThreadException, h
+        End Try
+        Assert.Empty(erreurs)
+        Assert.True(f.IsDisposed)
+        Assert.Contains(File.ReadAllLines(session), Function(l) l.StartsWith("LSG - Exode 1:1"))
+    End Sub
+
+    <Fact>
     Public Sub B5_Edition_ToutSelectionnerCopierColler()
         Dim f = DemarrageTests.Aller("LSG", "Exode", "1", "3")
         Dim fen = FenetreBible(f, "LSG - Exode 1:3")
@@ -96,9 +114,11 @@ Public Class MenusTests
         f.TileVerticalToolStripMenuItem.PerformClick()
         Assert.Equal(fen(0).Top, fen(1).Top)
         f.ArrangeIconsToolStripMenuItem.PerformClick()
+        f.txtConcordance.Text = "terre"
         f.btnFermerFenetres.PerformClick()
         Attendre()
         Assert.Empty(f.MdiChildren.Where(Function(x) x.Visible))
+        Assert.Equal("", f.txtConcordance.Text)
         Assert.Equal("BHS", f.txtVersion.Text)
     End Sub
 

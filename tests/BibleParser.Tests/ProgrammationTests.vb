@@ -185,19 +185,21 @@ Public Class ProgrammationTests
         Assert.Equal("avant", File.ReadAllText(sortie))
     End Sub
 
-    ' With a book typed in the concordance box, Load also merges the annotated-Bible files and
-    ' opens the result (Process.Start), which fails on this machine and so closes the form: the
-    ' words part is run with the box empty.
+    ' With a book typed in the concordance box, Load also merges that book's annotated-Bible
+    ' files (key 23) and lists them; opening the merged file (Process.Start) needs a program
+    ' this machine lacks, which is logged.
     <Fact>
     Public Sub H2_ConcepteurDB_SuggereAjouteEtEnregistre()
         Dim f = OutilsProg()
         Dim base = Cle("64")
         Dim avant = File.ReadAllText(base)
-        f.txtConcordance.Text = ""
+        f.txtConcordance.Text = "Mat"
         Try
             AvecDialogue(Sub() f.ConcepteurDeBaseDeDonnéesToolStripMenuItem1.PerformClick(),
                 Sub(d)
                     Dim c = CType(d, frmConcepteurDB)
+                    Assert.Equal(2, c.ListBox1.Items.Count)
+                    Assert.Contains("Mt 1:1 Livre de la genèse", File.ReadAllText(Cle("23")))
                     c.txtMot.Text = "λό"
                     Assert.Equal({"logos"}, c.lstSuggest.Items.Cast(Of String)().ToArray())
                     c.lstSuggest.SelectedIndex = 0
@@ -207,6 +209,7 @@ Public Class ProgrammationTests
             Assert.Contains(vbNewLine & "@logos,λόγος|", File.ReadAllText(base))
         Finally
             File.WriteAllText(base, avant)
+            f.txtConcordance.Text = ""
         End Try
     End Sub
 

@@ -180,6 +180,39 @@ Public Class RequeteTests
                       End Sub)
     End Sub
 
+    ' One word's link (#*MORPHOLOGIE_) opens frmChoisirMG, which hides the picker: the picker is
+    ' closed first, as a hidden modal picker would keep the query builder disabled.
+    <Fact>
+    Public Sub F2_SaisieMorphologie_UnMotDonneSonCodeEtLaRequeteTourne()
+        AvecRequeteur(Sub(d)
+                          d.cboVersions.Text = "Nestle-Aland, 27e ed. (NA27)"
+                          Dim ferme = False, fermeParLui = False
+                          DemarrageTests.Repondre(Sub() DemarrageTests.Evenement(d.txtMorfo, "OnMouseClick", New MouseEventArgs(MouseButtons.Left, 1, 5, 5, 0)),
+                              New Action(Of Form)(Sub(s)
+                                                      Dim r = CType(s, frmSaisieRequest)
+                                                      AddHandler r.FormClosed, Sub() ferme = True
+                                                      r.txtMot.Text = "egennhsen "
+                                                      AvecDialogue(Sub()
+                                                                       Cliquer(r.ctlWeb, "file://" & Path.Combine(Dossier, "tools", "tmp", "modele_html_temporaire.htm") & "#*MORPHOLOGIE_genna/w@G")
+                                                                       r.timer.Enabled = True
+                                                                       Attendre()
+                                                                   End Sub, Sub(m)
+                                                                                Dim c = CType(m, frmChoisirMG)
+                                                                                c.cbo1.SelectedItem = "Aoriste (A)"
+                                                                                c.cbo2.SelectedItem = "Active (A)"
+                                                                                c.cbo3.SelectedItem = "Indicatif (I)"
+                                                                                c.btnRechercher.PerformClick()
+                                                                            End Sub)
+                                                      fermeParLui = ferme
+                                                      If Not ferme Then r.Close()
+                                                  End Sub))
+                          Assert.True(fermeParLui)
+                          Assert.Equal("SELECT * FROM NTM WHERE Passage LIKE '%genna/w@vAAI%'", d.rtfRequete.Text)
+                          d.btnRechercher.PerformClick()
+                          Assert.StartsWith("2 résultats", d.lblInfo.Text)
+                      End Sub)
+    End Sub
+
     <Fact>
     Public Sub F3_LemmeGrecMorphologie_AjouteMotEtCodeALExpression()
         AvecRequeteur(Sub(d)

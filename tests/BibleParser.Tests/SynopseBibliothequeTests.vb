@@ -101,6 +101,7 @@ Public Class SynopseBibliothequeTests
         Dim b = Bible_Parser.My.MyProject.Forms.frmBibliotheque
         Dim perso As String = "" : EmplacementDuFichier(923, perso)
         Dim avant = File.ReadAllText(perso)
+        Dim livre = Path.Combine(Dossier, "ref", "bibli", "livres", "Calmet_Dictionnaire.pdf")
         Try
             AvecDialogue(Sub() b.btnNew.PerformClick(),
                          Sub(d)
@@ -113,12 +114,14 @@ Public Class SynopseBibliothequeTests
                          Sub(d)
                              Dim a = CType(d, frmBibliAjout)
                              a.txtTitre.Text = "Calmet, second exemplaire"
-                             a.txtEmplacement.Text = "\ref\bibli\livres\Calmet_Dictionnaire.pdf"
-                             a.btnSave.Enabled = True
+                             DemarrageTests.Repondre(Sub() a.btnParcourir.PerformClick(), livre)
                              AvecDialogue(Sub() a.btnSave.PerformClick(), Nothing)
                          End Sub)
-            Assert.EndsWith("Calmet, second exemplaire" & vbCrLf & "\ref\bibli\livres\Calmet_Dictionnaire.pdf", File.ReadAllText(perso))
-            Assert.Contains("Calmet, second exemplaire", Page(922))
+            ' Mono's file dialog gives the path with "/": the link still names the file alone.
+            Assert.EndsWith("Calmet, second exemplaire" & vbCrLf & livre, File.ReadAllText(perso))
+            Assert.Contains("<a href = '#*BIBLI_Calmet_Dictionnaire.pdf'>Calmet, second exemplaire</a>", Page(922))
+            b.txtMot.Text = "second "
+            Assert.Contains("<a href = '#*BIBLI_Calmet_Dictionnaire.pdf'>Calmet, <b>second</b> exemplaire</a>", Page(922))
         Finally
             File.WriteAllText(perso, avant)
             b.InitialiserLaBibliotheque()
