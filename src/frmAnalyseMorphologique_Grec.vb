@@ -17,4 +17,8 @@ Public Class frmAnalyseMorphologique_Grec
         ' Any resize, including minimising, hides the popup.
         Me.Hide()
     End Sub
+    Private Sub frmAnalyseMorphologique_Grec_FormClosing(ByVal sender As Object, ByVal e As FormClosingEventArgs) Handles Me.FormClosing
+        ' A dialog that only hid itself has no DialogResult, and Mono then keeps disabled the windows it disabled.
+        Me.DialogResult = Windows.Forms.DialogResult.Cancel
+    End Sub
 End Class

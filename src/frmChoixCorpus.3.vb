@@ -88,6 +88,10 @@ Partial Public Class frmChoixCorpus
     Private Sub Label6_Click(sender As Object, e As System.EventArgs) Handles Label6.Click
         Me.Hide()
     End Sub
+    Private Sub frmChoixCorpus_FormClosing(ByVal sender As Object, ByVal e As FormClosingEventArgs) Handles Me.FormClosing
+        ' A dialog that only hid itself has no DialogResult, and Mono then keeps disabled the windows it disabled.
+        Me.DialogResult = Windows.Forms.DialogResult.Cancel
+    End Sub
     Private Sub frmChoixCorpus_KeyUp(sender As Object, e As System.Windows.Forms.KeyEventArgs) Handles Me.KeyUp
         If e.KeyCode = Keys.Escape Then
             Me.Dispose()

@@ -214,6 +214,8 @@ Public Class frmChoixMethodeBLR
 
     Private Sub frmChoixMethodeBLR_Closing(sender As Object, e As ComponentModel.CancelEventArgs) Handles MyBase.Closing
 
+        ' A dialog that only hid itself has no DialogResult, and Mono then keeps disabled the windows it disabled.
+        Me.DialogResult = Windows.Forms.DialogResult.Cancel
         frmMain.Visible = True
         frmMain.Focus()
         frmMain.txtConcordance.Focus()

@@ -220,6 +220,8 @@ Public Class frmOptions
     ''' On Error Resume Next skips any failing step, so the dialog still closes.
     ''' </summary>
     Private Sub frmOptions_Closing(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles Me.Closing
+        ' A dialog that only hid itself has no DialogResult, and Mono then keeps disabled the windows it disabled.
+        Me.DialogResult = Windows.Forms.DialogResult.Cancel
         On Error Resume Next
         Dim prefs As String = ""
         Dim pasok As String = ""

@@ -117,4 +117,8 @@ Public Class frmPericopes
             Me.Hide()
         End If
     End Sub
+    Private Sub frmPericopes_FormClosing(ByVal sender As Object, ByVal e As FormClosingEventArgs) Handles Me.FormClosing
+        ' A dialog that only hid itself has no DialogResult, and Mono then keeps disabled the windows it disabled.
+        Me.DialogResult = Windows.Forms.DialogResult.Cancel
+    End Sub
 End Class

@@ -127,4 +127,8 @@ Partial Public Class frmReferences
 
     End Sub
 
+    Private Sub frmReferences_FormClosing(ByVal sender As Object, ByVal e As FormClosingEventArgs) Handles Me.FormClosing
+        ' A dialog that only hid itself has no DialogResult, and Mono then keeps disabled the windows it disabled.
+        Me.DialogResult = Windows.Forms.DialogResult.Cancel
+    End Sub
 End Class

@@ -31,4 +31,8 @@ Public Class frmVisuels
 
   
   
+    Private Sub frmVisuels_FormClosing(ByVal sender As Object, ByVal e As FormClosingEventArgs) Handles Me.FormClosing
+        ' A dialog that only hid itself has no DialogResult, and Mono then keeps disabled the windows it disabled.
+        Me.DialogResult = Windows.Forms.DialogResult.Cancel
+    End Sub
 End Class
