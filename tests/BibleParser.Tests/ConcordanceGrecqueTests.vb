@@ -45,4 +45,14 @@ Public Class ConcordanceGrecqueTests
         Assert.Equal(0, Bible_Parser.My.MyProject.Forms.frmConcordanceGrec.lstMotsSelectionnes.Items.Count)
     End Sub
 
+    <Fact>
+    Public Sub C5_DepuisNouveauCorpusGrec_LaFenetrePrincipaleReprendLaMain()
+        Dim f = Principal()
+        ' Each window is closed only if it did not close or hide itself.
+        DemarrageTests.Repondre(Sub() f.NewToolStripMenuItem.PerformClick(), New Action(Of Form)(
+            Sub(n) DemarrageTests.Repondre(Sub() DemarrageTests.Evenement(n.Controls.Find("Corpus", True)(0), "OnClick", EventArgs.Empty), New Action(Of Form)(
+                Sub(c) DemarrageTests.Repondre(Sub() DemarrageTests.Evenement(CType(c, frmConcordanceChoixCorpus).btnCorpusGrec, "OnClick", EventArgs.Empty), New Action(Of Form)(Sub(g) g.Close()))))))
+        Assert.True(f.Enabled)
+    End Sub
+
 End Class

@@ -228,6 +228,7 @@ Public Class DemarrageTests
         Attendre()
         Assert.NotNull(FenetreBible(f, "LSG - Genèse 2:3"))
         Assert.Equal("Genèse", f.cboLivres.Text)
+        Assert.True(f.Enabled)
     End Sub
 
     <Fact>

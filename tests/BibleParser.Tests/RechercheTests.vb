@@ -17,8 +17,9 @@ Public Class RechercheTests
         Dim fenetres = f.MdiChildren
         Try
             f.txtVersion.Text = laVersion
-            AvecDialogue(Sub() f.btnMethodeConcordance.PerformClick(),
-                         Sub(d) CType(d.Controls.Find(bouton, True)(0), Button).PerformClick())
+            DemarrageTests.Repondre(Sub() f.btnMethodeConcordance.PerformClick(),
+                                    New Action(Of Form)(Sub(d) CType(d.Controls.Find(bouton, True)(0), Button).PerformClick()))
+            Assert.True(f.Enabled)
             f.txtConcordance.Text = mot
             AvecDialogue(Sub() f.btnConcordance.PerformClick(), pendant)
         Finally
