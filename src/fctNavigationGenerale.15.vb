@@ -130,7 +130,7 @@ Partial Module fctNavigationGenerale
         Try
             frmMsg.txtMsg.Font = New Font(police, size)
             If File.Exists(image) Then
-                frmMsg.pctImage.Load(image)
+                frmMsg.pctImage.Load(image.Replace("\"c, IO.Path.DirectorySeparatorChar))
             End If
 
             frmMsg.Text = titre

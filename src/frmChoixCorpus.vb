@@ -540,7 +540,7 @@ Partial Public Class frmChoixCorpus
             Exit Sub
         End If
 
-        Bible_Parser.frmMain.pctVersion.Load(chemin)
+        Bible_Parser.frmMain.pctVersion.Load(chemin.Replace("\"c, IO.Path.DirectorySeparatorChar))
 
         ' The book list is filled before the text is read.
         Call fctNavigationGenerale.RemplirLivres()

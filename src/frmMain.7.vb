@@ -283,7 +283,7 @@ ConcordanceExecute:
 
 
             If System.IO.File.Exists(cheminImage) Then
-                pctVersion.Load(cheminImage)
+                pctVersion.Load(cheminImage.Replace("\"c, IO.Path.DirectorySeparatorChar))
                 Info.Text = "Version " & Trim(laligneConcordance) & " activée."
 
                 ' Clearing the box raises TextChanged again with empty text, which matches no

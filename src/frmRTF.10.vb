@@ -37,7 +37,7 @@ Partial Public Class frmRTF
                     ' A missing or unreadable picture must not block the concordance, so load
                     ' errors are ignored.
                     Try
-                        frmMain.pctVersion.Load(imagePath)
+                        frmMain.pctVersion.Load(imagePath.Replace("\"c, IO.Path.DirectorySeparatorChar))
                     Catch ex As Exception
                     End Try
 

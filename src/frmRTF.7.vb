@@ -379,7 +379,7 @@ Partial Public Class frmRTF
                     Try
                         ' txtVersion changes only when the picture loads; a load failure is only
                         ' logged.
-                        frmMain.pctVersion.Load(fichier)
+                        frmMain.pctVersion.Load(fichier.Replace("\"c, IO.Path.DirectorySeparatorChar))
                         frmMain.txtVersion.Text = version
                     Catch ex As Exception
                         BP_Log("frmRTF_MouseDown : " + ex.Message.ToString)

@@ -276,7 +276,7 @@ Partial Public Class frmRTF
         End If
 
         Try
-            frmMain.pctVersion.Load(le_pic)
+            frmMain.pctVersion.Load(le_pic.Replace("\"c, IO.Path.DirectorySeparatorChar))
         Catch ex As Exception
 
         End Try
@@ -446,7 +446,7 @@ Partial Public Class frmRTF
         End If
 
         Try
-            frmMain.pctVersion.Load(le_pic)
+            frmMain.pctVersion.Load(le_pic.Replace("\"c, IO.Path.DirectorySeparatorChar))
         Catch ex As Exception
 
         End Try

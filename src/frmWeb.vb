@@ -1895,7 +1895,7 @@ Public Class frmWeb
             frmMain.LireBible_BW(livre, Trim(numChap), Trim(numVer), "SBL", graphie, "", False)
             Dim ressource As String = ""
             EmplacementDuFichier(932, ressource)
-            frmAfficheLSG.PictureBox1.Load(ressource)
+            frmAfficheLSG.PictureBox1.Load(ressource.Replace("\"c, IO.Path.DirectorySeparatorChar))
             ctlWeb.Document.InvokeScript("InvokeVerse", New String() {graphie})
             frmMain.Info.Text = livre & " " & numChap & ":" & numVer
         Catch ex As Exception
@@ -1945,7 +1945,7 @@ Public Class frmWeb
             frmMain.LireBible_BW(livre, Trim(numChap), Trim(numVer), "BHS", graphie, "", False)
             Dim ressource As String = ""
             EmplacementDuFichier(933, ressource)
-            frmAfficheLSG.PictureBox1.Load(ressource)
+            frmAfficheLSG.PictureBox1.Load(ressource.Replace("\"c, IO.Path.DirectorySeparatorChar))
             ctlWeb.Document.InvokeScript("InvokeVerse", New String() {graphie})
             frmMain.Info.Text = livre & " " & numChap & ":" & numVer
         Catch ex As Exception

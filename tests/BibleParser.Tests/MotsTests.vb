@@ -89,8 +89,12 @@ Public Class MotsTests
         Dim w = Ouvrir(version, livre)
         w.Activate()
         Dim p = w.RTF.GetPositionFromCharIndex(w.RTF.Text.IndexOf(mot, StringComparison.Ordinal) + 2)
+        Dim journal = Path.Combine(Dossier, "tools", "log", "BP_evenements.log")
+        Dim avant = If(File.Exists(journal), File.ReadAllText(journal).Length, 0)
         GetType(frmRTF).GetMethod("RTF_MouseDown", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).
             Invoke(w, {w.RTF, New MouseEventArgs(MouseButtons.Right, 1, p.X + 1, p.Y + 2, 0)})
+        ' The version's picture loads (a failure is only logged).
+        Assert.DoesNotContain("frmRTF_MouseDown", If(File.Exists(journal), File.ReadAllText(journal).Substring(avant), ""))
         Return w
     End Function
 
