@@ -235,7 +235,32 @@ Public Class RequeteTests
                           Assert.Equal("SELECT * FROM NA27 WHERE ( Passage LIKE '%Βίβλος>%' OR Passage LIKE '%βίβλος>%')", d.rtfRequete.Text)
                           Assert.Contains("href = '#*BHS_אוֹר@H216'", Saisir(d, "BHS non vocalisée (TM)", "awr ", "#*BHS_אוֹר@H216"))
                           Assert.Equal("SELECT * FROM TM WHERE AND Passage LIKE '%H216>%'", d.rtfRequete.Text)
+                          ' The verse found is read in the consonantal BHS (BHC).
+                          d.btnRechercher.PerformClick()
+                          Assert.Equal("Gen 1:3 ויאמר אלהים יהי אור ויהי־אור׃", d.rtfDonnees.Text.Replace(vbCr, ""))
                       End Sub)
+    End Sub
+
+    ''' <summary>Length of the error log (key 33): a job that logs an error makes it grow.</summary>
+    Private Shared Function Journal() As Long
+        Dim f = New FileInfo(Path.Combine(Dossier, "tools", "log", "BP_evenements.log"))
+        Return If(f.Exists, f.Length, 0)
+    End Function
+
+    <Fact>
+    Public Sub F2_DerivesGrecsEtHebreux_LaFamilleEtSesVersets()
+        Dim avant = Journal()
+        AvecRequeteur(Sub(d)
+                          Saisir(d, "Dérivés grecs", "fw=s ", "#*TOUT")
+                          d.btnRechercher.PerformClick()
+                          Assert.Contains("NA27: Joh 1:5 καὶ τὸ φῶς ἐν τῇ σκοτίᾳ φαίνει", d.rtfDonnees.Text)
+                          d.rtfRequete.Text = ""
+                          Saisir(d, "Dérivés hébreux", "alhym ", "#*DVH_אֱלֹהִיםDVH_@H430", "#*TOUT")
+                          Assert.Equal("SELECT * FROM Dérivés hébreux WHERE ( Passage LIKE '%<H430>>%' OR Passage LIKE '%<H433>>%')", d.rtfRequete.Text)
+                          d.btnRechercher.PerformClick()
+                          Assert.Contains("BHS: Gen 1:3 וַיֹּאמֶר אֱלֹהִים", d.rtfDonnees.Text)
+                      End Sub)
+        Assert.Equal(avant, Journal())
     End Sub
 
     <Fact>
