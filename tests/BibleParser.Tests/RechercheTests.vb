@@ -96,6 +96,13 @@ Public Class RechercheTests
     End Sub
 
     <Fact>
+    Public Sub C3_LemmatiqueGrecqueEtoile_LaFamilleDuMotDansNA27()
+        Chercher("btnC3", "*biblos", Nothing, "NA27")
+        Assert.Contains("'#*NA27_Mat 1:1'>Matthieu 1:1</a></b> <b><font color = 'red'>Βίβλος</b>", Lire(3))
+        Assert.Equal("1 résultats dans 1 versets pour √βίβλος dans NA27", Principal().btnStats.ToolTipText)
+    End Sub
+
+    <Fact>
     Public Sub C3_LemmatiqueFrancaise_LesVersetsDesStrongDesMots()
         Dim titre As String = Nothing
         Dim d = Bible_Parser.My.MyProject.Forms.frmDonnees
