@@ -132,17 +132,20 @@ Public Class ProgrammationTests
         Assert.Equal("#name" & vbTab & "Test Unbound", lignes(1))
         Assert.Equal("Gen 1:1 In the beginning God created the heaven and the earth.", lignes(3))
         Assert.Equal("Gen 1:2 And the earth was without form, and void.", lignes(4))
+        Assert.Equal("Psa 23:1 The LORD is my shepherd; I shall not want.", lignes(5))
 
         Dim zefania = Entree("zefania.xml")
         Repondre(Sub() f.ConvertirUnModuleZefaniaXMLToolStripMenuItem.PerformClick(), "OK", zefania, "OK")
-        Assert.Equal(vbCrLf & "Gen 1:1 Au commencement, Dieu créa les cieux et la terre." & vbCrLf & "Gen 1:2 La terre était informe et vide.", File.ReadAllText(zefania))
+        Assert.Equal(vbCrLf & "Gen 1:1 Au commencement, Dieu créa les cieux et la terre." & vbCrLf & "Gen 1:2 La terre était informe et vide." &
+                     vbCrLf & "Psa 23:1 L'Éternel est mon berger: je ne manquerai de rien.", File.ReadAllText(zefania))
     End Sub
 
     <Fact>
     Public Sub H1_TheWord_LivresRenommesDansLePressePapier()
         Dim f = OutilsProg()
         Dim vus = Repondre(Sub() f.ConvertirUnModuleTheWordToolStripMenuItem1.PerformClick(), Entree("theword.bpf"), "OK")
-        Assert.Equal(vbCrLf & "Gen 1:1 Au commencement Dieu créa les cieux et la terre." & vbCrLf & "Act 2:4 Ils furent tous remplis du Saint-Esprit.", Clipboard.GetText())
+        Assert.Equal(vbCrLf & "Gen 1:1 Au commencement Dieu créa les cieux et la terre." & vbCrLf & "Act 2:4 Ils furent tous remplis du Saint-Esprit." &
+                     vbCrLf & "Psa 23:1 L'Éternel est mon berger: je ne manquerai de rien.", Clipboard.GetText())
         Assert.Equal(2, vus.Count)
     End Sub
 
