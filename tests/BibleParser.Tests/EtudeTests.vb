@@ -44,6 +44,8 @@ Public Class EtudeTests
 
     <Fact>
     Public Sub ReferencesCroisees_DuVerset()
+        Dim journal = Path.Combine(Dossier, "tools", "log", "BP_evenements.log")
+        Dim avant = If(File.Exists(journal), File.ReadAllText(journal), "")
         Dim f = Aller("Genèse", "1", "1")
         f.btnTSK.PerformClick()
         Fenetre(f, "TSK - Genèse 1:1")
@@ -51,6 +53,13 @@ Public Class EtudeTests
         Assert.Contains("#*LSG_Gen_2:4", html)
         Assert.Contains("#*LSG_Gen_2:3", html)
         Assert.DoesNotContain("Gen_1:9", html)
+        ' The Second Temple corpus of the verse (Citations et Allusions Bibliques): Josephus, the
+        ' scrolls of the whole chapter, the Mishna, not the entries of other verses.
+        Assert.Contains(">Ant. 1.27</a>", html)
+        Assert.Contains(">4Q422 (Paraphrase de la Genèse et de l'Exode)</a>", html)
+        Assert.Contains(">Hagigah 2:1</b>", html)
+        Assert.DoesNotContain("Ant. 1.34", html)
+        Assert.Equal(avant, If(File.Exists(journal), File.ReadAllText(journal), ""))
     End Sub
 
     <Fact>
