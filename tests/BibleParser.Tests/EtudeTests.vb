@@ -44,8 +44,7 @@ Public Class EtudeTests
 
     <Fact>
     Public Sub ReferencesCroisees_DuVerset()
-        Dim journal = Path.Combine(Dossier, "tools", "log", "BP_evenements.log")
-        Dim avant = If(File.Exists(journal), File.ReadAllText(journal), "")
+        Dim avant = Journal()
         Dim f = Aller("Genèse", "1", "1")
         f.btnTSK.PerformClick()
         Fenetre(f, "TSK - Genèse 1:1")
@@ -59,7 +58,34 @@ Public Class EtudeTests
         Assert.Contains(">4Q422 (Paraphrase de la Genèse et de l'Exode)</a>", html)
         Assert.Contains(">Hagigah 2:1</b>", html)
         Assert.DoesNotContain("Ant. 1.34", html)
-        Assert.Equal(avant, If(File.Exists(journal), File.ReadAllText(journal), ""))
+        Assert.Equal(avant, Journal())
+    End Sub
+
+    ''' <summary>The error log (key 33): a job that logs an error changes it.</summary>
+    Private Shared Function Journal() As String
+        Dim chemin = Path.Combine(Dossier, "tools", "log", "BP_evenements.log")
+        Return If(File.Exists(chemin), File.ReadAllText(chemin), "")
+    End Function
+
+    <Fact>
+    Public Sub InformationsChapitre_ClicDroitSurThemes()
+        Dim avant = Journal()
+        Dim f = Aller("Genèse", "1", "2")
+        ' Reading the verse enables the button when the verse has themes (Genèse 1:2 has).
+        f.txtVersion.Text = "LSG"
+        f.btnGo.PerformClick()
+        Attendre()
+        Dim fenetres = f.MdiChildren
+        GetType(ToolStripItem).GetMethod("OnMouseDown", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).
+            Invoke(f.btnThemes, {New MouseEventArgs(MouseButtons.Right, 1, 0, 0, 0)})
+        f.MdiChildren.Except(fenetres).Single().Close()
+        Dim html = Page(1020)
+        ' The pericope, the quotations and the rare words of Genèse 1, not those of other chapters.
+        Assert.Contains("&raquo; <b>Genèse 1:1-2:3 : La création", html)
+        Assert.Contains("#*VERSION(LSG) Heb 11:3", html)
+        Assert.DoesNotContain("Mat 3:3", html)
+        Assert.Contains("#*STR_H922", html)
+        Assert.Equal(avant, Journal())
     End Sub
 
     <Fact>
