@@ -44,6 +44,7 @@ Public Class EtudeTests
 
     <Fact>
     Public Sub ReferencesCroisees_DuVerset()
+        Dim avant = Journal()
         Dim f = Aller("Genèse", "1", "1")
         f.btnTSK.PerformClick()
         Fenetre(f, "TSK - Genèse 1:1")
@@ -51,6 +52,40 @@ Public Class EtudeTests
         Assert.Contains("#*LSG_Gen_2:4", html)
         Assert.Contains("#*LSG_Gen_2:3", html)
         Assert.DoesNotContain("Gen_1:9", html)
+        ' The Second Temple corpus of the verse (Citations et Allusions Bibliques): Josephus, the
+        ' scrolls of the whole chapter, the Mishna, not the entries of other verses.
+        Assert.Contains(">Ant. 1.27</a>", html)
+        Assert.Contains(">4Q422 (Paraphrase de la Genèse et de l'Exode)</a>", html)
+        Assert.Contains(">Hagigah 2:1</b>", html)
+        Assert.DoesNotContain("Ant. 1.34", html)
+        Assert.Equal(avant, Journal())
+    End Sub
+
+    ''' <summary>The error log (key 33): a job that logs an error changes it.</summary>
+    Private Shared Function Journal() As String
+        Dim chemin = Path.Combine(Dossier, "tools", "log", "BP_evenements.log")
+        Return If(File.Exists(chemin), File.ReadAllText(chemin), "")
+    End Function
+
+    <Fact>
+    Public Sub InformationsChapitre_ClicDroitSurThemes()
+        Dim avant = Journal()
+        Dim f = Aller("Genèse", "1", "2")
+        ' Reading the verse enables the button when the verse has themes (Genèse 1:2 has).
+        f.txtVersion.Text = "LSG"
+        f.btnGo.PerformClick()
+        Attendre()
+        Dim fenetres = f.MdiChildren
+        GetType(ToolStripItem).GetMethod("OnMouseDown", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).
+            Invoke(f.btnThemes, {New MouseEventArgs(MouseButtons.Right, 1, 0, 0, 0)})
+        f.MdiChildren.Except(fenetres).Single().Close()
+        Dim html = Page(1020)
+        ' The pericope, the quotations and the rare words of Genèse 1, not those of other chapters.
+        Assert.Contains("&raquo; <b>Genèse 1:1-2:3 : La création", html)
+        Assert.Contains("#*VERSION(LSG) Heb 11:3", html)
+        Assert.DoesNotContain("Mat 3:3", html)
+        Assert.Contains("#*STR_H922", html)
+        Assert.Equal(avant, Journal())
     End Sub
 
     <Fact>
