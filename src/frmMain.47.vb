@@ -72,7 +72,7 @@ Partial Public Class frmMain
         Dim chapitre_non_disponible As Boolean = False
         Call ATouNT2(livre_complet, fichier_apf, chapitre_non_disponible)
 
-        Dim emplacement_fichier_apf As String = "tools\lst\ref_Verses.bpf"
+        Dim emplacement_fichier_apf As String = My.Application.Info.DirectoryPath & "\tools\lst\ref_Verses.bpf"
         Dim f_lecteur As New StreamReader(emplacement_fichier_apf)
         Dim f_contenu As String = f_lecteur.ReadToEnd
         f_lecteur.Close()
@@ -81,7 +81,7 @@ Partial Public Class frmMain
         Dim f_fichier_apf As String = ""
         Dim apf_sans_chapitre As String = ""
 
-        emplacement_fichier_apf = "tools\lst\IndexBiblique_APF_Holmes.bpf"
+        emplacement_fichier_apf = My.Application.Info.DirectoryPath & "\tools\lst\IndexBiblique_APF_Holmes.bpf"
         Dim lecteur_f_apf As New StreamReader(emplacement_fichier_apf)
         f_fichier_apf = lecteur_f_apf.ReadToEnd
         lecteur_f_apf.Close()

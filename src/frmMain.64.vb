@@ -158,9 +158,7 @@ Partial Public Class frmMain
 
         If Test = "AT" Then
 
-            ' This is a relative path, so it resolves against the process current directory, not
-            ' the application folder used elsewhere.
-            Dim Adresse As New System.IO.StreamReader("tools\lst\IndexBiblique_MIS.bpf")
+            Dim Adresse As New System.IO.StreamReader(My.Application.Info.DirectoryPath & "\tools\lst\IndexBiblique_MIS.bpf")
             contenu_source = Adresse.ReadToEnd
             Adresse.Close()
             tableau_source = contenu_source.Split(vbCrLf)
