@@ -53,12 +53,18 @@ Public Class EtudeTests
         Assert.DoesNotContain("Gen_1:9", html)
     End Sub
 
+    ''' <summary>Each note comes from its own worker (NBS: thread 1, Sutcliffe: 7, Glaire-Vigouroux: 8,
+    ''' Trapp: 9): a worker that throws leaves its note out, or the other verse's note in.</summary>
     <Fact>
     Public Sub Commentaires_DuVerset_EtVersetSansNote()
         Dim f = Aller("Genèse", "1", "1")
         f.btnCommentaires.PerformClick()
         Fenetre(f, "Commentaires : Genèse 1:1")
-        Assert.Contains("bara", Page(168))
+        Dim html = Page(168)
+        For Each note In {"bara", "Moses opens with the creation", "quand le temps commença", "pre-existent matter"}
+            Assert.Contains(note, html)
+        Next
+        Assert.DoesNotContain("unpolished lump", html)
         f = Aller("Genèse", "1", "3")
         f.btnCommentaires.PerformClick()
         Fenetre(f, "Commentaires : Genèse 1:3")
