@@ -145,6 +145,16 @@ Public Class DemarrageTests
         Assert.Equal("2", f.txtVerset.Text)
     End Sub
 
+    ''' <summary>The next verse is the next line of the verse index (#24), here in another chapter.</summary>
+    <Fact>
+    Public Sub A3_VersetSuivant_ChapitreSuivantDeLIndex()
+        Principal().btnFermerFenetres.PerformClick()
+        Dim f = Aller("LSG", "Matthieu", "1", "3")
+        f.btnVersetSuivant.PerformClick()
+        Attendre()
+        Assert.NotNull(FenetreBible(f, "LSG - Matthieu 3:1"))
+    End Sub
+
     <Fact>
     Public Sub A4_ChoixDuCorpus_VersionsAbsentesCachees_ClicGaucheNavigue()
         Dim f = Principal()
