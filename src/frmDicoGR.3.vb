@@ -144,7 +144,7 @@ Partial Public Class frmDicoGR
         ' Beta-code conversion runs only when the caption names neither Hebrew nor encyclopedias
         ' and the first character of the entry is absent from file 808. An empty selection skips
         ' it, because InStr with an empty search string returns 1.
-        If Not (InStr(Text, "Hébreu", vbTextCompare) <> 0 Or InStr(Text, "Encyclopédies", vbTextCompare) <> 0) AndAlso InStr(ToutLire, Mid(StrHomonyme, 1, 1), vbTextCompare) = 0 Then
+        If Not (InStr(Text, "Hébreu", vbTextCompare) <> 0 Or InStr(Text, "Encyclopédies", vbTextCompare) <> 0) AndAlso InStr(ToutLire, LCase(Mid(StrHomonyme, 1, 1)), vbBinaryCompare) = 0 Then
 
             Strong_Depuis_MotUniGrec(StrNumeroStrong, StrHomonyme)
             GrecUni_BetaSansAccents(StrHomonyme)
