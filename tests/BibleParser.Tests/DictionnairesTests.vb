@@ -56,6 +56,26 @@ Public Class DictionnairesTests
                  End Sub)
     End Sub
 
+    ''' <summary>Each Greek headword of the list has its page (Dodson lemma, concordance); "f:" searches French.</summary>
+    <Fact>
+    Public Sub D1_Grec_MotsDeLaListeEtRechercheFrancaise()
+        Dim f = Principal()
+        AvecDico(f.GrecAncienGrecBibliqueToolStripMenuItem,
+                 Sub(d)
+                     For Each mot In {"βίβλος", "γεννάω", "Ἰούδας"}
+                         Dim message As String = Nothing
+                         AvecDialogue(Sub() d.lstMots.SelectedItem = mot, Sub(m) message = m.Text)
+                         Assert.Null(message)
+                         Dim html = Page("3")
+                         Assert.Contains("<b>" & mot & "</b>", html)
+                         Assert.Contains("Concordance : ", html)
+                     Next
+                     d.txtMot.Text = "f:lumiere "
+                     Assert.Contains("1 résultats : ", Page("3"))
+                     Assert.Contains(">φῶς</a> : lumière", Page("3"))
+                 End Sub)
+    End Sub
+
     <Fact>
     Public Sub D1_Latin_ListeEtDefinitionDeJeanneau()
         Dim f = Principal()
