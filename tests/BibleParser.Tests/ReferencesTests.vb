@@ -56,6 +56,24 @@ Public Class ReferencesTests
         Assert.DoesNotContain("Adam[[", html)
     End Sub
 
+    ''' <summary>Each Strong link of the report opens the definition of its word (keys 14/15).</summary>
+    <Fact>
+    Public Sub Rapport_LiensStrong_OuvrentLeurDefinition()
+        Dim f = Principal()
+        Dim sugg As String = ""
+        Rechercher(f, "abel", sugg)
+        Dim liens = Text.RegularExpressions.Regex.Matches(Page(168), "#\*(STR_[HG]\d+)").Cast(Of Text.RegularExpressions.Match)().Select(Function(m) m.Groups(1).Value).Distinct()
+        Dim titres As New List(Of String)
+        Dim w As New frmWeb With {.MdiParent = f}
+        w.Show()
+        For Each l In liens
+            Lien(w, l)
+            titres.Add(FermerRapport(f, "Dictionnaire d"))
+        Next
+        w.Close()
+        Assert.Equal({"Dictionnaire d'Hébreu Biblique : הֶבֶל", "Dictionnaire de Grec Biblique : Ἄβελ", "Dictionnaire de Grec Biblique : ἀμνός", "Dictionnaire d'Hébreu Biblique : כֶּבֶשׂ"}, titres)
+    End Sub
+
     <Fact>
     Public Sub Rapport_DUnMotQuAucuneSourceNeTient()
         Dim f = Principal()
