@@ -15,6 +15,7 @@ Partial Public Class frmRTF
         fctNavigationGenerale.EmplacementDuFichier("969", lefichier)
         Dim leStreamReader As IO.StreamReader = Nothing
         mot = Replace(mot, Chr(10), "")
+        mot = Replace(mot, Chr(13), "")
 
         Dim toutes_analyses As String = ""
         Dim FL_Dedans As Boolean = False
