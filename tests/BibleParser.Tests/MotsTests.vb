@@ -49,10 +49,10 @@ Public Class MotsTests
     <Fact>
     Public Sub G1_Hebreu_StrongEtDefinition()
         Assert.EndsWith(": bara (בָּרָא 1254)", Survol("BHS", "Genèse", "בָּרָא"))
-        Assert.StartsWith("1 : verbe qal accompli 3ème personne masculin singulier >> bara", Principal().Info.Text)
+        Assert.StartsWith("בָּרָא : verbe qal accompli 3ème personne masculin singulier >> bara", Principal().Info.Text)
         ' The last word of the line: under Mono the window's text ends it with a CR.
         Survol("BHS", "Genèse", "הָאָרֶץ׃")
-        Assert.StartsWith("1 : particule, article +  2 : nom commun (des deux genres) singulier absolu", Principal().Info.Text)
+        Assert.StartsWith("הָ : particule, article +  אָרֶץ : nom commun (des deux genres) singulier absolu", Principal().Info.Text)
     End Sub
 
     <Fact>
