@@ -57,6 +57,29 @@ Public Class DictionnairesTests
                  End Sub)
     End Sub
 
+    ''' <summary>Each Greek headword of the lists has its page (Dodson lemma, concordance; LSJ); "f:" searches French.</summary>
+    <Fact>
+    Public Sub D1_Grec_MotsDeLaListeEtRechercheFrancaise()
+        Dim f = Principal()
+        AvecDico(f.GrecAncienGrecBibliqueToolStripMenuItem,
+                 Sub(d)
+                     For Each mot In {"βίβλος", "γεννάω", "Ἰούδας"}
+                         Dim message As String = Nothing
+                         AvecDialogue(Sub() d.lstMots.SelectedItem = mot, Sub(m) message = m.Text)
+                         Assert.Null(message)
+                         Dim html = Page("3")
+                         Assert.Contains("<b>" & mot & "</b>", html)
+                         Assert.Contains("Concordance : ", html)
+                     Next
+                     d.txtMot.Text = "f:lumiere "
+                     Assert.Contains("1 résultats : ", Page("3"))
+                     Assert.Contains(">φῶς</a> : lumière", Page("3"))
+                     d.cboDicos.Text = "Liddell Scott Jones, A Greek-English Lexicon"
+                     d.lstMots.SelectedItem = "θεός"
+                     Assert.Contains("God, the Deity", Page("3"))
+                 End Sub)
+    End Sub
+
     <Fact>
     Public Sub D1_LSJ_SigmaFinal_TapeEtChoisi()
         Dim f = Principal()
