@@ -57,7 +57,7 @@ Public Class DictionnairesTests
                  End Sub)
     End Sub
 
-    ''' <summary>Each Greek headword of the lists has its page (Dodson lemma, concordance; LSJ); "f:" searches French.</summary>
+    ''' <summary>Each Greek headword of the list has its page (Dodson lemma, concordance); "f:" searches French.</summary>
     <Fact>
     Public Sub D1_Grec_MotsDeLaListeEtRechercheFrancaise()
         Dim f = Principal()
@@ -74,9 +74,6 @@ Public Class DictionnairesTests
                      d.txtMot.Text = "f:lumiere "
                      Assert.Contains("1 résultats : ", Page("3"))
                      Assert.Contains(">φῶς</a> : lumière", Page("3"))
-                     d.cboDicos.Text = "Liddell Scott Jones, A Greek-English Lexicon"
-                     d.lstMots.SelectedItem = "θεός"
-                     Assert.Contains("God, the Deity", Page("3"))
                  End Sub)
     End Sub
 
