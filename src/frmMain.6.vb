@@ -397,6 +397,7 @@ Partial Public Class frmMain
         If ConcordanceOptions = "#RFO#" Then CloseAllToolStripMenuItem_Click(Nothing, Nothing)
 
         Dim version As String = txtVersion.Text
+Relancer:
         Dim nomcomplet As String = "", droiteagauche As Boolean = False, betacode As Boolean = False
         Dim canon As String = "", police As String = "", langue As String = "", chemin As String = ""
         Infos_Versions(version, nomcomplet, droiteagauche, betacode, canon, police, langue, chemin)
@@ -468,6 +469,12 @@ Partial Public Class frmMain
             sr.Close()
         End Try
 
+        ' As Concordance_RTF_PartieDuMot does, BHS and WLC are searched again under TM, the text
+        ' without points (a word of "Trouver > Forme" comes without them).
+        If CompteurDeVersets = 0 And (version = "BHS" Or version = "WLC") Then
+            version = "TM"
+            GoTo Relancer
+        End If
         If CompteurDeVersets = 0 Then
             Info.Text = ""
             MessageBox.Show("Aucun verset de " & version & " ne contient " & mot & ".", "Concordance", MessageBoxButtons.OK, MessageBoxIcon.Information)

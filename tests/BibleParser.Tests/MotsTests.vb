@@ -88,6 +88,21 @@ Public Class MotsTests
         Next
     End Sub
 
+    ''' <summary>Trouver > Forme on a pointed Hebrew word searches it without its points.</summary>
+    <Fact>
+    Public Sub G3_Trouver_Forme_Hebreu()
+        Dim f = Principal()
+        Dim w = ClicDroit("BHS", "Genèse", "בָּרָא")
+        Dim avant = f.MdiChildren.ToList()
+        ' A message box ("Aucun verset...") is closed, and no window of results is found.
+        AvecDialogue(Sub() w.Trouver.DropDownItems.Cast(Of ToolStripItem)().First(Function(i) i.Text.StartsWith("Forme")).PerformClick(), Nothing)
+        Attendre(500)
+        w.Close()
+        Dim resultat = f.MdiChildren.Except(avant).OfType(Of frmWeb)().Single()
+        resultat.Close()
+        Assert.Equal("[ברא] 2 versets dans TM", resultat.Text)
+    End Sub
+
     ''' <summary>Right-clicks 'mot' in a new window as the menu's opening does and returns the window.</summary>
     Private Shared Function ClicDroit(version As String, livre As String, mot As String) As frmRTF
         Dim w = Ouvrir(version, livre)
