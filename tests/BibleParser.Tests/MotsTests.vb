@@ -189,6 +189,8 @@ Public Class MotsTests
         AvecFonctionsSemantiques(
             Sub()
                 Dim f = Principal()
+                Dim journal = Path.Combine(Dossier, "tools", "log", "BP_evenements.log")
+                Dim journalAvant = If(File.Exists(journal), File.ReadAllText(journal), "")
                 For Each cas In {({"NA27", "Matthieu", "Βίβλος", "Dictionnaire de Grec Biblique : βίβλος", "du papyrus ; livre", "γεννάω, engendrer"}),
                                  ({"BHS", "Genèse", "בָּרָא", "Dictionnaire d'Hébreu Biblique : בָּרָא", "Dieu seul est le sujet du verbe", "Le début, les prémices"})}
                     Dim w = ClicDroit(cas(0), cas(1), cas(2))
@@ -203,6 +205,8 @@ Public Class MotsTests
                     Assert.Contains(cas(4), page)
                     Assert.DoesNotContain(cas(5), page)
                 Next
+                ' Nothing logged: the Greek usage chart (NT concordance), the Hebrew Nelson page.
+                Assert.Equal(journalAvant, If(File.Exists(journal), File.ReadAllText(journal), ""))
                 ' A word with no Strong number opens no definition.
                 Dim sans = ClicDroit("NA27", "Matthieu", "Ἰησοῦ")
                 Dim fenetres = Application.OpenForms.Count
