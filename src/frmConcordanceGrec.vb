@@ -490,13 +490,12 @@ Public Class frmConcordanceGrec
 
             mot = Me.lstMotsSelectionnes.Text
 
-            MotUniGrec_Depuis_Strong(mot, lemma_uni2)
-
             lemma_beta = ""
             formes_uni = ""
             forme_originale = ""
             lemma_uni2 = ""
             formes_trouvees = ""
+            MotUniGrec_Depuis_Strong(mot, lemma_uni2)
 
             AnalyseMotGrec_Strong_New(lemma_uni2, lemma_beta, "", mot, formes_uni, "", forme_originale, "")
 

@@ -23,6 +23,8 @@ Public Class ConcordanceGrecqueTests
     Public Sub C5_DeuxLemmesDonnentLeursVersetsCommuns_UnMotAbsentAucuneSuggestion()
         Dim f = Principal()
         Dim suggestions As String = "", liste As String = ""
+        Dim journal = Path.Combine(Dossier, "tools", "log", "BP_evenements.log")
+        Dim avant = If(File.Exists(journal), File.ReadAllText(journal), "")
         AvecDialogue(Sub() f.ConcordanceLemmatiqueGrecToolStripMenuItem.PerformClick(),
                      Sub(x)
                          Dim d = CType(x, frmConcordanceGrec)
@@ -43,6 +45,8 @@ Public Class ConcordanceGrecqueTests
         Assert.DoesNotContain("1:1", resultat)
         Assert.Equal("<b> Pas de résultat.</b>", Lire(Script_JavaScript))
         Assert.Equal(0, Bible_Parser.My.MyProject.Forms.frmConcordanceGrec.lstMotsSelectionnes.Items.Count)
+        ' Each selected Strong's word is analysed (nothing logged).
+        Assert.Equal(avant, If(File.Exists(journal), File.ReadAllText(journal), ""))
     End Sub
 
     <Fact>
