@@ -12,9 +12,11 @@ Partial Module fctNavigationGenerale
         Dim trouve As Boolean = False
         Dim livre1 As String = livre.ToLower 'livre sans majuscule
         Dim abrev1 As String = abrev.ToLower 'abrev sans majuscule
-        Dim version_courante As String = frmMain.txtVersion.Text
+        ' A worker thread has no frmMain of its own: reading frmMain there built a new, hidden one
+        ' (empty version) on that thread, which corrupted Mono's heap. It reads the empty version.
+        Dim version_courante As String = If(My.Forms.m_frmMain Is Nothing, "", frmMain.txtVersion.Text)
         Dim version As String = ""
-        Dim dernière_version As String = frmMain.txtVersion.Text
+        Dim dernière_version As String = version_courante
 
         ' The listed versions use the per-version sections of the reference file. All other
         ' versions search the whole file for the first match.
