@@ -180,7 +180,7 @@ Partial Public Class frmRTF
                     ' BHS and WLC are searched under TM in this pass.
                     version = "TM"
                 End If
-                path3 = path3 & fichiercible
+                path3 = My.Application.Info.DirectoryPath & fichiercible
                 sr = New StreamReader(path3)
 
                 Dim DbVersion As String = ""

@@ -155,8 +155,12 @@ Public Class RechercheTests
             resultat.Close()
             bible.Activate()
             f.btnSearchConcordance.ToolTipText = "Rechercher : Babylone"
+            ' The second reading of the module, after a first one without a match, logs nothing.
+            Dim journal = Path.Combine(Dossier, "tools", "log", "BP_evenements.log")
+            Dim avant = If(File.Exists(journal), File.ReadAllText(journal), "")
             AvecDialogue(Sub() f.btnSearchConcordance.PerformClick(), Sub(d) message = True)
             Assert.True(message)
+            Assert.Equal(avant, If(File.Exists(journal), File.ReadAllText(journal), ""))
         Finally
             For Each c In f.MdiChildren.Except(fenetres)
                 c.Close()
