@@ -157,6 +157,11 @@ Public Class MotsTests
                 Dim w = ClicDroit("NA27", "Matthieu", "ἐγέννησεν")
                 ' Dérivés: the root's words, then the concordance of all of them.
                 Assert.Equal({"gen", "genesij", "gennaw", "Rechercher les 3 mots"}, w.Derives.DropDownItems.Cast(Of ToolStripItem)().Select(Function(i) i.Text))
+                ' A root's word (γίνομαι, absent from the text) gives a message and logs nothing.
+                Dim journal = Path.Combine(Dossier, "tools", "log", "BP_evenements.log")
+                Dim ecrit = If(File.Exists(journal), File.ReadAllText(journal), "")
+                AvecDialogue(Sub() w.Derives.DropDownItems(0).PerformClick(), Nothing)
+                Assert.Equal(ecrit, If(File.Exists(journal), File.ReadAllText(journal), ""))
                 Dim avant = f.MdiChildren.ToList()
                 w.Derives.DropDownItems(3).PerformClick()
                 Dim concordance = f.MdiChildren.Except(avant).OfType(Of frmWeb)().Single()
