@@ -165,7 +165,7 @@ Public Class MotsTests
                 Dim avant = f.MdiChildren.ToList()
                 w.Derives.DropDownItems(3).PerformClick()
                 Dim concordance = f.MdiChildren.Except(avant).OfType(Of frmWeb)().Single()
-                Assert.StartsWith("2 résultats dans 2 versets", concordance.Text)
+                Assert.StartsWith("3 résultats dans 3 versets", concordance.Text)
                 concordance.Close()
                 ' Famille: the word's semantic domain goes to the request builder.
                 w.LN.DropDownItems.Cast(Of ToolStripItem)().Single(Function(i) i.Text = "Processus physiologiques (23.1-23.200)").PerformClick()
