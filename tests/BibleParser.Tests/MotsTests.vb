@@ -157,10 +157,15 @@ Public Class MotsTests
                 Dim w = ClicDroit("NA27", "Matthieu", "ἐγέννησεν")
                 ' Dérivés: the root's words, then the concordance of all of them.
                 Assert.Equal({"gen", "genesij", "gennaw", "Rechercher les 3 mots"}, w.Derives.DropDownItems.Cast(Of ToolStripItem)().Select(Function(i) i.Text))
+                ' A root's word (γίνομαι, absent from the text) gives a message and logs nothing.
+                Dim journal = Path.Combine(Dossier, "tools", "log", "BP_evenements.log")
+                Dim ecrit = If(File.Exists(journal), File.ReadAllText(journal), "")
+                AvecDialogue(Sub() w.Derives.DropDownItems(0).PerformClick(), Nothing)
+                Assert.Equal(ecrit, If(File.Exists(journal), File.ReadAllText(journal), ""))
                 Dim avant = f.MdiChildren.ToList()
                 w.Derives.DropDownItems(3).PerformClick()
                 Dim concordance = f.MdiChildren.Except(avant).OfType(Of frmWeb)().Single()
-                Assert.StartsWith("2 résultats dans 2 versets", concordance.Text)
+                Assert.StartsWith("3 résultats dans 3 versets", concordance.Text)
                 concordance.Close()
                 ' Famille: the word's semantic domain goes to the request builder.
                 w.LN.DropDownItems.Cast(Of ToolStripItem)().Single(Function(i) i.Text = "Processus physiologiques (23.1-23.200)").PerformClick()
