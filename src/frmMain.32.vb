@@ -1085,7 +1085,9 @@ Partial Public Class frmMain
         Me.Text = ""
 
         ' The browser loads the file just written. Navigating before the save would show the
-        ' previous verse's page.
+        ' previous verse's page. A hidden window (made by a link that stops its timer) is replaced:
+        ' under Mono, a browser never navigated before another browser was closed cannot navigate.
+        If Not frmExegese.Visible Then frmExegese.Dispose()
         frmExegese.ctlWeb.Navigate(fichier)
         ' MdiParent is set before Show so the window opens as a child of this form. LayoutMdi runs
         ' after Show so the new window is included in the tiling.

@@ -19,6 +19,14 @@ Public Class EtudeTests
 
     ''' <summary>Waits for the child window whose title starts with 'titre', then closes it.</summary>
     Private Shared Function Fenetre(f As frmMain, titre As String) As String
+        Dim w = Attente(f, titre)
+        Dim t = w.Text
+        w.Close()
+        Return t
+    End Function
+
+    ''' <summary>Waits for the child window whose title starts with 'titre'.</summary>
+    Private Shared Function Attente(f As frmMain, titre As String) As Form
         Dim fin = Date.Now.AddSeconds(15)
         Dim w As Form = Nothing
         Do While w Is Nothing AndAlso Date.Now < fin
@@ -26,9 +34,7 @@ Public Class EtudeTests
             w = f.MdiChildren.FirstOrDefault(Function(x) x.Text.StartsWith(titre))
         Loop
         Assert.NotNull(w)
-        Dim t = w.Text
-        w.Close()
-        Return t
+        Return w
     End Function
 
     <Fact>
@@ -40,6 +46,14 @@ Public Class EtudeTests
         Assert.Contains("Treasury of Scriptural Knowledge", html)
         Assert.Contains("informe et vide", html)
         Assert.DoesNotContain("commencement", html)
+        ' A verse link of another page, then that page closed: the next exegesis still opens.
+        f.btnTSK.PerformClick()
+        Dim tsk = Attente(f, "TSK - Genèse 1:2")
+        CType(tsk, frmWeb).MenuContextuel_frmWeb("file:///tools/tmp/page.htm#*LSG_Gen_2:1")
+        tsk.Close()
+        f = Aller("Genèse", "1", "3")
+        f.btnInfoContextuelles.PerformClick()
+        Fenetre(f, "Exégèse : Genèse 1:3")
     End Sub
 
     <Fact>
