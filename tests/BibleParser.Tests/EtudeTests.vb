@@ -92,7 +92,11 @@ Public Class EtudeTests
         Dim fenetres = f.MdiChildren
         GetType(ToolStripItem).GetMethod("OnMouseDown", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).
             Invoke(f.btnThemes, {New MouseEventArgs(MouseButtons.Right, 1, 0, 0, 0)})
-        f.MdiChildren.Except(fenetres).Single().Close()
+        Dim infos = CType(f.MdiChildren.Except(fenetres).Single(), frmWeb)
+        ' A rare word's link opens the definition of that word.
+        infos.MenuContextuel_frmWeb("file:///tools/tmp/page.htm#*STR_H922")
+        Fenetre(f, "Dictionnaire d'Hébreu Biblique : בֹּהוּ")
+        infos.Close()
         Dim html = Page(1020)
         ' The pericope, the quotations and the rare words of Genèse 1, not those of other chapters.
         Assert.Contains("&raquo; <b>Genèse 1:1-2:3 : La création", html)
