@@ -96,12 +96,12 @@ Public Class frmConcepteurDB
                     ListBox1.Items.Add(nomfich)
                 End If
             Next
-            Clipboard.Clear()
-            Clipboard.SetText(Anass)
-
-            EmplacementDuFichier(23, Doc)
-            EnregistreCeDocument(Anass, Doc)
             Try
+                Clipboard.Clear()
+                Clipboard.SetText(Anass)
+
+                EmplacementDuFichier(23, Doc)
+                EnregistreCeDocument(Anass, Doc)
                 System.Diagnostics.Process.Start(Doc)
             Catch ex As Exception
                 BP_Log("frmConcepteurDB_Load : " & ex.Message)

@@ -196,8 +196,11 @@ Public Class ProgrammationTests
         Dim f = OutilsProg()
         Dim base = Cle("64")
         Dim avant = File.ReadAllText(base)
-        f.txtConcordance.Text = "Mat"
         Try
+            ' As the menu leaves it, the box names no book: the window opens with no file listed.
+            f.txtConcordance.Text = "mnuProg"
+            AvecDialogue(Sub() f.ConcepteurDeBaseDeDonnéesToolStripMenuItem1.PerformClick(), Sub(d) Assert.Empty(CType(d, frmConcepteurDB).ListBox1.Items))
+            f.txtConcordance.Text = "Mat"
             AvecDialogue(Sub() f.ConcepteurDeBaseDeDonnéesToolStripMenuItem1.PerformClick(),
                 Sub(d)
                     Dim c = CType(d, frmConcepteurDB)
