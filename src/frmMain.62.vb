@@ -2146,6 +2146,8 @@ Partial Public Class frmMain
         Me.Text = ""
         ' The page is loaded from the file just written, so the save must complete before this
         ' call.
+        ' A hidden window is replaced, as in Afficher_Exegese (Mono's browser).
+        If Not frmCommentaires.Visible Then frmCommentaires.Dispose()
         frmCommentaires.ctlWeb.Navigate(ITF)
         'On prétend faussement que c'est une fenêtre généraliste non contextuelle
         frmCommentaires.MdiParent = Me

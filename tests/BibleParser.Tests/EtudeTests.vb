@@ -118,8 +118,13 @@ Public Class EtudeTests
             Assert.Contains(note, html)
         Next
         Assert.DoesNotContain("unpolished lump", html)
+        ' A verse link of another page, then that page closed: the next commentary still opens.
+        f.btnTSK.PerformClick()
+        Dim tsk = Attente(f, "TSK - Genèse 1:1")
+        CType(tsk, frmWeb).MenuContextuel_frmWeb("file:///tools/tmp/page.htm#*LSG_Gen_2:1")
+        tsk.Close()
         f = Aller("Genèse", "1", "3")
-        f.btnCommentaires.PerformClick()
+        AvecDialogue(Sub() f.btnCommentaires.PerformClick(), Nothing)
         Fenetre(f, "Commentaires : Genèse 1:3")
         Assert.Contains("Aucun résultat", Page(168))
     End Sub
