@@ -23,8 +23,7 @@ Public Class ConcordanceGrecqueTests
     Public Sub C5_DeuxLemmesDonnentLeursVersetsCommuns_UnMotAbsentAucuneSuggestion()
         Dim f = Principal()
         Dim suggestions As String = "", liste As String = ""
-        Dim journal = Path.Combine(Dossier, "tools", "log", "BP_evenements.log")
-        Dim avant = If(File.Exists(journal), File.ReadAllText(journal), "")
+        Dim avant = Journal()
         AvecDialogue(Sub() f.ConcordanceLemmatiqueGrecToolStripMenuItem.PerformClick(),
                      Sub(x)
                          Dim d = CType(x, frmConcordanceGrec)
@@ -46,7 +45,7 @@ Public Class ConcordanceGrecqueTests
         Assert.Equal("<b> Pas de résultat.</b>", Lire(Script_JavaScript))
         Assert.Equal(0, Bible_Parser.My.MyProject.Forms.frmConcordanceGrec.lstMotsSelectionnes.Items.Count)
         ' Each selected Strong's word is analysed (nothing logged).
-        Assert.Equal(avant, If(File.Exists(journal), File.ReadAllText(journal), ""))
+        Assert.Equal(avant, Journal())
     End Sub
 
     <Fact>

@@ -75,12 +75,6 @@ Public Class EtudeTests
         Assert.Equal(avant, Journal())
     End Sub
 
-    ''' <summary>The error log (key 33): a job that logs an error changes it.</summary>
-    Private Shared Function Journal() As String
-        Dim chemin = Path.Combine(Dossier, "tools", "log", "BP_evenements.log")
-        Return If(File.Exists(chemin), File.ReadAllText(chemin), "")
-    End Function
-
     <Fact>
     Public Sub InformationsChapitre_ClicDroitSurThemes()
         Dim avant = Journal()

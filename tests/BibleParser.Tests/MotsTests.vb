@@ -108,12 +108,11 @@ Public Class MotsTests
         Dim w = Ouvrir(version, livre)
         w.Activate()
         Dim p = w.RTF.GetPositionFromCharIndex(w.RTF.Text.IndexOf(mot, StringComparison.Ordinal) + 2)
-        Dim journal = Path.Combine(Dossier, "tools", "log", "BP_evenements.log")
-        Dim avant = If(File.Exists(journal), File.ReadAllText(journal).Length, 0)
+        Dim avant = Journal().Length
         GetType(frmRTF).GetMethod("RTF_MouseDown", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).
             Invoke(w, {w.RTF, New MouseEventArgs(MouseButtons.Right, 1, p.X + 1, p.Y + 2, 0)})
         ' The version's picture loads (a failure is only logged).
-        Assert.DoesNotContain("frmRTF_MouseDown", If(File.Exists(journal), File.ReadAllText(journal).Substring(avant), ""))
+        Assert.DoesNotContain("frmRTF_MouseDown", Journal().Substring(avant))
         Return w
     End Function
 
@@ -158,10 +157,9 @@ Public Class MotsTests
                 ' Dérivés: the root's words, then the concordance of all of them.
                 Assert.Equal({"gen", "genesij", "gennaw", "Rechercher les 3 mots"}, w.Derives.DropDownItems.Cast(Of ToolStripItem)().Select(Function(i) i.Text))
                 ' A root's word (γίνομαι, absent from the text) gives a message and logs nothing.
-                Dim journal = Path.Combine(Dossier, "tools", "log", "BP_evenements.log")
-                Dim ecrit = If(File.Exists(journal), File.ReadAllText(journal), "")
+                Dim ecrit = Journal()
                 AvecDialogue(Sub() w.Derives.DropDownItems(0).PerformClick(), Nothing)
-                Assert.Equal(ecrit, If(File.Exists(journal), File.ReadAllText(journal), ""))
+                Assert.Equal(ecrit, Journal())
                 Dim avant = f.MdiChildren.ToList()
                 w.Derives.DropDownItems(3).PerformClick()
                 Dim concordance = f.MdiChildren.Except(avant).OfType(Of frmWeb)().Single()
@@ -194,8 +192,7 @@ Public Class MotsTests
         AvecFonctionsSemantiques(
             Sub()
                 Dim f = Principal()
-                Dim journal = Path.Combine(Dossier, "tools", "log", "BP_evenements.log")
-                Dim journalAvant = If(File.Exists(journal), File.ReadAllText(journal), "")
+                Dim journalAvant = Journal()
                 For Each cas In {({"NA27", "Matthieu", "Βίβλος", "Dictionnaire de Grec Biblique : βίβλος", "du papyrus ; livre", "γεννάω, engendrer"}),
                                  ({"BHS", "Genèse", "בָּרָא", "Dictionnaire d'Hébreu Biblique : בָּרָא", "Dieu seul est le sujet du verbe", "Le début, les prémices"})}
                     Dim w = ClicDroit(cas(0), cas(1), cas(2))
@@ -211,7 +208,7 @@ Public Class MotsTests
                     Assert.DoesNotContain(cas(5), page)
                 Next
                 ' Nothing logged: the Greek usage chart (NT concordance), the Hebrew Nelson page.
-                Assert.Equal(journalAvant, If(File.Exists(journal), File.ReadAllText(journal), ""))
+                Assert.Equal(journalAvant, Journal())
                 ' A word with no Strong number opens no definition.
                 Dim sans = ClicDroit("NA27", "Matthieu", "Ἰησοῦ")
                 Dim fenetres = Application.OpenForms.Count

@@ -54,6 +54,12 @@ Public Module Programme
         If erreur IsNot Nothing Then Throw New Exception("Dans le dialogue : " & erreur.Message, erreur)
     End Sub
 
+    ''' <summary>The error log (key 33): a job that logs an error changes it.</summary>
+    Public Function Journal() As String
+        Dim chemin = Path.Combine(Dossier, "tools", "log", "BP_evenements.log")
+        Return If(File.Exists(chemin), File.ReadAllText(chemin), "")
+    End Function
+
     Public Function FenetreBible(f As frmMain, titre As String) As frmRTF
         Return f.MdiChildren.OfType(Of frmRTF)().FirstOrDefault(Function(x) x.Text.StartsWith(titre))
     End Function

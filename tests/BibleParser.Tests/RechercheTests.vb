@@ -156,11 +156,10 @@ Public Class RechercheTests
             bible.Activate()
             f.btnSearchConcordance.ToolTipText = "Rechercher : Babylone"
             ' The second reading of the module, after a first one without a match, logs nothing.
-            Dim journal = Path.Combine(Dossier, "tools", "log", "BP_evenements.log")
-            Dim avant = If(File.Exists(journal), File.ReadAllText(journal), "")
+            Dim avant = Journal()
             AvecDialogue(Sub() f.btnSearchConcordance.PerformClick(), Sub(d) message = True)
             Assert.True(message)
-            Assert.Equal(avant, If(File.Exists(journal), File.ReadAllText(journal), ""))
+            Assert.Equal(avant, Journal())
         Finally
             For Each c In f.MdiChildren.Except(fenetres)
                 c.Close()

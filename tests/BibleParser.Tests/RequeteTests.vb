@@ -274,12 +274,6 @@ Public Class RequeteTests
                       End Sub)
     End Sub
 
-    ''' <summary>Length of the error log (key 33): a job that logs an error makes it grow.</summary>
-    Private Shared Function Journal() As Long
-        Dim f = New FileInfo(Path.Combine(Dossier, "tools", "log", "BP_evenements.log"))
-        Return If(f.Exists, f.Length, 0)
-    End Function
-
     <Fact>
     Public Sub F2_DerivesGrecsEtHebreux_LaFamilleEtSesVersets()
         Dim avant = Journal()
