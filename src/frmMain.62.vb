@@ -2144,10 +2144,10 @@ Partial Public Class frmMain
         EnregistreCeDocument(Texteborne & "<p>&nbsp;</p><p>&nbsp;</p><p>&nbsp;</p><p>&nbsp;</p><p>&nbsp;</p><p>&nbsp;</p><p>&nbsp;</p><p>&nbsp;</p><p>&nbsp;</p><p>&nbsp;</p><p>&nbsp;</p><p>&nbsp;</p><p>&nbsp;</p><p>&nbsp;</p><p>&nbsp;</p><p>&nbsp;</p><p>&nbsp;</p><p>&nbsp;</p><p>&nbsp;</p><p>&nbsp;</p>", ITF)
         'On affiche
         Me.Text = ""
-        ' The page is loaded from the file just written, so the save must complete before this
-        ' call.
         ' A hidden window is replaced, as in Afficher_Exegese (Mono's browser).
         If Not frmCommentaires.Visible Then frmCommentaires.Dispose()
+        ' The page is loaded from the file just written, so the save must complete before this
+        ' call.
         frmCommentaires.ctlWeb.Navigate(ITF)
         'On prétend faussement que c'est une fenêtre généraliste non contextuelle
         frmCommentaires.MdiParent = Me
