@@ -14,3 +14,21 @@ INSERT INTO VUL VALUES (3, 'Gen', 1, 3, 'Pentateuque', 'Gen 1:3', 'Dixitque Deus
 INSERT INTO VUL VALUES (4, 'Joh', 1, 1, 'Évangiles', 'Joh 1:1', 'In principio erat Verbum, et Verbum erat apud Deum, et Deus erat Verbum.');
 INSERT INTO VUL VALUES (5, 'Joh', 1, 4, 'Évangiles', 'Joh 1:4', 'In ipso vita erat, et vita erat lux hominum:');
 INSERT INTO VUL VALUES (6, 'Joh', 1, 5, 'Évangiles', 'Joh 1:5', 'et lux in tenebris lucet, et tenebrae eam non comprehenderunt.');
+-- NA27 sans accents (NAU) : les versets du module NA27, en grec Unicode sans accents ni esprits.
+CREATE TABLE NAU (VerseID INTEGER PRIMARY KEY, Livre TEXT, Chapitre INTEGER, Verset INTEGER, Corpus TEXT, Reference TEXT, Passage TEXT);
+INSERT INTO NAU VALUES (1, 'Mat', 1, 1, 'Évangiles', 'Mat 1:1', 'Βιβλος γενεσεως Ιησου Χριστου υιου Δαυιδ υιου Αβρααμ.');
+INSERT INTO NAU VALUES (2, 'Mat', 1, 2, 'Évangiles', 'Mat 1:2', 'Αβρααμ εγεννησεν τον Ισαακ, Ισαακ δε εγεννησεν τον Ιακωβ, Ιακωβ δε εγεννησεν τον Ιουδαν και τους αδελφους αυτου,');
+INSERT INTO NAU VALUES (3, 'Mat', 1, 3, 'Évangiles', 'Mat 1:3', 'Ιουδας δε εγεννησεν τον Φαρες και τον Ζαρα εκ της Θαμαρ, Φαρες δε εγεννησεν τον Εσρωμ, Εσρωμ δε εγεννησεν τον Αραμ,');
+INSERT INTO NAU VALUES (4, 'Mat', 3, 3, 'Évangiles', 'Mat 3:3', 'ουτος γαρ εστιν ο ρηθεις δια Ησαιου του προφητου λεγοντος· φωνη βοωντος εν τη ερημω· ετοιμασατε την οδον κυριου, ευθειας ποιειτε τας τριβους αυτου.');
+INSERT INTO NAU VALUES (5, 'Mar', 1, 2, 'Évangiles', 'Mar 1:2', 'Καθως γεγραπται εν τω Ησαια τω προφητη· ιδου αποστελλω τον αγγελον μου προ προσωπου σου, ος κατασκευασει την οδον σου·');
+INSERT INTO NAU VALUES (6, 'Joh', 1, 4, 'Évangiles', 'Joh 1:4', 'εν αυτω ζωη ην, και η ζωη ην το φως των ανθρωπων·');
+INSERT INTO NAU VALUES (7, 'Joh', 1, 5, 'Évangiles', 'Joh 1:5', 'και το φως εν τη σκοτια φαινει, και η σκοτια αυτο ου κατελαβεν.');
+-- NA27 avec transcriptions (NTT) : chaque verset du module NA27, suivi de « # » et de sa transcription (bêta-code sans accents).
+CREATE TABLE NTT (VerseID INTEGER PRIMARY KEY, Livre TEXT, Chapitre INTEGER, Verset INTEGER, Corpus TEXT, Reference TEXT, Passage TEXT);
+INSERT INTO NTT VALUES (1, 'Mat', 1, 1, 'Évangiles', 'Mat 1:1', 'Βίβλος γενέσεως Ἰησοῦ Χριστοῦ υἱοῦ Δαυὶδ υἱοῦ Ἀβραάμ. # *biblos genesews *ihsou *xristou uiou *dauid uiou *abraam');
+INSERT INTO NTT VALUES (2, 'Mat', 1, 2, 'Évangiles', 'Mat 1:2', 'Ἀβραὰμ ἐγέννησεν τὸν Ἰσαάκ, Ἰσαὰκ δὲ ἐγέννησεν τὸν Ἰακώβ, Ἰακὼβ δὲ ἐγέννησεν τὸν Ἰούδαν καὶ τοὺς ἀδελφοὺς αὐτοῦ, # *abraam egennhsen ton *isaak *isaak de egennhsen ton *iakwb *iakwb de egennhsen ton *ioudan kai tous adelfous autou');
+INSERT INTO NTT VALUES (3, 'Mat', 1, 3, 'Évangiles', 'Mat 1:3', 'Ἰούδας δὲ ἐγέννησεν τὸν Φαρὲς καὶ τὸν Ζάρα ἐκ τῆς Θαμάρ, Φαρὲς δὲ ἐγέννησεν τὸν Ἑσρώμ, Ἑσρὼμ δὲ ἐγέννησεν τὸν Ἀράμ, # *ioudas de egennhsen ton *fares kai ton *zara ek ths *qamar *fares de egennhsen ton *esrwm *esrwm de egennhsen ton *aram');
+INSERT INTO NTT VALUES (4, 'Mat', 3, 3, 'Évangiles', 'Mat 3:3', 'οὗτος γάρ ἐστιν ὁ ῥηθεὶς διὰ Ἠσαΐου τοῦ προφήτου λέγοντος· φωνὴ βοῶντος ἐν τῇ ἐρήμῳ· ἑτοιμάσατε τὴν ὁδὸν κυρίου, εὐθείας ποιεῖτε τὰς τρίβους αὐτοῦ. # outos gar estin o rhqeis dia *hsaiou tou profhtou legontos fwnh bowntos en th erhmw etoimasate thn odon kuriou euqeias poieite tas tribous autou');
+INSERT INTO NTT VALUES (5, 'Mar', 1, 2, 'Évangiles', 'Mar 1:2', 'Καθὼς γέγραπται ἐν τῷ Ἠσαΐᾳ τῷ προφήτῃ· ἰδοὺ ἀποστέλλω τὸν ἄγγελόν μου πρὸ προσώπου σου, ὃς κατασκευάσει τὴν ὁδόν σου· # *kaqws gegraptai en tw *hsaia tw profhth idou apostellw ton aggelon mou pro proswpou sou os kataskeuasei thn odon sou');
+INSERT INTO NTT VALUES (6, 'Joh', 1, 4, 'Évangiles', 'Joh 1:4', 'ἐν αὐτῷ ζωὴ ἦν, καὶ ἡ ζωὴ ἦν τὸ φῶς τῶν ἀνθρώπων· # en autw zwh hn kai h zwh hn to fws twn anqrwpwn');
+INSERT INTO NTT VALUES (7, 'Joh', 1, 5, 'Évangiles', 'Joh 1:5', 'καὶ τὸ φῶς ἐν τῇ σκοτίᾳ φαίνει, καὶ ἡ σκοτία αὐτὸ οὐ κατέλαβεν. # kai to fws en th skotia fainei kai h skotia auto ou katelaben');
