@@ -275,6 +275,20 @@ Public Class RequeteTests
     End Sub
 
     <Fact>
+    Public Sub F1_UnMotDansLaBHSPreselectionnee_DonneSesVersetsLusDansLaBHC()
+        Dim avant = Journal()
+        AvecRequeteur(Sub(d)
+                          Assert.Equal("Biblia Hebraica Stuttgartensia (BHS)", d.cboVersions.Text)
+                          d.txtMot.Text = "ברא"
+                          d.btnAdd.PerformClick()
+                          d.btnRechercher.PerformClick()
+                          Assert.Equal("Gen 1:1 בראשית ברא אלהים את השמים ואת הארץ׃" & vbLf &
+                                       "Gen 2:3 ויברך אלהים את־יום השביעי ויקדש אתו כי בו שבת מכל־מלאכתו אשר־ברא אלהים לעשות׃", d.rtfDonnees.Text.Replace(vbCr, ""))
+                      End Sub)
+        Assert.Equal(avant, Journal())
+    End Sub
+
+    <Fact>
     Public Sub F2_DerivesGrecsEtHebreux_LaFamilleEtSesVersets()
         Dim avant = Journal()
         AvecRequeteur(Sub(d)
