@@ -13,7 +13,19 @@ Public Class RequeteTests
             ' The pointer is kept off the Bible windows: hovering them runs the hover analysis.
             Cursor.Position = New Drawing.Point(0, 0)
             Dim f = Principal()
+            ' The query's error box ("Request Builder") is closed and makes the test fail, instead of blocking it.
+            Dim boite As String = Nothing
+            Dim t As New Timer With {.Interval = 500}
+            AddHandler t.Tick, Sub()
+                                   Dim m = Application.OpenForms.Cast(Of Form)().FirstOrDefault(Function(x) x.Text = "Request Builder" AndAlso TypeOf x IsNot frmDonnees)
+                                   If m Is Nothing Then Exit Sub
+                                   boite = m.Controls.Cast(Of Control)().Aggregate("", Function(a, c) a & c.Text)
+                                   m.Close()
+                               End Sub
+            t.Start()
             AvecDialogue(Sub() f.btnRequete.PerformClick(), Sub(d) pendant(CType(d, frmDonnees)))
+            t.Stop()
+            Assert.Null(boite)
         Finally
             For Each kv In copies
                 File.WriteAllText(Path.Combine(Dossier, kv.Key), kv.Value)
