@@ -92,6 +92,10 @@ Partial Public Class frmChoixCorpus
         ' A dialog that only hid itself has no DialogResult, and Mono then keeps disabled the windows it disabled.
         Me.DialogResult = Windows.Forms.DialogResult.Cancel
     End Sub
+    Private Sub frmChoixCorpus_VisibleChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.VisibleChanged
+        ' Mono's ShowDialog disables every open form, this one too once Show() has opened it; a disabled form ignores Close.
+        If Me.Modal And Me.Visible Then Me.Enabled = True
+    End Sub
     Private Sub frmChoixCorpus_KeyUp(sender As Object, e As System.Windows.Forms.KeyEventArgs) Handles Me.KeyUp
         If e.KeyCode = Keys.Escape Then
             Me.Dispose()

@@ -360,6 +360,8 @@ Public Class frmNavigationVerset
     End Sub
     Private Sub btn_CC_Back_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btn_CC_Back.Click
         frmMain.Show()
+        ' Mono disabled the hidden chooser too when this dialog was shown.
+        frmChoixCorpus.Enabled = True
         frmChoixCorpus.ShowDialog()
     End Sub
     Private Sub btn_CC_Close_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)

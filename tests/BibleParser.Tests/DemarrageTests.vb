@@ -186,6 +186,45 @@ Public Class DemarrageTests
         Assert.NotNull(FenetreBible(f, "BHS - Genèse 2:1"))
     End Sub
 
+    ''' <summary>"Changer de corpus" in the navigation dialog opens the chooser over it; a flag there
+    ''' sets the version of the dialog's lists, and afterwards the windows take clicks again.</summary>
+    <Fact>
+    Public Sub A4_ChoixDuCorpus_ChangerDeCorpusDansLaNavigation()
+        Dim f = Principal()
+        Dim avant = Journal()
+        Dim cc = Bible_Parser.My.MyProject.Forms.frmChoixCorpus
+        Evenement(f.pctVersion, "OnClick", EventArgs.Empty)
+        Dim choixActif = False
+        Dim t As New Timer With {.Interval = 100}
+        AddHandler t.Tick, Sub()
+                               If Not cc.Visible Then Exit Sub
+                               t.Stop()
+                               choixActif = cc.Enabled
+                               cc.Enabled = True ' a pick in a disabled chooser never ends its loop: choixActif tells it
+                               Evenement(cc.NA27, "OnClick", EventArgs.Empty)
+                           End Sub
+        Repondre(Sub() Evenement(cc.LSG, "OnClick", EventArgs.Empty),
+                 New Action(Of Form)(Sub(d)
+                                         Dim nv = CType(d, frmNavigationVerset)
+                                         t.Start()
+                                         nv.btn_CC_Back.PerformClick()
+                                         Assert.True(choixActif)
+                                         Assert.True(nv.Enabled)
+                                         Assert.Equal("NA27", f.txtVersion.Text)
+                                         Choisir(nv.lstLivres, "Matthieu")
+                                         Choisir(nv.lstChapitres, "1")
+                                         Choisir(nv.lstVersets, "3")
+                                     End Sub))
+        t.Stop()
+        Attendre()
+        Assert.NotNull(FenetreBible(f, "NA27 - Matthieu 1:3"))
+        Assert.True(f.Enabled)
+        Evenement(f.pctVersion, "OnClick", EventArgs.Empty)
+        Assert.True(Bible_Parser.My.MyProject.Forms.frmChoixCorpus.Visible)
+        Bible_Parser.My.MyProject.Forms.frmChoixCorpus.Hide()
+        Assert.Equal(avant, Journal())
+    End Sub
+
     ''' <summary>Runs 'action' with line 'n' of the preferences (#22) set to 'valeur', then puts the file back.</summary>
     Friend Shared Sub AvecPreference(n As Integer, valeur As String, action As Action)
         Dim fichier = Path.Combine(Dossier, "tools", "lst", "lst_Preferences.bpf")
