@@ -110,31 +110,32 @@ Partial Public Class frmDonnees
 
 
         ' The test is a case-insensitive substring match on the bracketed folder name anywhere in
-        ' the joined paths. Removing an item that is not in the list does nothing.
+        ' the joined paths. An entry is removed by its whole label, as the list holds it; removing
+        ' an item that is not in the list (WLC, SAT, SNT, LXM) does nothing.
         If InStr(FolderNames, "[TMN]", CompareMethod.Text) = 0 Then
-            cboVersions.Items.Remove("TMN")
+            cboVersions.Items.Remove("Traduction du Monde Nouveau (TMN)")
         End If
 
         If InStr(FolderNames, "[LXX]", CompareMethod.Text) = 0 Then
-            cboVersions.Items.Remove("LXX")
+            cboVersions.Items.Remove("Septante (LXX)")
         End If
 
-        ' One folder can govern several entries. The [LXX] folder controls LXX, LXU and LXM,
-        ' [NA27] controls NTT and NAU, and [LSG] controls LSG, SAT and SNT.
+        ' One folder can govern several entries. The [LXX] folder controls LXX and LXU, [NA27]
+        ' controls NTT and NAU, and [BHS] controls BHS and TM.
         If InStr(FolderNames, "[LXX]", CompareMethod.Text) = 0 Then
-            cboVersions.Items.Remove("LXU")
+            cboVersions.Items.Remove("Septante sans accents (LXU)")
         End If
 
         If InStr(FolderNames, "[NA27]", CompareMethod.Text) = 0 Then
-            cboVersions.Items.Remove("NTT")
+            cboVersions.Items.Remove("NA27 avec transcriptions (NTT)")
         End If
 
         If InStr(FolderNames, "[NA27]", CompareMethod.Text) = 0 Then
-            cboVersions.Items.Remove("NAU")
+            cboVersions.Items.Remove("NA27 sans accents (NAU)")
         End If
 
         If InStr(FolderNames, "[BHS]", CompareMethod.Text) = 0 Then
-            cboVersions.Items.Remove("BHS")
+            cboVersions.Items.Remove("Biblia Hebraica Stuttgartensia (BHS)")
         End If
 
         If InStr(FolderNames, "[WLC]", CompareMethod.Text) = 0 Then
@@ -142,11 +143,11 @@ Partial Public Class frmDonnees
         End If
 
         If InStr(FolderNames, "[BHS]", CompareMethod.Text) = 0 Then
-            cboVersions.Items.Remove("TM")
+            cboVersions.Items.Remove("BHS non vocalisée (TM)")
         End If
 
         If InStr(FolderNames, "[LSG]", CompareMethod.Text) = 0 Then
-            cboVersions.Items.Remove("LSG")
+            cboVersions.Items.Remove("Louis Segond (LSG)")
         End If
 
         If InStr(FolderNames, "[LSG]", CompareMethod.Text) = 0 Then
@@ -158,15 +159,15 @@ Partial Public Class frmDonnees
         End If
 
         If InStr(FolderNames, "[JER]", CompareMethod.Text) = 0 Then
-            cboVersions.Items.Remove("JER")
+            cboVersions.Items.Remove("Bible de Jérusalem (JER)")
         End If
 
         If InStr(FolderNames, "[TOB]", CompareMethod.Text) = 0 Then
-            cboVersions.Items.Remove("TOB")
+            cboVersions.Items.Remove("Traduction OEcuménique de la Bible (TOB)")
         End If
 
         If InStr(FolderNames, "[NBS]", CompareMethod.Text) = 0 Then
-            cboVersions.Items.Remove("NBS")
+            cboVersions.Items.Remove("Nouvelle Bible Segond (NBS)")
         End If
 
         If InStr(FolderNames, "[LXX]", CompareMethod.Text) = 0 Then
@@ -174,15 +175,15 @@ Partial Public Class frmDonnees
         End If
 
         If InStr(FolderNames, "[APF]", CompareMethod.Text) = 0 Then
-            cboVersions.Items.Remove("APM")
+            cboVersions.Items.Remove("Pères apostoliques grecs (APF)")
         End If
 
         If InStr(FolderNames, "[JOS]", CompareMethod.Text) = 0 Then
-            cboVersions.Items.Remove("JOS")
+            cboVersions.Items.Remove("Flavius Josèphe (JOS)")
         End If
 
         If InStr(FolderNames, "[PHI]", CompareMethod.Text) = 0 Then
-            cboVersions.Items.Remove("PHI")
+            cboVersions.Items.Remove("Philon d'Alexandrie (PHI)")
         End If
     End Sub
 
