@@ -111,7 +111,11 @@ Partial Public Class frmDonnees
 
         ' The test is a case-insensitive substring match on the bracketed folder name anywhere in
         ' the joined paths. An entry is removed by its whole label, as the list holds it; removing
-        ' an item that is not in the list (WLC, SAT, SNT, LXM) does nothing.
+        ' an item that is not in the list (WLC, SAT, SNT, LXM) does nothing. Mono's ComboBox,
+        ' removing an item above the chosen one, picks another entry and raises
+        ' SelectedIndexChanged, which rewrites the query: the choice is kept and put back.
+        Dim choix As String = cboVersions.Text
+        RemoveHandler cboVersions.SelectedIndexChanged, AddressOf cboVersions_SelectedIndexChanged
         If InStr(FolderNames, "[TMN]", CompareMethod.Text) = 0 Then
             cboVersions.Items.Remove("Traduction du Monde Nouveau (TMN)")
         End If
@@ -185,6 +189,8 @@ Partial Public Class frmDonnees
         If InStr(FolderNames, "[PHI]", CompareMethod.Text) = 0 Then
             cboVersions.Items.Remove("Philon d'Alexandrie (PHI)")
         End If
+        cboVersions.Text = choix
+        AddHandler cboVersions.SelectedIndexChanged, AddressOf cboVersions_SelectedIndexChanged
     End Sub
 
 End Class
