@@ -291,6 +291,8 @@ Public Class RequeteTests
         Dim avant = Journal()
         AvecRequeteur(Sub(d)
                           Assert.Equal("Biblia Hebraica Stuttgartensia (BHS)", d.cboVersions.Text)
+                          ' No [LXX] module folder ships: its entry is removed.
+                          Assert.DoesNotContain("Septante (LXX)", d.cboVersions.Items.Cast(Of String)())
                           d.txtMot.Text = "ברא"
                           d.btnAdd.PerformClick()
                           d.btnRechercher.PerformClick()
