@@ -13,6 +13,9 @@ Public Module Programme
     ''' <summary>The main window, opened once through the program's own default instance.</summary>
     Public Function Principal() As frmMain
         Dim f As frmMain = Bible_Parser.My.MyProject.Forms.frmMain
+        ' As under Application.Run, a worker's RunWorkerCompleted comes back to this thread: xunit's
+        ' own context ran it on another thread and resumed the next tests away from the windows.
+        Threading.SynchronizationContext.SetSynchronizationContext(New WindowsFormsSynchronizationContext())
         If Not f.Visible Then
             ' The pointer stays off the text windows: a hovered word starts its analysis.
             Cursor.Position = New Drawing.Point(0, 0)
