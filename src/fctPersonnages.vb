@@ -8,6 +8,8 @@ Module fctPersonnages
             Dim lecontenudufichier As String = ""
             Dim sr As New StreamReader(nomFichier)
             lecontenudufichier = sr.ReadToEnd
+            ' The reader must be closed before EnregistreCeDocument writes to the same path.
+            sr.Close()
             ' Line breaks are replaced by "9999" during SuppressionLettres and restored after it,
             ' so any "9999" already in the file also becomes a line break.
             lecontenudufichier = Replace(lecontenudufichier, vbCrLf, "9999")
@@ -15,8 +17,6 @@ Module fctPersonnages
             lecontenudufichier = Mid(lecontenudufichier, InStr(lecontenudufichier, " ") + 1, lecontenudufichier.Length)
             SuppressionLettres(lecontenudufichier)
             lecontenudufichier = Replace(lecontenudufichier, "9999", vbCrLf)
-            ' The reader must be closed before EnregistreCeDocument writes to the same path.
-            sr.Close()
             ' A single pass, so three line breaks in a row become two.
             lecontenudufichier = Replace(lecontenudufichier, vbCrLf & vbCrLf, vbCrLf)
             EnregistreCeDocument(lecontenudufichier, nomFichier)
