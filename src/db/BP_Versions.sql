@@ -54,25 +54,5 @@ INSERT INTO BHS VALUES (17, '1Ch', 11, 1, 'Livres historiques', '1Ch 11:1', 'ו�
 INSERT INTO BHS VALUES (18, '1Ch', 11, 2, 'Livres historiques', '1Ch 11:2', 'גם־תמול גם־שלשום גם בהיות שאול מלך אתה המוציא והמביא את־ישראל ויאמר יהוה אלהיך לך אתה תרעה את־עמי את־ישראל ואתה תהיה נגיד על עמי ישראל׃');
 INSERT INTO BHS VALUES (19, 'Isa', 40, 3, 'Grands prophètes', 'Isa 40:3', 'קול קורא במדבר פנו דרך יהוה ישרו בערבה מסלה לאלהינו׃');
 INSERT INTO BHS VALUES (20, 'Mal', 3, 1, 'Petits prophètes', 'Mal 3:1', 'הנני שלח מלאכי ופנה־דרך לפני ופתאם יבוא אל־היכלו האדון אשר־אתם מבקשים ומלאך הברית אשר־אתם חפצים הנה־בא אמר יהוה צבאות׃');
--- BHS non vocalisée (TM) : texte consonantique, affiché tel quel.
-CREATE TABLE TM (VerseID INTEGER PRIMARY KEY, Livre TEXT, Chapitre INTEGER, Verset INTEGER, Corpus TEXT, Reference TEXT, Passage TEXT);
-INSERT INTO TM VALUES (1, 'Gen', 1, 1, 'Pentateuque', 'Gen 1:1', 'בראשית ברא אלהים את השמים ואת הארץ׃');
-INSERT INTO TM VALUES (2, 'Gen', 1, 2, 'Pentateuque', 'Gen 1:2', 'והארץ היתה תהו ובהו וחשך על־פני תהום ורוח אלהים מרחפת על־פני המים׃');
-INSERT INTO TM VALUES (3, 'Gen', 1, 3, 'Pentateuque', 'Gen 1:3', 'ויאמר אלהים יהי אור ויהי־אור׃');
-INSERT INTO TM VALUES (4, 'Gen', 2, 1, 'Pentateuque', 'Gen 2:1', 'ויכלו השמים והארץ וכל־צבאם׃');
-INSERT INTO TM VALUES (5, 'Gen', 2, 2, 'Pentateuque', 'Gen 2:2', 'ויכל אלהים ביום השביעי מלאכתו אשר עשה וישבת ביום השביעי מכל־מלאכתו אשר עשה׃');
-INSERT INTO TM VALUES (6, 'Gen', 2, 3, 'Pentateuque', 'Gen 2:3', 'ויברך אלהים את־יום השביעי ויקדש אתו כי בו שבת מכל־מלאכתו אשר־ברא אלהים לעשות׃');
-INSERT INTO TM VALUES (7, 'Exo', 1, 1, 'Pentateuque', 'Exo 1:1', 'ואלה שמות בני ישראל הבאים מצרימה את יעקב איש וביתו באו׃');
-INSERT INTO TM VALUES (8, 'Exo', 1, 2, 'Pentateuque', 'Exo 1:2', 'ראובן שמעון לוי ויהודה׃');
-INSERT INTO TM VALUES (9, 'Exo', 1, 3, 'Pentateuque', 'Exo 1:3', 'יששכר זבולן ובנימן׃');
-INSERT INTO TM VALUES (10, 'Exo', 23, 20, 'Pentateuque', 'Exo 23:20', 'הנה אנכי שלח מלאך לפניך לשמרך בדרך ולהביאך אל־המקום אשר הכנתי׃');
-INSERT INTO TM VALUES (11, '1Sa', 31, 1, 'Livres historiques', '1Sa 31:1', 'ופלשתים נלחמים בישראל וינסו אנשי ישראל מפני פלשתים ויפלו חללים בהר הגלבע׃');
-INSERT INTO TM VALUES (12, '1Sa', 31, 2, 'Livres historiques', '1Sa 31:2', 'וידבקו פלשתים את־שאול ואת־בניו ויכו פלשתים את־יהונתן ואת־אבינדב ואת־מלכי־שוע בני שאול׃');
-INSERT INTO TM VALUES (13, '2Sa', 5, 1, 'Livres historiques', '2Sa 5:1', 'ויבאו כל־שבטי ישראל אל־דוד חברונה ויאמרו לאמר הננו עצמך ובשרך אנחנו׃');
-INSERT INTO TM VALUES (14, '2Sa', 5, 2, 'Livres historiques', '2Sa 5:2', 'גם־אתמול גם־שלשום בהיות שאול מלך עלינו אתה היית המוציא והמביא את־ישראל ויאמר יהוה לך אתה תרעה את־עמי את־ישראל ואתה תהיה לנגיד על־ישראל׃');
-INSERT INTO TM VALUES (15, '1Ch', 10, 1, 'Livres historiques', '1Ch 10:1', 'ופלשתים נלחמו בישראל וינס איש־ישראל מפני פלשתים ויפלו חללים בהר גלבע׃');
-INSERT INTO TM VALUES (16, '1Ch', 10, 2, 'Livres historiques', '1Ch 10:2', 'וידבקו פלשתים אחרי שאול ואחרי בניו ויכו פלשתים את־יונתן ואת־אבינדב ואת־מלכי־שוע בני שאול׃');
-INSERT INTO TM VALUES (17, '1Ch', 11, 1, 'Livres historiques', '1Ch 11:1', 'ויקבצו כל־ישראל אל־דויד חברונה לאמר הנה עצמך ובשרך אנחנו׃');
-INSERT INTO TM VALUES (18, '1Ch', 11, 2, 'Livres historiques', '1Ch 11:2', 'גם־תמול גם־שלשום גם בהיות שאול מלך אתה המוציא והמביא את־ישראל ויאמר יהוה אלהיך לך אתה תרעה את־עמי את־ישראל ואתה תהיה נגיד על עמי ישראל׃');
-INSERT INTO TM VALUES (19, 'Isa', 40, 3, 'Grands prophètes', 'Isa 40:3', 'קול קורא במדבר פנו דרך יהוה ישרו בערבה מסלה לאלהינו׃');
-INSERT INTO TM VALUES (20, 'Mal', 3, 1, 'Petits prophètes', 'Mal 3:1', 'הנני שלח מלאכי ופנה־דרך לפני ופתאם יבוא אל־היכלו האדון אשר־אתם מבקשים ומלאך הברית אשר־אתם חפצים הנה־בא אמר יהוה צבאות׃');
+-- BHS non vocalisée (TM) : le même texte consonantique que BHS, affiché tel quel.
+CREATE VIEW TM AS SELECT * FROM BHS;
