@@ -517,8 +517,10 @@ LBL_EXIT:
                     Do While (1 = 1)
                         sLine = objReader.ReadLine()
                         ' Check if it is start of new Def
-                        If sLine Is Nothing OrElse InStr(sLine, "@") <> 0 Then
+                        If sLine Is Nothing OrElse (InStr(sLine, "@") <> 0 AndAlso InStr(sLine, item) = 0) Then
                             Exit Do
+                        ElseIf InStr(sLine, item) <> 0 Then
+                            ' A following header of the same chapter starts another block to keep.
                         Else
                             sLine = Trim(sLine)
                             ' Chapter heading lines inside a block are left out.
