@@ -33,7 +33,7 @@ Partial Module fctAnalyseMorphologique
                 Case "PHI"
                     fctNavigationGenerale.EmplacementDuFichier(637, path_url)
 
-                Case "OTP", "OPM"
+                Case "OTP", "OPM", "OTM"
                     fctNavigationGenerale.EmplacementDuFichier(639, path_url)
 
                 Case "APF", "APM"
@@ -237,7 +237,8 @@ Partial Module fctAnalyseMorphologique
 
         Next
 
-        txt = Mid(txt, 4)
+        txt = Mid(txt, 3)
+        If Left(txt, 1) = vbLf Then txt = Mid(txt, 2)
         txt = Replace(txt, "  ", " ")
 
         ' This clears whatever was on the clipboard. Clipboard calls need an STA thread.
@@ -377,7 +378,8 @@ Partial Module fctAnalyseMorphologique
                         ligneretourinverse = Replace(code, "j;", "s")
                         fctNavigationGenerale.LireCodeMorph_BW(ligneretourinverse, analyse)
                         analyse = code
-                        code = ligneretourinverse
+                        code = Replace(ligneretourinverse, ";", "")
+                        TextReader.Close()
                         Exit Sub
                     End If
 
