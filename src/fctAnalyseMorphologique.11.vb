@@ -305,7 +305,7 @@ Partial Module fctAnalyseMorphologique
 
         ' The list of forms is shown only when more than one distinct form was found.
         If cpt_formes > 1 Then
-            chaine = "<p align = 'justify'>" & "<font face = 'Gentium' size '2'>" & "<b>" & cpt_formes.ToString & "</b>" & " formes : " & listeMots2 &
+            chaine = "<p align = 'justify'>" & "<font face = 'Gentium' size = '2'>" & "<b>" & cpt_formes.ToString & "</b>" & " formes : " & listeMots2 &
                  "<br>" & "<hr>" & "<br>" & "<font face = 'Gentium' size = '4'>" & chaine
         End If
 
