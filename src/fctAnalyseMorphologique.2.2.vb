@@ -62,6 +62,7 @@ Partial Module fctAnalyseMorphologique
         ' *Définition: variante BETA comprise dans les fichiers d'analyse morph. *
         ' ------------------------------------------------------------------------
         If trouve = False Then
+            MonFic.Close()
             EmplacementDuFichier(CStr(844), cheminfichier)
             MonFic = New System.IO.StreamReader(cheminfichier)
             Try
@@ -110,7 +111,7 @@ Partial Module fctAnalyseMorphologique
             UniHTMLtoUniRTF(lemme_beta, lemme_accentue)
             lemme_uni_sans_accents = lemme_accentue
             GrecUni_BetaSansAccents(lemme_uni_sans_accents)
-            UniHTMLtoUniRTF(lemme_beta, lemme_uni_sans_accents)
+            UniHTMLtoUniRTF(lemme_uni_sans_accents, lemme_uni_sans_accents)
             ' The status bar shows "word < lemma : code".
             frmMain.Info.Text = mot_accentue_sans_espace.ToString + " < " + lemme_accentue + " : " + code_morph
             Strong_Depuis_BetaCode_BaseNT(lemme_beta, strong, definition)
@@ -137,11 +138,13 @@ Partial Module fctAnalyseMorphologique
         ' *Recherche dans les fichiers d'analyse Strong
         ' ------------------------------------------
         If trouve = False Then
+            EmplacementDuFichier("83", cheminfichier)
+            MonFic = New System.IO.StreamReader(cheminfichier)
             Try
                 While MonFic.Peek <> -1 And trouve = False
                     line = MonFic.ReadLine()
-                    ' Under Option Compare Text this prefix test ignores case.
-                    If Left(line, mot_beta_sans_espace.Length) = mot_beta_sans_espace Then
+                    ' Under Option Compare Text this test of the whole first field ignores case.
+                    If Left(line, mot_beta_sans_espace.Length + 1) = mot_beta_sans_espace + ";" Then
                         trouve = True
                         Exit While
                     End If
@@ -248,8 +251,8 @@ Partial Module fctAnalyseMorphologique
         ' Padding with spaces makes InStr match whole words only, so " mot " does not match inside
         ' "moteur".
         Dim mot_francais_sansaccents As String = " " + Trim(mot_francais) + " "
-        mot_francais_sansaccents = Replace(mot_francais_sansaccents, vbLf, " ")
         mot_francais_sansaccents = Replace(mot_francais_sansaccents, vbCrLf, " ")
+        mot_francais_sansaccents = Replace(mot_francais_sansaccents, vbLf, " ")
         mot_francais_sansaccents = Replace(mot_francais_sansaccents, "  ", " ")
         ' Only the text before the first hyphen is kept: " peut-être " becomes " peut". That drops
         ' the trailing space, so the match becomes a word-prefix match.
@@ -296,8 +299,8 @@ Partial Module fctAnalyseMorphologique
             End Try
         End If
         mot_francais_sansaccents = mot_francais
-        mot_francais_sansaccents = Replace(mot_francais_sansaccents, vbLf, " ")
         mot_francais_sansaccents = Replace(mot_francais_sansaccents, vbCrLf, " ")
+        mot_francais_sansaccents = Replace(mot_francais_sansaccents, vbLf, " ")
         mot_francais_sansaccents = Replace(mot_francais_sansaccents, "  ", " ")
         mot_francais_sansaccents = Replace(mot_francais_sansaccents, "l’", "")
         mot_francais_sansaccents = Replace(mot_francais_sansaccents, "s’", "")
@@ -417,9 +420,12 @@ Partial Module fctAnalyseMorphologique
                     ' another does not match. Option Compare Text makes the test ignore case.
                     If Left(strIn, lemme_beta.Length + 1) = lemme_beta + "@" Then
                         SuppressionPonctuationCaracteresSpeciauxLangues(nformetexte)
-                        ' Replace marks every earlier occurrence of this form in nline with § and
-                        ' %, not just the latest one.
-                        nline = Replace(nline, nformetexte, " " + "§" + nformetexte + "%")
+                        ' Only the latest occurrence of this form in nline, the word just added,
+                        ' is marked with § and %.
+                        Dim p As Integer = InStrRev(nline, nformetexte)
+                        If p > 0 And nformetexte <> "" Then
+                            nline = Mid(nline, 1, p - 1) + " " + "§" + nformetexte + "%" + Mid(nline, p + nformetexte.Length)
+                        End If
                         ' The list holds space-padded forms, so a form is added only once.
                         If InStr(lst_a_coloriser, " " + nformetexte + " ") = 0 Then
                             lst_a_coloriser = lst_a_coloriser + " " + nformetexte + " "
