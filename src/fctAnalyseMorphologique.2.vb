@@ -50,6 +50,7 @@ Partial Module fctAnalyseMorphologique
         '1er essai datygrec
         If Not trouve Then
             fctNavigationGenerale.EmplacementDuFichier(CStr(844), fichier_durchmusterung)
+            StreamLecteur_morphologie.Close()
             StreamLecteur_morphologie = New System.IO.StreamReader(fichier_durchmusterung)
             Try
                 While StreamLecteur_morphologie.Peek <> -1
@@ -100,7 +101,7 @@ Partial Module fctAnalyseMorphologique
             fctNavigationGenerale.UniHTMLtoUniRTF(lemme_beta, MOT)
             lemme_uni_sans_accents = MOT
             fctNavigationGenerale.GrecUni_BetaSansAccents(lemme_uni_sans_accents)
-            fctNavigationGenerale.UniHTMLtoUniRTF(lemme_beta, lemme_uni_sans_accents)
+            fctNavigationGenerale.UniHTMLtoUniRTF(lemme_uni_sans_accents, lemme_uni_sans_accents)
             ' mot_trim, the input with all blanks removed, serves only this status text.
             frmMain.Info.Text = mot_trim.ToString & " < " & MOT & " : " & CODE_MORPH
 
@@ -139,7 +140,7 @@ Partial Module fctAnalyseMorphologique
                     ligne = StreamLecteur_morphologie.ReadLine
 
                     'Recherche par correspondance parfaite
-                    If Left(ligne, mot_beta_sansblanc.Length) = mot_beta_sansblanc Then
+                    If Left(ligne, mot_beta_sansblanc.Length + 1) = mot_beta_sansblanc & ";" Then
                         trouve = True
                         Exit While
                     End If
@@ -240,8 +241,8 @@ Partial Module fctAnalyseMorphologique
 
         'recherche du mot complet
         Dim mot_solo As String = " " & Trim(mot_francais) & " "
-        mot_solo = Replace(mot_solo, vbLf, " ")
         mot_solo = Replace(mot_solo, vbCrLf, " ")
+        mot_solo = Replace(mot_solo, vbLf, " ")
         mot_solo = Replace(mot_solo, "  ", " ")
 
         ' Cutting at the hyphen also drops the trailing space, so " peut-être " becomes " peut"
@@ -288,8 +289,8 @@ Partial Module fctAnalyseMorphologique
 
         'si pas trouvé: on essaie d'enlever les prefixes
         mot_solo = mot_francais
-        mot_solo = Replace(mot_solo, vbLf, " ")
         mot_solo = Replace(mot_solo, vbCrLf, " ")
+        mot_solo = Replace(mot_solo, vbLf, " ")
         mot_solo = Replace(mot_solo, "  ", " ")
         mot_solo = Replace(mot_solo, "l’", "")
         mot_solo = Replace(mot_solo, "s’", "")
@@ -404,9 +405,10 @@ Partial Module fctAnalyseMorphologique
                 If InStr(str_tmp, "@") Then 'grec: on insere ici dans la partie française
                     If Left(str_tmp, lemme_beta.Length + 1) = lemme_beta & "@" Then
                         fctNavigationGenerale.SuppressionPonctuationCaracteresSpeciauxLangues(a_inserer)
-                        ' Every earlier occurrence of the word in the French text is wrapped in §
-                        ' and %, not only the one paired with this Greek token.
-                        line_francais = Replace(line_francais, a_inserer, " " & "§" & a_inserer & "%", , , CompareMethod.Text)
+                        ' Only the French token paired with this Greek token is wrapped in §
+                        ' and %.
+                        Dim pos_mot As Integer = InStrRev(line_francais, " ")
+                        line_francais = Mid(line_francais, 1, pos_mot - 1) & Replace(Mid(line_francais, pos_mot), a_inserer, " " & "§" & a_inserer & "%", , 1, CompareMethod.Text)
                         ' The list is space-delimited and holds each word once; nbre_occ counts
                         ' every match, repeats included.
                         If InStr(lst_a_coloriser, " " & a_inserer & " ") = 0 Then
