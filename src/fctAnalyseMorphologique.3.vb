@@ -95,7 +95,7 @@ Partial Module fctAnalyseMorphologique
         Lemmes_Corr2 = Trim(Lemmes_Corr2)
         lemmes = Split(Lemmes_Corr2, " ", , CompareMethod.Text)
 
-        While sr.Peek <> -1
+        While sr IsNot Nothing AndAlso sr.Peek <> -1
             LaLigne = sr.ReadLine
             LaLigneToutSeule = LaLigne
             ' This is the same s-to-j rewrite applied to the typed words, so corpus endings match
@@ -262,7 +262,7 @@ NEM:
         lemmes = Split(Lemmes_Corr2, " ", , CompareMethod.Text)
         'Fin liste de lemmes
 
-        While sr.Peek <> -1
+        While sr IsNot Nothing AndAlso sr.Peek <> -1
             LaLigne = sr.ReadLine
             LaLigneToutSeule = LaLigne
             LaLigne = Replace(LaLigne, "s@", "j@", , , CompareMethod.Text)
