@@ -28,14 +28,22 @@ Partial Module fctAnalyseMorphologique
         Dim domaine_hebreu_complet As String = ""
         Ligne_A_Lire = New StreamReader(emplacement_strong)
         ls_sourcerlsl = ""
+        Dim strongtrouve As Boolean = False
         Do While Ligne_A_Lire.Peek <> -1
             ls_sourcerlsl = Ligne_A_Lire.ReadLine()
             ls_sourcerlsl = Replace(ls_sourcerlsl, "ï»¿", "")
             If InStr(1, ls_sourcerlsl, rech1, vbTextCompare) <> 0 Or InStr(1, ls_sourcerlsl, rech2, vbTextCompare) <> 0 Then
+                strongtrouve = True
                 Exit Do
             End If
         Loop
         Ligne_A_Lire.Close()
+        If strongtrouve = False Then
+            def = ""
+            genre = ""
+            domainehebreu = ""
+            Exit Sub
+        End If
         def = ls_sourcerlsl
 
 
@@ -56,7 +64,7 @@ Partial Module fctAnalyseMorphologique
         genre = Replace(genre, "masc.", "masculin ")
         genre = Replace(genre, "fem.", "féminin ")
         genre = Replace(genre, "neu.", "neutre ")
-        genre = Replace(genre, "art.", "article ")
+        genre = Replace(genre, "art.", "art")
         genre = Replace(genre, "art", "article ")
         genre = Replace(genre, "prep.", "préposition")
         genre = Replace(genre, "pt.", "particule")
@@ -86,6 +94,7 @@ Partial Module fctAnalyseMorphologique
         Dim c As Integer = 0
 
         Ligne_A_Lire = New StreamReader(emplacement_strong)
+        Try
         Do While Ligne_A_Lire.Peek <> -1
 
             ls_sourcerlsl = Ligne_A_Lire.ReadLine()
@@ -102,7 +111,7 @@ Partial Module fctAnalyseMorphologique
                     For g As Integer = 1 To Len(ls_sourcerlsl)
                         caracplus = Mid(ls_sourcerlsl, g, 1)
                         Select Case caracplus
-                            Case IsNumeric(caracplus), " ", ".", "-", "L", "N"
+                            Case "0" To "9", " ", ".", "-", "L", "N"
                                 sousbloc_lignes = sousbloc_lignes & caracplus
                         End Select
                         If caracplus = " " Then
@@ -152,8 +161,9 @@ Partial Module fctAnalyseMorphologique
             End If
 
         Loop
-
-        Ligne_A_Lire.Close()
+        Finally
+            Ligne_A_Lire.Close()
+        End Try
         domainehebreu = domaine_hebreu_complet
     End Sub
 
@@ -187,13 +197,14 @@ Partial Module fctAnalyseMorphologique
                     If InStr(ls_domaine, "-") <> 0 Then
                         ls_domaine = Mid(ls_domaine, 1, InStr(ls_domaine, "-") - 1)
                     End If
-                    If InStr(lst_domaines, ls_domaine, vbTextCompare) = 0 Then
+                    If InStr("|" & lst_domaines, "|" & ls_domaine & "|", vbTextCompare) = 0 Then
                         lst_domaines = lst_domaines & ls_domaine & "|"
                         ' The caller's lists are extended, not reset; premier_domaine is set only
                         ' while it is still empty.
                         If premier_domaine = "" Then
                             premier_domaine = ls_domaine
                         End If
+                        lst_domaine_uni = ""
                         LN_Nombre_Domaine(ls_domaine, lst_domaine_uni)
                         lst_noms_domaines_uni = lst_noms_domaines_uni & lst_domaine_uni & "|"
                     End If
@@ -236,19 +247,20 @@ Partial Module fctAnalyseMorphologique
         domainegrec = ""
 
         ' The prefix keeps its dot: "41.8" gives "41.". Without a dot it is empty and every line
-        ' passes the test below.
+        ' with a ";" passes the test below.
         ln1 = Mid(ln, 1, InStr(ln, "."))
 
         Dim sr_strongmod As StreamReader
         sr_strongmod = New StreamReader(emplacement_strongmod)
         ls_ligne = ""
+        Try
 
         Do While sr_strongmod.Peek <> -1
 
             ls_ligne = sr_strongmod.ReadLine
             mot_adetruire = ls_ligne
 
-            If Mid(ls_ligne, 1, InStr(ls_ligne, ";") - 1).Contains(ln1) Then
+            If InStr(ls_ligne, ";") <> 0 AndAlso Left(Mid(ls_ligne, 1, InStr(ls_ligne, ";") - 1), ln1.Length) = ln1 Then
 
                 ' Dots are removed before Val: "41.8" becomes 418, so valmin and valmax must be
                 ' given in that form.
@@ -271,9 +283,9 @@ Partial Module fctAnalyseMorphologique
                             ' strongsearch becomes the word when the number is found, and stays
                             ' the number otherwise.
                             MotUniGrec_Depuis_Strong(domainegrec, strongsearch)
-                            If InStr(lst_mots, " " & strongsearch & " ") = 0 Then
+                            If InStr(lst_mots & " ", " " & strongsearch & " ") = 0 Then
                                 ' In range mode the line must start with the prefix; the test
-                                ' above only requires it somewhere in the first field.
+                                ' above already requires this.
                                 If Left(mot_adetruire, ln1.Length) = ln1 Then
                                     lst_mots = lst_mots & " " & strongsearch
                                     lst_strong = lst_strong & " " & domainegrec
@@ -291,7 +303,7 @@ Partial Module fctAnalyseMorphologique
                     Else
 
                         MotUniGrec_Depuis_Strong(domainegrec, strongsearch)
-                        If InStr(lst_mots, " " & strongsearch & " ") = 0 Then
+                        If InStr(lst_mots & " ", " " & strongsearch & " ") = 0 Then
 
                             lst_mots = lst_mots & " " & strongsearch
                             lst_strong = lst_strong & " " & domainegrec
@@ -302,8 +314,9 @@ Partial Module fctAnalyseMorphologique
             End If
 
         Loop
-
-        sr_strongmod.Close()
+        Finally
+            sr_strongmod.Close()
+        End Try
 
     End Sub
 
@@ -325,6 +338,7 @@ Partial Module fctAnalyseMorphologique
             ' Lines must end with ", number".
             If Right(ls_sourcerlsl, strong.Length + 2) = ", " & strong Then strongtrouve = True : Exit Do
         Loop
+        LignelireStrong.Close()
 
         If strongtrouve = True Then
             ' The word is the field between the first and second commas. When nothing matches,
@@ -356,6 +370,7 @@ Partial Module fctAnalyseMorphologique
             End If
 
         Loop
+        LignelireStrong.Close()
 
         If strongtrouve = True Then
             ' The Strong number is everything after the second comma; strong is unchanged when
