@@ -261,7 +261,7 @@ Partial Module fctAnalyseMorphologique
                 ' The raw line is kept because the code after "@" is read from the unconverted
                 ' text, while the test uses the converted copy.
                 t5 = ligne
-                If ligne = "" Then t2 = t2 & t2
+                If ligne = "" Then Continue While
                 'on vire le +
                 ligne = Replace(ligne, "+", "")
                 ' dans le fichier BHS on vire aussi les accents 
@@ -304,7 +304,7 @@ Partial Module fctAnalyseMorphologique
                 While lecture.Peek <> -1
                     ligne = lecture.ReadLine
                     t5 = ligne
-                    If ligne = "" Then t2 = t2 & t2
+                    If ligne = "" Then Continue While
                     'on vire le +
                     ligne = Replace(ligne, "+", "")
                     ' dans le fichier BHS on vire aussi les accents 
