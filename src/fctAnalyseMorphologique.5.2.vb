@@ -61,8 +61,8 @@ Partial Module fctAnalyseMorphologique
         ' Inner spaces are removed too, so a multi-word definition is searched as one glued token,
         ' e.g. "grand prêtre" becomes "grandprêtre".
         def_fr = Replace(def_fr, " ", "")
-        def_fr = Replace(def_fr, vbLf, "")
         def_fr = Replace(def_fr, vbCrLf, "")
+        def_fr = Replace(def_fr, vbLf, "")
         def_fr = Replace(def_fr, Chr(9), "")
         def_fr = Replace(def_fr, ChrW(160), "")
 
@@ -198,6 +198,8 @@ Partial Module fctAnalyseMorphologique
 
         Catch ex As Exception
             BP_Log(ex.Message.ToString & vbCrLf)
+        Finally
+            deb.Close()
         End Try
 
         'Le strong a t'il été trouvé
@@ -498,6 +500,8 @@ Partial Module fctAnalyseMorphologique
             deb.Close()
         Catch ex As Exception
             BP_Log(ex.Message.ToString)
+        Finally
+            deb.Close()
         End Try
         Dim ChaineComplete As String = ""
 
