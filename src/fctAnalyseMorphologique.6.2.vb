@@ -98,22 +98,23 @@ Partial Module fctAnalyseMorphologique
         Try
             While cr_k.Peek <> -1
                 iko_n = cr_k.ReadLine()
-                ' A line without ";" makes Mid throw. The empty Catch then silently ends the scan
-                ' with whatever was gathered so far.
-                If Mid(iko_n, 1, InStr(iko_n, ";") - 1) = strong Then
+                ' A line without ";" is skipped, so the scan goes on with the next line.
+                If InStr(iko_n, ";") > 0 AndAlso Mid(iko_n, 1, InStr(iko_n, ";") - 1) = strong Then
                     lst_ln = lst_ln & "|" & Mid(iko_n, InStr(iko_n, ";") + 1, iko_n.Length)
                     'Obtient le nom du domaine de l' UBS Dictionnnaire
                     Call LN_Nombre_Domaine(Mid(iko_n, InStr(iko_n, ";") + 1, iko_n.Length), li_ll)
-                    ' Duplicate domain names are skipped by a substring test on the whole list,
+                    ' Duplicate domain names are skipped by a test on whole entries of the list,
                     ' case-insensitive under Option Compare Text.
-                    If InStr(lst_noms_dom, li_ll) = 0 Then
+                    If InStr(lst_noms_dom & "|", "|" & li_ll & "|") = 0 Then
                         lst_noms_dom = lst_noms_dom & "|" & li_ll
 
                     End If
                 End If
             End While
         Catch ex As Exception
-
+            Call BP_Log(ex.Message & vbCrLf & ex.StackTrace)
+        Finally
+            cr_k.Close()
         End Try
         ' Drops the leading "|". Both lists must come in as empty strings: a prior value loses its
         ' first character, and Nothing with no match throws on Length. With no match, each array
@@ -211,6 +212,7 @@ Partial Module fctAnalyseMorphologique
         If Not en_cours Then
             Call fctNavigationGenerale.EmplacementDuFichier(CStr(81), path81)
             Call fctNavigationGenerale.EmplacementDuFichier(CStr(81), path81)
+            cr_grec_83.Close()
             cr_grec_83 = New StreamReader(path81)
             Try
                 While cr_grec_83.Peek <> -1
@@ -286,11 +288,13 @@ Partial Module fctAnalyseMorphologique
             '*********************************************************************************
             'DEBUT Ici du HARD CODE POUR TRAITER LES PREFLXIONS DE MOTS GREC
             '*********************************************************************************
+            Call EmplacementDuFichier("83", path81)
+            cr_grec_83 = New StreamReader(path81)
             Try
                 While cr_grec_83.Peek <> -1 And Not en_cours
                     ligne_k = cr_grec_83.ReadLine
                     'DEBUT Lecture du fichier, sélection du code Morphologique correspondant
-                    If Left(ligne_k, code_Candidte_uni.Length) = code_Candidte_uni Then
+                    If Left(ligne_k, code_Candidte_uni.Length + 1) = code_Candidte_uni & ";" Then
                         en_cours = True
                         Exit While
                     End If
