@@ -41,7 +41,8 @@ Partial Module fctAnalyseMorphologique
             ' either side carries.
             If doc.Contains(mot) Or InStr(doc, mot, CompareMethod.Text) <> 0 Or doc2.Contains(mot4) Or InStr(doc2, mot4, CompareMethod.Text) <> 0 Then
                 lignedomaine = Mid(doc, 1, InStr(doc, ";", CompareMethod.Text) - 1)
-                If InStr(lst_domaines, "," & lignedomaine & ",", CompareMethod.Text) = 0 Then lst_domaines &= "," & lignedomaine
+                If InStr(lst_domaines & ",", "," & lignedomaine & ",", CompareMethod.Text) = 0 Then lst_domaines &= "," & lignedomaine
+                nom_domaine = ""
                 LN_Nombre_Domaine(lignedomaine, nom_domaine)
                 ' A name is appended for every matching line, including repeated numbers.
                 ' tabl_nom_domaines is therefore not index-aligned with tabl_domaines.
@@ -175,6 +176,7 @@ Partial Module fctAnalyseMorphologique
             End If
         End While
         sr.Close()
+        Return lst_definitions
     End Function
 
     'Permet de retrouver un domaine hébreu à partir d'un domaine grec via un vocable hébreu... c'est le même strong, tout simplement
@@ -187,17 +189,18 @@ Partial Module fctAnalyseMorphologique
         Dim Strong_reverse As String = " Str " & strong & ";"
         Dim Strong_reverse_more_nombres As String = " Str " & strong & ","
         Dim sr As New IO.StreamReader(EmplacementDuFichier)
-        Dim doc As String = "", temp2 As String = "", nom_domaine As String = "", doc_noms_domaines As String = "", temp3 As String = ""
+        Dim doc As String = "", temp2 As String = "", nom_domaine As String = "", doc_noms_domaines As String = "", temp3 As String = "", trouve As Boolean = False
 
         'Récupère la ligne du dictionnaire "hébreu-greco-hébreu"
         While sr.Peek <> -1
             doc = sr.ReadLine
             doc = Replace(doc, "ï»¿", "")
-            ' Only the first matching line is used. With no match, doc still holds the last line
-            ' of the file.
-            If InStr(1, doc, Strong_reverse, CompareMethod.Text) <> 0 Or InStr(1, doc, Strong_reverse_more_nombres, CompareMethod.Text) <> 0 Then Exit While
+            ' Only the first matching line is used. With no match, the outputs are cleared and
+            ' nothing else is done.
+            If InStr(1, doc, Strong_reverse, CompareMethod.Text) <> 0 Or InStr(1, doc, Strong_reverse_more_nombres, CompareMethod.Text) <> 0 Then trouve = True : Exit While
         End While
         sr.Close()
+        If trouve = False Then genre = "" : domainehebreu = "" : def = "" : Exit Sub
 
         'Récupère la genre du mot hébreu
         genre = Mid(doc, InStr(1, doc, ":", CompareMethod.Text) + 1, Len(doc))
@@ -215,7 +218,7 @@ Partial Module fctAnalyseMorphologique
         genre = Replace(genre, "neu.", "neutre ")
         genre = Replace(genre, "art.", "article ")
         ' This runs after "art." so that a dotted form does not become "article .".
-        genre = Replace(genre, "art", "article ")
+        genre = System.Text.RegularExpressions.Regex.Replace(genre, "\bart\b", "article ")
         genre = Replace(genre, "prep.", "préposition")
         genre = Replace(genre, "pt.", "particule")
         genre = Replace(genre, "vb.", "verbe ")
@@ -234,6 +237,7 @@ Partial Module fctAnalyseMorphologique
         'Récupération de la FAMILLE sémantique du strong de l'hébreu (trouvé via le domaine grec d'origine)... Ex. 741 (domaine hébreu 08.35 et comporte plusieurs domaines grecs)
         EnregistreCeDocument(doc, EmplacementDuFichier)
         sr = New IO.StreamReader(EmplacementDuFichier)
+        Try
         Dim temp As String = "", num_lemme As String = "", titleln As String = "", cpt As Integer = 0, num_domaine As String = ""
         While sr.Peek <> -1
             doc = sr.ReadLine
@@ -281,11 +285,13 @@ Partial Module fctAnalyseMorphologique
                 If temp2 <> num_domaine Then
                     LN_Nombre_Domaine(num_lemme, nom_domaine)
                     If InStr(1, doc_noms_domaines, nom_domaine, CompareMethod.Text) = 0 Then doc_noms_domaines = doc_noms_domaines & vbNewLine & nom_domaine
-                    temp2 = Mid(nom_domaine, 1, InStr(1, nom_domaine, " ", CompareMethod.Text) - 1)
+                    temp2 = nom_domaine.Split(" "c)(0)
                 End If
             End If
         End While
-        sr.Close()
+        Finally
+            sr.Close()
+        End Try
         domainehebreu = doc_noms_domaines
     End Sub
 
@@ -307,10 +313,11 @@ Partial Module fctAnalyseMorphologique
                     temp = Mid(doc, InStr(doc, ";", CompareMethod.Text) + 1, doc.Length)
                     ' Only the part before the first "-" is kept, which is the start of a range.
                     If InStr(temp, "-", CompareMethod.Text) <> 0 Then temp = Mid(temp, 1, InStr(temp, "-", CompareMethod.Text) - 1)
-                    If InStr(lst_domaines, temp, CompareMethod.Text) = 0 Then
+                    If InStr("|" & lst_domaines, "|" & temp & "|", CompareMethod.Text) = 0 Then
                         lst_domaines &= temp & "|"
                         ' Set only when the caller passed an empty value.
                         If premier_domaine = "" Then premier_domaine = temp
+                        nom_domaine = ""
                         LN_Nombre_Domaine(temp, nom_domaine)
                         noms_domaines &= nom_domaine & "|"
                     End If
@@ -346,7 +353,7 @@ Partial Module fctAnalyseMorphologique
         While sr.Peek <> -1
             temp = sr.ReadLine
             doc = temp
-            If Mid(temp, 1, InStr(temp, ";", CompareMethod.Text) - 1).Contains(recherche) Then
+            If InStr(temp, ";", CompareMethod.Text) <> 0 AndAlso Left(Mid(temp, 1, InStr(temp, ";", CompareMethod.Text) - 1), recherche.Length) = recherche Then
                 temp = Replace(temp, ".", "")
                 temp = Mid(temp, 1, InStr(temp, ";", CompareMethod.Text) - 1)
                 valeur = Val(temp)
@@ -362,7 +369,7 @@ Partial Module fctAnalyseMorphologique
                         ' Greek word. If the lookup finds nothing, valstrong stays the strong
                         ' number.
                         MotUniGrec_Depuis_Strong(lestrongs, valstrong)
-                        If InStr(lst_mots, " " & valstrong & " ", CompareMethod.Text) = 0 Then
+                        If InStr(lst_mots & " ", " " & valstrong & " ", CompareMethod.Text) = 0 Then
                             ' In this branch, only lines whose first field starts with the prefix
                             ' are added. lst_strong stays in the same order as lst_mots.
                             If Left(doc, recherche.Length) = recherche Then
@@ -377,7 +384,7 @@ Partial Module fctAnalyseMorphologique
                     lestrongs = valstrong
                     If valstrong = "-" Then Continue While
                     MotUniGrec_Depuis_Strong(lestrongs, valstrong)
-                    If InStr(lst_mots, " " & valstrong & " ", CompareMethod.Text) = 0 Then
+                    If InStr(lst_mots & " ", " " & valstrong & " ", CompareMethod.Text) = 0 Then
                         lst_mots &= " " & valstrong
                         lst_strong &= " " & lestrongs
                     End If
