@@ -199,9 +199,8 @@ Partial Module fctAnalyseMorphologique
         Try
             'Le verset intégral est récupéré
             lu = Mid(lu, InStr(lu, str_chap_verset, Microsoft.VisualBasic.CompareMethod.Text) + 1, lu.Length)
-            ' For the last verse of the file no ">" follows, so the length becomes -1 and Mid
-            ' throws. The catch then leaves lu holding everything after the marker.
-            lu = Mid(lu, 1, InStr(lu, ">", Microsoft.VisualBasic.CompareMethod.Text) - 1)
+            ' For the last verse of the file no ">" follows, so lu is kept up to its end.
+            If InStr(lu, ">", Microsoft.VisualBasic.CompareMethod.Text) <> 0 Then lu = Mid(lu, 1, InStr(lu, ">", Microsoft.VisualBasic.CompareMethod.Text) - 1)
 
             'le verset ne doit pas contenir la ligne de description qui le précède
             lu = Mid(lu, InStr(lu, vbCrLf, Microsoft.VisualBasic.CompareMethod.Text) + 1, lu.Length)
@@ -262,7 +261,7 @@ Partial Module fctAnalyseMorphologique
                 Case "LXX" : EmplacementDuFichier("42", path_url)
                 Case "JOS" : EmplacementDuFichier(636, path_url)
                 Case "PHI" : EmplacementDuFichier(637, path_url)
-                Case "OTP", "OPM" : EmplacementDuFichier(639, path_url)
+                Case "OTP", "OPM", "OTM" : EmplacementDuFichier(639, path_url)
                 Case "APF", "APM" : EmplacementDuFichier(638, path_url)
                 Case Else : EmplacementDuFichier("44", path_url)
             End Select
@@ -412,9 +411,10 @@ Partial Module fctAnalyseMorphologique
                 txt = txt & vbCrLf & lemm & " "
             End If
         Next
-        ' Three characters are dropped: the vbCrLf added in the loop and the vbLf that each piece
-        ' after the first keeps, since the text was split on vbCr alone.
-        txt = Mid(txt, 4)
+        ' The vbCrLf added in the loop is dropped, then the vbLf that a piece after the first
+        ' keeps, since the text was split on vbCr alone.
+        txt = Mid(txt, 3)
+        If Left(txt, 1) = vbLf Then txt = Mid(txt, 2)
         txt = Replace(txt, "  ", " ", , , Microsoft.VisualBasic.CompareMethod.Text)
 
         Clipboard.Clear()
@@ -528,6 +528,7 @@ Partial Module fctAnalyseMorphologique
                         LireCodeMorph_BW(mot_copy, analyse)
                         analyse = code
                         code = mot_copy
+                        sr.Close()
                         Exit Sub
                     End If
                 End While
