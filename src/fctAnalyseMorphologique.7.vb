@@ -29,6 +29,7 @@ Partial Module fctAnalyseMorphologique
             End If
 
         Loop
+        lecture.Close()
         ' When nothing matches, strong keeps whatever value the caller passed in.
         If trouve = True Then
             ' The result is the text after the second comma, e.g. "x, y, 123" gives "123".
@@ -80,6 +81,8 @@ Partial Module fctAnalyseMorphologique
             tout_vp = tout_vp & vbNewLine & livrechapitreverset & ";" & numerodupage
 
         Loop
+        stream_deux.Close()
+        stream.Close()
         ' The file is saved and opened only after the user clicks OK, as the message says.
         MessageBox.Show("Eh oui, c'est déjà terminé !" & vbNewLine & "Le fichier va s'ouvrir lorsque vous aurez cliqué sur OK.", "Terminé", MessageBoxButtons.OK, MessageBoxIcon.Information)
 
@@ -259,8 +262,8 @@ Partial Module fctAnalyseMorphologique
         def_fr = Trim(def_fr)
         ' All spaces are removed, so a term of several words is searched as one token.
         def_fr = Replace(def_fr, " ", "")
-        def_fr = Replace(def_fr, Chr(10), "")
         def_fr = Replace(def_fr, Chr(13) & Chr(10), "")
+        def_fr = Replace(def_fr, Chr(10), "")
         def_fr = Replace(def_fr, Chr(9), "")
         def_fr = Replace(def_fr, ChrW(160), "")
 
@@ -273,16 +276,16 @@ Partial Module fctAnalyseMorphologique
 
                 ligne_montee = ligne
 
-                ligne_montee = Replace(ligne, ",", " ")
-                ligne_montee = Replace(ligne, ".", " ")
-                ligne_montee = Replace(ligne, ";", " ")
-                ligne_montee = Replace(ligne, ".", " ")
-                ligne_montee = Replace(ligne, "(", " ")
-                ligne_montee = Replace(ligne, ")", " ")
-                ligne_montee = Replace(ligne, ";", " ")
-                ligne_montee = Replace(ligne, ":", " ")
-                ligne_montee = Replace(ligne, "[", " ")
-                ligne_montee = Replace(ligne, "]", " ")
+                ligne_montee = Replace(ligne_montee, ",", " ")
+                ligne_montee = Replace(ligne_montee, ".", " ")
+                ligne_montee = Replace(ligne_montee, ";", " ")
+                ligne_montee = Replace(ligne_montee, ".", " ")
+                ligne_montee = Replace(ligne_montee, "(", " ")
+                ligne_montee = Replace(ligne_montee, ")", " ")
+                ligne_montee = Replace(ligne_montee, ";", " ")
+                ligne_montee = Replace(ligne_montee, ":", " ")
+                ligne_montee = Replace(ligne_montee, "[", " ")
+                ligne_montee = Replace(ligne_montee, "]", " ")
                 ligne_montee = LCase(ligne_montee)
 
                 ' A match needs a space after the term. A space before it is optional, so the term
@@ -376,6 +379,10 @@ Partial Module fctAnalyseMorphologique
         Catch ex As Exception
 
             BP_Log(ex.Message & ex.StackTrace.ToString & vbNewLine)
+
+        Finally
+
+            stream.Close()
 
         End Try
 
