@@ -505,6 +505,7 @@ Partial Module fctAnalyseMorphologique
 
         Dim y As Integer
         Dim longmot As Integer
+        mot2 = LCase(mot2)
         longmot = Len(mot2)
         ' Each dot is dropped and the letter before it upper-cased, e.g. "b.r" gives "Br".
         For y = 1 To longmot
@@ -522,7 +523,6 @@ Partial Module fctAnalyseMorphologique
         mot2 = Replace(mot2, "7", "")
         mot2 = Replace(mot2, "8", "")
         mot2 = Replace(mot2, "9", "")
-        mot2 = LCase(mot2)
         ' Order matters in this chain. "#" becomes "X" before a leading "c" is turned into "#", so
         ' that new "#" survives. Likewise ")" becomes "a" and "&" becomes "f" only after "a" and
         ' "f" were removed, so the letters produced here are kept. Example: "k)" gives "ka", then
@@ -581,14 +581,13 @@ Partial Module fctAnalyseMorphologique
         Dim tous_les_versets As String = AL.ReadToEnd
         AL.Close()
 
-        ' If a step throws, the text from the last successful step is what gets saved. For
-        ' example, after the last verse no ">" follows, Mid gets length -1, and everything after
-        ' the marker is kept.
+        ' If a step throws, the text from the last successful step is what gets saved. After the
+        ' last verse no ">" follows, and the text is kept up to its end.
         Try
             ' InStr + 1 skips the marker's leading ">". The slice then stops before the next ">",
             ' where the following verse starts.
             tous_les_versets = Mid(tous_les_versets, InStr(tous_les_versets, andraia1, CompareMethod.Text) + 1, tous_les_versets.Length)
-            tous_les_versets = Mid(tous_les_versets, 1, InStr(tous_les_versets, ">", CompareMethod.Text) - 1)
+            If InStr(tous_les_versets, ">", CompareMethod.Text) <> 0 Then tous_les_versets = Mid(tous_les_versets, 1, InStr(tous_les_versets, ">", CompareMethod.Text) - 1)
 
             ' The Integer 1 is concatenated as "1". Text is kept from the newline before the first
             ' line starting with "1", so it begins with vbNewLine.
