@@ -29,9 +29,9 @@ Module fctEncyclopedies
 
                     Do
                         ligne_fichier = fichier_lecture.ReadLine()
-                        ' A line starting with "0" opens the next theme, and it is the only exit
-                        ' from this loop.
-                        If Mid(ligne_fichier, 1, 1) = "0" Then Exit Do
+                        ' A line starting with "0" opens the next theme, and it or the end of the
+                        ' file ends this loop.
+                        If ligne_fichier Is Nothing OrElse Mid(ligne_fichier, 1, 1) = "0" Then Exit Do
                         MiseEnForme_ThemesFR(ligne_fichier)
                         ligne_fichier = Trim(ligne_fichier)
                         If ligne_fichier <> "" Then theme_html = theme_html & vbCrLf & "<font color = 'blue'>" & ligne_fichier & "<font color = 'black'>"
@@ -41,6 +41,7 @@ Module fctEncyclopedies
         Catch ex As Exception
             BP_Log(ex.Message.ToUpper)
         End Try
+        fichier_lecture.Close()
 
         If theme_html <> "" Then
             ' The order of these replacements matters. The "{\\Voir " and "{\\#" openers and the
@@ -339,6 +340,8 @@ Module fctEncyclopedies
                 ' the text from the entry to the end of the file is kept.
                 ligne_fichier = Mid(ligne_fichier, 1, InStr(ligne_fichier, "*") - 1)
                 ligne_fichier = Trim(ligne_fichier)
+            Else
+                ligne_fichier = ""
             End If
         Catch ex As Exception
             BP_Log(ex.Message & vbCrLf & ex.StackTrace)
@@ -457,7 +460,7 @@ Module fctEncyclopedies
                         ligne_fichier = fichier_lecture.ReadLine()
                         ' The entry ends at the next line starting with "@". Exit Try ends both
                         ' loops.
-                        If Mid(ligne_fichier, 1, 1) = "@" Then Exit Try
+                        If ligne_fichier Is Nothing OrElse Mid(ligne_fichier, 1, 1) = "@" Then Exit Try
                         If ligne_fichier <> "" Then vgt = vgt & vbCrLf & Trim(ligne_fichier)
                     Loop
                 End If
@@ -506,7 +509,7 @@ Module fctEncyclopedies
                         ligne_fichier = fichier_lecture.ReadLine()
                         ' The entry ends at the next line starting with a digit, which is the next
                         ' numbered entry.
-                        If IsNumeric(Mid(ligne_fichier, 1, 1)) Then Exit Try
+                        If ligne_fichier Is Nothing OrElse IsNumeric(Mid(ligne_fichier, 1, 1)) Then Exit Try
                         def_zod = def_zod & vbCrLf & ligne_fichier
                     Loop
                 End If
@@ -579,7 +582,7 @@ Module fctEncyclopedies
         End Try
         fichier_lecture.Close()
 
-        LitToutCeDocument(emplacement, def_bagd)
+        If def_bagd = "" Then LitToutCeDocument(emplacement, def_bagd)
         Try
             ' If the word is absent, InStr gives 0 and Mid throws. The catch keeps the text
             ' unchanged.
@@ -860,7 +863,7 @@ Module fctEncyclopedies
                     Do
                         ligne_fichier = fichier_lecture.ReadLine()
                         ' The entry ends at the next line that opens with "/" and contains "/ ".
-                        If Mid(ligne_fichier, 1, 1) = "/" And InStr(ligne_fichier, "/ ") <> 0 Then Exit Try
+                        If ligne_fichier Is Nothing OrElse (Mid(ligne_fichier, 1, 1) = "/" And InStr(ligne_fichier, "/ ") <> 0) Then Exit Try
                         trench = trench & vbCrLf & ligne_fichier
                     Loop
                 End If
@@ -1248,7 +1251,7 @@ suivant:
                     Do
                         ligne_fichier = fichier_lecture.ReadLine()
                         ' The entry ends at the first line holding two consecutive spaces.
-                        If InStr(ligne_fichier, "  ") <> 0 Then Exit Try
+                        If ligne_fichier Is Nothing OrElse InStr(ligne_fichier, "  ") <> 0 Then Exit Try
                         liste = liste & vbCrLf & ligne_fichier
                     Loop
                 End If
@@ -1340,6 +1343,7 @@ suivant:
         If InStr(strong, "§") <> 0 Then
             zod = Mid(strong, 2)
             article_trouve = True
+            fichier_lecture.Close()
         Else
             Try
                 Do While fichier_lecture.Peek() <> -1
@@ -1545,7 +1549,7 @@ suivant:
                     txt_tdnt = ligne_fichier
                     Do
                         ligne_fichier = fichier_lecture.ReadLine()
-                        If Mid(ligne_fichier, 1, 1) = "@" Then Exit Try
+                        If ligne_fichier Is Nothing OrElse Mid(ligne_fichier, 1, 1) = "@" Then Exit Try
                         ' Lines holding an arrow are shown in green.
                         If InStr(ligne_fichier, "→") <> 0 Then
                             ligne_fichier = "<font color = 'green'>" & ligne_fichier & "<font color = 'black'>"
@@ -1753,6 +1757,8 @@ suivant:
             EmplacementDuFichier(Fichiers.SOF_Nelson_etendu, emplacement)
             EnregistreCeDocument(style & txt_nelson, emplacement)
 
+        Else
+            fichier_lecture.Close()
         End If
 
     End Sub
@@ -1853,6 +1859,7 @@ suivant:
             BP_Log(ex.Message & vbCrLf & ex.Message & vbCrLf & ex.StackTrace)
         End Try
         fichier_lecture.Close()
+        If InStr(ligne_fichier, article_a_chercher) = 0 Then ligne_fichier = ""
         txt_dbh = ligne_fichier
 
         If txt_dbh <> "" Then
@@ -1974,7 +1981,7 @@ suivant:
                     parametre = ligne_fichier
                     Do
                         ligne_fichier = fichier_lecture.ReadLine()
-                        If IsNumeric(Mid(ligne_fichier, 1, 1)) Then Exit Try
+                        If ligne_fichier Is Nothing OrElse IsNumeric(Mid(ligne_fichier, 1, 1)) Then Exit Try
                         parametre = parametre & " " & ligne_fichier
                     Loop
                 End If
@@ -2191,6 +2198,7 @@ suivant:
             Loop
         Catch
         End Try
+        sr.Close()
 
         If article_trouve Then
 
@@ -2227,14 +2235,15 @@ suivant:
 
             Do While sr.Peek <> -1
                 ligne_fichier = sr.ReadLine
+                Dim ligne_complete As String = ligne_fichier
                 If InStr(ligne_fichier, article_a_chercher) <> 0 Then
                     ligne_fichier = Mid(ligne_fichier, InStr(ligne_fichier, ";") + 1, ligne_fichier.Length)
                     ligne_fichier = Mid(ligne_fichier, 1, InStr(ligne_fichier, ";") - 1)
                     lst_racineune = lst_racineune & "," & ligne_fichier
                 End If
 
-                If InStr(ligne_fichier, grec_code2) <> 0 Then
-                    ligne_fichier = Mid(ligne_fichier, InStr(ligne_fichier, ";") + 1, ligne_fichier.Length)
+                If InStr(ligne_complete, grec_code2) <> 0 Then
+                    ligne_fichier = Mid(ligne_complete, InStr(ligne_complete, ";") + 1, ligne_complete.Length)
                     ligne_fichier = Mid(ligne_fichier, 1, InStr(ligne_fichier, ";") - 1)
                     racine = racine & "," & ligne_fichier
                 End If
@@ -2294,8 +2303,8 @@ suivant:
                 racine2 = liste_racine
             End If
 
-            If racine1 <> "" Then lst_racineune = lst_racineune & racine1 & " ; " & lst_racineune
-            If racine2 <> "" Then racine = racine & racine2 & " ; " & racine
+            If racine1 <> "" Then lst_racineune = racine1 & " ; " & lst_racineune
+            If racine2 <> "" Then racine = racine2 & " ; " & racine
 
             ' Each root link carries its related words in the title attribute, and its href goes
             ' nowhere.
