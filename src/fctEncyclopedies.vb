@@ -42,7 +42,7 @@ Module fctEncyclopedies
                         ligne = mon_fichier.ReadLine()
                         ' The entry ends at the next line starting with "0", and that line is not
                         ' kept. Blank lines inside the entry are skipped once trimmed.
-                        If Mid(ligne, 1, 1) = "0" Then Exit Do
+                        If ligne Is Nothing OrElse Mid(ligne, 1, 1) = "0" Then Exit Do
                         ligne = Trim(ligne)
                         If Not ligne = "" Then theme_html = theme_html & vbCrLf & "<font color = 'blue'>" & ligne & "<font color = 'black'>"
                     Loop
@@ -51,6 +51,7 @@ Module fctEncyclopedies
         Catch ex As Exception
             BP_Log(ex.Message & ex.StackTrace.ToUpper())
         End Try
+        mon_fichier.Close()
 
         If Not theme_html = "" Then '4.Faire quelques substitutions
             ' Order matters. The "{\\Voir " and "{\\#" openers and the "\\}" closer must go before
@@ -397,6 +398,8 @@ Module fctEncyclopedies
                 '5.Couper tout ce qui est après le second attribut
                 ligne_zone = Mid(ligne_zone, 1, InStr(ligne_zone, "*") - 1)
                 ligne_zone = Trim(ligne_zone)
+            Else
+                ligne_zone = ""
             End If
         Catch ex As Exception
             BP_Log(ex.Message & ex.StackTrace)
@@ -474,7 +477,7 @@ Module fctEncyclopedies
 
                     Do Until cle.Peek() = -1
                         ligne_dico = cle.ReadLine()
-                        Replace(ligne_dico, " - ", "-")
+                        ligne_dico = Replace(ligne_dico, " - ", "-")
                         ' Stops at the following heading, compared case-insensitively, or at any
                         ' line with the same length and the same first letter. Example: with
                         ' "Abraham" as end marker, a line "Absalom" also ends the entry. The
@@ -536,7 +539,7 @@ Module fctEncyclopedies
                         ligne_zone = vgt2.ReadLine()
                         ' The entry ends at the next line starting with "@". Exit Try leaves both
                         ' loops, and blank lines are skipped.
-                        If Mid(ligne_zone, 1, 1) = "@" Then Exit Try
+                        If ligne_zone Is Nothing OrElse Mid(ligne_zone, 1, 1) = "@" Then Exit Try
                         ' vgt is appended to, so it starts with a line break and keeps anything
                         ' the caller put in it.
                         If Not ligne_zone = "" Then vgt = vgt & vbCrLf & Trim(ligne_zone)
@@ -642,6 +645,7 @@ Module fctEncyclopedies
         the_sword = New IO.StreamReader(fichier_woodhouse)
 
         Try
+            the_sword.Close()
             the_sword = New IO.StreamReader(fichier_woodhouse)
             Do While Not the_sword.Peek() = -1
                 ligne_trav = the_sword.ReadLine
@@ -704,7 +708,7 @@ Module fctEncyclopedies
                         ligne_zone = zod.ReadLine()
                         ' The entry ends at the next line starting with a digit. Lines are kept
                         ' untrimmed, blank ones included.
-                        If IsNumeric(Mid(ligne_zone, 1, 1)) = True Then Exit Try
+                        If ligne_zone Is Nothing OrElse IsNumeric(Mid(ligne_zone, 1, 1)) = True Then Exit Try
                         def_zod = def_zod & vbCrLf & ligne_zone
                     Loop
                 End If
@@ -760,6 +764,7 @@ Module fctEncyclopedies
                 ' Length + 2 characters are searched.
                 If Mid(ligne_zone, 1, strong_uvalue.Length + 2).Contains(strong_uvalue) Then     'A Ajuster, il y a souvent des retours chariot fantome où il ne faudrait pas
                     def_bagd = ligne_zone
+                    trouve = True
 
                     Do
                         ligne_zone = bagd.ReadLine()
@@ -778,7 +783,7 @@ Module fctEncyclopedies
 
         bagd.Close()
 
-        LitToutCeDocument(fichier, def_bagd)
+        If Not trouve Then LitToutCeDocument(fichier, def_bagd)
         ' Keeps the text from the first occurrence of the Unicode form. When it is absent, InStr
         ' gives 0, Mid throws on a start of 0, and the Catch leaves the text unchanged.
         Try : def_bagd = Mid(def_bagd, InStr(def_bagd, strong_uvalue))
@@ -1065,7 +1070,7 @@ Module fctEncyclopedies
                         ligne = trench_new_fashion.ReadLine()
                         ' The article ends at the next line that starts with "/" and contains "/
                         ' ".
-                        If Mid(ligne, 1, 1) = "/" And InStr(ligne, "/ ") Then Exit Try
+                        If ligne Is Nothing OrElse (Mid(ligne, 1, 1) = "/" And InStr(ligne, "/ ")) Then Exit Try
                         trench = trench & vbCrLf & ligne
                     Loop
                 End If
@@ -1476,7 +1481,7 @@ Module fctEncyclopedies
                         ligne = sophocles_old_fashion.ReadLine()
                         ' The entry ends at the first line containing two spaces in a row, and
                         ' lines are not trimmed.
-                        If InStr(ligne, "  ") Then Exit Try
+                        If ligne Is Nothing OrElse InStr(ligne, "  ") Then Exit Try
                         zones = zones & vbCrLf & ligne
                     Loop
 
@@ -1583,6 +1588,7 @@ Module fctEncyclopedies
             ' skipped. Example: "§LOVE" looks up "Word: LOVE".
             word = Mid(strong, 2)
             verifier = True
+            vincent.Close()
         Else
             Try
                 Do While Not vincent.Peek() = -1
@@ -1782,7 +1788,7 @@ Module fctEncyclopedies
                         ligne_trav = tdnt2.ReadLine()
                         ' Ends at the next line starting with "@". Lines holding "→" are shown in
                         ' green, and blank lines are skipped.
-                        If Mid(ligne_trav, 1, 1) = "@" Then Exit Try
+                        If ligne_trav Is Nothing OrElse Mid(ligne_trav, 1, 1) = "@" Then Exit Try
                         If InStr(ligne_trav, "→") Then ligne_trav = "<font color = 'green'>" & ligne_trav & "<font color = 'black'>"
                         If Not ligne_trav = "" Then txt_tdnt = txt_tdnt & vbCrLf & Trim(ligne_trav)
                     Loop
@@ -2233,6 +2239,8 @@ Module fctEncyclopedies
             EmplacementDuFichier(929, fichier)
             EnregistreCeDocument(style & txt_nelson, fichier)
 
+        Else
+            nelsons_seeker.Close()
         End If
     End Sub
 
@@ -2345,6 +2353,7 @@ Module fctEncyclopedies
         End Try
         dbh.Close()
         '2.Formatage final	
+        If InStr(ligne, iacobi) = 0 Then ligne = ""
         txt_dbh = ligne
 
         If Not txt_dbh = "" Then
@@ -2466,7 +2475,7 @@ Module fctEncyclopedies
                         ligne = dblg.ReadLine()
                         ' Continuation lines are joined with spaces until the next line starting
                         ' with a digit.
-                        If IsNumeric(Mid(ligne, 1, 1)) = True Then Exit Try
+                        If ligne Is Nothing OrElse IsNumeric(Mid(ligne, 1, 1)) = True Then Exit Try
                         premiere_partie = premiere_partie & " " & ligne
                     Loop
                 End If
@@ -2682,6 +2691,7 @@ Module fctEncyclopedies
             Loop
         Catch
         End Try
+        fifi.Close()
 
         If verif = True Then
             racineune = ligne
@@ -2714,6 +2724,7 @@ Module fctEncyclopedies
 
             Do While Not fifi.Peek() = -1
                 ligne = fifi.ReadLine()
+                Dim ligne_complete As String = ligne
                 ' Every line containing ";25;" adds its second field to lst_racineune. Lines
                 ' containing the second root fill racinedeux_limite the same way.
                 If InStr(ligne, racineune_2) Then
@@ -2721,8 +2732,8 @@ Module fctEncyclopedies
                     ligne = Mid(ligne, 1, InStr(ligne, ";") - 1)
                     lst_racineune = lst_racineune & "," & ligne
                 End If
-                If InStr(ligne, racinedeux_2) Then
-                    ligne = Mid(ligne, InStr(ligne, ";") + 1, ligne.Length)
+                If InStr(ligne_complete, racinedeux_2) Then
+                    ligne = Mid(ligne_complete, InStr(ligne_complete, ";") + 1, ligne_complete.Length)
                     ligne = Mid(ligne, 1, InStr(ligne, ";") - 1)
                     racinedeux_limite = racinedeux_limite & "," & ligne
                 End If
@@ -2750,8 +2761,8 @@ Module fctEncyclopedies
             If Not recherche_racine = "" Then RacinesGrecques_BP(True, "", recherche_racine, "", sens_racinedeux, Nothing, Nothing, 0)
             sens_racinedeux = Replace(sens_racinedeux, "|", ", ")
 
-            If Not sens_racineune = "" Then lst_racineune = lst_racineune & sens_racineune & " ; " & lst_racineune
-            If Not sens_racinedeux = "" Then racinedeux_limite = racinedeux_limite & sens_racinedeux & " ; " & racinedeux_limite
+            If Not sens_racineune = "" Then lst_racineune = sens_racineune & " ; " & lst_racineune
+            If Not sens_racinedeux = "" Then racinedeux_limite = sens_racinedeux & " ; " & racinedeux_limite
             ' Each root becomes a link whose hover title lists the words found for it.
             racines_decomposees = "<a href = '#' title = '" & lst_racineune & "'>" & racineune & "</a> + <a href = '#' title = '" & racinedeux_limite & "'>" & racinedeux & "</a>"
             txt_racines_decomposees = "<font color = 'red'>" & racineune & "<font color = 'black'> : " & lst_racineune & " ; <font color = 'red'>" & racinedeux & "<font color = 'black'> : " & racinedeux_limite
