@@ -15,22 +15,19 @@ Friend Module fctGestionDesErreurs
     ''' </summary>
     Public Sub BP_Log(ByVal message As String)
         Dim cheminFichier As String
-        Dim streamFichierDeLog As StreamWriter
         Dim titreDeFenêtre As String
         Dim contenu As String
         Dim position As Integer
 
         Try
             cheminFichier = My.Application.Info.DirectoryPath & "\tools\log\BP_evenements.log"
-            ' True opens the file for appending and creates it if it is absent.
-            streamFichierDeLog = New StreamWriter(cheminFichier, True)
             titreDeFenêtre = frmMain.Text
             position = InStr(1, titreDeFenêtre, "*", vbTextCompare)
             contenu = "*" & DateAndTime.Now.ToString & " : " & vbNewLine & frmMain.txtVersion.Text & " " & frmMain.cboLivres.Text & " " & frmMain.txtChapitre.Text & ":" & frmMain.txtVerset.Text & vbNewLine & "Erreur rencontrée : " & message
 
-            streamFichierDeLog.WriteLine(contenu)
-
-            streamFichierDeLog.Close()
+            ' Appends the entry and creates the file if it is absent; the file is closed even when
+            ' the write fails.
+            File.AppendAllText(cheminFichier, contenu & Environment.NewLine)
 
             ' InStr returns 0 when the title has no "*". Otherwise Replace strips every "*" from
             ' it.
