@@ -981,6 +981,8 @@ Module fctLectureDesModulesBibliques
         'Modes
         ligne = Replace(ligne, " IND ", " indicatif ")
         ligne = Replace(ligne, " SUB ", " subjonctif ")
+        ' Runs before the " IMP" rules below, which would take the start of " IMPERS".
+        ligne = Replace(ligne, " IMPERS ", " impersonnel ")
         ligne = Replace(ligne, " IMP ", " impératif ")
         ligne = Replace(ligne, " INF ", " infinitif ")
         ligne = Replace(ligne, " PPL ", " participe ")
@@ -1010,8 +1012,7 @@ Module fctLectureDesModulesBibliques
         ligne = Replace(ligne, " TO_BEING ", " (dérivé du verbe être) ")
         ligne = Replace(ligne, " PRES ", " présent ")
         ligne = Replace(ligne, " TRANS ", " transitif ")
-        ligne = Replace(ligne, " INTRANS ", " présent ")
-        ligne = Replace(ligne, " IMPERS ", " présent ")
+        ligne = Replace(ligne, " INTRANS ", " intransitif ")
         ' The person codes are rewritten before the digit stripping below. Once stripped, " 1 S"
         ' would lose its digit.
         ligne = Replace(ligne, " 1 S", " 1ère pers. sing. ")
@@ -1129,12 +1130,11 @@ Module fctLectureDesModulesBibliques
         Dim cpt As Integer = 0
         Dim mot_ps_uni As String = ""
         Dim mot_tmb_uni As String = ""
-        ' Words are paired by index over the second file's words. The first file's line needs at
-        ' least as many words, or tableau_PS(cpt) throws outside the Try. Extra words in the first
-        ' file are ignored.
+        ' Words are paired by index over the second file's words. A word missing from the first
+        ' file's line is compared as an empty string. Extra words in the first file are ignored.
         For cpt = LBound(tableau_TMB) To UBound(tableau_TMB)
             mot_TMB = tableau_TMB(cpt)
-            mot_PS = tableau_PS(cpt)
+            If cpt <= UBound(tableau_PS) Then mot_PS = tableau_PS(cpt) Else mot_PS = ""
 
             'Convertir en Unicode. 
             OLBHEBtoUniRTF(mot_TMB, mot_tmb_uni)
@@ -1147,7 +1147,7 @@ Module fctLectureDesModulesBibliques
                 ' Each word is put in front of the text built so far, so txthtml ends in reverse
                 ' array order: words a, b, c give c, b, a.
                 txthtml = "<font color = 'red'> " & mot_tmb_uni & "</font> " & txthtml
-                rtfps = " " & mot_tmb_uni & " " & txthtml
+                rtfps = " " & mot_tmb_uni & " " & rtfps
             Else
                 txthtml = " " & mot_tmb_uni & " " & txthtml
                 rtfps = " " & mot_tmb_uni & " " & rtfps
@@ -1297,7 +1297,7 @@ Module fctLectureDesModulesBibliques
             frmMain.btnInfoContextuelles.ToolTipText = "Pentateuque Samaritain / Texte Massorétique : " & nbre_variantes.ToString & " variante"
 
         End If
-        If nbre_variantes > 0 Then
+        If nbre_variantes > 1 Then
             frmMain.btnInfoContextuelles.Enabled = True
             frmMain.btnInfoContextuelles.ToolTipText = "Pentateuque Samaritain / Texte Massorétique : " & nbre_variantes.ToString & " variantes"
         End If
@@ -1331,10 +1331,11 @@ Module fctLectureDesModulesBibliques
         Dim txt_dss_affichage As String = ""
 
         Dim s As IO.StreamReader = New IO.StreamReader(emplacement_s)
+        Try
         Select Case livre
             Case "Genèse", "Exode", "Lévitique", "Nombres", "Deutéronome"
                 ligne_s = ""
-                Do While s.Peek <> -1 Or trouve = False
+                Do While s.Peek <> -1 And trouve = False
                     ligne_s = s.ReadLine()
                     ' Quotes are removed before the fields are split on commas, so a comma inside
                     ' a quoted field also splits it.
@@ -1479,9 +1480,13 @@ Module fctLectureDesModulesBibliques
                 Dim var_texte_jointure As String = "<font color = 'grey'><i>" & nbre_variantes.ToString & " variantes TM vs PS, " & variantes_dss.ToString & " variantes dans les DSS.</i><font color = 'black'>"
                 emblème = "<a name = 'PS'><a href = '#menu'><img alt = 'Pentateuque Samaritain' src='" & emplacement_emblème & "' width='38' height='57' border = '0' /></a><b><font size = '7'>  Pentateuque Samaritain</font><font face = 'Gentium' size = '3'></b> "
                 txt_ps_affichage = emblème & "<br><font face= 'Gentium' size = '3'>" & var_texte_jointure & ligne_s & "</b><font color = 'black'>"
-                txt_ps_affichage = Replace(txt_ps_affichage, "0 variantes", "Aucune variante")
+                txt_ps_affichage = Replace(txt_ps_affichage, "<i>0 variantes", "<i>Aucune variante")
+                txt_ps_affichage = Replace(txt_ps_affichage, " 0 variantes", " Aucune variante")
                 txt_ps_affichage = Replace(txt_ps_affichage, ", Aucune", ", aucune")
         End Select
+        Finally
+            s.Close()
+        End Try
         'On affiche dans la Bible shamire comme on a raffiché dans frmPS
         txt_ps_affichage = Replace(txt_ps_affichage, "size = '4'", "size = '5'")
         txt_ps_affichage = Replace(txt_ps_affichage, "size = '7'", "size = '4'")
@@ -1544,8 +1549,8 @@ Module fctLectureDesModulesBibliques
                 'Entrons d'abord dans la structure du fichier.
                 If InStr(ligne_s, "*") <> Nothing Then
                     version = Mid(ligne_s, InStr(ligne_s, "[") + 1, ligne_s.Length)
+                    version = Mid(version, 1, InStr(version, "]") - 1)
                 End If
-                version = Mid(version, 1, InStr(version, "]") - 1)
                 'Extraire
                 If InStr(ligne_s, abrev & ";") <> Nothing Then
                     'On extrait le livre
