@@ -76,7 +76,7 @@ Partial Module fctNavigationGenerale
             endroit = Trim(endroit)
 
             ' With no ":" present, chapitre is empty and verset takes the whole remainder.
-            chapitre = Mid(endroit, 1, InStr(endroit, ":", CompareMethod.Binary) - 1)
+            chapitre = Mid(endroit, 1, Math.Max(InStr(endroit, ":", CompareMethod.Binary) - 1, 0))
             verset = Mid(endroit, InStr(endroit, ":", CompareMethod.Binary) + 1, endroit.Length)
 
         End If
