@@ -58,16 +58,16 @@ Partial Module fctNavigationGenerale
         If cmpEspece_Adv = "c" Then cmpEspece_Adv = "comparatif (c)"
         If cmpEspece_Adv = "s" Then cmpEspece_Adv = "superlatif (s)"
 
-        ' The full description is built only when every slot was mapped to a label; otherwise just
-        ' the kind and sub-kind are kept.
-        If Len(cmpEspece_Pro) > 3 And Len(partId) > 3 And Len(cmpCas) > 3 And Len(cmpGenre) > 3 And Len(cmpNombre) > 3 And Len(cmpEspece_Adv) > 3 Then
+        ' The full description is built only when every slot read was mapped to a label; otherwise
+        ' just the kind and sub-kind are kept.
+        If Len(cmpEspece_Pro) > 3 And (Len(partId) > 3 Or partId = "") And Len(cmpCas) > 3 And Len(cmpGenre) > 3 And Len(cmpNombre) > 3 And Len(cmpEspece_Adv) > 3 Then
             ' Each label ends in a letter in brackets, and Len - 3 cuts off that bracket while
             ' keeping the space before it: "adjectif (a)" has 12 characters and yields "adjectif
             ' ". Every letter read must therefore match a listed one, since a one-letter value
             ' would give Mid a negative length.
-            code = Mid(cmpEspece_Pro, 1, Len(cmpEspece_Pro) - 3) & Mid(partId, 1, Len(partId) - 3) & Mid(cmpCas, 1, Len(cmpCas) - 3) & Mid(cmpGenre, 1, Len(cmpGenre) - 3) & Mid(cmpNombre, 1, Len(cmpNombre) - 3) & Mid(cmpEspece_Adv, 1, Len(cmpEspece_Adv) - 3)
+            code = Mid(cmpEspece_Pro, 1, Len(cmpEspece_Pro) - 3) & If(partId = "", "", Mid(partId, 1, Len(partId) - 3)) & Mid(cmpCas, 1, Len(cmpCas) - 3) & Mid(cmpGenre, 1, Len(cmpGenre) - 3) & Mid(cmpNombre, 1, Len(cmpNombre) - 3) & Mid(cmpEspece_Adv, 1, Len(cmpEspece_Adv) - 3)
         Else
-            code = Mid(cmpEspece_Pro, 1, Len(cmpEspece_Pro) - 3) & Mid(partId, 1, Len(partId) - 3)
+            code = Mid(cmpEspece_Pro, 1, Len(cmpEspece_Pro) - 3) & If(partId = "", "", Mid(partId, 1, Len(partId) - 3))
         End If
 
         If cmpEspece_Adv = "aucun (n)" Then cmpEspece_Adv = ""
@@ -323,7 +323,7 @@ Partial Module fctNavigationGenerale
                         ligneFichier = Mid(ligneFichier, 1, ligneFichier.Length - 1) & "j"
                     End If
 
-                    If Right(ligneFichier, beta.Length) = beta Or Right(ligneFichier, beta.Length + 1) = "*" & beta Then
+                    If Right(ligneFichier, beta.Length) = beta.ToLower Or Right(ligneFichier, beta.Length + 1) = "*" & beta.ToLower Then
                         trouve = True
                         Exit Do
                     End If
@@ -398,12 +398,13 @@ Partial Module fctNavigationGenerale
         Finally
             anStreamReader.Close()
             ' This runs in Finally, so the Perseus fallback is also tried after a read error. A
-            ' non-empty strong_nt counts as found, but definition is not assigned here and keeps
-            ' its incoming value.
+            ' non-empty strong_nt counts as found and becomes the definition. It comes without
+            ' its lemma, so a ";" takes the lemma's place for the cut below.
             If Not trouve Then
                 Dim strong_nt As String = ""
                 Definition_GrecPerseus(lemmeRecherche, strong_nt)
                 If strong_nt <> "" Then
+                    definition = ";" & strong_nt
                     trouve = True
                 End If
             End If
