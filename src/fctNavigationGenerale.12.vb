@@ -1,4 +1,5 @@
 Imports System.IO
+Imports System.Text.RegularExpressions
 
 Partial Module fctNavigationGenerale
 
@@ -36,6 +37,7 @@ Partial Module fctNavigationGenerale
             objStreamReader.Close()
         End Try
 
+        If Not verset_trouve Then Exit Sub
 
         'Bloc pour trouver le strong du mot à la position demandée
         '------------------------------------------------------------------------------------------------------------------------------
@@ -67,7 +69,7 @@ Partial Module fctNavigationGenerale
             ' With the tags "<04480> <08028> <03068>" and pos_du_mot 2, the cut reversed back is
             ' "<08028> <03068>", and the token before the first space is "<08028>".
             tmpResult = Mid(tmpResult, 1, i)
-            tmpResult = StrReverse(tmpResult)
+            tmpResult = StrReverse(tmpResult) & " "
             strong = Mid(tmpResult, 1, InStr(tmpResult, " ") - 1)
             strong = Replace(strong, "<", "")
             strong = Replace(strong, ">", "")
@@ -177,16 +179,16 @@ Partial Module fctNavigationGenerale
             mls = Replace(mls, "Etym.", "<font color = 'green'>Etym.<font color = 'black'>")
             ' Line breaks become HTML breaks for display.
             mls = Replace(mls, vbNewLine, "<br>")
-            mls = Replace(mls, "VIII.", "<b>VIII.</b>")
-            mls = Replace(mls, "VII.", "<b>VII.</b>")
-            mls = Replace(mls, "III.", "<b>III.</b>")
-            mls = Replace(mls, "II.", "<b>II.</b>")
-            mls = Replace(mls, "IV.", "<b>IV.</b>")
-            mls = Replace(mls, "VI.", "<b>VI.</b>")
-            mls = Replace(mls, "V.", "<b>V.</b>")
-            mls = Replace(mls, "I.", "<b>I.</b>")
             mls = Replace(mls, "XI.", "<b>XI.</b>")
             mls = Replace(mls, "X.", "<b>X.</b>")
+            mls = Replace(mls, "VIII.", "<b>VIII.</b>")
+            mls = Replace(mls, "VII.", "<b>VII.</b>")
+            mls = Regex.Replace(mls, "III\.(?!</b>)", "<b>III.</b>")
+            mls = Regex.Replace(mls, "II\.(?!</b>)", "<b>II.</b>")
+            mls = Replace(mls, "IV.", "<b>IV.</b>")
+            mls = Replace(mls, "VI.", "<b>VI.</b>")
+            mls = Regex.Replace(mls, "V\.(?!</b>)", "<b>V.</b>")
+            mls = Regex.Replace(mls, "I\.(?!</b>)", "<b>I.</b>")
         End If
 
     End Sub
