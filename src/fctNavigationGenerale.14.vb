@@ -193,8 +193,8 @@ Partial Friend Module fctNavigationGenerale
         mot = Replace(mot, "s)", "j)")
         mot = Replace(mot, "s]", "j]")
         mot = Replace(mot, "s'", "j'")
-        mot = Replace(mot, "s-", "j-.")
-        mot = Replace(mot, "s_", "j_.")
+        mot = Replace(mot, "s-", "j-")
+        mot = Replace(mot, "s_", "j_")
         mot = Replace(mot, "s@", "j@")
         mot = Replace(mot, "s}", "j}")
         mot = Replace(mot, "s=", "j=")
@@ -209,8 +209,8 @@ Partial Friend Module fctNavigationGenerale
         mot = Replace(mot, "S)", "J)")
         mot = Replace(mot, "S]", "J]")
         mot = Replace(mot, "S'", "J'")
-        mot = Replace(mot, "S-", "J-.")
-        mot = Replace(mot, "S_", "J_.")
+        mot = Replace(mot, "S-", "J-")
+        mot = Replace(mot, "S_", "J_")
         mot = Replace(mot, "S@", "J@")
         mot = Replace(mot, "S}", "J}")
         mot = Replace(mot, "S=", "J=")
@@ -254,7 +254,7 @@ Partial Friend Module fctNavigationGenerale
             book = True
         End If
 
-        While lecteurs.Peek <> -1
+        While lecteurs IsNot Nothing AndAlso lecteurs.Peek <> -1
             ligne = lecteurs.ReadLine
 
             ' Only lines shaped like "Gen 1:1 text" are kept: a 3-character book code, a space at
@@ -321,7 +321,7 @@ Partial Friend Module fctNavigationGenerale
                         resultat = resultat & "<br><h2>Chapitre " & Trim(chap) & "</h2>" & vbCrLf
                     End If
 
-                    If ajoute_chapitre And Trim(chap) = "1" And Trim(verset) = "1" Then
+                    If ajoute_chapitre And Trim(chap) = "1" And Trim(verset) = "1" And Trim(chap) = Trim(chap_old) Then
                         resultat = resultat & "<br><h2>Chapitre " & Trim(chap) & "</h2>" & vbCrLf
                         ajoute_chapitre = False
                     End If
