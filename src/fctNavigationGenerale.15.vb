@@ -12,6 +12,7 @@ Partial Module fctNavigationGenerale
         texte = Replace(texte, "°", "&deg;")
         texte = Replace(texte, "›", "&raquo;")
         texte = Replace(texte, "§", "&sect;")
+        texte = Replace(texte, "â€™", "'")
         texte = Replace(texte, "â€", "-")
         texte = Replace(texte, "Ã´", "&ocirc;") ' o chapeau et â
         texte = Replace(texte, "Ã¹", "&ugrave;") 'u grave
@@ -31,9 +32,9 @@ Partial Module fctNavigationGenerale
         texte = Replace(texte, "–", "&#8211;")
         texte = Replace(texte, "œ", "oe")
         texte = Replace(texte, "oe", "oe") 'point de joint Tov et polices Greek Sbl Font et Gentium
-        texte = Replace(texte, "ae", "&aelig;")
+        texte = Replace(texte, "æ", "&aelig;")
         texte = Replace(texte, "â€™", "'")
-        texte = Replace(texte, "‘", "&laquo;")
+        texte = Replace(texte, "‘", "&lsquo;")
         texte = Replace(texte, "’", "&rsquo;")
         texte = Replace(texte, "á", "&aacute;") 'a avec accent aigu
         texte = Replace(texte, "à", "&agrave;") 'a avec accent grave
@@ -116,9 +117,9 @@ Partial Module fctNavigationGenerale
         ' follows that word, Mid receives -1 and raises.
         lelivreencours = Mid(aline, InStr(aline, " ") + 1)
         lelivreencours = Mid(lelivreencours, 1, InStr(lelivreencours, " ") - 1)
-        ' The book is written only the first time it appears anywhere in liste. This is a plain
-        ' substring search.
-        If InStr(liste, alivre) = 0 Then
+        ' The book is written only the first time it appears anywhere in liste. The search matches
+        ' the book as a whole entry name.
+        If InStr(liste, ", " & alivre & " ") = 0 Then
             liste = liste & ", " & alivre & " " & lelivreencours
         Else
             liste = liste & ", " & lelivreencours
@@ -270,12 +271,12 @@ Partial Module fctNavigationGenerale
                         Supprimer_Note_TOV(ligne6)
 
                         UniHTMLtoUniRTF(ligne6, ligne6)
-                        If InStr(ligne3, "§") <> 0 Then
+                        If InStr(ligne5, "§") <> 0 Then
                             ligne3 = Mid(ligne5, 1, InStr(ligne5, "§") - 1)
                         Else
                             'il faut que je puisse gérer deux mots grecs
                             ligne5 = Replace(ligne5, "§", "²")
-                            ligne3 = Mid(ligne5, 1, InStr(ligne5, "²") - 1)
+                            ligne3 = Mid(ligne5, 1, Max(0, InStr(ligne5, "²") - 1))
                             ligne3 = ligne3
                         End If
                         ligne3 = Replace(ligne3, note7, "")
@@ -307,7 +308,7 @@ Partial Module fctNavigationGenerale
                             ligne4 = ligne4 & "<td><div align='center'><font face = 'SBL Greek' size = '5' color = '#CC0000'><a xref = '#' title = '" & variante & "'>" & ligne6 & "</a><font color = 'black'></div></td>"
                             info_tov = info_tov & vbCrLf & "<font face = 'SBL Hebrew' size = '4'>" & ligne3 & "<font face = 'Gentium' size = '3'> / " & ligne6 & " : " & variante
                         End If
-                        ligne4 = Replace(ligne4, "*", "<a xref = '#' title = 'Vorlage supposée'>*</a>")
+                        ligne4 = Replace(ligne4, "*", "<a xref = '#' title = 'Vorlage supposée'>&#42;</a>")
                         ligne8 = ligne8 & vbCrLf & ligne3 & vbTab & "  :  " & vbTab & ligne6 & " " & info_tov
                         ' These are cleared so that a variant found on one row is not counted or
                         ' coloured on the next row.
@@ -317,6 +318,7 @@ Partial Module fctNavigationGenerale
                 End If
 
             Next j
+            nbre_variantes = nbre_var
 
             ligne4 = Replace(ligne4, "---", "<font color = 'red'>&#8212;<font color = 'black'>")
             ligne4 = ligne4 & "</table>"
@@ -333,7 +335,7 @@ Partial Module fctNavigationGenerale
                 EmplacementDuFichier(988, adresse_tov_lxx)
                 EnregistreCeDocument(info_tov, adresse_tov_lxx)
             Catch e As Exception
-                BP_Log("fctNavigationGenerale.LireTov : " & e.Message & vbCrLf & e.StackTrace & vbCrLf & "hebreu = " & ligne3 & vbCrLf & "grec = " & ligne6 & vbCrLf & "tabl(n) = " & tablpsg(j))
+                BP_Log("fctNavigationGenerale.LireTov : " & e.Message & vbCrLf & e.StackTrace & vbCrLf & "hebreu = " & ligne3 & vbCrLf & "grec = " & ligne6 & vbCrLf & "tabl(n) = " & ligne5)
             End Try
 
 
