@@ -128,7 +128,7 @@ Partial Module fctNavigationGenerale
                         ' grec was taken before this point, so rewriting "§" in tabl only affects
                         ' the Hebrew cut.
                         tabl = Replace(tabl, "§", "²")
-                        hebreu = Mid(tabl, 1, InStr(tabl, "²") - 1)
+                        hebreu = Mid(tabl, 1, Math.Max(InStr(tabl, "²") - 1, 0))
                     End If
 
                     hebreu = Replace(hebreu, note2, "") 'enleve les flags
@@ -186,7 +186,7 @@ Partial Module fctNavigationGenerale
                     End If
 
                     '------------------------------------
-                    texte_html = Replace(texte_html, "*", "<a xref = '#' title = 'Vorlage supposée'>*</a>")
+                    texte_html = Replace(texte_html, "*", "<a xref = '#' title = 'Vorlage supposée'>&#42;</a>")
 
                     texte_ligne = texte_ligne & vbCrLf & hebreu & vbTab & "  :  " & vbTab & grec & " " & info_tov
                     '---------------------------
@@ -250,6 +250,8 @@ Partial Module fctNavigationGenerale
 
             If (afficher = True) Then
                 Navigateur_Tov.Show()
+            Else
+                Navigateur_Tov.Dispose()
             End If
 
         Catch ex As Exception
@@ -291,7 +293,6 @@ Partial Module fctNavigationGenerale
     Public Sub Supprimer_Note_TOV(ByRef ligne As String)
 
         ligne = Replace(ligne, "--+", "")
-        ligne = Replace(ligne, "{..", "")
         ligne = Replace(ligne, "<sp>", "")
         ligne = Replace(ligne, "<nu", "")
         ligne = Replace(ligne, "~", "")
@@ -304,15 +305,16 @@ Partial Module fctNavigationGenerale
         ligne = Replace(ligne, "{..r}", "")
         ligne = Replace(ligne, "?", "")
         ligne = Replace(ligne, "{..p}", "")
+        ligne = Replace(ligne, "{..", "")
         ligne = Replace(ligne, "{!}", "")
         ligne = Replace(ligne, "{t}", "")
         ligne = Replace(ligne, "{v}", "")
-        ligne = Replace(ligne, "=%", "")
         ligne = Replace(ligne, "=%vap", "")
         ligne = Replace(ligne, "=%vpa", "")
-        ligne = Replace(ligne, "=%p", "")
         ligne = Replace(ligne, "=%p+", "")
         ligne = Replace(ligne, "=%p-", "")
+        ligne = Replace(ligne, "=%p", "")
+        ligne = Replace(ligne, "=%", "")
         ligne = Replace(ligne, "<q", "")
         ligne = Replace(ligne, "=;", "")
         ligne = Replace(ligne, "=+", "")
