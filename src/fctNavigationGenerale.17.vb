@@ -281,7 +281,7 @@ Partial Module fctNavigationGenerale
         hebreu = Replace(hebreu, "=", "")
 
         hebreu = Replace(hebreu, " m", " M")
-        hebreu = Replace(hebreu, " n", "N")
+        hebreu = Replace(hebreu, " n", " N")
         ' Only the first character is uppercased, and only for these letters.
         If Left(hebreu, 1) = "m" Then hebreu = "M" & Mid(hebreu, 2, Len(hebreu))
         If Left(hebreu, 1) = "n" Then hebreu = "N" & Mid(hebreu, 2, Len(hebreu))
