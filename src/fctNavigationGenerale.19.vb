@@ -199,8 +199,8 @@ Partial Module fctNavigationGenerale 'Everything in this MODULE is *not* ready f
             liste_mots_trouves = mots_trouves.Split(",")
             For i = LBound(liste_mots_trouves) To UBound(liste_mots_trouves)
                 ligne_ = liste_mots_trouves(i)
-                If InStr(Autre_Chapitre, ligne_) Then
-                    Autre_Chapitre = Replace(Autre_Chapitre, ligne_, "<font color = 'blue'>" & ligne_ & "<font color = 'black'>")
+                If InStr(Autre_Chapitre, ligne_.ToLower) Then
+                    Autre_Chapitre = Replace(Autre_Chapitre, ligne_.ToLower, "<font color = 'blue'>" & ligne_ & "<font color = 'black'>")
                 Else
                     Autre_Chapitre = Replace(Autre_Chapitre, Mid(ligne_, 1, 1).ToUpper & Mid(ligne_, 2, ligne_.Length).ToLower, "<font color = 'blue'>" & ligne_ & "<font color = 'black'>")
                 End If
@@ -412,11 +412,12 @@ Partial Module fctNavigationGenerale 'Everything in this MODULE is *not* ready f
 
             If InStr(titi, vbCrLf & zyx & vbCrLf) <> 0 And InStr(titi, vbCrLf & zyc & vbCrLf) <> 0 Then
                 zyx2 &= "," & iv
+                Exit For
             End If
 
         Next
-        ' Only whether zyx2 is non-empty is used. The tooltip is built from iv, zyx and zyc as
-        ' left by the last loop pass.
+        ' Only whether zyx2 is non-empty is used. The tooltip is built from iv, zyx and zyc of
+        ' the first matching entry, where the loop stopped.
         If zyx2 <> "" Then
             Dim zyx1 As String = ""
             Dim cf As String = ""
@@ -481,9 +482,7 @@ Partial Module fctNavigationGenerale 'Everything in this MODULE is *not* ready f
 
         If bool = True Then
 
-            ' On a match version becomes the text after ";" of that line, replacing any header
-            ' name read before.
-            version = Mid(abrev_, InStr(abrev_, ";") + 1, abrev_.Length)
+            ' On a match version keeps the last header name read before that line.
             version = Trim(version)
 
         Else
