@@ -148,8 +148,8 @@ Partial Module fctNavigationGenerale
         Grec = Replace(Grec, "a(/", "&#7941;")
         ' a)= &#7942;
         Grec = Replace(Grec, "a)=", "&#7942;")
-        ' a(\ &#7938;
-        Grec = Replace(Grec, "a(\", "&#7938;")
+        ' a(\ &#7939;
+        Grec = Replace(Grec, "a(\", "&#7939;")
         ' a(= &#7943;
         Grec = Replace(Grec, "a(=", "&#7943;")
         ' a)| &#8064;
@@ -207,8 +207,8 @@ Partial Module fctNavigationGenerale
         Grec = Replace(Grec, "(/a", "&#7941;")
         ' a)= &#7942;
         Grec = Replace(Grec, ")=a", "&#7942;")
-        ' a(\ &#7938;
-        Grec = Replace(Grec, "(\a", "&#7938;")
+        ' a(\ &#7939;
+        Grec = Replace(Grec, "(\a", "&#7939;")
         ' a(= &#7943;
         Grec = Replace(Grec, "(=a", "&#7943;")
         ' a)| &#8064;
@@ -298,22 +298,22 @@ Partial Module fctNavigationGenerale
 #End Region
 
 #Region "H"
-        ' H)\| &#8140;
-        Grec = Replace(Grec, ")\|H", "&#8140;")
-        ' H( \| &#8088;
-        Grec = Replace(Grec, "(\|H", "&#8088;")
-        ' H)/| &#8089;
-        Grec = Replace(Grec, ")/|H", "&#8089;")
-        ' H(/| &#8090;
-        Grec = Replace(Grec, "(/|H", "&#8090;")
-        ' H)=| &#8091;
-        Grec = Replace(Grec, ")=|H", "&#8091;")
-        ' H(=| &#8092;
-        Grec = Replace(Grec, "(=|H", "&#8092;")
-        ' H)| &#8093;
-        Grec = Replace(Grec, ")|H", "&#8093;")
-        ' H(| &#8094;
-        Grec = Replace(Grec, "(|H", "&#8094;")
+        ' H)\| &#8090;
+        Grec = Replace(Grec, ")\|H", "&#8090;")
+        ' H( \| &#8091;
+        Grec = Replace(Grec, "(\|H", "&#8091;")
+        ' H)/| &#8092;
+        Grec = Replace(Grec, ")/|H", "&#8092;")
+        ' H(/| &#8093;
+        Grec = Replace(Grec, "(/|H", "&#8093;")
+        ' H)=| &#8094;
+        Grec = Replace(Grec, ")=|H", "&#8094;")
+        ' H(=| &#8095;
+        Grec = Replace(Grec, "(=|H", "&#8095;")
+        ' H)| &#8088;
+        Grec = Replace(Grec, ")|H", "&#8088;")
+        ' H(| &#8089;
+        Grec = Replace(Grec, "(|H", "&#8089;")
 
         ' H)\ &#7978;
         Grec = Replace(Grec, ")\H", "&#7978;")
@@ -335,20 +335,20 @@ Partial Module fctNavigationGenerale
         Grec = Replace(Grec, "\H", "&#8138;")
         ' H/ &#905;
         Grec = Replace(Grec, "/H", "&#905;")
-        ' H| &#8095;
-        Grec = Replace(Grec, "|H", "&#8095;")
+        ' H| &#8140;
+        Grec = Replace(Grec, "|H", "&#8140;")
 
         ' Inversé
-        Grec = Replace(Grec, "H)\|", "&#8140;")
+        Grec = Replace(Grec, "H)\|", "&#8090;")
         ' Capital eta suffix forms run after its prefix forms, as with capital epsilon. Within
         ' each group the longer patterns come first so that "H)" does not split "H)\|".
-        Grec = Replace(Grec, "H(\|", "&#8088;")
-        Grec = Replace(Grec, "H)/|", "&#8089;")
-        Grec = Replace(Grec, "H(/|", "&#8090;")
-        Grec = Replace(Grec, "H)=|", "&#8091;")
-        Grec = Replace(Grec, "H(=|", "&#8092;")
-        Grec = Replace(Grec, "H)|", "&#8093;")
-        Grec = Replace(Grec, "H(|", "&#8094;")
+        Grec = Replace(Grec, "H(\|", "&#8091;")
+        Grec = Replace(Grec, "H)/|", "&#8092;")
+        Grec = Replace(Grec, "H(/|", "&#8093;")
+        Grec = Replace(Grec, "H)=|", "&#8094;")
+        Grec = Replace(Grec, "H(=|", "&#8095;")
+        Grec = Replace(Grec, "H)|", "&#8088;")
+        Grec = Replace(Grec, "H(|", "&#8089;")
 
         Grec = Replace(Grec, "H)\", "&#7978;")
         Grec = Replace(Grec, "H(\", "&#7979;")
@@ -567,6 +567,10 @@ Partial Module fctNavigationGenerale
         Grec = Replace(Grec, "O)/", "&#8012;")
         ' O(/ &#8013;
         Grec = Replace(Grec, "O(/", "&#8013;")
+        Grec = Replace(Grec, "O\", "&#8184;")
+        Grec = Replace(Grec, "O/", "&#908;")
+        Grec = Replace(Grec, "O)", "&#8008;")
+        Grec = Replace(Grec, "O(", "&#8009;")
 
         ' Capital omicron prefix forms with a breathing and an accent must run before the
         ' single-mark forms below, which would otherwise consume the breathing alone.
@@ -578,8 +582,8 @@ Partial Module fctNavigationGenerale
 
         ' o)\ &#8002;
         Grec = Replace(Grec, "o)\", "&#8002;")
-        ' o)/ &#8002;
-        Grec = Replace(Grec, "o)/", "&#8002;")
+        ' o)/ &#8004;
+        Grec = Replace(Grec, "o)/", "&#8004;")
         ' o(\ &#8003;
         Grec = Replace(Grec, "o(\", "&#8003;")
         ' o(/ &#8005;
@@ -605,7 +609,7 @@ Partial Module fctNavigationGenerale
 
         ' Inversé
         Grec = Replace(Grec, ")\o", "&#8002;")
-        Grec = Replace(Grec, ")/o", "&#8002;")
+        Grec = Replace(Grec, ")/o", "&#8004;")
         Grec = Replace(Grec, "(\o", "&#8003;")
         Grec = Replace(Grec, "(/o", "&#8005;")
         Grec = Replace(Grec, ")o", "&#8000;")
@@ -687,6 +691,12 @@ Partial Module fctNavigationGenerale
         Grec = Replace(Grec, ")=u", "&#8022;")
         ' U(= &#8023;
         Grec = Replace(Grec, "(=u", "&#8023;")
+        ' u+= &#8167;
+        Grec = Replace(Grec, "+=u", "&#8167;")
+        ' u+| &#8162;
+        Grec = Replace(Grec, "+\u", "&#8162;")
+        ' u+/ &#8163;
+        Grec = Replace(Grec, "+/u", "&#8163;")
         ' u\ &#8058;
         Grec = Replace(Grec, "\u", "&#8058;")
         ' u/ &#973;
@@ -715,12 +725,6 @@ Partial Module fctNavigationGenerale
         Grec = Replace(Grec, "<U", "&#8169;")
         Grec = Replace(Grec, "/U", "&#910;")
 
-        ' u+= &#8167;
-        Grec = Replace(Grec, "+=u", "&#8167;")
-        ' u+| &#8162;
-        Grec = Replace(Grec, "+\u", "&#8162;")
-        ' u+/ &#8163;
-        Grec = Replace(Grec, "+/u", "&#8163;")
         ' u+ &#8160;
         Grec = Replace(Grec, "+u", "&#8160;")
         ' u< &#8161;
