@@ -54,7 +54,7 @@ Partial Module fctNavigationGenerale
         Try
             Do While dsc.Peek <> -1   ' tant qu'il y a de quoi lire
                 s = dsc.ReadLine()    ' on lit la ligne
-                If InStr(s, maversion) Then
+                If InStr(Replace(s, ";", ","), maversion) Then
                     ' InStr is 1-based, so InStr - 1 is the length before ";". For "NT;a,b,",
                     ' InStr gives 3 and Substring(0, 2) gives "NT".
                     fichierducanon = s.Substring(0, InStr(s, ";") - 1)       ' obtiens le premier élément d'une ligne; format souhaité "NOMCANON;versions" (LE NOM DU CANON DOIT ÊTRE UN ITEM SANS VIRGULE ET PAS D'ESPACE AU DÉBUT OU FIN)
