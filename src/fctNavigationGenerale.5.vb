@@ -72,6 +72,7 @@ Partial Module fctNavigationGenerale
         Dim fic As String = ""
         EmplacementDuFichier("9", fic)
         Dim lect As New StreamReader(fic)
+        Dim trouve As Boolean = False
         Dim lig As String = ""
         Try
 
@@ -79,6 +80,7 @@ Partial Module fctNavigationGenerale
                 lig = lect.ReadLine
                 ' Appending "|" keeps "12" from matching a line starting with "123|".
                 If Left(lig, strong.Length + 1) = strong & "|" Then
+                    trouve = True
                     Exit Do
                 End If
             Loop
@@ -88,9 +90,13 @@ Partial Module fctNavigationGenerale
             lect.Close()
             ' Drops the number field and keeps every later field, the last one included, e.g.
             ' "25|a|b|c" gives "a ; b ; c", unlike the Greek branch of DefinitionStrong.
-            definition = lig.Substring(lig.IndexOf("|"))
-            definition = Mid(definition, InStr(definition, "|", CompareMethod.Binary) + 1, Len(definition))
-            definition = Replace(definition, "|", " ; ")
+            If trouve Then
+                definition = lig.Substring(lig.IndexOf("|"))
+                definition = Mid(definition, InStr(definition, "|", CompareMethod.Binary) + 1, Len(definition))
+                definition = Replace(definition, "|", " ; ")
+            Else
+                definition = ""
+            End If
         End Try
 
     End Sub
@@ -107,6 +113,7 @@ Partial Module fctNavigationGenerale
         codemorphologique = Replace(codemorphologique, Chr(9), "")
         Dim codemorphologiquet As String = Replace(codemorphologique, "-", "")
         Dim cod As String = ""
+        Dim trouve As Boolean = False
         Try
 
             Do While lect.Peek <> -1
@@ -118,6 +125,7 @@ Partial Module fctNavigationGenerale
                     ' The French description is the line after the matching code line, not the
                     ' code line itself.
                     lig = lect.ReadLine
+                    trouve = True
                     Exit Do
                 End If
             Loop
@@ -128,6 +136,10 @@ Partial Module fctNavigationGenerale
         End Try
 
 
+        If Not trouve OrElse lig Is Nothing Then
+            decode = ""
+            Exit Sub
+        End If
         ' Lowercasing first makes every English pattern below match whatever case the file uses.
         lig = lig.ToLower
         lig = Trim(lig)
@@ -146,8 +158,8 @@ Partial Module fctNavigationGenerale
         lig = Replace(lig, "relative adjective", "adjectif relatif")
         lig = Replace(lig, "demonstrative adjective", "adjectif démonstratif")
         lig = Replace(lig, "reflexive adjective", "adjectif réfléchi")
-        lig = Replace(lig, "definite article", "article défini")
         lig = Replace(lig, "indefinite article", "article indéfini")
+        lig = Replace(lig, "definite article", "article défini")
         lig = Replace(lig, "disjunctive particle", "particule disjonctive")
         lig = Replace(lig, "adjective", "adjectif")
         ' This also turns "pronoun" into "pronom", since "pro" + "nom" already gives the French
@@ -186,8 +198,8 @@ Partial Module fctNavigationGenerale
         lig = Replace(lig, "present", "présent")
         lig = Replace(lig, "aorist", "aoriste")
         lig = Replace(lig, "future", "futur")
-        lig = Replace(lig, "perfect", "parfait")
         lig = Replace(lig, "pluperfect", "p-q-p")
+        lig = Replace(lig, "perfect", "parfait")
         lig = Replace(lig, "indicative", "indicatif")
         lig = Replace(lig, "imperative", "imperatif")
         lig = Replace(lig, "subjunctive", "subjonctif")
@@ -197,7 +209,7 @@ Partial Module fctNavigationGenerale
         lig = Replace(lig, "particle", "particule")
         lig = Replace(lig, "conjunction", "conjonction ")
         lig = Replace(lig, "indefinite", "indéfini")
-        lig = Replace(lig, "attic form", "(forme attique)")
+        lig = Replace(lig, "attic form", "(form attique)")
         lig = Replace(lig, "contracted", "contracte")
         lig = Replace(lig, "inpure", "impropre")
         lig = Replace(lig, "irregular", "irrégulière")
@@ -234,8 +246,8 @@ Partial Module fctNavigationGenerale
 
         Dim ficun As String = ""
         Dim trouve As Boolean = False
-        ' Comparison is case sensitive; any other value, "AT" included, selects the Greek files.
-        If langue = "at" Or 'retour dans le dico
+        ' Comparison ignores case only for "at"; any other value selects the Greek files.
+        If LCase(langue) = "at" Or 'retour dans le dico
             langue = "hébreu" Or
             langue = "heb" Or
             langue = "HB" Then
@@ -282,10 +294,14 @@ Partial Module fctNavigationGenerale
         End Try
 
         ' Keeps the second ";" field, e.g. "#0007;X;..." gives "X".
-        uni = Mid(ligne_uni, InStr(ligne_uni, ";") + 1, Len(ligne_uni))
-        uni = Mid(uni, 1, InStr(uni, ";", CompareMethod.Binary) - 1)
+        If trouve Then
+            uni = Mid(ligne_uni, InStr(ligne_uni, ";") + 1, Len(ligne_uni))
+            If InStr(uni, ";", CompareMethod.Binary) > 0 Then uni = Mid(uni, 1, InStr(uni, ";", CompareMethod.Binary) - 1)
+        Else
+            uni = ""
+        End If
         trouve = False
-        If langue = "at" Or 'strongs hébreux
+        If LCase(langue) = "at" Or 'strongs hébreux
             langue = "hébreu" Or
             langue = "heb" Or
             langue = "HB" Then
