@@ -192,8 +192,8 @@ Partial Module fctNavigationGenerale
     ''' </summary>
     Sub EnleverCantillation_Hebreu(ByRef mot As String)
 
-        mot = LCase(mot)
         mot = Replace(mot, "A", "w")
+        mot = LCase(mot)
         mot = LCase(mot)
         mot = Replace(mot, "<", "")
         mot = Replace(mot, "%", "$")
