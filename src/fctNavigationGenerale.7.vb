@@ -23,6 +23,7 @@ Partial Module fctNavigationGenerale
         Select Case dernière_version
             Case "TBA", "TBE", "TBY", "TYE", "ROD", "TAL", _
                 "TOS", "TOE", "MIS", "MIH"
+                sum1.Close()
                 Call DecodeAbrevNew(frmMain.txtVersion.Text, livre, abrev)
             Case Else
                 ' A book written "@VER_Name" carries its own version. For "@XYZ_Genèse",
@@ -35,6 +36,7 @@ Partial Module fctNavigationGenerale
                     livre = Mid(livre, InStr(livre, "_") + 1)
                     DecodeAbrevNew(frmMain.txtVersion.Text, livre, abrev)
                     frmMain.txtVersion.Text = version_courante
+                    sum1.Close()
                     Exit Sub
                 End If
                 If livre <> "" Then
@@ -204,7 +206,7 @@ Partial Module fctNavigationGenerale
                         Else
                             ' Duplicate entries are skipped. New entries are put first, so the
                             ' file lists windows in the reverse order of this loop.
-                            If InStr(Session, document) = 0 Then
+                            If InStr(vbCrLf & Session & vbCrLf, vbCrLf & document & vbCrLf) = 0 Then
                                 Session = document & vbCrLf & Session
                             End If
                         End If
