@@ -16,8 +16,8 @@ Partial Module fctNavigationGenerale
         Dim ligneEnregistrement As String = ""
         ' The word is wrapped in semicolons so that it matches only a whole field of a record, not
         ' part of a longer word.
-        Dim mot2 As String = ";" & mot & ";"
         mot = Trim(mot)
+        Dim mot2 As String = ";" & mot & ";"
         Try
             ' A read error is logged but not raised. The word then counts as not found.
             Do While Not lecteur.Peek = -1
