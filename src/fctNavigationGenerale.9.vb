@@ -105,14 +105,14 @@ Partial Module fctNavigationGenerale
         ' "o=". It displays as intended only with a font that defines it.
         temp_beta = Replace(temp_beta, "e=", ChrW(&HE1B0))
 
-        temp_beta = Replace(temp_beta, "H)\|", "ῌ")
-        temp_beta = Replace(temp_beta, "H(\|", "ᾘ")
-        temp_beta = Replace(temp_beta, "H)/|", "ᾙ")
-        temp_beta = Replace(temp_beta, "H(/|", "ᾚ")
-        temp_beta = Replace(temp_beta, "H)=|", "ᾛ")
-        temp_beta = Replace(temp_beta, "H(=|", "ᾜ")
-        temp_beta = Replace(temp_beta, "H)|", "ᾝ")
-        temp_beta = Replace(temp_beta, "H(|", "ᾞ")
+        temp_beta = Replace(temp_beta, "H)\|", "ᾚ")
+        temp_beta = Replace(temp_beta, "H(\|", "ᾛ")
+        temp_beta = Replace(temp_beta, "H)/|", "ᾜ")
+        temp_beta = Replace(temp_beta, "H(/|", "ᾝ")
+        temp_beta = Replace(temp_beta, "H)=|", "ᾞ")
+        temp_beta = Replace(temp_beta, "H(=|", "ᾟ")
+        temp_beta = Replace(temp_beta, "H)|", "ᾘ")
+        temp_beta = Replace(temp_beta, "H(|", "ᾙ")
         temp_beta = Replace(temp_beta, "H)\", "Ἢ")
         temp_beta = Replace(temp_beta, "H(\", "Ἣ")
         temp_beta = Replace(temp_beta, "H)/", "Ἤ")
@@ -123,7 +123,7 @@ Partial Module fctNavigationGenerale
         temp_beta = Replace(temp_beta, "H(", "Ἡ")
         temp_beta = Replace(temp_beta, "H\", "Ὴ")
         temp_beta = Replace(temp_beta, "H/", "Ή")
-        temp_beta = Replace(temp_beta, "H|", "ᾟ")
+        temp_beta = Replace(temp_beta, "H|", "ῌ")
         ' ************************************** Minuscules ********************************
         temp_beta = Replace(temp_beta, "h)\|", "ᾒ")
         temp_beta = Replace(temp_beta, "h(\|", "ᾓ")
@@ -184,6 +184,10 @@ Partial Module fctNavigationGenerale
         temp_beta = Replace(temp_beta, "O(\", "Ὃ")
         temp_beta = Replace(temp_beta, "O)/", "Ὄ")
         temp_beta = Replace(temp_beta, "O(/", "Ὅ")
+        temp_beta = Replace(temp_beta, "O\", "Ὸ")
+        temp_beta = Replace(temp_beta, "O/", "Ό")
+        temp_beta = Replace(temp_beta, "O)", "Ὀ")
+        temp_beta = Replace(temp_beta, "O(", "Ὁ")
 
 
         ' **************************************** Minuscules ******************************************
