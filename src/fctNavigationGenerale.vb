@@ -79,7 +79,7 @@ Partial Module fctNavigationGenerale
         ElseIf livre = "Osée" Then
             passage = "28O"
         ElseIf livre = "Obadiah" Then
-            passage = "23O"
+            passage = "31O"
         ElseIf livre = "Joël" Then
             passage = "29O"
         ElseIf livre = "Amos" Then
