@@ -13,11 +13,11 @@ Public NotInheritable Class frmAbout
 	End Sub
 
 	Private Sub LinkLabel2_LinkClicked(sender As System.Object, e As System.Windows.Forms.LinkLabelLinkClickedEventArgs) Handles LinkLabel2.LinkClicked
-		Process.Start("http:///www.site-officiel.example")
+		Process.Start("http://www.site-officiel.example")
 	End Sub
 
 	Private Sub LinkLabel3_LinkClicked(sender As System.Object, e As System.Windows.Forms.LinkLabelLinkClickedEventArgs) Handles LinkLabel3.LinkClicked
-		Process.Start("http:///www.auteur-logiciel.example/blog")
+		Process.Start("http://www.auteur-logiciel.example/blog")
 	End Sub
 
 	Private Sub frmAbout_KeyUp(sender As Object, e As KeyEventArgs) Handles Me.KeyUp
@@ -44,7 +44,7 @@ Public NotInheritable Class frmAbout
 
 			Dim is64Bitsysteme As Boolean = Environment.Is64BitOperatingSystem
 			Dim proc As String = ""
-			Dim processorName As ManagementObjectSearcher = New ManagementObjectSearcher("root\CIMV2", "SELECT * FROM Win32_Processor")
+			Using processorName As ManagementObjectSearcher = New ManagementObjectSearcher("root\CIMV2", "SELECT * FROM Win32_Processor")
 			Dim is64BitProcess As Boolean = Environment.Is64BitProcess
 			Dim l As String = ""
 
@@ -99,9 +99,12 @@ Public NotInheritable Class frmAbout
 			' Each processor found overwrites lblNamePC, so the "PC : " machine name set above is
 			' replaced by the processor name and core count, and only the last processor stays
 			' shown.
-			For Each baseBoard As ManagementObject In processorName.Get()
+			Using processorList As ManagementObjectCollection = processorName.Get()
+			For Each baseBoard As ManagementObject In processorList
 				lblNamePC.Text = baseBoard("Name") & ", " & baseBoard("NumberOfCores") & " coeurs"
 			Next baseBoard
+			End Using
+			End Using
 
 		Catch err As Exception
 			If lblOSUser.Text = "lblOS_User" Then lblOSUser.Visible = False
