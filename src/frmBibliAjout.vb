@@ -91,6 +91,7 @@ Public Class frmBibliAjout
             ' The library is reloaded only after the file is saved, so it shows the new entry.
             Call frmBibliotheque.InitialiserLaBibliotheque()
         Catch ex As Exception
+            MessageBox.Show(ex.Message, "Bibliothèque", MessageBoxButtons.OK, MessageBoxIcon.Error)
 
         End Try
     End Sub
