@@ -39,8 +39,8 @@ Public Class frmBibliotheque
             Dim sPathWEBBase As String = Mid(strPath, InStr(strPath, "#") + 2, strPath.Length)
             Dim sPath As String = ""
             If InStr(sPathWEBBase, "BIBLI_") <> 0 Then
-                ' The timer is stopped here so the book opens only once; ctlWeb_Navigating turns
-                ' it on again at the next navigation.
+                ' The timer is stopped here so the book opens only once; ctlWeb_Navigated turns
+                ' it on again once the next navigation is done.
                 timer.Enabled = False
                 ' Only the text up to the first "_" is cut, so "BIBLI_Livre.pdf" becomes
                 ' "Livre.pdf" and any later "_" in the name is kept.
@@ -74,10 +74,14 @@ Public Class frmBibliotheque
     End Sub
 
     ''' <summary>
-    ''' Each navigation, including reloading the generated page, restarts polling for a clicked
-    ''' link.
+    ''' Polling pauses while a navigation is under way; each completed navigation, including
+    ''' reloading the generated page, restarts polling for a clicked link.
     ''' </summary>
     Private Sub ctlWeb_Navigating(sender As Object, e As System.Windows.Forms.WebBrowserNavigatingEventArgs) Handles ctlWeb.Navigating
+        timer.Enabled = False
+    End Sub
+
+    Private Sub ctlWeb_Navigated(sender As Object, e As System.Windows.Forms.WebBrowserNavigatedEventArgs) Handles ctlWeb.Navigated
         timer.Enabled = True
     End Sub
 
@@ -134,7 +138,7 @@ Public Class frmBibliotheque
                             strID = Mid(strID, 1, InStr(strID, "\") - 1)
                             strID = StrReverse(strID)
                         Catch
-                            strID = strID
+                            strID = StrReverse(strID)
                         End Try
                     End If
                     ' With the option checked, local books missing on disk are skipped before
@@ -176,12 +180,14 @@ Public Class frmBibliotheque
                                 strID = Mid(strID, 1, InStr(strID, "\") - 1)
                                 strID = StrReverse(strID)
                             Catch
-                                strID = strID
+                                strID = StrReverse(strID)
                             End Try
                         End If
                         If chkOption.CheckState = CheckState.Checked Then
                             If strID.Contains("http") = False Then
-                                frmWeb.EmplacementBibliotheque(strID, LINKPATH)
+                                LINKPATH = ""
+                                frmWeb.EmplacementBibliothequePerso(strID, LINKPATH)
+                                If LINKPATH = "" Then frmWeb.EmplacementBibliotheque(strID, LINKPATH)
                                 If IO.File.Exists(LINKPATH) = False Then Continue Do
                             End If
                         End If
@@ -270,7 +276,7 @@ Public Class frmBibliotheque
                                 strID = Mid(strID, 1, InStr(strID, "\") - 1)
                                 strID = StrReverse(strID)
                             Catch
-                                strID = strID
+                                strID = StrReverse(strID)
                             End Try
                         End If
                         If chkOption.CheckState = CheckState.Checked Then
@@ -283,8 +289,8 @@ Public Class frmBibliotheque
                         End If
                         strPR = "<br><a href = '#*BIBLI_" & strID & "'>" & strContenu & "</a>"
                         LINK1 = LINK1 & vbNewLine & strPR
+                        nbdoc = nbdoc + 1
                     End If
-                    nbdoc = nbdoc + 1
                 End If
             Loop
         Catch ex As Exception
@@ -317,19 +323,21 @@ Public Class frmBibliotheque
                                 strID = Mid(strID, 1, InStr(strID, "\") - 1)
                                 strID = StrReverse(strID)
                             Catch
-                                strID = strID
+                                strID = StrReverse(strID)
                             End Try
                         End If
                         If chkOption.CheckState = CheckState.Checked Then
                             If strID.Contains("http") = False Then
-                                frmWeb.EmplacementBibliotheque(strID, LINKPATH)
+                                LINKPATH = ""
+                                frmWeb.EmplacementBibliothequePerso(strID, LINKPATH)
+                                If LINKPATH = "" Then frmWeb.EmplacementBibliotheque(strID, LINKPATH)
                                 If IO.File.Exists(LINKPATH) = False Then Continue Do
                             End If
                         End If
                         strPR = "<br><a href = '#*BIBLI_" & strID & "'>" & strContenu & "</a>"
                         LINK1 = LINK1 & vbNewLine & strPR
+                        nbdoc = nbdoc + 1
                     End If
-                    nbdoc = nbdoc + 1
                 End If
             Loop
             objReader.Close()
