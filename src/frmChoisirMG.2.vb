@@ -71,6 +71,8 @@ recom:
                 ' For example "Nominatif (n)" and "Génitif (g)" give ",Nominatif (n),Génitif (g)"
                 ' and two items.
                 AllFic = ficGrammaire.ReadLine
+                ' The end of the file closes the last class in the same way as a new class header.
+                If AllFic Is Nothing Then AllFic = "@"
                 ' A line containing "@" starts the next word class, so the values gathered so far
                 ' form the last field of this class.
                 If InStr(AllFic, "@", CompareMethod.Text) Then
