@@ -127,7 +127,7 @@ Partial Public Class frmChoixCorpus
         Catch ex As Exception : End Try
         ' If no line matched, livre keeps the value it came in with and only a log entry is
         ' written.
-        objReader.Close() : If trouvé = False Then BP_Log("fctLivresENtoFR : Livre pas trouvé : " & livre)
+        objReader.Close() : If trouvé = False Then BP_Log("fctLivresENtoFR : Livre pas trouvé : " & livreen)
     End Sub
 
 End Class
