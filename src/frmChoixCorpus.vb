@@ -300,7 +300,7 @@ Partial Public Class frmChoixCorpus
             SKG.Visible = False
         End If
         If InStr(sFile, "[DLZ]", CompareMethod.Text) = 0 Then
-            SKG.Visible = False
+            DLZ.Visible = False
         End If
         If InStr(sFile, "[BIB]", CompareMethod.Text) = 0 Then
             PAR.Visible = False
