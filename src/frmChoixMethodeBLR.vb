@@ -220,7 +220,6 @@ Public Class frmChoixMethodeBLR
         frmMain.Focus()
         frmMain.txtConcordance.Focus()
         Me.Dispose()
-        Me.Close()
     End Sub
 
 End Class
