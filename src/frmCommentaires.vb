@@ -12,6 +12,7 @@ Public Class frmCommentaires
             Dim sURL As String
             sURL = ctlWeb.Url.ToString()
             If InStr(sURL, "#*", CompareMethod.Text) <> 0 Then
+                timer_Commentaires.Enabled = False
                 frmWeb.MenuContextuel_frmWeb(sURL)
             End If
         End If
