@@ -44,6 +44,8 @@ Public Class frmConcepteurDB
                     End If
                 End While
             Catch ex As Exception
+            Finally
+                oFileToParse.Close()
             End Try
         End If
     End Sub
