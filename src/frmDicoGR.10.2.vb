@@ -175,7 +175,7 @@ Partial Public Class frmDicoGR
         def = Replace(def, "<cit>", "</b><font color = 'green'><cit>")
         def = Replace(def, "</cit>", "</b><font color = 'black'></cit>")
         def = Replace(def, "<quote", "</b><font color = 'green'><quote")
-        def = Replace(def, "</quote>", "</b><font color = 'black'></qyote>")
+        def = Replace(def, "</quote>", "</b><font color = 'black'></quote>")
         def = Replace(def, "<mood>", "</b><font color = 'red'><mood>")
         def = Replace(def, "</mood>", "</b><font color = 'black'></mood>")
         def = Replace(def, "<bibl", "</b><font color = 'brown'><bibl")
@@ -378,9 +378,10 @@ Partial Public Class frmDicoGR
                     analyse = mot_trouve
 
                     '---
-                    fctNavigationGenerale.UniHTMLtoUniRTF2(beta, beta)
+                    Dim beta_uni As String = ""
+                    fctNavigationGenerale.UniHTMLtoUniRTF2(beta, beta_uni)
                     ' Each match reads as "beta < lemma : analysis".
-                    formateX = beta & " < " & lemme_uni & " : " & mot_trouve
+                    formateX = beta_uni & " < " & lemme_uni & " : " & mot_trouve
                     html = html & vbCrLf & "<br>" & formateX
 
                 End If
@@ -390,10 +391,6 @@ Partial Public Class frmDicoGR
         End Try
 
         FichierALire.Close()
-
-        ' html returns only the last match's line, without "<br>"; with no match it comes back
-        ' empty.
-        html = formateX
 
     End Sub
 End Class
