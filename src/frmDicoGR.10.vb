@@ -663,7 +663,7 @@ FinDeCetteRoutine:
         def = Replace(def, "<cit>", "</b><font color = 'green'><cit>")
         def = Replace(def, "</cit>", "</b><font color = 'black'></cit>")
         def = Replace(def, "<quote", "</b><font color = 'green'><quote")
-        def = Replace(def, "</quote>", "</b><font color = 'black'></qyote>")
+        def = Replace(def, "</quote>", "</b><font color = 'black'></quote>")
         def = Replace(def, "<mood>", "</b><font color = 'red'><mood>")
         def = Replace(def, "</mood>", "</b><font color = 'black'></mood>")
         def = Replace(def, "<bibl", "</b><font color = 'brown'><bibl")
