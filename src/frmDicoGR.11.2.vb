@@ -71,7 +71,7 @@ Partial Public Class frmDicoGR
                     ' longer form.
                     If InStr(lst_suggestions, ", " & mot_uni & ", ") = 0 Then
                         lst_suggestions = lst_suggestions & ", " & mot_uni & ", "
-                        suggestion_html = "<a title = '" & lemme & "' href = '#*HEB_" & mot_uni & "'>" & mot_uni & "</a>"
+                        suggestion_html = "<a title = '" & Replace(lemme, "'", "`") & "' href = '#*HEB_" & mot_uni & "'>" & mot_uni & "</a>"
                         suggestions_html = suggestions_html & ", " & suggestion_html
                     End If
                 End If
