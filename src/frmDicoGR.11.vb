@@ -198,8 +198,8 @@ Partial Public Class frmDicoGR
                     UniHTMLtoUniRTF2(lemme_beta, lemme_uni)
 
                     analyse = contenu_analyse
-                    UniHTMLtoUniRTF2(beta, beta)
-                    an = beta & " < " & lemme_uni & " : " & contenu_analyse
+                    UniHTMLtoUniRTF2(beta, an)
+                    an = an & " < " & lemme_uni & " : " & contenu_analyse
                     html = html & vbCrLf & "<br>" & an
                 End If
 
@@ -208,7 +208,6 @@ Partial Public Class frmDicoGR
         End Try
 
         sr.Close()
-        html = an
     End Sub
 
     Public Sub StrongDuMotHebreu_Depuis_LemmeUniFormeNominale(ByVal mot As String, ByRef strong As String)
@@ -330,7 +329,7 @@ Partial Public Class frmDicoGR
             Loop
         Catch ex As Exception
         End Try
-        sr.Close() 'do not forget this line
+        If sr IsNot Nothing Then sr.Close() 'do not forget this line
         Try
             EmplacementDuFichier(115, repertoire)
             sr = New StreamReader(repertoire)
