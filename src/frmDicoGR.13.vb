@@ -120,7 +120,7 @@ Partial Public Class frmDicoGR
                 ' In a Latin window a typed "*" or "@" is followed by an added space. Setting Text
                 ' raises TextChanged again, and that nested call sees the space and starts the
                 ' lookup.
-                If (InStr(Text, "Latin", CompareMethod.Text) <> 0 And InStr(txtMot.Text, "*", CompareMethod.Text) <> 0) Or (InStr(Text, "Latin", CompareMethod.Text) <> 0 And InStr(txtMot.Text, "@", CompareMethod.Text) <> 0) Then
+                If ((InStr(Text, "Latin", CompareMethod.Text) <> 0 And InStr(txtMot.Text, "*", CompareMethod.Text) <> 0) Or (InStr(Text, "Latin", CompareMethod.Text) <> 0 And InStr(txtMot.Text, "@", CompareMethod.Text) <> 0)) And InStr(txtMot.Text, " ", CompareMethod.Text) = 0 Then
                     txtMot.Text &= " "
 
                 End If
