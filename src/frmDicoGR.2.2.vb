@@ -27,9 +27,8 @@ Partial Public Class frmDicoGR
         Else 'Mot grec
             'Adapter le format du mot 
             Strong_Depuis_BetaCode_BaseNT(mot, prmStrong, prmRegle)
-            ' And binds tighter than Or, so an empty Strong number enters this branch whatever the
-            ' last letter is. "-" enters only when the word ends in "w".
-            If prmStrong = "" Or prmStrong = "-" And Mid(mot, mot.Length, 1) = "w" Then
+            ' An empty Strong number or "-" enters this branch only when the word ends in "w".
+            If (prmStrong = "" Or prmStrong = "-") And Microsoft.VisualBasic.Right(mot, 1) = "w" Then
                 ' The final letter is swapped for "omai" and the word is looked up again, e.g.
                 ' "agapaw" becomes "agapaomai".
                 mot = Mid(mot, 1, mot.Length - 1) & "omai"       'Il s'agit du verbe contract
