@@ -263,7 +263,7 @@ Partial Public Class frmDicoGR
             Do While read.Peek <> -1
                 ligne = read.ReadLine()
                 If InStr(ligne, mot, CompareMethod.Text) <> 0 Then
-                    suggest = suggest & vbNewLine & "<br>* <a href = '#*LSJ_" & ligne & "'>" & ligne & "</a>"
+                    suggest = suggest & vbNewLine & "<br>* <a href = '#*LSJ_" & Replace(ligne, "'", "&#39;") & "'>" & ligne & "</a>"
                     i += 1
                 End If
             Loop
@@ -431,7 +431,7 @@ Partial Public Class frmDicoGR
             Do While read.Peek <> -1
                 ligne = read.ReadLine()
                 If InStr(ligne.ToLower, mot.ToLower, CompareMethod.Text) <> 0 Then
-                    suggest = suggest & vbNewLine & "<br>* <a href = '#*LSJ_" & ligne & "'>" & ligne & "</a>"
+                    suggest = suggest & vbNewLine & "<br>* <a href = '#*LSJ_" & Replace(ligne, "'", "&#39;") & "'>" & ligne & "</a>"
                     i += 1
                 End If
             Loop
@@ -470,7 +470,7 @@ Partial Public Class frmDicoGR
             Do While read.Peek <> -1
                 ligne = read.ReadLine()
                 If InStr(ligne.ToLower, mot.ToLower, CompareMethod.Text) <> 0 Then
-                    suggest = suggest & vbNewLine & "<br>* <a href = '#*LSJ_" & ligne & "'>" & ligne & "</a>"
+                    suggest = suggest & vbNewLine & "<br>* <a href = '#*LSJ_" & Replace(ligne, "'", "&#39;") & "'>" & ligne & "</a>"
                     i += 1
                 End If
             Loop
@@ -557,7 +557,7 @@ Partial Public Class frmDicoGR
             Do While read.Peek <> -1
                 ligne = read.ReadLine()
                 If InStr(ligne.ToLower, mot.ToLower, CompareMethod.Text) <> 0 Then
-                    suggest = suggest & vbNewLine & "<br>* <a href = '#*LSJ_" & ligne & "'>" & ligne & "</a>"
+                    suggest = suggest & vbNewLine & "<br>* <a href = '#*LSJ_" & Replace(ligne, "'", "&#39;") & "'>" & ligne & "</a>"
                     i += 1
                 End If
             Loop
