@@ -133,7 +133,7 @@ Partial Public Class frmDicoGR
             txtMot.Text = tt & " "
         End If
         '*************************************************************************************
-        If InStr(tt, "STR", vbTextCompare) <> 0 Then
+        If InStr(tt, "STR", vbTextCompare) <> 0 AndAlso InStr(tt, "#*", vbTextCompare) <> 0 Then
             tt = Mid(tt, InStr(tt, "STR", vbTextCompare), tt.Length)
             tt = Mid(tt, InStr(tt, "_", vbTextCompare) + 1, tt.Length)
             txtMot.Text = tt & " "
@@ -181,7 +181,7 @@ Partial Public Class frmDicoGR
                 End While
             Catch ex As Exception
             End Try
-            sr.Close()
+            If sr IsNot Nothing Then sr.Close()
             If Not succes Then
                 'Suggestions de mots Français et Grecs.
                 Remplir_Suggestion_DicoGR_Bailly(mot, sugg)
@@ -227,11 +227,11 @@ Partial Public Class frmDicoGR
                 ' vbTextCompare, "<BR>" is matched too.
                 definitions = Replace(definitions, "<br>", "</b><br>", , , vbTextCompare)
                 ' Each "(" opens a blue font and each ")" switches back to black before the
-                ' bracket. Square brackets get gray on both sides.
+                ' bracket. Each "[" opens gray and each "]" switches back to black.
                 definitions = Replace(definitions, "(", "(<font color = 'blue'>", , , vbTextCompare)
                 definitions = Replace(definitions, ")", "<font color = 'black'>)", , , vbTextCompare)
                 definitions = Replace(definitions, "[", "[<font color = 'gray'>", , , vbTextCompare)
-                definitions = Replace(definitions, "]", "<font color = 'gray'>]", , , vbTextCompare)
+                definitions = Replace(definitions, "]", "<font color = 'black'>]", , , vbTextCompare)
             End If
         End If
         'Accès du fichier .html et navigation.
@@ -271,7 +271,7 @@ Partial Public Class frmDicoGR
             End While
         Catch ex As Exception
         End Try
-        sr.Close()
+        If sr IsNot Nothing Then sr.Close()
         Dim ligne_tt As String = ""
         Try
             'Lecture des entrées du Dictionnaire de Bailly.
@@ -306,7 +306,7 @@ Partial Public Class frmDicoGR
         definitions = Replace(definitions, "(", "(<font color = 'blue'>", , , vbTextCompare)
         definitions = Replace(definitions, ")", "<font color = 'black'>)", , , vbTextCompare)
         definitions = Replace(definitions, "[", "[<font color = 'gray'>", , , vbTextCompare)
-        definitions = Replace(definitions, "]", "<font color = 'gray'>]", , , vbTextCompare)
+        definitions = Replace(definitions, "]", "<font color = 'black'>]", , , vbTextCompare)
         def_bailly = definitions
     End Sub
 #End Region
