@@ -183,7 +183,7 @@ Partial Public Class frmDicoGR
                 ' The whole line is matched and shown, with no ";" parsing, so a line without ";"
                 ' is listed in full and does not end the scan.
                 If InStr(Ch.ToLower, mot.ToLower, CompareMethod.Text) <> 0 Then
-                    suggest = suggest & vbCrLf & "<br>* <a href = '#*LSJ_" & Ch & "'>" & Ch & "</a>"
+                    suggest = suggest & vbCrLf & "<br>* <a href = '#*LSJ_" & Replace(Ch, "'", "&#39;") & "'>" & Ch & "</a>"
                     nbrLigne += 1
                 End If
             End While
@@ -228,7 +228,7 @@ Partial Public Class frmDicoGR
             While sorti.Peek <> -1
                 Ch = sorti.ReadLine
                 If InStr(Ch.ToLower, mot.ToLower, CompareMethod.Text) <> 0 Then
-                    suggest = suggest & vbCrLf & "<br>* <a href = '#*LSJ_" & Ch & "'>" & Ch & "</a>"
+                    suggest = suggest & vbCrLf & "<br>* <a href = '#*LSJ_" & Replace(Ch, "'", "&#39;") & "'>" & Ch & "</a>"
                     nbrLigne += 1
                 End If
             End While
@@ -326,7 +326,7 @@ Partial Public Class frmDicoGR
             While sorti.Peek <> -1
                 Ch = sorti.ReadLine
                 If InStr(Ch.ToLower, mot.ToLower, CompareMethod.Text) <> 0 Then
-                    suggest = suggest & vbCrLf & "<br>* <a href = '#*LSJ_" & Ch & "'>" & Ch & "</a>"
+                    suggest = suggest & vbCrLf & "<br>* <a href = '#*LSJ_" & Replace(Ch, "'", "&#39;") & "'>" & Ch & "</a>"
                     nbrLigne += 1
                 End If
             End While
@@ -459,7 +459,8 @@ Partial Public Class frmDicoGR
 
 
             ' The word branches are separate Ifs, not ElseIf. Each works on tt as left by the
-            ' blocks before it, so a later marker found inside an extracted word cuts it again.
+            ' blocks before it, so a later marker found inside an extracted word cuts it again,
+            ' except STR, which applies only while tt still holds "#*".
             If InStr(tt, "DGB", CompareMethod.Text) <> 0 Then
                 tt = Mid(tt, InStr(tt, "DGB", CompareMethod.Text), tt.Length)
                 tt = Mid(tt, InStr(tt, "_", CompareMethod.Text) + 1, tt.Length)
@@ -501,7 +502,7 @@ Partial Public Class frmDicoGR
                 tt = Mid(tt, InStr(tt, "_", CompareMethod.Text) + 1, tt.Length)
                 txtMot.Text = (tt & " ")
             End If
-            If InStr(tt, "STR", CompareMethod.Text) <> 0 Then
+            If InStr(tt, "STR", CompareMethod.Text) <> 0 AndAlso InStr(tt, "#*", CompareMethod.Text) <> 0 Then
                 tt = Mid(tt, InStr(tt, "STR", CompareMethod.Text), tt.Length)
                 tt = Mid(tt, InStr(tt, "_", CompareMethod.Text) + 1, tt.Length)
                 txtMot.Text = (tt & " ")
