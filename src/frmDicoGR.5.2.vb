@@ -43,7 +43,7 @@ Partial Public Class frmDicoGR
         Catch ex As Exception
 
         End Try
-        Lecteur.Close()
+        If Lecteur IsNot Nothing Then Lecteur.Close()
 
         ' Both branches stop here. Only an empty Mot3 from the suggestion routine raises the
         ' "unknown word" message.
