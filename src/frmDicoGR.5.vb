@@ -44,7 +44,7 @@ Partial Public Class frmDicoGR
             End While
         Catch x As Exception
         End Try
-        sr.Close()
+        If sr IsNot Nothing Then sr.Close()
 
         ' When the word is not in the index, the page is not rewritten. The message appears only
         ' if the suggestion call left chMotRecherche2 empty.
@@ -97,7 +97,7 @@ Partial Public Class frmDicoGR
         chMotRecherche2 = Replace(chMotRecherche2, "(", "(<font color = 'blue'>", 1, , 1)
         chMotRecherche2 = Replace(chMotRecherche2, ")", "<font color = 'black'>)", 1, , 1)
         chMotRecherche2 = Replace(chMotRecherche2, "[", "[<font color = 'gray'>", 1, , 1)
-        chMotRecherche2 = Replace(chMotRecherche2, "]", "<font color = 'gray'>]", 1, , 1)
+        chMotRecherche2 = Replace(chMotRecherche2, "]", "<font color = 'black'>]", 1, , 1)
 
 ' Both the normal path and the "f:" path reach this point. On the "f:" path chMotAbouti is still
 ' "", so lstMots.Text is cleared.
@@ -148,7 +148,7 @@ FinProcedure:
             End While
         Catch x As Exception
         End Try
-        sr.Close()
+        If sr IsNot Nothing Then sr.Close()
 
         'Construction du code pour la page web
         Dim chLigneLue As String = ""
@@ -187,7 +187,7 @@ FinProcedure:
         chMotRecherche2 = Replace(chMotRecherche2, "(", "(<font color = 'blue'>", 1, , 1)
         chMotRecherche2 = Replace(chMotRecherche2, ")", "<font color = 'black'>)", 1, , 1)
         chMotRecherche2 = Replace(chMotRecherche2, "[", "[<font color = 'gray'>", 1, , 1)
-        chMotRecherche2 = Replace(chMotRecherche2, "]", "<font color = 'gray'>]", 1, , 1)
+        chMotRecherche2 = Replace(chMotRecherche2, "]", "<font color = 'black'>]", 1, , 1)
 
         ' def_bailly is assigned even when no line matched in either file.
         def_bailly = chMotRecherche2
@@ -404,7 +404,7 @@ FinProcedure:
             End While
         Catch x As Exception
         End Try
-        sr.Close()
+        If sr IsNot Nothing Then sr.Close()
 
         If booTrouve = False Then
             Remplir_Suggestion_DicoGR_LSJ(mot, chMotRecherche2)
