@@ -96,6 +96,7 @@ Partial Public Class frmDicoGR
 
 		' tente de trouver le mot dans le fichier du dictionnaire
 		Try
+			Lecteur_dicohebreu.Close()
 			Lecteur_dicohebreu = New StreamReader(fichiertempo)
 
 			' boucle tant qu'on est pas a la fin du fichier
@@ -194,6 +195,7 @@ Partial Public Class frmDicoGR
 
 		' tente de trouver le mot dans le fichier du dictionnaire
 		Try
+			Lecteur_dicohebreu.Close()
 			Lecteur_dicohebreu = New StreamReader(fichiertempo)
 
 			' boucle tant qu'on est pas a la fin du fichier
@@ -281,6 +283,7 @@ Partial Public Class frmDicoGR
 
 		' tente de trouver le mot dans le fichier du dictionnaire
 		Try
+			Lecteur_dicohebreu.Close()
 			Lecteur_dicohebreu = New StreamReader(fichiertempo)
 
 			' boucle tant qu'on est pas a la fin du fichier
@@ -366,6 +369,7 @@ Partial Public Class frmDicoGR
 
 		' tente de trouver le mot dans le fichier du dictionnaire
 		Try
+			Lecteur_dicohebreu.Close()
 			Lecteur_dicohebreu = New StreamReader(fichiertempo)
 
 			' boucle tant qu'on est pas a la fin du fichier
@@ -451,6 +455,7 @@ Partial Public Class frmDicoGR
 
 		' tente de trouver le mot dans le fichier du dictionnaire
 		Try
+			Lecteur_dicohebreu.Close()
 			Lecteur_dicohebreu = New StreamReader(fichiertempo)
 
 			' boucle tant qu'on est pas a la fin du fichier
@@ -542,6 +547,7 @@ Partial Public Class frmDicoGR
 
 		' tente de trouver le mot dans le fichier du dictionnaire
 		Try
+			Lecteur_dicohebreu.Close()
 			Lecteur_dicohebreu = New StreamReader(fichiertempo)
 
 			' boucle tant qu'on est pas a la fin du fichier
@@ -622,6 +628,7 @@ Partial Public Class frmDicoGR
 
 		' tente de trouver le mot dans le fichier du dictionnaire
 		Try
+			Lecteur_dicohebreu.Close()
 			Lecteur_dicohebreu = New StreamReader(fichiertempo)
 
 			' boucle tant qu'on est pas a la fin du fichier
@@ -711,6 +718,7 @@ Partial Public Class frmDicoGR
 
 		' tente de trouver le mot dans le fichier du dictionnaire
 		Try
+			Lecteur_dicohebreu.Close()
 			Lecteur_dicohebreu = New StreamReader(fichiertempo)
 
 			' boucle tant qu'on est pas a la fin du fichier
@@ -798,6 +806,7 @@ Partial Public Class frmDicoGR
 
 		' tente de trouver le mot dans le fichier du dictionnaire
 		Try
+			Lecteur_dicohebreu.Close()
 			Lecteur_dicohebreu = New StreamReader(fichiertempo)
 
 			' boucle tant qu'on est pas a la fin du fichier
@@ -885,6 +894,7 @@ Partial Public Class frmDicoGR
 
 		' tente de trouver le mot dans le fichier du dictionnaire
 		Try
+			Lecteur_dicohebreu.Close()
 			Lecteur_dicohebreu = New StreamReader(fichiertempo)
 
 			' boucle tant qu'on est pas a la fin du fichier
@@ -972,6 +982,7 @@ Partial Public Class frmDicoGR
 
 		' tente de trouver le mot dans le fichier du dictionnaire
 		Try
+			Lecteur_dicohebreu.Close()
 			Lecteur_dicohebreu = New StreamReader(fichiertempo)
 
 			' boucle tant qu'on est pas a la fin du fichier
