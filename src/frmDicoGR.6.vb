@@ -51,7 +51,7 @@ Partial Public Class frmDicoGR
         Catch ex As Exception
         End Try
         ' Closing after the Try means an error swallowed mid-scan still releases the file.
-        sr.Close()
+        If sr IsNot Nothing Then sr.Close()
 
 
         'RECHERCHE DE LA DEFINITION
@@ -137,7 +137,7 @@ Partial Public Class frmDicoGR
             Loop
         Catch ex As Exception
         End Try
-        sr.Close()
+        If sr IsNot Nothing Then sr.Close()
 
         '=====================
         ' Mot non trouvé
@@ -232,7 +232,7 @@ Partial Public Class frmDicoGR
             Loop
         Catch ex As Exception
         End Try
-        sr.Close()
+        If sr IsNot Nothing Then sr.Close()
         If le_lemme_a_ete_trouve = False Then
             def_pape = ""
             Exit Sub
@@ -307,7 +307,7 @@ Partial Public Class frmDicoGR
             Loop
         Catch ex As Exception
         End Try
-        sr.Close()
+        If sr IsNot Nothing Then sr.Close()
 
         '=====================
         ' Mot non trouvé
@@ -524,7 +524,7 @@ Partial Public Class frmDicoGR
         Dim seul_mot_trouve As String = ""
         Dim mot_a_ete_trouve As Boolean = False
 
-        Dim sr As IO.StreamReader = New IO.StreamReader(emplacement)
+        Dim sr As IO.StreamReader = Nothing
         ' Backticks become apostrophes before the comparison. The suggestion lookup also
         ' receives this normalised word.
         mot = Replace(mot, "`", "'", 1, -1, CompareMethod.Text)
@@ -545,7 +545,7 @@ Partial Public Class frmDicoGR
             Loop
         Catch ex As Exception
         End Try
-        sr.Close()
+        If sr IsNot Nothing Then sr.Close()
         '=====================
         ' Mot non trouvé
         '====================
@@ -598,7 +598,7 @@ Partial Public Class frmDicoGR
         EmplacementDuFichier(152, emplacement) 'CliquableCalmet.txt
         Dim seul_mot_trouve As String = ""
         Dim mot_a_ete_trouve As Boolean = False
-        Dim sr As IO.StreamReader = New IO.StreamReader(emplacement)
+        Dim sr As IO.StreamReader = Nothing
         mot = Replace(mot, "`", "'", 1, -1, CompareMethod.Text)
         Try
             sr = New IO.StreamReader(emplacement)
@@ -613,7 +613,7 @@ Partial Public Class frmDicoGR
             Loop
         Catch ex As Exception
         End Try
-        sr.Close()
+        If sr IsNot Nothing Then sr.Close()
         '=====================
         ' Mot non trouvé
         '====================
@@ -657,7 +657,7 @@ Partial Public Class frmDicoGR
         EmplacementDuFichier(154, emplacement) 'CliquableBost
         Dim seul_mot_trouve As String = ""
         Dim mot_a_ete_trouve As Boolean = False
-        Dim sr As IO.StreamReader = New IO.StreamReader(emplacement)
+        Dim sr As IO.StreamReader = Nothing
         mot = Replace(mot, "`", "'", 1, -1, CompareMethod.Text)
         Try
             sr = New IO.StreamReader(emplacement)
@@ -672,7 +672,7 @@ Partial Public Class frmDicoGR
             Loop
         Catch ex As Exception
         End Try
-        sr.Close()
+        If sr IsNot Nothing Then sr.Close()
         '=====================
         ' Mot non trouvé
         '====================
@@ -717,7 +717,7 @@ Partial Public Class frmDicoGR
         EmplacementDuFichier(872, emplacement) 'THEBREU_LEM
         Dim seul_mot_trouve As String = ""
         Dim mot_a_ete_trouve As Boolean = False
-        Dim sr As IO.StreamReader = New IO.StreamReader(emplacement)
+        Dim sr As IO.StreamReader = Nothing
         mot = Replace(mot, "`", "'", 1, -1, CompareMethod.Text)
         Try
             sr = New IO.StreamReader(emplacement)
@@ -732,7 +732,7 @@ Partial Public Class frmDicoGR
             Loop
         Catch ex As Exception
         End Try
-        sr.Close()
+        If sr IsNot Nothing Then sr.Close()
         '=====================
         ' Mot non trouvé
         '====================
