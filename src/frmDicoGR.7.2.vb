@@ -29,7 +29,7 @@ Partial Public Class frmDicoGR
         End If
         Dim SmithTrouve As Boolean = False
         Dim LigneCourante As String = "" ' mot@origine@déf@refs@trad
-        Dim SReader As New StreamReader(FichierSortie)
+        Dim SReader As StreamReader = Nothing
         ' Backquotes in the input are compared as apostrophes.
         mot = Replace(mot, "`", "'")
         Try
@@ -89,18 +89,17 @@ Partial Public Class frmDicoGR
             Contenu = "<font face = 'Gentium' size = '4'><font color = 'blue'><b>" & mot.ToUpper & "</b><font size = '3'><p align = 'justify'><font color = 'black'>" & Contenu
         End If
 
+        Try
+            ' Any exception from Scripturize is ignored.
+            My.Forms.frmReferences.Scripturize(Contenu)
+        Catch
+        End Try
+
         ' 4. Ecriture de l'article dans le dictionnaire :
         EmplacementDuFichier(3, FichierSortie)
         ' When no definition came back, Contenu is still "" and an empty page is written and
         ' shown.
         EnregistreCeDocument(Contenu, FichierSortie)
-
-        Try
-            ' The page is already saved, so the displayed file does not depend on this call. Any
-            ' exception from it is ignored.
-            My.Forms.frmReferences.Scripturize(Contenu)
-        Catch
-        End Try
 
         ctlWeb.Navigate(FichierSortie)
         ' Setting Text on a ListBox selects the item with that text, if the list has one.
@@ -131,7 +130,7 @@ Partial Public Class frmDicoGR
         ' Structure : mot@origine@référence(s)@déf revue@catégorie_gram@déf nrj
         Dim WoodhouseTrouve As Boolean = False
         Dim LigneCourante As String = "" ' mot@origine@déf@refs@trad
-        Dim WReader As New StreamReader(FichierSortie)
+        Dim WReader As StreamReader = Nothing
         Try
             WReader = New IO.StreamReader(FichierSortie)
             While WReader.Peek <> -1
@@ -176,7 +175,7 @@ Partial Public Class frmDicoGR
         ' Emplacement : Dico_WOODHOUSE_Bc.txt = définitions : 
         EmplacementDuFichier(883, FichierSortie)
         ' Structure : mot@origine@référence(s)@déf revue@catégorie_gram@déf nrj
-        WReader = New IO.StreamReader(FichierSortie)
+        WReader = Nothing
         Try
             WReader = New IO.StreamReader(FichierSortie)
             While WReader.Peek <> -1
@@ -247,7 +246,7 @@ Partial Public Class frmDicoGR
 
         Dim KittoTrouve As Boolean = False
         Dim LigneCourante As String = "" ' mot@origine@déf@refs@trad
-        Dim SReader As New StreamReader(FichierSortie)
+        Dim SReader As StreamReader = Nothing
         mot = Replace(mot, "`", "'")
         Try
             SReader = New IO.StreamReader(FichierSortie)
@@ -360,7 +359,7 @@ Partial Public Class frmDicoGR
                 While Reader_Sophocles_Definitions.Peek <> -1
                     Ligne_Courante = Reader_Sophocles_Definitions.ReadLine
                     Ligne_Def_Sophocles_Traitee = Replace(Ligne_Courante, "-", "")
-                    Ligne_Def_Sophocles_Traitee = Replace(Ligne_Courante, "*", "")
+                    Ligne_Def_Sophocles_Traitee = Replace(Ligne_Def_Sophocles_Traitee, "*", "")
                     If Ligne_Courante.Contains(Ligne_Def_Sophocles) Then
 
                         ' The key must begin within the first three characters of the line. The
@@ -386,7 +385,7 @@ Partial Public Class frmDicoGR
             contenu2 = Replace(contenu2, "(", "(<font color = 'blue'>")
             contenu2 = Replace(contenu2, ")", "<font color = 'black'>)")
             contenu2 = Replace(contenu2, "[", "[<font color = 'gray'>")
-            contenu2 = Replace(contenu2, "]", "<font color = 'gray'>]")
+            contenu2 = Replace(contenu2, "]", "<font color = 'black'>]")
 
             def_sophocles = contenu2
         End If
@@ -548,7 +547,7 @@ Partial Public Class frmDicoGR
         Definition_Traitee_Jeanneau = Replace(Definition_Traitee_Jeanneau, "(", "(<font color = 'brown'>")
         Definition_Traitee_Jeanneau = Replace(Definition_Traitee_Jeanneau, ")", "<font color = 'black'>)")
         Definition_Traitee_Jeanneau = Replace(Definition_Traitee_Jeanneau, "[", "[<font color = 'gray'>")
-        Definition_Traitee_Jeanneau = Replace(Definition_Traitee_Jeanneau, "]", "<font color = 'gray'>]")
+        Definition_Traitee_Jeanneau = Replace(Definition_Traitee_Jeanneau, "]", "<font color = 'black'>]")
 
         ' Runs after the sense numbers are inserted, so each of them also gets a <br>.
         Definition_Traitee_Jeanneau = Replace(Definition_Traitee_Jeanneau, vbCrLf, vbCrLf & "<br>")
