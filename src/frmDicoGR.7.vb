@@ -22,6 +22,7 @@ Partial Public Class frmDicoGR
 		Dim DicoTrouve As Boolean = False
 		
 		Dim sr As StreamReader = New StreamReader(emplacement)
+		sr.Close()
 		' Backticks become apostrophes so the word can match index entries written with an
 		' apostrophe.
 		mot = Replace(mot, "`", "'")
@@ -109,6 +110,7 @@ Partial Public Class frmDicoGR
 		Dim DicoTrouve As Boolean = False
 		
 		Dim sr As StreamReader = New StreamReader(emplacement)
+		sr.Close()
 		mot = Replace(mot, "`", "'")
 		
 		Try
@@ -177,6 +179,7 @@ Partial Public Class frmDicoGR
 		Dim DicoTrouve As Boolean = False
 		
 		Dim sr As StreamReader = New StreamReader(emplacement)
+		sr.Close()
 		mot = Replace(mot, "`", "'")
 		
 		Try
@@ -249,6 +252,7 @@ Partial Public Class frmDicoGR
 		Dim DicoTrouve As Boolean = False
 		
 		Dim sr As StreamReader = New StreamReader(emplacement)
+		sr.Close()
 		mot = Replace(mot, "`", "'")
 		
 		Try
@@ -321,6 +325,7 @@ Partial Public Class frmDicoGR
 		Dim DicoTrouve As Boolean = False
 		
 		Dim sr As StreamReader = New StreamReader(emplacement)
+		sr.Close()
 		mot = Replace(mot, "`", "'")
 		
 		Try
@@ -394,6 +399,7 @@ Partial Public Class frmDicoGR
 		Dim DicoTrouve As Boolean = False
 		
 		Dim sr As StreamReader = New StreamReader(emplacement)
+		sr.Close()
 		mot = Replace(mot, "`", "'")
 		
 		Try
@@ -465,6 +471,7 @@ Partial Public Class frmDicoGR
 		Dim DicoTrouve As Boolean = False
 		
 		Dim sr As StreamReader = New StreamReader(emplacement)
+		sr.Close()
 		mot = Replace(mot, "`", "'")
 		
 		Try
@@ -544,6 +551,7 @@ Partial Public Class frmDicoGR
 		Dim DicoTrouve As Boolean = False
 		
 		Dim sr As StreamReader = New StreamReader(emplacement)
+		sr.Close()
 		mot = Replace(mot, "`", "'")
 		
 		Try
@@ -602,14 +610,14 @@ Partial Public Class frmDicoGR
 			resultat = "<font face = 'Gentium' size = '4'><font color = 'blue'><b>" & mot.ToUpper & "</b><font size = '3'><p align = 'justify'><font color = 'black'>" & resultat
 		End If
 		
-		EmplacementDuFichier(3, emplacement)
-		EnregistreCeDocument(resultat, emplacement)
 		
 		Try
 			frmReferences.Scripturize(resultat)
 		Catch ex As Exception
 			
 		End Try
+		EmplacementDuFichier(3, emplacement)
+		EnregistreCeDocument(resultat, emplacement)
 		
 		
 		Me.ctlWeb.Navigate(emplacement)
@@ -633,6 +641,7 @@ Partial Public Class frmDicoGR
 		Dim DicoTrouve As Boolean = False
 		
 		Dim sr As StreamReader = New StreamReader(emplacement)
+		sr.Close()
 		
 		
 		
@@ -682,6 +691,7 @@ Partial Public Class frmDicoGR
 			EmplacementDuFichier(883, emplacement)
 			
 			sr = New StreamReader(emplacement)
+			sr.Close()
 			
 			Try
 				
@@ -765,6 +775,7 @@ Partial Public Class frmDicoGR
 		Dim DicoTrouve As Boolean = False
 		
 		Dim sr As StreamReader = New StreamReader(emplacement)
+		sr.Close()
 		mot = Replace(mot, "`", "'")
 		
 		Try
