@@ -44,7 +44,7 @@ Partial Public Class frmDicoGR
             texte = Replace(texte, "(", "(<font color = 'blue'>")
             texte = Replace(texte, ")", "<font color = 'black'>)")
             texte = Replace(texte, "[", "[<font color = 'gray'>")
-            texte = Replace(texte, "]", "<font color = 'gray'>]")
+            texte = Replace(texte, "]", "<font color = 'black'>]")
 
             ' Every lookup in this region writes its page through location 3 and then navigates to
             ' it, so each result replaces the previous page.
@@ -180,7 +180,7 @@ Partial Public Class frmDicoGR
                 ligneCourante = objReader.ReadLine()
                 ' The word must fill a whole ";"-delimited field, optionally followed by one
                 ' space. A longer word containing it does not match.
-                If ligneCourante.ToLower.Contains(";" & mot & ";") Or ligneCourante.ToLower.Contains(";" & mot & " ;") Then
+                If ligneCourante.ToLower.Contains(";" & mot.ToLower & ";") Or ligneCourante.ToLower.Contains(";" & mot.ToLower & " ;") Then
                     best = True
                     ' Skip the first character and keep everything up to the next ";". For
                     ' example, ";mot;autre;" gives "mot".
@@ -191,7 +191,7 @@ Partial Public Class frmDicoGR
             Loop
         Catch ex As Exception
         End Try
-        objReader.Close()
+        If objReader IsNot Nothing Then objReader.Close()
 
         ' The suggestion routine reports through mot_trouve, and an empty value means nothing
         ' close was found.
@@ -223,6 +223,9 @@ Partial Public Class frmDicoGR
                     End If
                 Loop
             Catch ex As Exception
+                objReader.Close()
+                MessageBox.Show(ex.Message, "Mot = " & mot, MessageBoxButtons.OK, MessageBoxIcon.Error)
+                Exit Sub
             End Try
             objReader.Close()
             'unique ------------------------------------------------
@@ -267,7 +270,7 @@ Partial Public Class frmDicoGR
             Loop
         Catch ex As Exception
         End Try
-        objReader.Close()
+        If objReader IsNot Nothing Then objReader.Close()
 
         If Not best Then
             Remplir_Suggestion_DicoGR_Littre(mot, mot_trouve)
@@ -336,7 +339,7 @@ Partial Public Class frmDicoGR
             Loop
         Catch ex As Exception
         End Try
-        objReader.Close()
+        If objReader IsNot Nothing Then objReader.Close()
 
         If Not best Then
             Remplir_Suggestion_DicoGR_AcadFR(mot, mot_trouve)
@@ -412,7 +415,7 @@ Partial Public Class frmDicoGR
             Loop
         Catch ex As Exception
         End Try
-        objReader.Close()
+        If objReader IsNot Nothing Then objReader.Close()
 
         If best = False Then
             Call Remplir_Suggestion_DicoGR_GENERIQUE(liste_mots, mot, mot_trouve)
@@ -494,7 +497,7 @@ Partial Public Class frmDicoGR
                 End If
                 ' InStr returns a position, so any non-zero value counts as true. Under Option
                 ' Compare Text this match ignores case.
-                If Microsoft.VisualBasic.Left(ligne.ToLower, mot.Length + 1) <> mot.ToLower & "," And InStr(ligne.ToLower, ", " & mot & ".") Then
+                If Microsoft.VisualBasic.Left(ligne.ToLower, mot.Length + 1) <> mot.ToLower & "," And InStr(ligne.ToLower, "," & mot & ".") Then
                     code_mot = Mid(ligne, InStr(ligne, ".") + 1, ligne.Length)
                     Call DecodeCode_DELAF(code_mot, syntaxeU)
                     ' The form is the text before the first comma.
@@ -503,7 +506,7 @@ Partial Public Class frmDicoGR
             Loop
         Catch ex As Exception
         End Try
-        objReader.Close()
+        If objReader IsNot Nothing Then objReader.Close()
 
         ' Variants come first, then forms. Line breaks become <br> for the page.
         Dim texte As String = Replace(variantes & vbCrLf & formes, vbCrLf, "<br>")
@@ -534,7 +537,7 @@ Partial Public Class frmDicoGR
             Loop
         Catch ex As Exception
         End Try
-        objReader.Close()
+        If objReader IsNot Nothing Then objReader.Close()
 
         If trouve = False Then
             Call Remplir_Suggestion_DicoGR_Pape(mot, mot_trouve)
@@ -555,6 +558,9 @@ Partial Public Class frmDicoGR
                     End If
                 Loop
             Catch ex As Exception
+                objReader.Close()
+                MessageBox.Show(ex.Message, "Mot = " & mot, MessageBoxButtons.OK, MessageBoxIcon.Error)
+                Exit Sub
             End Try
             objReader.Close()
             '------------------------------------
