@@ -41,7 +41,7 @@ Partial Public Class frmDicoGR
         Catch ex As Exception
 
         End Try
-        fs.Close()
+        If fs IsNot Nothing Then fs.Close()
         ' With no index hit, def_sophocles is left exactly as the caller passed it.
         If found = False Then Exit Sub
 
@@ -53,7 +53,7 @@ Partial Public Class frmDicoGR
             Do While fs.Peek <> -1
                 txtLine = fs.ReadLine()
                 txt = Replace(txtLine, "-", "", , , CompareMethod.Text)
-                txt = Replace(txtLine, "*", "", , , CompareMethod.Text)
+                txt = Replace(txt, "*", "", , , CompareMethod.Text)
 
                 ' mot_trouve must start within its own length plus two characters, so "logos" must
                 ' begin in the first seven. The line's first character, after "*" is removed, must
@@ -87,7 +87,7 @@ Partial Public Class frmDicoGR
         res_propre = Replace(res_propre, ")", "<font color = 'black'>)", , , CompareMethod.Text)
 
         res_propre = Replace(res_propre, "[", "[<font color = 'gray'>", , , CompareMethod.Text)
-        res_propre = Replace(res_propre, "]", "<font color = 'gray'>]", , , CompareMethod.Text)
+        res_propre = Replace(res_propre, "]", "<font color = 'black'>]", , , CompareMethod.Text)
 
         def_sophocles = res_propre
 
@@ -137,7 +137,7 @@ Partial Public Class frmDicoGR
             Catch ex As Exception
 
             End Try
-            fs.Close()
+            If fs IsNot Nothing Then fs.Close()
 
             '--- Sortie si le mot existe
             If found = True Then GoTo jusquici_2
@@ -251,7 +251,7 @@ jusquici_2:
         res_propre = Replace(res_propre, ")", "<font color = 'black'>)", , , CompareMethod.Text)
 
         res_propre = Replace(res_propre, "[", "[<font color = 'gray'>", , , CompareMethod.Text)
-        res_propre = Replace(res_propre, "]", "<font color = 'gray'>]", , , CompareMethod.Text)
+        res_propre = Replace(res_propre, "]", "<font color = 'black'>]", , , CompareMethod.Text)
 
         ' This runs after the sense-number replacements so their inserted line breaks also get a
         ' <br>. The breaks added for m./f./n. below come later and stay plain whitespace in the
@@ -492,7 +492,7 @@ jusquici_2:
             resp = Replace(resp, ")", "<font color = 'black'>)", , , CompareMethod.Text)
 
             resp = Replace(resp, "[", "[<font color = 'gray'>", , , CompareMethod.Text)
-            resp = Replace(resp, "]", "<font color = 'gray'>]", , , CompareMethod.Text)
+            resp = Replace(resp, "]", "<font color = 'black'>]", , , CompareMethod.Text)
 
             '--- Enregistrer et afficher la définition
             Call EmplacementDuFichier(3, txtDBF)
@@ -670,7 +670,7 @@ jusquici_2:
         Catch ex As Exception
 
         End Try
-        fs.Close()
+        If fs IsNot Nothing Then fs.Close()
         ' When suggestions exist, nothing is displayed and the method simply ends.
         If found = False Then
             Call Remplir_Suggestion_DicoGR_GWK(mot, mot_vr)
@@ -704,7 +704,9 @@ jusquici_2:
                     txtline_tronc = ""
                 Loop
             Catch ex As Exception
-
+                fs.Close()
+                MessageBox.Show(ex.Message, "Mot = " & mot, MessageBoxButtons.OK, MessageBoxIcon.Error)
+                Exit Sub
             End Try
             fs.Close()
 
