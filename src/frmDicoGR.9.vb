@@ -37,7 +37,7 @@ Partial Public Class frmDicoGR
             Loop
         Catch ex As Exception
         End Try
-        lecteur.Close()
+        If lecteur IsNot Nothing Then lecteur.Close()
 
         If Not ok_mot Then
             Remplir_Suggestion_DicoGR_Littre(mot, suggestion)
@@ -127,7 +127,7 @@ Partial Public Class frmDicoGR
             Loop
         Catch ex As Exception
         End Try
-        lecteur.Close()
+        If lecteur IsNot Nothing Then lecteur.Close()
 
         If Not ok_mot Then
             Remplir_Suggestion_DicoGR_AcadFR(mot, suggestion)
@@ -208,7 +208,7 @@ Partial Public Class frmDicoGR
             Loop
         Catch ex As Exception
         End Try
-        lecteur.Close()
+        If lecteur IsNot Nothing Then lecteur.Close()
 
         If Not ok_mot Then
             ' Here the list id comes before the word, unlike the other suggestion calls.
@@ -301,9 +301,9 @@ Partial Public Class frmDicoGR
                     If intitulé_fr = "" Then intitulé_fr = mot
                     intitulé_gr = intitulé_gr & vbCrLf & "* " & mot & " < <b>" & intitulé_fr & "</b> : " & infos_grammaticales
                 End If 'début de fiche
-                ' Other lines that contain ", word." (comma, space, word, period) add their own
+                ' Other lines that contain ",word." (comma, word, period) add their own
                 ' form, which is the text before their first comma.
-                If VB.Left(ligne.ToLower, mot.Length + 1) <> mot.ToLower & "," And InStr(ligne.ToLower, ", " & mot & ".") Then 'chercher les mots en fin de phrase
+                If VB.Left(ligne.ToLower, mot.Length + 1) <> mot.ToLower & "," And InStr(ligne.ToLower, "," & mot & ".") Then 'chercher les mots en fin de phrase
                     c_entrée = Mid(ligne, InStr(ligne, ".") + 1, ligne.Length) 'code des infos grammaticales
                     ' Unlike the heading part, these decoded infos keep plain semicolons.
                     DecodeCode_DELAF(c_entrée, infos_grammaticales)
@@ -313,7 +313,7 @@ Partial Public Class frmDicoGR
         Catch ex As Exception
         End Try
 
-        lecteur.Close()
+        If lecteur IsNot Nothing Then lecteur.Close()
 
         'ECRIRE DEFINITION
         Dim texte As String
@@ -350,7 +350,7 @@ Partial Public Class frmDicoGR
             Loop
         Catch ex As Exception
         End Try
-        lecteur.Close()
+        If lecteur IsNot Nothing Then lecteur.Close()
 
         If Not ok_mot Then
             Remplir_Suggestion_DicoGR_Pape(mot, suggestion)
@@ -373,6 +373,9 @@ Partial Public Class frmDicoGR
                 End If
             Loop
         Catch ex As Exception
+            lecteur.Close()
+            MessageBox.Show(ex.Message, "Mot = " & mot, MessageBoxButtons.OK, MessageBoxIcon.Error)
+            Exit Sub
         End Try
         lecteur.Close()
 
