@@ -210,7 +210,7 @@ Partial Public Class frmDicoGR
                 txtMot.Font = New Font("SPIonic", 12)
             End If
 
-            If InStr(Me.Text, "Latin") <> 0 And InStr(txtMot.Text, "*") <> 0 Or InStr(Me.Text, "Latin") <> 0 And InStr(txtMot.Text, "@") <> 0 Then
+            If (InStr(Me.Text, "Latin") <> 0 And InStr(txtMot.Text, "*") <> 0 Or InStr(Me.Text, "Latin") <> 0 And InStr(txtMot.Text, "@") <> 0) And Microsoft.VisualBasic.Right(txtMot.Text, 1) <> " " Then
                 txtMot.Text &= " "
             End If
         End If
