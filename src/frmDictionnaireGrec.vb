@@ -149,7 +149,15 @@ Public Class frmDictionnaireGrec
         If txtMot.Text <> "" Then
             Dim sentree As String = ""
             Dim maligne_strong As String = ""
+            Dim sgrec As String = ""
+            ' Typed BetaCode (shown in Greek by the font) is converted; Greek text passes unchanged.
+            UniHTMLtoUniRTF(txtMot.Text, sgrec)
+            Dim sgrec_accentue As String = ""
+            Dim sbeta As String = ""
+            Dim sbeta_accentue As String = ""
+            UniGrecAccentue_Depuis_GrecSansAccent(sgrec, sgrec_accentue, sbeta, sbeta_accentue, sentree)
             Definition_Strong_NT(sentree, maligne_strong)
+            RTF_DefinitionFR.Text = maligne_strong
         End If
     End Sub
 
