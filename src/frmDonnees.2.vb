@@ -16,8 +16,6 @@ Partial Public Class frmDonnees
         frmMain.Show()
         frmMain.Focus()
 
-        ShowDialog()
-
         ' Several codes share one entry. For example, BHS, WLC and SHO all select the BHS entry.
         ' An unlisted code leaves the box text unchanged.
         Select Case frmMain.txtVersion.Text
