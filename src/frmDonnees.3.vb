@@ -26,7 +26,7 @@ Partial Public Class frmDonnees
 
         Focus()
 
-        Dim tip = New ToolTip
+        Static tip As ToolTip = New ToolTip
         tip.SetToolTip(Me.rtfRequete, "Double-cliquer pour effacer.")
 
         If InStr(cboVersions.Text, "non voc", CompareMethod.Text) <> 0 Or InStr(cboVersions.Text, "BHS", CompareMethod.Text) <> 0 Then
@@ -164,6 +164,7 @@ Partial Public Class frmDonnees
             Conn.Open()
         Catch ex As Exception
             MessageBox.Show(ex.Message & ex.StackTrace)
+            Exit Sub
         End Try
 
         frmMain.Info.Text = "Connexion réussie."
