@@ -87,7 +87,7 @@ Partial Public Class frmDonnees
                 cboCorpus.Items.Add("Livres poétiques")
                 cboCorpus.Items.Add("Grands prophètes")
                 cboCorpus.Items.Add("Petits prophètes")
-            Case "JOS", "PHI", "APF", "OTP" 'pas de corpus pour joséphe
+            Case "JOS", "PHI", "APF", "OTP", "Dérivés grecs", "Synonymes grecs", "Champs sémantiques grecs", "Champs sémantiques hébreux" 'pas de corpus pour joséphe
                 cboCorpus.Enabled = False
             Case Else
                 cboCorpus.Items.Clear()
@@ -139,11 +139,11 @@ Partial Public Class frmDonnees
 
                     Case test
                         'respecter la casse
-                        partie_requete = "Passage LIKE BINARY '%" & txtMot.Text & "%'"
+                        partie_requete = "Passage LIKE BINARY '%" & Replace(txtMot.Text, "'", "''") & "%'"
 
                     Case Else
                         's'affranchir de la casse
-                        partie_requete = "Passage LIKE '%" & txtMot.Text & "%'"
+                        partie_requete = "Passage LIKE '%" & Replace(txtMot.Text, "'", "''") & "%'"
 
                 End Select
 
@@ -634,7 +634,7 @@ Partial Public Class frmDonnees
             txtExclure.Text = Trim(exclure)
 
 
-            partie_requete = "Passage NOT LIKE '%" & txtExclure.Text & "%'"
+            partie_requete = "Passage NOT LIKE '%" & Replace(txtExclure.Text, "'", "''") & "%'"
 
             If Strings.Right(Req, 5) = "WHERE" _
                 Or Strings.Right(Req, 1) <> ")" _
