@@ -99,9 +99,10 @@ Partial Public Class frmDonnees
 		' listed here opens no dialog at all.
 		Select Case cbo0
 
-			' This branch sets no font, so txtMot keeps the font left by an earlier click.
+			' This branch sets txtMot back to its designer font, clearing any font left by an earlier click.
 			Case "LGS"
 				frmSaisieRequest.Text = "Request Builder / Français"
+				txtMot.Font = New Font("Gentium", 12)
 				frmSaisieRequest.ShowDialog()
 
 			Case "NA27", "LXX"
@@ -460,7 +461,7 @@ Partial Public Class frmDonnees
                 Ligne = "GIG"
                 If Version4 = "" Then
                     frmMain.LireBible_BW(Abrev2, Livre, Verset, "LSG", Version4, "", False)
-                    Ligne = "GIG"
+                    Ligne = "LSG"
                 End If
             Else
                 frmMain.LireBible_BW(Abrev2, Livre, Verset, "JER", Version4, "", False)
