@@ -202,9 +202,9 @@ Partial Public Class frmDonnees
                 'Replace le retour à la ligne
                 item = Replace(item, vbLf, "", , , CompareMethod.Text)
 
-                If item <> "" Then
-                    ' A non-empty line with no ";" makes the Mid length -1 and throws. The empty
-                    ' Catch then stops the loop, and the menu keeps the items added so far.
+                If item <> "" AndAlso InStr(item, ";") > 0 Then
+                    ' A non-empty line with no ";" is not an entry of its own and is skipped, so
+                    ' the loop goes on to the remaining entries.
                     listeAjout_titre = Mid(item, 1, InStr(item, ";") - 1)
                     listeAjout_requete = Mid(item, InStr(item, ";") + 1, item.Length)
                     If item <> "" Then
@@ -239,7 +239,7 @@ Partial Public Class frmDonnees
 
         Do While ReadListW.Peek <> -1
             ligne = ReadListW.ReadLine
-            If ligne <> "" Then
+            If ligne <> "" AndAlso InStr(ligne, ";") > 0 Then
                 ' The title is matched back through sender.ToString, which for a menu item is its
                 ' Text. With duplicate titles, the first line in file order wins, which is the
                 ' oldest one.
