@@ -314,7 +314,7 @@ Partial Public Class frmDonnees
 
     End Sub
 
-    Private Sub MotAExclure(ByVal liste_formes As String)
+    Private Sub MotAExclure(ByRef liste_formes As String)
 
         ' Words match only with a pipe on each side. A pass does not rescan its own output, so
         ' "|et|et|" leaves "|et|".
@@ -330,7 +330,7 @@ Partial Public Class frmDonnees
         liste_formes = Replace(liste_formes, "|vers|", "|")
         liste_formes = Replace(liste_formes, "|mon|", "|")
         liste_formes = Replace(liste_formes, "|son|", "|")
-        liste_formes = Replace(liste_formes, "|ton", "|")
+        liste_formes = Replace(liste_formes, "|ton|", "|")
         liste_formes = Replace(liste_formes, "|leur|", "|")
         liste_formes = Replace(liste_formes, "|ses|", "|")
         liste_formes = Replace(liste_formes, "|leurs|", "|")
