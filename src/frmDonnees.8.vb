@@ -98,11 +98,11 @@ Partial Public Class frmDonnees
         rq = Replace(rq, "9 Passage", "9 " & operateur & " Passage", , , CompareMethod.Text)
         rq = Replace(rq, "9 Verse", "9 " & operateur & " Verse", , , CompareMethod.Text)
 
-        rq = Replace(rq, "' Corpus", "9 " & operateur & " Corpus", , , CompareMethod.Text)
-        rq = Replace(rq, "' Livre", "9 " & operateur & " Livre", , , CompareMethod.Text)
-        rq = Replace(rq, "' Reference", "9 " & operateur & " Reference", , , CompareMethod.Text)
-        rq = Replace(rq, "' Passage", "9 " & operateur & " Passage", , , CompareMethod.Text)
-        rq = Replace(rq, "' Verse", "9 " & operateur & " Verse", , , CompareMethod.Text)
+        rq = Replace(rq, "' Corpus", "' " & operateur & " Corpus", , , CompareMethod.Text)
+        rq = Replace(rq, "' Livre", "' " & operateur & " Livre", , , CompareMethod.Text)
+        rq = Replace(rq, "' Reference", "' " & operateur & " Reference", , , CompareMethod.Text)
+        rq = Replace(rq, "' Passage", "' " & operateur & " Passage", , , CompareMethod.Text)
+        rq = Replace(rq, "' Verse", "' " & operateur & " Verse", , , CompareMethod.Text)
 
         rq = Replace(rq, "' (", "' " & operateur & " (", , , CompareMethod.Text)
         rq = Replace(rq, ") (", ") " & operateur & " (", , , CompareMethod.Text)
@@ -131,8 +131,7 @@ Partial Public Class frmDonnees
     End Sub
 
     Private Sub btnRegex_MouseLeave(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnRegex.MouseLeave
-        Dim customToolTip As System.Windows.Forms.ToolTip
-        customToolTip = New ToolTip()
+        Static customToolTip As System.Windows.Forms.ToolTip = New ToolTip()
         customToolTip.SetToolTip(Me.btnRegex, "Formuler une expression régulière")
     End Sub
 
@@ -140,6 +139,7 @@ Partial Public Class frmDonnees
         Dim customToolTip As System.Windows.Forms.ToolTip
         customToolTip = New System.Windows.Forms.ToolTip()
         customToolTip.SetToolTip(Me.btnRegex, "")
+        customToolTip.Dispose()
     End Sub
 
     ''' <summary>
