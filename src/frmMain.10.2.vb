@@ -426,9 +426,10 @@ Partial Public Class frmMain
                     Or InStr(data, tp & "-") <> 0 Then
 
                     ' The required character after tp keeps "3:1" from matching "3:16". When one
-                    ' entry cites the verse on several lines, its number is added once per line,
-                    ' and its text is added that many times.
-                    texte_du_num = texte_du_num & "," & item
+                    ' entry cites the verse on several lines, its number is added only once.
+                    If InStr(texte_du_num & ",", "," & item & ",") = 0 Then
+                        texte_du_num = texte_du_num & "," & item
+                    End If
                 End If
             Loop
 
@@ -541,7 +542,7 @@ Partial Public Class frmMain
         '*** Initialisation variables ***
         Dim data, fichier As String
 
-        ' Returns the text of the first entry whose header line contains num_art, with lines
+        ' Returns the text of the first entry whose header number is num_art, with lines
         ' joined by "<br />". Reopens and scans file 939 from the start on every call.
         data = ""
         fichier = ""
@@ -555,9 +556,9 @@ Partial Public Class frmMain
             Do While read.Peek() <> -1
                 data = read.ReadLine
 
-                ' The first line containing num_art anywhere is taken as the header, and only that
-                ' one entry is read.
-                If InStr(data, num_art) <> 0 Then
+                ' The first "@" line whose number equals num_art is taken as the header, and only
+                ' that one entry is read.
+                If InStr(data, "@") <> 0 AndAlso Trim(Mid(data, InStr(data, "@") + 1)) = num_art Then
                     ' The line right after the header is skipped. Collecting starts on the second
                     ' line after it.
                     data = read.ReadLine
