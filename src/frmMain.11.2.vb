@@ -475,8 +475,9 @@ Stapfer:
 
         Else
 
-            ' titrevolume is ByRef and the caller reuses one variable across lines, so this
-            ' fallback runs only until some title has been set.
+            ' titrevolume is ByRef and the caller reuses one variable across lines, so it is
+            ' cleared here before the fallback sets it.
+            titrevolume = ""
             If titrevolume = "" Then
 
                 Select Case serie
