@@ -440,7 +440,7 @@ Partial Public Class frmMain
     End Sub
 
     ''' <summary>
-    ''' titrevolume is ByRef, and its incoming value matters: it is kept when no title can be read.
+    ''' titrevolume is ByRef, and its incoming value is kept when the page exists but holds no title.
     ''' </summary>
     Private Sub TitreVolumeECFDepuisNomFichier_Threading(ByVal fichier As String, ByVal serie As String, ByRef titrevolume As String)
         Dim dossier As String = ""
@@ -461,8 +461,9 @@ Partial Public Class frmMain
             Catch ex As Exception
             End Try
         Else
-            ' The fallback applies only when titrevolume is still empty, so a title set by an
-            ' earlier call carries over when the file is missing.
+            ' When the file is missing, the title always comes from the series, so a title set by
+            ' an earlier call does not carry over.
+            titrevolume = ""
             If titrevolume = "" Then
                 Select Case serie
                     Case "001" : titrevolume = "The Ante-Nicene Fathers, I : The Apostolic Fathers, Justin Martyr, Irenaeaus "
