@@ -207,8 +207,9 @@ Partial Public Class frmMain
                 ligne = Trim(ligne)
 
                 ' Only the start of the line has to match here, so a header with more text after
-                ' the reference is also accepted. The first matching line wins.
-                If Strings.Left(ligne, entete.Length) = entete Then
+                ' the reference is also accepted, unless that text continues the verse number
+                ' with another digit. The first matching line wins.
+                If Strings.Left(ligne, entete.Length) = entete AndAlso Not (ligne.Length > entete.Length AndAlso Char.IsDigit(ligne(entete.Length))) Then
                     Do
                         ligne = SR.ReadLine
                         If ligne Is Nothing Then Exit Do
@@ -290,7 +291,7 @@ Partial Public Class frmMain
                 ligne = SR.ReadLine
                 ligne = Trim(ligne)
 
-                If Strings.Left(ligne, entete.Length) = entete Then
+                If Strings.Left(ligne, entete.Length) = entete AndAlso Not (ligne.Length > entete.Length AndAlso Char.IsDigit(ligne(entete.Length))) Then
                     Do
                         ligne = SR.ReadLine
                         If ligne Is Nothing Then Exit Do
@@ -368,7 +369,7 @@ Partial Public Class frmMain
                 ligne = SR.ReadLine
                 ligne = Trim(ligne)
 
-                If Strings.Left(ligne, entete.Length) = entete Then
+                If Strings.Left(ligne, entete.Length) = entete AndAlso Not (ligne.Length > entete.Length AndAlso Char.IsDigit(ligne(entete.Length))) Then
                     Do
                         ligne = SR.ReadLine
                         If ligne Is Nothing Then Exit Do
