@@ -94,7 +94,7 @@ Fini:
         End If
 
         Dim CheminOuSauvegarder As String = ""
-        ' Any failure while building or saving is swallowed without logging.
+        ' Any failure while building or saving is logged.
         Try
             EmplacementDuFichier(417, CheminOuSauvegarder)
             Body = "<a name = 'GNO'><a href = '#menu'><img alt = 'Johann Bengel, Gnomon Novi Testamenti' src='" & CheminOuSauvegarder & "' width='38' height='57' border = '0' /></a><b><font size = '4'>  Johann Bengel, Gnomon Novi Testamenti</font><font face = 'Gentium' size = '3'></b> "
@@ -114,6 +114,7 @@ Fini:
             EmplacementDuFichier(416, NomDeRecherche)
             EnregistreCeDocument(PASSAGE_SYNTHESE, NomDeRecherche)
         Catch ex As Exception
+            BP_Log(ex.Message & ex.StackTrace)
         End Try
     End Sub
 
@@ -213,6 +214,7 @@ Fini:
             EmplacementDuFichier(556, NomDeRecherche)
             EnregistreCeDocument(PASSAGE_SYNTHESE, NomDeRecherche)
         Catch ex As Exception
+            BP_Log(ex.Message & ex.StackTrace)
         End Try
     End Sub
 
@@ -300,6 +302,7 @@ Fini:
             EmplacementDuFichier(408, NomDeRecherche)
             EnregistreCeDocument(PASSAGE_SYNTHESE, NomDeRecherche)
         Catch ex As Exception
+            BP_Log(ex.Message & ex.StackTrace)
         End Try
     End Sub
 
@@ -380,6 +383,7 @@ Fini:
             EmplacementDuFichier(405, NomDeRecherche)
             EnregistreCeDocument(PASSAGE_SYNTHESE, NomDeRecherche)
         Catch ex As Exception
+            BP_Log(ex.Message & ex.StackTrace)
         End Try
     End Sub
 
@@ -461,6 +465,7 @@ Fini:
             EmplacementDuFichier(402, NomDeRecherche)
             EnregistreCeDocument(PASSAGE_SYNTHESE, NomDeRecherche)
         Catch ex As Exception
+            BP_Log(ex.Message & ex.StackTrace)
         End Try
     End Sub
 
@@ -546,6 +551,7 @@ Fini:
             EmplacementDuFichier(559, NomDeRecherche)
             EnregistreCeDocument(PASSAGE_SYNTHESE, NomDeRecherche)
         Catch ex As Exception
+            BP_Log(ex.Message & ex.StackTrace)
         End Try
     End Sub
 
