@@ -55,10 +55,9 @@ Partial Public Class frmMain
         Dim LigneCompte As String = ""
         Try
             ' This is the marker of the following verse, which ends the article. For "Gen 1:5" Val
-            ' reads 5 and the marker is "#006", while verse 12 gives "#0013" because the "#00"
-            ' prefix is fixed. Without a ":" the whole reference is read, Val gives 0 and the
-            ' marker is "#001".
-            LigneCompte = "#00" & CType(Val(Mid(mot, InStr(mot, ":") + 1, mot.Length)) + 1, Integer).ToString
+            ' reads 5 and the marker is "#006", and verse 12 gives "#013". Without a ":" the whole
+            ' reference is read, Val gives 0 and the marker is "#001".
+            LigneCompte = "#" & CType(Val(Mid(mot, InStr(mot, ":") + 1, mot.Length)) + 1, Integer).ToString("000")
         Catch ex1 As Exception
         End Try
 
@@ -73,6 +72,7 @@ Partial Public Class frmMain
         ' Set once the heading is found. A heading needs both the reference and "@@". The second
         ' test lower-cases both sides, so the match ignores case.
         Dim vPremiereLigneArticle As Boolean = False
+        Dim aPremiereLigne As String = ""
         Try
             While mreader.Peek <> -1
                 a = mreader.ReadLine()
@@ -84,6 +84,7 @@ Partial Public Class frmMain
                     Or ((InStr(a.ToLower(), mEntree.ToLower(), vbBinaryCompare) <> 0) And (InStr(a, "@@", vbBinaryCompare) <> 0)) Then
                     'on a trouve la première ligne de l'article
                     vPremiereLigneArticle = True
+                    aPremiereLigne = a
                     ' Reads the body until the next "@@" heading, the next-verse marker or end of
                     ' file. The GoTo leaves both loops, so only the first matching article is
                     ' kept.
@@ -105,10 +106,9 @@ label:
 
         mreader.Close()
 
-        ' Here a is the line that ended the scan, not the heading. At end of file it is Nothing,
-        ' and VB compares Nothing equal to "", so the next test reports no entry.
+        ' An empty body falls back to the heading line itself, so the found entry is still shown.
         If vPremiereLigneArticle And mParagraphe = "" Then
-            mParagraphe = a
+            mParagraphe = aPremiereLigne
         End If
 
         If mParagraphe <> "" Then
@@ -119,10 +119,9 @@ label:
             Try
                 ' Reversing, cutting after the first " p<" and reversing back keeps only the text
                 ' before the last "<p " of the article, and drops that tag and everything after
-                ' it. With no "<p " at all, InStr gives 0 and the cut starts at 3, so the last two
-                ' characters are lost instead.
+                ' it. With no "<p " at all, the article is kept whole.
                 mParagraphe = StrReverse(mParagraphe)
-                mParagraphe = Mid(mParagraphe, InStr(mParagraphe, " p<") + 3, mParagraphe.Length)
+                If InStr(mParagraphe, " p<") <> 0 Then mParagraphe = Mid(mParagraphe, InStr(mParagraphe, " p<") + 3, mParagraphe.Length)
                 mParagraphe = StrReverse(mParagraphe)
 
                 mParagraphe = Replace(mParagraphe, "{", "<font color = 'green'><b>")
@@ -238,7 +237,8 @@ label:
                 a = Trim(a)
 
                 ' on trouve les deux entrées ... on ne va lire que la seconde
-                If Strings.Left(a, mEntree.Length) = mEntree Then
+                If Strings.Left(a, mEntree.Length) = mEntree AndAlso _
+                    (a.Length = mEntree.Length OrElse Not Char.IsDigit(a(mEntree.Length))) Then
                     'on a trouve la première ligne de l'article
                     LigneImpaire = True
                     ' The body ends at the next line holding "@" anywhere, or at end of file. Only
