@@ -106,8 +106,8 @@ Goto_Fin_In_BP:
 
         Dim Lien_Image_Csn As String
         Lien_Image_Csn = ""
-        ' Any failure in the path lookups or the save is swallowed without logging, so this
-        ' commentary's page may simply not be updated.
+        ' Any failure in the path lookups or the save is logged, and this commentary's page
+        ' may then not be updated.
         Try
             Call EmplacementDuFichier(CStr(400), Lien_Image_Csn)
 
@@ -135,6 +135,9 @@ Goto_Fin_In_BP:
             Call EnregistreCeDocument(THE_BACK_BONE_CSN, Emplacement_Csn_Entre_Libre)
 
         Catch excpt As Exception
+            Dim msg As String = excpt.Message
+            Dim st As String = excpt.StackTrace
+            BP_Log(msg & st)
         End Try
 
     End Sub
@@ -236,6 +239,9 @@ Goto_Fin_In_BP:
             Call EnregistreCeDocument(THE_BACK_BONE_TPC, Emplacement_Tpc_Entre_Libre)
 
         Catch excpt As Exception
+            Dim msg As String = excpt.Message
+            Dim st As String = excpt.StackTrace
+            BP_Log(msg & st)
         End Try
 
     End Sub
@@ -277,10 +283,10 @@ Goto_Fin_In_BP:
                 Ligne_De_Texte = VB.Trim(Ligne_De_Texte)
 
                 ' This is a prefix match, so a heading line that carries text after the
-                ' reference still counts, and so does any heading that merely starts with
-                ' Cible. Only the first one in file order is collected, because the GoTo below
-                ' leaves both loops.
-                If VB.Left(Ligne_De_Texte, Cible.Length) = Cible Then
+                ' reference still counts, but not one where a digit follows Cible, such as a
+                ' longer verse number. Only the first one in file order is collected, because
+                ' the GoTo below leaves both loops.
+                If VB.Left(Ligne_De_Texte, Cible.Length) = Cible AndAlso Not IsNumeric(VB.Mid(Ligne_De_Texte, Cible.Length + 1, 1)) Then
                     Do While MonFichierLecture.Peek <> -1
                         Ligne_De_Texte = MonFichierLecture.ReadLine
                         If InStr(Ligne_De_Texte, "@") Then GoTo Goto_Fin_In_BP
@@ -350,6 +356,9 @@ Goto_Fin_In_BP:
             Call EnregistreCeDocument(THE_BACK_BONE_CALVIN, Emplacement_Calvin_Entre_Libre)
 
         Catch excpt As Exception
+            Dim msg As String = excpt.Message
+            Dim st As String = excpt.StackTrace
+            BP_Log(msg & st)
         End Try
 
     End Sub
@@ -393,7 +402,7 @@ Goto_Fin_In_BP:
 
                 ' This is a prefix match, as in the Calvin reader, and only the first matching
                 ' heading is used.
-                If VB.Left(Ligne_De_Texte, Cible.Length) = Cible Then
+                If VB.Left(Ligne_De_Texte, Cible.Length) = Cible AndAlso Not IsNumeric(VB.Mid(Ligne_De_Texte, Cible.Length + 1, 1)) Then
                     Do While MonFichierLecture.Peek <> -1
                         Ligne_De_Texte = MonFichierLecture.ReadLine
                         If InStr(Ligne_De_Texte, "@") Then GoTo Goto_Fin_In_BP
@@ -464,6 +473,9 @@ Goto_Fin_In_BP:
             Call EnregistreCeDocument(THE_BACK_BONE_CLARKE, Emplacement_Clarke_Entre_Libre)
 
         Catch excpt As Exception
+            Dim msg As String = excpt.Message
+            Dim st As String = excpt.StackTrace
+            BP_Log(msg & st)
         End Try
 
     End Sub
@@ -506,7 +518,7 @@ Goto_Fin_In_BP:
 
                 ' This is a prefix match, as in the Calvin reader, and only the first matching
                 ' heading is used.
-                If VB.Left(Ligne_De_Texte, Cible.Length) = Cible Then
+                If VB.Left(Ligne_De_Texte, Cible.Length) = Cible AndAlso Not IsNumeric(VB.Mid(Ligne_De_Texte, Cible.Length + 1, 1)) Then
                     Do While MonFichierLecture.Peek <> -1
                         Ligne_De_Texte = MonFichierLecture.ReadLine
                         If InStr(Ligne_De_Texte, "@") Then GoTo Goto_Fin_In_BP
@@ -575,6 +587,9 @@ Goto_Fin_In_BP:
             Call EnregistreCeDocument(THE_BACK_BONE_COKE, Emplacement_Coke_Entre_Libre)
 
         Catch excpt As Exception
+            Dim msg As String = excpt.Message
+            Dim st As String = excpt.StackTrace
+            BP_Log(msg & st)
         End Try
 
     End Sub
