@@ -63,7 +63,7 @@ Partial Public Class frmMain
                         ' Exit While leaves the whole search, not just this block. So only the
                         ' first block after the chapter key is collected, and the range check
                         ' below never runs once the key has matched.
-                        If InStr(ligne, "@") <> 0 Then Exit While
+                        If ligne Is Nothing OrElse InStr(ligne, "@") <> 0 Then Exit While
                         ligne = Trim(ligne)
                         If ligne <> "" Then tempo &= vbCrLf & ligne
                     Loop
@@ -85,7 +85,7 @@ Partial Public Class frmMain
                         Do
                             ' Same stop rule as above: the next "@" line ends the whole search.
                             ligne = Lecteur.ReadLine
-                            If InStr(ligne, "@") <> 0 Then Exit While
+                            If ligne Is Nothing OrElse InStr(ligne, "@") <> 0 Then Exit While
                             ligne = Trim(ligne)
                             If ligne <> "" Then tempo &= vbCrLf & ligne
                         Loop
@@ -196,7 +196,7 @@ Partial Public Class frmMain
                     Do
                         ligne = Lecteur.ReadLine
                         ' As in BCP, the first "@" line after the key ends the whole search.
-                        If InStr(ligne, "@") <> 0 Then Exit While
+                        If ligne Is Nothing OrElse InStr(ligne, "@") <> 0 Then Exit While
                         ligne = Trim(ligne)
                         If ligne <> "" Then tempo &= vbCrLf & ligne
                     Loop
@@ -292,7 +292,7 @@ Partial Public Class frmMain
                     Do
                         ligne = Lecteur.ReadLine
                         ' ignore les entrées au niveau chapitre-entier (nouvellement ajoutées dans les toutes dernières entrées à la toute fin du fichier ; ces toutes dernières entrées sont comme des titre de chapitre)
-                        If InStr(ligne, "@") <> 0 Then Exit While
+                        If ligne Is Nothing OrElse InStr(ligne, "@") <> 0 Then Exit While
                         If InStr(ligne, " <") <> 0 Then Exit While
                         ' seulement ces deux premiers ifs divergent de l'original
                         ligne = Trim(ligne)
@@ -392,7 +392,7 @@ Partial Public Class frmMain
                 If ligne = livre_chapitre Then
                     Do
                         ligne = Lecteur.ReadLine
-                        If InStr(ligne, "@") <> 0 Then Exit While
+                        If ligne Is Nothing OrElse InStr(ligne, "@") <> 0 Then Exit While
                         ligne = Trim(ligne)
                         If ligne <> "" Then
                             ligne = "<font color = 'green'><b>" & ligne
