@@ -44,7 +44,7 @@ Partial Public Class frmMain
             ' the next verse where collecting stops. Without a ":" the whole reference goes to
             ' Val, which returns 0 for text starting with a letter, so the marker is "#001".
             Dim JTrouverLeChapitre As Integer = Val(Mid(mot, InStr(mot, ":") + 1, mot.Length)) + 1
-            VerseNumber = "#00" & JTrouverLeChapitre.ToString
+            VerseNumber = "#" & JTrouverLeChapitre.ToString("000")
         Catch ex As Exception
             'n'est traité que les introductions de chaque livre
         End Try
@@ -53,6 +53,7 @@ Partial Public Class frmMain
         Dim newword As String = ""
         Dim finalword As String = ""
         Dim LeChapitreEstExact As Boolean = False
+        Dim LigneEntete As String = ""
         Try
             While MonStream.Peek <> -1
                 TemporaryString = MonStream.ReadLine()
@@ -60,6 +61,7 @@ Partial Public Class frmMain
                 ' second test is the same one made case-insensitive.
                 If (InStr(TemporaryString, mot1) <> 0 And InStr(TemporaryString, "@@") <> 0) Or (InStr(TemporaryString.ToLower, mot1.ToLower) <> 0 And InStr(TemporaryString, "@@") <> 0) Then
                     LeChapitreEstExact = True
+                    LigneEntete = TemporaryString
                     While True
                         TemporaryString = MonStream.ReadLine
                         If TemporaryString Is Nothing Then Exit Try
@@ -75,10 +77,8 @@ Partial Public Class frmMain
         MonStream.Close()
         'si je n'ai pas trouvé le bon chapitre, je prend le premier trouvé...
         If LeChapitreEstExact And finalword = "" Then
-            ' If the header matched but no body line followed, the stop line itself is shown. At
-            ' end of file that line is Nothing, and VB compares Nothing equal to "", so the page
-            ' shows "Aucune entrée."
-            finalword = TemporaryString
+            ' If the header matched but no body line followed, the header line itself is shown.
+            finalword = LigneEntete
         End If
         If finalword <> "" Then
             newword = "x"
@@ -88,7 +88,7 @@ Partial Public Class frmMain
                 ' before it is kept. Example: "abc<p x" reverses to "x p<cba", InStr gives 2, Mid
                 ' from 5 gives "cba", and reversing again gives "abc".
                 finalword = StrReverse(finalword)
-                finalword = Mid(finalword, InStr(finalword, " p<") + 3, finalword.Length)
+                If InStr(finalword, " p<") <> 0 Then finalword = Mid(finalword, InStr(finalword, " p<") + 3, finalword.Length)
                 finalword = StrReverse(finalword)
                 finalword = Replace(finalword, "{", "<font color = 'green'><b>")
                 finalword = Replace(finalword, "}", "<font color = 'black'></b>")
@@ -124,7 +124,8 @@ Partial Public Class frmMain
             End Try
             fctNavigationGenerale.EmplacementDuFichier(494, DocumentTampon)
             fctNavigationGenerale.EnregistreCeDocument(finalword, DocumentTampon)
-        Catch
+        Catch ex As Exception
+            fctGestionDesErreurs.BP_Log(ex.Message & ex.StackTrace)
         End Try
     End Sub
 #End Region
@@ -155,7 +156,7 @@ Partial Public Class frmMain
             While MonStream.Peek <> -1
                 TemporaryString = MonStream.ReadLine()
                 TemporaryString = Trim(TemporaryString)
-                If Strings.Left(TemporaryString, mot1.Length) = mot1 Then
+                If Strings.Left(TemporaryString, mot1.Length) = mot1 AndAlso (TemporaryString.Length = mot1.Length OrElse Not Char.IsDigit(TemporaryString(mot1.Length))) Then
                     LeChapitreEstExact = True
                     While True
                         TemporaryString = MonStream.ReadLine
@@ -210,7 +211,8 @@ Partial Public Class frmMain
             End Try
             fctNavigationGenerale.EmplacementDuFichier(381, DocumentTampon)
             fctNavigationGenerale.EnregistreCeDocument(finalword, DocumentTampon)
-        Catch
+        Catch ex As Exception
+            fctGestionDesErreurs.BP_Log(ex.Message & ex.StackTrace)
         End Try
 
     End Sub
@@ -308,7 +310,8 @@ Partial Public Class frmMain
             End Try
             fctNavigationGenerale.EmplacementDuFichier(378, DocumentTampon)
             fctNavigationGenerale.EnregistreCeDocument(finalword, DocumentTampon)
-        Catch
+        Catch ex As Exception
+            fctGestionDesErreurs.BP_Log(ex.Message & ex.StackTrace)
         End Try
     End Sub
 
@@ -398,7 +401,8 @@ Partial Public Class frmMain
             End Try
             fctNavigationGenerale.EmplacementDuFichier(371, DocumentTampon)
             fctNavigationGenerale.EnregistreCeDocument(finalword, DocumentTampon)
-        Catch
+        Catch ex As Exception
+            fctGestionDesErreurs.BP_Log(ex.Message & ex.StackTrace)
         End Try
     End Sub
 
