@@ -197,7 +197,7 @@ Partial Module fctAnalyseMorphologique
         ' Consecutive spaces in Formes leave empty items, which this collapses.
         ListeFormes = Replace(ListeFormes, ", ,", ", ")
         If NbFormes > 1 Then
-            Resultats = "<p align = 'justify'><font face = 'Gentium' size '2'><b>" & NbFormes.ToString & "</b> formes : " & ListeFormes & "<br><hr><br><font face = 'Gentium' size = '4'>" & Resultats
+            Resultats = "<p align = 'justify'><font face = 'Gentium' size = '2'><b>" & NbFormes.ToString & "</b> formes : " & ListeFormes & "<br><hr><br><font face = 'Gentium' size = '4'>" & Resultats
         End If
 
         EmplacementDuFichier("3", strJERepertoire)
