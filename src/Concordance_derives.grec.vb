@@ -160,7 +160,7 @@ Partial Module fctAnalyseMorphologique
 
         ' The header with the form count appears only when there is more than one form.
         If trv_rv_i > 1 Then
-            resultats = "<p align = 'justify'><font face = 'Gentium' size '2'><b>" & trv_rv_i.ToString & "</b> formes : " & total_formes & "<br><hr><br><font face = 'Gentium' size = '4'>" & resultats
+            resultats = "<p align = 'justify'><font face = 'Gentium' size = '2'><b>" & trv_rv_i.ToString & "</b> formes : " & total_formes & "<br><hr><br><font face = 'Gentium' size = '4'>" & resultats
         End If
 
         fctNavigationGenerale.EmplacementDuFichier(3, rr)
