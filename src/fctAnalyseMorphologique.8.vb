@@ -154,6 +154,8 @@ Partial Module fctAnalyseMorphologique
             lire.Close()
         Catch ex As Exception
             BP_Log(ex.Message & ex.StackTrace.ToString)
+        Finally
+            lire.Close()
         End Try
         Dim def_finale As String = ""
         If trouve = True Then
@@ -229,18 +231,18 @@ Partial Module fctAnalyseMorphologique
             While lire.Peek() <> -1
                 ligne = lire.ReadLine
                 ' The first ";" field must equal the Strong, without case distinction under Option
-                ' Compare Text. A line without ";" makes Mid throw, and the empty Catch then ends
-                ' the search silently.
-                If Mid(ligne, 1, InStr(ligne, ";", CompareMethod.Text) - 1) = strong Then
+                ' Compare Text. A line without ";" is skipped.
+                If InStr(ligne, ";", CompareMethod.Text) <> 0 AndAlso Mid(ligne, 1, InStr(ligne, ";", CompareMethod.Text) - 1) = strong Then
                     lst_ln &= "|" & Mid(ligne, InStr(ligne, ";", CompareMethod.Text) + 1, ligne.Length)
                     LN_Nombre_Domaine(Mid(ligne, InStr(ligne, ";", CompareMethod.Text) + 1, ligne.Length), nom_dom)
-                    ' Duplicates are skipped by a substring test, so a name contained in one
-                    ' already listed is not added either.
-                    If InStr(lst_noms_dom, nom_dom, CompareMethod.Text) = 0 Then _
+                    ' Duplicates are skipped by a test on whole entries of the list.
+                    If InStr(lst_noms_dom & "|", "|" & nom_dom & "|", CompareMethod.Text) = 0 Then _
                     lst_noms_dom &= "|" & nom_dom
                 End If
             End While
         Catch ex As Exception
+        Finally
+            lire.Close()
         End Try
         ' -- Simplifier
         lst_noms_dom = Mid(lst_noms_dom, 2, lst_noms_dom.Length)
@@ -299,6 +301,7 @@ Partial Module fctAnalyseMorphologique
         If Trouve = False Then
             EmplacementDuFichier(81, doc)
             EmplacementDuFichier(81, doc)
+            lire.Close()
             lire = New System.IO.StreamReader(doc)
             Try
                 ' -- Ouvrir-lire
@@ -361,7 +364,7 @@ Partial Module fctAnalyseMorphologique
             Try
                 While lire.Peek() <> -1 And Trouve = False
                     ligne = lire.ReadLine()
-                    If Left(ligne, betacode.Length()) = betacode Then
+                    If Left(ligne, betacode.Length() + 1) = betacode & ";" Then
                         Trouve = True
                         Exit While
                     End If
