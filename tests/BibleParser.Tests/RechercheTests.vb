@@ -97,6 +97,26 @@ Public Class RechercheTests
     End Sub
 
     <Fact>
+    Public Sub C2_LemmatiqueNA27_UneFormeDeuxFoisDansLeVerset_ChacuneEnRougeUneFois()
+        Chercher("btnStrong", "υἱοῦ", Nothing, "NA27")
+        Assert.Contains("Χριστοῦ <b><font color = 'red'>υἱοῦ</b><font color = 'black'> Δαυὶδ <b><font color = 'red'>υἱοῦ</b><font color = 'black'> Ἀβραάμ", Lire(3))
+    End Sub
+
+    <Fact>
+    Public Sub C2_LemmatiqueAvecLXXPrefereeSansSonFichier_UnMessageEtLaMain()
+        Dim titre As String = Nothing
+        Dim prefs = Path.Combine(Dossier, "tools", "lst", "lst_Preferences.bpf"), avant = File.ReadAllBytes(prefs)
+        ' Sans retour de la recherche, le processus de test s'arrête au lieu de rester bloqué.
+        Using garde As New Threading.Timer(Sub(o)
+                                               File.WriteAllBytes(prefs, avant)
+                                               Environment.FailFast("La recherche lemmatique ne rend pas la main.")
+                                           End Sub, Nothing, 60000, Threading.Timeout.Infinite)
+            DemarrageTests.AvecPreference(11, "Préférer LXX", Sub() Chercher("btnStrong", "ἐγέννησεν", Sub(d) titre = d.Text, "NA27"))
+        End Using
+        Assert.Equal("", titre)
+    End Sub
+
+    <Fact>
     Public Sub C3_LemmatiqueGrecqueEtoile_LaFamilleDuMotDansNA27()
         Chercher("btnC3", "*biblos", Nothing, "NA27")
         Assert.Contains("'#*NA27_Mat 1:1'>Matthieu 1:1</a></b> <b><font color = 'red'>Βίβλος</b>", Lire(3))
