@@ -254,4 +254,17 @@ Public Class ProgrammationTests
         Assert.Contains("<h2>Chapitre 1</h2>", page)
     End Sub
 
+    ' 2 Jean follows 1 Jean 5: its chapter 1 gets one heading, not a second forced one.
+    <Fact>
+    Public Sub H3_ExporterUnModule_LivreSuivantUnAutreChapitre_UnSeulTitreChapitre1()
+        Dim f = Principal()
+        Dim fichier = Path.Combine(Path.GetTempPath(), "bp_prog_jean.bpf")
+        File.WriteAllText(fichier, "1Jo 5:21 Petits enfants, gardez-vous des idoles." & vbCrLf & "2Jo 1:1 L'ancien, à Kyria l'élue." & vbCrLf)
+        SansVisionneuse(Sub() Repondre(Sub() f.ExporterUnModuleVersLogosToolStripMenuItem.PerformClick(), fichier, "No", "Yes", "OK"))
+        Dim page = File.ReadAllText(Cle("3"))
+        Dim deuxJean = page.Substring(page.IndexOf("<h1>2 Jean</h1>"))
+        Assert.Contains("<h2>Chapitre 1</h2>", deuxJean)
+        Assert.Equal(deuxJean.IndexOf("<h2>Chapitre 1</h2>"), deuxJean.LastIndexOf("<h2>Chapitre 1</h2>"))
+    End Sub
+
 End Class
