@@ -16,14 +16,12 @@ Module fctGestionDesErreurs
         ' Any failure while logging is swallowed, so this never throws to its caller.
         Try
             Dim d As String = My.Application.Info.DirectoryPath & "\tools\log\BP_evenements.log"
-            ' The file is opened in append mode. The folder must already exist, or the entry is
-            ' silently lost.
-            Dim log As New StreamWriter(d, True)
             Dim titre As String = frmMain.Text
             Dim v As Integer = InStr(titre, "*", vbTextCompare)
             Dim line As String = "*" & DateTime.Now.ToString & " : " & vbNewLine & frmMain.txtVersion.Text & " " & frmMain.cboLivres.Text & " " & frmMain.txtChapitre.Text & ":" & frmMain.txtVerset.Text & vbNewLine & "Erreur rencontrée : " & message
-            log.WriteLine(line)
-            log.Close()
+            ' The entry is appended and the file closed even when the write fails. The folder must
+            ' already exist, or the entry is silently lost.
+            File.AppendAllText(d, line & Environment.NewLine)
             ' After an error is logged, any "*" is removed from the main form's title.
             If v <> 0 Then
                 titre = Replace(titre, "*", "")
