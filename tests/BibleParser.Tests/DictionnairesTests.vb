@@ -168,6 +168,20 @@ Public Class DictionnairesTests
         f.txtConcordance.Text = ""
     End Sub
 
+    ''' <summary>A word typed in BetaCode (shown in Greek by the box's font), then the search
+    ''' button: its definition is shown.</summary>
+    <Fact>
+    Public Sub D3_DictionnaireGrec_MotTapeEtRecherche()
+        Dim f = Principal()
+        f.DictionnaireDeGrecBibliqueToolStripMenuItem.PerformClick()
+        Dim d = Bible_Parser.My.MyProject.Forms.frmDictionnaireGrec
+        d.txtMot.Text = "qeoj"
+        d.btnRecherche.PerformClick()
+        Dim def = d.RTF_DefinitionFR.Text
+        d.Close()
+        Assert.StartsWith("θεός ; theos ; dieu", def)
+    End Sub
+
     <Fact>
     Public Sub D4_RootFinder_NTLXX_LXX_Classiques_BHS()
         Dim f = Principal()

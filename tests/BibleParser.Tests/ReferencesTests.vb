@@ -175,6 +175,25 @@ Public Class ReferencesTests
         End Try
     End Sub
 
+    ''' <summary>A Hebrew word that the Swanson dictionary (DBH) lacks gets no Swanson entry,
+    ''' not the dictionary's last line (the entry of another word).</summary>
+    <Fact>
+    Public Sub Lien_StrongHebreuAbsentDuSwanson_SansEntreeSwanson()
+        Dim f = Principal()
+        Dim w As New frmWeb With {.MdiParent = f}
+        w.Show()
+        Lien(w, "STR_H430")
+        FermerRapport(f, "Dictionnaire d'Hébreu Biblique")
+        Assert.Contains("Str 430; Dieu, dieux", Page(198))
+        Lien(w, "STR_H1893")
+        FermerRapport(f, "Dictionnaire d'Hébreu Biblique")
+        w.Close()
+        Attendre()
+        Dim html = Page(198)
+        Assert.Contains("הֶבֶל", html)
+        Assert.DoesNotContain("Str 430", html)
+    End Sub
+
     <Fact>
     Public Sub Lien_FichierAbsent_Message()
         Dim f = Principal()
