@@ -365,10 +365,11 @@ t100:
                 If InStr(a, e) Then
                     While True
                         a = lecteur1.ReadLine
-                        ' The header line that ends a block is read here, so the outer loop never
-                        ' tests it against e.
-                        If InStr(a, "@") Then
+                        ' A header of another chapter ends the block; a following header of the
+                        ' same chapter starts another block to keep.
+                        If InStr(a, "@") <> 0 AndAlso InStr(a, e) = 0 Then
                             Exit While
+                        ElseIf InStr(a, e) <> 0 Then
                         Else
                             a = Trim(a)
                             ' Lines starting with "CHAPTER" are left out of the collected text.
