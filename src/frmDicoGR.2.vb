@@ -348,9 +348,9 @@ Partial Public Class frmDicoGR
             Suggestions_FrancaisGrec(mot, html)
         Else
             Call fctNavigationGenerale.Strong_Depuis_BetaCode_BaseNT(mot, numStrong, strong)
-            ' With no Strong number, or "-" for a word ending in w, the last character is replaced
+            ' With no Strong number or "-", a word ending in w has its last character replaced
             ' by "omai" and the lookup retried. For example, "luw" is retried as "luomai".
-            If numStrong = "" Or (numStrong = "-" And Mid(mot, mot.Length, 1) = "w") Then
+            If (numStrong = "" Or numStrong = "-") And Strings.Right(mot, 1) = "w" Then
                 mot = Mid(mot, 1, mot.Length - 1) & "omai"
                 Call fctNavigationGenerale.Strong_Depuis_BetaCode_BaseNT(mot, numStrong, strong)
                 ' The "omai" form is kept only when the retry returns exactly "-". Otherwise the
