@@ -113,6 +113,30 @@ Public Class DictionnairesTests
         Assert.Contains("qwxz", message)
     End Sub
 
+    ''' <summary>"*" in a Latin word adds one space, which starts one lookup of the word without it.</summary>
+    <Fact>
+    Public Sub D1_Latin_MotMarque_UneSeuleRecherche()
+        Dim f = Principal()
+        Dim message As String = ""
+        AvecDico(f.LatinToolStripMenuItem,
+                 Sub(d)
+                     AvecDialogue(Sub() d.txtMot.Text = "amo*", Sub(m) message = m.Text)
+                     Assert.Equal("amo", d.txtMot.Text)
+                 End Sub)
+        Assert.Equal("Mot = amo", message)
+    End Sub
+
+    ''' <summary>A lone space (an empty word) in the Greek dictionary is looked up without an error.</summary>
+    <Fact>
+    Public Sub D1_Grec_MotVide_SansErreur()
+        Dim f = Principal()
+        AvecDico(f.GrecAncienGrecBibliqueToolStripMenuItem,
+                 Sub(d)
+                     d.txtMot.Text = " "
+                     Assert.Contains("λόγος <sup>LXX</sup>", Page("3"))
+                 End Sub)
+    End Sub
+
     <Fact>
     Public Sub D1_FrancaisEtAutresLangues_Definitions()
         Dim f = Principal()
