@@ -331,10 +331,9 @@ Partial Public Class frmMain
                 ' not match inside "Jean 3:16". A reference at the very end of a line has no such
                 ' character and is not found.
                 If InStr(line, dest_chap_ver & " ", vbBinaryCompare) <> Nothing Or InStr(line, dest_chap_ver & ")", vbBinaryCompare) <> Nothing Or InStr(line, dest_chap_ver & ",", vbBinaryCompare) <> Nothing Or InStr(line, dest_chap_ver & ";", vbBinaryCompare) <> Nothing Or InStr(line, dest_chap_ver & ".", vbBinaryCompare) <> Nothing Or InStr(line, dest_chap_ver & "-", vbBinaryCompare) <> Nothing Then
-                    ' The heading is added once per matching line, so an article that cites the
-                    ' verse on two lines appears twice. A match before any "@" line adds an empty
-                    ' heading.
-                    List_num_art = List_num_art & "," & Heading
+                    ' The heading is added only once, even when the article cites the verse on
+                    ' several lines. A match before any "@" line adds an empty heading.
+                    If InStr(List_num_art & ",", "," & Heading & ",", vbBinaryCompare) = 0 Then List_num_art = List_num_art & "," & Heading
                 End If
             Loop
         Catch Ex As Exception
@@ -400,9 +399,9 @@ Partial Public Class frmMain
     End Sub
 
     ''' <summary>
-    ''' Appends to art the body found after the first line containing num_art. The line right after
-    ''' it is skipped, then trimmed non-blank lines are taken until the next "@" line or the end of
-    ''' the file.
+    ''' Appends to art the body found after the first "@" line whose heading is num_art. The line
+    ''' right after it is skipped, then trimmed non-blank lines are taken until the next "@" line or
+    ''' the end of the file.
     ''' </summary>
     Private Sub Freeman_NumToContent(num_art As String, ByRef art As String)
         Dim line As String = ""
@@ -415,9 +414,9 @@ Partial Public Class frmMain
         Try
             Do While objreader.Peek() <> -1
                 line = objreader.ReadLine()
-                ' This is a substring match, so the first line anywhere that contains num_art is
-                ' used, whether it is a heading or not.
-                If InStr(line, num_art, vbBinaryCompare) <> Nothing Then
+                ' Only a heading line counts, and its trimmed text after the first "@" must be
+                ' num_art itself.
+                If InStr(line, "@", vbBinaryCompare) <> Nothing AndAlso Trim(Mid(line, InStr(line, "@", vbBinaryCompare) + 1)) = num_art Then
                     line = objreader.ReadLine()
                     While True
                         line = objreader.ReadLine()
