@@ -400,8 +400,9 @@ Partial Public Class frmReferences
 
         Else
 
-            ' The fixed titles apply only when the file is absent and the caller passed an empty
-            ' titrevolume.
+            ' The fixed titles apply whenever the file is absent, so a title from an earlier
+            ' entry does not carry over.
+            titrevolume = ""
             If titrevolume = "" Then
                 Select Case serie
 
