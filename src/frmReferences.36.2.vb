@@ -44,8 +44,9 @@ Partial Public Class frmReferences
 
         Else
 
-            ' A title is chosen by series code only when the file is missing and the caller passed
-            ' an empty title. An unknown code gives the generic title.
+            ' A title is chosen by series code whenever the file is missing, so a title from an
+            ' earlier entry does not carry over. An unknown code gives the generic title.
+            titrevolume = ""
             If titrevolume = "" Then
 
                 Select Case serie
