@@ -66,6 +66,29 @@ Public Class RequeteTests
     End Sub
 
     <Fact>
+    Public Sub F1_UnLivrePuisUnVerset_DonneCeVerset()
+        AvecRequeteur(Sub(d)
+                          Ajouter(d, "Louis Segond (LSG)", "lumière")
+                          d.txtLivre.Text = "Joh"
+                          d.btnAjoutLivre.PerformClick()
+                          d.txtVerset.Text = "5"
+                          d.btnAjoutVerset.PerformClick()
+                          d.btnRechercher.PerformClick()
+                          Assert.Equal("Joh 1:5- La lumière luit dans les ténèbres, et les ténèbres ne l'ont point reçue.", d.rtfDonnees.Text.Replace(vbCr, ""))
+                      End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub F1_UnMotAvecApostrophe_DonneSonVerset()
+        AvecRequeteur(Sub(d)
+                          Ajouter(d, "Louis Segond (LSG)", "l'ont")
+                          d.btnRechercher.PerformClick()
+                          Assert.StartsWith("Joh 1:5- La lumière luit", d.rtfDonnees.Text)
+                          Assert.StartsWith("1 résultats", d.lblInfo.Text)
+                      End Sub)
+    End Sub
+
+    <Fact>
     Public Sub F1_UnMotVide_NAjouteRien()
         AvecRequeteur(Sub(d)
                           Ajouter(d, "Vulgate (VUL)", "")
@@ -251,6 +274,22 @@ Public Class RequeteTests
                           d.ContextMenuStrip1.Close()
                           Assert.Equal("SELECT * FROM VUL WHERE Passage LIKE '%lux%'", d.rtfRequete.Text)
                           Assert.Equal("VUL", d.cboVersions.Text)
+                      End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub F4_Historique_UneRequeteSurDeuxLignesGardeLesAutres()
+        AvecRequeteur(Sub(d)
+                          File.WriteAllText(Path.Combine(Dossier, "tools/sql/queries/historique_requetes.log"),
+                                            "Lux;SELECT * FROM VUL WHERE Passage LIKE '%lux%'" & vbCrLf &
+                                            "Deux;SELECT * FROM LSG WHERE" & vbCrLf & "Passage LIKE '%lumière%'" & vbCrLf &
+                                            "Lumière;SELECT * FROM LSG WHERE Passage LIKE '%lumière%'")
+                          d.btnHisto.PerformClick()
+                          Dim items = d.HistoriqueRécentToolStripMenuItem.DropDownItems
+                          Assert.Equal({"Lumière", "Deux", "Lux"}, items.Cast(Of ToolStripItem)().Select(Function(i) i.Text))
+                          items(0).PerformClick()
+                          d.ContextMenuStrip1.Close()
+                          Assert.Equal("SELECT * FROM LSG WHERE Passage LIKE '%lumière%'", d.rtfRequete.Text)
                       End Sub)
     End Sub
 
