@@ -81,10 +81,11 @@ Public Class frmChoisirMG
                     ' items. An option containing a comma is split in two.
                     Do
                         strLine = sr.ReadLine()
+                        ' The end of the file closes the last section as a header would.
+                        If strLine Is Nothing Then strLine = "@"
                         ' A line containing "@" is the next section's header, so the pending group
                         ' is added and reading stops. Once a header has matched, this GoTo is the
-                        ' only way out of the loops, so the section must be followed by a line
-                        ' with "@".
+                        ' only way out of the loops.
                         If InStr(strLine, "@") Then
                             strMorphoTemp = Mid(strMorphoTemp, 2, strMorphoTemp.Length)
                             TabOfX = strMorphoTemp.Split(CChar(","))
