@@ -8,7 +8,7 @@ Public Class frmExegese
 
     ''' <summary>
     ''' This is the same "#*" check as in the commentary form, but it is skipped while frmSynopse is
-    ''' visible, and the timer stays on so the check repeats.
+    ''' visible; a handled link stops the timer until the next navigation.
     ''' </summary>
     Private Sub timer_Exegese_Tick(ByVal sender As Object, ByVal e As System.EventArgs) Handles timer_Exegese.Tick
 
@@ -18,6 +18,7 @@ Public Class frmExegese
             If frmSynopse.Visible = False Then
                 timer_Exegese.Enabled = True
                 If InStr(sURL, "#*", CompareMethod.Text) <> 0 Then
+                    timer_Exegese.Enabled = False
                     frmWeb.MenuContextuel_frmWeb(sURL)
                 End If
             End If
