@@ -7,6 +7,7 @@ Public Class frmWeb2
             ' Polled on each tick after any navigation. A URL containing "#*" is passed to
             ' frmWeb's context menu.
             If InStr(QueryAString, "#*") <> 0 Then
+                timer_Web2.Enabled = False
                 frmWeb.MenuContextuel_frmWeb(QueryAString)
             End If
         End If
