@@ -15,6 +15,7 @@ Public Class frmWeb
             Dim adresse As String = ctlWeb.Url.ToString
             'Liens vers outils perso :
             If InStr(adresse, "#*", CompareMethod.Text) <> 0 Then
+                timer_Web.Enabled = False
                 MenuContextuel_frmWeb(adresse)
                 Exit Sub
             End If
