@@ -135,6 +135,32 @@ Public Class RequeteTests
                       End Sub)
     End Sub
 
+    ' The last word class of the grammar file, with no "@" line after it, ends at the end of the file.
+    <Fact>
+    Public Sub F2_ChoisirMG_DerniereClasseDuFichier()
+        Dim grammaire As String = "" : EmplacementDuFichier(626, grammaire)
+        Dim avant = File.ReadAllText(grammaire)
+        File.WriteAllText(grammaire, avant.Replace("@fin", "").TrimEnd())
+        Try
+            AvecRequeteur(Sub(d)
+                              d.cboVersions.Text = "Nestle-Aland, 27e ed. (NA27)"
+                              Formes.frmChoisirMG.lblMot.Text = "e)ge/nnhsen"
+                              Formes.frmChoisirMG.lblTypeDeMot.Text = "v"
+                              AvecDialogue(Sub() Formes.frmChoisirMG.ShowDialog(), Sub(m)
+                                                                              Dim c = CType(m, frmChoisirMG)
+                                                                              Assert.Equal(3, c.cbo3.Items.Count)
+                                                                              c.cbo1.SelectedItem = "Aoriste (A)"
+                                                                              c.cbo2.SelectedItem = "Active (A)"
+                                                                              c.cbo3.SelectedItem = "Indicatif (I)"
+                                                                              c.btnRechercher.PerformClick()
+                                                                          End Sub)
+                              Assert.Equal("SELECT * FROM NTM WHERE Passage LIKE '%e)ge/nnhsen@vAAI%'", d.rtfRequete.Text)
+                          End Sub)
+        Finally
+            File.WriteAllText(grammaire, avant)
+        End Try
+    End Sub
+
     <Fact>
     Public Sub F4_EnregistrerPuisOuvrirUneRequete()
         AvecRequeteur(Sub(d)

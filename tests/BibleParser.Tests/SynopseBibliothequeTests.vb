@@ -94,6 +94,31 @@ Public Class SynopseBibliothequeTests
         End Try
     End Sub
 
+    ' A personal list ending in blank lines: the blank lines are no books, and the personal book,
+    ' which is on disk, stays listed when only the available books are shown.
+    <Fact>
+    Public Sub Bibliotheque_OuvragePersoCompteEtDisponible()
+        Dim f = Principal()
+        Dim perso As String = "" : EmplacementDuFichier(923, perso)
+        Dim avant = File.ReadAllText(perso)
+        File.WriteAllText(perso, avant & vbCrLf & vbCrLf & vbCrLf)
+        f.BibliothèqueToolStripMenuItem.PerformClick()
+        Dim b = Bible_Parser.My.MyProject.Forms.frmBibliotheque
+        Try
+            b.InitialiserLaBibliotheque()
+            Assert.Contains("<b>4</b> ouvrages", Page(922))
+            b.chkOption.Checked = True
+            Assert.Contains("#*BIBLI_Notes_Genese.pdf", Page(922))
+            b.txtMot.Text = "genèse "
+            Assert.Contains("<b>1</b> ouvrages", Page(922))
+            Assert.Contains("#*BIBLI_Notes_Genese.pdf", Page(922))
+        Finally
+            File.WriteAllText(perso, avant)
+            b.chkOption.Checked = False
+            b.Close()
+        End Try
+    End Sub
+
     <Fact>
     Public Sub BibliAjout_AjouteUnTitreMaisPasSansTitre()
         Dim f = Principal()
