@@ -261,7 +261,9 @@ L0:
                 If InStr(MaLigne, motcomplet) <> 0 Then
                     Do
                         MaLigne = MonStreamReader.ReadLine()
-                        If InStr(MaLigne, "@") <> 0 Then Exit Do
+                        If MaLigne Is Nothing OrElse (InStr(MaLigne, "@") <> 0 AndAlso InStr(MaLigne, motcomplet) = 0) Then Exit Do
+                        ' A following header of the same chapter starts another block to keep.
+                        If InStr(MaLigne, motcomplet) <> 0 Then Continue Do
                         MaLigne = Trim(MaLigne)
                         ' Lines starting with "CHAPTER" are headings and are left out of the
                         ' entry.
