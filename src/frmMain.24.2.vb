@@ -412,7 +412,9 @@ Partial Public Class frmMain
                         'Get the next line containing the commentary related to this verse
                         Ligne = SR.ReadLine()
 
-                        If InStr(Ligne, "@") Then Exit Do
+                        If Ligne Is Nothing OrElse (InStr(Ligne, "@") <> 0 AndAlso InStr(Ligne, MotRecherche) = 0) Then Exit Do
+                        ' A following header of the same chapter starts another block to keep.
+                        If InStr(Ligne, MotRecherche) <> 0 Then Continue Do
                         Ligne = Trim(Ligne)
                         ' Lines starting with "CHAPTER" are dropped. Each kept line, even a blank
                         ' one, gets "<br>" and a line break in front of it.
