@@ -1633,7 +1633,7 @@ suivant:
                     If InStr(ligne_fichier, article_a_chercher) <> 0 Then
                         Do
                             ligne_fichier = fichier_lecture.ReadLine()
-                            If InStr(ligne_fichier, "@") <> 0 Then Exit Try
+                            If ligne_fichier Is Nothing OrElse InStr(ligne_fichier, "@") <> 0 Then Exit Try
                             ligne_fichier = Trim(ligne_fichier)
                             If ligne_fichier <> "" Then texte_twot = texte_twot & vbCrLf & ligne_fichier
                         Loop
@@ -1710,7 +1710,7 @@ suivant:
                     If InStr(ligne_fichier, article_a_chercher) <> 0 Then
                         Do
                             ligne_fichier = fichier_lecture.ReadLine()
-                            If InStr(ligne_fichier, "@") <> 0 Then Exit Try
+                            If ligne_fichier Is Nothing OrElse InStr(ligne_fichier, "@") <> 0 Then Exit Try
                             ligne_fichier = Trim(ligne_fichier)
                             If ligne_fichier.Contains("Strong's Number:") Then
                                 ' The number is read between "<" and ">" without its first
@@ -1790,7 +1790,7 @@ suivant:
                     mot_nelson = "<b><font color = 'blue'>" & article_a_chercher.ToUpper & "<font color = 'black'></b>" & vbCrLf
                     Do
                         ligne_fichier = fichier_lecture.ReadLine()
-                        If InStr(ligne_fichier, "@") <> 0 Then Exit Try
+                        If ligne_fichier Is Nothing OrElse InStr(ligne_fichier, "@") <> 0 Then Exit Try
                         ligne_fichier = Trim(ligne_fichier)
                         If ligne_fichier.Contains("Strong's Number:") Then
                             strong = Mid(ligne_fichier, InStr(ligne_fichier, "<") + 1)

@@ -2088,7 +2088,7 @@ Module fctEncyclopedies
                             ligne = webster_old_fashion.ReadLine()
                             ' The entry ends at the next line containing "@" anywhere, and blank
                             ' lines are skipped.
-                            If InStr(ligne, "@") Then Exit Try
+                            If ligne Is Nothing OrElse InStr(ligne, "@") Then Exit Try
                             ligne = Trim(ligne)
                             If Not ligne = "" Then txt_nwords = txt_nwords & vbCrLf & ligne
                         Loop
@@ -2184,7 +2184,7 @@ Module fctEncyclopedies
                         Do
                             ligne = nelsons_seeker.ReadLine()
                             ' The entry ends at the next line containing "@".
-                            If InStr(ligne, "@") Then Exit Try
+                            If ligne Is Nothing OrElse InStr(ligne, "@") Then Exit Try
                             ligne = Trim(ligne)
 
                             'extraire les strongs
@@ -2283,7 +2283,7 @@ Module fctEncyclopedies
 
                     Do
                         ligne = nelsons_seeker.ReadLine()
-                        If InStr(ligne, "@") Then Exit Try
+                        If ligne Is Nothing OrElse InStr(ligne, "@") Then Exit Try
                         ligne = Trim(ligne)
 
                         'extraire les strongs
