@@ -387,7 +387,7 @@ Partial Public Class frmDicoGR
             definitions = Replace(definitions, "(", "(<font color = 'blue'>", , , vbTextCompare)
             definitions = Replace(definitions, ")", "<font color = 'black'>)", , , vbTextCompare)
             definitions = Replace(definitions, "[", "[<font color = 'gray'>", , , vbTextCompare)
-            definitions = Replace(definitions, "]", "<font color = 'gray'>]", , , vbTextCompare)
+            definitions = Replace(definitions, "]", "<font color = 'black'>]", , , vbTextCompare)
             'Accès du fichier .html et navigation.
             EmplacementDuFichier(3, fichier_tt)
             definitions = "<font face = 'Gentium' size = '3'>" & definitions
@@ -468,7 +468,7 @@ Partial Public Class frmDicoGR
         definitions = Replace(definitions, "(", "(<font color = 'blue'>", , , vbTextCompare)
         definitions = Replace(definitions, ")", "<font color = 'black'>)", , , vbTextCompare)
         definitions = Replace(definitions, "[", "[<font color = 'gray'>", , , vbTextCompare)
-        definitions = Replace(definitions, "]", "<font color = 'gray'>]", , , vbTextCompare)
+        definitions = Replace(definitions, "]", "<font color = 'black'>]", , , vbTextCompare)
         def_woitrain = definitions
     End Sub
 #End Region

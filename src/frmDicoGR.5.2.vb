@@ -95,7 +95,7 @@ Partial Public Class frmDicoGR
         chaine = Replace(chaine, "(", "(<font color = 'blue'>", 1, , CompareMethod.Text)
         chaine = Replace(chaine, ")", "<font color = 'black'>)", 1, , CompareMethod.Text)
         chaine = Replace(chaine, "[", "[<font color = 'gray'>", 1, , CompareMethod.Text)
-        chaine = Replace(chaine, "]", "<font color = 'gray'>]", 1, , CompareMethod.Text)
+        chaine = Replace(chaine, "]", "<font color = 'black'>]", 1, , CompareMethod.Text)
         Call EmplacementDuFichier(Page_Vierge, Emplacement)
         chaine = "<font face = 'Gentium' size = '3'>" & chaine
         ' Every lookup overwrites the same Page_Vierge file, so each display replaces the previous
@@ -169,7 +169,7 @@ Partial Public Class frmDicoGR
             chaine = Replace(chaine, "(", "(<font color = 'blue'>", 1, , CompareMethod.Text)
             chaine = Replace(chaine, ")", "<font color = 'black'>)", 1, , CompareMethod.Text)
             chaine = Replace(chaine, "[", "[<font color = 'gray'>", 1, , CompareMethod.Text)
-            chaine = Replace(chaine, "]", "<font color = 'gray'>]", 1, , CompareMethod.Text)
+            chaine = Replace(chaine, "]", "<font color = 'black'>]", 1, , CompareMethod.Text)
             def_lsj = chaine
         End If
     End Sub
@@ -237,7 +237,7 @@ Partial Public Class frmDicoGR
         chaine = Replace(chaine, "(", "(<font color = 'blue'>", 1, , CompareMethod.Text)
         chaine = Replace(chaine, ")", "<font color = 'black'>)", 1, , CompareMethod.Text)
         chaine = Replace(chaine, "[", "[<font color = 'gray'>", 1, , CompareMethod.Text)
-        chaine = Replace(chaine, "]", "<font color = 'gray'>]", 1, , CompareMethod.Text)
+        chaine = Replace(chaine, "]", "<font color = 'black'>]", 1, , CompareMethod.Text)
         Call EmplacementDuFichier(Page_Vierge, Emplacement)
         chaine = "<font face = 'Gentium' size = '3'>" & chaine
         Call EnregistreCeDocument(chaine, Emplacement)
@@ -297,7 +297,7 @@ Partial Public Class frmDicoGR
             chaine = Replace(chaine, "(", "(<font color = 'blue'>", 1, , CompareMethod.Text)
             chaine = Replace(chaine, ")", "<font color = 'black'>)", 1, , CompareMethod.Text)
             chaine = Replace(chaine, "[", "[<font color = 'gray'>", 1, , CompareMethod.Text)
-            chaine = Replace(chaine, "]", "<font color = 'gray'>]", 1, , CompareMethod.Text)
+            chaine = Replace(chaine, "]", "<font color = 'black'>]", 1, , CompareMethod.Text)
             supplement_bailly = chaine
         End If
     End Sub
@@ -365,7 +365,7 @@ Partial Public Class frmDicoGR
         chaine = Replace(chaine, "(", "(<font color = 'blue'>", 1, , CompareMethod.Text)
         chaine = Replace(chaine, ")", "<font color = 'black'>)", 1, , CompareMethod.Text)
         chaine = Replace(chaine, "[", "[<font color = 'gray'>", 1, , CompareMethod.Text)
-        chaine = Replace(chaine, "]", "<font color = 'gray'>]", 1, , CompareMethod.Text)
+        chaine = Replace(chaine, "]", "<font color = 'black'>]", 1, , CompareMethod.Text)
         Call EmplacementDuFichier(Page_Vierge, Emplacement)
         chaine = "<font face = 'Gentium' size = '3'>" & chaine
         Call EnregistreCeDocument(chaine, Emplacement)
@@ -428,7 +428,7 @@ Partial Public Class frmDicoGR
         chaine = Replace(chaine, "(", "(<font color = 'blue'>", 1, , CompareMethod.Text)
         chaine = Replace(chaine, ")", "<font color = 'black'>)", 1, , CompareMethod.Text)
         chaine = Replace(chaine, "[", "[<font color = 'gray'>", 1, , CompareMethod.Text)
-        chaine = Replace(chaine, "]", "<font color = 'gray'>]", 1, , CompareMethod.Text)
+        chaine = Replace(chaine, "]", "<font color = 'black'>]", 1, , CompareMethod.Text)
         def_pape = chaine
     End Sub
 
@@ -509,7 +509,7 @@ Partial Public Class frmDicoGR
         chaine = Replace(chaine, "(", "(<font color = 'blue'>", 1, , CompareMethod.Text)
         chaine = Replace(chaine, ")", "<font color = 'black'>)", 1, , CompareMethod.Text)
         chaine = Replace(chaine, "[", "[<font color = 'gray'>", 1, , CompareMethod.Text)
-        chaine = Replace(chaine, "]", "<font color = 'gray'>]", 1, , CompareMethod.Text)
+        chaine = Replace(chaine, "]", "<font color = 'black'>]", 1, , CompareMethod.Text)
         Call EmplacementDuFichier(Page_Vierge, Emplacement)
         chaine = "<font face = 'Gentium' size = '3'>" & chaine
         Call EnregistreCeDocument(chaine, Emplacement)

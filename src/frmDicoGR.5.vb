@@ -282,7 +282,7 @@ FinProcedure:
         chMotRecherche2 = Replace(chMotRecherche2, "(", "(<font color = 'blue'>", 1, , 1)
         chMotRecherche2 = Replace(chMotRecherche2, ")", "<font color = 'black'>)", 1, , 1)
         chMotRecherche2 = Replace(chMotRecherche2, "[", "[<font color = 'gray'>", 1, , 1)
-        chMotRecherche2 = Replace(chMotRecherche2, "]", "<font color = 'gray'>]", 1, , 1)
+        chMotRecherche2 = Replace(chMotRecherche2, "]", "<font color = 'black'>]", 1, , 1)
 
         'Navigation
         EmplacementDuFichier(3, chFic)
@@ -370,7 +370,7 @@ FinProcedure:
         chMotRecherche2 = Replace(chMotRecherche2, "(", "(<font color = 'blue'>", 1, , 1)
         chMotRecherche2 = Replace(chMotRecherche2, ")", "<font color = 'black'>)", 1, , 1)
         chMotRecherche2 = Replace(chMotRecherche2, "[", "[<font color = 'gray'>", 1, , 1)
-        chMotRecherche2 = Replace(chMotRecherche2, "]", "<font color = 'gray'>]", 1, , 1)
+        chMotRecherche2 = Replace(chMotRecherche2, "]", "<font color = 'black'>]", 1, , 1)
 
         def_woitrain = chMotRecherche2
     End Sub
@@ -443,7 +443,7 @@ FinProcedure:
         chMotRecherche2 = Replace(chMotRecherche2, "(", "(<font color = 'blue'>", 1, , 1)
         chMotRecherche2 = Replace(chMotRecherche2, ")", "<font color = 'black'>)", 1, , 1)
         chMotRecherche2 = Replace(chMotRecherche2, "[", "[<font color = 'gray'>", 1, , 1)
-        chMotRecherche2 = Replace(chMotRecherche2, "]", "<font color = 'gray'>]", 1, , 1)
+        chMotRecherche2 = Replace(chMotRecherche2, "]", "<font color = 'black'>]", 1, , 1)
 
         'Navigation
         EmplacementDuFichier(3, chFic)
@@ -518,7 +518,7 @@ FinProcedure:
             chMotRecherche2 = Replace(chMotRecherche2, "(", "(<font color = 'blue'>", 1, , 1)
             chMotRecherche2 = Replace(chMotRecherche2, ")", "<font color = 'black'>)", 1, , 1)
             chMotRecherche2 = Replace(chMotRecherche2, "[", "[<font color = 'gray'>", 1, , 1)
-            chMotRecherche2 = Replace(chMotRecherche2, "]", "<font color = 'gray'>]", 1, , 1)
+            chMotRecherche2 = Replace(chMotRecherche2, "]", "<font color = 'black'>]", 1, , 1)
 
             def_lsj = chMotRecherche2
         End If
@@ -589,7 +589,7 @@ FinProcedure:
         chMotRecherche2 = Replace(chMotRecherche2, "(", "(<font color = 'blue'>", 1, , 1)
         chMotRecherche2 = Replace(chMotRecherche2, ")", "<font color = 'black'>)", 1, , 1)
         chMotRecherche2 = Replace(chMotRecherche2, "[", "[<font color = 'gray'>", 1, , 1)
-        chMotRecherche2 = Replace(chMotRecherche2, "]", "<font color = 'gray'>]", 1, , 1)
+        chMotRecherche2 = Replace(chMotRecherche2, "]", "<font color = 'black'>]", 1, , 1)
 
         'Navigation
         EmplacementDuFichier(3, chFic)

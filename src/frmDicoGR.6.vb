@@ -83,11 +83,11 @@ Partial Public Class frmDicoGR
             ' Digits are coloured before the bracket tags are inserted.
             ColoriserChiffres("chiffres", "vert", def_bailly)
             ' Each bracket adds a <font> tag without closing it. Text inside ( ) turns blue,
-            ' and ')' switches back to black; text from '[' on turns gray.
+            ' and ')' switches back to black; text from '[' to ']' turns gray.
             def_bailly = Replace(def_bailly, "(", "(<font color = 'blue'>", 1, -1, CompareMethod.Text)
             def_bailly = Replace(def_bailly, ")", "<font color = 'black'>)", 1, -1, CompareMethod.Text)
             def_bailly = Replace(def_bailly, "[", "[<font color = 'gray'>", 1, -1, CompareMethod.Text)
-            def_bailly = Replace(def_bailly, "]", "<font color = 'gray'>]", 1, -1, CompareMethod.Text)
+            def_bailly = Replace(def_bailly, "]", "<font color = 'black'>]", 1, -1, CompareMethod.Text)
             ' The ByRef result is assigned only when the lemma was found; otherwise the
             ' caller's value is left unchanged. A lemma found with no matching entry line
             ' gives "".
@@ -177,7 +177,7 @@ Partial Public Class frmDicoGR
             def_pape = Replace(def_pape, "(", "(<font color = 'blue'>", 1, -1, CompareMethod.Text)
             def_pape = Replace(def_pape, ")", "<font color = 'black'>)", 1, -1, CompareMethod.Text)
             def_pape = Replace(def_pape, "[", "[<font color = 'gray'>", 1, -1, CompareMethod.Text)
-            def_pape = Replace(def_pape, "]", "<font color = 'gray'>]", 1, -1, CompareMethod.Text)
+            def_pape = Replace(def_pape, "]", "<font color = 'black'>]", 1, -1, CompareMethod.Text)
 
             'AFFICHAGE DU RESULTAT
             '=================================================================================================
@@ -262,7 +262,7 @@ Partial Public Class frmDicoGR
         def_pape = Replace(def_pape, "(", "(<font color = 'blue'>", 1, -1, CompareMethod.Text)
         def_pape = Replace(def_pape, ")", "<font color = 'black'>)", 1, -1, CompareMethod.Text)
         def_pape = Replace(def_pape, "[", "[<font color = 'gray'>", 1, -1, CompareMethod.Text)
-        def_pape = Replace(def_pape, "]", "<font color = 'gray'>]", 1, -1, CompareMethod.Text)
+        def_pape = Replace(def_pape, "]", "<font color = 'black'>]", 1, -1, CompareMethod.Text)
 
     End Sub
 #End Region
@@ -351,7 +351,7 @@ Partial Public Class frmDicoGR
             def_sophocles = Replace(def_sophocles, "(", "(<font color = 'blue'>", 1, -1, CompareMethod.Text)
             def_sophocles = Replace(def_sophocles, ")", "<font color = 'black'>)", 1, -1, CompareMethod.Text)
             def_sophocles = Replace(def_sophocles, "[", "[<font color = 'gray'>", 1, -1, CompareMethod.Text)
-            def_sophocles = Replace(def_sophocles, "]", "<font color = 'gray'>]", 1, -1, CompareMethod.Text)
+            def_sophocles = Replace(def_sophocles, "]", "<font color = 'black'>]", 1, -1, CompareMethod.Text)
 
             EmplacementDuFichier(3, emplacement)
             def_sophocles = "<font face = 'Gentium' size = '3'>" & def_sophocles

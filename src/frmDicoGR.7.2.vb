@@ -743,7 +743,7 @@ Partial Public Class frmDicoGR
             Contenu2 = Replace(Contenu2, "(", "(<font color = 'blue'>")
             Contenu2 = Replace(Contenu2, ")", "<font color = 'black'>)")
             Contenu2 = Replace(Contenu2, "[", "[<font color = 'gray'>")
-            Contenu2 = Replace(Contenu2, "]", "<font color = 'gray'>]")
+            Contenu2 = Replace(Contenu2, "]", "<font color = 'black'>]")
 
             ' 4. Affichage de l'article dans le dictionnaire :
             EmplacementDuFichier(3, FichierSortie)

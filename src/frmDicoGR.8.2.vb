@@ -234,7 +234,7 @@ Partial Public Class frmDicoGR
             definition = Replace(definition, "(", "(<font color = 'blue'>")
             definition = Replace(definition, ")", "<font color = 'black'>)")
             definition = Replace(definition, "[", "[<font color = 'gray'>")
-            definition = Replace(definition, "]", "<font color = 'gray'>]")
+            definition = Replace(definition, "]", "<font color = 'black'>]")
 
             Call fctNavigationGenerale.EmplacementDuFichier(3, fichier)
             definition = "<font face = 'Gentium' size = '3'>" & definition

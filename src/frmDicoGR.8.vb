@@ -429,7 +429,7 @@ jusquici_2:
             resp = Replace(resp, ")", "<font color = 'black'>)", , , CompareMethod.Text)
 
             resp = Replace(resp, "[", "[<font color = 'gray'>", , , CompareMethod.Text)
-            resp = Replace(resp, "]", "<font color = 'gray'>]", , , CompareMethod.Text)
+            resp = Replace(resp, "]", "<font color = 'black'>]", , , CompareMethod.Text)
 
             '--- Enregistrer et afficher la définition
             Call EmplacementDuFichier(3, txtDBF)
@@ -719,7 +719,7 @@ jusquici_2:
             res_propre = Replace(res_propre, ")", "<font color = 'black'>)", , , CompareMethod.Text)
 
             res_propre = Replace(res_propre, "[", "[<font color = 'gray'>", , , CompareMethod.Text)
-            res_propre = Replace(res_propre, "]", "<font color = 'gray'>]", , , CompareMethod.Text)
+            res_propre = Replace(res_propre, "]", "<font color = 'black'>]", , , CompareMethod.Text)
 
             Call EmplacementDuFichier(3, txtDBF)
             res_propre = "<font face = 'Gentium' size = '3'>" & res_propre
