@@ -503,7 +503,7 @@ Partial Public Class frmDicoGR
                 FlLngGrecSynFR = FlLngGrecSynFR_.ReadLine
                 If InStr(FlLngGrecSynFR, mot, vbTextCompare) <> 0 Then
 
-                    suggest = suggest & vbCrLf & "<br>* <a href = '#*LSJ_" & FlLngGrecSynFR & "'>" & FlLngGrecSynFR & "</a>"
+                    suggest = suggest & vbCrLf & "<br>* <a href = '#*LSJ_" & Replace(FlLngGrecSynFR, "'", "&#39;") & "'>" & FlLngGrecSynFR & "</a>"
                     intNombreResultatsTraouves += 1
                 End If
 
