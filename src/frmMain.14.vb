@@ -69,9 +69,7 @@ Partial Public Class frmMain
         Catch excpt As Exception
             ' After a read error the text collected so far still goes on to be formatted and
             ' saved. The error is only logged.
-            Dim msg As String = excpt.Message
-            Dim st As String = excpt.StackTrace
-            BP_Log(msg & st)
+            BP_Log(excpt.Message & excpt.StackTrace)
         End Try
 
 Goto_Fin_In_BP:
@@ -135,9 +133,7 @@ Goto_Fin_In_BP:
             Call EnregistreCeDocument(THE_BACK_BONE_CSN, Emplacement_Csn_Entre_Libre)
 
         Catch excpt As Exception
-            Dim msg As String = excpt.Message
-            Dim st As String = excpt.StackTrace
-            BP_Log(msg & st)
+            BP_Log(excpt.Message & excpt.StackTrace)
         End Try
 
     End Sub
@@ -190,9 +186,7 @@ Goto_Fin_In_BP:
                 End If
             Loop
         Catch excpt As Exception
-            Dim msg As String = excpt.Message
-            Dim st As String = excpt.StackTrace
-            BP_Log(msg & st)
+            BP_Log(excpt.Message & excpt.StackTrace)
         End Try
 
 Goto_Fin_In_BP:
@@ -239,9 +233,7 @@ Goto_Fin_In_BP:
             Call EnregistreCeDocument(THE_BACK_BONE_TPC, Emplacement_Tpc_Entre_Libre)
 
         Catch excpt As Exception
-            Dim msg As String = excpt.Message
-            Dim st As String = excpt.StackTrace
-            BP_Log(msg & st)
+            BP_Log(excpt.Message & excpt.StackTrace)
         End Try
 
     End Sub
@@ -298,9 +290,7 @@ Goto_Fin_In_BP:
                 End If
             Loop
         Catch excpt As Exception
-            Dim msg As String = excpt.Message
-            Dim st As String = excpt.StackTrace
-            BP_Log(msg & st)
+            BP_Log(excpt.Message & excpt.StackTrace)
         End Try
 
 Goto_Fin_In_BP:
@@ -356,9 +346,7 @@ Goto_Fin_In_BP:
             Call EnregistreCeDocument(THE_BACK_BONE_CALVIN, Emplacement_Calvin_Entre_Libre)
 
         Catch excpt As Exception
-            Dim msg As String = excpt.Message
-            Dim st As String = excpt.StackTrace
-            BP_Log(msg & st)
+            BP_Log(excpt.Message & excpt.StackTrace)
         End Try
 
     End Sub
@@ -414,9 +402,7 @@ Goto_Fin_In_BP:
                 End If
             Loop
         Catch excpt As Exception
-            Dim msg As String = excpt.Message
-            Dim st As String = excpt.StackTrace
-            BP_Log(msg & st)
+            BP_Log(excpt.Message & excpt.StackTrace)
         End Try
 
 Goto_Fin_In_BP:
@@ -464,18 +450,14 @@ Goto_Fin_In_BP:
                 ' saved.
                 Call Scripturize_Threading(THE_BACK_BONE_CLARKE)
             Catch excpt As Exception
-                Dim msg As String = excpt.Message
-                Dim st As String = excpt.StackTrace
-                BP_Log(msg & st)
+                BP_Log(excpt.Message & excpt.StackTrace)
             End Try
 
             Call EmplacementDuFichier(CStr(393), Emplacement_Clarke_Entre_Libre)
             Call EnregistreCeDocument(THE_BACK_BONE_CLARKE, Emplacement_Clarke_Entre_Libre)
 
         Catch excpt As Exception
-            Dim msg As String = excpt.Message
-            Dim st As String = excpt.StackTrace
-            BP_Log(msg & st)
+            BP_Log(excpt.Message & excpt.StackTrace)
         End Try
 
     End Sub
@@ -530,9 +512,7 @@ Goto_Fin_In_BP:
                 End If
             Loop
         Catch excpt As Exception
-            Dim msg As String = excpt.Message
-            Dim st As String = excpt.StackTrace
-            BP_Log(msg & st)
+            BP_Log(excpt.Message & excpt.StackTrace)
         End Try
 
 Goto_Fin_In_BP:
@@ -578,18 +558,14 @@ Goto_Fin_In_BP:
             Try
                 Call Scripturize_Threading(THE_BACK_BONE_COKE)
             Catch excpt As Exception
-                Dim msg As String = excpt.Message
-                Dim st As String = excpt.StackTrace
-                BP_Log(msg & st)
+                BP_Log(excpt.Message & excpt.StackTrace)
             End Try
 
             Call EmplacementDuFichier(CStr(385), Emplacement_Coke_Entre_Libre)
             Call EnregistreCeDocument(THE_BACK_BONE_COKE, Emplacement_Coke_Entre_Libre)
 
         Catch excpt As Exception
-            Dim msg As String = excpt.Message
-            Dim st As String = excpt.StackTrace
-            BP_Log(msg & st)
+            BP_Log(excpt.Message & excpt.StackTrace)
         End Try
 
     End Sub
