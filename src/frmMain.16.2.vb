@@ -111,7 +111,7 @@ Partial Public Class frmMain
                                     ' block, so a line with both ":" and "." goes through both
                                     ' blocks.
                                     vers_trouver = "</i><font color = 'green'>" + Mid(ligne, 1, InStr(ligne, ".")) + "<font black>"
-                                    ligne = vers_trouver & Mid(ligne, InStr(ligne, ":") + 1, ligne.Length)
+                                    ligne = vers_trouver & Mid(ligne, InStr(ligne, ".") + 1, ligne.Length)
 
                                 End If
 
@@ -209,8 +209,6 @@ Partial Public Class frmMain
         Dim chemin As String = ""
         fctNavigationGenerale.EmplacementDuFichier(672, chemin)
 
-        Dim monFichierLignes As New StreamReader(chemin)
-
         Dim ligne As String = ""
 
         Dim abrev As String = ""
@@ -228,9 +226,9 @@ Partial Public Class frmMain
         '---------------------------------------------------Préparer le veteur sur le début du verset que l'on cherche
         mot = Mid(mot, InStr(mot, " ") + 1, mot.Length)
         ' mot is reduced to the chapter number. " Eph 1:3" becomes "1:3", then "1", so
-        ' vers_recherche is "@Eph 1:". This runs outside the Try. Without a colon, Mid gets a
-        ' length of -1 and throws ArgumentException out of the method.
-        mot = Mid(mot, 1, InStr(mot, ":") - 1)
+        ' vers_recherche is "@Eph 1:". This runs outside the Try. Without a colon, mot is
+        ' already the chapter number and is kept as is.
+        If InStr(mot, ":") <> 0 Then mot = Mid(mot, 1, InStr(mot, ":") - 1)
 
         Dim vers_recherche As String = "@" + abrevFrancaise + " " + mot + ":"
 
@@ -245,6 +243,8 @@ Partial Public Class frmMain
 
         Dim bible As String = leFichierTexte_Verset.ReadToEnd
         leFichierTexte_Verset.Close()
+
+        Dim monFichierLignes As New StreamReader(chemin)
 
         'Variables pour lire le fichier txt
 
@@ -413,8 +413,6 @@ Partial Public Class frmMain
         ' image and output paths.
         fctNavigationGenerale.EmplacementDuFichier(669, chemin)
 
-        Dim monFichierLignes As New StreamReader(chemin)
-
         Dim ligne As String = ""
 
         Dim abrev As String = ""
@@ -429,9 +427,9 @@ Partial Public Class frmMain
 
         '---------------------------------------------------Préparer le veteur sur le début du verset que l'on cherche
         mot = Mid(mot, InStr(mot, " ") + 1, mot.Length)
-        ' Reduces mot to the chapter number. Without a colon this throws ArgumentException outside
-        ' the Try.
-        mot = Mid(mot, 1, InStr(mot, ":") - 1)
+        ' Reduces mot to the chapter number. Without a colon mot is already the chapter number and
+        ' is kept as is.
+        If InStr(mot, ":") <> 0 Then mot = Mid(mot, 1, InStr(mot, ":") - 1)
 
         Dim vers_recherche As String = "@" + abrevFrancaise + " " + mot + ":"
 
@@ -446,6 +444,8 @@ Partial Public Class frmMain
 
         Dim bible As String = leFichierTexte_Verset.ReadToEnd
         leFichierTexte_Verset.Close()
+
+        Dim monFichierLignes As New StreamReader(chemin)
 
         'Variables pour lire le fichier txt
 
