@@ -13,9 +13,6 @@ Partial Public Class frmMain
     Private Sub Ajouter_BCP_Threading(ByVal mot As String)
         Dim NomDuFichier As String = ""
         EmplacementDuFichier(678, NomDuFichier)
-        ' The reader is opened before the Try, so a failure to open the file throws to the caller
-        ' instead of reaching BP_Log.
-        Dim FichierLecture As New StreamReader(NomDuFichier)
         Dim LigneFichier = ""
         Dim LivreFRr = ""
         Dim Livre = Mid(mot, 1, 3)
@@ -44,6 +41,9 @@ Partial Public Class frmMain
         Dim VersetDansLeRange As Boolean = False
 
         Dim Rangeverset As String = ""
+        ' The reader is opened before the Try, so a failure to open the file throws to the caller
+        ' instead of reaching BP_Log.
+        Dim FichierLecture As New StreamReader(NomDuFichier)
 
         Try
             While FichierLecture.Peek <> -1
@@ -440,8 +440,6 @@ Terminer:
                             LigneFichier = FichierLecture.ReadLine
                             If InStr(LigneFichier, "@") <> 0 Then GoTo Terminer
                             If LigneFichier <> "" Then
-                                ' Lines starting "Ver " are shown in grey italic.
-                                If Mid(LigneFichier, 1, 4) = "Ver " Then LigneFichier = "<font color = 'grey'><i>" & LigneFichier & "</i><font color = 'black'>"
                                 If InStr(LigneFichier, ":") <> 0 And Mid(LigneFichier, 1, 4) <> "Ver " Then
                                     ' Text up to the first colon turns green. The next block does
                                     ' the same up to the first full stop, measured on the line
@@ -453,6 +451,8 @@ Terminer:
                                     Rangeverset = "</i><font color = 'green'>" & Mid(LigneFichier, 1, InStr(LigneFichier, ".")) & "<font black>"
                                     LigneFichier = Rangeverset & Mid(LigneFichier, InStr(LigneFichier, ".") + 1, LigneFichier.Length)
                                 End If
+                                ' Lines starting "Ver " are shown in grey italic.
+                                If Mid(LigneFichier, 1, 4) = "Ver " Then LigneFichier = "<font color = 'grey'><i>" & LigneFichier & "</i><font color = 'black'>"
                                 EntreeTrouvee = EntreeTrouvee & vbNewLine & "</i>" & LigneFichier
                             End If
                         End While
