@@ -14,7 +14,6 @@ Partial Public Class frmMain
     Private Sub Ajouter_CBC_Threading(ByVal mot As String, ByRef trouvecbc As Boolean)
         Dim Result As String = ""
         EmplacementDuFichier(666, Result)
-        Dim EcritureDansLeFichierCBC As New System.IO.StreamReader(Result)
         Dim Line As String = ""
         Dim Ligne As String = ""
         ' mot must start with a three-character abbreviation followed by " chapter:verse". Without
@@ -38,6 +37,7 @@ Partial Public Class frmMain
         Dim sr As System.IO.StreamReader = New System.IO.StreamReader(Result2)
         Dim sString As String = sr.ReadToEnd()
         sr.Close()
+        Dim EcritureDansLeFichierCBC As New System.IO.StreamReader(Result)
         Dim trouvi As Boolean = False
         Dim cherchefin As String = ""
         ' Reset up front so the caller sees False whenever no exact header matches.
@@ -145,7 +145,6 @@ Partial Public Class frmMain
     Private Sub Ajouter_Haldane_Threading(ByVal mot As String)
         Dim Result As String = ""
         EmplacementDuFichier(851, Result)
-        Dim EcritureDansLeFichierHALDANE As New System.IO.StreamReader(Result)
         Dim Line As String = ""
         Dim Ligne As String = ""
         Dim Livre As String = VB.Mid(mot, 1, 3)
@@ -166,6 +165,7 @@ Partial Public Class frmMain
         Dim sr As System.IO.StreamReader = New System.IO.StreamReader(Result2)
         Dim sString As String = sr.ReadToEnd()
         sr.Close()
+        Dim EcritureDansLeFichierHALDANE As New System.IO.StreamReader(Result)
         Dim trouvi As Boolean = False
         Dim cherchefin As String = ""
         Try
@@ -251,7 +251,6 @@ Partial Public Class frmMain
     Private Sub Ajouter_Horae_Threading(ByVal mot As String)
         Dim Result As String = ""
         EmplacementDuFichier(681, Result)
-        Dim EcritureDansLeFichierHORAE As New System.IO.StreamReader(Result)
         Dim Line As String = ""
         Dim Ligne As String = ""
         Dim Livre As String = VB.Mid(mot, 1, 3)
@@ -272,6 +271,7 @@ Partial Public Class frmMain
         Dim sr As System.IO.StreamReader = New System.IO.StreamReader(Result2)
         Dim sString As String = sr.ReadToEnd()
         sr.Close()
+        Dim EcritureDansLeFichierHORAE As New System.IO.StreamReader(Result)
         Dim trouvi As Boolean = False
         Dim cherchefin As String = ""
         Try
