@@ -62,7 +62,7 @@ Partial Public Class frmMain
                 reclecture = sr.ReadLine
                 reclecture = Trim(reclecture)
                 If reclecture = verschercher Then
-                    Do While 0 = 0
+                    Do While sr.Peek <> -1
                         reclecture = sr.ReadLine
                         If InStr(reclecture, "@") Then
                             ' An "@" line starts the next entry, so the whole search ends here and
@@ -106,7 +106,7 @@ Partial Public Class frmMain
                     VerifSiMonVersetEstDansCeRange(reclecture, Range, versetFinal, verstrouveentreleRange)
 
                     If verstrouveentreleRange Then
-                        Do While 0 = 0
+                        Do While sr.Peek <> -1
                             reclecture = sr.ReadLine
                             If InStr(reclecture, "@") Then
                                 Exit Try
@@ -243,7 +243,7 @@ Partial Public Class frmMain
                 reclecture = sr.ReadLine
                 reclecture = Trim(reclecture)
                 If reclecture = verschercher Then
-                    Do While 0 = 0
+                    Do While sr.Peek <> -1
                         reclecture = sr.ReadLine
                         If InStr(reclecture, "@") Then
                             Exit Try
@@ -276,7 +276,7 @@ Partial Public Class frmMain
                     VerifSiMonVersetEstDansCeRange(reclecture, Range, versetFinal, verstrouveentreleRange)
 
                     If verstrouveentreleRange Then
-                        Do While 0 = 0
+                        Do While sr.Peek <> -1
                             reclecture = sr.ReadLine
                             If InStr(reclecture, "@") Then
                                 Exit Try
@@ -408,7 +408,7 @@ Partial Public Class frmMain
                     ' Set before any text is read, so it is True even when the entry under the
                     ' heading is empty.
                     trouvecbc = True
-                    Do While 0 = 0
+                    Do While sr.Peek <> -1
                         reclecture = sr.ReadLine
                         If InStr(reclecture, "@") Then
                             Exit Try
@@ -437,7 +437,7 @@ Partial Public Class frmMain
                     VerifSiMonVersetEstDansCeRange(reclecture, Range, versetFinal, verstrouveentreleRange)
 
                     If verstrouveentreleRange Then
-                        Do While 0 = 0
+                        Do While sr.Peek <> -1
                             reclecture = sr.ReadLine
                             If InStr(reclecture, "@") Then
                                 Exit Try
