@@ -307,11 +307,10 @@ entreDansLeVerset:
                     If InStr(ligneBrute, "@") Then GoTo quittonsLaFichier
                     ' In this file a line that ends in a digit and contains a colon also ends the
                     ' entry. The test runs before Trim, so trailing spaces hide the digit. It
-                    ' jumps to verifieLaPlage, but that test needs an "@", and lines with "@" were
-                    ' rejected just above. So it fails and the outer scan goes on from the next
-                    ' line, where a later matching header can still add text.
+                    ' leaves the scan the same way as a line holding "@", so no later header can
+                    ' add text.
                     If IsNumeric(Microsoft.VisualBasic.Right(ligneBrute, 1)) And InStr(ligneBrute, ":") <> 0 And ligneBrute <> "" Then
-                        GoTo verifieLaPlage
+                        GoTo quittonsLaFichier
                     End If
                     ligneBrute = Trim(ligneBrute)
                     If ligneBrute = "" Then
