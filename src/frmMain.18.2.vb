@@ -53,7 +53,7 @@ Partial Public Class frmMain
                         ' Any line with "@" starts the next entry, so Exit Try ends the whole
                         ' search and jumps to sr.Close. Only the first matching entry is
                         ' collected.
-                        If InStr(str_TEMP, "@") <> 0 Then Exit Try
+                        If str_TEMP Is Nothing OrElse InStr(str_TEMP, "@") <> 0 Then Exit Try
                         ' Exit Do leaves str_TEMP holding this untrimmed verse line, so the range
                         ' test below still runs on it. A line ending in a digit and holding a
                         ' colon is taken as the first verse heading after the introduction.
@@ -90,10 +90,10 @@ Partial Public Class frmMain
                     VerifSiMonVersetEstDansCeRange(str_TEMP, str_DebutRange, LivresDeLaBible, bool_TraitementRange)
                     If bool_TraitementRange = True Then
                         ' This loop has no Exit Do. It ends only through Exit Try at the next "@"
-                        ' line, so at most one range block is collected.
+                        ' line or at the end of the file, so at most one range block is collected.
                         Do
                             str_TEMP = sr.ReadLine
-                            If InStr(str_TEMP, "@") <> 0 Then Exit Try
+                            If str_TEMP Is Nothing OrElse InStr(str_TEMP, "@") <> 0 Then Exit Try
                             str_TEMP = Trim(str_TEMP)
                             If str_TEMP <> "" Then
                                 'On cherche les RC dans le document
@@ -216,7 +216,7 @@ Partial Public Class frmMain
                         str_TEMP = sr.ReadLine
                         ' As in Ajouter_CMC_Threading, the next "@" line ends the whole search, so
                         ' only the first matching entry is kept.
-                        If InStr(str_TEMP, "@") <> 0 Then Exit Try
+                        If str_TEMP Is Nothing OrElse InStr(str_TEMP, "@") <> 0 Then Exit Try
                         ' Leaves str_TEMP on the verse line so the range test below still sees it.
                         If IsNumeric(Microsoft.VisualBasic.Right(str_TEMP, 1)) And InStr(str_TEMP, ":") <> 0 And str_TEMP <> "" Then Exit Do
                         str_TEMP = Trim(str_TEMP)
@@ -241,11 +241,11 @@ Partial Public Class frmMain
                     str_DebutRange = Replace(str_DebutRange, str_TEMPLIV_EN, str_TEMPLIV)
                     VerifSiMonVersetEstDansCeRange(str_TEMP, str_DebutRange, LivresDeLaBible, bool_TraitementRange)
                     If bool_TraitementRange = True Then
-                        ' Ends only through Exit Try at the next "@" line, so at most one range
-                        ' block is collected.
+                        ' Ends only through Exit Try at the next "@" line or at the end of the
+                        ' file, so at most one range block is collected.
                         Do
                             str_TEMP = sr.ReadLine
-                            If InStr(str_TEMP, "@") <> 0 Then Exit Try
+                            If str_TEMP Is Nothing OrElse InStr(str_TEMP, "@") <> 0 Then Exit Try
                             str_TEMP = Trim(str_TEMP)
                             If str_TEMP <> "" Then
                                 'On cherche les RC dans le document
@@ -356,10 +356,10 @@ Partial Public Class frmMain
                     'l'introduction
                     Do
                         ' With no verse-line Exit Do, the introduction runs until the next "@"
-                        ' line and Exit Try. Once the exact header matches, the range test is
-                        ' never reached.
+                        ' line or the end of the file, and Exit Try. Once the exact header
+                        ' matches, the range test is never reached.
                         str_TEMP = sr.ReadLine
-                        If InStr(str_TEMP, "@") <> 0 Then Exit Try
+                        If str_TEMP Is Nothing OrElse InStr(str_TEMP, "@") <> 0 Then Exit Try
                         str_TEMP = Trim(str_TEMP)
                         If str_TEMP <> "" Then
                             str_RESULTAT = str_RESULTAT & vbNewLine & str_TEMP
@@ -377,11 +377,11 @@ Partial Public Class frmMain
                     str_DebutRange = Replace(str_DebutRange, str_TEMPLIV_EN, str_TEMPLIV)
                     VerifSiMonVersetEstDansCeRange(str_TEMP, str_DebutRange, LivresDeLaBible, bool_TraitementRange)
                     If bool_TraitementRange = True Then
-                        ' Ends only through Exit Try at the next "@" line, so at most one range
-                        ' block is collected.
+                        ' Ends only through Exit Try at the next "@" line or at the end of the
+                        ' file, so at most one range block is collected.
                         Do
                             str_TEMP = sr.ReadLine
-                            If InStr(str_TEMP, "@") <> 0 Then Exit Try
+                            If str_TEMP Is Nothing OrElse InStr(str_TEMP, "@") <> 0 Then Exit Try
                             str_TEMP = Trim(str_TEMP)
                             If str_TEMP <> "" Then
                                 str_RESULTAT = str_RESULTAT & vbNewLine & str_TEMP
