@@ -72,7 +72,7 @@ Partial Public Class frmMain
                         ligne = tReader.ReadLine()
                         ' A line holding "@" is the next header. Exit Try leaves both loops at
                         ' once, so nothing further in the file is scanned.
-                        If InStr(ligne, "@") <> 0 Then
+                        If ligne Is Nothing OrElse InStr(ligne, "@") <> 0 Then
                             Exit Try
                         End If
 
@@ -111,7 +111,7 @@ Partial Public Class frmMain
                     If SiMonVersetEstDansCeRange Then
                         Do
                             ligne = tReader.ReadLine()
-                            If InStr(ligne, "@") <> 0 Then
+                            If ligne Is Nothing OrElse InStr(ligne, "@") <> 0 Then
                                 Exit Try
                             End If
 
@@ -253,7 +253,7 @@ Partial Public Class frmMain
                     'OK IL N'Y A PAS DE CONTEXTE_ON PREND TOUS LES VERSETS.
                     Do
                         ligne = tReader.ReadLine()
-                        If InStr(ligne, "@") <> 0 Then
+                        If ligne Is Nothing OrElse InStr(ligne, "@") <> 0 Then
                             Exit Try
                         End If
 
@@ -278,7 +278,7 @@ Partial Public Class frmMain
                     If SiMonVersetEstDansCeRange Then
                         Do
                             ligne = tReader.ReadLine()
-                            If InStr(ligne, "@") <> 0 Then
+                            If ligne Is Nothing OrElse InStr(ligne, "@") <> 0 Then
                                 Exit Try
                             End If
 
@@ -402,7 +402,7 @@ Partial Public Class frmMain
                 If ligne = RechercheContexte Then
                     Do
                         ligne = tReader.ReadLine()
-                        If InStr(ligne, "@") <> 0 Then
+                        If ligne Is Nothing OrElse InStr(ligne, "@") <> 0 Then
                             Exit Try
                         End If
                         'Si c'est un "contexte" pour les versets on s'arrête donc
@@ -430,7 +430,7 @@ Partial Public Class frmMain
                     If SiMonVersetEstDansCeRange Then
                         Do
                             ligne = tReader.ReadLine()
-                            If InStr(ligne, "@") <> 0 Then
+                            If ligne Is Nothing OrElse InStr(ligne, "@") <> 0 Then
                                 Exit Try
                             End If
 
