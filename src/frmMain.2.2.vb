@@ -129,8 +129,9 @@ Partial Public Class frmMain
 
             Catch ex As Exception
                 Dim StrMessage As String
-                StrMessage = "Erreur lors de l'enregistrement " & vbNewLine & ex.Message() & vbNewLine & ex.ToString()
+                StrMessage = "Erreur lors de l'ouverture " & vbNewLine & ex.Message() & vbNewLine & ex.ToString()
                 BP_Log(ex.Message.ToString + vbNewLine + ex.StackTrace.ToString())
+                MessageBox.Show(StrMessage)
             Finally
                 ' This runs even when FileOpen failed, so number 1 is closed in every case.
                 FileClose(1)
@@ -147,26 +148,26 @@ Partial Public Class frmMain
             Dim currentChild As Form = ActiveMdiChild
 
             Dim SelectedText As String = ""
-            ' When no RichTextBox has focus, SelectedText stays empty and still reaches SetText
-            ' below.
+            ' When no RichTextBox has focus, SelectedText stays empty and the message below is
+            ' shown.
             If currentChild IsNot Nothing Then
                 Dim TB As RichTextBox = TryCast(currentChild.ActiveControl, RichTextBox)
                 If TB IsNot Nothing Then
 
                     SelectedText = TB.SelectedText
 
-                    If SelectedText = "" Then
-                        Dim Message As String = "Vous n'avez pas sélectionné de texte à copier."
-                        Dim Caption As String = "Copier"
-                        Dim Buttons As MessageBoxButtons = MessageBoxButtons.OK
-                        Dim Icon As MessageBoxIcon = MessageBoxIcon.Information
-
-                        MessageBox.Show(Message, Caption, Buttons, Icon)
-
-                        Exit Sub
-                    End If
-
                 End If
+            End If
+
+            If SelectedText = "" Then
+                Dim Message As String = "Vous n'avez pas sélectionné de texte à copier."
+                Dim Caption As String = "Copier"
+                Dim Buttons As MessageBoxButtons = MessageBoxButtons.OK
+                Dim Icon As MessageBoxIcon = MessageBoxIcon.Information
+
+                MessageBox.Show(Message, Caption, Buttons, Icon)
+
+                Exit Sub
             End If
 
             My.Computer.Clipboard.SetText(SelectedText)
@@ -302,9 +303,10 @@ Partial Public Class frmMain
         'Charge les livres dans la Combo Box des livres
         Dim STMLivres As String = ""
         Call EmplacementDuFichier("1", STMLivres)
-        Dim STMr As New StreamReader(STMLivres)
+        Dim STMr As StreamReader = Nothing
         If Not System.IO.File.Exists(STMLivres) Then BP_Log("Fichier manquant : " + STMLivres + " n'existe pas.")
         Try
+            STMr = New StreamReader(STMLivres)
             Dim strLigne As String
             ' Each line of the file becomes one entry in the list, in file order.
             Do While STMr.Peek() <> -1
@@ -314,7 +316,7 @@ Partial Public Class frmMain
         Catch ex As Exception
             BP_Log(ex.Message + vbNewLine + ex.StackTrace)
         Finally
-            STMr.Close()
+            If STMr IsNot Nothing Then STMr.Close()
         End Try
 
         'Recupere la demande d'affichage de la derniere navigation.
