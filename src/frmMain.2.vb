@@ -4,6 +4,7 @@ Partial Public Class frmMain
     Private Sub Copte()
 
         Dim MonStream As New IO.StreamReader(My.Application.Info.DirectoryPath & "/modules/" & "[BOH] Copte bohairique/" & "BOH_AT_TEMP - Copie.bpf")
+        Try
         Dim ligne As String = ""
         Dim ligne2 As String = ""
         Dim retour As String = ""
@@ -26,15 +27,18 @@ Partial Public Class frmMain
             ' Retour keeps growing, so each clipboard write below holds every line read so far,
             ' including the first line of the new book.
             retour &= vbCrLf & ligne2
-            ' The clipboard is only refreshed when the book changes, so lines after the last
-            ' change are never copied.
+            ' The clipboard is refreshed when the book changes, and once more after the loop
+            ' so the last book is copied too.
             If livre <> ancien_livre Then
                 Clipboard.SetText(retour)
             End If
             ancien_livre = livre
 
         Loop
-        MonStream.Close()
+        If retour <> "" Then Clipboard.SetText(retour)
+        Finally
+            MonStream.Close()
+        End Try
 
     End Sub
 
@@ -43,6 +47,7 @@ Partial Public Class frmMain
     ''' ends as Hos.
     ''' </summary>
     Public Sub CopteLivre(ByVal num As String, ByRef livre As String)
+        livre = ""
 
         If num = "50" Then livre = "Gen" '50 Gen
         If num = "51" Then livre = "Exo" '51 Exo
@@ -130,15 +135,16 @@ Partial Public Class frmMain
                 m_ChildFormNumber += 1
                 ChildForm.Text = FileName
 
-                ' Text that is not valid RTF makes this assignment throw; the catch below logs it
-                ' and no window is shown.
+                ' Text that is not valid RTF makes this assignment throw; the catch below logs and
+                ' reports it, and no child window is shown.
                 ChildForm.RTF.Rtf = content
                 ChildForm.Show()
 
                 Info.Text = "Fichier ouvert."
 
             Catch ex As Exception
-                Dim reponse As String = "Erreur lors de l'enregistrement " & vbCrLf & ex.Message & vbCrLf & ex.ToString
+                Dim reponse As String = "Erreur lors de l'ouverture " & vbCrLf & ex.Message & vbCrLf & ex.ToString
+                MessageBox.Show(reponse, "Ouvrir", MessageBoxButtons.OK, MessageBoxIcon.Error)
                 fctGestionDesErreurs.BP_Log(ex.Message & ex.StackTrace.ToString & vbCrLf & ex.StackTrace.ToString)
             Finally
                 FileClose(monFichier)
@@ -322,13 +328,14 @@ Partial Public Class frmMain
         Dim monFichier As String = ""
         fctNavigationGenerale.EmplacementDuFichier("1", monFichier)
 
-        Dim monStream As New IO.StreamReader(monFichier)
+        Dim monStream As IO.StreamReader = Nothing
 
         If Not IO.File.Exists(monFichier) Then
             fctGestionDesErreurs.BP_Log("Fichier manquant : " & monFichier & " n'existe pas.")
         End If
 
         Try
+            monStream = New IO.StreamReader(monFichier)
             ' Each line of file 1 is added in file order as one book name in cboLivres.
             Do While monStream.Peek() <> -1
 
@@ -338,7 +345,7 @@ Partial Public Class frmMain
         Catch ex As Exception
             fctGestionDesErreurs.BP_Log(ex.Message & ex.StackTrace)
         Finally
-            monStream.Close()
+            If monStream IsNot Nothing Then monStream.Close()
         End Try
 
         '=============================================================================
