@@ -57,7 +57,7 @@ Partial Public Class frmMain
                         ' The next "@" header ends the whole scan through Exit Try. That jumps
                         ' past the Catch to sr.Close, so only the first matching verse entry is
                         ' kept.
-                        If InStr(ligne, "@") Then Exit Try
+                        If ligne Is Nothing OrElse InStr(ligne, "@") <> 0 Then Exit Try
                         ' A line ending in a digit and holding a colon, such as "John 3:17",
                         ' closes the verse entry and is not added. The test runs on the untrimmed
                         ' line.
@@ -107,7 +107,7 @@ Partial Public Class frmMain
                         ' after the first range that matches.
                         Do
                             ligne = sr.ReadLine
-                            If InStr(ligne, "@") Then
+                            If ligne Is Nothing OrElse InStr(ligne, "@") <> 0 Then
                                 Exit Try
                             Else
                                 ligne = Trim(ligne)
@@ -248,7 +248,7 @@ Partial Public Class frmMain
                     ' without colouring. Only the later replacements add colour.
                     Do
                         ligne = sr.ReadLine
-                        If InStr(ligne, "@") Then Exit Try
+                        If ligne Is Nothing OrElse InStr(ligne, "@") <> 0 Then Exit Try
                         If IsNumeric(Strings.Right(ligne, 1)) And InStr(ligne, ":") <> 0 And ligne <> "" Then
                             Exit Do
                         Else
@@ -280,7 +280,7 @@ Partial Public Class frmMain
                     If TrouveRange Then
                         Do
                             ligne = sr.ReadLine
-                            If InStr(ligne, "@") Then
+                            If ligne Is Nothing OrElse InStr(ligne, "@") <> 0 Then
                                 Exit Try
                             Else
                                 ligne = Trim(ligne)
@@ -402,11 +402,10 @@ Partial Public Class frmMain
                 If ligne = ENLivreSourceInText Then
                     ' Blocks here end with Exit Do, not Exit Try, so the scan goes on and chapter,
                     ' verse and range sections can all be collected in one pass. The "@" header
-                    ' that ends a block is consumed by this loop and is not itself tested as a new
-                    ' section.
+                    ' that ends this block is tested below as a possible verse or range section.
                     Do
                         ligne = sr.ReadLine
-                        If InStr(ligne, "@") Then Exit Do
+                        If ligne Is Nothing OrElse InStr(ligne, "@") <> 0 Then Exit Do
                         ligne = Trim(ligne)
                         If ligne <> "" Then
                             If ligne <> "" Then
@@ -414,12 +413,13 @@ Partial Public Class frmMain
                             End If
                         End If
                     Loop
-                ElseIf ligne = ENLivreSourceInText_Chap_Sauv Then
+                End If
+                If Trim(ligne) = ENLivreSourceInText_Chap_Sauv Then
                     ' Verse-header text goes into TrouveDansListeDeReference2. Chapter and range
                     ' text share TrouveDansListeDeReference and are joined to it at the end.
                     Do
                         ligne = sr.ReadLine
-                        If InStr(ligne, "@") Then Exit Do
+                        If ligne Is Nothing OrElse InStr(ligne, "@") <> 0 Then Exit Do
                         ligne = Trim(ligne)
                         If ligne <> "" Then
                             If InStr(ligne, "]") Then
@@ -449,7 +449,7 @@ Partial Public Class frmMain
                     If TrouveRange Then
                         Do
                             ligne = sr.ReadLine
-                            If InStr(ligne, "@") Then Exit Do
+                            If ligne Is Nothing OrElse InStr(ligne, "@") <> 0 Then Exit Do
                             ligne = Trim(ligne)
                             If ligne <> "" Then
                                 ' A line holding "]" opens bold green. The "</b>" added to every
@@ -473,10 +473,10 @@ Partial Public Class frmMain
         ' Drops the leading "@" and puts an em-dash heading above the chapter and range text, e.g.
         ' "——John 3".
         If TrouveDansListeDeReference <> "" Then ENLivreSourceInText = Mid(ENLivreSourceInText, 2, ENLivreSourceInText.Length) : TrouveDansListeDeReference = "<b><br><font color = 'green'>&#8212;&#8212;" & ENLivreSourceInText & "</b><br><font color = 'black'>" & TrouveDansListeDeReference
-        ' Chapter and range text reach the page only through this append, so they are shown only
-        ' when the verse has its own entry. When shown, they follow the verse notes after a
-        ' "<br>".
-        If TrouveDansListeDeReference2 <> "" Then ENLivreSourceInText_Chap_Sauv = "<b><font color = 'green'>&#8212;&#8212;" & Mid(ENLivreSourceInText_Chap, 2, ENLivreSourceInText_Chap_Sauv.Length) & "<font color = 'black'></b>" : If TrouveDansListeDeReference <> "" Then TrouveDansListeDeReference2 = TrouveDansListeDeReference2 & "<br>" & TrouveDansListeDeReference
+        ' Chapter and range text reach the page only through this append. They follow any verse
+        ' notes, which get their own heading, after a "<br>".
+        If TrouveDansListeDeReference2 <> "" Then ENLivreSourceInText_Chap_Sauv = "<b><font color = 'green'>&#8212;&#8212;" & Mid(ENLivreSourceInText_Chap, 2, ENLivreSourceInText_Chap_Sauv.Length) & "<font color = 'black'></b>" : TrouveDansListeDeReference2 = ENLivreSourceInText_Chap_Sauv & TrouveDansListeDeReference2
+        If TrouveDansListeDeReference <> "" Then TrouveDansListeDeReference2 = TrouveDansListeDeReference2 & "<br>" & TrouveDansListeDeReference
         If TrouveDansListeDeReference2 <> "" Then
 
             FoundInText = "x"
