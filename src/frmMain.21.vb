@@ -206,8 +206,8 @@ Partial Public Class frmMain
                 ' Prefix match on the trimmed line. The trailing "." keeps "Mat_5:3." from
                 ' matching a line that starts "Mat_5:30.".
                 If Mid$(Texte_Lu, 1, Temp_Texte_2.Length) = Temp_Texte_2 Then
+                    Verset_Texte = Verset_Texte & vbCrLf & Texte_Lu
                     Do While Flux_Entree.Peek <> -1
-                        Verset_Texte = Verset_Texte & vbCrLf & Texte_Lu
                         Texte_Lu = Flux_Entree.ReadLine
                         ' Tested before Trim, so only a next header at column 1 ends the section.
                         ' Exit Try stops the whole scan, so only the first matching section is
