@@ -16,7 +16,6 @@ Partial Public Class frmMain
         Dim FichierBarnes As String = ""
         EmplacementDuFichier(727, FichierBarnes)
         ' Failures opening this file or the ranges file are outside any Try and reach the caller.
-        Dim monlecteur As New System.IO.StreamReader(FichierBarnes)
         Dim monblurb As String = ""
         Dim mareference As String = ""
         Dim mareference_abrev As String = ""
@@ -44,6 +43,7 @@ Partial Public Class frmMain
         ' The ranges file is read once per call and passed whole to each range check.
         Dim lesRanges As String = MonStream.ReadToEnd 'adapte automatiquement la taille pour contenir le document
         MonStream.Close()
+        Dim monlecteur As New System.IO.StreamReader(FichierBarnes)
         Dim VerifSiVersetInclus As Boolean = False
 
         Dim leverset As String = ""
@@ -182,7 +182,6 @@ Partial Public Class frmMain
     Private Sub Ajouter_Pett_Threading(ByVal mot As String) 'Notes pour Pett
         Dim FichierBarnes As String = ""
         EmplacementDuFichier(730, FichierBarnes)
-        Dim monlecteur As New System.IO.StreamReader(FichierBarnes)
         Dim monblurb As String = ""
         Dim mareference As String = ""
         Dim mareference_abrev As String = ""
@@ -202,6 +201,7 @@ Partial Public Class frmMain
         Dim MonStream As New StreamReader(CheminLesRanges)
         Dim lesRanges As String = MonStream.ReadToEnd 'adapte automatiquement la taille pour contenir le document
         MonStream.Close()
+        Dim monlecteur As New System.IO.StreamReader(FichierBarnes)
         Dim VerifSiVersetInclus As Boolean = False
 
 
@@ -303,7 +303,6 @@ Partial Public Class frmMain
     Private Sub Ajouter_PHC_Threading(ByVal mot As String) 'Notes pour Preacher Homelitical Commentary (BIBLE DU PREDICATEUR)
         Dim FichierPHC As String = ""
         EmplacementDuFichier(733, FichierPHC)
-        Dim monlecteur As New System.IO.StreamReader(FichierPHC)
         Dim monblurb As String = ""
         Dim mareference As String = ""
         Dim mareference_abrev As String = ""
@@ -323,6 +322,7 @@ Partial Public Class frmMain
         Dim MonStream As New StreamReader(CheminLesRanges)
         Dim lesRanges As String = MonStream.ReadToEnd 'adapte automatiquement la taille pour contenir le document
         MonStream.Close()
+        Dim monlecteur As New System.IO.StreamReader(FichierPHC)
         Dim VerifSiVersetInclus As Boolean = False
         Dim leverset As String = ""
 
