@@ -56,7 +56,7 @@ Partial Public Class frmMain
                         ' Right is taken from the untrimmed line, so a trailing space keeps a
                         ' verse line such as "2:1" from ending the block.
                         Dim encore As String = Microsoft.VisualBasic.Right(ligne, 1)
-                        If InStr(ligne, "@") <> 0 Then
+                        If ligne Is Nothing OrElse InStr(ligne, "@") <> 0 Then
                             ' The first "@" header after a matched entry ends the whole scan, so
                             ' later entries in the file are never gathered.
                             GoTo ResumeEtude
@@ -88,7 +88,7 @@ Partial Public Class frmMain
                         'On prend toutes les reponses jusqu'à la prochaine formule
                         Do While True
                             ligne = FichierATraiter.ReadLine
-                            If InStr(ligne, "@") <> 0 Then
+                            If ligne Is Nothing OrElse InStr(ligne, "@") <> 0 Then
                                 GoTo ResumeEtude
                             Else
                                 ligne = Trim(ligne)
@@ -197,9 +197,10 @@ ResumeEtude:
                             ligne = j.ReadLine
                             ' ReadLine returns Nothing at end of file, and this ends the scan
                             ' there.
-                            If ligne = Nothing Then
+                            If ligne Is Nothing Then
                                 GoTo ResumeEtude
                             ElseIf InStr(ligne, "@") <> 0 Then
+                                ligne = Trim(ligne)
                                 Exit Do
                             Else
                                 ligne = Trim(ligne)
@@ -210,10 +211,11 @@ ResumeEtude:
                                 End If
                             End If
                         Loop
-                    ElseIf ligne = songAChercher2 Then
+                    End If
+                    If ligne = songAChercher2 Then
                         Do While True
                             ligne = j.ReadLine
-                            If InStr(ligne, "@") <> 0 Then
+                            If ligne Is Nothing OrElse InStr(ligne, "@") <> 0 Then
                                 Exit Do
                             Else
                                 ligne = Trim(ligne)
@@ -238,7 +240,7 @@ ResumeEtude:
                             'On prend toutes les reponses jusqu'à la prochaine formule
                             Do While True
                                 ligne = j.ReadLine
-                                If InStr(ligne, "@") <> 0 Then
+                                If ligne Is Nothing OrElse InStr(ligne, "@") <> 0 Then
                                     Exit Do
                                 Else
                                     ligne = Trim(ligne)
@@ -348,7 +350,7 @@ ResumeEtude:
                     Do While True
                         ligne = FichierATraiter.ReadLine
                         Dim encore As String = Microsoft.VisualBasic.Right(ligne, 1)
-                        If InStr(ligne, "@") <> 0 Then
+                        If ligne Is Nothing OrElse InStr(ligne, "@") <> 0 Then
                             GoTo ResumeEtude
                         ElseIf IsNumeric(encore) = True And InStr(ligne, ":") <> 0 And ligne <> "" Then
                             'Case des verset de début de chapitre
@@ -381,7 +383,7 @@ ResumeEtude:
                         'On prend toutes les reponses jusqu'à la prochaine formule
                         Do While True
                             ligne = FichierATraiter.ReadLine
-                            If InStr(ligne, "@") <> 0 Then
+                            If ligne Is Nothing OrElse InStr(ligne, "@") <> 0 Then
                                 GoTo ResumeEtude
                             Else
                                 ligne = Trim(ligne)
