@@ -52,10 +52,10 @@ Partial Public Class frmMain
                     Do
                         Ligne = Fic.ReadLine
                         'si on est rendu à un autre livre on arrête
-                        If InStr(Ligne, "@") <> 0 Then
+                        If Ligne Is Nothing OrElse InStr(Ligne, "@") <> 0 Then
                             ' Exit Try ends the whole scan, not just this loop, and falls through
                             ' to Fic.Close. Only the first matching entry is ever collected, and
-                            ' it ends at the next line holding "@".
+                            ' it ends at the next line holding "@" or at the end of the file.
                             Exit Try
                         Else
                             ' On ajoute le texte de l`article.
@@ -88,8 +88,7 @@ Partial Public Class frmMain
                         Do
                             'si on est rendu à un autre livre on arrête
                             Ligne = Fic.ReadLine
-                            Ligne = Fic.ReadLine
-                            If InStr(Ligne, "@") <> 0 Then
+                            If Ligne Is Nothing OrElse InStr(Ligne, "@") <> 0 Then
                                 Exit Try
                             Else
                                 ' On ajoute le texte de l`article.
@@ -214,7 +213,7 @@ Partial Public Class frmMain
                     Do
                         Ligne = Fic.ReadLine
                         'si on est rendu à un autre livre on arrête
-                        If InStr(Ligne, " --") <> 0 And InStr(Ligne, ":") <> 0 Then
+                        If Ligne Is Nothing OrElse (InStr(Ligne, " --") <> 0 And InStr(Ligne, ":") <> 0) Then
                             Exit Try
                         Else
                             ' On ajoute le texte de l`article.
@@ -258,7 +257,7 @@ Partial Public Class frmMain
                         Do
                             'si on est rendu à un autre livre on arrête
                             Ligne = Fic.ReadLine
-                            If InStr(Ligne, " --") <> 0 And InStr(Ligne, ":") <> 0 Then
+                            If Ligne Is Nothing OrElse (InStr(Ligne, " --") <> 0 And InStr(Ligne, ":") <> 0) Then
                                 Exit Try
                             Else
                                 ' On ajoute le texte de l`article.
@@ -365,7 +364,7 @@ Partial Public Class frmMain
                     Do
                         Ligne = Fic.ReadLine
                         'si on est rendu à un autre livre on arrête
-                        If InStr(Ligne, "@") <> 0 Then
+                        If Ligne Is Nothing OrElse InStr(Ligne, "@") <> 0 Then
                             Exit Try
                         End If
                         ' A line ending in a digit and containing ":" is taken as the next verse
@@ -396,7 +395,7 @@ Partial Public Class frmMain
                         Do
                             'si on est rendu à un autre livre on arrête
                             Ligne = Fic.ReadLine
-                            If InStr(Ligne, "@") <> 0 Then
+                            If Ligne Is Nothing OrElse InStr(Ligne, "@") <> 0 Then
                                 Exit Try
                             Else
                                 ' On ajoute le texte de l`article.
