@@ -499,7 +499,6 @@ Partial Public Class frmMain
                         Do
 
                             CettePhrase = MonFichier.ReadLine()
-                            CettePhrase = MonFichier.ReadLine()
                             If CettePhrase Is Nothing Then
                                 Exit Try
                             End If
