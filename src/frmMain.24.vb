@@ -54,7 +54,7 @@ Partial Public Class frmMain
                     partsSelec = partsSelec & "<font color = 'blue'><b>" & ligne
                     Do
                         ligne = fichier.ReadLine
-                        If InStr(ligne, " --") <> 0 And InStr(ligne, ":") <> 0 Then GoTo nePasLireLeTexte
+                        If ligne Is Nothing OrElse (InStr(ligne, " --") <> 0 And InStr(ligne, ":") <> 0) Then GoTo nePasLireLeTexte
                         ligne = Trim(ligne)
                         If ligne = "" Then
                             'pass
@@ -90,7 +90,7 @@ Partial Public Class frmMain
                         partsSelec = partsSelec & "<font color = 'blue'><b>" & ligne
                         Do
                             ligne = fichier.ReadLine
-                            If InStr(ligne, " --") <> 0 And InStr(ligne, ":") <> 0 Then GoTo nePasLireLeTexte
+                            If ligne Is Nothing OrElse (InStr(ligne, " --") <> 0 And InStr(ligne, ":") <> 0) Then GoTo nePasLireLeTexte
                             ligne = Trim(ligne)
                             If ligne = "" Then
                                 'pass
@@ -188,7 +188,7 @@ nePasLireLeTexte:
                 If ligne = strPourLeMatch Then
                     Do
                         ligne = fichier.ReadLine
-                        If InStr(ligne, "@") Then GoTo nePasLireLeTexte
+                        If ligne Is Nothing OrElse InStr(ligne, "@") <> 0 Then GoTo nePasLireLeTexte
                         ' Exit Do, not GoTo, lets the line that ended this entry fall through to
                         ' the range test below. A range heading right after it is still checked.
                         If IsNumeric(Strings.Right(ligne, 1)) And InStr(ligne, ":") <> 0 And ligne <> "" Then  'pour bien lire toutes les pages (845)
@@ -220,7 +220,7 @@ nePasLireLeTexte:
                     If estDansLeRange = True Then
                         Do
                             ligne = fichier.ReadLine
-                            If InStr(ligne, "@") Then GoTo nePasLireLeTexte
+                            If ligne Is Nothing OrElse InStr(ligne, "@") <> 0 Then GoTo nePasLireLeTexte
                             ligne = Trim(ligne)
                             If ligne = "" Then
                                 'pass
@@ -304,6 +304,7 @@ nePasLireLeTexte:
         Try
             Do While fichier.Peek <> -1
                 ligne = fichier.ReadLine
+verifierLeRange:
                 ligne = Trim(ligne)
 
                 ' This also accepts a heading that merely contains the reference, so longer
@@ -335,9 +336,9 @@ nePasLireLeTexte:
                     If estDansLeRange = True Then
                         Do
                             ligne = fichier.ReadLine
-                            ' Exit Do, not GoTo, keeps the scan going, so every range section
-                            ' covering the verse is collected, not only the first.
-                            If InStr(ligne, "@") Then Exit Do
+                            ' Going back to the heading tests keeps the scan going and checks the heading that
+                            ' ended this section, so every range section covering the verse is collected.
+                            If ligne Is Nothing OrElse InStr(ligne, "@") <> 0 Then GoTo verifierLeRange
                             ligne = Trim(ligne)
                             If ligne = "" Then
                                 'pass
