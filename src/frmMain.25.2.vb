@@ -19,7 +19,6 @@ Partial Public Class frmMain
         Dim livre_mot As String 'contient le nom complet du livre
 
         EmplacementDuFichier(918, DocStr)
-        Dim DocLecture As New StreamReader(DocStr)
         Dim ligne As String = ""
         Dim livre_protestant As String = ""
         Dim abrev_du_fichier As String
@@ -48,6 +47,7 @@ Partial Public Class frmMain
         du_Verset = file_reader_bh.ReadToEnd
         file_reader_bh.Close()
         '===================================================================
+        Dim DocLecture As New StreamReader(DocStr)
         Try
             While DocLecture.Peek <> -1
                 ligne = DocLecture.ReadLine
@@ -188,7 +188,7 @@ Fin_Lecture:
                             Exit While
                         End If
                         ligne = Trim(ligne)
-                        ligne = Replace(ligne, "Heb.", "Heb.<font color = 'green' face = 'SBL Hebrew'", 1, -1, CompareMethod.Binary)
+                        ligne = Replace(ligne, "Heb.", "Heb.<font color = 'green' face = 'SBL Hebrew'>", 1, -1, CompareMethod.Binary)
                         ligne = Replace(ligne, ". ", ". <font face = 'Gentium' size = '3' color = 'black'>", 1, -1, CompareMethod.Binary)
                         ' Every line, blank ones included, is prefixed with "<br>" and vbCrLf; the
                         ' later vbCrLf replacement adds a second "<br>" after each break.
@@ -250,11 +250,11 @@ Fin_Lecture:
             Catch ex As Exception
 
             End Try
-            ' Save errors here are dropped by the empty Catch without logging.
+            ' Save errors here are logged.
             EmplacementDuFichier(658, LeDossierDeCeLivre)
             EnregistreCeDocument(commentaire, LeDossierDeCeLivre)
-        Catch
-
+        Catch ex As Exception
+            BP_Log("frmMain.Ajouter_Rashi_Threading : " & ex.Message & vbCrLf & ex.StackTrace)
         End Try
 
     End Sub
@@ -362,8 +362,8 @@ Fin_Lecture:
             End Try
             EmplacementDuFichier(553, LeDossierDeCeLivre)
             EnregistreCeDocument(commentaire, LeDossierDeCeLivre)
-        Catch
-
+        Catch ex As Exception
+            BP_Log("frmMain.Ajouter_SchaffPopularCommentary_Threading : " & ex.Message & vbCrLf & ex.StackTrace)
         End Try
 
     End Sub
@@ -460,7 +460,7 @@ Fin_Lecture:
             EmplacementDuFichier(359, LeDossierDeCeLivre)
             EnregistreCeDocument(commentaire, LeDossierDeCeLivre)
         Catch ex As Exception
-
+            BP_Log("frmMain.Ajouter_BCB_Threading : " & ex.Message & vbCrLf & ex.StackTrace)
         End Try
     End Sub
 #End Region
