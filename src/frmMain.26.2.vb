@@ -77,14 +77,20 @@ Partial Public Class frmMain
         Dim BuVersetActuel As String = ""
 
         Dim BulleBiblique As String
+        Dim LigneEnAttente As String = Nothing
 
         Try
 
             ' The whole file is scanned. Every block whose heading matches is appended, so a
             ' heading repeated in the file adds its text again.
-            While myStreamReader.Peek() <> -1
+            While LigneEnAttente IsNot Nothing OrElse myStreamReader.Peek() <> -1
 
-                BuDonneesArtICCNT2 = myStreamReader.ReadLine()
+                If LigneEnAttente IsNot Nothing Then
+                    BuDonneesArtICCNT2 = LigneEnAttente
+                    LigneEnAttente = Nothing
+                Else
+                    BuDonneesArtICCNT2 = myStreamReader.ReadLine()
+                End If
                 BuDonneesArtICCNT2 = Trim(BuDonneesArtICCNT2)
 
                 If BuDonneesArtICCNT2 = CleVersetIccnt2 Then
@@ -92,13 +98,14 @@ Partial Public Class frmMain
                     While True
 
                         ' A block runs until the next line containing '@' anywhere in it. That
-                        ' closing line is consumed here and never tested by the outer loop, so a
-                        ' heading directly after a block cannot match. ReadLine returns Nothing at
+                        ' closing line is handed back to the outer loop and tested there, so a
+                        ' heading directly after a block can match. ReadLine returns Nothing at
                         ' end of file and only '@' stops this loop, so every block must be
                         ' followed by a line holding '@'.
                         BuDonneesArtICCNT2 = myStreamReader.ReadLine()
 
                         If InStr(BuDonneesArtICCNT2, "@") Then
+                            LigneEnAttente = BuDonneesArtICCNT2
                             Exit While
                         End If
 
@@ -120,10 +127,11 @@ Partial Public Class frmMain
                     While True
 
                         ' Same stop rule as the chapter block: it ends on a line containing '@',
-                        ' which is consumed here.
+                        ' which is handed back to the outer loop.
                         BuDonneesArtICCNT2 = myStreamReader.ReadLine()
 
                         If InStr(BuDonneesArtICCNT2, "@") <> 0 Then
+                            LigneEnAttente = BuDonneesArtICCNT2
                             Exit While
                         End If
 
@@ -467,11 +475,17 @@ Partial Public Class frmMain
         Dim BuMotCleAstuce As String = "" 'Notes des plages de versets
 
         Dim BulleBiblique As String
+        Dim LigneEnAttente As String = Nothing
         Try
 
-            While myStreamReader.Peek() <> -1
+            While LigneEnAttente IsNot Nothing OrElse myStreamReader.Peek() <> -1
 
-                BuDonneesArtALF = myStreamReader.ReadLine()
+                If LigneEnAttente IsNot Nothing Then
+                    BuDonneesArtALF = LigneEnAttente
+                    LigneEnAttente = Nothing
+                Else
+                    BuDonneesArtALF = myStreamReader.ReadLine()
+                End If
                 BuDonneesArtALF = Trim(BuDonneesArtALF)
 
                 If BuDonneesArtALF = CleVersetAlf Then
@@ -503,16 +517,16 @@ Partial Public Class frmMain
 
                         BuDonneesArtALF = myStreamReader.ReadLine()
 
-                        ' Substring test on the full verse key, so a repeated heading for this
-                        ' verse is skipped instead of ending the block. It also matches any longer
-                        ' key that begins with it, such as '@Hebrews 1:30' for '@Hebrews 1:3'. It
+                        ' Exact test on the trimmed line against the full verse key, so a repeated
+                        ' heading for this verse is skipped instead of ending the block. It
                         ' runs before the '@' test, which would otherwise stop the block on that
-                        ' line.
-                        If InStr(BuDonneesArtALF, BuVersetCheck) <> 0 Then
+                        ' line. Any other heading ends the block and is handed back to the outer loop.
+                        If Trim(BuDonneesArtALF) = BuVersetCheck Then
                             Continue While
                         End If
 
                         If InStr(BuDonneesArtALF, "@") <> 0 Then
+                            LigneEnAttente = BuDonneesArtALF
                             Exit While
                         End If
 
