@@ -68,7 +68,7 @@ Partial Public Class frmMain
                         ' only a header.
                         If MaLigneTemp Is Nothing OrElse InStr(MaLigneTemp, "@") <> 0 Then Exit Do
                         MaLigneTemp = Trim(MaLigneTemp)
-                        MaLigneTemp = Replace(MaLigneTemp, "Heb.", "Heb.<font color = 'green' face = 'SBL Hebrew'")
+                        MaLigneTemp = Replace(MaLigneTemp, "Heb.", "Heb.<font color = 'green' face = 'SBL Hebrew'>")
                         ' Runs after the "Heb." replacement, which has already removed the ". "
                         ' following "Heb.", so that period gets no black font tag.
                         MaLigneTemp = Replace(MaLigneTemp, ". ", ". <font face = 'Gentium' size = '3' color = 'black'>")
