@@ -42,7 +42,7 @@ Partial Public Class frmMain
 
                         ' The "@" line that ends an entry is consumed here, so the outer loop
                         ' never tests it as a header of its own.
-                        If InStr(entreeContenu, "@") Then Exit Do 'Fin
+                        If entreeContenu Is Nothing OrElse InStr(entreeContenu, "@") <> 0 Then Exit Do 'Fin
 
                         entreeContenu = Replace(entreeContenu, ligne1, "<font color = 'green'>" & ligne1 & "<font color = 'black'>")
                         entreeContenu = Replace(entreeContenu, ligne2, "<font color = 'green'>" & ligne2 & "<font color = 'black'>")
@@ -140,7 +140,7 @@ Partial Public Class frmMain
         Catch erreur As Exception
         End Try
 
-        entree = New IO.StreamReader(pathP).ReadToEnd
+        entree = IO.File.ReadAllText(pathP)
         ' When the series found no work, the file holds "Aucune entrée" and the general study
         ' Bible links are not added.
         If InStr(entree, "Aucune entrée") = 0 Then
@@ -148,7 +148,7 @@ Partial Public Class frmMain
         End If
 
 
-        If entree <> "" And entree <> "<br>Aucune entrée." Then entreeExiste = True Else entreeExiste = False
+        If entree <> "" And InStr(entree, "Aucune entrée") = 0 Then entreeExiste = True Else entreeExiste = False
 
         Dim cheminIconeCS As String = ""
         Try
@@ -262,6 +262,7 @@ Partial Public Class frmMain
 
         If InStr(nomdufichier, "http://") <> 0 Then 'Si le fichier est un lien distant
             path = nomdufichier
+            bibliotheque.Close()
             Exit Sub
         End If
 
@@ -272,8 +273,7 @@ Partial Public Class frmMain
                 If entree.Contains(nomdufichier) Or InStr(entree, nomdufichier) Then
 
                     ' Reversing lets the text up to the first "\" become the file name:
-                    ' "docs\BJ1998.pdf" gives "BJ1998.pdf". A line with a "." but no "\" makes Mid
-                    ' throw, which ends the whole scan through the Catch.
+                    ' "docs\BJ1998.pdf" gives "BJ1998.pdf". A line with no "\" is the file name.
                     FichierVerifie = StrReverse(entree)
 
                     ' A line starting with "\" is returned at once as a path under the application
@@ -281,11 +281,12 @@ Partial Public Class frmMain
                     ' below never sees it.
                     If Mid(entree, 1, 1) = "\" Then ' Si le chemin partiel complet est défini
                         path = My.Application.Info.DirectoryPath & entree
+                        bibliotheque.Close()
                         Exit Sub     'Fin fichier
                     End If
 
                     If InStr(FichierVerifie, ".") Then
-                        FichierVerifie = Mid(FichierVerifie, 1, (InStr(FichierVerifie, "\") - 1))
+                        If InStr(FichierVerifie, "\") <> 0 Then FichierVerifie = Mid(FichierVerifie, 1, (InStr(FichierVerifie, "\") - 1))
                         FichierVerifie = StrReverse(FichierVerifie)
                     End If
                     ' Only an exact, case-insensitive match ends the search. The substring test
@@ -313,7 +314,7 @@ Partial Public Class frmMain
             Call BP_Log(erreur.Message & vbCrLf & erreur.Message & vbCrLf & erreur.StackTrace)
         End Try
         bibliotheque.Close()
-        If path <> "" Then path = My.Application.Info.DirectoryPath & path
+        If path <> "" Then path = My.Application.Info.DirectoryPath & If(path.StartsWith("\"), "", "\") & path
         If IO.File.Exists(path) Then GoTo Verif 'FINSI
 
         ' A ".html" name is tried as given, relative to the current directory.
@@ -394,7 +395,7 @@ Verif:
         Dim EstCeDedans As String = ""
         Dim trouve As Boolean = False
         ' Matches any header in the same chapter, such as "[[@Bible:1Co 13.".
-        Dim verseFormatte As String = "[[@Bible:" & Mid(mot, 1, 3) & " " & entreeC & "."
+        Dim verseFormatte As String = "[[@Bible:" & Trim(Mid(mot, 1, 3)) & " " & entreeC & "."
 
 
         Try
@@ -407,7 +408,7 @@ Verif:
                     lig3F = lig3F & "<br /><br /><font color = 'green'><b>" & Mid(lig2, (InStr(lig2, "]") + 2), lig2.Length)
                     Do      '' Passage dans la seconde entrée
                         lig2 = oeuvre.ReadLine
-                        If InStr(lig2, "@") Then Exit Do
+                        If lig2 Is Nothing OrElse InStr(lig2, "@") <> 0 Then Exit Do
                         lig3F = lig3F & vbCrLf & lig2
                     Loop
                 End If
@@ -428,7 +429,7 @@ Verif:
                         lig3F = lig3F & "<br /><br /><font color = 'green'><b>" & Mid(lig2, (InStr(lig2, "]") + 2), lig2.Length)
                         Do      '' Passage dans la seconde entrée
                             lig2 = oeuvre.ReadLine
-                            If InStr(lig2, "@") Then Exit Do
+                            If lig2 Is Nothing OrElse InStr(lig2, "@") <> 0 Then Exit Do
                             lig3F = lig3F & vbCrLf & lig2
                         Loop
                         ' Reset so the next header is tested afresh.
