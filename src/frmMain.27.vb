@@ -35,7 +35,9 @@ Partial Public Class frmMain
                     Do
                         UneLigne = LeFichier.ReadLine
 
-                        If UneLigne = "" Then
+                        If UneLigne Is Nothing Then
+                            Exit Do
+                        ElseIf UneLigne = "" Then
 
                         Else
                             If InStr(UneLigne, "@") <> 0 Then
@@ -113,6 +115,7 @@ Fini:
             fctNavigationGenerale.EmplacementDuFichier(353, EmplacementduMot)
             fctNavigationGenerale.EnregistreCeDocument(ResultText, EmplacementduMot)
         Catch ex As Exception
+            fctGestionDesErreurs.BP_Log("frmMain.Ajouter_MEYER_Threading : " & ex.Message & vbNewLine & ex.StackTrace)
         End Try
 
     End Sub
@@ -169,6 +172,7 @@ Fini:
         Try
             Do While LeFichier.Peek <> -1
                 UneLigne = LeFichier.ReadLine
+VerifierEntete:
                 UneLigne = Trim(UneLigne)
 
                 If UneLigne = AbbrevAC2 Then
@@ -201,10 +205,12 @@ Fini:
                 Do
                     UneLigne = LeFichier.ReadLine
 
-                    If InStr(UneLigne, ChapitreCDMotEntier) <> 0 Then
+                    If UneLigne Is Nothing Then
+                        Exit Do
+                    ElseIf InStr(UneLigne, ChapitreCDMotEntier) <> 0 Then
 
                     ElseIf InStr(UneLigne, "@") Then
-                        GoTo Suivant
+                        Exit Do
                     Else
                         UneLigne = Trim(UneLigne)
                         If UneLigne <> "" Then
@@ -240,8 +246,10 @@ Prochain:
                     If OKplus Then
                         Do
                             UneLigne = LeFichier.ReadLine
-                            If InStr(UneLigne, "@") Then
+                            If UneLigne Is Nothing Then
                                 Exit Do
+                            ElseIf InStr(UneLigne, "@") Then
+                                GoTo VerifierEntete
                             Else
                                 UneLigne = Trim(UneLigne)
                                 If UneLigne <> "" Then
@@ -384,13 +392,16 @@ Suivant:
         Try
             Do While LeFichier.Peek <> -1
                 UneLigne = LeFichier.ReadLine
+VerifierEntete:
                 UneLigne = Trim(UneLigne)
 
                 If UneLigne = AbbrevAC2 Then
                     Do
                         UneLigne = LeFichier.ReadLine
 
-                        If InStr(UneLigne, "@") Then
+                        If UneLigne Is Nothing Then
+                            Exit Do
+                        ElseIf InStr(UneLigne, "@") Then
                             GoTo Prochain
                         Else
                             UneLigne = Trim(UneLigne)
@@ -407,8 +418,10 @@ Suivant:
                     Do
                         UneLigne = LeFichier.ReadLine
 
-                        If InStr(UneLigne, "@") Then
-                            GoTo Prochain
+                        If UneLigne Is Nothing Then
+                            Exit Do
+                        ElseIf InStr(UneLigne, "@") Then
+                            GoTo VerifierEntete
                         Else
                             UneLigne = Trim(UneLigne)
                             If UneLigne <> "" Then
@@ -438,7 +451,7 @@ Suivant:
                     If OKplus Then
                         Do
                             UneLigne = LeFichier.ReadLine
-                            If InStr(UneLigne, "@") Then
+                            If UneLigne Is Nothing OrElse InStr(UneLigne, "@") <> 0 Then
                                 Exit Do
                             Else
                                 UneLigne = Trim(UneLigne)
@@ -531,7 +544,7 @@ Prochain:
                 If UneLigne = Cible Then
                     Do
                         UneLigne = LeFichier.ReadLine
-                        If InStr(UneLigne, "@") Then
+                        If UneLigne Is Nothing OrElse InStr(UneLigne, "@") <> 0 Then
                             Exit Do
                         Else
                             ' Lines are kept untrimmed, blank ones included, so each of them
