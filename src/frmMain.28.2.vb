@@ -245,7 +245,7 @@ Partial Public Class frmMain
 
     'Traiter les images si oui, en faire des liens
     '------------------------------------------------
-    Dim tmp() As String = VersetRetenu.Split(CChar(vbCr))
+    Dim tmp() As String = VersetRetenu.Split(New String() {vbNewLine}, StringSplitOptions.None)
     VersetRetenu = ""
     For iaBibleIno = LBound(tmp) To UBound(tmp)
       ligne = tmp(iaBibleIno)
@@ -331,7 +331,7 @@ Partial Public Class frmMain
   ''' plus "\pics\i" plus name plus ".jpg". For "==&gt; figure 12" the path ends in
   ''' "\pics\i12.jpg". The name "12" in the line is then replaced by an image link 150 by 200.
   ''' </summary>
-  Private Sub TraitementImageNBS_Threading(ByVal ligne As String)
+  Private Sub TraitementImageNBS_Threading(ByRef ligne As String)
     Try
 
       If InStr(ligne, "==> figure", CompareMethod.Binary) = 0 Then Exit Sub
@@ -507,7 +507,7 @@ Partial Public Class frmMain
     Scripturize_Threading(leChapitre)
 
 
-    If leChapitre <> "" Then
+    If Trim(contenuHtml) <> "" Then
       simpleText = leChapitre
       hasGBNotes = "x"
     Else
@@ -541,7 +541,7 @@ Partial Public Class frmMain
   ''' Text containing "Aucune entrée" is left alone. A pattern that does not compile throws inside
   ''' the Try and is only logged.
   ''' </summary>
-  Private Sub Scripturize_Threading(ByVal ligne As String)
+  Private Sub Scripturize_Threading(ByRef ligne As String)
     'Déterminer si la ligne de comporte pas la mention " Aucune entrée"
     '-------------------------------------------------------------------
     If InStr(ligne, "Aucune entrée", CompareMethod.Binary) <> 0 Then Exit Sub
@@ -578,11 +578,9 @@ Partial Public Class frmMain
 
       'éliminer tous accents typographique pour que la recherche ne soit pas infructueuse.
       '-----------------------------------------------------------------------------------
-      ligne = Replace(ligne, "é", "e")
-
       'Get the matches.
       '----------------
-      Dim matches As MatchCollection = regex.Matches(ligne)
+      Dim matches As MatchCollection = regex.Matches(Replace(ligne, "é", "e"))
       If matches.Count > 0 Then
         For Each match As Match In matches
           countVersesFound = countVersesFound + 1
@@ -616,7 +614,7 @@ Partial Public Class frmMain
         ' any "LSG_" are removed from T first.
         unLink = "<a href = '#*LSG_" & Trim(temp & "'>" & Trim(temp & "</a>"))
         If InStr(ligne, unLink, CompareMethod.Binary) = 0 Then
-          ligne = Replace(ligne, Trim(temp), unLink)
+          ligne = System.Text.RegularExpressions.Regex.Replace(ligne, System.Text.RegularExpressions.Regex.Escape(Trim(temp)) & "(?!\d)", unLink)
         End If
 
       Next iaBibleInfo
