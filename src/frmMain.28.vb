@@ -45,9 +45,15 @@ Partial Public Class frmMain
 
         Dim bb_prime As Boolean = False
         Dim Ligneencours As String = "" : Dim Ligneencours2 As String = ""
+        Dim ligneEnAttente As String = ""
         Try
-            While SR_Alford.Peek <> -1
-                LigneDuFichier = SR_Alford.ReadLine
+            While SR_Alford.Peek <> -1 Or ligneEnAttente <> ""
+                If ligneEnAttente <> "" Then
+                    LigneDuFichier = ligneEnAttente
+                    ligneEnAttente = ""
+                Else
+                    LigneDuFichier = SR_Alford.ReadLine
+                End If
                 LigneDuFichier = Trim(LigneDuFichier)
 
                 ' The chapter heading is tested first, so an exact chapter match is never treated
@@ -55,9 +61,10 @@ Partial Public Class frmMain
                 If LigneDuFichier = reference_passage Then
                     Do
                         LigneDuFichier = SR_Alford.ReadLine
-                        ' The heading that ends a block is consumed here and is not tested again
+                        If LigneDuFichier Is Nothing Then Exit Do
+                        ' The heading that ends a block is kept in ligneEnAttente and tested again
                         ' by the outer loop.
-                        If InStr(LigneDuFichier, "@") <> 0 Then Exit Do
+                        If InStr(LigneDuFichier, "@") <> 0 Then ligneEnAttente = LigneDuFichier : Exit Do
                         LigneDuFichier = Trim(LigneDuFichier)
                         If LigneDuFichier <> "" Then
                             If LigneDuFichier <> "" Then
@@ -70,6 +77,7 @@ Partial Public Class frmMain
                         LigneDuFichier = SR_Alford.ReadLine
                         ' Lines that repeat the verse heading are skipped rather than ending the
                         ' block.
+                        If LigneDuFichier Is Nothing Then Exit Do
                         If InStr(LigneDuFichier, reference_chapitre_b) = 0 Then
                             If InStr(LigneDuFichier, "@") <> 0 Then Exit Do
 
@@ -106,7 +114,7 @@ Partial Public Class frmMain
                         Do
 
                             LigneDuFichier = SR_Alford.ReadLine
-                            If InStr(LigneDuFichier, "@") <> 0 Then Exit Do
+                            If LigneDuFichier Is Nothing OrElse InStr(LigneDuFichier, "@") <> 0 Then Exit Do
                             LigneDuFichier = Trim(LigneDuFichier)
                             If LigneDuFichier <> "" Then
 
@@ -235,7 +243,7 @@ Partial Public Class frmMain
                     bb = True
                     Do
                         LigneDuFichier = SR_Godet.ReadLine
-                        If InStr(LigneDuFichier, "@") <> 0 Then Exit Do
+                        If LigneDuFichier Is Nothing OrElse InStr(LigneDuFichier, "@") <> 0 Then Exit Do
                         LigneDuFichier = Replace(LigneDuFichier, ref_Will, "<font color = 'green'>" & ref_Will & "<font color = 'black'>")
                         LigneDuFichier = Replace(LigneDuFichier, reference_Ver, "<font color = 'green'>" & reference_Ver & "<font color = 'black'>")
                         presence_entree_generale &= "<br>" + vbCrLf + LigneDuFichier
@@ -313,7 +321,7 @@ Partial Public Class frmMain
             contenu = contenu & "<p><img src='ferme.jpg' border='0' /><b>Bibles d'étude & Commentaires généraux</b> : " & _
                             "<a title = 'Bible du Centenaire (NT 1929)' href = '#*BIBLI_BCT_NT.pdf'>BCT</a>, " & _
                             "<a title = 'Bible de Jérusalem (1998)' href = '#*BIBLI_BJ1998.pdf'>BJ</a>, " & _
-                            "<a title = 'Loisy, Les livres du Nouveau Testament (1922)' href = '#*BIBLI_Loisy_NT.pdf'>BJ</a>, " & _
+                            "<a title = 'Loisy, Les livres du Nouveau Testament (1922)' href = '#*BIBLI_Loisy_NT.pdf'>Loisy</a>, " & _
                              "<a title = 'Crampon 1894' href = '#*BIBLI_Crampon_1894.djvu'>Crampon</a>, " & _
                           "<a title = 'Reuss' href = '#*BIBLI_REUSS.pdf'>Reuss</a>, " & _
                            "<a title = 'ZIBBC / NT' href = '#*BIBLI_ZIBBC_NT.pdf'>ZIBBC NT</a>, " & _
@@ -395,11 +403,11 @@ Partial Public Class frmMain
                     If var_bibli = "" Then GoTo finBibli
 
                     Try
-                        ' A line without ";" makes Mid throw. The title and file then keep the
-                        ' values from the previous line.
+                        ' A line without ";" makes Mid throw, and that line is then
+                        ' skipped.
                         titreouvrage = Mid(var_bibli, 1, InStr(var_bibli, ";") - 1)
                         fichierpdf = Mid(var_bibli, InStr(var_bibli, ";") + 1, var_bibli.Length)
-                    Catch : End Try
+                    Catch : Continue Do : End Try
 
                     EmplacementBibliotheque_Threading(fichierpdf, entree6)
 
@@ -444,6 +452,7 @@ finBibli:
 
         If InStr(nomdufichier, "http://") <> 0 Then
             path = nomdufichier
+            SR_emplacement.Close()
             Exit Sub
         End If
 
@@ -461,6 +470,7 @@ finBibli:
                     ' directory, without any existence check.
                     If Mid(entree2, 1, 1) = "\" Then
                         path = My.Application.Info.DirectoryPath & entree2
+                        SR_emplacement.Close()
                         Exit Sub
                     End If
 
