@@ -17,10 +17,10 @@ Partial Public Class frmMain
         Dim F As Form
         For Each F In Me.MdiChildren
             ' The test is by containment because the window title holds more than the reference.
-            ' The title adds " ~ " and the pericope, as in "Exégèse : Jean 3:16 ~ ...", and it
-            ' still contains strFenetreVerset. InStr gives a position, and any nonzero position
-            ' counts as True.
-            If InStr(F.Text, strFenetreVerset) Then Exit Sub
+            ' The title adds " ~ " and the pericope, as in "Exégèse : Jean 3:16 ~ ...", so it
+            ' contains strFenetreVerset followed by " ~ ". InStr gives a position, and any nonzero
+            ' position counts as True.
+            If InStr(F.Text, strFenetreVerset & " ~ ") Then Exit Sub
         Next
 
         '============================================================================== AJOUTER UNE REFERENCE REQUISE
