@@ -28,7 +28,7 @@ Partial Public Class frmMain
                 fctNavigationGenerale.DecodeAbrev(livre, persineo)
                 If livre = "Cantique des cantiques" Then
                     livre = "Cantique"
-                    rech_exacte = Replace(leversetencours, "Cantique des cantiques", "Cantique")
+                    rech_exacte = Replace(rech_exacte, "Cantique des cantiques", "Cantique")
                 End If
                 rech_exacte = Replace(rech_exacte, livre & "_", persineo & " ")
             End If
@@ -163,7 +163,8 @@ Fin:
                 fctNavigationGenerale.EmplacementDuFichier(342, emplacementfichier)
 
                 fctNavigationGenerale.EnregistreCeDocument(txt, emplacementfichier)
-            Catch
+            Catch ex As Exception
+                fctGestionDesErreurs.BP_Log("Ajouter_KuenNew : " & ex.Message & vbCrLf & ex.StackTrace)
             End Try
         Catch ex As Exception
             fctGestionDesErreurs.BP_Log("frmMain.Ajouter_KuenNew : " & ex.Message & vbCrLf & ex.StackTrace)
