@@ -343,16 +343,16 @@ Partial Public Class frmMain
                             If Microsoft.VisualBasic.Left(lstHitEGS, 1) = "0" Then lstHitEGS = Mid(lstHitEGS, 2, lstHitEGS.Length)
                             If Microsoft.VisualBasic.Left(lstHitEGS, 1) = "0" Then lstHitEGS = Mid(lstHitEGS, 2, lstHitEGS.Length)
                             If Microsoft.VisualBasic.Left(lstHitEGS, 1) = "0" Then lstHitEGS = Mid(lstHitEGS, 2, lstHitEGS.Length)
-                            If InStr(themes, "," & lstHitEGS) = 0 Then themes &= "," & lstHitEGS
+                            If InStr(Replace(themes, " ", "") & ",", "," & lstHitEGS & ",") = 0 Then themes &= "," & lstHitEGS
                         End If
                     Loop
-                    FichierApp_Lecture.Close()
                 End If
+                FichierApp_Lecture.Close()
 
             Next
 
         Catch ex As Exception
-
+            If FichierApp_Lecture IsNot Nothing Then FichierApp_Lecture.Close()
         End Try
 
         ' *** Recherche les thèmes qui ont des intersections avec la table ThemesFr
@@ -364,9 +364,9 @@ Partial Public Class frmMain
             Dim titre As String = ""
             Dim TMB_IMG As String = ""
             EmplacementDuFichier(383, TMB_IMG)
-            ' Removes the first two characters, the ", " placed before an entry taken from the
-            ' exegesis file. The Trim below absorbs the spaces after later commas.
-            themes = Mid(themes, 3, themes.Length)
+            ' Removes the first character, the leading comma placed before the first entry. The
+            ' Trim below absorbs the spaces after commas.
+            themes = Mid(themes, 2, themes.Length)
             themeDecomposes = themes.Split(",")
             themes = ""
             For i = LBound(themeDecomposes) To UBound(themeDecomposes)
