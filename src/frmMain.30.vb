@@ -108,7 +108,7 @@ Partial Public Class frmMain
 
             EnregistreCeDocument(net, emplacement_du_fichier_notes)
         Catch ex As Exception
-
+            BP_Log(ex.Message & ex.StackTrace)
         End Try
 
     End Sub
@@ -427,7 +427,7 @@ Partial Public Class frmMain
             lecteur1.Close()
             tobnotes = Mid(tobnotes, InStr(tobnotes, "<h1>" & titre_chapitre))
             ' Mid with length InStr keeps the "<" of the next book's "<h1>".
-            tobnotes = Mid(tobnotes, 1, InStr(tobnotes, "<h1>" & titre_courant))
+            If InStr(tobnotes, "<h1>" & titre_courant) <> 0 Then tobnotes = Mid(tobnotes, 1, InStr(tobnotes, "<h1>" & titre_courant))
 
             Dim lignes As String() = tobnotes.Split(vbNewLine)
 
