@@ -105,7 +105,7 @@ suitevgtek:
                     Loop
 
                 End If
-                If Microsoft.VisualBasic.Left(ligneTSKe, LivreEtPassage.Length) = LivreEtPassage Then   '@abr ch:ve
+                If Microsoft.VisualBasic.Left(ligneTSKe, LivreEtPassage.Length) = LivreEtPassage AndAlso Not Char.IsDigit(Mid(ligneTSKe & " ", LivreEtPassage.Length + 1, 1), 0) Then   '@abr ch:ve
                     '(Extrait le numéro du nom --------------------------------------------------------------------------------------------
                     '      puis le texte du nom
                     '      puis sauvegarde la section --------------------------------------------------------------------------------------
@@ -114,7 +114,7 @@ suitevgtek:
                         ' This test runs before Trim. Any '@' ends all reading through Exit Try,
                         ' so only the first verse block is used, and the stream is closed below
                         ' either way.
-                        If InStr(ligneTSKe, "@") <> 0 Then Exit Try    '>>>>>>>>>>>>>>>> fin de la lecture <<<<<<<<<<<<<<<<<<
+                        If ligneTSKe Is Nothing OrElse InStr(ligneTSKe, "@") <> 0 Then Exit Try    '>>>>>>>>>>>>>>>> fin de la lecture <<<<<<<<<<<<<<<<<<
                         ligneTSKe = Trim(ligneTSKe)
                         If ligneTSKe = "" Then GoTo suitemvbgkel
                         If InStr(ligneTSKe, ":") <> 0 Then
@@ -127,6 +127,9 @@ suitevgtek:
                             Else
                                 vsNom = ligneTSKe
                             End If
+                        Else
+                            ordonneeTSKr = ""
+                            vsNom = ligneTSKe
                         End If
                         If InStr(ordonneeTSKr, "_") <> 0 Then
                             If InStr(ordonneeTSKr, ":<") = 0 Then
@@ -192,6 +195,7 @@ suitemvbgkel:
             EmplacementDuFichier(433, emplacementtexteedité)
             EnregistreCeDocument(ordonnéeTSKrBrut, emplacementtexteedité)
         Catch ex As System.Exception
+            BP_Log(ex.Message & vbCrLf & ex.StackTrace)
         End Try
 
     End Sub    'TSKe par recherche dans la Base
@@ -241,13 +245,13 @@ suitemvbgkel:
                 Catch ex As Exception
                 End Try
                 motcherche = Replace(motencours, ",", "")
-                motcherche = Replace(motencours, "?", "")
-                motcherche = Replace(motencours, "?", "")
-                motcherche = Replace(motencours, ";", "")
-                motcherche = Replace(motencours, ",", "")
+                motcherche = Replace(motcherche, "?", "")
+                motcherche = Replace(motcherche, "?", "")
+                motcherche = Replace(motcherche, ";", "")
+                motcherche = Replace(motcherche, ",", "")
                 motcherche = Replace(motcherche, "'", "")
-                ' The link target is the displayed word with commas and apostrophes removed, and
-                ' its underscores are already turned into spaces.
+                ' The link target is the displayed word with commas, question marks, semicolons and
+                ' apostrophes removed, and its underscores are already turned into spaces.
                 ligne = " <a href = '#*LSG_" & motcherche & "' title = '" & zfMeta & "'>" & motencours & "</a>"
             Else
                 ligne = " " & motencours
