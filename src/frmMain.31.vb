@@ -39,8 +39,7 @@ Partial Public Class frmMain
         fichierNotelsgLivre)
 
         'Detection du verset
-        Dim lecteuravances As StreamReader
-        lecteuravances = New StreamReader(emplacementFichier)
+        Dim lecteuravances As StreamReader = Nothing
         Dim ligne As String = ""
         Dim debutversicule As String = "<data><v/><h1>" & titreLivre
         Dim item As String = ""
@@ -50,6 +49,7 @@ Partial Public Class frmMain
         Dim etiketrouvee As Boolean = False
 
         Try
+            lecteuravances = New StreamReader(emplacementFichier)
             item = lecteuravances.ReadToEnd
             ' Closed here and again below, so the file is released even when ReadToEnd throws. A
             ' second Close does nothing.
@@ -58,6 +58,10 @@ Partial Public Class frmMain
             ' Keeps only the text from this book's heading to the heading built from
             ' fichierNotelsgLivre. If that second heading is missing, the length is 0 and item
             ' ends up empty.
+            If InStr(item, debutversicule) = 0 Then
+                item = ""
+                Exit Try
+            End If
             item = Mid(item, InStr(item, debutversicule))
             item = Mid(item, 1, InStr(item, "<data><v/><h1>" & fichierNotelsgLivre))
 
@@ -65,6 +69,7 @@ Partial Public Class frmMain
             item = Replace(item, "<span", vbCrLf & "<span", , , vbBinaryCompare)
 
             Dim lignes() As String = item.Split(vbCrLf)
+            item = ""
             For indice As Integer = LBound(lignes) To UBound(lignes)
                 ligne = lignes(indice)
                 If InStr(ligne, debutverset) <> 0 Then
@@ -82,6 +87,8 @@ Partial Public Class frmMain
                             Exit For
                         End If
                     End If
+                ElseIf InStr(ligne, "cn"">") <> 0 Then
+                    etiketrouvee = False
                 End If
                 ' The verse marker only counts after its chapter marker has been seen, since the
                 ' same verse number appears in every chapter.
@@ -99,7 +106,7 @@ Partial Public Class frmMain
             Call BP_Log(ex.Message & ex.StackTrace)
         End Try
 
-        lecteuravances.Close()
+        If lecteuravances IsNot Nothing Then lecteuravances.Close()
         'C'est la note.
         Dim nouvelleligne As String = ""
         ' A note of four characters or fewer counts as no entry.
@@ -134,7 +141,7 @@ Partial Public Class frmMain
 
 
         Catch ex As Exception
-
+            Call BP_Log(ex.Message & ex.StackTrace)
         End Try
     End Sub
 
@@ -165,11 +172,12 @@ Partial Public Class frmMain
             emplacementFichier & _
             "' alt='' height='200' width='150' /> </a>"
             ' For "i12.jpg", Mid(…, 2, 3) gives "12." and the next line drops the dot, leaving
-            ' "12". Every occurrence of that number in ligne is then replaced by the link, not
-            ' only the one after the marker.
+            ' "12". Only the last occurrence of that number in ligne, the one after the marker, is
+            ' then replaced by the link.
             nomDuFichierImage = Mid(nomDuFichierImage, 2, InStr(nomDuFichierImage, ".") - 1)
             nomDuFichierImage = Replace(nomDuFichierImage, ".", "")
-            ligne = Replace(ligne, nomDuFichierImage, imageTelechargee)
+            Dim positionNumero As Integer = InStrRev(ligne, nomDuFichierImage)
+            ligne = Mid(ligne, 1, positionNumero - 1) & imageTelechargee & Mid(ligne, positionNumero + nomDuFichierImage.Length)
 
             ligne = ligne
         Catch ex As Exception
@@ -239,7 +247,7 @@ Partial Public Class frmMain
         Catch ex As Exception
             Call BP_Log("Ajouter_BibleAnnoteeNew : " & ex.Message & vbCrLf & ex.StackTrace)
         End Try
-        lecteur.Close()
+        If lecteur IsNot Nothing Then lecteur.Close()
 
         ' lignemax is still empty here, so this second scan always runs. It looks for a heading
         ' whose verse number is followed by a space and appends any match to texte.
@@ -265,7 +273,7 @@ Partial Public Class frmMain
             Catch ex As Exception
                 Call BP_Log("Ajouter_BibleAnnoteeNew : " & ex.Message & vbCrLf & ex.StackTrace)
             End Try
-            lecteur.Close()
+            If lecteur IsNot Nothing Then lecteur.Close()
         End If
         entrees = "<font class = 'interface' face = 'Gentium' size = '3'>" & _
         texte & "</font>"
@@ -296,7 +304,7 @@ Partial Public Class frmMain
             Call EnregistreCeDocument(texte, fichier370)
 
         Catch ex As Exception
-
+            Call BP_Log("Ajouter_BibleAnnoteeNew : " & ex.Message & vbCrLf & ex.StackTrace)
         End Try
     End Sub
 
