@@ -15,7 +15,7 @@ Partial Public Class frmMain
         If InStr(code, "verbe") Then mot_colorise = "<a title = 'Verbe'><font color = 'red'><b>" + mot_colorise + "</b><font color = 'black'></a>"
         If InStr(code, "datif") Then mot_colorise = "<a title = 'Datif (lieu - moyen)'><font color = 'violet'>" + mot_colorise + "<font color = 'black'></a>"
         If InStr(code, "nominatif") Then mot_colorise = "<a title = 'Nominatif (sujet - attribut)'><font color = 'blue'>" + mot_colorise + "<font color = 'black'></a>"
-        If InStr(code, "accusatif") Then mot_colorise = "<a title = 'Accusatif (objet)'><font color = 'brown'>" + mot_colorise + "<font color = 'black'>"
+        If InStr(code, "accusatif") Then mot_colorise = "<a title = 'Accusatif (objet)'><font color = 'brown'>" + mot_colorise + "<font color = 'black'></a>"
         If InStr(code, "vocatif") Then mot_colorise = "<a title = 'Vocatif (discours direct)'><font color = 'orange'>" + mot_colorise + "<font color = 'black'></a>"
         If InStr(code, "génitif") Then mot_colorise = "<a title = 'Génitif (complément du nom)'><font color = 'green'>" + mot_colorise + "<font color = 'black'></a>"
         ' Or combines the positions bitwise. Positions are never negative, so the result is
@@ -72,7 +72,7 @@ Partial Public Class frmMain
     Public Sub Ajouter_BibliParCategorie(ByVal categorie As String)
         Dim EmplBiblio As String = ""
         EmplacementDuFichier(169, EmplBiblio)
-        Dim swBibl As New System.IO.StreamReader(EmplBiblio)
+        Dim swBibl As New System.IO.StreamReader(EmplBiblio) : swBibl.Close()
         Dim txt As String = ""
         categorie.ToLower()
         Dim ligneHTML As String = "", ligneHTML2 As String = "", ligneSOutil As String = "", Rep As String = "", fichier As String = "", EmplacementOuvrage As String = ""
@@ -358,11 +358,12 @@ notrouvz:
         apres = False
         Try
             While fichsr.Peek <> -1
-                ' apres becomes True at the first line containing the trimmed search followed by a
-                ' space. It is False when no line matches or when a read error is logged.
+                ' At the first line containing the trimmed search followed by a space, apres is True
+                ' when the next line contains the trimmed ref followed by a space. It is False
+                ' otherwise, when no line matches or when a read error is logged.
                 If InStr(fichsr.ReadLine, Trim(search) + " ") <> 0 Then
                     'lecture de la ligne suivante pour voir si le verset suivant (celui ciblé) est présent
-                    fichsr.ReadLine() : apres = True : Exit While
+                    apres = InStr(fichsr.ReadLine(), Trim(ref) + " ") <> 0 : Exit While
                 End If
             End While
         Catch ex As Exception : fctGestionDesErreurs.BP_Log(ex.Message.ToString) : End Try
