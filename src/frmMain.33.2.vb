@@ -48,6 +48,7 @@ Partial Public Class frmMain
         Dim resu37 As String = ""
         Dim resu38 As String = ""
         Dim resu39 As String = ""
+        Dim parallelesInitial As String = paralleles
 
         fctAnalyseMorphologique.ATouNT(livre, typ)
 
@@ -136,7 +137,7 @@ Partial Public Class frmMain
                     End If
                     ' resu22 keeps the last line naming this exact verse. Lines with "@" go into
                     ' neither list.
-                    If InStr(ligne, textecomplet) <> 0 AndAlso ligne.Contains("@") = False Then
+                    If ReferenceVersetPresente(ligne, textecomplet) AndAlso ligne.Contains("@") = False Then
                         resu22 = ligne
                     End If
                 End If
@@ -227,7 +228,7 @@ Partial Public Class frmMain
                         If InStr(ligne, "@") = 0 Then
                             resu28 = resu28 & " | " & ligne
                         End If
-                        If InStr(ligne, textecomplet, CompareMethod.Binary) <> 0 AndAlso ligne.Contains("@") = False Then
+                        If ReferenceVersetPresente(ligne, textecomplet) AndAlso ligne.Contains("@") = False Then
                             resu29 = ligne
                         End If
                     End If
@@ -297,7 +298,7 @@ Partial Public Class frmMain
             Try
                 While file.Peek <> -1
                     ligne = file.ReadLine 'Lecture de chaque ligne du fichier txt <=> verset par verset   
-                    If InStr(ligne, vref, CompareMethod.Binary) <> 0 Then ' Si on trouve la ref recherchée 
+                    If ReferenceVersetPresente(ligne, vref) Then ' Si on trouve la ref recherchée
 
                         ligne = Trim(ligne)
 
@@ -516,7 +517,7 @@ Partial Public Class frmMain
                 reference = reference & "<br>%<b>" & Replace(resu34, ":", "</b>:")
             End If
 
-            If resu34J <> "" Then
+            If resu34J <> "" AndAlso resu35B = "" Then
                 reference = reference & "<br>%<b>" & Replace(resu34J, ":", "</b>:")
             End If
 
@@ -603,7 +604,7 @@ Partial Public Class frmMain
             paralleles = paralleles & vbCrLf & resu34J
         End If
 
-        If paralleles <> "" Then
+        If parallelesInitial = "" AndAlso paralleles <> "" Then
             ' Each part was prefixed with vbCrLf, so dropping two characters removes the first
             ' one: vbCrLf & "A" & vbCrLf & "B" gives "A" & vbCrLf & "B".
             paralleles = Mid(paralleles, 3, paralleles.Length)
@@ -626,6 +627,19 @@ Partial Public Class frmMain
             fctGestionDesErreurs.BP_Log("frmMain.ParallelesBibliques : " + ex.Message + vbNewLine + ex.StackTrace)
         End Try
     End Sub
+
+    ''' <summary>
+    ''' True when ligne contains reference not directly followed by a digit.
+    ''' </summary>
+    Private Function ReferenceVersetPresente(ByVal ligne As String, ByVal reference As String) As Boolean
+        Dim pos As Integer = ligne.IndexOf(reference, StringComparison.Ordinal)
+        While pos >= 0
+            Dim fin As Integer = pos + reference.Length
+            If fin >= ligne.Length OrElse Not Char.IsDigit(ligne(fin)) Then Return True
+            pos = ligne.IndexOf(reference, pos + 1, StringComparison.Ordinal)
+        End While
+        Return False
+    End Function
 
 #End Region
 
