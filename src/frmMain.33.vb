@@ -303,10 +303,10 @@ exit_try:
             Dim len As String()
             len = result2.Split(" ")
             For Each themesFRparam In len
-                fichthemesFR = New StreamReader(themesFR_emplacement)
                 ' Only words longer than four characters are looked up, each as a case-insensitive
                 ' substring of the theme lines.
                 If themesFRparam.Length > 4 Then
+                    fichthemesFR = New StreamReader(themesFR_emplacement)
                     Do While fichthemesFR.Peek <> -1
                         enr = fichthemesFR.ReadLine
                         If InStr(enr.ToLower, themesFRparam.ToLower) Then
@@ -318,7 +318,7 @@ exit_try:
                             If Strings.Left(enr, 1) = "0" Then enr = Mid(enr, 2, enr.Length)
                             If Strings.Left(enr, 1) = "0" Then enr = Mid(enr, 2, enr.Length)
                             If Strings.Left(enr, 1) = "0" Then enr = Mid(enr, 2, enr.Length)
-                            If InStr(result_param, "," & enr) = 0 Then result_param &= "," & enr
+                            If InStr(Replace(result_param, " ", "") & ",", "," & enr & ",") = 0 Then result_param &= "," & enr
                         End If
                     Loop
                     fichthemesFR.Close()
@@ -334,7 +334,7 @@ exit_try:
             Dim grec As String = ""
             Dim grec_chapitres As String = ""
             EmplacementDuFichier(383, grec_chapitres)
-            result_param = Mid(result_param, 3, result_param.Length)
+            result_param = Mid(result_param, 2, result_param.Length)
             TMB_terme_hebreu = result_param.Split(",")
             result_param = ""
             For Each entree In TMB_terme_hebreu
