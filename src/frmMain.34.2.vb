@@ -63,6 +63,7 @@ Partial Public Class frmMain
 
 
             Dim lecteurFichier As New System.IO.StreamReader(n)      'Lecteur de fichier pour TraitementsPreliminaires
+            Try
 
             While lecteurFichier.Peek <> -1
 
@@ -111,7 +112,7 @@ Partial Public Class frmMain
 
                     'Mise en page pour le fichier BP
                     If InStr(articleTw, ")") <> 0 Or InStr(articleTw, " ") <> 0 Then
-                        articleTw = Mid(articleTw, 1, InStr(articleTw, " ") - 1)
+                        If InStr(articleTw, " ") <> 0 Then articleTw = Mid(articleTw, 1, InStr(articleTw, " ") - 1)
                         articleTw = Replace(articleTw, ")", "")
                     End If
                     ' DecodeAbrev has already run, so trimming articleBp here only changes the
@@ -141,10 +142,12 @@ Partial Public Class frmMain
 
             End While
 
+            Finally
             lecteurFichier.Close() 'Fermeture du fichier 
+            End Try
 
             Clipboard.Clear()
-            Clipboard.SetText(result)
+            If result <> "" Then Clipboard.SetText(result)
 
             MessageBox.Show("Terminé.")
             Info.Text = "Conversion terminée"
@@ -288,6 +291,7 @@ Partial Public Class frmMain
 
                     If lvptt6.Contains(lvptt8) Then
                         '#Si un verset de la lte de versets contient la présence d'un verset synoptique
+                        presence = False
                         TraitementLigneSynopse(lvptt6, presence, lvptt7, lvptt3)
 
                         If presence = True Then
