@@ -109,7 +109,7 @@ Partial Public Class frmMain
                         While True
                             ' Advancing j moves the outer For counter, so the word lines read here
                             ' are not tried again as headers.
-                            If j + 1 < tableau_BulksHeb_text.Length Then j = j + 1
+                            If j + 1 < tableau_BulksHeb_text.Length Then j = j + 1 Else Exit While
                             table_BulksHeb = tableau_BulksHeb_text(j)
                             table_BulksHeb = Trim(table_BulksHeb)
                             table_BulksHeb = Replace(table_BulksHeb, vbLf, "")
@@ -206,6 +206,7 @@ fin:
             fctNavigationGenerale.EnregistreCeDocument(rptxt, ldptmp)
 
         Catch ex As Exception
+            fctGestionDesErreurs.BP_Log(ex.Message & ex.StackTrace)
         End Try
 
     End Sub
@@ -278,7 +279,7 @@ fin:
             fctGestionDesErreurs.BP_Log(ex.Message & ex.StackTrace)
         End Try
 suite:
-        fichier_lu.Close()
+        If fichier_lu IsNot Nothing Then fichier_lu.Close()
 
 
         ' This removes the vbCrLf placed before the first entry.
@@ -300,6 +301,7 @@ suite:
                 Else
                     txt_accents = table_accents
                 End If
+                mot_code = ""
                 GoTo accent_versetWTT_est_nothing
             End Try
 
