@@ -79,7 +79,7 @@ Partial Public Class frmMain
 
                 If InStr(lng_record, "<VERS vnumber=") Then
                     lng_record = Trim(lng_record)
-                    lng_record = Replace(lng_record, Chr(34), "")
+                    lng_record = Replace(Mid(lng_record, 1, InStr(lng_record, ">")), Chr(34), "") & Mid(lng_record, InStr(lng_record, ">") + 1)
                     lng_record = Replace(lng_record, "<VERS vnumber=", "")
                     ' A verse must sit on one line with its tag. Example: <VERS
                     ' vnumber="16">text</VERS> gives verset 16 and body "text". Lines with no
@@ -196,7 +196,7 @@ Partial Public Class frmMain
                         ' This looser match on the book alone lets a range that starts in another
                         ' chapter still be tested.
                         VerifSiMonVersetEstDansCeRange(lng_record, Verset_recherche_ch & chapitre & ":" & verset, modulebible, verset_trouve)
-                        If Verset_recherche_ch & " " & chapitre & ":" & verset = lng_record Then verset_trouve = True
+                        If Verset_recherche_ch & chapitre & ":" & verset = lng_record Then verset_trouve = True
                         If verset_trouve = True Then Exit Do
                     Catch ex As Exception
 
@@ -376,6 +376,7 @@ Partial Public Class frmMain
             End Try
             For Each ligne As String In lng_fichier_Aj.Split(vbCr)
                 strLNG = ligne
+                If InStr(strLNG, ";") = 0 Then Continue For
                 strETAB = Mid(strLNG, 1, InStr(strLNG, ";") - 1)
                 Nom_Fichier_AJ = Mid(strLNG, InStr(strLNG, ";") + 1, strLNG.Length)
                 Try
@@ -457,13 +458,14 @@ Partial Public Class frmMain
 
     Private Sub bgw_Exegese_DoWork(ByVal sender As System.Object, ByVal e As System.ComponentModel.DoWorkEventArgs) Handles bgw_Exegese.DoWork
 
-        ' Exceptions are swallowed, so the worker always completes with e.Error left Nothing.
+        ' Exceptions are passed on, so the worker completes with them in e.Error.
         Try
             ' Example: book X, chapter " 3 ", verse "16" gives "X_3:16".
-            leversetencours = cboLivres.Text & "_" & Trim(txtChapitre.Text) & ":" & Trim(txtVerset.Text)
+            leversetencours = CStr(Me.Invoke(New Func(Of String)(Function() cboLivres.Text & "_" & Trim(txtChapitre.Text) & ":" & Trim(txtVerset.Text))))
             Afficher_Exegese_Threading()
         Catch ex As Exception
-
+            BP_Log("bgw_Exegese_DoWork : " & ex.ToString)
+            Throw
         End Try
 
     End Sub
