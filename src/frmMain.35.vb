@@ -86,13 +86,14 @@ Partial Public Class frmMain
                 If InStr(1, CodeEntree, "Ya") Then tempoinfo = " Accent disjonctif : Telisha Qetana [ב֩]" '(Y)
                 If InStr(1, CodeEntree, "Za") Then tempoinfo = " Accent conjonctif : Galgal ou Jerah [ב֪]" '(Z)
                 If InStr(1, CodeEntree, "Wa") Then tempoinfo = " Accent conjonctif : Darga [ב֧]" '(W)
+
+                accent = tempoinfo
         End Select
     End Sub
 
     Public Sub Generer_AnalyseStrong_Verse_AT(ByVal livre As String, ByVal chapitre As String, ByVal verset As String)
         Dim StrongEmplacement As String = ""
         EmplacementDuFichier(16, StrongEmplacement)
-        StrongEmplacement = StrongEmplacement & livre & ".bpf"
 
         Dim TempoVerset As String = ""
         Dim TempoVerset1 As String = ""
@@ -106,6 +107,7 @@ Partial Public Class frmMain
             chapitre = Mid(chapitre, 1, InStr(chapitre, ":") - 1)
             verset = Mid(leversetencours, InStr(leversetencours, ":") + 1)
         End If
+        StrongEmplacement = StrongEmplacement & livre & ".bpf"
 
         Try
             Du_fichier = New StreamReader(StrongEmplacement)
@@ -136,7 +138,8 @@ Partial Public Class frmMain
         Try
             EmplacementDuFichier(999, StrongEmplacement)
             EnregistreCeDocument(TempoVerset1, StrongEmplacement)
-        Catch
+        Catch ex As Exception
+            BP_Log("frmMain_Generer_AnalyseStrong_Verse_AT : " & ex.Message & vbCrLf & ex.StackTrace)
         End Try
     End Sub
 
@@ -201,14 +204,14 @@ Partial Public Class frmMain
         ' Adresse de mise à jour.
         Dim AdresseMàJ As String = "http://www.majlogiciel.example/maj.txt"
 
-        Info.Text = "Vérification des mises à jour du logiciel..." : Me.Refresh()
+        AfficherInfo("Vérification des mises à jour du logiciel...")
         Dim FichierMàJ As String = My.Application.Info.DirectoryPath & "\tools\wb\maj.txt"
         Kill(FichierMàJ)
 
         Dim DL = My.Computer.Network.IsAvailable
         If DL = False Then
             ' Pas de connection Internet disponible actuellement.
-            MessageBox.Show("Pas de connection Internet disponible actuellement. Veuillez vérifier vos paramètres réseau.", "MAJ", MessageBoxButtons.OK, MessageBoxIcon.Error)
+            AfficherMessage("Pas de connection Internet disponible actuellement. Veuillez vérifier vos paramètres réseau.", "MAJ", MessageBoxButtons.OK, MessageBoxIcon.Error)
             Exit Sub
         Else
             My.Computer.Network.DownloadFile(AdresseMàJ, FichierMàJ) '(source, destination)
@@ -219,11 +222,11 @@ Partial Public Class frmMain
         Dim version_locale As String = My.Application.Info.Version.ToString
         Dim num_version_distante As String = ""
         If Not System.IO.File.Exists(FichierMàJ) Then
-            Info.Text = "Pas de mise à jour." : Me.Refresh()
+            AfficherInfo("Pas de mise à jour.")
             Exit Sub
         Else
             Dim Du_fichier_maj As New System.IO.StreamReader(FichierMàJ)
-            num_version_distante = Du_fichier_maj.ReadToEnd()
+            num_version_distante = Du_fichier_maj.ReadToEnd().Trim()
             Du_fichier_maj.Close()
 
             'Court la version afin qu'elle n'ait qu'une variable numérique.
@@ -234,31 +237,48 @@ Partial Public Class frmMain
         End If
 
         If Val(num_version_distante) > Val(version_locale) Then
-            Info.Text = "Mise à jour disponible." : Me.Refresh()
+            AfficherInfo("Mise à jour disponible.")
 
             Dim Réponse
             Dim VersionCouranteImmé As Boolean = False
             If Val(version_locale) + 1 = Val(num_version_distante) Then
-                Réponse = MessageBox.Show("Une mise à jour est disponible : v." & num_version_distante.ToString & ". Vous avez la version immédiatement antérieure (" & version_locale & ")." & vbCrLf & vbCrLf & "Voulez-vous télécharger directement le fichier de mise à jour ?" & vbCrLf & vbCrLf & "Nota : une fois le fichier téléchargé, fermez Bible Parser, lancez la MAJ et confirmez les remplacements.", "Mise à jour", MessageBoxButtons.YesNo, MessageBoxIcon.Information)
+                Réponse = AfficherMessage("Une mise à jour est disponible : v." & num_version_distante.ToString & ". Vous avez la version immédiatement antérieure (" & version_locale & ")." & vbCrLf & vbCrLf & "Voulez-vous télécharger directement le fichier de mise à jour ?" & vbCrLf & vbCrLf & "Nota : une fois le fichier téléchargé, fermez Bible Parser, lancez la MAJ et confirmez les remplacements.", "Mise à jour", MessageBoxButtons.YesNo, MessageBoxIcon.Information)
                 VersionCouranteImmé = True
             Else
-                Réponse = MessageBox.Show("Une mise à jour est disponible : v." & num_version_distante.ToString & ", mais il semble que votre version (v." & version_locale.ToString & ") soit obsolète (téléchargement direct indisponible)." & vbCrLf & vbCrLf & "Voulez-vous consulter le site officiel ?" & vbCrLf & vbCrLf & "Nota : les mises à jour sont à effectuer les unes après les autres, et dans l'ordre (ne pas sauter de mise à jour).", "Mise à jour", MessageBoxButtons.YesNo, MessageBoxIcon.Information)
+                Réponse = AfficherMessage("Une mise à jour est disponible : v." & num_version_distante.ToString & ", mais il semble que votre version (v." & version_locale.ToString & ") soit obsolète (téléchargement direct indisponible)." & vbCrLf & vbCrLf & "Voulez-vous consulter le site officiel ?" & vbCrLf & vbCrLf & "Nota : les mises à jour sont à effectuer les unes après les autres, et dans l'ordre (ne pas sauter de mise à jour).", "Mise à jour", MessageBoxButtons.YesNo, MessageBoxIcon.Information)
             End If
 
             If Réponse = Windows.Forms.DialogResult.Yes Then
                 If VersionCouranteImmé = True Then 'Ne télécharge que s'il s'agit de la prochaine version.
                     FichierMàJ = "http://www.majlogiciel.example/pdf/" & num_version_distante & ".exe"
                     Process.Start(FichierMàJ)
-                    Info.Text = "Vérification terminée : mise à jour disponible (" & num_version_distante & ")." : Me.Refresh()
+                    AfficherInfo("Vérification terminée : mise à jour disponible (" & num_version_distante & ").")
                 Else 'Patch séquentiel obligatoire
                     FichierMàJ = "http://www.majlogiciel.example/maj.html"
                     Process.Start(FichierMàJ)
                 End If
             End If
         Else
-            MessageBox.Show("Vous avez la dernière version : v." & version_locale.ToString, "Mise à jour", MessageBoxButtons.OK, MessageBoxIcon.Information)
-            Info.Text = "Vérification terminée : pas de mise à jour." : Me.Refresh()
+            AfficherMessage("Vous avez la dernière version : v." & version_locale.ToString, "Mise à jour", MessageBoxButtons.OK, MessageBoxIcon.Information)
+            AfficherInfo("Vérification terminée : pas de mise à jour.")
         End If
+    End Sub
+
+    Private Delegate Function AfficherMessageDelegue(ByVal texte As String, ByVal titre As String, ByVal boutons As MessageBoxButtons, ByVal icone As MessageBoxIcon) As System.Windows.Forms.DialogResult
+
+    Private Function AfficherMessage(ByVal texte As String, ByVal titre As String, ByVal boutons As MessageBoxButtons, ByVal icone As MessageBoxIcon) As System.Windows.Forms.DialogResult
+        If Me.InvokeRequired Then
+            Return CType(Me.Invoke(New AfficherMessageDelegue(AddressOf AfficherMessage), texte, titre, boutons, icone), System.Windows.Forms.DialogResult)
+        End If
+        Return MessageBox.Show(Me, texte, titre, boutons, icone)
+    End Function
+
+    Private Sub AfficherInfo(ByVal texte As String)
+        If Me.InvokeRequired Then
+            Me.Invoke(New Action(Of String)(AddressOf AfficherInfo), texte)
+            Return
+        End If
+        Info.Text = texte : Me.Refresh()
     End Sub
 
     Public Sub VérifierLesMisesÀJourToolStripMenuItem_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles VérifierLesMisesÀJourToolStripMenuItem.Click
@@ -297,7 +317,7 @@ Partial Public Class frmMain
         ' Adresse de mise à jour.
         Dim AdresseMàJ As String = "http://www.majlogiciel.example/maj.txt"
 
-        Info.Text = "Vérification des mises à jour du logiciel..." : Me.Refresh()
+        AfficherInfo("Vérification des mises à jour du logiciel...")
         Dim FichierMàJ As String = My.Application.Info.DirectoryPath & "\tools\wb\maj.txt"
         Kill(FichierMàJ)
 
@@ -308,7 +328,7 @@ Partial Public Class frmMain
         Dim version_locale As String = My.Application.Info.Version.ToString
         Dim num_version_distante As String = ""
         If Not System.IO.File.Exists(FichierMàJ) Then
-            Info.Text = "Pas de mise à jour." : Me.Refresh()
+            AfficherInfo("Pas de mise à jour.")
             Exit Sub
         Else
             Dim Du_fichier_maj As New System.IO.StreamReader(FichierMàJ)
@@ -323,20 +343,20 @@ Partial Public Class frmMain
         End If
 
         If Val(num_version_distante) > Val(version_locale) Then
-            Info.Text = "Mise à jour disponible." : Me.Refresh()
+            AfficherInfo("Mise à jour disponible.")
 
-            Dim Réponse As System.Windows.Forms.DialogResult = MessageBox.Show("Une mise à jour est disponible : v." & num_version_distante.ToString & vbCrLf & "Voulez-vous la télécharger ?" & vbCrLf & vbCrLf & "Si vous déclinez, Bible Parser vous orientera simplement vers la page officielle de mise à jour, sans télécharger le fichier.", "Mise à jour", MessageBoxButtons.YesNo, MessageBoxIcon.Information)
+            Dim Réponse As System.Windows.Forms.DialogResult = AfficherMessage("Une mise à jour est disponible : v." & num_version_distante.ToString & vbCrLf & "Voulez-vous la télécharger ?" & vbCrLf & vbCrLf & "Si vous déclinez, Bible Parser vous orientera simplement vers la page officielle de mise à jour, sans télécharger le fichier.", "Mise à jour", MessageBoxButtons.YesNo, MessageBoxIcon.Information)
             If Réponse = Windows.Forms.DialogResult.Yes Then
                 FichierMàJ = "http://www.majlogiciel.example/pdf/" & num_version_distante & ".exe"
                 Process.Start(FichierMàJ)
-                Info.Text = "Vérification terminée : mise à jour disponible (" & num_version_distante & ")." : Me.Refresh()
+                AfficherInfo("Vérification terminée : mise à jour disponible (" & num_version_distante & ").")
             Else
                 FichierMàJ = "http://www.majlogiciel.example/maj.html"
                 Process.Start(FichierMàJ)
             End If
         Else
-            MessageBox.Show("Vous avez la dernière version.", "Mise à jour", MessageBoxButtons.OK, MessageBoxIcon.Information)
-            Info.Text = "Vérification terminée : pas de mise à jour." : Me.Refresh()
+            AfficherMessage("Vous avez la dernière version.", "Mise à jour", MessageBoxButtons.OK, MessageBoxIcon.Information)
+            AfficherInfo("Vérification terminée : pas de mise à jour.")
         End If
     End Sub
 
