@@ -9,6 +9,7 @@ Partial Public Class frmMain
         EmplacementDuFichier(169, s1)
 
         Dim lecteur As New System.IO.StreamReader(s1)
+        lecteur.Close()
         Dim ligne As String = ""
 
         categorie.ToLower()
