@@ -1,4 +1,5 @@
 Imports System.IO
+Imports System.Text.RegularExpressions
 
 Partial Public Class frmMain
     Inherits System.Windows.Forms.Form
@@ -146,7 +147,7 @@ Partial Public Class frmMain
                         sparall2 = sparall2 & " | " & s
                     End If
 
-                    If InStr(s, refe) <> 0 Then
+                    If Regex.IsMatch(s, Regex.Escape(refe) & "(?!\d)") Then
                         If s.Contains("@") = False Then
                             ' This is overwritten on each match, so the last line that cites the
                             ' verse wins.
@@ -256,7 +257,7 @@ Partial Public Class frmMain
                             Evans = Evans & " | " & s
                         End If
 
-                        If InStr(s, refe) <> 0 Then
+                        If Regex.IsMatch(s, Regex.Escape(refe) & "(?!\d)") Then
                             If s.Contains("@") = False Then
                                 Quelle = s
                             End If
@@ -344,7 +345,7 @@ Partial Public Class frmMain
                     s = SR.ReadLine()
 
 
-                    If InStr(s, rt) <> 0 Then
+                    If Regex.IsMatch(s, Regex.Escape(rt) & "(?!\d)") Then
                         'nettoyage
                         s = Trim(s)
 
@@ -596,7 +597,7 @@ Partial Public Class frmMain
                 ptmp = ptmp & "<br>%<b>" & Replace(Josephe, ":", "</b>:")
             End If
 
-            If vJosephe1abr <> "" Then
+            If vJosephe1abr <> "" And pr2josephe = "" Then
                 ptmp = ptmp & "<br>%<b>" & Replace(vJosephe1abr, ":", "</b>:")
             End If
 
