@@ -266,7 +266,7 @@ Partial Public Class frmMain
             If resultat = "NT" Then
                 ouvragesaafficher = ouvragesaafficher & "<br><img src = '" & emp & "'/><b><a href = '#*BIBLIOTHEQUETHEMATIQUE_Grammaires / grec'>Consulter les ouvrages de la Bibliothèque pour</b> : Grammaires / grec</a>"
             Else
-                ouvragesaafficher = ouvragesaafficher & "<br><img src = '" & emp & "'/><b><a href = '#*BIBLIOTHEQUETHEMATIQUE_Grammaires / hébreu'>Consulter les ouvrages de la Bibliothèque pour</b> : Grammaires / hébreu"
+                ouvragesaafficher = ouvragesaafficher & "<br><img src = '" & emp & "'/><b><a href = '#*BIBLIOTHEQUETHEMATIQUE_Grammaires / hébreu'>Consulter les ouvrages de la Bibliothèque pour</b> : Grammaires / hébreu</a>"
             End If
 
             Dim emplacement_gram As String = ""
@@ -391,8 +391,7 @@ Partial Public Class frmMain
                             Try
                                 ' Entries are "title;path". Without a ";", lien becomes the whole
                                 ' line and the Mid length of -1 throws. The error is shown in a
-                                ' message box, and the entry is still processed with the previous
-                                ' title.
+                                ' message box, and the entry is skipped.
                                 lien = Mid(myStr1, InStr(myStr1, ";") + 1, myStr1.Length)
                                 monTitre1 = Mid(myStr1, 1, InStr(myStr1, ";") - 1)
 
@@ -401,6 +400,7 @@ Partial Public Class frmMain
 
                             Catch ex As Exception
                                 MessageBox.Show(ex.Message)
+                                Continue Do
                             End Try
 
 
@@ -408,7 +408,7 @@ Partial Public Class frmMain
 
                             ' A missing local book is still linked, marked with the location 172
                             ' icon and a tooltip saying it is not owned.
-                            If File.Exists(monnom) = False And InStr(lien, "http:") = 0 Then
+                            If File.Exists(monnom) = False And InStr(lien, "http") = 0 Then
 
                                 '----- Pas de livre correspondant - donc barré et sans lien
                                 Dim emp As String = ""
@@ -446,6 +446,7 @@ Partial Public Class frmMain
         End Try
 
         SW2.Close()
+        If verifEncyclopedie = True Then sw.Close()
 
         If verifEncyclopedie = False Then
 
@@ -521,8 +522,9 @@ Partial Public Class frmMain
 
 
                         ' When the book is missing, a local entry is skipped if preference 25 is
-                        ' "#BND#". A web entry is labelled "En ligne". resultatBib is never reset,
-                        ' so an entry with no branch taken keeps the previous entry's label.
+                        ' "#BND#". A web entry is labelled "En ligne". resultatBib is reset first,
+                        ' so an entry with no branch taken gets the default label.
+                        resultatBib = "Ouvrir cet ouvrage"
                         If File.Exists(lien) = False Or lien = "" Then
 
                             '--- Pas de livre correspondant - donc barré et sans lien---
@@ -579,6 +581,7 @@ ExitDo:
                         If numerorent = True Then
 
                             monTitre2 = "<a title = '" & resultatBib & "' href = '#*HTTP_" & monnom & "'>" & Trim(myStr1) & "</a>"
+                            monTitre21 = monTitre21 & " " & monTitre2
                             numerorent = False
                         End If
 
