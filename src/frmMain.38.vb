@@ -107,6 +107,7 @@ Partial Public Class frmMain
                         SourceBiblique = Mid(srData, InStr(srData, "<h1>"))
                         Do
                             srData = oRead.ReadLine
+                            If srData Is Nothing Then Exit Do
                             ' Only the text before the first "</span>" is kept. The rest of that
                             ' line is dropped.
                             If InStr(srData, "</span>", CompareMethod.Binary) <> 0 Then
@@ -174,6 +175,7 @@ Partial Public Class frmMain
                     If srData = "Introduction" Then
                         Do
                             srData = oRead.ReadLine
+                            If srData Is Nothing Then Exit Try
                             ' The first line with the long dash separator ends the intro. Exit Try
                             ' leaves both loops at once.
                             If InStr(srData, "—————", CompareMethod.Binary) Then Exit Try
@@ -254,6 +256,7 @@ Partial Public Class frmMain
                 If InStr(srData, nom_livre, CompareMethod.Binary) <> 0 Then
                     Do
                         srData = oRead.ReadLine
+                        If srData Is Nothing Then Exit Do
                         If InStr(srData, "</span>", CompareMethod.Binary) Then
                             sh_chapitre = sh_chapitre & Mid(srData, 1, InStr(srData, "</span>") - 1)
                             intro_s21 = intro_s21 & vbCrLf & sh_chapitre
