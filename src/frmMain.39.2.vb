@@ -3,7 +3,7 @@ Partial Public Class frmMain
 
 #Region "Fonctions Grammaticales"
 
-    Private Sub Grammaire_Waltke(ByVal livre As String, ByVal chapitre As String, ByVal verset As String, ByVal ibhs As String)
+    Private Sub Grammaire_Waltke(ByVal livre As String, ByVal chapitre As String, ByVal verset As String, ByRef ibhs As String)
 
         'Ce module comporte trois sections :
         'I-Déclaration variables
@@ -78,7 +78,7 @@ Partial Public Class frmMain
 
     End Sub
 
-    Private Sub Grammaire_JouonMuraoka_Threading(ByVal livre As String, ByVal chapitre As String, ByVal verset As String, ByVal jm As String)
+    Private Sub Grammaire_JouonMuraoka_Threading(ByVal livre As String, ByVal chapitre As String, ByVal verset As String, ByRef jm As String)
 
 
         'Ce module comporte trois sections :
@@ -122,9 +122,10 @@ Partial Public Class frmMain
                     'on vérifie si le chapitre reste le même
                     Do 'on poursuit
                         temp2 = ecrire.ReadLine 'Lecture de la ligne suivante
-                        ' This loop stops only at end of file or at a line containing chap. It
-                        ' does not stop at the next "#" book header.
+                        ' This loop stops at end of file, at a line containing chap, or at the
+                        ' next "#" book header.
                         If temp2 Is Nothing Then Exit Try
+                        If Strings.Left(Trim(temp2), 1) = "#" Then Exit Try
                     Loop Until InStr(temp2, chap) <> 0
 
                     'C'est le livre est le chapitre cherchés. On évalue maintenant si le verset se trouve dans le paragraphe sélectionné
@@ -172,7 +173,7 @@ Partial Public Class frmMain
 
     End Sub
 
-    Private Sub Grammaire_Touzard_Threading(ByVal livre As String, ByVal chapitre As String, ByVal verset As String, ByVal touzard As String)
+    Private Sub Grammaire_Touzard_Threading(ByVal livre As String, ByVal chapitre As String, ByVal verset As String, ByRef touzard As String)
 
 
         'Ce module comporte trois sections :
