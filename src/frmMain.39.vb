@@ -29,7 +29,7 @@ Partial Public Class frmMain
         ' presence becomes True on an exact line or a matching range and stops there. A range that
         ' misses sets it False. Lines without "-" leave it as the caller set it.
         For iLigne = LBound(tab_lignes) To UBound(tab_lignes)
-            uneligne = tab_lignes(iLigne)
+            uneligne = Replace(tab_lignes(iLigne), vbLf, "")
             If uneligne = search Then
                 presence = True
                 Exit Sub
@@ -446,6 +446,8 @@ Partial Public Class frmMain
             'on réinitialise versets
             listeversets = ""
 
+        Else
+            contenu_fichier_traductions = ""
         End If
 
         fctNavigationGenerale.EmplacementDuFichier(FichierRessourcesTextuels.video_texte_haut_de_page, traductions_de_ce_verset)
@@ -514,6 +516,7 @@ Partial Public Class frmMain
 
             For iarchetexte = LBound(contenu_archetexte) To UBound(contenu_archetexte)
                 ligne = contenu_archetexte(iarchetexte)
+                If InStr(ligne, ";") = 0 Then Continue For
                 ' Lines read "reference;Whiston text".
                 ref = Mid(ligne, 1, InStr(ligne, ";") - 1)
                 contenu = Mid(ligne, InStr(ligne, ";") + 1, ligne.Length)
