@@ -107,11 +107,10 @@ Partial Public Class frmMain
                     ' chapter's lines must be adjacent in the file. bw_Done makes the outer loop
                     ' leave on its next pass.
                     bw_Done = True ' We found what we wanted.
-                    ' Cuts the length of the tab-free prefix, not the tabbed one. With bw_PreCh
-                    ' "B\t3\t16\t", bw_Verset_Only is "B316", so 4 characters are removed from
-                    ' every chapter line, whatever its verse number. A line shorter than that
-                    ' throws and is logged by the Catch.
-                    bw_LineIn = bw_LineIn.Substring(Len(bw_Verset_Only))
+                    ' Cuts the chapter key, then the line's own verse number up to the next tab,
+                    ' so only the verse text remains.
+                    bw_LineIn = Mid(bw_LineIn, InStr(bw_LineIn, bw_SearchString) + Len(bw_SearchString))
+                    bw_LineIn = Mid(bw_LineIn, InStr(bw_LineIn, vbTab) + 1)
                     bw_LineIn = Trim(bw_LineIn)
                     Dim bw_LineIn_RTF As String
                     bw_LineIn_RTF = bw_LineIn
@@ -153,7 +152,8 @@ Partial Public Class frmMain
                         End If
 
                         If InStr(bw_LineIn, bw_SearchString) Then
-                            bw_LineIn = bw_LineIn.Substring(Len(bw_Verset_Only))
+                            bw_LineIn = Mid(bw_LineIn, InStr(bw_LineIn, bw_SearchString) + Len(bw_SearchString))
+                            bw_LineIn = Mid(bw_LineIn, InStr(bw_LineIn, vbTab) + 1)
                             bw_LineIn = Trim(bw_LineIn)
                             bw_LineIn_RTF = bw_LineIn
                             MiseEnFormeLigneVersetUnbound(bw_LineIn_RTF)
@@ -260,10 +260,9 @@ Partial Public Class frmMain
         Try
             Dim valeursRTF As RichTextBox = ChildForm.RTF
             With valeursRTF
-                ' Find returns -1 when bw_ncl is absent. A match at 0 or no match gives a negative
-                ' start, which RichTextBox rejects, and the empty Catch then skips the blue
-                ' highlight.
-                .SelectionStart = returnValue - 1
+                ' Find returns -1 when bw_ncl is absent. No match gives a negative start, which
+                ' RichTextBox rejects, and the empty Catch then skips the blue highlight.
+                .SelectionStart = returnValue
                 .SelectionLength = bw_ncl.Length
 
                 'recherche de couleur
@@ -333,7 +332,7 @@ Partial Public Class frmMain
 
 
         ' Lecture de la Bible optionnée dans le menu
-        Dim objReader As New StreamReader(cheminBibleParser)
+        Dim objReader As StreamReader
         Dim bw_LineIn As String
         Dim bw_Done As Boolean
         bw_Done = False
@@ -362,7 +361,9 @@ Partial Public Class frmMain
         If Not (System.IO.File.Exists(cheminBibleParser)) Then
             BP_Log("Fichier manquant : " & cheminBibleParser & " n'existe pas.")
 
+            Exit Sub
         End If
+        objReader = New StreamReader(cheminBibleParser)
 
         Try
 
@@ -403,7 +404,7 @@ Partial Public Class frmMain
                     If InStr(bw_versionIn_RTF, bw_SearchString) And (Not printInterlinear) Then
 
                         'Modif le 5 février 2021 - Suppression chiffres et vbTab
-                        bw_TempResult = Mid(bw_LineIn, InStr(bw_LineIn, " ") + 1, bw_LineIn.Length)
+                        bw_TempResult = Mid(bw_LineIn, InStr(bw_LineIn, bw_SearchString) + Len(bw_SearchString), bw_LineIn.Length)
 
                     End If
 
@@ -418,6 +419,7 @@ Partial Public Class frmMain
                         ' first colon: "Jn 3:16 text" gives "16 text".
                         bw_FullVerse = bw_FullVerse & bw_LineIn.Substring(InStr(bw_LineIn, ":"))
                     End If
+                    bw_Done = True
 
                     Do While objReader.Peek() <> -1
                         bw_LineIn = objReader.ReadLine()
@@ -606,7 +608,7 @@ Partial Public Class frmMain
 
 
         ' Lecture de la Bible optionnée dans le menu
-        Dim objReader As New StreamReader(cheminBibleParser)
+        Dim objReader As StreamReader
         Dim bw_LineIn As String
         Dim bw_versionIn As String
         Dim bw_Done As Boolean
@@ -622,7 +624,9 @@ Partial Public Class frmMain
         If Not (System.IO.File.Exists(cheminBibleParser)) Then
             BP_Log("Fichier manquant : " & cheminBibleParser & " n'existe pas.")
 
+            Exit Sub
         End If
+        objReader = New StreamReader(cheminBibleParser)
 
         Try
 
@@ -630,9 +634,8 @@ Partial Public Class frmMain
             ' Peek reader returns -1 for end of file
             Do While objReader.Peek() <> -1
 
-                ' bw_Done is never set in this method. The outer loop therefore stops only at end
-                ' of file, and every later block of lines containing the chapter prefix is
-                ' appended too.
+                ' bw_Done is set once the chapter block has been read, so the outer loop stops
+                ' after it and later blocks containing the chapter prefix are not appended.
                 If bw_Done Then
                     Exit Do
                 End If
@@ -677,6 +680,7 @@ Partial Public Class frmMain
                     Else
                         bw_FullVerse = bw_FullVerse & bw_LineIn.Substring(InStr(bw_LineIn, ":"))
                     End If
+                    bw_Done = True
 
                     Do While objReader.Peek() <> -1
                         bw_LineIn = objReader.ReadLine()
