@@ -293,6 +293,7 @@ Partial Public Class frmMain
                 ' The text goes to the HTML display. Exit Sub skips Show, so the child form built
                 ' above never appears.
                 CasParticulierAffichageVersionsHTML(ReconstituerCompletVerset, "PES")
+                ChildForm.Dispose()
                 Exit Sub
 
             Case Else
@@ -315,9 +316,9 @@ Partial Public Class frmMain
             Try
                 'Change couleur de la ligne du verset trouvé
                 With ChildForm.RTF
-                    ' The highlight starts one character before the match. A match at 10 with a
-                    ' length of 20 colours characters 9 to 28.
-                    .SelectionStart = pointeurVersetCible - 1
+                    ' The highlight starts at the match. A match at 10 with a
+                    ' length of 20 colours characters 10 to 29.
+                    .SelectionStart = pointeurVersetCible
                     .SelectionLength = indexPosition.Length
                     .SelectionColor = Color.Blue
                     '---------------------------------------
@@ -462,9 +463,9 @@ Partial Public Class frmMain
 
                     If InStr(FichierHtmlLu, ChercheVerset) <> 0 And ModeHTML = False Then
 
-                        ' Text after the first space. "Abbr 3:16 text" gives "3:16 text", which is
+                        ' Text after the first colon. "Abbr 3:16 text" gives "16 text", which is
                         ' later searched for and coloured.
-                        ReconstituerVerset = Mid(LigneLue, InStr(LigneLue, " ") + 1, LigneLue.Length)
+                        ReconstituerVerset = LigneLue.Substring(InStr(LigneLue, ":"))
 
                     End If
 
