@@ -288,12 +288,12 @@ Partial Public Class frmMain
             'Enregistrement du contenu du verset ci
 
             Call EmplacementDuFichier(935, TempsSourceCI2)
-            ' The block is saved before the leading CRLFs are stripped, so the saved text starts
-            ' with the newline that every append puts first.
-            EnregistreCeDocument(Temps112, TempsSourceCI2)
+            ' The leading CRLFs that every append puts first are stripped before the block is
+            ' saved.
+            If Mid(Temps112, 1, 2) = vbCrLf Then Temps112 = Mid(Temps112, 3)
+            If Mid(Temps112, 1, 2) = vbCrLf Then Temps112 = Mid(Temps112, 3)
 
-            If Mid(Temps112, 1, 2) = vbCrLf Then Temps112 = Mid(Temps112, 3)
-            If Mid(Temps112, 1, 2) = vbCrLf Then Temps112 = Mid(Temps112, 3)
+            EnregistreCeDocument(Temps112, TempsSourceCI2)
 
         Catch Fichier As Exception
 
@@ -397,8 +397,9 @@ Partial Public Class frmMain
             Dim deux2 As String = "Utilisé par Westcott et Hort pour indiqué un texte qu'ils ne pensaient pas authentiques, mais qu'ils n'estimaient pas devoir supprimer du texte imprimé en raison de son antiquité ou de son intérêt intrinsèque."
             sblhtml = Replace(sblhtml, " ]]", "<a title = '" & deux2 & "'> ]]</a>")
 
-            ' sbl gets the same cut but no Trim, so it keeps the leading space.
-            sbl = Mid(sbl, (sblReference.Length), sbl.Length)
+            ' sbl is cut from where the key sits in the line, with no Trim, so it keeps the leading space.
+            Dim debutRef As Integer = If(Microsoft.VisualBasic.Left(sbl, sblReference.Length) = sblReference, 1, InStr(sbl, sblReference & " "))
+            sbl = Mid(sbl, debutRef + sblReference.Length - 1, sbl.Length)
             sblhtml = Trim(sblhtml)
 
             sblhtml = "<br><font face = 'Gentium'>" & sblhtml & "<font color ='black'>"
