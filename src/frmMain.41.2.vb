@@ -4,6 +4,7 @@ Imports System.Security
 Imports Microsoft.Win32
 Imports System.Runtime.InteropServices
 Imports System.Runtime.CompilerServices
+Imports System.Text.RegularExpressions
 
 Partial Public Class frmMain
     Inherits Form
@@ -126,7 +127,7 @@ Partial Public Class frmMain
                     End If
 
                     ' On regarde si le chapitre du verset possède des parallèles AT - NT
-                    If InStr(s, ArrêtVerset) <> 0 And s.Contains("@") = False Then
+                    If Regex.IsMatch(s, Regex.Escape(ArrêtVerset) & "(?!\d)") And s.Contains("@") = False Then
                         Paralleles_AT = s
                     End If
                 End If
@@ -229,7 +230,7 @@ Partial Public Class frmMain
                         End If
 
                         ' On regarde si le chapitre possède des parallèles
-                        If InStr(s, ArrêtVerset) <> 0 And s.Contains("@") = False Then
+                        If Regex.IsMatch(s, Regex.Escape(ArrêtVerset) & "(?!\d)") And s.Contains("@") = False Then
                             Paralleles_AT_DC_NT = s
                         End If
                     End If
@@ -491,7 +492,7 @@ Partial Public Class frmMain
                 info = info & "<br>%<b>" & Replace(Paralleles_AT_Josephe, ":", "</b>:")
             End If
 
-            If ParallelesJosephe <> "" Then
+            If ParallelesJosephe <> "" And Start_AT_Josephe = "" Then
                 info = info & "<br>%<b>" & Replace(ParallelesJosephe, ":", "</b>:")
             End If
 
