@@ -294,7 +294,6 @@ Partial Public Class frmMain
             fctNavigationGenerale.SuppressionChiffres(hottp)
 
             'Remise en forme
-            hottp = Mid(hottp, InStr(hottp, ";") + 1)
             hottp = Replace(hottp, "Rem.: HOTTP :", "")
 
             ' Only one trailing ";" is removed, so the tab join does not end with an empty column.
