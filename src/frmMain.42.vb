@@ -75,6 +75,7 @@ Partial Public Class frmMain
             ' used as the heading to look for.
             RechEncyclo = mot
             Bool_Encyclo = True
+            MyStreamMySabreDB.Close()
             GoTo Recherche_Encyclo
         Else
             RechEncyclo = "#Encyclopédies"
@@ -87,7 +88,12 @@ Recherche_Encyclo:
         'Lancement de la recherche pour ENCYCLOS
         '---------------------------------------
         Dim MyStreamMySabreDB_Encyclo As StreamReader
-        MyStreamMySabreDB_Encyclo = New StreamReader(Emplacement_Encyclos)
+        Try
+            MyStreamMySabreDB_Encyclo = New StreamReader(Emplacement_Encyclos)
+        Catch
+            MyStreamMySabreDB.Close()
+            Throw
+        End Try
 
         Try
             Do While MyStreamMySabreDB_Encyclo.Peek <> -1
@@ -142,6 +148,7 @@ PrendreJusquaFinDuFichier:
                             fctNavigationGenerale.EmplacementDuFichier(172, emplacement3)
 
                             Helper3 = "<img src='" & emplacement3 & "' width='16' height='16' /> <a title = 'Vous ne possédez pas cet ouvrage : " & vbCrLf & Help_4 & "' href = '#*BIBLI_" & Help_4 & "'>" & Trim(Helper2) & "</a>"
+                            Helper5 = Helper5 & " " & Helper3
 
                             Helper6 = Helper6 & "<p><img src='ferme.jpg' border='0' /> " & Helper3
 
@@ -149,7 +156,7 @@ PrendreJusquaFinDuFichier:
 
                             If ModeDoubleFichier = "#BND#" Then
                                 Helper3 = "<a title = '" & Helper2 & "' href = '#*BIBLI_" & Help_4 & "'>" & Trim(Helper2) & "</a>"
-                                ' Only this branch adds to Helper5. An empty Helper5 later
+                                ' This branch adds to Helper5. An empty Helper5 later
                                 ' replaces the list with "Aucune entrée."
                                 Helper5 = Helper5 & " " & Helper3
                                 Helper6 = Helper6 & "<p><img src='ferme.jpg' border='0' /> " & Helper3
@@ -311,12 +318,13 @@ CA_CONTINUE:
 
                         Helper5 = Helper5 & " " & Helper3
 
-' Online entries jump here, so they get a #*HTTP_ link and are never added to Helper5.
+' Online entries jump here, so they get a #*HTTP_ link and are added to Helper5 below.
 FinLeTraitement:
                         '----------------------------------------------------
 
                         If ModeMultiRequete = True Then
                             Helper3 = "<a title = '" & Info_Requete & "' href = '#*HTTP_" & Info_Bibli & "'>" & Trim(bbb) & "</a>"
+                            Helper5 = Helper5 & " " & Helper3
                             ModeMultiRequete = False
                         End If
 
@@ -437,7 +445,7 @@ FinLeTraitement:
     ''' with "chapter:verse;". The text after the first ";" is kept with semicolons removed, so
     ''' "1:1;§ 5;§ 7" gives "§ 5§ 7". If the verse is not found, the result is "Texte non cité.".
     ''' </summary>
-    Private Sub Grammaire_BDF_Threading(ByVal livre As String, ByVal chapitre As String, ByVal verset As String, ByVal bdf As String)
+    Private Sub Grammaire_BDF_Threading(ByVal livre As String, ByVal chapitre As String, ByVal verset As String, ByRef bdf As String)
         Dim Source, Ligne, Chapitre_Verset As String
         Dim ok_bdf As Boolean
         Chapitre_Verset = ""
@@ -517,7 +525,7 @@ Fin_Lecture_Bdf:
     ''' This follows the same scheme as Grammaire_BDF_Threading, but reads the file from slot 474
     ''' and uses a heading that is the bare book name.
     ''' </summary>
-    Private Sub Grammaire_Waltke(ByVal livre As String, ByVal chapitre As String, ByVal verset As String, ByVal ibhs As String)
+    Private Sub Grammaire_Waltke(ByVal livre As String, ByVal chapitre As String, ByVal verset As String, ByRef ibhs As String)
 
         Dim Source, Ligne, Chapitre_Verset As String
         Dim ok_bdf As Boolean
@@ -586,7 +594,7 @@ Fin_Lecture_Bdf:
     End Sub
 
 
-    Private Sub Grammaire_JouonMuraoka_Threading(ByVal livre As String, ByVal chapitre As String, ByVal verset As String, ByVal jm As String)
+    Private Sub Grammaire_JouonMuraoka_Threading(ByVal livre As String, ByVal chapitre As String, ByVal verset As String, ByRef jm As String)
         Dim Source, Ligne, Livre_en_entree, stockage_chapitre, stockage_verset As String
         Dim ok_bdf As Boolean
         Livre_en_entree = ""
@@ -622,6 +630,7 @@ Fin_Lecture_Bdf:
 Reconsult_Bdf:
                     Ligne = MyStreamJHM.ReadLine
                     If Ligne Is Nothing Then GoTo Fin_Lecture_Bdf
+                    If Mid(Trim(Ligne), 1, 1) = "#" Then GoTo Fin_Lecture_Bdf
                     If InStr(Ligne, stockage_chapitre) = 0 Then
                         GoTo Reconsult_Bdf
                     Else
@@ -655,10 +664,10 @@ Fin_Lecture_Bdf:
         MyStreamJHM.Close()
 
         If ok_bdf = True Then
-            ' This drops as many leading characters as the verse key has. For example, ";16;§
+            ' This keeps the text after the verse key. For example, ";16;§
             ' 112a;§ 113" with key ";16;" gives "§ 112a;§ 113", and the next line turns that into
-            ' "§ 112a,§ 113". This assumes the line starts with the key.
-            jm = Mid(Ligne, stockage_verset.Length + 1, Ligne.Length)
+            ' "§ 112a,§ 113".
+            jm = Mid(Ligne, InStr(Ligne, stockage_verset) + stockage_verset.Length, Ligne.Length)
             jm = Replace(jm, ";", ",")
         Else
             jm = "Texte non cité."
@@ -671,7 +680,7 @@ Fin_Lecture_Bdf:
     ''' using the book name from DecodeAbrev. For example, the key could be "Genèse 3:16;". The text
     ''' after the first ";" is kept with its semicolons.
     ''' </summary>
-    Private Sub Grammaire_Touzard_Threading(ByVal livre As String, ByVal chapitre As String, ByVal verset As String, ByVal touzard As String)
+    Private Sub Grammaire_Touzard_Threading(ByVal livre As String, ByVal chapitre As String, ByVal verset As String, ByRef touzard As String)
         Dim Source, Ligne, Chapitre_Verset, Livre_en_entree As String
         Dim ok_bdf As Boolean
 
