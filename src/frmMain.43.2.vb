@@ -132,7 +132,7 @@ Partial Public Class frmMain
                                 If txtpassage <> "" Then
                                     If Hebreu = True Then
 
-                                        passage_uni = Replace(passage_uni, "Ò", "") ' enlever la tjm du code unicod
+                                        passage_uni = Replace(Ligne, "Ò", "") ' enlever la tjm du code unicod
 
                                         UniHTMLtoUniRTF(passage_uni, Ligne)
                                     End If
@@ -458,10 +458,10 @@ Suite:
         Dim livre As String = StrReverse(TexteDuFichier)
 
 
-        Dim titreverset As String = "VVF - Versions françaises : " & livre & " " & chapitre & ":" & Verset
+        Dim titreverset As String = "VVF - Versions françaises : " & cboLivres.Text & " " & txtChapitre.Text & ":" & txtVerset.Text
 
-        ' The reference checked here comes from the file, i.e. the last saved search, not from the
-        ' toolbar. If a child window already shows it, nothing is started.
+        ' The reference checked here comes from the toolbar's current book, chapter and verse. If a
+        ' child window already shows it, nothing is started.
         For Each child As Form In Me.MdiChildren
             If InStr(child.Text, titreverset) <> 0 Then
 
@@ -534,10 +534,9 @@ Suite:
             For Each MaLigne In ArrLines
                 Ligne = MaLigne
                 ' Each line is "<parallel>;<reference>", and the part after the first ";" must
-                ' equal Reference exactly. Every line read before a match must contain a ";",
-                ' because otherwise Mid gets a length of -1.
+                ' equal Reference exactly. A line with no ";" gives an empty parallel.
                 Dim PassageNt As String = Mid(Ligne, InStr(Ligne, ";") + 1, Ligne.Length)
-                PassageAchercher = Mid(Ligne, 1, InStr(Ligne, ";") - 1)
+                PassageAchercher = Mid(Ligne, 1, Math.Max(InStr(Ligne, ";") - 1, 0))
 
                 If PassageNt = Reference Then
                     EntreeTrouvee = True
