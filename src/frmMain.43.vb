@@ -180,6 +180,11 @@ Partial Public Class frmMain
         Dim doc As String = Lecteur.ReadToEnd
         Lecteur.Close()
 
+        ' si l'utilisateur s'est désistée de l'affichage des infos contextuelles, il faut s'arrêter là
+        Dim i As String = ""
+        LectureDesPreferences(20, i)
+        If i = "#ICN#" Then Exit Sub
+
         ' The cache key is "@Livre chapitre:verset@", for example "@Genèse 1:1@". The compare is
         ' binary, so case and accents must match the saved key exactly. A match anywhere in the
         ' file counts as a hit.
@@ -201,12 +206,6 @@ Partial Public Class frmMain
 
 
         Try
-            ' si l'utilisateur s'est désistée de l'affichage des infos contextuelles, il faut s'arrêter là
-            Dim i As String = ""
-            ' This is checked only after a cache miss, so a verse already in the cache file still
-            ' shows its notes after the user opts out.
-            LectureDesPreferences(20, i)
-            If i = "#ICN#" Then Exit Sub
 
 
             Dim c As String = txtChapitre.Text
@@ -406,9 +405,8 @@ Partial Public Class frmMain
 
                 Try
                     Call Bullinger_FOS(l, c, v, Bullinger)
-                    ' Bullinger is appended without an emptiness test. When it is empty and the
-                    ' tooltip is not, InStr returns 1, so nothing is added.
-                    If InStr(btnInfoContextuelles.ToolTipText, Bullinger, vbBinaryCompare) = 0 Then
+                    ' Bullinger is appended only when it is not empty and not already present.
+                    If Bullinger <> "" And InStr(btnInfoContextuelles.ToolTipText, Bullinger, vbBinaryCompare) = 0 Then
                         btnInfoContextuelles.ToolTipText = btnInfoContextuelles.ToolTipText & vbCrLf & Bullinger
                     End If
 
