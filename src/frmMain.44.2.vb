@@ -257,7 +257,7 @@ Partial Public Class frmMain
         LayoutMdi(System.Windows.Forms.MdiLayout.TileVertical)
 
         Clipboard.Clear()
-        Clipboard.SetText(Texte)
+        If Texte <> "" Then Clipboard.SetText(Texte)
         Info.Text = "Le fichier événements a été copié au Presse-Papier"
         Me.Refresh()
         Me.Focus()
@@ -286,7 +286,7 @@ Partial Public Class frmMain
         Commande = Mid(Commande, InStr(Commande, " ") + 1, Commande.Length)
         Dim livreActif As String = StrReverse(Commande)
 
-        Dim RefActive As String = "VVF - Versions françaises : " & livreActif & " " & chapitreActif & ":" & verséActif
+        Dim RefActive As String = "VVF - Versions françaises : " & cboLivres.Text & " " & txtChapitre.Text & ":" & txtVerset.Text
         Dim With_va As Boolean = True
 
         ' A window whose title already holds this reference means the lookup is already shown, so
@@ -304,10 +304,9 @@ Partial Public Class frmMain
             Me.Refresh()
             Try
                 EmplacementDuFichier(934, Fichier_Définition_VA)
-                ' The current toolbar reference overwrites the file read above, so the next click
-                ' compares against it.
+                ' The current toolbar reference overwrites the file read above.
                 Call EnregistreCeDocument(cboLivres.Text & " " & txtChapitre.Text & ":" & txtVerset.Text, Fichier_Définition_VA)
-                Dim tampon As String = txtVersion.Text
+                Dim tampon As String = txtVerset.Text
                 bgw_VA.RunWorkerAsync()
                 txtVerset.Text = tampon
             Catch ex As Exception
@@ -367,7 +366,9 @@ Partial Public Class frmMain
             If InStr(Str_Toutes_Lignes, MotCherchéSIii) <> 0 Or
                         InStr(Str_Toutes_Lignes.ToLower, MotCherchéSIii.ToLower) <> 0 Then
                 MotTrouvéTest = True
-                MotCherchéTest = Mid(Str_Toutes_Lignes, InStr(Str_Toutes_Lignes, MotCherchéSIii), Str_Toutes_Lignes.Length)
+                Dim PosMot As Integer = InStr(Str_Toutes_Lignes, MotCherchéSIii)
+                If PosMot = 0 Then PosMot = InStr(Str_Toutes_Lignes.ToLower, MotCherchéSIii.ToLower)
+                MotCherchéTest = Mid(Str_Toutes_Lignes, PosMot, Str_Toutes_Lignes.Length)
                 MotCherchéTest = Mid(MotCherchéTest, InStr(MotCherchéTest, "<") + 1, MotCherchéTest.Length)
                 MotCherchéTest = Mid(MotCherchéTest, 1, InStr(MotCherchéTest, ">") - 1)
                 If MotTrouvéSIIii = "" Then
