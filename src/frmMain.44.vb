@@ -252,10 +252,10 @@ Partial Public Class frmMain
 
             'Enregistrement du nouveau contenu Infos_Contextuelles
             EmplacementDuFichier("935", fichierEspionne)
-            ' Every append prefixes vbNewLine, so the saved text starts with a line break.
+            ' Every append prefixes vbNewLine, so leading line breaks are removed before saving.
+            If Mid(NOTRDA, 1, 2) = vbNewLine Then NOTRDA = Mid(NOTRDA, 3)
+            If Mid(NOTRDA, 1, 2) = vbNewLine Then NOTRDA = Mid(NOTRDA, 3)
             EnregistreCeDocument(NOTRDA, fichierEspionne)
-            If Mid(NOTRDA, 1, 2) = vbNewLine Then NOTRDA = Mid(NOTRDA, 3)
-            If Mid(NOTRDA, 1, 2) = vbNewLine Then NOTRDA = Mid(NOTRDA, 3)
         Catch ex As Exception
             ' Errors are logged and not rethrown. If one happens before the save above, file
             ' 935 keeps its previous content.
@@ -340,7 +340,7 @@ Partial Public Class frmMain
             sblhtml = Replace(sblhtml, " [[", "<a title = '" & TitreCrochets1 & "'> [[</a>")
             Dim TitreCrochets2 As String = "Utilisé par Westcott et Hort pour indiqué un texte qu'ils ne pensaient pas authentiques, mais qu'ils n'estimaient pas devoir supprimer du texte imprimé en raison de son antiquité ou de son intérêt intrinsèque."
             sblhtml = Replace(sblhtml, " ]]", "<a title = '" & TitreCrochets2 & "'> ]]</a>")
-            sbl = Mid(sbl, Verss.Length, sbl.Length)
+            sbl = Mid(sbl, InStr(sbl, Verss) + Verss.Length - 1, sbl.Length)
             sblhtml = Trim(sblhtml)
             sblhtml = "<br><font face = 'Gentium'>" & sblhtml & "<font color ='black'>"
             sbl = "Apparat SBL/GNT : " & sbl.ToString
