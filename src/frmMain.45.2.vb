@@ -23,6 +23,7 @@ Partial Public Class frmMain
 
         ' The whole file is read once, and every Strong number then scans all of its lines.
         phrase = cr.ReadToEnd
+        cr.Close()
         Dim tampon As String = ""
 
         Dim mot() As String = txt_strong.Split(" "c)
@@ -45,7 +46,7 @@ Partial Public Class frmMain
                     phrase = Mid(tampon, 1, InStr(tampon, str) - 2)
                     phrase = StrReverse(phrase)
                     phrase = Trim(phrase)
-                    phrase = Mid(phrase, 1, InStr(phrase, " ") - 1)
+                    If InStr(phrase, " ") <> 0 Then phrase = Mid(phrase, 1, InStr(phrase, " ") - 1)
 
                     ' Words of one letter are not kept.
                     If phrase.Length >= 2 Then
@@ -59,7 +60,7 @@ Partial Public Class frmMain
                         phrase = Replace(phrase, ",", "")
                         phrase = Replace(phrase, ".", "")
 
-                        If InStr(txt_formes, phrase) <> 0 Then
+                        If InStr(txt_formes, phrase) = 0 Then
                             txt_formes = txt_formes & " " & phrase
 
                         End If
