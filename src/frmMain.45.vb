@@ -141,7 +141,7 @@ Partial Public Class frmMain
                     If InStr(Ligne_Lue, "@") = 0 Then
                         Parallele_Bibl_chapitre = Parallele_Bibl_chapitre & " | " & Ligne_Lue
                     End If
-                    If InStr(Ligne_Lue, VersetCherché_long) <> 0 Then
+                    If ContientVerset(Ligne_Lue, VersetCherché_long) Then
                         If Not Ligne_Lue.Contains("@") Then
                             ' Each matching line overwrites the previous one, so the last matching
                             ' line of the file wins.
@@ -220,7 +220,7 @@ Partial Public Class frmMain
                         If InStr(Ligne_Lue, "@") = 0 Then
                             ParallChap_NT_AT = ParallChap_NT_AT & " | " & Ligne_Lue
                         End If
-                        If InStr(Ligne_Lue, VersetCherché_long) <> 0 Then
+                        If ContientVerset(Ligne_Lue, VersetCherché_long) Then
                             If Not Ligne_Lue.Contains("@") Then
                                 ParallChap_NT_AT_verset = Ligne_Lue
                             End If
@@ -288,7 +288,7 @@ Partial Public Class frmMain
             Try
                 Do While SourceLue.Peek <> -1
                     Ligne_Lue = SourceLue.ReadLine
-                    If InStr(Ligne_Lue, VersetRecherché) Then
+                    If ContientVerset(Ligne_Lue, VersetRecherché) Then
                         Ligne_Lue = Trim(Ligne_Lue)
                         If Not Mid(Ligne_Lue, 1, 1) = "|" Then
                             Ligne_Lue = Mid(Ligne_Lue, InStr(Ligne_Lue, "|") - 1, Ligne_Lue.Length)
@@ -370,7 +370,7 @@ Partial Public Class frmMain
             End If
             ' Evangiles apocryphes
             If Paralleles_EvAp <> "" Then
-                If Paralleles_EvAp.Length > 65 Then
+                If Paralleles_EvAp.Length > 150 Then
                     Result_END = Result_END & "<br>" & Mid(Paralleles_EvAp, 1, 150) & "..."
                 Else
                     Result_END = Result_END & "<br>" & Paralleles_EvAp
@@ -470,7 +470,7 @@ Partial Public Class frmMain
             If Paral_Josephe <> "" Then
                 Result_END = Result_END & "<br>%<b>" & Replace(Paral_Josephe, ":", "</b>:")
             End If
-            If Paral_Josephe2 <> "" Then
+            If Paral_Josephe2 <> "" And LienJosepheHtml = "" Then
                 Result_END = Result_END & "<br>%<b>" & Replace(Paral_Josephe2, ":", "</b>:")
             End If
             Dim Chemin_Puce As String = ""
@@ -515,7 +515,7 @@ Partial Public Class frmMain
         End If
         ' Evangiles apocryphes
         If Paralleles_EvAp <> "" Then
-            If Paralleles_EvAp.Length > 65 Then
+            If Paralleles_EvAp.Length > 150 Then
                 paralleles = paralleles & vbCrLf & Mid(Paralleles_EvAp, 1, 150) & "..."
             Else
                 paralleles = paralleles & vbCrLf & Paralleles_EvAp
@@ -585,5 +585,16 @@ Partial Public Class frmMain
         End Try
 
     End Sub
+
+    ' True when the key occurs in the line and is not followed by another digit.
+    Private Function ContientVerset(ByVal ligne As String, ByVal cle As String) As Boolean
+        Dim pos As Integer = InStr(ligne, cle)
+        Do While pos <> 0
+            Dim suite As Integer = pos + cle.Length
+            If suite > ligne.Length OrElse Not Char.IsDigit(ligne(suite - 1)) Then Return True
+            pos = InStr(suite, ligne, cle)
+        Loop
+        Return False
+    End Function
 
 End Class
