@@ -35,15 +35,17 @@ Partial Public Class frmMain
                             lignedocument = Mid(lignedocument, 4, lignedocument.Length)
                             ' Every kept line needs a ":" after the chapter and a space after the
                             ' verse number. Without them InStr returns 0, Mid gets a length of -1
-                            ' and throws. Here the exception leaves the loop through the outer
-                            ' Catch, so reading stops at that line, while the tab-separated
-                            ' handler skips only the bad line.
+                            ' and throws. Here, as in the tab-separated handler, the exception
+                            ' skips only the bad line, and VerseId is not advanced for it.
+                            Try
                             PartieDocument_Chapitre = Mid(lignedocument, 1, InStr(lignedocument, ":") - 1)
                             lignedocument = Trim(lignedocument)
                             lignedocument = Mid(lignedocument, InStr(lignedocument, ":") + 1, lignedocument.Length)
                             lignedocument = Trim(lignedocument)
                             PartieDocument_Verset = Mid(lignedocument, 1, InStr(lignedocument, " ") - 1)
                             lignedocument = Mid(lignedocument, InStr(lignedocument, " ") + 1, lignedocument.Length)
+                            Catch e8 As Exception : Continue Do
+                            End Try
                             ' Apostrophes must become backticks before double quotes become
                             ' apostrophes; in the other order the converted quotes would turn into
                             ' backticks as well.
@@ -66,6 +68,8 @@ Partial Public Class frmMain
                 Loop
                 lecture.Close()
             Catch e2 As Exception : fctGestionDesErreurs.BP_Log("frmMain.ConvertirUneVersionEnCSVToolStripMenuItem_Click : " & e2.Message & vbCrLf & e2.StackTrace)
+            Finally
+                If lecture IsNot Nothing Then lecture.Close()
             End Try
 
             ' Keeps the last path segment and drops its final extension, working on the reversed
