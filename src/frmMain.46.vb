@@ -146,7 +146,7 @@ Partial Public Class frmMain
                     If InStr(ContenuFichierTempSaintJerome_, "@") = 0 Then ParallèlesAT_ContenuChapitre = ParallèlesAT_ContenuChapitre & " | " & ContenuFichierTempSaintJerome_
                     ' Lines containing "@" go into neither list. There is no Exit Do, so the last
                     ' line that contains the verse key wins.
-                    If InStr(ContenuFichierTempSaintJerome_, NewVerset) <> 0 AndAlso ContenuFichierTempSaintJerome_.Contains("@") = False Then
+                    If ContientVerset(ContenuFichierTempSaintJerome_, NewVerset) AndAlso ContenuFichierTempSaintJerome_.Contains("@") = False Then
                         ParallèlesAT_ContenuVerset = ContenuFichierTempSaintJerome_
                     End If
                 End If
@@ -228,7 +228,7 @@ Partial Public Class frmMain
                         ContenuFichierTempSaintJerome_ = Replace(ContenuFichierTempSaintJerome_, " " & CompareSaintJerome, " // " & CompareSaintJerome)
 
                         If InStr(ContenuFichierTempSaintJerome_, "@") = 0 Then Syno_Chapitre = Syno_Chapitre & " | " & ContenuFichierTempSaintJerome_
-                        If InStr(ContenuFichierTempSaintJerome_, NewVerset) <> 0 AndAlso ContenuFichierTempSaintJerome_.Contains("@") = False Then
+                        If ContientVerset(ContenuFichierTempSaintJerome_, NewVerset) AndAlso ContenuFichierTempSaintJerome_.Contains("@") = False Then
                             Syno_ContenuVerset = ContenuFichierTempSaintJerome_
                         End If
                     End If
@@ -285,13 +285,13 @@ Partial Public Class frmMain
             TrouveBibliques = False
             CompareSaintJerome = ""
             Call DecodeAbrev(livre, CompareSaintJerome)
-            ' There is no terminator and no Exit Do, so the last matching line overwrites
-            ' Jude_Bibli.
+            ' A match must not be followed by a digit. There is no Exit Do, so the last matching
+            ' line overwrites Jude_Bibli.
             Ligne = CompareSaintJerome & " " & chapitre & ":" & verset
             Try
                 Do While StrReader.Peek <> -1
                     ContenuFichierTempSaintJerome_ = StrReader.ReadLine()
-                    If InStr(ContenuFichierTempSaintJerome_, Ligne) <> 0 Then
+                    If ContientVerset(ContenuFichierTempSaintJerome_, Ligne) Then
                         ContenuFichierTempSaintJerome_ = Trim(ContenuFichierTempSaintJerome_)
                         If Mid(ContenuFichierTempSaintJerome_, 1, 1) <> "|" Then
                             ContenuFichierTempSaintJerome_ = Mid(ContenuFichierTempSaintJerome_, InStr(ContenuFichierTempSaintJerome_, "|") - 1, ContenuFichierTempSaintJerome_.Length)
@@ -375,7 +375,7 @@ Partial Public Class frmMain
                 ParallelesBibliques = ParallelesBibliques & "<br>" & ParallèlesAT_ContenuChapitre
             End If
             If Evans <> "" Then
-                If Evans.Length > 65 Then
+                If Evans.Length > 150 Then
                     ParallelesBibliques = ParallelesBibliques & "<br>" & Mid(Evans, 1, 150) & "..."
                 Else
                     ParallelesBibliques = ParallelesBibliques & "<br>" & Evans
@@ -471,7 +471,7 @@ Partial Public Class frmMain
 
             ' The "Josèphe :" label is stripped, and the text after the first "=" becomes the
             ' anchor with "." turned into ":". For example, "... = 5.3" links to "#*JOS_5:3". The
-            ' stripped Josèphe_ is also appended again below.
+            ' stripped Josèphe_ is still used by the plain-text summary.
             If InStr(Josèphe_, "Josèphe :") <> 0 Then
                 Josèphe_ = Trim(Mid(Josèphe_, InStr(Josèphe_, ":") + 1, Josèphe_.Length))
                 NuméroVersetJosèphe = Mid(Josèphe_, InStr(Josèphe_, "=") + 1, Josèphe_.Length)
@@ -482,7 +482,7 @@ Partial Public Class frmMain
             If Josèphe2_ <> "" Then
                 ParallelesBibliques = ParallelesBibliques & "<br>%<b>" & Replace(Josèphe2_, ":", "</b>:")
             End If
-            If Josèphe_ <> "" Then
+            If Josèphe_ <> "" AndAlso ParalJosèphe_ChapitreEntier = "" Then
                 ParallelesBibliques = ParallelesBibliques & "<br>%<b>" & Replace(Josèphe_, ":", "</b>:")
             End If
 
@@ -534,7 +534,7 @@ Partial Public Class frmMain
             paralleles = paralleles & vbCrLf & "Parallèles Bibliques (AT) : " & ParallèlesAT_ContenuVerset
         End If
         If Evans <> "" Then
-            If Evans.Length > 65 Then
+            If Evans.Length > 150 Then
                 paralleles = paralleles & vbCrLf & Mid(Evans, 1, 150) & "..."
             Else
                 paralleles = paralleles & vbCrLf & Evans
