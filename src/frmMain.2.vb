@@ -206,12 +206,12 @@ Partial Public Class frmMain
                 If Not textBox Is Nothing Then
 
                     SS = textBox.SelectedText
-                    If SS = "" Then
-                        MessageBox.Show("Vous n'avez pas sélectionné de texte à copier.", "Copier", MessageBoxButtons.OK, MessageBoxIcon.Information)
-                        Exit Sub
-                    End If
                 End If
             End If 'Form
+            If SS = "" Then
+                MessageBox.Show("Vous n'avez pas sélectionné de texte à copier.", "Copier", MessageBoxButtons.OK, MessageBoxIcon.Information)
+                Exit Sub
+            End If
 
             My.Computer.Clipboard.SetText(SS)
             ' Str adds a leading space for positive numbers, e.g. Str(12) is " 12", which gives
