@@ -477,6 +477,7 @@ Partial Public Class frmMain
                         ' skipped. "Abbr 3:16 text" gives "16 text".
                         indexPosition = indexPosition & LigneLue.Substring(InStr(LigneLue, ":"))
                     End If
+                    FichierVersionLoade = True
 
                     Do While (StreamR.Peek <> -1)
 
@@ -484,9 +485,8 @@ Partial Public Class frmMain
                         FichierHtmlLu = LigneLue
 
                         If (InStr(FichierHtmlLu, ChercheChapitre) = 0) Then
-                            ' Continue While resumes the outer While, which keeps scanning the
-                            ' file. A later line of the same chapter enters this branch again and
-                            ' is appended once more.
+                            ' Continue While resumes the outer While, which stops there, as the
+                            ' chapter has been read.
                             Continue While
                         End If
 
@@ -751,6 +751,7 @@ Partial Public Class frmMain
                         indexPosition = indexPosition & StreamLu.Substring(InStr(StreamLu, ":"))
 
                     End If
+                    FichierVersionLoade = True
 
 ' This GoTo loop reads the lines that follow the first chapter line. It leaves through Continue
 ' While at the first line outside the chapter, or when the file ends.
