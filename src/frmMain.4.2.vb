@@ -236,6 +236,7 @@ Partial Public Class frmMain
                 ' PES hands the text to CasParticulierAffichageVersionsHTML and returns, so
                 ' ChildForm is created but never shown.
                 CasParticulierAffichageVersionsHTML(bw_FullVerse, "PES")
+                ChildForm.Dispose()
 
                 Exit Sub
 
