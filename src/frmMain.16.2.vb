@@ -89,10 +89,6 @@ Partial Public Class frmMain
                             'S'il y a une ligne, on la conserve dans la variable
                             If ligne <> "" Then
 
-                                'On met en gris les references de version, Ver 1 ou Ver 10 par exemple.
-                                If Mid(ligne, 1, 4) = "Ver " Then _
-                                    ligne = "<font color = 'grey'><i>" + ligne + "</i><font color = 'black'>"
-
                                 'On met en vert tout dans l'entrée de l'auteur avant le premier ":" pour ne laisser que le texte de l'entrée.
                                 If InStr(ligne, ":") <> 0 And Mid(ligne, 1, 4) <> "Ver " Then
 
@@ -114,6 +110,10 @@ Partial Public Class frmMain
                                     ligne = vers_trouver & Mid(ligne, InStr(ligne, ".") + 1, ligne.Length)
 
                                 End If
+
+                                'On met en gris les references de version, Ver 1 ou Ver 10 par exemple.
+                                If Mid(ligne, 1, 4) = "Ver " Then _
+                                    ligne = "<font color = 'grey'><i>" + ligne + "</i><font color = 'black'>"
 
                                 ' Each kept line is prefixed with vbCrLf, which is later expanded
                                 ' into a <br> break.
