@@ -6,6 +6,7 @@ Partial Public Class frmMain
 
     Private Sub Copte()
         Dim STM As New StreamReader(My.Application.Info.DirectoryPath + "/modules/[BOH] Copte bohairique/BOH_AT_TEMP - Copie.bpf")
+        Try
         Dim strLigneLue As String = ""
         Dim strLigneEnrichie As String = ""
         Dim strChaine As String = ""
@@ -39,12 +40,15 @@ Partial Public Class frmMain
                 StrLivreVieux = StrLivre
             End If
         Loop Until strLigneLue Is Nothing
+        If strChaine <> "" Then Clipboard.SetText(strChaine)
 
-        STM.Close()
+        Finally
+            STM.Close()
+        End Try
     End Sub
 
     Sub CopteLivre(ByVal num As String, ByRef livre As String)
-
+        livre = ""
 
         If num = "50" Then livre = "Gen"
         If num = "51" Then livre = "Exo"
@@ -73,8 +77,7 @@ Partial Public Class frmMain
         If num = "67" Then livre = "Zec"
         If num = "68" Then livre = "Mal"
 
-        ' The fallback is used only while no book has been set yet; an unknown code after a known
-        ' one keeps the previous name.
+        ' An unknown code gets the fallback.
         If livre = "" Then livre = "XXXXXXXXXXXXX"
     End Sub
 
