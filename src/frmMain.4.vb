@@ -54,8 +54,6 @@ Partial Public Class frmMain
         ' Référence sans tabulations
         Dim ChercheLivreSansTab As String
 
-        ' The reference with its tabs removed, for example "X316". Only its length is used below,
-        ' to cut the reference off each line.
         ChercheLivreSansTab = Replace(ChercheLivre, Out, "")
 
         Dim pathTemp As String
@@ -139,10 +137,10 @@ Partial Public Class frmMain
                     End If
 
                     Break = True
-                    ' The leading characters removed are as many as the tab-free reference has. A
-                    ' line shorter than that throws, the Catch logs it, and the chapter text
-                    ' gathered so far is still shown.
-                    StreamLu = StreamLu.Substring(Len(ChercheLivreSansTab))
+                    ' Cuts the chapter key, then the line's own verse number up to the next tab,
+                    ' so only the verse text remains.
+                    StreamLu = Mid(StreamLu, InStr(StreamLu, ChercheChapitre) + Len(ChercheChapitre))
+                    StreamLu = Mid(StreamLu, InStr(StreamLu, vbTab) + 1)
                     StreamLu = Trim(StreamLu)
                     MiseEnFormeLigneVersetUnbound(StreamLu)
 
@@ -197,7 +195,8 @@ Partial Public Class frmMain
                             Continue While
                         End If
 
-                        StreamLu = StreamLu.Substring(Len(ChercheLivreSansTab))
+                        StreamLu = Mid(StreamLu, InStr(StreamLu, ChercheChapitre) + Len(ChercheChapitre))
+                        StreamLu = Mid(StreamLu, InStr(StreamLu, vbTab) + 1)
                         StreamLu = Trim(StreamLu)
                         MiseEnFormeLigneVersetUnbound(StreamLu)
 
