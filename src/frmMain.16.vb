@@ -24,10 +24,9 @@ Partial Public Class frmMain
         LivreENr = Livre
         Dim Str = "@" & Livre & Mid(mot, 4, mot.Length)
         mot = Mid(mot, InStr(mot, " ") + 1, mot.Length)
-        ' mot must hold a space with a colon somewhere after it. With no colon, InStr returns 0,
-        ' Mid gets length -1 and throws here, outside any Try. For example, "Pro 3:5" leaves "3",
-        ' so Str2 becomes "@" & Livre & " 3:".
-        mot = Mid(mot, 1, InStr(mot, ":") - 1)
+        ' "Pro 3:5" leaves "3", so Str2 becomes "@" & Livre & " 3:". Without a colon, mot is
+        ' already the chapter number and is kept as is.
+        If InStr(mot, ":") <> 0 Then mot = Mid(mot, 1, InStr(mot, ":") - 1)
         Dim Str2 = "@" & Livre & " " & mot & ":"
         Dim DocumentSpecifique As String = ""
         Dim EntreeTrouvee As String = ""
