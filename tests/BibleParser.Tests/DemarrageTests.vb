@@ -102,6 +102,25 @@ Public Class DemarrageTests
         Assert.NotEqual(Drawing.Color.Blue, Couleur(rtf, "וְהָאָרֶץ הָיְתָה"))
     End Sub
 
+    ''' <summary>Without the book list (#1) the start logs it and still opens the first passage.</summary>
+    <Fact>
+    Public Sub A1_ListeDesLivresAbsente_LeDemarrageSePoursuit()
+        Dim f = Principal()
+        Dim livres = ""
+        EmplacementDuFichier("1", livres)
+        f.btnFermerFenetres.PerformClick()
+        File.WriteAllText(Path.Combine(Dossier, "tools", "tmp", "session.bpf"), "")
+        File.Move(livres, livres & ".bak")
+        Try
+            f.frmMain_Load(f, EventArgs.Empty)
+            Attendre()
+        Finally
+            File.Move(livres & ".bak", livres)
+        End Try
+        Assert.Contains("Fichier manquant : " & livres, Journal())
+        Assert.NotNull(FenetreBible(f, "BHS - Genèse 1:1"))
+    End Sub
+
     <Fact>
     Public Sub A2_BarreDeNavigation_OuvreLePassage_EnPlaceDeLaFenetreDeLaVersion()
         Aller("LSG", "Genèse", "1", "1")
