@@ -18,10 +18,6 @@ Partial Public Class frmMain
         Dim emplacement As String = ""
         fctNavigationGenerale.EmplacementDuFichier(672, emplacement)
 
-        ' Opened outside any Try, so a missing file throws out of the sub before anything is
-        ' saved.
-        Dim sr As New System.IO.StreamReader(emplacement)
-
         Dim reclecture As String = ""
         Dim livrefrancais As String = ""
 
@@ -53,6 +49,9 @@ Partial Public Class frmMain
         Dim sr2 As New System.IO.StreamReader(emplacementBref)
         Dim versetFinal As String = sr2.ReadToEnd
         sr2.Close()
+        ' Opened outside any Try, so a missing file throws out of the sub before anything is
+        ' saved.
+        Dim sr As New System.IO.StreamReader(emplacement)
 
         Dim verstrouveentreleRange As Boolean = False
         Dim Range As String = ""
@@ -207,8 +206,6 @@ Partial Public Class frmMain
         Dim emplacement As String = ""
         fctNavigationGenerale.EmplacementDuFichier(669, emplacement)
 
-        Dim sr As New System.IO.StreamReader(emplacement)
-
         Dim reclecture As String = ""
         Dim livrefrancais As String = ""
 
@@ -234,6 +231,7 @@ Partial Public Class frmMain
         Dim sr2 As New System.IO.StreamReader(emplacementBref)
         Dim versetFinal As String = sr2.ReadToEnd
         sr2.Close()
+        Dim sr As New System.IO.StreamReader(emplacement)
 
         Dim verstrouveentreleRange As Boolean = False
         Dim Range As String = ""
@@ -366,8 +364,6 @@ Partial Public Class frmMain
         Dim emplacement As String = ""
         fctNavigationGenerale.EmplacementDuFichier(666, emplacement)
 
-        Dim sr As New System.IO.StreamReader(emplacement)
-
         Dim reclecture As String = ""
         Dim livrefrancais As String = ""
 
@@ -393,6 +389,7 @@ Partial Public Class frmMain
         Dim sr2 As New System.IO.StreamReader(emplacementBref)
         Dim versetFinal As String = sr2.ReadToEnd
         sr2.Close()
+        Dim sr As New System.IO.StreamReader(emplacement)
 
         Dim verstrouveentreleRange As Boolean = False
         Dim Range As String = ""
