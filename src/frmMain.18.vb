@@ -11,7 +11,6 @@ Partial Public Class frmMain
     Private Sub Ajouter_Haldane_Threading(ByVal mot As String)
         Dim emplDuFichier As String = ""
         EmplacementDuFichier(851, emplDuFichier)
-        Dim lectureFichier As StreamReader = New StreamReader(emplDuFichier)
         Dim ligneBrute As String = ""
         Dim abrev As String = ""
         ' The first three characters of mot are taken as the book abbreviation.
@@ -43,6 +42,7 @@ Partial Public Class frmMain
         ' every range check.
         Dim rngNewRead As String = rngNewReader.ReadToEnd()
         rngNewReader.Close()
+        Dim lectureFichier As StreamReader = New StreamReader(emplDuFichier)
         Dim versetTrouveDansRange As Boolean = False
         Dim refDebutDistancePllAutreRange As String = ""
 
@@ -159,7 +159,6 @@ quittonsLaFichier:
     Private Sub Ajouter_Horae_Threading(ByVal mot As String)
         Dim emplDuFichier As String = ""
         EmplacementDuFichier(681, emplDuFichier)
-        Dim lectureFichier As StreamReader = New StreamReader(emplDuFichier)
         Dim ligneBrute As String = ""
         Dim abrev As String = ""
         Dim precedAbrev As String = Mid(mot, 1, 3)
@@ -181,6 +180,7 @@ quittonsLaFichier:
         Dim rngNewReader As StreamReader = New StreamReader(rngNewAbrev)
         Dim rngNewRead As String = rngNewReader.ReadToEnd()
         rngNewReader.Close()
+        Dim lectureFichier As StreamReader = New StreamReader(emplDuFichier)
         Dim versetTrouveDansRange As Boolean = False
         Dim refDebutDistancePllAutreRange As String = ""
 
@@ -271,7 +271,6 @@ quittonsLaFichier:
     Private Sub Ajouter_CMC_Threading(ByVal mot As String)
         Dim emplDuFichier As String = ""
         EmplacementDuFichier(687, emplDuFichier)
-        Dim lectureFichier As StreamReader = New StreamReader(emplDuFichier)
         Dim ligneBrute As String = ""
         Dim abrev As String = ""
         Dim precedAbrev As String = Mid(mot, 1, 3)
@@ -293,6 +292,7 @@ quittonsLaFichier:
         Dim rngNewReader As StreamReader = New StreamReader(rngNewAbrev)
         Dim rngNewRead As String = rngNewReader.ReadToEnd()
         rngNewReader.Close()
+        Dim lectureFichier As StreamReader = New StreamReader(emplDuFichier)
         Dim versetTrouveDansRange As Boolean = False
         Dim refDebutDistancePllAutreRange As String = ""
 
