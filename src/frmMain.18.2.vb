@@ -8,7 +8,6 @@ Partial Public Class frmMain
     ''' </summary>
     Private Sub Ajouter_CMC_Threading(ByVal mot As String)
         Dim EMP As String = "" : fctNavigationGenerale.EmplacementDuFichier(CStr(687), EMP)
-        Dim sr As New System.IO.StreamReader(EMP)
         Dim str_TEMP As String = ""
         Dim str_TEMP2 As String = ""
         Dim str_TEMPLIV As String = Mid(mot, 1, 3) : fctNavigationGenerale.DecodeAbrev(str_TEMP2, str_TEMPLIV)
@@ -34,6 +33,7 @@ Partial Public Class frmMain
         ' The book list is read in full on every call and is only passed to the range check.
         Dim LivresDeLaBible As String = srLivres.ReadToEnd
         srLivres.Close()
+        Dim sr As New System.IO.StreamReader(EMP)
 
         Dim bool_TraitementRange As Boolean = False
         Dim str_DebutRange As String = ""
@@ -180,7 +180,6 @@ Partial Public Class frmMain
     ''' </summary>
     Private Sub Ajouter_Gaebelein_Threading(ByVal mot As String)
         Dim EMP As String = "" : fctNavigationGenerale.EmplacementDuFichier(CStr(684), EMP)
-        Dim sr As New System.IO.StreamReader(EMP)
         Dim str_TEMP As String = ""
         Dim str_TEMP2 As String = ""
         Dim str_TEMPLIV As String = Mid(mot, 1, 3) : fctNavigationGenerale.DecodeAbrev(str_TEMP2, str_TEMPLIV)
@@ -198,6 +197,7 @@ Partial Public Class frmMain
         Dim srLivres As New System.IO.StreamReader(strEMP)
         Dim LivresDeLaBible As String = srLivres.ReadToEnd
         srLivres.Close()
+        Dim sr As New System.IO.StreamReader(EMP)
 
         Dim bool_TraitementRange As Boolean = False
         Dim str_DebutRange As String = ""
@@ -322,7 +322,6 @@ Partial Public Class frmMain
     Private Sub Ajouter_Scofield_Threading(ByVal mot As String)
 
         Dim EMP As String = "" : fctNavigationGenerale.EmplacementDuFichier(CStr(690), EMP)
-        Dim sr As New System.IO.StreamReader(EMP)
         Dim str_TEMP As String = ""
         Dim str_TEMP2 As String = ""
         Dim str_TEMPLIV As String = Mid(mot, 1, 3) : fctNavigationGenerale.DecodeAbrev(str_TEMP2, str_TEMPLIV)
@@ -340,6 +339,7 @@ Partial Public Class frmMain
         Dim srLivres As New System.IO.StreamReader(strEMP)
         Dim LivresDeLaBible As String = srLivres.ReadToEnd
         srLivres.Close()
+        Dim sr As New System.IO.StreamReader(EMP)
 
         Dim bool_TraitementRange As Boolean = False
         Dim str_DebutRange As String = ""
