@@ -123,6 +123,24 @@ Public Class EtudeTests
         Assert.Contains("Aucun résultat", Page(168))
     End Sub
 
+    ' The last note of the Sutcliffe file, with no "@" line after it, ends at the end of the file.
+    <Fact>
+    Public Sub Commentaires_DerniereNoteDuFichier()
+        Dim sutcliffe As String = "" : EmplacementDuFichier(669, sutcliffe)
+        File.WriteAllText(Path.Combine(Dossier, "tools", "tmp", "sutcliffe.txt"), File.ReadAllText(sutcliffe).TrimEnd().TrimEnd("@"c))
+        Dim lst = Path.Combine(Dossier, "tools", "lst", "lst_Locations.bpf")
+        Dim avant = File.ReadAllBytes(lst)
+        File.WriteAllText(lst, File.ReadAllText(lst).Replace("#669;\ref\notes\Sutcliffe.txt", "#669;\tools\tmp\sutcliffe.txt"))
+        Try
+            Dim f = Aller("Genèse", "2", "4")
+            f.btnCommentaires.PerformClick()
+            Fenetre(f, "Commentaires : Genèse 2:4")
+            Assert.Contains("These are the generations: the history now returns", Page(168))
+        Finally
+            File.WriteAllBytes(lst, avant)
+        End Try
+    End Sub
+
     <Fact>
     Public Sub VersionsFrancaises_DuVerset()
         Dim f = Aller("Genèse", "1", "1")
