@@ -271,10 +271,10 @@ ResumeEtude:
         End If
         If TitreCorrect <> "" Then
             songAChercher2 = "<b><font color = 'green'>&#8212;&#8212;" & Mid(songAChercher, 2, songAChercher2.Length) & "<font color = 'black'></b>"
-            ' Chapter and range text reach the page only when a verse entry was found; with no
-            ' verse entry the page shows "Aucune entrée." even if chapter text was gathered.
-            If SCommentaire <> "" Then TitreCorrect = TitreCorrect & "<br>" & SCommentaire
+            TitreCorrect = songAChercher2 & TitreCorrect
         End If
+        ' Chapter and range text follow any verse notes, which get their own heading.
+        If SCommentaire <> "" Then TitreCorrect = TitreCorrect & "<br>" & SCommentaire
         If TitreCorrect <> "" Then
             Scorrect = "x"
             Try
