@@ -318,7 +318,6 @@ ResumeEtude:
     Private Sub Ajouter_Barnes_Threading(ByVal mot As String)
         Dim emplacement As String = ""
         Call EmplacementDuFichier(727, emplacement)
-        Dim FichierATraiter As New System.IO.StreamReader(emplacement)
         Dim ligne As String = ""
         Dim motAChercher As String = ""
         Dim abrev As String = Mid(mot, 1, 3)
@@ -337,6 +336,7 @@ ResumeEtude:
         Dim chargementModule As New System.IO.StreamReader(plage)
         Dim exportMod As String = chargementModule.ReadToEnd()
         chargementModule.Close()
+        Dim FichierATraiter As New System.IO.StreamReader(emplacement)
         Dim siVersetDansLaListe As Boolean = False
         Dim motRange As String = ""
         Try
