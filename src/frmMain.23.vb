@@ -15,7 +15,6 @@ Partial Public Class frmMain
         Dim EmplacementDuFichier As String = ""
         fctNavigationGenerale.EmplacementDuFichier(730, EmplacementDuFichier)
 
-        Dim MonFichier As New IO.StreamReader(EmplacementDuFichier)
         Dim CettePhrase As String = ""
         Dim LivreFR As String = ""
         Dim Livre As String = ""
@@ -54,6 +53,7 @@ Partial Public Class frmMain
         Dim MonFichierCalvinDeXML As New IO.StreamReader(EmplacementDuFichierCalvinDeXML_Number)
         MonFichierCalvinDeXML_Number = MonFichierCalvinDeXML.ReadToEnd()
         MonFichierCalvinDeXML.Close()
+        Dim MonFichier As New IO.StreamReader(EmplacementDuFichier)
 
         Dim IsItTheOneVerseInTheRange As Boolean = False
         Dim VersetDebutDeLaSection As String = ""
@@ -238,7 +238,6 @@ Partial Public Class frmMain
         Dim EmplacementDuFichier As String = ""
         fctNavigationGenerale.EmplacementDuFichier(733, EmplacementDuFichier)
 
-        Dim MonFichier As New IO.StreamReader(EmplacementDuFichier)
         Dim CettePhrase As String = ""
         Dim LivreFR As String = ""
         Dim Livre As String = ""
@@ -268,6 +267,7 @@ Partial Public Class frmMain
         Dim MonFichierCalvinDeXML As New IO.StreamReader(EmplacementDuFichierCalvinDeXML_Number)
         MonFichierCalvinDeXML_Number = MonFichierCalvinDeXML.ReadToEnd()
         MonFichierCalvinDeXML.Close()
+        Dim MonFichier As New IO.StreamReader(EmplacementDuFichier)
 
         Dim IsItTheOneVerseInTheRange As Boolean = False
         Dim VersetDebutDeLaSection As String = ""
