@@ -141,6 +141,47 @@ Public Class EtudeTests
         End Try
     End Sub
 
+    ''' <summary>Sources added to the list: Scofield's entry ends its file, Cambridge's chapter
+    ''' entry holds a blank line and runs into the verse's entry, the Illustrator's range entry has
+    ''' three lines, Broadus's entry two; for 1:2 Cambridge has only a range entry.</summary>
+    <Fact>
+    Public Sub Commentaires_SourcesAjoutees_FinDeFichierEtPlages()
+        Dim lst = Path.Combine(Dossier, "tools", "lst", "lst_Locations.bpf")
+        Dim onglets = Path.Combine(Dossier, "tools", "lst", "lst_Commentaires_Onglets.bpf")
+        Dim avantLst = File.ReadAllBytes(lst), avantOnglets = File.ReadAllBytes(onglets)
+        Dim tmp = Path.Combine(Dossier, "tools", "tmp")
+        File.WriteAllLines(Path.Combine(tmp, "sco.bpf"), {"@Genesis 1:2", "Autre note", "@Genesis 1:1", "Note de Scofield"})
+        File.WriteAllLines(Path.Combine(tmp, "cbs.bpf"), {"@Genesis 1", "Intro un", "", "Intro deux", "@Genesis 1:1", "Note du verset", "@Genesis 1:2-3", "Note de la plage"})
+        File.WriteAllLines(Path.Combine(tmp, "ebi.bpf"), {"@Genesis 1:1-2", "Ligne une", "Ligne deux", "Ligne trois", "@Genesis 1:3", "Autre"})
+        File.WriteAllLines(Path.Combine(tmp, "bcm.bpf"), {"Mat_1:1. Le livre", "Suite une", "Suite deux", "Mat_1:2. Autre"})
+        Try
+            File.AppendAllLines(lst, {"#690;\tools\tmp\sco.bpf", "#691;\tools\tmp\sco.htm", "#692;\tools\tmp\sco.png",
+                                      "#724;\tools\tmp\cbs.bpf", "#725;\tools\tmp\cbs.htm", "#726;\tools\tmp\cbs.png",
+                                      "#736;\tools\tmp\ebi.bpf", "#737;\tools\tmp\ebi.htm", "#738;\tools\tmp\ebi.png",
+                                      "#711;\tools\tmp\bcm.bpf", "#712;\tools\tmp\bcm.htm", "#713;\tools\tmp\bcm.png"})
+            File.AppendAllLines(onglets, {"Scofield", "Cambridge Bible", "Exell, Biblical Illustrator", "Broadus"})
+            Dim f = Aller("Genèse", "1", "1")
+            f.btnCommentaires.PerformClick()
+            Fenetre(f, "Commentaires : Genèse 1:1")
+            Dim html = Page(168)
+            For Each note In {"Note de Scofield", "Intro deux", "Note du verset", "Ligne une", "Ligne trois"}
+                Assert.Contains(note, html)
+            Next
+            f = Aller("Genèse", "1", "2")
+            f.btnCommentaires.PerformClick()
+            Fenetre(f, "Commentaires : Genèse 1:2")
+            Assert.Contains("Note de la plage", Page(168))
+            f = Aller("Matthieu", "1", "1")
+            f.btnCommentaires.PerformClick()
+            Fenetre(f, "Commentaires : Matthieu 1:1")
+            html = Page(168)
+            Assert.Equal(1, html.Split({"Suite une"}, StringSplitOptions.None).Length - 1)
+        Finally
+            File.WriteAllBytes(lst, avantLst)
+            File.WriteAllBytes(onglets, avantOnglets)
+        End Try
+    End Sub
+
     <Fact>
     Public Sub VersionsFrancaises_DuVerset()
         Dim f = Aller("Genèse", "1", "1")
