@@ -332,7 +332,7 @@ Partial Public Class frmMain
             Exit Sub
         Else
             Dim Du_fichier_maj As New System.IO.StreamReader(FichierMàJ)
-            num_version_distante = Du_fichier_maj.ReadToEnd()
+            num_version_distante = Du_fichier_maj.ReadToEnd().Trim()
             Du_fichier_maj.Close()
 
             'Court la version afin qu'elle n'ait qu'une variable numérique.
