@@ -775,13 +775,14 @@ Partial Public Class frmMain
 				' leaves without saving a page.
 				Contenu_Fichier_Morphologique = Mid(Contenu_Fichier_Morphologique, InStr(Contenu_Fichier_Morphologique, CodeLangue_Local))
 				' If no CrLf follows the verse line, Mid throws here. The catch then goes on with
-				' the text from the key to the end, and the Replace below is skipped.
+				' the text from the key to the end, and removes the key from it.
 				Contenu_Fichier_Morphologique = Mid(Contenu_Fichier_Morphologique, 1, InStr(Contenu_Fichier_Morphologique, vbCrLf) - 1)
 				Contenu_Fichier_Morphologique = Replace(Contenu_Fichier_Morphologique, CodeLangue_Local, "")
 			Catch ex As Exception
 				If InStr(Contenu_Fichier_Morphologique, CodeLangue_Local) = 0 Then
 					Exit Sub
 				End If
+				Contenu_Fichier_Morphologique = Replace(Contenu_Fichier_Morphologique, CodeLangue_Local, "")
 			Finally
 				LecteurFichier.Close()
 			End Try
@@ -1131,8 +1132,9 @@ Partial Public Class frmMain
 				LigneFichier = Replace(LigneFichier, "׃", "", , , CompareMethod.Binary)
 
 				For Each LigneFichierLocal In LignesFichierMorphologique
-					' The Hebrew word is the text after the first ";". If the verse was not found
-					' in the .bpf file, the only record is empty and Mid throws with length -1.
+					' The Hebrew word is the text after the first ";". A record without ";", such
+					' as the empty one left when the verse is not in the .bpf file, is skipped.
+					If InStr(LigneFichierLocal, ";") = 0 Then Continue For
 					Copie_MotHebreuUnicode = Mid(LigneFichierLocal, InStr(LigneFichierLocal, ";") + 1, LigneFichierLocal.Length - 1)
 					Copie_MotHebreuUnicode = Replace(Copie_MotHebreuUnicode, ";", "", , , CompareMethod.Binary)
 
@@ -1253,6 +1255,9 @@ Partial Public Class frmMain
 					CodeMorphologique = "-"
 
 				Next
+				If CodeMorphologique = "-" Then
+					LigneFichierMorphologie = ""
+				End If
 
 
 				' Tokens of zero or one character, such as those left by double spaces, give
@@ -1262,8 +1267,8 @@ Partial Public Class frmMain
 					If DefinitionStrong <> "" Then
 						TexteAffichageGenerique_Morpho &= "<b><br>" & "<font face = 'SBL Hebrew' size = '5'>" & MotMorphologique & "</b><br>" & "<font size = '4'> <font face = 'SBL Hebrew' color = 'blue'>" & "&nbsp;&nbsp;&nbsp;&nbsp;&nbsp;&nbsp;&nbsp;&nbsp;&nbsp;&nbsp;" & MotNormal & "</a>" & "<font face = 'Gentium' color = 'black'>, <i>" & CodeMorphologique & "</i> (" & "<a title = 'Etude de mot pour " & MotNormal & "' href = '#*STR_H" & CodeStrong & "'>" & "H" & CodeStrong & "</a>) : <b>" & DefinitionStrong & "</b>"
 					End If
-					' LigneFichierMorphologie still holds the line where the accent search
-					' stopped. Its text goes into the tooltip and decides the bars below.
+					' LigneFichierMorphologie holds the line where the accent search stopped, or
+					' is empty when no line matched. Its text goes into the tooltip and decides the bars below.
 					Versets_Avec_Liens &= " <a href = '#*STR_H" & CodeStrong & "' title = 'Définition : " & DefinitionStrong & vbCrLf & LigneFichierMorphologie & vbCrLf & "(Cliquez pour consulter le Dictionnaire linguistique)'>" & LigneFichier & "</a>"
 
 					' A disjunctive accent adds " | " and an Athnach adds " |", so one word can
