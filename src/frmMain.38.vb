@@ -435,6 +435,7 @@ Partial Public Class frmMain
                 syn_cell_por = Mid(ligne_en_cours, 1, InStr(ligne_en_cours, "|") - 1)
                 ligne_en_cours = Mid(ligne_en_cours, InStr(ligne_en_cours, "|") + 1, ligne_en_cours.Length)
                 If ligne_en_cours.Contains(ref_courte) Then
+                    verset_pourparsyn = False
                     Call TraitementLigneSynopse(ligne_en_cours, verset_pourparsyn, versetencours, _verset)
                     If verset_pourparsyn = True Then
                         syn_cell_por = Replace(syn_cell_por, vbLf, "")
