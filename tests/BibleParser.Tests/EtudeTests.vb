@@ -300,6 +300,26 @@ Public Class EtudeTests
         Assert.DoesNotContain("ἀρχῇ", html)
     End Sub
 
+    <Fact>
+    Public Sub ParallelesBibliques_DepuisExegese_LigneDuVersetSeulement()
+        Dim onglets As String = "", paralleles As String = ""
+        EmplacementDuFichier(855, onglets)
+        EmplacementDuFichier(530, paralleles)
+        Dim avantOnglets = File.ReadAllBytes(onglets), avantParalleles = File.ReadAllBytes(paralleles)
+        File.AppendAllText(onglets, vbCrLf & "Parallèles Bibliques")
+        File.WriteAllText(paralleles, "Esprit|Gen 1:2|Psa 104:30" & vbCrLf & "Oiseaux|Gen 1:20|Psa 148:10" & vbCrLf)
+        Try
+            Exegese("Genèse", "1", "2")
+            ' The line for verse 20 is no line for verse 2.
+            Dim html = Page(532)
+            Assert.Contains("Parallèles (AT)</b> : <font color = 'red'><b>Gen 1:2</b><font color = 'black'> Psa 104:30", html)
+            Assert.DoesNotContain("(AT)</b> : Gen 1:20", html)
+        Finally
+            File.WriteAllBytes(onglets, avantOnglets)
+            File.WriteAllBytes(paralleles, avantParalleles)
+        End Try
+    End Sub
+
     ''' <summary>Runs bgw_IC for the verse of file 934 (as the start does) and returns the tooltip.</summary>
     Private Shared Function InfosContextuelles(f As frmMain, reference As String) As String
         Dim courant As String = ""
