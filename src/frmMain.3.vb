@@ -564,8 +564,8 @@ Partial Public Class frmMain
             SR.Close()
             ' A full reference typed in the book field overrides the chapter and verse fields. For
             ' "Jean 13:5", the verse is "5". The reversed text "5:31 naeJ" gives "31", which is
-            ' reversed back to chapter "13". The book text needs a space before the chapter
-            ' number.
+            ' reversed back to chapter "13". Without a space before the chapter number, the whole
+            ' text before the colon is taken as the chapter.
             If InStr(livre, ":") <> 0 Then ''Indiquée directement dans le formulaire
                 Dim verset_tmp As String
                 verset_tmp = Mid(livre, InStr(livre, ":") + 1, Len(livre))
@@ -574,7 +574,7 @@ Partial Public Class frmMain
                 Dim chapitre_tmp As String
                 chapitre_tmp = StrReverse(livre)
                 chapitre_tmp = Mid(chapitre_tmp, InStr(chapitre_tmp, ":") + 1, Len(chapitre_tmp))
-                chapitre_tmp = Mid(chapitre_tmp, 1, InStr(chapitre_tmp, " ") - 1)
+                chapitre_tmp = Mid(chapitre_tmp, 1, InStr(chapitre_tmp & " ", " ") - 1)
                 chapitre_tmp = StrReverse(chapitre_tmp)
                 txtChapitre.Text = chapitre_tmp
                 ' Restores the version as typed, undoing the "PAR" default.

@@ -294,7 +294,7 @@ Partial Class frmMain
         '
         Me.LatinToolStripMenuItem.Image = CType(resources.GetObject("LatinToolStripMenuItem.Image"), System.Drawing.Image)
         Me.LatinToolStripMenuItem.Name = "LatinToolStripMenuItem"
-        Me.LatinToolStripMenuItem.ShortcutKeys = CType((System.Windows.Forms.Keys.Control Or System.Windows.Forms.Keys.L), System.Windows.Forms.Keys)
+        Me.LatinToolStripMenuItem.ShortcutKeys = CType(((System.Windows.Forms.Keys.Control Or System.Windows.Forms.Keys.Shift) Or System.Windows.Forms.Keys.L), System.Windows.Forms.Keys)
         Me.LatinToolStripMenuItem.Size = New System.Drawing.Size(311, 26)
         Me.LatinToolStripMenuItem.Text = "Latin"
         '
@@ -626,7 +626,7 @@ Partial Class frmMain
         '
         Me.AfficherLaDernièreErreurToolStripMenuItem.Image = My.Resources.Resources.onebit_10
         Me.AfficherLaDernièreErreurToolStripMenuItem.Name = "AfficherLaDernièreErreurToolStripMenuItem"
-        Me.AfficherLaDernièreErreurToolStripMenuItem.ShortcutKeys = CType((System.Windows.Forms.Keys.Control Or System.Windows.Forms.Keys.E), System.Windows.Forms.Keys)
+        Me.AfficherLaDernièreErreurToolStripMenuItem.ShortcutKeys = CType(((System.Windows.Forms.Keys.Control Or System.Windows.Forms.Keys.Shift) Or System.Windows.Forms.Keys.E), System.Windows.Forms.Keys)
         Me.AfficherLaDernièreErreurToolStripMenuItem.Size = New System.Drawing.Size(341, 26)
         Me.AfficherLaDernièreErreurToolStripMenuItem.Text = "Afficher la dernière erreur"
         '
@@ -634,7 +634,7 @@ Partial Class frmMain
         '
         Me.AfficherLeFichierDévénementsToolStripMenuItem.Image = CType(resources.GetObject("AfficherLeFichierDévénementsToolStripMenuItem.Image"), System.Drawing.Image)
         Me.AfficherLeFichierDévénementsToolStripMenuItem.Name = "AfficherLeFichierDévénementsToolStripMenuItem"
-        Me.AfficherLeFichierDévénementsToolStripMenuItem.ShortcutKeys = CType((System.Windows.Forms.Keys.Control Or System.Windows.Forms.Keys.L), System.Windows.Forms.Keys)
+        Me.AfficherLeFichierDévénementsToolStripMenuItem.ShortcutKeys = CType((System.Windows.Forms.Keys.Control Or System.Windows.Forms.Keys.J), System.Windows.Forms.Keys)
         Me.AfficherLeFichierDévénementsToolStripMenuItem.Size = New System.Drawing.Size(341, 26)
         Me.AfficherLeFichierDévénementsToolStripMenuItem.Text = "Afficher le fichier d'événements"
         '
@@ -1056,7 +1056,7 @@ Partial Class frmMain
         '
         'txtConcordance
         '
-        Me.txtConcordance.AutoCompleteCustomSource.AddRange(New String() {"Genèse", "Exode", "Lévitique", "Nombres", "Deutéronome", "Josué", "Juges", "Ruth", "1 Samuel", "2 Samuel", "1 Rois", "2 Rois", "1 Chroniques", "2 Chroniques", "Esdras", "Néhémie", "Esther", "Job", "Psaumes", "Proverbes", "Ecclésiaste", "Cantique des cantiques", "Esaïe", "Jérémie", "Lamentations", "Ezéchiel", "Daniel", "Osée", "Osée", "Joël", "Amos", "Abdias", "Jonas", "Michée", "Habaquq", "Sophonie", "Aggée", "Nahoum", "Zacharie", "Malachie", "Matthieu", "Marc", "Luc", "Jean", "Actes", "Romains", "1 Corinthiens", "2 Corinthiens", "Galates", "Ephésiens", "Philippiens", "Colossiens", "1 Thessaloniciens", "2 Thessaloniciens", "1 Timothée", "2 Timothée", "Tite", "Philémon", "Hébreux", "Jacques", "1 Pierre", "2 Pierre", "1 Jean", "2 Jean", "3 Jean", "Jude", "Révélation"})
+        Me.txtConcordance.AutoCompleteCustomSource.AddRange(New String() {"Genèse", "Exode", "Lévitique", "Nombres", "Deutéronome", "Josué", "Juges", "Ruth", "1 Samuel", "2 Samuel", "1 Rois", "2 Rois", "1 Chroniques", "2 Chroniques", "Esdras", "Néhémie", "Esther", "Job", "Psaumes", "Proverbes", "Ecclésiaste", "Cantique des cantiques", "Esaïe", "Jérémie", "Lamentations", "Ezéchiel", "Daniel", "Osée", "Joël", "Amos", "Abdias", "Jonas", "Michée", "Habaquq", "Sophonie", "Aggée", "Nahoum", "Zacharie", "Malachie", "Matthieu", "Marc", "Luc", "Jean", "Actes", "Romains", "1 Corinthiens", "2 Corinthiens", "Galates", "Ephésiens", "Philippiens", "Colossiens", "1 Thessaloniciens", "2 Thessaloniciens", "1 Timothée", "2 Timothée", "Tite", "Philémon", "Hébreux", "Jacques", "1 Pierre", "2 Pierre", "1 Jean", "2 Jean", "3 Jean", "Jude", "Révélation"})
         Me.txtConcordance.BackColor = System.Drawing.Color.White
         Me.txtConcordance.BorderStyle = System.Windows.Forms.BorderStyle.FixedSingle
         Me.txtConcordance.Font = New System.Drawing.Font("Microsoft Sans Serif", 14.25!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
