@@ -576,6 +576,12 @@ Partial Public Class frmMain
             End Try
 
             Try
+                thCommentaires6.Join()
+            Catch ex As Exception
+                BP_Log(ex.Message & ex.StackTrace)
+            End Try
+
+            Try
                 thCommentaires7.Join()
             Catch ex As Exception
                 BP_Log(ex.Message & ex.StackTrace)
