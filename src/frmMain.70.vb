@@ -481,9 +481,8 @@ Partial Public Class frmMain
                     ' Each verse must sit on one line with its tags. For example, <VERS
                     ' vnumber="5">Texte</VERS> gives verse "5" and text "Texte".
                     ligne = Trim(ligne)
-                    ' This removes every double quote on the line, including any inside the verse
-                    ' text.
-                    ligne = Replace(ligne, """", "")
+                    ' The double quotes are removed from the tag only, not from the verse text.
+                    ligne = Replace(Mid(ligne, 1, InStr(ligne, ">")), """", "") & Mid(ligne, InStr(ligne, ">") + 1)
                     ligne = Replace(ligne, "<VERS vnumber=", "")
 
                     NumeroVerset = Mid(ligne, 1, InStr(ligne, ">") - 1)
