@@ -299,7 +299,7 @@ Partial Public Class frmMain
                         ligne_chroniques = Mid(ligne_chroniques, InStr(ligne_chroniques, code_bible_chapitre), ligne_chroniques.Length)
                         ligne_chroniques = Mid(ligne_chroniques, 1, InStr(ligne_chroniques, "|") - 1)
                         Call VerifSiMonVersetEstDansCeRange(ligne_chroniques, code_bible_chapitre & chapitre & ":" & verset, f_contenu, unverset)
-                        If code_bible_chapitre & " " & chapitre & ":" & verset = ligne_chroniques Then unverset = True
+                        If code_bible_chapitre & chapitre & ":" & verset = ligne_chroniques Then unverset = True
                         If unverset = True Then Exit While
                     Catch ex As Exception
                         code_bible_verset = Err.Description
