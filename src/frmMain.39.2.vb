@@ -159,9 +159,9 @@ Partial Public Class frmMain
 
 #Region "III-On recherche le verset en question"
         If bangpas = True Then
-            ' Drops the first vers.Length characters of the matched line. For verset "16" that is
-            ' four characters. The remaining ";" separators become "," below.
-            jm = Mid(temp2, vers.Length + 1, temp2.Length)
+            ' Keeps the text after vers in the matched line. For verset "16" that is what follows
+            ' ";16;". The remaining ";" separators become "," below.
+            jm = Mid(temp2, InStr(temp2, vers) + vers.Length, temp2.Length)
 
 
             'on remet les ";" pour mettre en évidence la note
