@@ -285,14 +285,13 @@ Partial Public Class frmMain
             TrouvéPar = False
             Abrev = ""
             fctNavigationGenerale.DecodeAbrev(livre, Abrev)
-            ' No ';' follows the verse, so this is a substring test. Start keeps only the last
-            ' matching line.
+            ' A match must not be followed by a digit. Start keeps only the last matching line.
             Arrêt = Abrev & " " & chapitre & ":" & verset
 
             Try
                 Do While objStreamReader.Peek <> -1
                     s = objStreamReader.ReadLine()
-                    If InStr(s, Arrêt) <> 0 Then 'Si on a trouvé la ligne (Livre Chapitre)
+                    If Regex.IsMatch(s, Regex.Escape(Arrêt) & "(?!\d)") Then 'Si on a trouvé la ligne (Livre Chapitre)
                         s = Trim(s)
                         If Mid(s, 1, 1) <> "|" Then
                             s = Mid(s, InStr(s, "|") - 1, s.Length)
