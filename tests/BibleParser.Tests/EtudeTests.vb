@@ -354,4 +354,26 @@ Public Class EtudeTests
         End Try
     End Sub
 
+    ''' <summary>The parallels line of Genèse 1:1 is shown, not that of Genèse 1:10 read after it.</summary>
+    <Fact>
+    Public Sub InfosContextuelles_ParallelesDuVerset_PasDunVersetQuiLeProlonge()
+        Dim f = Principal()
+        Dim prefs As String = "", paralleles As String = ""
+        EmplacementDuFichier(22, prefs)
+        EmplacementDuFichier(530, paralleles)
+        Dim avant = File.ReadAllBytes(prefs), avantParalleles = File.ReadAllBytes(paralleles)
+        Dim lignes = File.ReadAllLines(prefs)
+        lignes(19) = "#ICO#"
+        File.WriteAllLines(prefs, lignes)
+        File.WriteAllLines(paralleles, {"|Gen 1:1|Ps 33:6", "|Gen 1:10|Ps 95:5"})
+        Try
+            Dim bulle = InfosContextuelles(f, "Genèse 1:1")
+            Assert.Contains("Parallèles Bibliques (AT) : Gen 1:1 Ps 33:6", bulle)
+            Assert.DoesNotContain("Ps 95:5", bulle)
+        Finally
+            File.WriteAllBytes(prefs, avant)
+            File.WriteAllBytes(paralleles, avantParalleles)
+        End Try
+    End Sub
+
 End Class
