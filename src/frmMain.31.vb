@@ -316,12 +316,12 @@ Partial Public Class frmMain
     ''' Finds verse references in ligne with the pattern read from document 887, and wraps each one
     ''' in a link.
     ''' </summary>
-    Private Sub Scripturize_Threading(ByVal ligne As String)
+    Private Sub Scripturize_Threading(ByRef ligne As String)
         Dim nombre As Integer = 0
         Dim phrase4 As String = "", abr As String = ""
         If InStr(ligne, "Aucune entrée") = 0 Then
-            ' Entities are decoded and é is flattened to e before matching, so the text is in the
-            ' form the pattern is matched against.
+            ' Entities are decoded, and é is flattened to e in the copy the pattern is matched
+            ' against.
             ligne = Replace(ligne, "&eacute;", "é", , , vbBinaryCompare)
             ligne = Replace(ligne, "&egrave;", "è", , , vbBinaryCompare)
             ligne = Replace(ligne, "&euml;", "ë", , , vbBinaryCompare)
@@ -333,8 +333,7 @@ Partial Public Class frmMain
             If ligne <> "" Then
                 Try
                     Dim verses As Regex = New Regex(docresrF, RegexOptions.IgnoreCase Or RegexOptions.Multiline)
-                    ligne = Replace(ligne, "é", "e", , , vbBinaryCompare)
-                    Dim matches As MatchCollection = verses.Matches(ligne)
+                    Dim matches As MatchCollection = verses.Matches(Replace(ligne, "é", "e", , , vbBinaryCompare))
                     If matches.Count > 0 Then
                         For Each match As Match In matches
                             nombre = nombre + 1
@@ -360,9 +359,10 @@ Partial Public Class frmMain
                             deuxieme = Replace(deuxieme, "LSG_", "")
                             ' For "X 3:16" this gives <a href = '#*LSG_X 3:16'>X 3:16</a>.
                             lien = "<a href = '#*LSG_" & Trim(deuxieme & "'>" & Trim(deuxieme & "</a>"))
-                            ' A reference already linked is not wrapped twice.
+                            ' A reference already linked is not wrapped twice, nor one followed by a digit
+                            ' (3:1 in 3:16).
                             If InStr(ligne, lien) = 0 Then
-                                ligne = Replace(ligne, Trim(deuxieme), lien)
+                                ligne = Regex.Replace(ligne, Regex.Escape(Trim(deuxieme)) & "(?!\d)", lien)
                             End If
                         End If
                     Next
