@@ -165,9 +165,7 @@ Partial Public Class frmMain
 
         Dim bal_introduction As String = "{==> NBS_Notes " & ControlChars.Quote
         Dim bal_fin As String = ControlChars.Quote & "}"
-        ' vbNewLine is passed to Split as a single Char, so the text is split on the carriage
-        ' return only.
-        Dim notes() As String = nbsnotes.Split(vbNewLine)
+        Dim notes() As String = nbsnotes.Split(New String() {vbNewLine}, StringSplitOptions.None)
         nbsnotes = ""
         For Each enregistrement_lu_du_fichier In notes
 
