@@ -18,7 +18,7 @@ Partial Public Class frmMain
         ' matches and the whole search runs again for a verse that is already open.
         Dim Exegese As String = "Exégèse : " & livre & " " & chapitre & ":" & verset
         For Each f As Form In Me.MdiChildren
-            If InStr(f.Text, Exegese) <> 0 Then
+            If InStr(f.Text, Exegese & " ~ ") <> 0 Then
                 Exit Sub
             End If
         Next
