@@ -112,6 +112,9 @@ Public Class EtudeTests
             Assert.Contains(note, html)
         Next
         Assert.DoesNotContain("unpolished lump", html)
+        ' A verse cited in a note becomes a link to it, and the note keeps its accents.
+        Assert.Contains("cf. <a href = '#*LSG_Jean 1:1'>Jean 1:1</a>", html)
+        Assert.Contains("Dieu créa", html)
         ' A verse link of another page, then that page closed: the next commentary still opens.
         f.btnTSK.PerformClick()
         Dim tsk = Attente(f, "TSK - Genèse 1:1")
