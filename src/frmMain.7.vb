@@ -97,10 +97,10 @@ Partial Public Class frmMain
 
         ' Vérifier qu'il n'est pas déjà ouvert :
         Dim mavar06 As Form
-        ' Any child whose title contains "Exégèse : Book c:v" stops the handler, so no second
+        ' Any child whose title contains "Exégèse : Book c:v ~ " stops the handler, so no second
         ' notes window opens for the same verse.
         For Each mavar06 In MdiChildren
-            If InStr(mavar06.Text, mavar02) <> 0 Then
+            If InStr(mavar06.Text, mavar02 & " ~ ") <> 0 Then
                 Exit Sub
             End If
         Next
