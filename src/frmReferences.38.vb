@@ -524,10 +524,10 @@ Prochain:
 
                 Entrant = Mot
 
-                Entrant = Replace(Mot, ",", "")
-                Entrant = Replace(Mot, "?", "")
-                Entrant = Replace(Mot, "?", "")
-                Entrant = Replace(Mot, ";", "")
+                Entrant = Replace(Entrant, ",", "")
+                Entrant = Replace(Entrant, "?", "")
+                Entrant = Replace(Entrant, "?", "")
+                Entrant = Replace(Entrant, ";", "")
 
                 ' Underscores become spaces before Entrant is derived, so both the anchor and the
                 ' link text use spaces.
@@ -572,10 +572,10 @@ Prochain:
                 End Try
 
                 Entrant = Replace(Mot, ",", "")
-                Entrant = Replace(Mot, "?", "")
-                Entrant = Replace(Mot, "?", "")
-                Entrant = Replace(Mot, ";", "")
-                Entrant = Replace(Mot, ",", "")
+                Entrant = Replace(Entrant, "?", "")
+                Entrant = Replace(Entrant, "?", "")
+                Entrant = Replace(Entrant, ";", "")
+                Entrant = Replace(Entrant, ",", "")
                 ' Apostrophes are removed so the single-quoted href is not closed early.
                 Entrant = Replace(Entrant, "'", "")
                 ligne = " <a href = '#*LSG_" & Entrant & "' title = '" & MotAAfficher & "'>" & Mot & "</a>"
