@@ -71,7 +71,7 @@ Partial Public Class frmMain
                 ' Each line is "Josephus reference;passage", matched against the passage written
                 ' as "abbreviation chapter:verse".
                 leverset = lstCorrespondances(i) : strValeur = Mid(leverset, (InStr(leverset, ";") + 1), leverset.Length)
-                strPassageJoséphe = Mid(leverset, 1, (InStr(leverset, ";") - 1))
+                strPassageJoséphe = Mid(leverset, 1, Math.Max(InStr(leverset, ";") - 1, 0))
                 If strValeur = Passage Then
                     trouve = True : Exit For
                 Else
@@ -238,7 +238,7 @@ suite:
         ' Tiles the MDI children vertically so the log window sits beside those already open.
         Me.LayoutMdi(MdiLayout.TileVertical)
 
-        Clipboard.Clear() : Clipboard.SetText(strNote)
+        Clipboard.Clear() : If strNote <> "" Then Clipboard.SetText(strNote)
         Me.Info.Text = "Le fichier événements a été copié au Presse-Papier"
         Me.Refresh() : Me.Focus() : txtConcordance.Focus()
     End Sub
@@ -347,7 +347,7 @@ suite:
         Info.Text = "Recherche des formes correspondant aux Strong : " & txt_strong : Me.Refresh()
 
         Dim strFichier As String = "" : EmplacementDuFichier(100, strFichier) : Dim sr As New StreamReader(strFichier)
-        Dim strLignes As String = "" : strLignes = sr.ReadToEnd() : Dim unseulstrong As String = ""
+        Dim strLignes As String = "" : strLignes = sr.ReadToEnd() : sr.Close() : Dim unseulstrong As String = ""
         Dim lstStrong() As String = txt_strong.Split(" ") : Dim lstLignes() As String = strLignes.Split(vbCr)
 
         For i = LBound(lstStrong) To UBound(lstStrong)
@@ -360,7 +360,7 @@ suite:
                     strLignes = Mid(strLignes, 1, (InStr(strLignes, unseulstrong) - 2))
                     strLignes = StrReverse(strLignes)
                     strLignes = Trim(strLignes)
-                    strLignes = Mid(strLignes, 1, (InStr(strLignes, " ") - 1))
+                    If InStr(strLignes, " ") <> 0 Then strLignes = Mid(strLignes, 1, (InStr(strLignes, " ") - 1))
 
                     ' Single-letter forms are dropped.
                     If strLignes.Length >= 2 Then
