@@ -454,7 +454,6 @@ Partial Public Class frmMain
             ' The first two characters are the vbCrLf that precedes the first entry.
             hottp = Mid(hottp, 3)
             fctNavigationGenerale.SuppressionChiffres(hottp)
-            hottp = Mid(hottp, InStr(hottp, ";") + 1)
             hottp = Replace(hottp, "Rem.: HOTTP :", "")
             If Microsoft.VisualBasic.Right(hottp, 1) = ";" Then hottp = Mid(hottp, 1, hottp.Length - 1)
             ' Fields are shown separated by tabs. A trailing ";" is removed first so there is no
