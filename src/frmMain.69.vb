@@ -109,6 +109,7 @@ Partial Public Class frmMain
                     '-------------------------------------------------------------------------------desamorçage de l'information concernant le livre
                     contenus_Fichier = Mid(contenus_Fichier, 4, contenus_Fichier.Length)
                     '------------------------------------------------------------------------------partie amorçage des numéros de chapitre
+                    Try
                     chapitre = Mid(contenus_Fichier, 1, (InStr(contenus_Fichier, ":")) - 1)
                     '----------------------------------------------------------------------------déamorçage des informations de chapitre
                     contenus_Fichier = Trim(contenus_Fichier)
@@ -118,6 +119,8 @@ Partial Public Class frmMain
                     verset = Mid(contenus_Fichier, 1, (InStr(contenus_Fichier, " ")) - 1)
                     '------------------------------------------------------------------------déamorçage de l'information verset
                     contenus_Fichier = Mid(contenus_Fichier, InStr(contenus_Fichier, " ") + 1, contenus_Fichier.Length)
+                    Catch ex2 As Exception : Continue While
+                    End Try
                     'On remplace les apostrophes <'> par des accents graves <`>
                     contenus_Fichier = Replace(contenus_Fichier, "'", "`")
                     '----------------------------------------------------création de l'id unique du verset.................................
@@ -141,6 +144,8 @@ Partial Public Class frmMain
             ' Errors are only logged. The file below is still written with the rows collected
             ' before the error.
             BP_Log("frmMain.ConvertirUneVersionEnCSVToolStripMenuItem_Click : " & ex.Message & vbCrLf & ex.StackTrace)
+        Finally
+            If chaine_deCaracteres IsNot Nothing Then chaine_deCaracteres.Close()
         End Try
         'On crée le fichier
         Dim DeuxiemeEmplacement As String = "" 'variable qui contiendra le nom du fichier
