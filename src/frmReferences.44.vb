@@ -511,10 +511,10 @@ ESSEULER:
 
         If pirotte = True Then
 
-            ' This assumes the verse line starts with ";verse;": ";3;12a;45b;" becomes "12a;45b;"
+            ' This keeps the text after ";verse;": ";3;12a;45b;" becomes "12a;45b;"
             ' here and "12a,45b," after the Replace. It also overwrites any value set from a
             ' chapter line.
-            jm = Mid(Branchlocator, verstete.Length + 1, Branchlocator.Length)
+            jm = Mid(Branchlocator, InStr(Branchlocator, verstete) + verstete.Length, Branchlocator.Length)
             jm = Replace(jm, ";", ",")
 
         Else
