@@ -363,7 +363,7 @@ Partial Public Class frmReferences
         lecture.Close()
 
         If found = True Then
-            jm = Mid(phrase_trouvee, ver.Length + 1, phrase_trouvee.Length)
+            jm = Mid(phrase_trouvee, InStr(phrase_trouvee, ver) + ver.Length, phrase_trouvee.Length)
             jm = Replace(jm, ";", ",") ' Ajouter des virgules au lieu des points-virgules.
             Exit Sub
         Else
