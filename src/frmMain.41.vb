@@ -405,7 +405,7 @@ Partial Public Class frmMain
             If Novo = "NT" Then
                 Contenu_Grammaires = Contenu_Grammaires & "<br><img src = '" & Lien_Image_Bibli & "'/><b><a href = '#*BIBLIOTHEQUETHEMATIQUE_Grammaires / grec'>Consulter les ouvrages de la Bibliothèque pour</b> : Grammaires / grec</a>"
             Else
-                Contenu_Grammaires = Contenu_Grammaires & "<br><img src = '" & Lien_Image_Bibli & "'/><b><a href = '#*BIBLIOTHEQUETHEMATIQUE_Grammaires / hébreu'>Consulter les ouvrages de la Bibliothèque pour</b> : Grammaires / hébreu"
+                Contenu_Grammaires = Contenu_Grammaires & "<br><img src = '" & Lien_Image_Bibli & "'/><b><a href = '#*BIBLIOTHEQUETHEMATIQUE_Grammaires / hébreu'>Consulter les ouvrages de la Bibliothèque pour</b> : Grammaires / hébreu</a>"
             End If
 
 
