@@ -356,7 +356,7 @@ Partial Public Class frmReferences
                 grammaire = grammaire & "<br>" & _
                                         "<img src = '" & icone_branche & "'/>" & _
                                         "<b><a href = '#*BIBLIOTHEQUETHEMATIQUE_Grammaires / hébreu'>" & _
-                                        "Consulter les ouvrages de la Bibliothèque pour</b> : Grammaires / hébreu"
+                                        "Consulter les ouvrages de la Bibliothèque pour</b> : Grammaires / hébreu</a>"
             End If
 
             '/<grammaire>
