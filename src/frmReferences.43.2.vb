@@ -217,7 +217,7 @@ Partial Public Class frmReferences
                 ' Ajouter_Bibli above.
                 added_GRA = added_GRA & "<br><img src = '" & emp_bouton & "'/><b><a href = '#*BIBLIOTHEQUETHEMATIQUE_Grammaires / grec'>Consulter les ouvrages de la Bibliothèque pour</b> : Grammaires / grec</a>"
             Else
-                added_GRA = added_GRA & "<br><img src = '" & emp_bouton & "'/><b><a href = '#*BIBLIOTHEQUETHEMATIQUE_Grammaires / hébreu'>Consulter les ouvrages de la Bibliothèque pour</b> : Grammaires / hébreu"
+                added_GRA = added_GRA & "<br><img src = '" & emp_bouton & "'/><b><a href = '#*BIBLIOTHEQUETHEMATIQUE_Grammaires / hébreu'>Consulter les ouvrages de la Bibliothèque pour</b> : Grammaires / hébreu</a>"
             End If
 
             Dim emp_doc As String = ""
