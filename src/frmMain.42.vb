@@ -141,7 +141,7 @@ PrendreJusquaFinDuFichier:
                         ' If a work is neither found locally nor an http link, it is listed with
                         ' the icon from slot 172. Found or online works are listed only in "#BND#"
                         ' mode.
-                        If System.IO.File.Exists(Info_Bibli) = False And InStr(Help_4, "http:") = 0 Then
+                        If System.IO.File.Exists(Info_Bibli) = False And InStr(Help_4, "http") = 0 Then
                             Dim emplacement3 As String
                             emplacement3 = ""
 
