@@ -24,8 +24,6 @@ Partial Public Class frmMain
         fichier = ""
         EmplacementDuFichier(CStr(684), fichier)
 
-        Dim tReader As New IO.StreamReader(fichier)
-
         Dim ligne As String = ""
 
         Dim NomDuDocument As String = ""
@@ -60,6 +58,7 @@ Partial Public Class frmMain
         ' The whole verse list is read once and handed to each range check.
         Dim VersetsEnsemble As String = VDP.ReadToEnd()
         VDP.Close()
+        Dim tReader As New IO.StreamReader(fichier)
 
         Dim SiMonVersetEstDansCeRange As Boolean = False
         Dim debutRange As String = ""
@@ -210,8 +209,6 @@ Partial Public Class frmMain
         fichier = ""
         EmplacementDuFichier(CStr(690), fichier)
 
-        Dim tReader As New IO.StreamReader(fichier)
-
         Dim ligne As String = ""
 
         Dim NomDuDocument As String = ""
@@ -239,6 +236,7 @@ Partial Public Class frmMain
         Dim VDP As New StreamReader(VersetsDeProtestantDroiture)
         Dim VersetsEnsemble As String = VDP.ReadToEnd()
         VDP.Close()
+        Dim tReader As New IO.StreamReader(fichier)
 
         Dim SiMonVersetEstDansCeRange As Boolean = False
         Dim debutRange As String = ""
@@ -364,8 +362,6 @@ Partial Public Class frmMain
         fichier = ""
         EmplacementDuFichier(CStr(693), fichier)
 
-        Dim tReader As New IO.StreamReader(fichier)
-
         Dim ligne As String = ""
 
         Dim NomDuDocument As String = ""
@@ -392,6 +388,7 @@ Partial Public Class frmMain
         Dim VDP As New StreamReader(VersetsDeProtestantDroiture)
         Dim VersetsEnsemble As String = VDP.ReadToEnd()
         VDP.Close()
+        Dim tReader As New IO.StreamReader(fichier)
 
         Dim SiMonVersetEstDansCeRange As Boolean = False
         Dim debutRange As String = ""
