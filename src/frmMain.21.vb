@@ -19,7 +19,6 @@ Partial Public Class frmMain
 
         fctNavigationGenerale.EmplacementDuFichier(708, Emplacement)
 
-        Dim Flux_Entree As New StreamReader(Emplacement)
         Dim Texte_Lu As String = ""
         Dim Verset_Texte As String = ""
         Dim Nom_Livre As String = ""
@@ -52,6 +51,7 @@ Partial Public Class frmMain
         Dim Lecture As String = Flux_Entree_Parametres_Biblia.ReadToEnd
 
         Flux_Entree_Parametres_Biblia.Close()
+        Dim Flux_Entree As New StreamReader(Emplacement)
 
         Try
             Do While Flux_Entree.Peek <> -1
@@ -180,7 +180,6 @@ Partial Public Class frmMain
         'Emplacement de la banque de données
         Dim Emplacement As String = ""
         fctNavigationGenerale.EmplacementDuFichier(711, Emplacement)
-        Dim Flux_Entree As New StreamReader(Emplacement)
         Dim Texte_Lu As String = ""
         ' Uses the first three characters of mot as they stand. DecodeAbrev and LivresFRtoEN are
         ' not called here, so the file's headers must use that same form.
@@ -198,6 +197,7 @@ Partial Public Class frmMain
         Dim Lecture As String = Flux_Entree_Parametres_Biblia.ReadToEnd
 
         Flux_Entree_Parametres_Biblia.Close()
+        Dim Flux_Entree As New StreamReader(Emplacement)
 
         Try
             Do While Flux_Entree.Peek <> -1
@@ -283,7 +283,6 @@ Partial Public Class frmMain
         'Emplacement de la banque de données
         Dim Emplacement As String = ""
         fctNavigationGenerale.EmplacementDuFichier(702, Emplacement)
-        Dim Flux_Entree As New StreamReader(Emplacement)
         Dim Texte_Lu As String = ""
         Dim Nom_Livre As String = ""
         Dim Abrev_Anglaise As String = Mid$(mot, 1, 3)
@@ -304,6 +303,7 @@ Partial Public Class frmMain
         Dim Flux_Entree_Parametres_Biblia As New StreamReader(Chemin)
         Dim Lecture As String = Flux_Entree_Parametres_Biblia.ReadToEnd
         Flux_Entree_Parametres_Biblia.Close()
+        Dim Flux_Entree As New StreamReader(Emplacement)
 
         Dim FlagBool As Boolean = False
         Dim Txt As String = ""
@@ -443,7 +443,6 @@ Partial Public Class frmMain
         'Emplacement de la banque de données
         Dim Emplacement As String = ""
         fctNavigationGenerale.EmplacementDuFichier(714, Emplacement)
-        Dim Flux_Entree As New StreamReader(Emplacement)
         Dim Texte_Lu As String = ""
         Dim Nom_Livre As String = ""
         Dim Abrev_Anglaise As String = Mid$(mot, 1, 3)
@@ -467,6 +466,7 @@ Partial Public Class frmMain
         Dim Lecture As String = Flux_Entree_Parametres_Biblia.ReadToEnd
 
         Flux_Entree_Parametres_Biblia.Close()
+        Dim Flux_Entree As New StreamReader(Emplacement)
 
         Dim FlagBool As Boolean = False
         Dim Txt As String = ""
