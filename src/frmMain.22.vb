@@ -15,7 +15,6 @@ Partial Public Class frmMain
     Private Sub Ajouter_Hampton_Threading(ByVal mot As String)
         Dim emplacement As String = ""
         Call EmplacementDuFichier(717, emplacement)
-        Dim FichierATraiter As New System.IO.StreamReader(emplacement)
         Dim ligne As String = ""
         Dim motAChercher As String = ""
         Dim abrev As String = Mid(mot, 1, 3)
@@ -41,6 +40,7 @@ Partial Public Class frmMain
         ' Read once before the scan, since every range header found is checked against it.
         Dim exportMod As String = chargementModule.ReadToEnd()
         chargementModule.Close()
+        Dim FichierATraiter As New System.IO.StreamReader(emplacement)
         Dim siVersetDansLaListe As Boolean = False
         Dim motRange As String = ""
         Try
@@ -155,7 +155,6 @@ ResumeEtude:
     Private Sub Ajouter_CBS_Threading(ByVal mot As String)
         Dim i As String = ""
         Call EmplacementDuFichier(724, i)
-        Dim j As New System.IO.StreamReader(i)
         Dim ligne As String = ""
         Dim motAChercher As String = ""
         Dim abrev As String = Mid(mot, 1, 3)
@@ -181,6 +180,7 @@ ResumeEtude:
         Dim chargementModule As New System.IO.StreamReader(plage)
         Dim exportMod As String = chargementModule.ReadToEnd()
         chargementModule.Close()
+        Dim j As New System.IO.StreamReader(i)
         Dim siVersetDansLaListe As Boolean = False
         Dim motRange As String = ""
         ' When the book abbreviation contains "Song", no search is made and the page shows "Aucune
