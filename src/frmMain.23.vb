@@ -420,7 +420,6 @@ Partial Public Class frmMain
         Dim EmplacementDuFichier As String = ""
         fctNavigationGenerale.EmplacementDuFichier(736, EmplacementDuFichier)
 
-        Dim MonFichier As New IO.StreamReader(EmplacementDuFichier)
         Dim CettePhrase As String = ""
         Dim LivreFR As String = ""
         Dim Livre As String = ""
@@ -450,6 +449,7 @@ Partial Public Class frmMain
         Dim MonFichierCalvinDeXML As New IO.StreamReader(EmplacementDuFichierCalvinDeXML_Number)
         MonFichierCalvinDeXML_Number = MonFichierCalvinDeXML.ReadToEnd()
         MonFichierCalvinDeXML.Close()
+        Dim MonFichier As New IO.StreamReader(EmplacementDuFichier)
 
         Dim IsItTheOneVerseInTheRange As Boolean = False
         Dim VersetDebutDeLaSection As String = ""
