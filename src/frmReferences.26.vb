@@ -12,7 +12,6 @@ Partial Public Class frmReferences
 
         Dim CheminCommentaire As String = ""
         EmplacementDuFichier(733, CheminCommentaire)
-        Dim truc As New StreamReader(CheminCommentaire)
         Dim Verset As String = ""
         Dim MonBook As String = ""
         ' The book abbreviation is taken as exactly the first three characters of the reference.
@@ -37,6 +36,7 @@ Partial Public Class frmReferences
         Dim LecteurVersets As New StreamReader(VersePath)
         Dim VerseContent As String = LecteurVersets.ReadToEnd
         LecteurVersets.Close()
+        Dim truc As New StreamReader(CheminCommentaire)
         Dim isVerseInRange As Boolean = False
         Dim VerseInNote As String = ""
         Try
@@ -158,7 +158,6 @@ Partial Public Class frmReferences
 
         Dim CheminCommentaire As String = ""
         EmplacementDuFichier(730, CheminCommentaire)
-        Dim truc As New StreamReader(CheminCommentaire)
         Dim Verset As String = ""
         Dim MonBook As String = ""
         Dim LivreFR As String = Mid(mot, 1, 3)
@@ -177,6 +176,7 @@ Partial Public Class frmReferences
         Dim LecteurVersets As New StreamReader(VersePath)
         Dim VerseContent As String = LecteurVersets.ReadToEnd
         LecteurVersets.Close()
+        Dim truc As New StreamReader(CheminCommentaire)
         Dim isVerseInRange As Boolean = False
         Dim VerseInNote As String = ""
         Try
@@ -270,7 +270,6 @@ Partial Public Class frmReferences
     Private Sub Ajouter_Barnes(ByVal mot As String)
         Dim CheminCommentaire As String = ""
         EmplacementDuFichier(727, CheminCommentaire)
-        Dim truc As New StreamReader(CheminCommentaire)
         Dim Verset As String = ""
         Dim MonBook As String = ""
         Dim LivreFR As String = Mid(mot, 1, 3)
@@ -289,6 +288,7 @@ Partial Public Class frmReferences
         Dim LecteurVersets As New StreamReader(VersePath)
         Dim VerseContent As String = LecteurVersets.ReadToEnd
         LecteurVersets.Close()
+        Dim truc As New StreamReader(CheminCommentaire)
         Dim isVerseInRange As Boolean = False
         Dim VerseInNote As String = ""
         Try
