@@ -5,7 +5,6 @@ Partial Public Class frmReferences
         Dim SonChemin As String = ""
         EmplacementDuFichier(733, SonChemin)
 
-        Dim monstreamR As New System.IO.StreamReader(SonChemin)
         Dim MaLigne As String = ""
         Dim Mot_En As String = ""
         Dim Mot_Abrev As String = Mid(mot, 1, 3)
@@ -40,6 +39,7 @@ Partial Public Class frmReferences
         ' The whole file at index 24 is read once per call and passed to the range check.
         Dim strContents3 As String = monstream22.ReadToEnd()
         monstream22.Close()
+        Dim monstreamR As New System.IO.StreamReader(SonChemin)
         Dim checker As Boolean = False
         Dim newVerse As String = ""
 
@@ -176,7 +176,6 @@ Fin:
         Dim SonChemin As String = ""
         EmplacementDuFichier(730, SonChemin)
 
-        Dim monstreamR As New System.IO.StreamReader(SonChemin)
         Dim MaLigne As String = ""
         Dim Mot_En As String = ""
         Dim Mot_Abrev As String = Mid(mot, 1, 3)
@@ -203,6 +202,7 @@ Fin:
 
         Dim strContents3 As String = monstream22.ReadToEnd()
         monstream22.Close()
+        Dim monstreamR As New System.IO.StreamReader(SonChemin)
         Dim checker As Boolean = False
         Dim newVerse As String = ""
 
@@ -315,7 +315,6 @@ Fin:
         Dim SonChemin As String = ""
         EmplacementDuFichier(727, SonChemin)
 
-        Dim monstreamR As New System.IO.StreamReader(SonChemin)
         Dim MaLigne As String = ""
         Dim Mot_En As String = ""
         Dim Mot_Abrev As String = Mid(mot, 1, 3)
@@ -342,6 +341,7 @@ Fin:
 
         Dim strContents3 As String = monstream22.ReadToEnd()
         monstream22.Close()
+        Dim monstreamR As New System.IO.StreamReader(SonChemin)
         Dim checker As Boolean = False
         Dim newVerse As String = ""
 
