@@ -142,6 +142,20 @@ Public Class MenusTests
         Modale(Of frmAbout)(Sub() f.AboutToolStripMenuItem.PerformClick())
     End Sub
 
+    <Fact>
+    Public Sub B8_Aide_JournalVide_SAfficheSansErreur()
+        Dim f = Principal()
+        Dim journal = Path.Combine(Dossier, "tools", "log", "BP_evenements.log")
+        Dim avant = File.ReadAllText(journal)
+        File.WriteAllText(journal, "")
+        Try
+            f.AfficherLeFichierDévénementsToolStripMenuItem.PerformClick()
+            Assert.Equal("Le fichier événements a été copié au Presse-Papier", f.Info.Text)
+        Finally
+            File.WriteAllText(journal, avant & File.ReadAllText(journal))
+        End Try
+    End Sub
+
     Private Shared Function Preferences() As String()
         Return File.ReadAllLines(Path.Combine(Dossier, "tools", "lst", "lst_Preferences.bpf"))
     End Function

@@ -117,6 +117,20 @@ Public Class ProgrammationTests
     End Sub
 
     <Fact>
+    Public Sub H1_VersionEnCSV_UneLigneSansChapitreNArretePasLaLecture()
+        Dim f = OutilsProg()
+        Dim fichier = Path.Combine(Path.GetTempPath(), "bp_prog_titre.bpf")
+        File.WriteAllText(fichier, "Gen Genèse" & vbCrLf & "Gen 1:1 Au commencement." & vbCrLf)
+        Dim sortie = Path.Combine(Dossier, "tools", "sql", "bp_prog_titre.csv")
+        Try
+            Repondre(Sub() f.ConvertirUneVersionEnCSVToolStripMenuItem1.PerformClick(), fichier, "OK")
+            Assert.Equal("Gen 1:1;Gen;1;1;""Au commencement."";1" & vbCr, File.ReadAllText(sortie))
+        Finally
+            File.Delete(sortie)
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub H1_ZefaniaMorphologie_MotsEtStrongParVerset()
         Dim f = OutilsProg()
         Repondre(Sub() f.ConvertirMorphologieZefaniaToolStripMenuItem1.PerformClick(), Entree("zefania_morph.xml"), "OK")
