@@ -265,7 +265,7 @@ Consulter_un_sujet:
                             ' Books that are not on disk and are not web ids get the placeholder
                             ' icon; books that are present are listed only when preference 25 is
                             ' "#BND#".
-                            If Not IO.File.Exists(bibli_specifique) And (InStr(Id_sujet, "http:")) = 0 Then
+                            If Not IO.File.Exists(bibli_specifique) And (InStr(Id_sujet, "http")) = 0 Then
                                 Dim provisoire As String = ""
                                 fctNavigationGenerale.EmplacementDuFichier(172, provisoire)
 

@@ -220,7 +220,7 @@ Partial Public Class frmReferences
 
                                 Call frmWeb.EmplacementBibliotheque(lienAAsimiler, NomTitre)
 
-                                If File.Exists(NomTitre) = False And InStr(lienAAsimiler, "http:") = False Then
+                                If File.Exists(NomTitre) = False And InStr(lienAAsimiler, "http") = False Then
                                     '' Fichier Non Existant
                                     Dim Ressource_ajout_bouton_jaune As String = ""
                                     Call fctNavigationGenerale.EmplacementDuFichier(EPS.BPE.Ref_CheminInaccessible, Ressource_ajout_bouton_jaune)
