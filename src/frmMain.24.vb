@@ -307,12 +307,12 @@ nePasLireLeTexte:
 verifierLeRange:
                 ligne = Trim(ligne)
 
-                ' This also accepts a heading that merely contains the reference, so longer
-                ' headings count as the verse's introduction.
-                If ligne = strPourLeMatch Or InStr(ligne, strPourLeMatch) <> 0 Then
+                ' This also accepts a heading that holds the reference followed by no digit, so a
+                ' heading of a longer verse number (1:10 for 1:1) is not taken as the introduction.
+                If ligne = strPourLeMatch Or (ligne & " ") Like "*" & strPourLeMatch & "[!0-9]*" Then
                     Do
                         ligne = fichier.ReadLine
-                        If InStr(ligne, "@") Then GoTo nePasLireLeTexte
+                        If ligne Is Nothing OrElse InStr(ligne, "@") <> 0 Then GoTo nePasLireLeTexte
                         If IsNumeric(Strings.Right(ligne, 1)) And InStr(ligne, ":") <> 0 And ligne <> "" Then  'pour bien lire toutes les pages (845)
                             Exit Do
                         End If
