@@ -43,18 +43,19 @@ Partial Public Class frmMain
         Dim VersetEstDansCeRange As Boolean = False
         Dim SeriesDeVersets As String = ""
         Dim ChapSectField As String = ""
+        Dim LigneDejaLue As Boolean = False
         Try
             Do While SR.Peek <> -1
                 'Read each line.
-                Ligne = SR.ReadLine()
+                If LigneDejaLue Then LigneDejaLue = False Else Ligne = SR.ReadLine()
                 Ligne = Trim(Ligne)
                 'If we have a corresponding verse title and it is not a blank line
-                If Ligne = Mot_Avec_Arobase Or InStr(Ligne, Mot_Avec_Arobase) <> 0 Then
+                If Ligne = Mot_Avec_Arobase Or (Ligne & " ") Like "*" & Mot_Avec_Arobase & "[!0-9]*" Then
                     Do
                         'Get the next line containing the commentary related to this verse
                         Ligne = SR.ReadLine()
                         'If another verse title, stop reading.
-                        If InStr(Ligne, "@") Then Exit Try
+                        If Ligne Is Nothing OrElse InStr(Ligne, "@") <> 0 Then Exit Try
                         '@Rom 1:10
                         'If we reach the end of the paragraph  
                         'Gal 3:5
@@ -82,8 +83,10 @@ Partial Public Class frmMain
                             'Get the next line containing the commentary related to this verse
                             Ligne = SR.ReadLine()
                             ' Unlike the title block, a range block ends with Exit Do, so the scan
-                            ' goes on and several matching ranges can be added to Commentaire.
-                            If InStr(Ligne, "@") Then Exit Do
+                            ' goes on and several matching ranges can be added to Commentaire. The
+                            ' heading that ends it is tested again by the outer loop.
+                            If Ligne Is Nothing Then Exit Do
+                            If InStr(Ligne, "@") <> 0 Then LigneDejaLue = True : Exit Do
                             Ligne = Trim(Ligne)
                             If Ligne <> "" Then Commentaire = Commentaire & vbCrLf & Ligne
                         Loop
@@ -196,7 +199,7 @@ Partial Public Class frmMain
                         'Get the next line containing the commentary related to this verse
                         Ligne = SR.ReadLine()
                         'If another verse title, stop reading.
-                        If InStr(Ligne, "@") Then Exit Try
+                        If Ligne Is Nothing OrElse InStr(Ligne, "@") <> 0 Then Exit Try
                         'If we reach the end of the paragraph  
                         If IsNumeric(Microsoft.VisualBasic.Right(Ligne, 1)) And InStr(Ligne, ":") <> 0 And Ligne <> "" Then Exit Do
                         Ligne = Trim(Ligne)
@@ -224,7 +227,7 @@ Partial Public Class frmMain
                             ' Here a range block ends with Exit Try, so scanning stops after the
                             ' first range containing the verse. Its notes join the direct notes in
                             ' SeriesDeVersets.
-                            If InStr(Ligne, "@") Then Exit Try
+                            If Ligne Is Nothing OrElse InStr(Ligne, "@") <> 0 Then Exit Try
                             Ligne = Trim(Ligne)
                             If Ligne <> "" Then SeriesDeVersets = SeriesDeVersets & vbCrLf & Ligne
                         Loop
@@ -315,7 +318,7 @@ Partial Public Class frmMain
                         'Get the next line containing the commentary related to this verse
                         Ligne = SR.ReadLine()
                         'If another verse title, stop reading.
-                        If InStr(Ligne, "@") Then Exit Try
+                        If Ligne Is Nothing OrElse InStr(Ligne, "@") <> 0 Then Exit Try
                         'If we reach the end of the paragraph  
                         If IsNumeric(Microsoft.VisualBasic.Right(Ligne, 1)) And InStr(Ligne, ":") <> 0 And Ligne <> "" Then Exit Do
                         Ligne = Trim(Ligne)
