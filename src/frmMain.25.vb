@@ -331,7 +331,6 @@ L0:
 
         Dim NomDuFichier As String = ""
         EmplacementDuFichier(918, NomDuFichier)
-        Dim MonStreamReader As New System.IO.StreamReader(NomDuFichier)
         Dim MaLigne As String = ""
 
         Dim MaSubstr As String = ""
@@ -349,6 +348,7 @@ L0:
         Dim SR As System.IO.StreamReader = New StreamReader(MaDB)
         Dim bible As String = SR.ReadToEnd
         SR.Close()
+        Dim MonStreamReader As New System.IO.StreamReader(NomDuFichier)
         Try
             Do While MonStreamReader.Peek() <> -1
                 MaLigne = MonStreamReader.ReadLine()
