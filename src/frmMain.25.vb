@@ -54,7 +54,7 @@ Partial Public Class frmMain
                         MaLigne = MonStreamReader.ReadLine()
                         ' A line containing "@" is the next entry's header, so the whole search
                         ' ends here and not just this entry.
-                        If InStr(MaLigne, "@") Then GoTo L0
+                        If MaLigne Is Nothing OrElse InStr(MaLigne, "@") <> 0 Then GoTo L0
                         ' A line ending in a digit and containing ":" is read as another verse
                         ' reference. It ends the entry, and because MaLigne still holds it, it is
                         ' tested as a possible range header just below.
@@ -82,7 +82,7 @@ Partial Public Class frmMain
 
                         Do
                             MaLigne = MonStreamReader.ReadLine()
-                            If InStr(MaLigne, "@") Then GoTo L0
+                            If MaLigne Is Nothing OrElse InStr(MaLigne, "@") <> 0 Then GoTo L0
                             MaLigne = Trim(MaLigne)
                             If MaLigne <> "" Then
                                 res = res & vbNewLine & MaLigne
@@ -172,7 +172,7 @@ L0:
                 If MaLigne = MonMot Then
                     Do
                         MaLigne = MonStreamReader.ReadLine()
-                        If InStr(MaLigne, "@") Then GoTo L0
+                        If MaLigne Is Nothing OrElse InStr(MaLigne, "@") <> 0 Then GoTo L0
                         If IsNumeric(Strings.Right(MaLigne, 1)) And InStr(MaLigne, ":") <> 0 And MaLigne <> "" Then Exit Do
                         MaLigne = Trim(MaLigne)
                         If MaLigne <> "" Then
@@ -359,7 +359,7 @@ L0:
                     MaLigne = MonStreamReader.ReadLine()
                     Do
                         MaLigne = MonStreamReader.ReadLine()
-                        If InStr(MaLigne, "@") Then GoTo L0
+                        If MaLigne Is Nothing OrElse InStr(MaLigne, "@") <> 0 Then GoTo L0
                         MaLigne = Trim(MaLigne)
                         If MaLigne <> "" Then
                             If InStr(MaLigne, "-") Then
