@@ -139,7 +139,7 @@ Partial Public Class frmMain
             fctNavigationGenerale.EmplacementDuFichier(658, titreResultatSecondaire)
             fctNavigationGenerale.EnregistreCeDocument(MonTexte, titreResultatSecondaire)
         Catch ex As Exception
-
+            fctGestionDesErreurs.BP_Log("frmMain.Ajouter_Rashi_Threading : " & ex.Message & vbNewLine & ex.StackTrace)
         End Try
     End Sub
 #End Region
@@ -250,7 +250,7 @@ Partial Public Class frmMain
             fctNavigationGenerale.EmplacementDuFichier(553, titreResultatSecondaire)
             fctNavigationGenerale.EnregistreCeDocument(MonTexte, titreResultatSecondaire)
         Catch ex As Exception
-
+            fctGestionDesErreurs.BP_Log("frmMain.Ajouter_SchaffPopularCommentary_Threading : " & ex.Message & vbNewLine & ex.StackTrace)
         End Try
     End Sub
 #End Region
@@ -359,7 +359,7 @@ Partial Public Class frmMain
             fctNavigationGenerale.EmplacementDuFichier(359, titreResultatSecondaire)
             fctNavigationGenerale.EnregistreCeDocument(MonTexteFinal, titreResultatSecondaire)
         Catch ex As Exception
-
+            fctGestionDesErreurs.BP_Log("frmMain.Ajouter_BCB_Threading : " & ex.Message & vbNewLine & ex.StackTrace)
         End Try
     End Sub
 #End Region
@@ -518,7 +518,7 @@ Partial Public Class frmMain
             fctNavigationGenerale.EmplacementDuFichier(356, titreResultatSecondaire)
             fctNavigationGenerale.EnregistreCeDocument(MonTexteFinal, titreResultatSecondaire)
         Catch ex As Exception
-
+            fctGestionDesErreurs.BP_Log("frmMain.Ajouter_NICOLL_Threading : " & ex.Message & vbNewLine & ex.StackTrace)
         End Try
     End Sub
 #End Region
