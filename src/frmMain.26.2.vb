@@ -99,12 +99,11 @@ Partial Public Class frmMain
 
                         ' A block runs until the next line containing '@' anywhere in it. That
                         ' closing line is handed back to the outer loop and tested there, so a
-                        ' heading directly after a block can match. ReadLine returns Nothing at
-                        ' end of file and only '@' stops this loop, so every block must be
-                        ' followed by a line holding '@'.
+                        ' heading directly after a block can match. The end of the file also
+                        ' stops this loop.
                         BuDonneesArtICCNT2 = myStreamReader.ReadLine()
 
-                        If InStr(BuDonneesArtICCNT2, "@") Then
+                        If BuDonneesArtICCNT2 Is Nothing OrElse InStr(BuDonneesArtICCNT2, "@") <> 0 Then
                             LigneEnAttente = BuDonneesArtICCNT2
                             Exit While
                         End If
@@ -130,7 +129,7 @@ Partial Public Class frmMain
                         ' which is handed back to the outer loop.
                         BuDonneesArtICCNT2 = myStreamReader.ReadLine()
 
-                        If InStr(BuDonneesArtICCNT2, "@") <> 0 Then
+                        If BuDonneesArtICCNT2 Is Nothing OrElse InStr(BuDonneesArtICCNT2, "@") <> 0 Then
                             LigneEnAttente = BuDonneesArtICCNT2
                             Exit While
                         End If
@@ -170,7 +169,8 @@ Partial Public Class frmMain
                         While True
                             BuDonneesArtICCNT2 = myStreamReader.ReadLine()
 
-                            If InStr(BuDonneesArtICCNT2, "@") <> 0 Then
+                            If BuDonneesArtICCNT2 Is Nothing OrElse InStr(BuDonneesArtICCNT2, "@") <> 0 Then
+                                LigneEnAttente = BuDonneesArtICCNT2
                                 Exit While
                             End If
                             BuDonneesArtICCNT2 = Trim(BuDonneesArtICCNT2)
@@ -340,7 +340,7 @@ Partial Public Class frmMain
 
                         BuMot1 = myStreamReader.ReadLine()
 
-                        If InStr(BuMot1, "@") Then
+                        If BuMot1 Is Nothing OrElse InStr(BuMot1, "@") <> 0 Then
                             Exit While
                         End If
 
@@ -494,7 +494,8 @@ Partial Public Class frmMain
 
                         BuDonneesArtALF = myStreamReader.ReadLine()
 
-                        If InStr(BuDonneesArtALF, "@") Then
+                        If BuDonneesArtALF Is Nothing OrElse InStr(BuDonneesArtALF, "@") <> 0 Then
+                            LigneEnAttente = BuDonneesArtALF
                             Exit While
                         End If
 
@@ -525,7 +526,7 @@ Partial Public Class frmMain
                             Continue While
                         End If
 
-                        If InStr(BuDonneesArtALF, "@") <> 0 Then
+                        If BuDonneesArtALF Is Nothing OrElse InStr(BuDonneesArtALF, "@") <> 0 Then
                             LigneEnAttente = BuDonneesArtALF
                             Exit While
                         End If
@@ -557,7 +558,8 @@ Partial Public Class frmMain
                         While True
                             BuDonneesArtALF = myStreamReader.ReadLine()
 
-                            If InStr(BuDonneesArtALF, "@") <> 0 Then
+                            If BuDonneesArtALF Is Nothing OrElse InStr(BuDonneesArtALF, "@") <> 0 Then
+                                LigneEnAttente = BuDonneesArtALF
                                 Exit While
                             End If
                             BuDonneesArtALF = Trim(BuDonneesArtALF)
