@@ -185,7 +185,7 @@ VerifierEntete:
                         If UneLigne = Nothing Then
                             Exit Do
                         ElseIf InStr(UneLigne, "@") Then
-                            GoTo Suivant
+                            GoTo VerifierEntete
                         Else
                             UneLigne = Trim(UneLigne)
                             If UneLigne <> "" Then
@@ -207,7 +207,7 @@ VerifierEntete:
 
                     If UneLigne Is Nothing Then
                         Exit Do
-                    ElseIf InStr(UneLigne, ChapitreCDMotEntier) <> 0 Then
+                    ElseIf Trim(UneLigne) = ChapitreCDMotEntier Then
 
                     ElseIf InStr(UneLigne, "@") Then
                         Exit Do
@@ -402,7 +402,7 @@ VerifierEntete:
                         If UneLigne Is Nothing Then
                             Exit Do
                         ElseIf InStr(UneLigne, "@") Then
-                            GoTo Prochain
+                            GoTo VerifierEntete
                         Else
                             UneLigne = Trim(UneLigne)
                             If UneLigne <> "" Then
@@ -451,8 +451,10 @@ VerifierEntete:
                     If OKplus Then
                         Do
                             UneLigne = LeFichier.ReadLine
-                            If UneLigne Is Nothing OrElse InStr(UneLigne, "@") <> 0 Then
+                            If UneLigne Is Nothing Then
                                 Exit Do
+                            ElseIf InStr(UneLigne, "@") Then
+                                GoTo VerifierEntete
                             Else
                                 UneLigne = Trim(UneLigne)
                                 If UneLigne <> "" Then
