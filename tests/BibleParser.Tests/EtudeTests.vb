@@ -185,6 +185,33 @@ Public Class EtudeTests
         End Try
     End Sub
 
+    ''' <summary>MacLaren (thread 4) and Rashi (thread 3) added to the chosen commentaries: the
+    ''' verse's MacLaren entry ends its file, and its Rashi note names a Hebrew word.</summary>
+    <Fact>
+    Public Sub Commentaires_DerniereEntreeDuFichier_EtMotHebreu()
+        Dim lst = Path.Combine(Dossier, "tools", "lst", "lst_Locations.bpf")
+        Dim choix As String = "" : EmplacementDuFichier(857, choix)
+        Dim avantLst = File.ReadAllBytes(lst), avantChoix = File.ReadAllBytes(choix)
+        Dim tmp = Path.Combine(Dossier, "tools", "tmp")
+        File.AppendAllText(lst, vbCrLf & "#742;\tools\tmp\mcl.bpf" & vbCrLf & "#743;\tools\tmp\mcl.htm" & vbCrLf &
+                           "#657;\tools\tmp\rashi.bpf" & vbCrLf & "#658;\tools\tmp\rashi.htm" & vbCrLf)
+        File.AppendAllText(choix, vbCrLf & "MacLaren" & vbCrLf & "Rashi")
+        File.WriteAllText(Path.Combine(tmp, "mcl.bpf"), "@Genesis 1:2" & vbCrLf & "The Spirit moving." & vbCrLf & "@Genesis 1:1" & vbCrLf & "God before all things.")
+        File.WriteAllText(Path.Combine(tmp, "rashi.bpf"), "@Genesis 1:1" & vbCrLf & "Heb. בְּרֵאשִׁית is a construct." & vbCrLf & "@Genesis 1:2" & vbCrLf & "Other note.")
+        Try
+            Dim f = Aller("Genèse", "1", "1")
+            f.btnCommentaires.PerformClick()
+            Fenetre(f, "Commentaires : Genèse 1:1")
+            Dim html = Page(168)
+            Assert.Contains("God before all things", html)
+            Assert.DoesNotContain("The Spirit moving", html)
+            Assert.Contains("'SBL Hebrew'> בְּרֵאשִׁית", html)
+        Finally
+            File.WriteAllBytes(lst, avantLst)
+            File.WriteAllBytes(choix, avantChoix)
+        End Try
+    End Sub
+
     <Fact>
     Public Sub VersionsFrancaises_DuVerset()
         Dim f = Aller("Genèse", "1", "1")
