@@ -225,6 +225,7 @@ L0:
             EmplacementDuFichier(362, DossierCache)
             EnregistreCeDocument(res, DossierCache)
         Catch ex As Exception
+            BP_Log("frmMain.Ajouter_JFB_Threading : " & ex.Message & vbNewLine & ex.StackTrace)
         End Try
     End Sub
     Private Sub Ajouter_JNTC_Threading(ByVal mot As String)
@@ -325,6 +326,7 @@ L0:
             EmplacementDuFichier(661, DossierCache)
             EnregistreCeDocument(lecommentaire, DossierCache)
         Catch ex As Exception
+            BP_Log("frmMain.Ajouter_JNTC_Threading : " & ex.Message & vbNewLine & ex.StackTrace)
         End Try
     End Sub
     Private Sub Ajouter_HJO_Threading(ByVal mot As String)
