@@ -373,7 +373,7 @@ Partial Public Class frmMain
             EnregistreCeDocument(Commentaire, Emplacement)
 
         Catch E As Exception
-
+            BP_Log("frmMain.Ajouter_JFB_Threading : " & E.Message & vbCrLf & E.StackTrace)
         End Try
 
     End Sub
@@ -475,7 +475,7 @@ Partial Public Class frmMain
             EmplacementDuFichier(661, Emplacement)
             EnregistreCeDocument(Commentaire, Emplacement)
         Catch E As Exception
-
+            BP_Log("frmMain.Ajouter_JNTC_Threading : " & E.Message & vbCrLf & E.StackTrace)
         End Try
 
     End Sub
