@@ -113,7 +113,7 @@ Partial Public Class frmMain
             Call EmplacementDuFichier(550, monFichier)
             Call EnregistreCeDocument(VersetPrecedentRecupere, monFichier)
         Catch erreur As Exception
-
+            Call BP_Log("frmMain.Ajouter_Godet_Commentaires_Threading : " & erreur.Message & vbCrLf & erreur.StackTrace)
         End Try
     End Sub
 
@@ -166,6 +166,7 @@ Partial Public Class frmMain
             Call EmplacementDuFichier(517, monFichier)
             Call EnregistreCeDocument(entree, monFichier)
         Catch erreur As Exception
+            Call BP_Log("frmMain.Ajouter_CommentairesSpecialises_Threading : " & erreur.Message & vbCrLf & erreur.StackTrace)
         End Try
 
     End Sub
@@ -498,7 +499,7 @@ Verif:
             Call EmplacementDuFichier(342, monFichier)
             Call EnregistreCeDocument(lig3F, monFichier)
         Catch erreur As Exception
-
+            Call BP_Log("frmMain.Ajouter_Kuen_Threading : " & erreur.Message & vbCrLf & erreur.StackTrace)
         End Try
     End Sub
 End Class
