@@ -21,9 +21,6 @@ Partial Public Class frmMain
     'objectif: récupérer pour un verset donné, le texte du commentaire de Molles.
 
     Dim EmplacementMOL As String = "" : FCTNavigationGenerale.EmplacementDuFichier(699, EmplacementMOL)
-    ' The file is opened outside the Try, so a missing file throws out of this method instead of
-    ' being logged.
-    Dim txtMOL As New IO.StreamReader(EmplacementMOL)
     Dim Ligne_ As String = ""
     Dim test As String = ""
     Dim base As String = Mid(mot, 1, 3)
@@ -56,6 +53,9 @@ Partial Public Class frmMain
     ' every range header met.
     monPchtDeBible = strReader.ReadToEnd
     strReader.Close()
+    ' The file is opened outside the Try, so a missing file throws out of this method instead of
+    ' being logged.
+    Dim txtMOL As New IO.StreamReader(EmplacementMOL)
 
     Dim monversetEstDansCeRange As Boolean = False
     Dim Auxiliaire As String = ""
@@ -190,7 +190,6 @@ Partial Public Class frmMain
   Private Sub Ajouter_MNP_Threading(mot As String)
     'objectif: récupérer pour un verset donné, le texte du commentaire de Mackintosh.
     Dim EmplacementMNP As String = "" : FCTNavigationGenerale.EmplacementDuFichier(696, EmplacementMNP)
-    Dim txtMNP As New IO.StreamReader(EmplacementMNP)
     Dim Ligne_ As String = ""
     Dim test As String = ""
     Dim base As String = Mid(mot, 1, 3)
@@ -217,6 +216,7 @@ Partial Public Class frmMain
     strReader = New StreamReader(TB)
     monPchtDeBible = strReader.ReadToEnd
     strReader.Close()
+    Dim txtMNP As New IO.StreamReader(EmplacementMNP)
 
     Dim monversetEstDansCeRange As Boolean = False
     Dim Auxiliaire As String = ""
@@ -332,7 +332,6 @@ Partial Public Class frmMain
   Private Sub Ajouter_Kretzmann_Threading(mot As String)
     'objectif: récupérer pour un verset donné, le texte du commentaire de Kretzmann.
     Dim EmplacementKRE As String = "" : FCTNavigationGenerale.EmplacementDuFichier(705, EmplacementKRE)
-    Dim txtKRE As New IO.StreamReader(EmplacementKRE)
     Dim Ligne_ As String = ""
     Dim test As String = ""
     Dim base As String = Mid(mot, 1, 3)
@@ -359,6 +358,7 @@ Partial Public Class frmMain
     strReader = New StreamReader(TB)
     monPchtDeBible = strReader.ReadToEnd
     strReader.Close()
+    Dim txtKRE As New IO.StreamReader(EmplacementKRE)
 
     Dim monversetEstDansCeRange As Boolean = False
     Dim Auxiliaire As String = ""
