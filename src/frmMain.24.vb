@@ -10,9 +10,6 @@ Partial Public Class frmMain
     Private Sub Ajouter_WCA_Threading(ByVal mot As String)
         Dim mfi As String = ""
         EmplacementDuFichier(739, mfi)
-        ' The reader is opened outside the Try, so a missing file throws to the caller. Every path
-        ' that reaches the label closes it.
-        Dim fichier As New StreamReader(mfi)
         Dim ligne As String = ""
         Dim abre As String = ""
         Dim abre2 As String = Mid(mot, 1, 3)
@@ -39,6 +36,9 @@ Partial Public Class frmMain
         ' The whole verse file is read once and passed to every range check.
         Dim verseme As String = FileReader.ReadToEnd
         FileReader.Close()
+        ' The reader is opened outside the Try, so a missing file throws to the caller. Every path
+        ' that reaches the label closes it.
+        Dim fichier As New StreamReader(mfi)
         Dim estDansLeRange As Boolean = False
         Dim leRangeEN As String = ""
         Dim leRangeFR As String = ""
@@ -157,7 +157,6 @@ nePasLireLeTexte:
     Private Sub Ajouter_MCL_Threading(ByVal mot As String)
         Dim mfi As String = ""
         EmplacementDuFichier(742, mfi)
-        Dim fichier As New StreamReader(mfi)
         Dim ligne As String = ""
         Dim abre As String = ""
         Dim abre2 As String = Mid(mot, 1, 3)
@@ -178,6 +177,7 @@ nePasLireLeTexte:
         Dim FileReader As New StreamReader(mfiv)
         Dim verseme As String = FileReader.ReadToEnd
         FileReader.Close()
+        Dim fichier As New StreamReader(mfi)
         Dim estDansLeRange As Boolean = False
         Dim leRange As String = ""
         Try
@@ -277,7 +277,6 @@ nePasLireLeTexte:
     Private Sub Ajouter_Fairbairn_Threading(ByVal mot As String)
         Dim mfi As String = ""
         EmplacementDuFichier(750, mfi)
-        Dim fichier As New StreamReader(mfi)
         Dim ligne As String = ""
         Dim abre As String = ""
         Dim abre2 As String = Mid(mot, 1, 3)
@@ -298,6 +297,7 @@ nePasLireLeTexte:
         Dim FileReader As New StreamReader(mfiv)
         Dim verseme As String = FileReader.ReadToEnd
         FileReader.Close()
+        Dim fichier As New StreamReader(mfi)
         Dim estDansLeRange As Boolean = False
         Dim leRange As String = ""
         Dim leRangeDeLintroduction As String = ""
