@@ -14,7 +14,6 @@ Partial Public Class frmMain
 
         Dim NomDuFichier As String = ""
         EmplacementDuFichier(663, NomDuFichier)
-        Dim MonStreamReader As New System.IO.StreamReader(NomDuFichier)
         Dim MaLigne As String = ""
 
         Dim MaSubstr As String = ""
@@ -42,6 +41,7 @@ Partial Public Class frmMain
         ' falls inside a range.
         Dim bible As String = SR.ReadToEnd
         SR.Close()
+        Dim MonStreamReader As New System.IO.StreamReader(NomDuFichier)
         Dim vu As Boolean = False
         Dim ct As String = ""
 
