@@ -375,7 +375,6 @@ Partial Public Class frmMain
         Dim MonFichier As String = ""
         fctNavigationGenerale.EmplacementDuFichier(355, MonFichier)
         Dim MonVraieOngletDansNicoll As String = mot
-        Dim MonFichierSource As New StreamReader(MonFichier)
         Dim TexteDuFichier As String = ""
         Dim MaLigneTemp As String = ""
         ' Nicoll blocks cover a whole chapter, so the header is mot up to the colon plus ":1-99".
@@ -401,6 +400,7 @@ Partial Public Class frmMain
         Dim MonFichiersourceNicoll As New StreamReader(MonFichierNicoll)
         MonTexteNicoll = MonFichiersourceNicoll.ReadToEnd
         MonFichiersourceNicoll.Close()
+        Dim MonFichierSource As New StreamReader(MonFichier)
 
         Dim VraieOngletVraiment As String = ""
         Try
