@@ -128,7 +128,6 @@ Fini:
     Private Sub Ajouter_CGS2_Threading(ByVal mot As String)
         Dim UnFichier As String = ""
         fctNavigationGenerale.EmplacementDuFichier(349, UnFichier)
-        Dim LeFichier As New StreamReader(UnFichier)
         Dim UneLigne As String = ""
         Dim NouveauMot As String = ""
 
@@ -166,6 +165,7 @@ Fini:
         Dim LecteurMonCommentaire As New StreamReader(EmplacementMonCommentaire)
         Dim MonCommentaire As String = LecteurMonCommentaire.ReadToEnd
         LecteurMonCommentaire.Close()
+        Dim LeFichier As New StreamReader(UnFichier)
 
         Dim OKplus As Boolean = False
         Dim ConstrucResultText2 As String = ""
@@ -358,7 +358,6 @@ Suivant:
         Dim abbrev As String = ""
 
         fctNavigationGenerale.EmplacementDuFichier(722, UnFichier)
-        Dim LeFichier As New StreamReader(UnFichier)
         UneLigne = ""
 
         abbrev = Mid(mot, 1, 3)
@@ -386,6 +385,7 @@ Suivant:
         Dim LecteurMonCommentaire As New StreamReader(EmplacementMonCommentaire)
         Dim MonCommentaire As String = LecteurMonCommentaire.ReadToEnd
         LecteurMonCommentaire.Close()
+        Dim LeFichier As New StreamReader(UnFichier)
 
         OKplus = False
 
