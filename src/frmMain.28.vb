@@ -11,7 +11,6 @@ Partial Public Class frmMain
     Private Sub Ajouter_Alford2_Threading(ByVal mot As String)
         Dim cheminAlford As String = ""
         EmplacementDuFichier(723, cheminAlford)
-        Dim SR_Alford As New StreamReader(cheminAlford)
         Dim LigneDuFichier As String = ""
         Dim aa As String = ""
         ' For "Rom 8:28" this is "Rom". After LivresFRtoEN the lookups are built from the
@@ -42,6 +41,7 @@ Partial Public Class frmMain
         ' reopened for each range heading.
         Dim SR_Alford8 As String = SR_Alford7.ReadToEnd
         SR_Alford7.Close()
+        Dim SR_Alford As New StreamReader(cheminAlford)
 
         Dim bb_prime As Boolean = False
         Dim Ligneencours As String = "" : Dim Ligneencours2 As String = ""
@@ -76,10 +76,10 @@ Partial Public Class frmMain
                     Do
                         LigneDuFichier = SR_Alford.ReadLine
                         ' Lines that repeat the verse heading are skipped rather than ending the
-                        ' block.
+                        ' block. Another heading ends it and is tested again by the outer loop.
                         If LigneDuFichier Is Nothing Then Exit Do
-                        If InStr(LigneDuFichier, reference_chapitre_b) = 0 Then
-                            If InStr(LigneDuFichier, "@") <> 0 Then Exit Do
+                        If Not (LigneDuFichier & " ") Like "*" & reference_chapitre_b & "[!0-9]*" Then
+                            If InStr(LigneDuFichier, "@") <> 0 Then ligneEnAttente = LigneDuFichier : Exit Do
 
                             LigneDuFichier = Trim(LigneDuFichier)
                             If LigneDuFichier <> "" Then
@@ -114,7 +114,8 @@ Partial Public Class frmMain
                         Do
 
                             LigneDuFichier = SR_Alford.ReadLine
-                            If LigneDuFichier Is Nothing OrElse InStr(LigneDuFichier, "@") <> 0 Then Exit Do
+                            If LigneDuFichier Is Nothing Then Exit Do
+                            If InStr(LigneDuFichier, "@") <> 0 Then ligneEnAttente = LigneDuFichier : Exit Do
                             LigneDuFichier = Trim(LigneDuFichier)
                             If LigneDuFichier <> "" Then
 
@@ -290,7 +291,8 @@ Partial Public Class frmMain
             EmplacementDuFichier(550, fichier1)
 
             EnregistreCeDocument(Passage_complet, fichier1)
-        Catch : End Try
+        Catch ex As Exception : BP_Log("frmMain.Ajouter_Godet_Commentaires_Threading : " + ex.Message + vbCrLf + ex.StackTrace)
+        End Try
 
     End Sub
 
@@ -350,7 +352,8 @@ Partial Public Class frmMain
 
 
             EnregistreCeDocument(contenu, ToutDansUnFichier)
-        Catch : End Try
+        Catch ex As Exception : BP_Log("frmMain.Ajouter_CommentairesSpecialises_Threading : " + ex.Message + vbCrLf + ex.StackTrace)
+        End Try
 
 
 
