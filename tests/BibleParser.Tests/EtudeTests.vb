@@ -185,6 +185,30 @@ Public Class EtudeTests
         End Try
     End Sub
 
+    ''' <summary>Alford added to the chosen commentaries: the entry of verse 1:1 ends at the
+    ''' heading of 1:10, and the chapter entry that follows is still read.</summary>
+    <Fact>
+    Public Sub Commentaires_Alford_VersetUnPasDix()
+        Dim lst = Path.Combine(Dossier, "tools", "lst", "lst_Locations.bpf")
+        Dim choix As String = "" : EmplacementDuFichier(857, choix)
+        Dim avantLst = File.ReadAllBytes(lst), avantChoix = File.ReadAllBytes(choix)
+        File.AppendAllText(lst, vbCrLf & "#723;\tools\tmp\alf.bpf" & vbCrLf & "#344;\tools\tmp\alf.htm" & vbCrLf)
+        File.AppendAllText(choix, vbCrLf & "Alford")
+        File.WriteAllLines(Path.Combine(Dossier, "tools", "tmp", "alf.bpf"), {"@Matthew 1:1", "Note un", "@Matthew 1:10", "Note dix", "@Matthew 1", "Intro"})
+        Try
+            Dim f = Aller("Matthieu", "1", "1")
+            f.btnCommentaires.PerformClick()
+            Fenetre(f, "Commentaires : Matthieu 1:1")
+            Dim html = Page(344)
+            Assert.Contains("Note un", html)
+            Assert.Contains("Intro", html)
+            Assert.DoesNotContain("Note dix", html)
+        Finally
+            File.WriteAllBytes(lst, avantLst)
+            File.WriteAllBytes(choix, avantChoix)
+        End Try
+    End Sub
+
     ''' <summary>MacLaren (thread 4) and Rashi (thread 3) added to the chosen commentaries: the
     ''' verse's MacLaren entry ends its file, and its Rashi note names a Hebrew word.</summary>
     <Fact>
