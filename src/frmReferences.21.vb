@@ -19,8 +19,6 @@ Partial Public Class frmReferences
         'Ensuite, je vais relire le résultat _
         'et voir si mon verset est dans une portée
         fctNavigationGenerale.EmplacementDuFichier(340, chemin_des_references)
-        ' The reader is opened outside the Try, so a missing file throws to the caller.
-        Dim FReferences As New IO.StreamReader(chemin_des_references)
         Dim Ligne As String = ""
         ' Kuen writes verses with a dot, e.g. "5.3"; Mot3 turns mot back to colon form for the
         ' range check.
@@ -42,6 +40,8 @@ Partial Public Class frmReferences
         Dim FDocument3 As New StreamReader(StreamDocument)
         Dim Document As String = FDocument3.ReadToEnd
         FDocument3.Close()
+        ' The reader is opened outside the Try, so a missing file throws to the caller.
+        Dim FReferences As New IO.StreamReader(chemin_des_references)
         'fin reoptimisation
         Dim VersetCourant As String = ""
         Dim verifseculier As Boolean = False
@@ -54,7 +54,7 @@ Partial Public Class frmReferences
                     Kue = Kue & "<br /><br /><font color = 'green'><b>" & Mid(Ligne, InStr(Ligne, "]") + 2, Ligne.Length)
                     Do
                         Ligne = FReferences.ReadLine
-                        If InStr(Ligne, "@") <> 0 Then Exit Do
+                        If Ligne Is Nothing OrElse InStr(Ligne, "@") <> 0 Then Exit Do
                         Kue = Kue & vbNewLine & Ligne
                     Loop
                 End If
@@ -76,7 +76,7 @@ Partial Public Class frmReferences
                         Kue = Kue & "<br /><br /><font color = 'green'><b>" & Mid(Ligne, InStr(Ligne, "]") + 2, Ligne.Length)
                         Do
                             Ligne = FReferences.ReadLine
-                            If InStr(Ligne, "@") <> 0 Then Exit Do
+                            If Ligne Is Nothing OrElse InStr(Ligne, "@") <> 0 Then Exit Do
                             Kue = Kue & vbNewLine & Ligne
                         Loop
                         ' The flag is passed in again for the next range line, so it is reset here
