@@ -327,7 +327,6 @@ Partial Public Class frmReferences
         Dim emplac As String = ""
 
         fctNavigationGenerale.EmplacementDuFichier(681, emplac)
-        Dim objReaderBasePseudos_B As New StreamReader(emplac)
         Dim contenu As String = ""
 
         Dim abrev As String = ""
@@ -358,6 +357,7 @@ Partial Public Class frmReferences
         Dim tempStreamReader As New StreamReader(codeHTML)
         Dim Xhtml As String = tempStreamReader.ReadToEnd
         tempStreamReader.Close()
+        Dim objReaderBasePseudos_B As New StreamReader(emplac)
 
         Dim trouve As Boolean = False
 
