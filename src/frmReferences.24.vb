@@ -23,7 +23,6 @@ Partial Public Class frmReferences
         EmplacementDuFichier(851, Fichier)
 
         ' Décodons chaque ligne de ce fichier
-        Dim objStreamReader As New System.IO.StreamReader(Fichier)
         Dim s As String = ""
         Dim Livre As String = ""
         Dim CODAbrev As String = ""
@@ -56,6 +55,7 @@ Partial Public Class frmReferences
         ' to the range check.
         Dim Bible As String = objStreamReader2.ReadToEnd()
         objStreamReader2.Close()
+        Dim objStreamReader As New System.IO.StreamReader(Fichier)
 
 
         ' --------------------------------------------------------------------------------------'
@@ -195,7 +195,6 @@ Terminus:
         EmplacementDuFichier(663, Fichier)
 
         ' Décodons chaque ligne de ce fichier
-        Dim objStreamReader As New System.IO.StreamReader(Fichier)
         Dim s As String = ""
         Dim Livre As String = ""
         Dim CODAbrev As String = ""
@@ -220,6 +219,7 @@ Terminus:
         Dim objStreamReader2 As New System.IO.StreamReader(Fichier2)
         Dim Bible As String = objStreamReader2.ReadToEnd()
         objStreamReader2.Close()
+        Dim objStreamReader As New System.IO.StreamReader(Fichier)
 
 
         ' --------------------------------------------------------------------------------------'
@@ -235,7 +235,7 @@ Terminus:
                     ' Va falloir extraire tous les versets jusqu'à la prochaine ligne @XXXX
                     Do
                         s = objStreamReader.ReadLine
-                        If InStr(s, "@") Then GoTo Terminus
+                        If s Is Nothing OrElse InStr(s, "@") <> 0 Then GoTo Terminus
                         ' A non-empty line that ends in a digit and holds a ':' is taken as a
                         ' verse reference. It ends the chapter text without ending the search, and
                         ' in this same pass that line falls through to the range test below.
@@ -256,7 +256,7 @@ Terminus:
                     If FoundTheVerse Then
                         Do
                             s = objStreamReader.ReadLine
-                            If InStr(s, "@") Then GoTo Terminus
+                            If s Is Nothing OrElse InStr(s, "@") <> 0 Then GoTo Terminus
                             s = Trim(s) 'enlever les espaces avant ou après le verset
                             If s <> "" Then Texte = Texte & vbCrLf & s
                         Loop While True
@@ -340,7 +340,6 @@ Terminus:
         EmplacementDuFichier(750, Fichier)
 
         ' Décodons chaque ligne de ce fichier
-        Dim objStreamReader As New System.IO.StreamReader(Fichier)
         Dim s As String = ""
         Dim Livre As String = ""
         Dim CODAbrev As String = ""
@@ -365,6 +364,7 @@ Terminus:
         Dim objStreamReader2 As New System.IO.StreamReader(Fichier2)
         Dim Bible As String = objStreamReader2.ReadToEnd()
         objStreamReader2.Close()
+        Dim objStreamReader As New System.IO.StreamReader(Fichier)
 
 
         ' --------------------------------------------------------------------------------------'
@@ -377,14 +377,16 @@ Terminus:
             Do While objStreamReader.Peek <> -1
 
                 s = objStreamReader.ReadLine
+VerifierEntete:
                 s = Trim(s)
-                ' The InStr test also accepts a header with text after the reference, as with the
-                ' chapter introduction lines.
-                If s = Chapitre Or InStr(s, Chapitre) <> 0 Then
+                ' The Like test also accepts a header with text after the reference, as with the
+                ' chapter introduction lines, but not the header of a longer verse number (1:10
+                ' for 1:1).
+                If s = Chapitre Or (s & " ") Like "*" & Chapitre & "[!0-9]*" Then
                     ' Va falloir extraire tous les versets jusqu'à la prochaine ligne @XXXX
                     Do
                         s = objStreamReader.ReadLine
-                        If InStr(s, "@") Then GoTo Terminus
+                        If s Is Nothing OrElse InStr(s, "@") <> 0 Then GoTo Terminus
                         ' This is the same stop rule as in Ajouter_Benson, but the lines before it
                         ' go to entete, not Texte.
                         If IsNumeric(Strings.Right(s, 1)) And InStr(s, ":") <> 0 And s <> "" Then Exit Do
@@ -404,9 +406,10 @@ Terminus:
                     If FoundTheVerse Then
                         Do
                             s = objStreamReader.ReadLine
-                            ' Exit Do instead of GoTo keeps the scan going, so every range header
-                            ' that passes the check adds its block to Texte, in file order.
-                            If InStr(s, "@") Then Exit Do
+                            ' Going back to the heading tests keeps the scan going and tests the heading
+                            ' that ends this block, so every range header that passes the check adds
+                            ' its block to Texte, in file order.
+                            If s Is Nothing OrElse InStr(s, "@") <> 0 Then GoTo VerifierEntete
                             s = Trim(s) 'enlever les espaces avant ou après le verset
                             If s <> "" Then Texte = Texte & vbCrLf & s
                         Loop While True
