@@ -11,7 +11,6 @@ Partial Public Class frmReferences
         Dim EmplacementFichier As String = ""
 
         EmplacementDuFichier(742, EmplacementFichier)
-        Dim LectureFichier As New StreamReader(EmplacementFichier)
         Dim LigneLue As String = ""
         Dim LivreEnFR As String = ""
         Dim LivreEnEN As String = ""
@@ -39,6 +38,7 @@ Partial Public Class frmReferences
         Dim or_LectureFichierBible As New StreamReader(EmplacementBibleCSV)
         Dim or_Bible As String = or_LectureFichierBible.ReadToEnd()
         or_LectureFichierBible.Close()
+        Dim LectureFichier As New StreamReader(EmplacementFichier)
 
         Dim VersetEstDansCeRange As Boolean = False
 
@@ -164,7 +164,6 @@ Partial Public Class frmReferences
         Dim EmplacementFichier As String = ""
 
         EmplacementDuFichier(739, EmplacementFichier)
-        Dim LectureFichier As New StreamReader(EmplacementFichier)
         Dim LigneLue As String = ""
         Dim LivreEnFR As String = ""
         Dim LivreEnEN As String = ""
@@ -188,6 +187,7 @@ Partial Public Class frmReferences
         Dim or_LectureFichierBible As New StreamReader(EmplacementBibleCSV)
         Dim or_Bible As String = or_LectureFichierBible.ReadToEnd()
         or_LectureFichierBible.Close()
+        Dim LectureFichier As New StreamReader(EmplacementFichier)
 
         Dim VersetEstDansCeRange As Boolean = False
 
@@ -318,7 +318,6 @@ Partial Public Class frmReferences
         Dim EmplacementFichier As String = ""
 
         EmplacementDuFichier(736, EmplacementFichier)
-        Dim LectureFichier As New StreamReader(EmplacementFichier)
         Dim LigneLue As String = ""
         Dim LivreEnFR As String = ""
         Dim LivreEnEN As String = ""
@@ -340,6 +339,7 @@ Partial Public Class frmReferences
         Dim or_LectureFichierBible As New StreamReader(EmplacementBibleCSV)
         Dim or_Bible As String = or_LectureFichierBible.ReadToEnd()
         or_LectureFichierBible.Close()
+        Dim LectureFichier As New StreamReader(EmplacementFichier)
 
         Dim VersetEstDansCeRange As Boolean = False
 
