@@ -11,7 +11,6 @@ Partial Public Class frmReferences
 
         Dim emplacementDuFichier_Entree As String = ""
         EmplacementDuFichier(918, emplacementDuFichier_Entree)
-        Dim monfichier_HJO As New IO.StreamReader(emplacementDuFichier_Entree)
         Dim ligne_EN_COURS As String = ""
         Dim abrev_fr As String = ""
         Dim abrev_en As String = Mid(mot, 1, 3)
@@ -30,6 +29,7 @@ Partial Public Class frmReferences
         Dim monfichier_sub_GENESIS As New IO.StreamReader(MODULEPROGRAMME)
         monfichier_sub_GENESIS.ReadToEnd()
         monfichier_sub_GENESIS.Close()
+        Dim monfichier_HJO As New IO.StreamReader(emplacementDuFichier_Entree)
         'trouver la ligne avec le mot cherché
 
         Try
@@ -144,7 +144,6 @@ CI_DESSOUS:
         'The Cambridge Bible for Schools and Colleges (54 vols) 
         Dim emplacementDuFichier_Entree As String = ""
         EmplacementDuFichier(724, emplacementDuFichier_Entree)
-        Dim monfichier_CBS As New IO.StreamReader(emplacementDuFichier_Entree)
         Dim ligne_EN_COURS As String = "", abrev As String = ""
         Dim abrev_fr As String = Mid(mot, 1, 3)
         DecodeAbrev(abrev, abrev_fr)
@@ -170,6 +169,7 @@ CI_DESSOUS:
         Dim monfichier_sub_ALLBIBLE As New IO.StreamReader(MODULEPROGRAMME)
         Dim CONTENU_SUB_ALLBIBLE As String = monfichier_sub_ALLBIBLE.ReadToEnd()
         monfichier_sub_ALLBIBLE.Close()
+        Dim monfichier_CBS As New IO.StreamReader(emplacementDuFichier_Entree)
         Dim SPECIAL As Boolean = False
         Dim MODULE_FIN As String = ""
         'trouver la ligne avec le mot cherché
@@ -351,7 +351,6 @@ CI_DESSOUS:
         'International Critical Commentary / New Testament
         Dim emplacementDuFichier_Entree As String = ""
         EmplacementDuFichier(722, emplacementDuFichier_Entree)
-        Dim monfichier_ICCNT As New IO.StreamReader(emplacementDuFichier_Entree)
         Dim ligne_EN_COURS As String = "", abrev As String = ""
         Dim abrev_fr As String = Mid(mot, 1, 3)
         DecodeAbrev(abrev, abrev_fr)
@@ -376,6 +375,7 @@ CI_DESSOUS:
         Dim monfichier_sub_ALLBIBLE As New IO.StreamReader(MODULEPROGRAMME)
         Dim CONTENU_SUB_ALLBIBLE As String = monfichier_sub_ALLBIBLE.ReadToEnd()
         monfichier_sub_ALLBIBLE.Close()
+        Dim monfichier_ICCNT As New IO.StreamReader(emplacementDuFichier_Entree)
         Dim SPECIAL As Boolean = False
         Dim MODULE_FIN As String = ""
         'trouver la ligne avec le mot cherché
@@ -384,6 +384,7 @@ CI_DESSOUS:
             While monfichier_ICCNT.Peek <> -1
 
                 ligne_EN_COURS = monfichier_ICCNT.ReadLine
+VerifierEntete:
                 ligne_EN_COURS = Trim(ligne_EN_COURS)
 
                 If ligne_EN_COURS = monmot Then
@@ -397,10 +398,10 @@ SOUSMODULE_FIN:
 PROCHAINLIGNE:
                     ligne_EN_COURS = monfichier_ICCNT.ReadLine
 
-                    ' As in Ajouter_CBS, the header that ends a block is consumed here and is not
-                    ' matched by the outer loop.
+                    ' Unlike Ajouter_CBS, the header that ends a block goes back to the header tests
+                    ' of the outer loop.
                     If ligne_EN_COURS Is Nothing Then Continue While
-                    If InStr(ligne_EN_COURS, "@") Then Continue While
+                    If InStr(ligne_EN_COURS, "@") Then GoTo VerifierEntete
                     ligne_EN_COURS = Trim(ligne_EN_COURS)
                     If ligne_EN_COURS = "" Then GoTo PROCHAINLIGNE
                     If ligne_EN_COURS = "" Then GoTo PROCHAINLIGNE
@@ -416,7 +417,7 @@ PROCHAINLIGNE_2EME_PASSE:
                     'On lit chaque ligne du fichier... tt le fichier... 
                     'jusqu'à la prochaine lettre @
                     If ligne_EN_COURS Is Nothing Then Continue While
-                    If InStr(ligne_EN_COURS, "@") Then Continue While
+                    If InStr(ligne_EN_COURS, "@") Then GoTo VerifierEntete
                     ligne_EN_COURS = Trim(ligne_EN_COURS)
                     If ligne_EN_COURS = "" Then GoTo PROCHAINLIGNE_2EME_PASSE
                     If InStr(ligne_EN_COURS, "]") Then
@@ -441,7 +442,7 @@ PROCHAINLIGNE_2EME_PASSE:
 SPECIAL_LOOP:
                         ligne_EN_COURS = monfichier_ICCNT.ReadLine
                         If ligne_EN_COURS Is Nothing Then Continue While
-                        If InStr(ligne_EN_COURS, "@") Then Continue While
+                        If InStr(ligne_EN_COURS, "@") Then GoTo VerifierEntete
                         ligne_EN_COURS = Trim(ligne_EN_COURS)
                         If ligne_EN_COURS <> "" Then
 
