@@ -14,7 +14,6 @@ Partial Public Class frmReferences
     Dim fichierCGS As String = ""
     fctNavigationGenerale.EmplacementDuFichier(349, fichierCGS)
 
-    Dim sr1 As New IO.StreamReader(fichierCGS) 'il s"agit du fichier CGS a traiter
     Dim ligne As String = ""
     Dim motAUtiliser As String = ""
     Dim nomcourtdulivre As String = Mid(mot, 1, 3)
@@ -48,6 +47,7 @@ Partial Public Class frmReferences
     'ce fihier sert a verifier si mon verset se trouve ou pas dans la zone du texte.
     Dim textecompletdeverset As String = sr11.ReadToEnd
     sr11.Close()
+    Dim sr1 As New IO.StreamReader(fichierCGS) 'il s"agit du fichier CGS a traiter
     Dim reponsesioui As Boolean = False
     Dim textepourcomparer As String = ""
     Dim textecomplet2 As String = ""
@@ -55,15 +55,16 @@ Partial Public Class frmReferences
 
       While (sr1.Peek <> -1)
         ligne = sr1.ReadLine
+VerifierEntete:
         ligne = Trim(ligne)
         If ligne = motAUtiliser1 Then
-          ' The header line that ends this block is read here and never reaches the outer loop's
-          ' tests, so a header directly after a kept block is not matched.
+          ' The header line that ends this block goes back to the outer loop's tests, so a header
+          ' directly after a kept block is matched.
           While (sr1.Peek <> -1)
             'on continue jusquau prochain@
             ligne = sr1.ReadLine
             If InStr(ligne, "@") <> 0 Then
-              Exit While
+              GoTo VerifierEntete
             Else
               'on prends la string reponse
               ligne = Trim(ligne)
@@ -84,9 +85,9 @@ Partial Public Class frmReferences
             'on continue jusquau prochain@
             ligne = sr1.ReadLine
             ' Lines repeating the verse header are skipped without ending the block.
-            If InStr(ligne, texte4) = 0 Then
+            If Trim(ligne) <> texte4 Then
               If InStr(ligne, "@") <> 0 Then
-                Exit While
+                GoTo VerifierEntete
               Else
                 'on prends la string reponse
                 ligne = Trim(ligne)
@@ -124,7 +125,7 @@ Partial Public Class frmReferences
               'on continue jusquau prochain@
               ligne = sr1.ReadLine
               If InStr(ligne, "@") <> 0 Then
-                Exit While
+                GoTo VerifierEntete
               Else
                 'on prends la string reponse
                 ligne = Trim(ligne)
@@ -235,7 +236,6 @@ Partial Public Class frmReferences
     Dim fichierAlf As String = ""
     fctNavigationGenerale.EmplacementDuFichier(723, fichierAlf)
 
-    Dim sr1 As New IO.StreamReader(fichierAlf) 'il s"agit du fichier Alford a traiter
     Dim ligne As String = ""
     Dim motAUtiliser As String = ""
     Dim nomcourtdulivre As String = Mid(mot, 1, 3)
@@ -264,6 +264,7 @@ Partial Public Class frmReferences
     'ce fihier sert a verifier si mon verset se trouve ou pas dans la zone du texte.
     Dim textecompletdeverset As String = sr11.ReadToEnd
     sr11.Close()
+    Dim sr1 As New IO.StreamReader(fichierAlf) 'il s"agit du fichier Alford a traiter
     Dim reponsesioui As Boolean = False
     Dim textepourcomparer As String = ""
     Dim textecomplet2 As String = ""
@@ -271,6 +272,7 @@ Partial Public Class frmReferences
 
       While (sr1.Peek <> -1)
         ligne = sr1.ReadLine
+VerifierEntete:
         ligne = Trim(ligne)
         ' Keep this block in step with Ajouter_CGS2.
         If ligne = motAUtiliser1 Then
@@ -278,7 +280,7 @@ Partial Public Class frmReferences
             'on continue jusquau prochain@
             ligne = sr1.ReadLine
             If InStr(ligne, "@") <> 0 Then
-              Exit While
+              GoTo VerifierEntete
             Else
               'on prends la string reponse
               ligne = Trim(ligne)
@@ -298,9 +300,9 @@ Partial Public Class frmReferences
           While (sr1.Peek <> -1)
             'on continue jusquau prochain@
             ligne = sr1.ReadLine
-            If InStr(ligne, texte4) = 0 Then
+            If Trim(ligne) <> texte4 Then
               If InStr(ligne, "@") <> 0 Then
-                Exit While
+                GoTo VerifierEntete
               Else
                 'on prends la string reponse
                 ligne = Trim(ligne)
@@ -333,7 +335,7 @@ Partial Public Class frmReferences
               'on continue jusquau prochain@
               ligne = sr1.ReadLine
               If InStr(ligne, "@") <> 0 Then
-                Exit While
+                GoTo VerifierEntete
               Else
                 'on prends la string reponse
                 ligne = Trim(ligne)
@@ -436,7 +438,6 @@ Partial Public Class frmReferences
     Dim fichierHPT As String = ""
     fctNavigationGenerale.EmplacementDuFichier(717, fichierHPT)
 
-    Dim sr1 As New IO.StreamReader(fichierHPT) 'il s"agit du fichier Hampton a traiter.
     Dim ligne As String = ""
     Dim motAUtiliser As String = ""
     Dim nomcourtdulivre As String = Mid(mot, 1, 3)
@@ -460,6 +461,7 @@ Partial Public Class frmReferences
     'ce fihier sert a verifier si mon verset se trouve ou pas dans la zone du texte.
     Dim textecompletdeverset As String = sr11.ReadToEnd
     sr11.Close()
+    Dim sr1 As New IO.StreamReader(fichierHPT) 'il s"agit du fichier Hampton a traiter.
     Dim reponsesioui As Boolean = False
     Dim textepourcomparer As String = ""
 
