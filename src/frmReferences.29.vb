@@ -8,8 +8,6 @@ Partial Public Class frmReferences
         Dim EmplacementDuDocument As String = ""
         fctNavigationGenerale.EmplacementDuFichier(714, EmplacementDuDocument)
 
-        ' The reader is opened outside the Try, so a missing file throws to the caller.
-        Dim objStream As New StreamReader(EmplacementDuDocument)
         Dim strLigneAnalyse As String = ""
         Dim strLivreNomLong As String = ""
         Dim strLivreNomAbbrege As String = Mid(mot, 1, 3)
@@ -42,6 +40,8 @@ Partial Public Class frmReferences
         Dim objStreamBible As New StreamReader(EmplacementDeLaBible)
         Dim LaBible As String = objStreamBible.ReadToEnd
         objStreamBible.Close()
+        ' The reader is opened outside the Try, so a missing file throws to the caller.
+        Dim objStream As New StreamReader(EmplacementDuDocument)
 
         'analyse du document
         Dim VersetEstDansCetIntervalle As Boolean = False
@@ -230,7 +230,6 @@ Partial Public Class frmReferences
         Dim EmplacementDuDocument As String = ""
         fctNavigationGenerale.EmplacementDuFichier(702, EmplacementDuDocument)
 
-        Dim objStream As New StreamReader(EmplacementDuDocument)
         Dim strLigneAnalyse As String = ""
         Dim strLivreNomLong As String = ""
         Dim strLivreNomAbbrege As String = Mid(mot, 1, 3)
@@ -258,6 +257,7 @@ Partial Public Class frmReferences
         Dim objStreamBible As New StreamReader(EmplacementDeLaBible)
         Dim LaBible As String = objStreamBible.ReadToEnd
         objStreamBible.Close()
+        Dim objStream As New StreamReader(EmplacementDuDocument)
 
         'analyse du document
         Dim VersetEstDansCetIntervalle As Boolean = False
@@ -393,7 +393,6 @@ Partial Public Class frmReferences
         Dim EmplacementDuDocument As String = ""
         fctNavigationGenerale.EmplacementDuFichier(711, EmplacementDuDocument)
 
-        Dim objStream As New StreamReader(EmplacementDuDocument)
         Dim strLigneAnalyse As String = ""
         Dim strLivreAbbrege As String = Mid(mot, 1, 3)
         Dim strRefVerser As String = "@" & strLivreAbbrege & Mid(mot, 4, mot.Length)
@@ -413,6 +412,7 @@ Partial Public Class frmReferences
         Dim objStreamBible As New StreamReader(EmplacementDeLaBible)
         Dim LaBible As String = objStreamBible.ReadToEnd
         objStreamBible.Close()
+        Dim objStream As New StreamReader(EmplacementDuDocument)
 
         Try
 
@@ -518,7 +518,6 @@ Partial Public Class frmReferences
         Dim EmplacementDuDocument As String = ""
         fctNavigationGenerale.EmplacementDuFichier(708, EmplacementDuDocument)
 
-        Dim objStream As New StreamReader(EmplacementDuDocument)
         Dim strLigneAnalyse As String = ""
         Dim strLivreNomLong As String = ""
         Dim strLivreNomAbbrege As String = Mid(mot, 1, 3)
@@ -549,6 +548,7 @@ Partial Public Class frmReferences
         Dim objStreamBible As New StreamReader(EmplacementDeLaBible)
         LaBible = objStreamBible.ReadToEnd
         objStreamBible.Close()
+        Dim objStream As New StreamReader(EmplacementDuDocument)
 
 
         Try
