@@ -6,9 +6,6 @@ Partial Public Class frmReferences
     Private Sub Ajouter_Kretzmann(ByVal mot As String)
         Dim cheminFichier = ""
         EmplacementDuFichier(705, cheminFichier)
-        ' Opened before any Try, so a missing source file throws out of the method. Close after
-        ' the Catch still runs when the scan itself fails.
-        Dim lecteur As New StreamReader(cheminFichier)
         Dim ligne As String = ""
         Dim abrev As String = ""
         Dim livre As String = Mid(mot, 1, 3)
@@ -36,6 +33,9 @@ Partial Public Class frmReferences
         ' The verse table is read once here and handed to every range check below.
         Dim bdTraductionDesVersets As String = lectFichierTrad.ReadToEnd
         lectFichierTrad.Close()
+        ' Opened before any Try, so a missing source file throws out of the method. Close after
+        ' the Catch still runs when the scan itself fails.
+        Dim lecteur As New StreamReader(cheminFichier)
         Dim faireAjout As Boolean = False
         Dim refCaracteres As String = ""
         Try
@@ -153,7 +153,6 @@ Partial Public Class frmReferences
     Private Sub Ajouter_MNP(ByVal mot As String)
         Dim cheminFichier = ""
         EmplacementDuFichier(696, cheminFichier)
-        Dim lecteur As New StreamReader(cheminFichier)
         Dim ligne As String = ""
         Dim abrev As String = ""
         Dim livre As String = Mid(mot, 1, 3)
@@ -172,6 +171,7 @@ Partial Public Class frmReferences
         Dim lectFichierTrad = New StreamReader(fichierTraductionDesVersets)
         Dim bdTraductionDesVersets As String = lectFichierTrad.ReadToEnd
         lectFichierTrad.Close()
+        Dim lecteur As New StreamReader(cheminFichier)
         Dim faireAjout As Boolean = False
         Dim refCaracteres As String = ""
         Try
@@ -260,7 +260,6 @@ Partial Public Class frmReferences
     Private Sub Ajouter_MOL(ByVal mot As String)
         Dim cheminFichier = ""
         EmplacementDuFichier(699, cheminFichier)
-        Dim lecteur As New StreamReader(cheminFichier)
         Dim ligne As String = ""
         Dim abrev As String = ""
         Dim livre As String = Mid(mot, 1, 3)
@@ -279,6 +278,7 @@ Partial Public Class frmReferences
         Dim lectFichierTrad = New StreamReader(fichierTraductionDesVersets)
         Dim bdTraductionDesVersets As String = lectFichierTrad.ReadToEnd
         lectFichierTrad.Close()
+        Dim lecteur As New StreamReader(cheminFichier)
         Dim faireAjout As Boolean = False
         Dim refCaracteres As String = ""
         Try
