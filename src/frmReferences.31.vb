@@ -8,7 +8,6 @@ Partial Public Class frmReferences
         Dim ficNotesversets As String = ""
         EmplacementDuFichier(693, ficNotesversets)
 
-        Dim SR As New StreamReader(ficNotesversets)
         Dim texte As String = ""
 
         Dim code1 As String = ""
@@ -43,6 +42,7 @@ Partial Public Class frmReferences
         ' The whole Bible text is read once and handed to every range check in the scan.
         contenuBible = SR2.ReadToEnd
         SR2.Close()
+        Dim SR As New StreamReader(ficNotesversets)
 
         Dim isdansRange As Boolean = False
         Dim range As String = ""
@@ -194,7 +194,6 @@ Partial Public Class frmReferences
         Dim ficNotesversets As String = ""
         EmplacementDuFichier(690, ficNotesversets)
 
-        Dim SR As New StreamReader(ficNotesversets)
         Dim texte As String = ""
 
         Dim code1 As String = ""
@@ -221,6 +220,7 @@ Partial Public Class frmReferences
         Dim SR2 As New StreamReader(ficbible)
         contenuBible = SR2.ReadToEnd
         SR2.Close()
+        Dim SR As New StreamReader(ficNotesversets)
 
 
         Dim isdansRange As Boolean = False
@@ -344,7 +344,6 @@ Partial Public Class frmReferences
         Dim ficNotesversets As String = ""
         EmplacementDuFichier(684, ficNotesversets)
 
-        Dim SR As New StreamReader(ficNotesversets)
         Dim texte As String = ""
 
         Dim code1 As String = ""
@@ -371,6 +370,7 @@ Partial Public Class frmReferences
         Dim SR2 As New StreamReader(ficbible)
         contenuBible = SR2.ReadToEnd
         SR2.Close()
+        Dim SR As New StreamReader(ficNotesversets)
 
         Dim isdansRange As Boolean = False
         Dim range As String = ""
