@@ -16,7 +16,6 @@ Partial Public Class frmReferences
         ' The path from 687 is the text scanned below. 689 becomes the icon src and 688 the save
         ' path.
         EmplacementDuFichier(687, sDocumentPath)
-        Dim SR As New StreamReader(sDocumentPath)
 
         Dim sLine As String = ""
 
@@ -49,6 +48,7 @@ Partial Public Class frmReferences
         ' The full text is only handed to the range check, and it is read again on every call.
         Dim Bible As String = SR2.ReadToEnd
         SR2.Close()
+        Dim SR As New StreamReader(sDocumentPath)
         Dim goodVerset As Boolean = False
         Dim theActualRef As String = ""
         Try
@@ -184,7 +184,6 @@ Partial Public Class frmReferences
 
         Dim sDocumentPath As String = ""
         EmplacementDuFichier(678, sDocumentPath)
-        Dim SR As New StreamReader(sDocumentPath)
 
         Dim sLine As String = ""
 
@@ -210,6 +209,7 @@ Partial Public Class frmReferences
         Dim SR2 As New StreamReader(strPath)
         Dim Bible As String = SR2.ReadToEnd
         SR2.Close()
+        Dim SR As New StreamReader(sDocumentPath)
         Dim goodVerset As Boolean = False
         Dim theActualRef As String = ""
         Try
@@ -320,7 +320,6 @@ Partial Public Class frmReferences
 
         Dim sDocumentPath As String = ""
         EmplacementDuFichier(669, sDocumentPath)
-        Dim SR As New StreamReader(sDocumentPath)
 
         Dim sLine As String = ""
 
@@ -346,6 +345,7 @@ Partial Public Class frmReferences
         Dim SR2 As New StreamReader(strPath)
         Dim Bible As String = SR2.ReadToEnd
         SR2.Close()
+        Dim SR As New StreamReader(sDocumentPath)
         Dim goodVerset As Boolean = False
         Dim theActualRef As String = ""
         Try
