@@ -6,7 +6,6 @@ Partial Public Class frmReferences
 
         Dim EmpDoc As String = ""
         EmplacementDuFichier(CStr(672), EmpDoc)
-        Dim textstream As New System.IO.StreamReader(EmpDoc)
 
         Dim ligne As String = ""
 
@@ -40,6 +39,7 @@ Partial Public Class frmReferences
         ' The whole Bible text is loaded on every call and is only used by the range check.
         Dim MaBible As String = BibleTextStream.ReadToEnd
         BibleTextStream.Close()
+        Dim textstream As New System.IO.StreamReader(EmpDoc)
 
         Dim VersetDansLeRange As Boolean = False
 
@@ -170,7 +170,6 @@ Partial Public Class frmReferences
 
         Dim EmpDoc As String = ""
         EmplacementDuFichier(CStr(666), EmpDoc)
-        Dim textstream As New System.IO.StreamReader(EmpDoc)
 
         Dim ligne As String = ""
 
@@ -197,6 +196,7 @@ Partial Public Class frmReferences
         Dim BibleTextStream As New System.IO.StreamReader(EmplacementFichierBibleSelectionne)
         Dim MaBible As String = BibleTextStream.ReadToEnd
         BibleTextStream.Close()
+        Dim textstream As New System.IO.StreamReader(EmpDoc)
 
         Dim VersetDansLeRange As Boolean = False
 
