@@ -361,7 +361,7 @@ Partial Public Class frmReferences
                     vide = True
                     Do
                         line = monFichier.ReadLine
-                        If InStr(line, "@") <> 0 Then Exit Do
+                        If line Is Nothing OrElse InStr(line, "@") <> 0 Then Exit Do
                         line = Replace(line, verset, "<font color = 'green'>" & verset & "<font color = 'black'>")
                         line = Replace(line, versFR, "<font color = 'green'>" & versFR & "<font color = 'black'>")
                         commentaire = commentaire & "<br>" & vbCrLf & line
