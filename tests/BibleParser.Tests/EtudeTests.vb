@@ -144,96 +144,96 @@ Public Class EtudeTests
         End Try
     End Sub
 
+    ''' <summary>Adds commentary sources for the time of a test: their keys to the locations list,
+    ''' their names to the chosen commentaries (#857), their files to tools\tmp; then puts both
+    ''' lists back.</summary>
+    Private Sub AvecCommentaires(cles As String(), noms As String(), fichiers As Dictionary(Of String, String()), test As Action)
+        Dim lst = Path.Combine(Dossier, "tools", "lst", "lst_Locations.bpf")
+        Dim choix As String = "" : EmplacementDuFichier(857, choix)
+        Dim avantLst = File.ReadAllBytes(lst), avantChoix = File.ReadAllBytes(choix)
+        For Each fichier In fichiers
+            File.WriteAllLines(Path.Combine(Dossier, "tools", "tmp", fichier.Key), fichier.Value)
+        Next
+        Try
+            File.AppendAllLines(lst, cles)
+            File.AppendAllLines(choix, noms)
+            test()
+        Finally
+            File.WriteAllBytes(lst, avantLst)
+            File.WriteAllBytes(choix, avantChoix)
+        End Try
+    End Sub
+
     ''' <summary>Sources added to the list: Scofield's entry ends its file, Cambridge's chapter
     ''' entry holds a blank line and runs into the verse's entry, the Illustrator's range entry has
     ''' three lines, Broadus's entry two; for 1:2 Cambridge has only a range entry.</summary>
     <Fact>
     Public Sub Commentaires_SourcesAjoutees_FinDeFichierEtPlages()
-        Dim lst = Path.Combine(Dossier, "tools", "lst", "lst_Locations.bpf")
-        Dim onglets = Path.Combine(Dossier, "tools", "lst", "lst_Commentaires_Onglets.bpf")
-        Dim avantLst = File.ReadAllBytes(lst), avantOnglets = File.ReadAllBytes(onglets)
-        Dim tmp = Path.Combine(Dossier, "tools", "tmp")
-        File.WriteAllLines(Path.Combine(tmp, "sco.bpf"), {"@Genesis 1:2", "Autre note", "@Genesis 1:1", "Note de Scofield"})
-        File.WriteAllLines(Path.Combine(tmp, "cbs.bpf"), {"@Genesis 1", "Intro un", "", "Intro deux", "@Genesis 1:1", "Note du verset", "@Genesis 1:2-3", "Note de la plage"})
-        File.WriteAllLines(Path.Combine(tmp, "ebi.bpf"), {"@Genesis 1:1-2", "Ligne une", "Ligne deux", "Ligne trois", "@Genesis 1:3", "Autre"})
-        File.WriteAllLines(Path.Combine(tmp, "bcm.bpf"), {"Mat_1:1. Le livre", "Suite une", "Suite deux", "Mat_1:2. Autre"})
-        Try
-            File.AppendAllLines(lst, {"#690;\tools\tmp\sco.bpf", "#691;\tools\tmp\sco.htm", "#692;\tools\tmp\sco.png",
-                                      "#724;\tools\tmp\cbs.bpf", "#725;\tools\tmp\cbs.htm", "#726;\tools\tmp\cbs.png",
-                                      "#736;\tools\tmp\ebi.bpf", "#737;\tools\tmp\ebi.htm", "#738;\tools\tmp\ebi.png",
-                                      "#711;\tools\tmp\bcm.bpf", "#712;\tools\tmp\bcm.htm", "#713;\tools\tmp\bcm.png"})
-            File.AppendAllLines(onglets, {"Scofield", "Cambridge Bible", "Exell, Biblical Illustrator", "Broadus"})
-            Dim f = Aller("Genèse", "1", "1")
-            f.btnCommentaires.PerformClick()
-            Fenetre(f, "Commentaires : Genèse 1:1")
-            Dim html = Page(168)
-            For Each note In {"Note de Scofield", "Intro deux", "Note du verset", "Ligne une", "Ligne trois"}
-                Assert.Contains(note, html)
-            Next
-            f = Aller("Genèse", "1", "2")
-            f.btnCommentaires.PerformClick()
-            Fenetre(f, "Commentaires : Genèse 1:2")
-            Assert.Contains("Note de la plage", Page(168))
-            f = Aller("Matthieu", "1", "1")
-            f.btnCommentaires.PerformClick()
-            Fenetre(f, "Commentaires : Matthieu 1:1")
-            html = Page(168)
-            Assert.Equal(1, html.Split({"Suite une"}, StringSplitOptions.None).Length - 1)
-        Finally
-            File.WriteAllBytes(lst, avantLst)
-            File.WriteAllBytes(onglets, avantOnglets)
-        End Try
+        AvecCommentaires({"#690;\tools\tmp\sco.bpf", "#691;\tools\tmp\sco.htm", "#692;\tools\tmp\sco.png",
+                          "#724;\tools\tmp\cbs.bpf", "#725;\tools\tmp\cbs.htm", "#726;\tools\tmp\cbs.png",
+                          "#736;\tools\tmp\ebi.bpf", "#737;\tools\tmp\ebi.htm", "#738;\tools\tmp\ebi.png",
+                          "#711;\tools\tmp\bcm.bpf", "#712;\tools\tmp\bcm.htm", "#713;\tools\tmp\bcm.png"},
+                         {"Scofield", "Cambridge Bible", "Exell, Biblical Illustrator", "Broadus"},
+                         New Dictionary(Of String, String()) From {
+                             {"sco.bpf", {"@Genesis 1:2", "Autre note", "@Genesis 1:1", "Note de Scofield"}},
+                             {"cbs.bpf", {"@Genesis 1", "Intro un", "", "Intro deux", "@Genesis 1:1", "Note du verset", "@Genesis 1:2-3", "Note de la plage"}},
+                             {"ebi.bpf", {"@Genesis 1:1-2", "Ligne une", "Ligne deux", "Ligne trois", "@Genesis 1:3", "Autre"}},
+                             {"bcm.bpf", {"Mat_1:1. Le livre", "Suite une", "Suite deux", "Mat_1:2. Autre"}}},
+            Sub()
+                Dim f = Aller("Genèse", "1", "1")
+                f.btnCommentaires.PerformClick()
+                Fenetre(f, "Commentaires : Genèse 1:1")
+                Dim html = Page(168)
+                For Each note In {"Note de Scofield", "Intro deux", "Note du verset", "Ligne une", "Ligne trois"}
+                    Assert.Contains(note, html)
+                Next
+                f = Aller("Genèse", "1", "2")
+                f.btnCommentaires.PerformClick()
+                Fenetre(f, "Commentaires : Genèse 1:2")
+                Assert.Contains("Note de la plage", Page(168))
+                f = Aller("Matthieu", "1", "1")
+                f.btnCommentaires.PerformClick()
+                Fenetre(f, "Commentaires : Matthieu 1:1")
+                html = Page(168)
+                Assert.Equal(1, html.Split({"Suite une"}, StringSplitOptions.None).Length - 1)
+            End Sub)
     End Sub
 
     ''' <summary>Alford added to the chosen commentaries: the entry of verse 1:1 ends at the
     ''' heading of 1:10, and the chapter entry that follows is still read.</summary>
     <Fact>
     Public Sub Commentaires_Alford_VersetUnPasDix()
-        Dim lst = Path.Combine(Dossier, "tools", "lst", "lst_Locations.bpf")
-        Dim choix As String = "" : EmplacementDuFichier(857, choix)
-        Dim avantLst = File.ReadAllBytes(lst), avantChoix = File.ReadAllBytes(choix)
-        File.AppendAllText(lst, vbCrLf & "#723;\tools\tmp\alf.bpf" & vbCrLf & "#344;\tools\tmp\alf.htm" & vbCrLf)
-        File.AppendAllText(choix, vbCrLf & "Alford")
-        File.WriteAllLines(Path.Combine(Dossier, "tools", "tmp", "alf.bpf"), {"@Matthew 1:1", "Note un", "@Matthew 1:10", "Note dix", "@Matthew 1", "Intro"})
-        Try
-            Dim f = Aller("Matthieu", "1", "1")
-            f.btnCommentaires.PerformClick()
-            Fenetre(f, "Commentaires : Matthieu 1:1")
-            Dim html = Page(344)
-            Assert.Contains("Note un", html)
-            Assert.Contains("Intro", html)
-            Assert.DoesNotContain("Note dix", html)
-        Finally
-            File.WriteAllBytes(lst, avantLst)
-            File.WriteAllBytes(choix, avantChoix)
-        End Try
+        AvecCommentaires({"#723;\tools\tmp\alf.bpf", "#344;\tools\tmp\alf.htm"}, {"Alford"},
+                         New Dictionary(Of String, String()) From {{"alf.bpf", {"@Matthew 1:1", "Note un", "@Matthew 1:10", "Note dix", "@Matthew 1", "Intro"}}},
+            Sub()
+                Dim f = Aller("Matthieu", "1", "1")
+                f.btnCommentaires.PerformClick()
+                Fenetre(f, "Commentaires : Matthieu 1:1")
+                Dim html = Page(344)
+                Assert.Contains("Note un", html)
+                Assert.Contains("Intro", html)
+                Assert.DoesNotContain("Note dix", html)
+            End Sub)
     End Sub
 
     ''' <summary>MacLaren (thread 4) and Rashi (thread 3) added to the chosen commentaries: the
     ''' verse's MacLaren entry ends its file, and its Rashi note names a Hebrew word.</summary>
     <Fact>
     Public Sub Commentaires_DerniereEntreeDuFichier_EtMotHebreu()
-        Dim lst = Path.Combine(Dossier, "tools", "lst", "lst_Locations.bpf")
-        Dim choix As String = "" : EmplacementDuFichier(857, choix)
-        Dim avantLst = File.ReadAllBytes(lst), avantChoix = File.ReadAllBytes(choix)
-        Dim tmp = Path.Combine(Dossier, "tools", "tmp")
-        File.AppendAllText(lst, vbCrLf & "#742;\tools\tmp\mcl.bpf" & vbCrLf & "#743;\tools\tmp\mcl.htm" & vbCrLf &
-                           "#657;\tools\tmp\rashi.bpf" & vbCrLf & "#658;\tools\tmp\rashi.htm" & vbCrLf)
-        File.AppendAllText(choix, vbCrLf & "MacLaren" & vbCrLf & "Rashi")
-        File.WriteAllText(Path.Combine(tmp, "mcl.bpf"), "@Genesis 1:2" & vbCrLf & "The Spirit moving." & vbCrLf & "@Genesis 1:1" & vbCrLf & "God before all things.")
-        File.WriteAllText(Path.Combine(tmp, "rashi.bpf"), "@Genesis 1:1" & vbCrLf & "Heb. בְּרֵאשִׁית is a construct." & vbCrLf & "@Genesis 1:2" & vbCrLf & "Other note.")
-        Try
-            Dim f = Aller("Genèse", "1", "1")
-            f.btnCommentaires.PerformClick()
-            Fenetre(f, "Commentaires : Genèse 1:1")
-            Dim html = Page(168)
-            Assert.Contains("God before all things", html)
-            Assert.DoesNotContain("The Spirit moving", html)
-            Assert.Contains("'SBL Hebrew'> בְּרֵאשִׁית", html)
-        Finally
-            File.WriteAllBytes(lst, avantLst)
-            File.WriteAllBytes(choix, avantChoix)
-        End Try
+        AvecCommentaires({"#742;\tools\tmp\mcl.bpf", "#743;\tools\tmp\mcl.htm", "#657;\tools\tmp\rashi.bpf", "#658;\tools\tmp\rashi.htm"},
+                         {"MacLaren", "Rashi"},
+                         New Dictionary(Of String, String()) From {
+                             {"mcl.bpf", {"@Genesis 1:2", "The Spirit moving.", "@Genesis 1:1", "God before all things."}},
+                             {"rashi.bpf", {"@Genesis 1:1", "Heb. בְּרֵאשִׁית is a construct.", "@Genesis 1:2", "Other note."}}},
+            Sub()
+                Dim f = Aller("Genèse", "1", "1")
+                f.btnCommentaires.PerformClick()
+                Fenetre(f, "Commentaires : Genèse 1:1")
+                Dim html = Page(168)
+                Assert.Contains("God before all things", html)
+                Assert.DoesNotContain("The Spirit moving", html)
+                Assert.Contains("'SBL Hebrew'> בְּרֵאשִׁית", html)
+            End Sub)
     End Sub
 
     <Fact>
