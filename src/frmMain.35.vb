@@ -264,11 +264,9 @@ Partial Public Class frmMain
         End If
     End Sub
 
-    Private Delegate Function AfficherMessageDelegue(ByVal texte As String, ByVal titre As String, ByVal boutons As MessageBoxButtons, ByVal icone As MessageBoxIcon) As System.Windows.Forms.DialogResult
-
     Private Function AfficherMessage(ByVal texte As String, ByVal titre As String, ByVal boutons As MessageBoxButtons, ByVal icone As MessageBoxIcon) As System.Windows.Forms.DialogResult
         If Me.InvokeRequired Then
-            Return CType(Me.Invoke(New AfficherMessageDelegue(AddressOf AfficherMessage), texte, titre, boutons, icone), System.Windows.Forms.DialogResult)
+            Return CType(Me.Invoke(New Func(Of String, String, MessageBoxButtons, MessageBoxIcon, System.Windows.Forms.DialogResult)(AddressOf AfficherMessage), texte, titre, boutons, icone), System.Windows.Forms.DialogResult)
         End If
         Return MessageBox.Show(Me, texte, titre, boutons, icone)
     End Function
