@@ -309,7 +309,7 @@ verifierLeRange:
 
                 ' This also accepts a heading that holds the reference followed by no digit, so a
                 ' heading of a longer verse number (1:10 for 1:1) is not taken as the introduction.
-                If ligne = strPourLeMatch Or (ligne & " ") Like "*" & strPourLeMatch & "[!0-9]*" Then
+                If ligne = strPourLeMatch Or ContientVerset(ligne, strPourLeMatch) Then
                     Do
                         ligne = fichier.ReadLine
                         If ligne Is Nothing OrElse InStr(ligne, "@") <> 0 Then GoTo nePasLireLeTexte

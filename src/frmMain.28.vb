@@ -78,7 +78,7 @@ Partial Public Class frmMain
                         ' Lines that repeat the verse heading are skipped rather than ending the
                         ' block. Another heading ends it and is tested again by the outer loop.
                         If LigneDuFichier Is Nothing Then Exit Do
-                        If Not (LigneDuFichier & " ") Like "*" & reference_chapitre_b & "[!0-9]*" Then
+                        If Not ContientVerset(LigneDuFichier, reference_chapitre_b) Then
                             If InStr(LigneDuFichier, "@") <> 0 Then ligneEnAttente = LigneDuFichier : Exit Do
 
                             LigneDuFichier = Trim(LigneDuFichier)

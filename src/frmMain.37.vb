@@ -1,5 +1,4 @@
 Imports System.IO
-Imports System.Text.RegularExpressions
 
 Partial Public Class frmMain
     Inherits System.Windows.Forms.Form
@@ -147,7 +146,7 @@ Partial Public Class frmMain
                         sparall2 = sparall2 & " | " & s
                     End If
 
-                    If Regex.IsMatch(s, Regex.Escape(refe) & "(?!\d)") Then
+                    If ContientVerset(s, refe) Then
                         If s.Contains("@") = False Then
                             ' This is overwritten on each match, so the last line that cites the
                             ' verse wins.
@@ -257,7 +256,7 @@ Partial Public Class frmMain
                             Evans = Evans & " | " & s
                         End If
 
-                        If Regex.IsMatch(s, Regex.Escape(refe) & "(?!\d)") Then
+                        If ContientVerset(s, refe) Then
                             If s.Contains("@") = False Then
                                 Quelle = s
                             End If
@@ -345,7 +344,7 @@ Partial Public Class frmMain
                     s = SR.ReadLine()
 
 
-                    If Regex.IsMatch(s, Regex.Escape(rt) & "(?!\d)") Then
+                    If ContientVerset(s, rt) Then
                         'nettoyage
                         s = Trim(s)
 
