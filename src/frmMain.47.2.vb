@@ -5,7 +5,7 @@ Partial Public Class frmMain
 
     ''' <summary>
     ''' Reads TMN.bpf line by line, expecting "&lt;book&gt; &lt;chapter&gt;:&lt;verse&gt;
-    ''' &lt;text&gt;", and copies the edited text to the clipboard. There is no Try here: a line
+    ''' &lt;text&gt;", and copies the edited text to the clipboard. There is no Catch here: a line
     ''' lacking ":" or the space after the verse gives a Mid length of -1, which throws.
     ''' </summary>
     Private Sub ModifTMN()
@@ -21,6 +21,7 @@ Partial Public Class frmMain
         Dim numVerset2 As String = ""
         Dim numVersetPrecedent As String = ""
 
+        Try
         While s1.Peek <> -1
 
             ligne = s1.ReadLine()
@@ -34,7 +35,7 @@ Partial Public Class frmMain
 
             ' Acts only on the first line of a new chapter whose verse number is not "1".
             If numVerset1 <> numVersetPrecedent And numVerset2 <> "1" Then
-                ligne = Replace(ligne, ":" & numVerset1, ":1")
+                ligne = Replace(ligne, ":" & numVerset2 & " ", ":1 ", 1, 1)
             End If
 
 
@@ -44,8 +45,9 @@ Partial Public Class frmMain
             numVersetPrecedent = numVerset1
 
         End While
-
-        s1.Close()
+        Finally
+            s1.Close()
+        End Try
 
         Clipboard.Clear()
         Clipboard.SetText(total)
@@ -111,6 +113,12 @@ Partial Public Class frmMain
 
                     If Microsoft.VisualBasic.Left(sBuffer, chap.Length) = chap Then
                         bonsirven = "," & Mid(sBuffer, InStr(sBuffer, ";") + 1, sBuffer.Length)
+                    ElseIf InStr(sBuffer, "-") Then
+                        VerifSiMonVersetEstDansCeRange(Mid(sBuffer, 1, InStr(sBuffer, ";") - 1), Replace(version, ";", ""), abr, ok)
+                        If ok Then
+                            bonsirven = "," & Mid(sBuffer, InStr(sBuffer, ";") + 1, sBuffer.Length)
+                            Exit While
+                        End If
                     End If
 
                     If Microsoft.VisualBasic.Left(sBuffer, version.Length) = version Then
@@ -128,7 +136,7 @@ Partial Public Class frmMain
                         End If
 
                         If Microsoft.VisualBasic.Left(sBuffer, version.Length) = version Then
-                            bonsirven = bonsirven & Mid(sBuffer, InStr(sBuffer, ";") + 1, sBuffer.Length)
+                            bonsirven = bonsirven & "," & Mid(sBuffer, InStr(sBuffer, ";") + 1, sBuffer.Length)
                             Exit Try
                         End If
 
@@ -239,7 +247,7 @@ Partial Public Class frmMain
                         End If
 
                         If Microsoft.VisualBasic.Left(sBuffer, version.Length) = version Then
-                            justin = justin & Mid(sBuffer, InStr(sBuffer, ";") + 1, sBuffer.Length)
+                            justin = justin & "," & Mid(sBuffer, InStr(sBuffer, ";") + 1, sBuffer.Length)
                             Exit Try
                         End If
 
@@ -268,8 +276,7 @@ Partial Public Class frmMain
         sReader.Close()
 
         If justin <> "" Then
-            ' The comma is tested first because an exact verse found during the chapter scan is
-            ' appended without one.
+            ' The comma is tested first, and removed only when present.
             If Microsoft.VisualBasic.Left(justin, 1) = "," Then justin = Mid(justin, 2, justin.Length)
             ' Replace compares case-sensitively here, so every uppercase "D" in the references
             ' becomes the Dialogue title. For example, "D12,Res3" gives "Dialogue avec Tryphon
@@ -350,7 +357,7 @@ Partial Public Class frmMain
                         End If
 
                         If Microsoft.VisualBasic.Left(sBuffer, version.Length) = version Then
-                            eusebe = eusebe & Mid(sBuffer, InStr(sBuffer, ";") + 1, sBuffer.Length)
+                            eusebe = eusebe & "," & Mid(sBuffer, InStr(sBuffer, ";") + 1, sBuffer.Length)
                             Exit Try
                         End If
 
@@ -453,7 +460,7 @@ Partial Public Class frmMain
                         End If
 
                         If Microsoft.VisualBasic.Left(sBuffer, version.Length) = version Then
-                            irenee = irenee & Mid(sBuffer, InStr(sBuffer, ";") + 1, sBuffer.Length)
+                            irenee = irenee & "," & Mid(sBuffer, InStr(sBuffer, ";") + 1, sBuffer.Length)
                             Exit Try
                         End If
 
@@ -633,9 +640,11 @@ Partial Public Class frmMain
             If InStr(total, "@") = 0 And total.Length > 1 And InStr(total, ":") = 0 Then
                 BWtoOLB2(total)
             End If
-            content = content & total
+            lignes(index) = total
 
         Next
+
+        content = String.Join(vbCr, lignes)
 
         BWtoOLB2(total)
         EnregistreCeDocument(content, sPath)
@@ -690,9 +699,8 @@ Partial Public Class frmMain
                         erreurAnalyse = Replace(erreurAnalyse, ")", "")
                         erreurAnalyse = Replace(erreurAnalyse, "<", "")
                         erreurAnalyse = Trim(erreurAnalyse)
-                        ' With no space left, the Mid length is -1 and this throws; there is no
-                        ' Try in this method.
-                        erreurAnalyse = Mid(erreurAnalyse, 1, InStr(erreurAnalyse, " ") - 1)
+                        ' With no space left, the whole text is kept.
+                        If InStr(erreurAnalyse, " ") Then erreurAnalyse = Mid(erreurAnalyse, 1, InStr(erreurAnalyse, " ") - 1)
                     End If
 
                     erreurAnalyse = StrReverse(erreurAnalyse)
