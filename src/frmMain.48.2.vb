@@ -114,8 +114,8 @@ Partial Public Class frmMain
         Call frmSynopse.btnRechercher_Click(Nothing, Nothing)
 
         ' The label comes from the search run on frmSynopse just above. If the list has no
-        ' selection, the label is empty, and InStr with an empty search string returns 1, so the
-        ' first line of table 646 counts as found.
+        ' selection, the label is empty, and InStr with an empty search string returns 1, so an
+        ' empty label is not searched for.
         Dim pericope_aland As String = frmSynopse.lstPericopes.Text
         trouve = False
 
@@ -132,7 +132,7 @@ Partial Public Class frmMain
         Try
             While sr1.Peek() <> -1
                 txt1 = sr1.ReadLine()
-                If InStr(txt1, pericope_aland) <> 0 Then
+                If pericope_aland <> "" AndAlso InStr(txt1, pericope_aland) <> 0 Then
                     trouve = True
 
                     Exit While
@@ -366,6 +366,7 @@ FinRecherche:
                                 ' The letter after the saying number sets the kind of parallel. C
                                 ' is tested last, so it wins when more than one letter is present.
                                 ' The letters are then removed so that only the number is shown.
+                                degre_de_parallele = ""
                                 If InStr(thomas_abrev, "A") <> 0 Then
                                     degre_de_parallele = " (Parallèle proche)"
                                 End If
@@ -382,11 +383,13 @@ FinRecherche:
                                 resultat = "Parallèle avec l'Evangile de Thomas §" & thomas_abrev & " - " & resultat_thomas & degre_de_parallele
 
                                 If degre_de_parallele = " (Parallèles multiples)" Then
-                                    While j <> i + 1
-                                        j = i + 1
+                                    parallele_finfin = thomas_abrev
+                                    j = i
+                                    While j < UBound(rows_thomas)
+                                        j = j + 1
 
                                         membre = rows_thomas(j)
-                                        If InStr(membre, parallele_finfin) <> 0 Then
+                                        If NumeroThomas(membre) = parallele_finfin Then
                                             membre = Trim(Mid(membre, InStr(membre, ":") + 1, membre.Length))
                                             membre = Replace(membre, "Mat", "Matthieu")
                                             membre = Replace(membre, "Luk", "Luc")
@@ -428,6 +431,13 @@ FinRecherche:
         End If
 
     End Sub
+
+    'Numéro du logion en tête de ligne, sans les lettres A, B et C.
+    Private Function NumeroThomas(ByVal ligne As String) As String
+        If InStr(ligne, ":") = 0 Then Return ""
+        Dim numero As String = Trim(Replace(Mid(ligne, 1, InStr(ligne, ":") - 1), vbLf, ""))
+        Return Replace(Replace(Replace(numero, "A", ""), "B", ""), "C", "")
+    End Function
 
 #End Region
 
