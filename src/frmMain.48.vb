@@ -185,7 +185,7 @@ Partial Public Class frmMain
                             ' appended after a newline rather than replacing it.
                             If txtpassage <> "" Then
                                 If bimt Then
-                                    textehtml = Replace(textehtml, "Ò", "")
+                                    textehtml = Replace(ligne, "Ò", "")
                                     fctNavigationGenerale.UniHTMLtoUniRTF(textehtml, ligne)
                                 End If
                                 ' Mid drops the "Book ch:" prefix and keeps "verse text". With
