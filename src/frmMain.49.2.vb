@@ -197,7 +197,7 @@ Partial Public Class frmMain
                 If txt = search Then 'Gen 1:1
                     Do
                         txt = objReader.ReadLine()
-                        If InStr(txt, "@") <> 0 Then
+                        If txt Is Nothing OrElse InStr(txt, "@") <> 0 Then
                             Exit While
                         End If
                         result = result & vbCrLf & txt
@@ -382,6 +382,7 @@ Partial Public Class frmMain
         tmp_syn = My.Application.Info.DirectoryPath & "\lex\tmp_syn.txt"
 
         Dim objReader As New StreamReader(tmp_syn)
+        objReader.Close()
 
         Index_RegEx()
 
