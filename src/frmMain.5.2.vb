@@ -457,13 +457,14 @@ lignesuivante:
     Public Sub DecodeAbrev_AbrevVersLivre(ByRef livre As String, ByRef abrev As String)
         Dim NomDuFichier As String = ""
         Call fctNavigationGenerale.EmplacementDuFichier("2", NomDuFichier)
+        If Not (System.IO.File.Exists(NomDuFichier)) Then
+            fctGestionDesErreurs.BP_Log("Fichier manquant : " + NomDuFichier + " n'existe pas.")
+            Exit Sub
+        End If
+
         Dim myfile As System.IO.StreamReader = New System.IO.StreamReader(NomDuFichier)
         Dim myline As String
         Dim BookIdentityOK As Boolean = False
-
-        If Not (System.IO.File.Exists(NomDuFichier)) Then
-            fctGestionDesErreurs.BP_Log("Fichier manquant : " + NomDuFichier + " n'existe pas.")
-        End If
 
         Try
             Do While myfile.Peek <> -1
