@@ -149,7 +149,7 @@ Partial Public Class frmMain
                                     ' the chapter is appended after it.
                                     If txtpassage <> "" Then
                                         If hebreu = True Then
-                                            verset_plat = Replace(verset_plat, ChrW(210), "")
+                                            verset_plat = Replace(linebuttexte, ChrW(210), "")
                                             UniHTMLtoUniRTF(verset_plat, linebuttexte)
                                         End If
                                         txtpassage = txtpassage & vbCrLf & Mid(linebuttexte, lechapitre.Length + 1, linebuttexte.Length)
@@ -174,7 +174,7 @@ Partial Public Class frmMain
                                         End If
                                         verset_plat = linebuttexte
                                         '256 profil exeget : modif ajout du or suivant 
-                                        If InStr(linebuttexte, lechapitre) = 0 And InStr(lineburtf, leversetico_lower) = 0 And InStr(cboLivres.Text, "de Barnabé") = 0 Then
+                                        If InStr(linebuttexte, lechapitre) = 0 And InStr(lineburtf, leversetico_lower) = 0 And InStr(livre, "de Barnabé") = 0 Then
                                             Exit Do
                                         Else
                                             If hebreu = True Then UniHTMLtoUniRTF(verset_plat, linebuttexte)
@@ -525,7 +525,7 @@ L0:
                     nomdefichier = version & "_Novum_Testamentum.html"
                     EmplacementDuFichier(nomdefichier, lechemin)
                     typeatnt = "NT"
-                    droiteagauche = True
+                    droiteagauche = False
                     vversit = "SBL Greek"
                 Case "GPE", "P72", "SIN", "ALX"
                     EmplacementDuFichier(954, lechemin)
@@ -533,7 +533,7 @@ L0:
                     nomdefichier = version & ".html"
                     EmplacementDuFichier(nomdefichier, lechemin)
                     typeatnt = "NT"
-                    droiteagauche = True
+                    droiteagauche = False
                     vversit = "SBL Greek"
                 Case "TBY", "MIH", "MIE", "TOS", "TOE", "TYE", "TEV", "TBA", "SKG", "DLZ"
                     typeatnt = "AT"
