@@ -53,7 +53,7 @@ Partial Public Class frmMain
         lire.Close()
     End Sub
 
-    Private Sub LemmeLXX_DepuisForme(ByVal mot As String, ByVal lemme_lxx As String)
+    Private Sub LemmeLXX_DepuisForme(ByVal mot As String, ByRef lemme_lxx As String)
         Dim lgn As String = ""
         Dim lire As New IO.StreamReader(My.Application.Info.DirectoryPath & "\lex\nt_lxx\lst_base_lemmes_BGR.bpf")
         Try
@@ -169,12 +169,12 @@ Partial Public Class frmMain
             lgn = Trim(lgn)
             uni = Trim(Mid(lgn, 1, InStr(lgn, vbTab)))
             lgn = Mid(lgn, InStr(lgn, vbTab) + 1, lgn.Length)
-            ' The second field runs to the next tab. A line without a second tab makes Mid fail,
-            ' and this method has no Try.
-            lgn = Mid(lgn, 1, InStr(lgn, vbTab) - 1)
+            ' The second field runs to the next tab. A line without a second tab keeps the rest
+            ' of the line.
+            If InStr(lgn, vbTab) <> 0 Then lgn = Mid(lgn, 1, InStr(lgn, vbTab) - 1)
             Trim(lgn)
-            uni = Replace(uni, "_", "")
             uni = Replace(uni, "_-", "")
+            uni = Replace(uni, "_", "")
             uni = Replace(uni, vbTab, "")
             ' A form already in the output is skipped. The search checks the whole text, so a
             ' match in the RTF column also counts.
