@@ -7,11 +7,10 @@ Partial Public Class frmMain
         Dim fichier_evenements As String = ""
         fctNavigationGenerale.EmplacementDuFichier(eFichier.eBP_Log, fichier_evenements)
 
-        Dim monstreamreader As New StreamReader(fichier_evenements)
-
         Dim s As String = ""
 
         Try
+            Dim monstreamreader As New StreamReader(fichier_evenements)
             s = monstreamreader.ReadToEnd
             monstreamreader.Close()
             s = StrReverse(s)
@@ -207,7 +206,7 @@ Partial Public Class frmMain
                     fos_a_ajouter = Replace(fos_a_ajouter, ControlChars.CrLf, ControlChars.CrLf & "<br>")
                     fos_a_ajouter = Replace(fos_a_ajouter, "(", "(<font color = 'blue'>")
                     fos_a_ajouter = Replace(fos_a_ajouter, ")", "<font color = 'black'>)")
-                    fos_a_ajouter = Replace(fos_a_ajouter, reference_avec_parentheses, "<font color = 'red'>" & reference_avec_parentheses & "<font color = 'black'>")
+                    fos_a_ajouter = Replace(fos_a_ajouter, "(<font color = 'blue'>" & Mid(reference_avec_parentheses, 2, reference_avec_parentheses.Length - 2) & "<font color = 'black'>)", "<font color = 'red'>" & reference_avec_parentheses & "<font color = 'black'>")
                     fos_a_ajouter = Replace(fos_a_ajouter, reference_avec_point, "<font color = 'red'>" & reference_avec_point & "<font color = 'black'>")
                     fos_a_ajouter = Replace(fos_a_ajouter, reference_avec_espace, "<font color = 'red'>" & reference_avec_espace & "<font color = 'black'>")
                     fos_a_ajouter = Replace(fos_a_ajouter, reference_avec_sep, "<font color = 'red'>" & reference_avec_sep & "<font color = 'black'>")
