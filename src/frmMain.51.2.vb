@@ -33,6 +33,7 @@ Partial Public Class frmMain
         Dim o As Integer
         For o = LBound(qRef) To UBound(qRef)
             strLigne = qRef(o)
+            strLigne = Replace(strLigne, vbLf, "")
 
             ' A line with neither "_" nor "@" starts a new headword that applies to every
             ' following "@" line.
@@ -87,8 +88,9 @@ Partial Public Class frmMain
             strLigne = Replace(strLigne, vbLf, "")
 
             strMot = Mid(strLigne, 2, strLigne.Length)
-            ' Every line, including an empty trailing one, must contain ";" after its first
-            ' character; otherwise the length passed to Mid is -1.
+            ' Lines with no ";" after their first character, such as an empty trailing one, are
+            ' skipped.
+            If InStr(strMot, ";") = 0 Then Continue For
             strMot = Mid(strMot, 1, InStr(strMot, ";") - 1)
             EnleverAccentsGrec_BetaCode(strMot)
 
@@ -171,6 +173,7 @@ Partial Public Class frmMain
         strCheminReferences = ""
         EmplacementDuFichier(44, strCheminReferences)
         Dim srFichier As New StreamReader(strCheminReferences)
+        Try
 
         Dim strLigne As String
         Dim strLigneSansAccent As String
@@ -197,10 +200,10 @@ Partial Public Class frmMain
         intIndex = 0
         Dim y As Integer
         For y = LBound(qData) To UBound(qData)
-            strLigne = qData(y)
+            strLigne = Replace(qData(y), vbLf, "")
             If InStr(strLigne, "@") <> 0 Then
-                ' Keeps the text between the first character and the first "@".
-                strLigneSansAccent = Mid(strLigne, 2, InStr(strLigne, "@") - 2)
+                ' Keeps the text before the first "@".
+                strLigneSansAccent = Mid(strLigne, 1, InStr(strLigne, "@") - 1)
                 strMotAComparer = strLigneSansAccent
 
                 ' Matching uses "@word@" so one word cannot match inside another. The list holds
@@ -225,6 +228,9 @@ Partial Public Class frmMain
         strA_Garder = Replace(strA_Garder, "@", vbCrLf)         'Remettre en forme
         System.Windows.Forms.Clipboard.Clear()
         System.Windows.Forms.Clipboard.SetText(strA_Garder)
+        Finally
+            srFichier.Close()
+        End Try
     End Sub
     'Fin de la Creation de la liste de mots
 
@@ -368,7 +374,7 @@ Partial Public Class frmMain
         strLigneNette = Replace(strLigneNette, " :", ":")
         strLigneNette = Replace(strLigneNette, " |", "|")
         System.Windows.Forms.Clipboard.Clear()
-        System.Windows.Forms.Clipboard.SetText(strLigneNette)
+        If strLigneNette <> "" Then System.Windows.Forms.Clipboard.SetText(strLigneNette)
     End Sub
 
 End Class
