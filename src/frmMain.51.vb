@@ -10,7 +10,7 @@ Partial Public Class frmMain
         Select Case livre
             Case "Genèse", "Exode", "Lévitique", "Nombres", "Deutéronome"
                 corpus = "Pentateuque"
-            Case "Josué", "Juges", "1 Samuel", "2 Samuel", "1 Rois", "2 Rois", "1 Chroniques", "2 Chroniques", "Esdras", "Néhémie", "Esther", "Tobit", "Judith", "1 Maccabées", "2 Maccabées"
+            Case "Josué", "Juges", "Ruth", "1 Samuel", "2 Samuel", "1 Rois", "2 Rois", "1 Chroniques", "2 Chroniques", "Esdras", "Néhémie", "Esther", "Tobit", "Judith", "1 Maccabées", "2 Maccabées"
                 corpus = "Livres historiques"
             Case "Job", "Psaumes", "Proverbes", "Ecclésiaste", "Cantique des cantiques", "Sagesse de Salomon", "Ecclésiastique", "Siracide"
                 corpus = "Livres poétiques"
@@ -133,8 +133,8 @@ Partial Public Class frmMain
 
                 If InStr(Ligne1, Targ3) <> 0 Then
 
-                    ' A "chapter:0" entry covers the whole chapter and is kept unless an exact
-                    ' verse entry replaces it.
+                    ' A "chapter:0" entry covers the whole chapter and is kept; a verse or range
+                    ' entry found after it is added to it.
                     If Strings.Left(Ligne1, Targ2.Length) = Targ2 Then
                         bonsirven = "," & Mid(Ligne1, InStr(Ligne1, ";") + 1, Ligne1.Length)
                     End If
@@ -145,7 +145,11 @@ Partial Public Class frmMain
                         Exit Do
 
                     Else
-                        Do
+                        If InStr(Ligne1, "-") <> 0 Then
+                            VerifSiMonVersetEstDansCeRange(Mid(Ligne1, 1, InStr(Ligne1, ";") - 1), Replace(Targ1, ";", ""), FullText, boolMultiVerset)
+                        End If
+
+                        Do Until boolMultiVerset
                             ' At end of file ReadLine returns Nothing, InStr then gives 0, and the
                             ' search ends as if the chapter were left.
                             Ligne1 = Sr.ReadLine()
@@ -156,14 +160,14 @@ Partial Public Class frmMain
                             End If
 
                             If Strings.Left(Ligne1, Targ1.Length) = Targ1 Then
-                                bonsirven = bonsirven & Mid(Ligne1, InStr(Ligne1, ";") + 1, Ligne1.Length)
+                                bonsirven = bonsirven & "," & Mid(Ligne1, InStr(Ligne1, ";") + 1, Ligne1.Length)
                                 Exit Try
                             End If
 
                             If InStr(Ligne1, "-") <> 0 Then
-                                ' This is the only place a range entry can match; when
-                                ' boolMultiVerset comes back True, the loop exits with Ligne1
-                                ' still holding that range line.
+                                ' A range entry can match here or on the chapter's first line;
+                                ' when boolMultiVerset comes back True, the loop exits with
+                                ' Ligne1 still holding that range line.
                                 VerifSiMonVersetEstDansCeRange(Mid(Ligne1, 1, InStr(Ligne1, ";") - 1), Replace(Targ1, ";", ""), FullText, boolMultiVerset)
 
                                 If boolMultiVerset = True Then
