@@ -16,6 +16,7 @@ Partial Public Class frmMain
         Dim FichierThemesBiblique_Verset As String = ""
         Dim FichierThemesBiblique_Verset_TEXT As String = ""
         Dim traitement As String = ""
+        Dim livre_cache As String = livre
 
 
         EmplacementDuFichier(891, FichierThemesBiblique_Verset)
@@ -1057,7 +1058,7 @@ Partial Public Class frmMain
             ' The anchor text is a single space, so it takes almost no room on the page. Its
             ' handlers call through window.external, so the object set as the browser's
             ' ObjectForScripting must expose JS_Verse_IN and JS_Verse_OUT.
-            b = vbNewLine & vbNewLine & "<a href = '#' onmouseover=" & Chr(34) & "window.external.JS_Verse_IN('" & motclef_bible & "')" & Chr(34) & " onmouseout=" & Chr(34) & "window.external.JS_Verse_OUT(void)" & Chr(34) & "> </a>"
+            b = vbNewLine & vbNewLine & "<a href = '#' onmouseover=" & Chr(34) & "window.external.JS_Verse_IN('" & motclef_bible & "')" & Chr(34) & " onmouseout=" & Chr(34) & "window.external.JS_Verse_OUT('')" & Chr(34) & "> </a>"
             ' This defines InvokeVerse for the page script. It hands the verse text to afficheLSG
             ' on the same scripting object.
             Dim fctVerse As String = vbCrLf & "<script>" & vbCrLf & "function InvokeVerse(txtverset) {" & vbCrLf & "window.external.afficheLSG(txtverset);" & vbCrLf & "}" & vbCrLf & "</script>"
@@ -1071,20 +1072,22 @@ Partial Public Class frmMain
         Catch ex As Exception
         End Try
 
-        ' When nothing matched, the cache at slot 891 keeps the previous verse. A verse with no
-        ' entries is therefore scanned again on every call.
+        ' When nothing matched, the cache at slot 891 is cleared, since the page no longer belongs
+        ' to the previous verse. A verse with no entries is therefore scanned again on every call.
         If fichierexiste = False Then
             btnThemes.Enabled = False
+            EmplacementDuFichier(891, filetemp)
+            EnregistreCeDocument("", filetemp)
 
         Else
             ' fichierexiste is true if any line in any source matched, even when a Bost or Pigeon
             ' title collapsed into an existing link.
             btnThemes.Enabled = True
             EmplacementDuFichier(891, filetemp)
-            ' The key is built from livre as it stands after the LivresFRtoEN call in the DBT
-            ' step. The check at the top builds its key from the caller's livre. Both must give
+            ' The key is built from the caller's livre, saved before the LivresFRtoEN call in the
+            ' DBT step. The check at the top builds its key from the caller's livre. Both must give
             ' the same text, or the early exit never fires.
-            EnregistreCeDocument(";" & livre & " " & chapitre & ":" & verset & ";", filetemp)
+            EnregistreCeDocument(";" & livre_cache & " " & chapitre & ":" & verset & ";", filetemp)
         End If
     End Sub
 
