@@ -7,10 +7,10 @@ Partial Public Class frmMain
         Try
             ' Reversing, cutting before the first '»' and reversing back keeps the text after the
             ' last '»': "a»b»cd" gives "cd".
-            art = StrReverse(art)
+            Dim rev As String = StrReverse(art)
             ' With no '»' the Mid length is -1 and it throws; the catch swallows it.
-            art = Mid(art, 1, InStr(art, "»") - 1)
-            art = StrReverse(art)
+            rev = Mid(rev, 1, InStr(rev, "»") - 1)
+            art = StrReverse(rev)
             SuppressionLettres(art)
         Catch ex As Exception
 
@@ -87,6 +87,7 @@ Partial Public Class frmMain
 
 
                 Dim err As String = ""
+                t_Ln2 = ""
                 For i As Integer = 0 To taille - 1
                     fichier = t_Knt(i)
 
@@ -115,8 +116,8 @@ Partial Public Class frmMain
                                 For y = LBound(argb) To UBound(argb)
                                     t_Ln = argb(y)
                                     If InStr(t_Ln, "ref=") <> 0 Then
-                                        ' t_Ln2 is not reset between letters, so each refs file
-                                        ' also holds the results of the letters entered before it.
+                                        ' t_Ln2 is reset for each letter, so each refs file
+                                        ' holds only the results of its own letter.
                                         t_Ln2 = t_Ln2 & vbNewLine & lettre & ";|" & t_Ln & "|"
                                     End If
 
@@ -190,7 +191,7 @@ Partial Public Class frmMain
         Next
 #End Region
         Clipboard.Clear()
-        Clipboard.SetText(t_Ln2)
+        If t_Ln2 <> "" Then Clipboard.SetText(t_Ln2)
         Dim t_f As String = ""
         EmplacementBibliotheque_Threading(3, t_f)
         EnregistreCeDocument(err, "D:\temp\tmp.txt")
@@ -234,6 +235,7 @@ Partial Public Class frmMain
                     For i = LBound(Arg_mot) To UBound(Arg_mot)
                         mot_Simp = Arg_mot(i)
                         Try
+                            tmp = ""
                             Strong_Depuis_MotHebreuUniSansAccents(mot_Simp, tmp, t_fi)
                             Str2 = Str2 & vbNewLine & mot_Simp & "_H" & tmp
                         Catch ex As Exception
@@ -369,6 +371,7 @@ Partial Public Class frmMain
 
         End Try
         sr.Close()
+        If Microsoft.VisualBasic.Left(str, Entete.Length) <> Entete Then str = ""
         ' Removes the header and puts each '@'-separated word entry on its own line before the
         ' file is written and read back.
         str = Replace(str, Entete, "")
@@ -485,6 +488,7 @@ Partial Public Class frmMain
 
         End Try
         sr.Close()
+        If Not str.Contains(Entete) Then str = ""
         If str <> "" Then
             ' The header is removed before ':' is stripped on the next lines, since the header
             ' itself contains ':' and would no longer match afterwards.
@@ -525,7 +529,7 @@ Partial Public Class frmMain
                 tmp = tmp3 & ", " & memSt
                 ' '@' separates entries while building; the leading one is dropped and the rest
                 ' become line breaks before saving.
-                memRes = memRes & "@" & tmp
+                If tmp3 <> "" Then memRes = memRes & "@" & tmp
                 tmp2 = tmp3
             Next
         End If
