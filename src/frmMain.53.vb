@@ -1,4 +1,5 @@
 Imports System.IO
+Imports System.Text.RegularExpressions
 
 Partial Public Class frmMain
     Inherits Form
@@ -66,7 +67,7 @@ Partial Public Class frmMain
                     ' already appears anywhere in jos is not added.
                     If InStr(jos, Mid(Ligne_Lue_dans_index_general, 1, InStr(Ligne_Lue_dans_index_general, ";") - 1)) = 0 Then
 
-                        jos = "," & Mid(Ligne_Lue_dans_index_general, 1, InStr(Ligne_Lue_dans_index_general, ";") - 1)
+                        jos = jos & "," & Mid(Ligne_Lue_dans_index_general, 1, InStr(Ligne_Lue_dans_index_general, ";") - 1)
 
                     End If
 
@@ -207,7 +208,7 @@ Partial Public Class frmMain
 
                     If InStr(dss, Mid(Ligne_Lue_dans_index_general, 1, InStr(Ligne_Lue_dans_index_general, ";") - 1)) = 0 Then
 
-                        dss = "," & Mid(Ligne_Lue_dans_index_general, 1, InStr(Ligne_Lue_dans_index_general, ";") - 1)
+                        dss = dss & "," & Mid(Ligne_Lue_dans_index_general, 1, InStr(Ligne_Lue_dans_index_general, ";") - 1)
 
                     End If
 
@@ -215,7 +216,7 @@ Partial Public Class frmMain
 
                     If InStr(dss, Mid(Ligne_Lue_dans_index_general, 1, InStr(Ligne_Lue_dans_index_general, ";") - 1)) = 0 Then
 
-                        dss = "," & Mid(Ligne_Lue_dans_index_general, 1, InStr(Ligne_Lue_dans_index_general, ";") - 1)
+                        dss = dss & "," & Mid(Ligne_Lue_dans_index_general, 1, InStr(Ligne_Lue_dans_index_general, ";") - 1)
 
                     End If
 
@@ -551,9 +552,9 @@ Partial Public Class frmMain
                         VerifierChapitre = True
                     End If
 
-                    ' This test is looser than the others: "3:4" is searched as plain text, so it
-                    ' is also found inside "3:45" or in another chapter's reference.
-                    If InStr(Ligne_Lue_dans_index_general, ";" & Verset_de_la_Bible_Final2) <> 0 And InStr(Ligne_Lue_dans_index_general, chapitre & ":" & verset) <> 0 Then
+                    ' This test is looser than the others: "3:4" is searched without its book, so
+                    ' it is also found in another book's reference.
+                    If InStr(Ligne_Lue_dans_index_general, ";" & Verset_de_la_Bible_Final2) <> 0 And Regex.IsMatch(Ligne_Lue_dans_index_general, "(?<!\d)" & Regex.Escape(chapitre & ":" & verset) & "(?!\d)") Then
                         VerifierChapitre = True
                     End If
 
