@@ -72,6 +72,7 @@ nextoneNo:
             ' Each reference line is "word,number"; a doubled comma is collapsed first so the
             ' number follows the first comma.
             strRef = Replace(strRef, ",,", ",")
+            If InStr(strRef, ",") = 0 Then Continue For
             strRefClean = Mid(strRef, InStr(strRef, ",") + 1)
             ' The line must hold a comma: with none, InStr returns 0 and Mid gets a length of -1.
             strRef = Mid(strRef, 1, InStr(strRef, ",") - 1)
@@ -255,9 +256,13 @@ nextoneNo:
         Dim versetAinserer As String = StrReverse(strReference)
         Dim mafinalPeni As String = "Commentaires : " & versetAinserer & " " & chapitreAinserer & ":" & livreAinserer
         ' If a child window titled with this reference is already open, nothing new is added.
-        For Each frm As Form In Me.MdiChildren
-            If InStr(frm.Text, mafinalPeni) <> 0 Then Exit Sub
-        Next
+        Dim dejaOuvert As Boolean = CBool(Me.Invoke(New Func(Of Boolean)(Function()
+                                                                           For Each frm As Form In Me.MdiChildren
+                                                                               If InStr(frm.Text, mafinalPeni) <> 0 Then Return True
+                                                                           Next
+                                                                           Return False
+                                                                       End Function)))
+        If dejaOuvert Then Exit Sub
         Ajouter_Commentaires_Threading()
     End Sub
 
