@@ -59,6 +59,14 @@ Partial Public Class frmMain
                         Exit While
                     End If
 
+                    If InStr(chaineParcourue, "-") <> False Then
+                        VerifSiMonVersetEstDansCeRange(Mid(chaineParcourue, 1, InStr(chaineParcourue, ";") - 1), Replace(seriePartielle1, ";", ""), contenuDoc, quitter)
+                        If quitter = True Then
+                            eusebe = eusebe & "," & Mid(chaineParcourue, InStr(chaineParcourue, ";") + 1, chaineParcourue.Length)
+                            Exit While
+                        End If
+                    End If
+
                     Do
                         ' At end of file ReadLine returns Nothing, so InStr gives 0 and the scan
                         ' ends.
@@ -69,7 +77,7 @@ Partial Public Class frmMain
                         End If
 
                         If Microsoft.VisualBasic.Left(chaineParcourue, seriePartielle1.Length) = seriePartielle1 Then
-                            eusebe = eusebe & Mid(chaineParcourue, InStr(chaineParcourue, ";") + 1, chaineParcourue.Length)
+                            eusebe = eusebe & "," & Mid(chaineParcourue, InStr(chaineParcourue, ";") + 1, chaineParcourue.Length)
                             Exit While
                         End If
 
@@ -216,6 +224,14 @@ Partial Public Class frmMain
                         Exit While
                     End If
 
+                    If InStr(chaineParcourue, "-") <> False Then
+                        VerifSiMonVersetEstDansCeRange(Mid(chaineParcourue, 1, InStr(chaineParcourue, ";") - 1), Replace(seriePartielle1, ";", ""), contenuDoc, quitter)
+                        If quitter = True Then
+                            irenee = irenee & "," & Mid(chaineParcourue, InStr(chaineParcourue, ";") + 1, chaineParcourue.Length)
+                            Exit While
+                        End If
+                    End If
+
                     Do
                         chaineParcourue = sr.ReadLine
 
@@ -224,7 +240,7 @@ Partial Public Class frmMain
                         End If
 
                         If Microsoft.VisualBasic.Left(chaineParcourue, seriePartielle1.Length) = seriePartielle1 Then
-                            irenee = irenee & Mid(chaineParcourue, InStr(chaineParcourue, ";") + 1, chaineParcourue.Length)
+                            irenee = irenee & "," & Mid(chaineParcourue, InStr(chaineParcourue, ";") + 1, chaineParcourue.Length)
                             Exit While
                         End If
 
@@ -388,6 +404,7 @@ Partial Public Class frmMain
         ' keeps a leading LF. A blank line is then just that LF, and the Length > 1 test below
         ' skips it.
         Dim serie() As String = contenuDoc.Split(vbNewLine)
+        contenuDoc = ""
         For Each ligne In serie
 
             ligne = Replace(ligne, "§", " ")
@@ -397,11 +414,11 @@ Partial Public Class frmMain
                 BWtoOLB2(ligne)
             End If
 
-            contenuDoc = contenuDoc & ligne
+            contenuDoc = contenuDoc & vbCr & ligne
         Next
         BWtoOLB2(ligne)
 
-        EnregistreCeDocument(contenuDoc, chemin)
+        EnregistreCeDocument(Mid(contenuDoc, 2), chemin)
     End Sub
 
     Private Sub CreeIndexLSG()
