@@ -1819,10 +1819,11 @@ Partial Public Class frmMain
             End If
         End If
 
-        ' This icon is not limited to the six books the Combined section reads. It is added for
-        ' any book whenever the tag is absent from OnComResultsTous.
+        ' This icon is limited to the six books the Combined section reads. It is added for those
+        ' books whenever the tag is absent from OnComResultsTous.
         If InStr(SNB, "Combined") Then
-            If InStr(OnComResultsTous, "CBC") = 0 Then
+            If InStr(OnComResultsTous, "CBC") = 0 AndAlso _
+            (sDuquelOn = "Ephésiens" Or sDuquelOn = "Tite" Or sDuquelOn = "Galates" Or sDuquelOn = "Jean" Or sDuquelOn = "Hébreux" Or sDuquelOn = "Actes") Then
                 EmplacementDuFichier(668, ToutLeFiShort)
                 ComMur = ComMur & " <a title = 'Combined Bible Commentary ' href = '#CBC'><img src='" & ToutLeFiShort & "' border='0' width='38' height='57' /></a>"
             End If
