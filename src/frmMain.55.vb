@@ -34,7 +34,7 @@ Partial Public Class frmMain
                 contenu_complet = lecteur.ReadLine
                 ' The first line of file 646 containing the pericope text is kept, and later lines
                 ' are not read.
-                If InStr(contenu_complet, Synopse_AlandPericope) <> 0 Then
+                If Synopse_AlandPericope <> "" AndAlso InStr(contenu_complet, Synopse_AlandPericope) <> 0 Then
                     trouve = True
                     Exit Do
                 End If
@@ -275,9 +275,11 @@ Partial Public Class frmMain
                             ' overwrites ResultatThomas. Only a C match stops both loops.
                             ResultatThomas = "Parallèle avec l'Evangile de Thomas §" & abrev_thomas & " - " & ligne_destination & type_de_parallele
                             If type_de_parallele = " (Parallèles multiples)" Then
+                                ligne_origine = Trim(Replace(Mid(tableau_de_versets_thomas(n), 1, InStr(tableau_de_versets_thomas(n), ":") - 1), vbLf, ""))
+                                i = n
                                 Do While True
 
-                                    If i = n + 1 Then Exit Do
+                                    If i = n + 1 Or n + 1 > UBound(tableau_de_versets_thomas) Then Exit Do
 
                                     i = n + 1
                                     ligne_thomas = tableau_de_versets_thomas(i)
@@ -359,7 +361,8 @@ Partial Public Class frmMain
                 End If
             Loop
         Catch ex As Exception
-            source_lue = source_lue
+            BP_Log("frmMain.CreerMis : " & ex.Message.ToString)
+            MsgBox("Lecture interrompue : " & ex.Message.ToString)
         End Try
         lecteur.Close()
 
