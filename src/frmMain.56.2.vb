@@ -43,9 +43,11 @@ Partial Public Class frmMain
         Dim VersetTitre As String = ""
         VersetTitre = "TSK - " & bk & " " & bkABREV & ":" & ChapReverse
 
-        ' This skips the work when any MDI child title already contains this passage's title.
+        ' This skips the work when any MDI child title already contains this passage's title,
+        ' not followed by another digit.
         For Each mdiChildForm As Form In Me.MdiChildren
-            If InStr(mdiChildForm.Text, VersetTitre) <> 0 Then
+            Dim posTitre As Integer = InStr(mdiChildForm.Text, VersetTitre)
+            If posTitre <> 0 AndAlso (posTitre - 1 + VersetTitre.Length >= mdiChildForm.Text.Length OrElse Not Char.IsDigit(mdiChildForm.Text(posTitre - 1 + VersetTitre.Length))) Then
                 GoTo FinSans_Affichage
             End If
         Next
@@ -87,6 +89,10 @@ FinSans_Affichage:
         bkABREV = StrReverse(bkABREV)
         DernierDocumentAnalyse = Mid(DernierDocumentAnalyse, InStr(DernierDocumentAnalyse, " ") + 1, DernierDocumentAnalyse.Length)
         bk = StrReverse(DernierDocumentAnalyse)
+
+        Dim bkPassage As String = bk
+        Dim bkABREVPassage As String = bkABREV
+        Dim ChapReversePassage As String = ChapReverse
 
         Dim emplacement As String = ""
         Dim liste As String = ""
@@ -143,7 +149,7 @@ fin:
 
         '-----------------------------
 
-        le_tabV = ListeCrossRef.Split(" ")
+        le_tabV = Replace(ListeCrossRef, vbNewLine, " ").Split(" ")
 
         Dim citation_verset As String = ""
         Dim vers_traité_propre As String = ""
@@ -282,9 +288,8 @@ fin_de_boucle:
         Dim ptr As String = ""
 
         Try
-            ' At this point bk, bkABREV and ChapReverse hold the values of the last cited verse
-            ' from the loop above.
-            ParallelesBibliques(bk, bkABREV, ChapReverse, ptr)
+            ' The values saved for the analysed passage are used here, not those of the loop above.
+            ParallelesBibliques(bkPassage, bkABREVPassage, ChapReversePassage, ptr)
         Catch ex As Exception
             fctGestionDesErreurs.BP_Log("frmMain.Afficher_CrossRefs / Parallèles Bibliques : " & ex.Message & vbNewLine & ex.StackTrace)
         End Try
