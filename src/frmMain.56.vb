@@ -321,6 +321,8 @@ Partial Public Class frmMain
 
 				bgw_TSK.RunWorkerAsync()
 			Catch ex As Exception
+				BP_Log("frmMain.btnTSK_Click : " & ex.Message & vbCrLf & ex.StackTrace)
+				Info.Text = ""
 			End Try
 
 		End If
@@ -530,7 +532,7 @@ sortir:
 		Dim VieuxTesNouv As String = ""
 		ToutLireFichier(532, VieuxTesNouv)
 		If Not IsNothing(Parallèles_Temp) Then
-			VieuxTesNouv = Mid(VieuxTesNouv, 1, InStr(VieuxTesNouv, "Parallèles - AT") - 48)
+			If InStr(VieuxTesNouv, "Parallèles - AT") >= 48 Then VieuxTesNouv = Mid(VieuxTesNouv, 1, InStr(VieuxTesNouv, "Parallèles - AT") - 48)
 			VieuxTesNouv = Replace(VieuxTesNouv, "<img src", "<br><img src")
 			VieuxTesNouv = Replace(VieuxTesNouv, "<br><b><br>", "<b><br>")
 
