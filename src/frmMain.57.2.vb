@@ -83,9 +83,9 @@ Partial Public Class frmMain
                     Try
                         ' The ';' is dropped to build the key "." & ref & "#" searched in the 441
                         ' text. The value wanted runs from the next '#' to the end of that line.
-                        ' Entree_Josephe stays without ';' for the rest of the loop.
-                        Entree_Josephe = Replace(Entree_Josephe, ";", "", 1, -1, CompareMethod.Binary)
-                        Entree_CAB = Mid(str_brut_sup, InStr(str_brut_sup, "." & Entree_Josephe & "#") + 1, str_brut_sup.Length)
+                        ' Entree_Josephe keeps its ';' for the following lines of the loop.
+                        Dim Cle_Josephe As String = Replace(Entree_Josephe, ";", "", 1, -1, CompareMethod.Binary)
+                        Entree_CAB = Mid(str_brut_sup, InStr(str_brut_sup, "." & Cle_Josephe & "#") + 1, str_brut_sup.Length)
                         Entree_CAB = Mid(Entree_CAB, InStr(Entree_CAB, "#") + 1, Entree_CAB.Length)
                         ' If the key or the line end is missing, the exception is ignored and
                         ' Entree_CAB keeps its previous value.
