@@ -154,7 +154,7 @@ Partial Public Class frmMain
 #End Region
 
 #Region "LexiqueLXX depuis la liste de la forme. TRENCH (LXX) uniquement."
-    Private Sub LemmeLXX_DepuisForme(ByVal mot As String, ByVal lemme_lxx As String)
+    Private Sub LemmeLXX_DepuisForme(ByVal mot As String, ByRef lemme_lxx As String)
         'Ici, trench n'utilise que la TOV donc, le lemme va de soit.
         Dim ligne As String = ""
 
@@ -259,9 +259,8 @@ Partial Public Class frmMain
             ry = Trim(Mid(xdfd, 1, InStr(xdfd, vbTab)))
 
             xdfd = Mid(xdfd, InStr(xdfd, vbTab) + 1, xdfd.Length)
-            ' Each line needs at least two tabs after '{'. Otherwise the length becomes -1 and Mid
-            ' throws, and there is no Try here.
-            xdfd = Mid(xdfd, 1, InStr(xdfd, vbTab) - 1)
+            ' The text is cut at the second tab after '{'. Without it, the whole remainder is kept.
+            If InStr(xdfd, vbTab) <> 0 Then xdfd = Mid(xdfd, 1, InStr(xdfd, vbTab) - 1)
             xdfd = Trim(xdfd)
 
             ry = Replace(ry, "_", "")
