@@ -12,6 +12,23 @@ Imports System.text.RegularExpressions
 Partial Public Class frmMain
     Inherits System.Windows.Forms.Form
 
+    Private VVF_DejaOuverte As Boolean
+
+    Private Delegate Function VerifierFenetreVVF(ByVal titre As String) As Boolean
+
+    Private Function Fenetre_VVF_Ouverte(ByVal titre As String) As Boolean
+        For Each frm As Form In MdiChildren
+
+            ' Any child window whose title contains this text counts as already open, and then no
+            ' page is written.
+            If InStr(frm.Text, titre) <> 0 Then
+                Return True
+            End If
+
+        Next
+        Return False
+    End Function
+
     ''' <summary>
     ''' Intégration des versions françaises
     ''' Thread
@@ -83,15 +100,10 @@ Partial Public Class frmMain
         titre1 = "VVF - Versions françaises : " & LivreWeb & " " & ChapitreWeb & ":" & Versetweb
 
         'Vérifier que la fenêtre n'est pas déjà ouverte
-        For Each frm As Form In MdiChildren
-
-            ' Any child window whose title contains this text counts as already open, and then no
-            ' page is written.
-            If InStr(frm.Text, titre1) <> 0 Then
-                Exit Sub
-            End If
-
-        Next
+        VVF_DejaOuverte = CBool(Me.Invoke(New VerifierFenetreVVF(AddressOf Fenetre_VVF_Ouverte), titre1))
+        If VVF_DejaOuverte Then
+            Exit Sub
+        End If
 
         'Isoler les versions françaises
         EmplacementDuFichier(CStr(57), FichierAlire)
@@ -115,6 +127,8 @@ Partial Public Class frmMain
             End While
         Catch ex As Exception
 
+        Finally
+            FichierBDD.Close()
         End Try
         ' Drops the leading comma, so ",A,B" becomes "A,B". If no line matched, Version1 is empty
         ' and Split still returns one empty entry, so the loop runs once.
@@ -187,6 +201,11 @@ Partial Public Class frmMain
     ''' </summary>
     Private Sub bgw_VVF_RunWorkerCompleted(ByVal sender As Object, ByVal e As System.ComponentModel.RunWorkerCompletedEventArgs) Handles bgw_VVF.RunWorkerCompleted
 
+        If VVF_DejaOuverte Then
+            Info.Text = ""
+            Exit Sub
+        End If
+
         Dim Comparer_Versions_FR As New frmWeb
 
         'Lancer la requete de comparaison
@@ -222,6 +241,7 @@ Partial Public Class frmMain
 
     Private Sub bgw_VVF_DoWork(ByVal sender As System.Object, ByVal e As System.ComponentModel.DoWorkEventArgs) Handles bgw_VVF.DoWork
 
+        VVF_DejaOuverte = False
         Ajouter_Comparer_VersionsFR_Threading()
 
     End Sub
@@ -441,7 +461,7 @@ Partial Public Class frmMain
 & "<font face = 'Gentium' size = '3'>" & Lien_Lie_Textuel & "<font face = 'Gentium' size = '3'>" & _
 "<br><b><a title = 'New English Translation of the Septuagint'>NETS</a> : </b>" _
 & "<font face = 'Gentium' size = '3'>" & AWA & "<font face = 'Gentium' size = '3'>" _
- & "<br><b><a title = 'Brenton's translation of the Septuagint'>BRE</a> : </b>" _
+ & "<br><b><a title = 'Brenton&#39;s translation of the Septuagint'>BRE</a> : </b>" _
 & "<font face = 'Gentium' size = '3'>" & VLSAL & "<font face = 'Gentium' size = '3'>" & _
 "<br><b><a title = 'Vulgate'>VUL</a> : </b>" & "<font face = 'Gentium' size = '3'>" & VUS & "<font face = 'Gentium' size = '3'>" & _
 "<br>"
@@ -468,7 +488,7 @@ Partial Public Class frmMain
 & "<font face = 'Gentium' size = '3'>" & Samar & "<font face = 'Gentium' size = '3'>" & _
 "<br><b><a title = 'New English Translation of the Septuagint'>NETS</a> : </b>" _
 & "<font face = 'Gentium' size = '3'>" & AWA & "<font face = 'Gentium' size = '3'>" _
-& "<br><b><a title = 'Brenton's translation of the Septuagint'>BRE</a> : </b>" _
+& "<br><b><a title = 'Brenton&#39;s translation of the Septuagint'>BRE</a> : </b>" _
 & "<font face = 'Gentium' size = '3'>" & VLSAL & "<font face = 'Gentium' size = '3'>" & _
 "<br><b><a title = 'Vulgate'>VUL</a> : </b>" & "<font face = 'Gentium' size = '3'>" & VUS & "<font face = 'Gentium' size = '3'>" & _
 "<br>"
