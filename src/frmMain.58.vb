@@ -132,9 +132,8 @@ Partial Public Class frmMain
 
         Dim strMot_Grec$ = ""
         Dim strConstantes_Bible_233$ = "" : ToutLireFichier(850, strConstantes_Bible_233)
-        ' Split receives vbCrLf as a single Char, so it splits on the carriage return only. Every
-        ' piece after the first keeps a leading line feed.
-        Dim t_Base_Bible_233$() = strConstantes_Bible_233.Split(vbCrLf)
+        ' Split receives vbCrLf as a whole string, so no piece keeps a leading line feed.
+        Dim t_Base_Bible_233$() = strConstantes_Bible_233.Split(New String() {vbCrLf}, StringSplitOptions.None)
         strConstantes_Bible_233 = ""
         Dim sLigne_502$ = "", FicheBase$ = ""
 
@@ -171,9 +170,10 @@ Partial Public Class frmMain
             ' This removes the line feed that the carriage-return split left at the start of each
             ' piece.
             sLigne_502 = Replace(sLigne_502, vbLf, "")
-            ' The first character is skipped, and the word runs up to the first ";". Each line
-            ' must hold a ";" after its first character, or Mid$ gets a length of -1 and raises.
+            ' The first character is skipped, and the word runs up to the first ";". A line with
+            ' no ";" after its first character is skipped.
             strMot_Grec = Mid$(sLigne_502, 2, sLigne_502.Length)
+            If InStr(strMot_Grec, ";") = 0 Then Continue For
             strMot_Grec = Mid$(strMot_Grec, 1, InStr(strMot_Grec, ";") - 1)
 
             EnleverAccentsGrec_BetaCode(strMot_Grec)
@@ -242,6 +242,7 @@ Partial Public Class frmMain
         Dim strCheminDictionnaire$ = ""
         Call fctNavigationGenerale.EmplacementDuFichier(44, strCheminDictionnaire)
         Dim x = New StreamReader(strCheminDictionnaire)
+        x.Close()
 
         Dim strTempo$ = "", strMot_Grec$ = "", strTempo2 As String = ""
         Dim strListe_Mots_Grec$ = "", sMots_Grecs_Verif As String = "", sMot_Grec_Compte$ = ""
@@ -252,7 +253,7 @@ Partial Public Class frmMain
         ' also splits a word.
         strTempo = Replace(strTempo, " ", "%")
         strTempo = Replace(strTempo, "%", vbCrLf)
-        t = strTempo.Split(vbCrLf)
+        t = strTempo.Split(New String() {vbCrLf}, StringSplitOptions.None)
         strTempo = ""
 
         Dim nLigne As Integer = 0
@@ -262,10 +263,9 @@ Partial Public Class frmMain
 
             If InStr(strTempo, "@") Then
 
-                ' Each piece after the first begins with the line feed left by the split, which is
-                ' why extraction starts at position 2. For vbLf + "logos@…", "@" is at 7, so
-                ' Mid$(s, 2, 5) gives "logos".
-                strMot_Grec = Mid$(strTempo, 2, InStr(strTempo, "@") - 2)
+                ' The split leaves no line feed in the pieces, so extraction starts at position 1.
+                ' For "logos@…", "@" is at 6, so Mid$(s, 1, 5) gives "logos".
+                strMot_Grec = Mid$(strTempo, 1, InStr(strTempo, "@") - 1)
                 strTempo2 = strMot_Grec
                 If InStr(sMots_Grecs_Verif, "@" + strMot_Grec + "@") = 0 Then
                     UniHTMLtoUniRTF2(strMot_Grec, strMot_Grec)
@@ -279,7 +279,6 @@ Partial Public Class frmMain
         Next
 
         Clipboard.Clear() : Clipboard.SetText(strListe_Mots_Grec)
-        x.Close()
 
         ' "@a@@b@" becomes "@a@b@" and then one word per line. The text begins and ends with a
         ' blank line.
@@ -318,9 +317,8 @@ Partial Public Class frmMain
                     End If
                 End If
             Next
-            ' If every entry was dropped, this gives a single empty entry. Because of the
-            ' carriage-return split, entries after the first keep a leading line feed.
-            t = strListeDictionnaires.Split(vbCrLf)
+            ' If every entry was dropped, this gives a single empty entry.
+            t = strListeDictionnaires.Split(New String() {vbCrLf}, StringSplitOptions.None)
         End If
 
         frmDicoGR.Text = "Encyclopédies Bibliques"
@@ -404,9 +402,10 @@ Partial Public Class frmMain
 
             Loop
         Catch ex As Exception
-            ' Any exception ends the loop. Whatever was gathered so far is still cleaned and
-            ' copied below.
+            ' Any exception ends the routine. Nothing gathered so far is copied.
             BP_Log("frmReferences.Scripturize : " & ex.Message & vbNewLine & ex.StackTrace)
+            z.Close()
+            Exit Sub
         End Try
 
         z.Close()
