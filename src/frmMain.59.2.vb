@@ -401,12 +401,12 @@ Partial Public Class frmMain
             verset_NA27N = code_apparat_parallèle & "<br>" & "<font face= 'Gentium' size = '3'>" & verset_NA27N & "</b><font color = 'black'><font face = 'Gentium' size = '3'>"
 
             EmplacementDuFichier(455, emplacement_commentaire_grk)
-            ' Any error from locating or saving the file is caught by the empty Catch below and is
-            ' not logged, unlike errors in the reading block above.
+            ' Any error from locating or saving the file is caught by the Catch below and is
+            ' logged, like errors in the reading block above.
             EnregistreCeDocument(verset_NA27N, emplacement_commentaire_grk)
 
         Catch ex As Exception
-
+            BP_Log(ex.Message & vbCrLf & ex.StackTrace)
         End Try
     End Sub
 
