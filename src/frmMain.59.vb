@@ -1470,7 +1470,7 @@ Partial Public Class frmMain
             ' 18. Its old content, the cache key read at 22, is no longer needed at this point.
             yathemes = ""
             Dim MaListeThemes As String = "Phi 2:9"
-            yathemes = vbCrLf & vbCrLf & "<a href = '#' onmouseover=""window.external.JS_Verse_IN('" & MaListeThemes & "')"" onmouseout=""window.external.JS_Verse_OUT(void)""> </a>"
+            yathemes = vbCrLf & vbCrLf & "<a href = '#' onmouseover=""window.external.JS_Verse_IN('" & MaListeThemes & "')"" onmouseout=""window.external.JS_Verse_OUT('')""> </a>"
 
             ' The page calls window.external.afficheLSG, JS_Verse_IN and JS_Verse_OUT, so whatever
             ' hosts the page must expose those members.
@@ -1493,9 +1493,11 @@ Partial Public Class frmMain
 
         Try
 
-            ' A verse with no themes returns here before 1418, so the cache file keeps whatever
-            ' verse it already held. The page file has still been rewritten at 1395.
+            ' A verse with no themes returns here before 1418, and the cache file is emptied so
+            ' that no verse matches it. The page file has still been rewritten at 1395.
             If YaThemesBib = False Then
+
+                fctNavigationGenerale.EnregistreCeDocument("", ByLivreChapitreVerset)
 
                 ' The button stays disabled when no source found a theme, including when every
                 ' scan failed.
