@@ -37,6 +37,7 @@ Partial Public Class frmMain
                 End If
             End If
         End If
+        If AChild = "" Then Exit Sub
         My.Computer.Clipboard.SetText(AChild)
         Info.Text = ("La sélection a été copiée dans le Presse-Papier : " & Str(AChild.Length) & " caractères.")
     End Sub
@@ -97,7 +98,7 @@ Partial Public Class frmMain
             Info.Text = ("Conversion terminée.")
         End If
     End Sub
-    Private Sub ConversionHebreuBeta_Uni(ByVal line As String)
+    Private Sub ConversionHebreuBeta_Uni(ByRef line As String)
         line = Replace(line, "a", "א")
         line = Replace(line, "b", "ב")
         line = Replace(line, "g", "ג")
