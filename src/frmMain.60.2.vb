@@ -533,7 +533,7 @@ Partial Public Class frmMain
         'Titre 4 Personnages Bibliques
         If InStr(stcReponse, "Personnages Bibliques") <> 0 And InStr(stcFilesA, "Personnages") = 0 Then
             fctNavigationGenerale.EmplacementDuFichier(428, stcIcon)
-            stcRef &= " <a title = 'Visuels' href = '#Personnages'><img src='" & stcIcon & "' border='0' width='38' height='57' /></a>"
+            stcRef &= " <a title = 'Personnages Bibliques' href = '#Personnages'><img src='" & stcIcon & "' border='0' width='38' height='57' /></a>"
         End If
         'Titre 5 Atlas
         If InStr(stcReponse, "Atlas") <> 0 And InStr(stcFilesA, "Atlas") = 0 And blnAtlas = True Then
@@ -671,7 +671,7 @@ Partial Public Class frmMain
         ' give "3 références", and with none the header says "Aucun résultat".
         If intNul > 0 Then
             stcTitles = Replace(stcTitles, "@", stcRef, , , CompareMethod.Binary) & "<b><table width='' border='0'>" &
-        "  <tr>    <td width='10'>&nbsp;</td>    <td width=''><b><font face = 'Gentium' size '3'>" & intNul.ToString & "</b> références.</td>  </tr></table><hr></b>"
+        "  <tr>    <td width='10'>&nbsp;</td>    <td width=''><b><font face = 'Gentium' size = '3'>" & intNul.ToString & "</b> références.</td>  </tr></table><hr></b>"
         Else
             stcTitles = Replace(stcTitles, "@", stcRef, , , CompareMethod.Binary) & "<b><font face = 'Gentium'>Aucun résultat</b>."
         End If
@@ -745,7 +745,8 @@ Partial Public Class frmMain
 
         ' The icon path is relative to the application folder. A missing file makes the Icon
         ' constructor throw before the window is shown.
-        Dim Icoic As New System.Drawing.Icon(My.Application.Info.DirectoryPath & "\tools\pics\icopng\exegese.ico")
+        Static Icoic As System.Drawing.Icon
+        If Icoic Is Nothing Then Icoic = New System.Drawing.Icon(My.Application.Info.DirectoryPath & "\tools\pics\icopng\exegese.ico")
         frmExegese.Icon = Icoic
 
         Dim stcPericopes As String = ""
