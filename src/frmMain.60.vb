@@ -26,8 +26,8 @@ Partial Public Class frmMain
         Dim reference As String = ""
 
         rech = Trim(rech)
-        ' An open range written "-;" is closed at verse 99, and the ";" is taken with it.
-        ligne = Replace(ligne, "-;", "-99")
+        ' An open range written "-;" is closed at verse 99, and the ";" is kept.
+        ligne = Replace(ligne, "-;", "-99;")
 
         Try
             ' The book abbreviation is exactly the three characters after "|".
@@ -51,21 +51,20 @@ Partial Public Class frmMain
                 reference = Trim(reference)
 
                 ' Only ranges in the line's own book and chapter are checked as written, e.g. "Gen
-                ' 1:3-5". A full reference without "-", or a range without the book, matches no
-                ' branch and is skipped.
+                ' 1:3-5". Any other full reference matches no branch and is skipped.
                 If InStr(reference, abrevLivre & " " & chapitreRef & ":") <> 0 And InStr(reference, "-") <> 0 Then
                     VerifSiMonVersetEstDansCeRange(reference, rech, corpus, presence)
                     If presence = True Then
                         Exit Sub
                     End If
-                ElseIf InStr(reference, abrevLivre) = 0 And InStr(reference, ":") <> 0 And InStr(reference, "-") = 0 Then
+                ElseIf InStr(reference, abrevLivre) = 0 And InStr(reference, ":") <> 0 Then
                     ' "2:4" lacks only the book, so it becomes "Gen 2:4".
                     reference = abrevLivre & " " & reference
                     VerifSiMonVersetEstDansCeRange(reference, rech, corpus, presence)
                     If presence = True Then
                         Exit Sub
                     End If
-                ElseIf InStr(reference, abrevLivre) = 0 And InStr(reference, ":") = 0 And InStr(reference, "-") = 0 Then
+                ElseIf InStr(reference, abrevLivre) = 0 And InStr(reference, ":") = 0 Then
                     ' A bare verse "7" takes both book and chapter: "Gen 1:7".
                     reference = abrevLivre & " " & chapitreRef & ":" & reference
                     VerifSiMonVersetEstDansCeRange(reference, rech, corpus, presence)
@@ -81,11 +80,11 @@ Partial Public Class frmMain
 
     Private Sub TraitementArticle_DBT(ByRef art As String)
         Try
-            art = StrReverse(art)
+            Dim inverse As String = StrReverse(art)
             ' Keeps only the text after the last "»", found as the first one in the reversed
             ' string.
-            art = Mid(art, 1, InStr(art, "»") - 1)
-            art = StrReverse(art)
+            inverse = Mid(inverse, 1, InStr(inverse, "»") - 1)
+            art = StrReverse(inverse)
             SuppressionLettres(art)
         Catch ex As Exception
         End Try
@@ -252,7 +251,9 @@ Partial Public Class frmMain
         Next
 
         Clipboard.Clear()
-        Clipboard.SetText(liste)
+        If liste <> "" Then
+            Clipboard.SetText(liste)
+        End If
         emplacement = ""
         EmplacementBibliotheque_Threading(3, emplacement)
         EnregistreCeDocument(erreurs, "D:\temp\tmp.txt")
@@ -398,6 +399,9 @@ Partial Public Class frmMain
         End Try
         inStream.Close()
 
+        If Strings.Left(Lecture, DebutVerset.Length) <> DebutVerset Then
+            Lecture = ""
+        End If
         Lecture = Replace(Lecture, DebutVerset, "")
         ' Each "@" starts a word, so the file written under 77 holds one word per line and is read
         ' back below.
