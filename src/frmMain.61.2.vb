@@ -67,7 +67,7 @@ Partial Public Class frmMain
 
             reader.Close()
 
-            System.Windows.Forms.Clipboard.SetText(sortie)
+            If sortie <> "" Then System.Windows.Forms.Clipboard.SetText(sortie)
 
             MessageBox.Show("Fini : " & "résultats copiés dans le Presse Papier", "", MessageBoxButtons.OK, MessageBoxIcon.Information)
             Info.Text = ""
