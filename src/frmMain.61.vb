@@ -40,8 +40,8 @@ Partial Public Class frmMain
         Dim tmpTexteEntreeMot As String = ""
         Dim DataStrong As String = ""
 
-        ' The Catch swallows read errors, so the reader is always closed and parsing goes on with
-        ' the last line read.
+        ' The Catch swallows read errors, so the reader is always closed and parsing goes on only
+        ' if the last line read holds the reference.
         Dim sr1 As New StreamReader(Fichier)
         Try
             While sr1.Peek <> -1
@@ -52,6 +52,7 @@ Partial Public Class frmMain
         Catch ex As Exception
         End Try
         sr1.Close()
+        If Not tmpTextDoc.Contains(Entree) Then tmpTextDoc = ""
         ' Analyse le string trouve (ici tmpTextDoc) pour les mots du verset recherche
         If tmpTextDoc <> "" Then ' Analyse les strings du verset si trouve
             ' The reference is removed before ":" is stripped below, because afterwards the text
@@ -200,6 +201,7 @@ Partial Public Class frmMain
             s = tabMotsStrongs(indexi)
             ' Collapses a doubled comma so the first comma separates the word from its number.
             s = Replace(s, ",,", ",")
+            If InStr(s, ",") = 0 Then Continue For
             NumStrong = Mid(s, InStr(s, ",") + 1)
             s = Mid(s, 1, InStr(s, ",") - 1)
             NumStrong = Trim(NumStrong)
@@ -382,7 +384,7 @@ Partial Public Class frmMain
                     EntreeTemp = FormatWord
                     EntreeTemp = Replace(EntreeTemp, "mot_hebreu", s)
                     EntreeTemp = Replace(EntreeTemp, "inter", "-")
-                    Resultat = Resultat & " " & EntreeTemp
+                    Resultat = EntreeTemp & " " & Resultat
                 End If
             End If
             trouve = False
@@ -487,7 +489,8 @@ Partial Public Class frmMain
             For Each currentForm As Form In Me.MdiChildren
                 ' Matching on a part of the title lets a window titled with extra text still count
                 ' as already open.
-                If InStr(currentForm.Text, stitle) <> 0 Then
+                Dim posTitre As Integer = InStr(currentForm.Text, stitle)
+                If posTitre <> 0 AndAlso Not IsNumeric(Mid(currentForm.Text, posTitre + stitle.Length, 1)) Then
                     ' La note est deja affichee
                     Exit Sub
                 End If
