@@ -1869,7 +1869,7 @@ Partial Public Class frmMain
 
         'Y a-t-il un commentaire dans Combined ?
         If InStr(listetitres, "Combined") <> 0 Then
-            If InStr(Matrice, "CBC") = 0 Then
+            If InStr(Matrice, "CBC") = 0 And (LivreATraiter = "Ephésiens" Or LivreATraiter = "Tite" Or LivreATraiter = "Galates" Or LivreATraiter = "Jean" Or LivreATraiter = "Hébreux" Or LivreATraiter = "Actes") Then
                 EmplacementDuFichier(668, LienEnCours)
                 Menu = Menu & " <a title = 'Combined Bible Commentary ' href = '#CBC'><img src='" & LienEnCours & "' border='0' width='38' height='57' /></a>"
 
