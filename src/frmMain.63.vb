@@ -60,6 +60,7 @@ Partial Public Class frmMain
             strNomInt = leversetencours : strNomInt = Mid(strNomInt, 1, InStr(strNomInt, "_") - 1) : strNomAbr = Mid(leversetencours, InStr(leversetencours, "_") + 1) : strNomAbr = Mid(strNomAbr, 1, InStr(strNomAbr, ":") - 1) : strBooleen = Mid(leversetencours, InStr(leversetencours, ":") + 1)
         End If
         Dim strNomEn As String = "" : fctNavigationGenerale.LivresFRtoEN(strNomInt, strNomEn)
+        Dim strNomIntVerset As String = strNomInt : Dim strNomAbrVerset As String = strNomAbr : Dim strBooleenVerset As String = strBooleen
         ' The entry starts at the line that equals this header exactly. Its lines run until the
         ' next line containing "@" or the end of the file.
         Dim MotsRecherches As String = "@" & strNomEn & " " & strNomAbr & ":" & strBooleen : Dim strCorpus As String = "" : Dim strLigneCorpus As String = ""
@@ -80,16 +81,16 @@ Partial Public Class frmMain
         End Try
         ' Read errors are swallowed above, so the reader is always closed here.
         readerDataBase.Close()
-        ' Punctuation is stripped so that splitting on spaces yields bare references.
-        strCorpus = Replace(strCorpus, ".", "") : strCorpus = Replace(strCorpus, ",", "") : strCorpus = Replace(strCorpus, ";", "") : strCorpus = strCorpus
+        ' Punctuation is stripped and line breaks become spaces so that splitting on spaces yields bare references.
+        strCorpus = Replace(strCorpus, ".", "") : strCorpus = Replace(strCorpus, ",", "") : strCorpus = Replace(strCorpus, ";", "") : strCorpus = Replace(strCorpus, vbCrLf, " ")
         ' With no entry, nothing is saved and only a message is shown.
         If strCorpus = "" Or IsNothing(strCorpus) Then MessageBox.Show("Pas de références croisées pour ce passage.", "Références croisées", MessageBoxButtons.OK, MessageBoxIcon.Information) : Exit Sub
         Dim arrayTSK() As String : arrayTSK = strCorpus.Split(" "c)
         Dim strStrongVersetTSK As String = "" : Dim strStrongTSK As String = "" : Dim strTSK As String = "" : Dim strNom As String = ""
         For i As Integer = LBound(arrayTSK) To UBound(arrayTSK) : strTSK = arrayTSK(i) : If InStr(strTSK, "_") <> 0 Then
                 If InStr(strTSK, " ") <> 0 Then strTSK = Mid(strTSK, 1, (InStr(strTSK, " ")) - 1)
-                ' Splitting only on spaces leaves line breaks inside tokens. Only the text before
-                ' the first line break is kept.
+                ' Line breaks are turned into spaces before the split. If one remained, only the
+                ' text before it would be kept.
                 If InStr(strTSK, vbCrLf) <> 0 Then strTSK = Mid(strTSK, 1, (InStr(strTSK, vbCrLf)) - 1)
                 strStrongTSK = strStrongTSK & " " & strTSK
             End If
@@ -138,8 +139,8 @@ Partial Public Class frmMain
         '-------------7. Parallèles Bibliques
         Dim FichierParallelesBibliques As String = ""
         Try
-            ' These three values are those set for the last reference in the loop above.
-            ParallelesBibliques(strNomInt, strNomAbr, strBooleen, FichierParallelesBibliques)
+            ' These three values are those of the current verse, saved before the loop above.
+            ParallelesBibliques(strNomIntVerset, strNomAbrVerset, strBooleenVerset, FichierParallelesBibliques)
         Catch ex As Exception
             fctGestionDesErreurs.BP_Log("frmMain.Afficher_CrossRefs / Parallèles Bibliques : " & ex.Message & vbCrLf & ex.StackTrace)
         End Try
