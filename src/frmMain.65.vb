@@ -61,7 +61,20 @@ Partial Public Class frmMain
 
         Dim Lieu4 As String = ""  'Va chercher la position du curseur sur la bible. 
         EmplacementDuFichier(934, Lieu4)
-        Dim VerseToCompare As String = My.Computer.FileSystem.ReadAllText(Lieu4)
+        Dim VerseToCompare As String = ""
+        Try
+            VerseToCompare = My.Computer.FileSystem.ReadAllText(Lieu4)
+        Catch ex As Exception
+            Thread.Sleep(600)
+            Try
+                VerseToCompare = My.Computer.FileSystem.ReadAllText(Lieu4)
+            Catch ex2 As Exception
+                BP_Log("frmMain_bgw_VVF_RunWorkerCompleted : " & ex2.Message & vbCrLf & ex2.StackTrace)
+                fWeb.Dispose()
+                Info.Text = ""
+                Exit Sub
+            End Try
+        End Try
         VerseToCompare = StrReverse(VerseToCompare)
         Dim bqLivre As String = VerseToCompare
         bqLivre = Mid(bqLivre, 1, InStr(bqLivre, ":") - 1)
@@ -87,9 +100,19 @@ Partial Public Class frmMain
         End If
 
 
+        Dim bqTitreVVF As String = "VVF - Versions françaises : " & bqVerse & " " & bqChapitre & ":" & bqLivre
+        For Each child As Form In Me.MdiChildren
+            If child IsNot fWeb AndAlso child.Text = bqTitreVVF Then
+                fWeb.Dispose()
+                child.Activate()
+                Info.Text = ""
+                Exit Sub
+            End If
+        Next child
+
         Dim icone As Icon = New Icon(My.Application.Info.DirectoryPath & "\tools\pics\icopng\references.ico")
         fWeb.Icon = icone
-        fWeb.Text = "VVF - Versions françaises : " & bqVerse & " " & bqChapitre & ":" & bqLivre
+        fWeb.Text = bqTitreVVF
         fWeb.Show()
         ' Tiling comes after Show so the new child window is part of the layout.
         Me.LayoutMdi(MdiLayout.TileVertical)
@@ -165,9 +188,8 @@ Partial Public Class frmMain
         '  Confirmer si la fenêtre existe déjà ---------------------------------------------
 
         For Each child As Form In Me.MdiChildren
-            ' InStr returns a position, and any nonzero value counts as True. A child whose title
-            ' contains this title stops the build.
-            If InStr(child.Text, bqTitre) Then
+            ' A child whose title equals this title stops the build.
+            If child.Text = bqTitre Then
                 Exit Sub
             End If
         Next child
@@ -192,6 +214,7 @@ Partial Public Class frmMain
             End While
         Catch ex As Exception
         End Try
+        sr.Dispose()
 
         ' Drops the leading comma. If no line matched, the string stays empty and Split returns
         ' one empty element.
