@@ -148,7 +148,7 @@ Partial Public Class frmMain
                     "<b><font face = 'SBL Hebrew' size = '6'><a title = 'Targums (CAL)'>CAL</a> : </b>" & Entree_CAL & "<font face = 'Gentium' size = '3'><br>" &
                     "<br><b><a title = 'Septante'>LXX</a> : </b><font face = 'Gentium' size = '3'>" & Entree_LXX & "<font face = 'Gentium' size = '3'><br>" &
                     "<b><a title = 'New English Translation of the Septuagint'>NETS</a> : </b><font face = 'Gentium' size = '3'>" & Entree_NETS & "<font face = 'Gentium' size = '3'><br>" &
-                    "<b><a title = 'Brenton's translation of the Septuagint'>BRE</a> : </b><font face = 'Gentium' size = '3'>" & Entree_BRE & "<font face = 'Gentium' size = '3'><br>" &
+                    "<b><a title = 'Brenton&#39;s translation of the Septuagint'>BRE</a> : </b><font face = 'Gentium' size = '3'>" & Entree_BRE & "<font face = 'Gentium' size = '3'><br>" &
                     "<b><a title = 'Vulgate'>VUL</a> : </b><font face = 'Gentium' size = '3'>" & Entree_VUL & "<font face = 'Gentium' size = '3'><br>"
 
             Else
@@ -164,7 +164,7 @@ Partial Public Class frmMain
                     "<br><b><a title = 'Septante'>LXX</a> : </b><font face = 'Gentium' size = '3'>" & Entree_LXX & "<font face = 'Gentium' size = '3'><br>" &
                     "<b><a title = 'Giguet'>GIG</a> : </b><font face = 'Gentium' size = '3'>" & Entree_GIG & "<font face = 'Gentium' size = '3'><br>" &
                     "<b><a title = 'New English Translation of the Septuagint'>NETS</a> : </b><font face = 'Gentium' size = '3'>" & Entree_NETS & "<font face = 'Gentium' size = '3'><br>" &
-                    "<b><a title = 'Brenton's translation of the Septuagint'>BRE</a> : </b><font face = 'Gentium' size = '3'>" & Entree_BRE & "<font face = 'Gentium' size = '3'><br>" &
+                    "<b><a title = 'Brenton&#39;s translation of the Septuagint'>BRE</a> : </b><font face = 'Gentium' size = '3'>" & Entree_BRE & "<font face = 'Gentium' size = '3'><br>" &
                     "<b><a title = 'Vulgate'>VUL</a> : </b><font face = 'Gentium' size = '3'>" & Entree_VUL & "<font face = 'Gentium' size = '3'><br>"
             End If
 
