@@ -603,7 +603,9 @@ Partial Public Class frmMain
             fctNavigationGenerale.EmplacementDuFichier(455, retourligne)
 
             fctNavigationGenerale.EnregistreCeDocument(apparat, retourligne)
-        Catch : End Try
+        Catch ex As Exception
+            fctGestionDesErreurs.BP_Log(ex.Message & ex.StackTrace)
+        End Try
     End Sub
 #End Region
 
