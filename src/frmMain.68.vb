@@ -553,7 +553,7 @@ Partial Public Class frmMain
         If InStr(strTraductions, "Personnages Bibliques") <> 0 Then
             If InStr(strContenuDuNon_Resultat, "Personnages") = 0 Then
                 fctNavigationGenerale.EmplacementDuFichier(0428, strIcon)
-                strBarreMenu = strBarreMenu & " <a title = 'Visuels' href = '#Personnages'><img src='" & strIcon & "' border='0' width='38' height='57' /></a>"
+                strBarreMenu = strBarreMenu & " <a title = 'Personnages Bibliques' href = '#Personnages'><img src='" & strIcon & "' border='0' width='38' height='57' /></a>"
             End If
         End If
         'Atlas
@@ -736,7 +736,7 @@ Partial Public Class frmMain
                             "<table width='' border='0'>" & _
                             "  <tr>" & _
                             "    <td width='10'>&nbsp;</td>" & _
-                            "    <td width=''><b><font face = 'Gentium' size '3'>" & intNbrSignets.ToString & "</b> références.</td>" & _
+                            "    <td width=''><b><font face = 'Gentium' size = '3'>" & intNbrSignets.ToString & "</b> références.</td>" & _
                             "  </tr>" & _
                             "</table><hr></b>"
         Else
