@@ -162,8 +162,7 @@ Partial Public Class frmMain
             Loop
         Catch ex As Exception
             MessageBox.Show("Une erreur est survenue : " & ChaineTestSuppression.ToString)
-            fctNavigationGenerale.EmplacementDuFichier(numDoc.Nouveau, sFichier)
-            fctNavigationGenerale.EnregistreCeDocument(sResult, sFichier)
+            Exit Sub
         Finally
             ' Finally runs after success and after an error, so the reader is closed and the
             ' collected result is saved in both cases.
@@ -172,9 +171,6 @@ Partial Public Class frmMain
             fctNavigationGenerale.EnregistreCeDocument(sResult, sFichier)
         End Try
         MessageBox.Show("Terminé")
-
-        fctNavigationGenerale.EmplacementDuFichier(numDoc.Nouveau, sFichier)
-        fctNavigationGenerale.EnregistreCeDocument(sResult, sFichier)
 
     End Sub
 
