@@ -185,6 +185,7 @@ Partial Public Class frmMain
         Dim LivreAAdapter As String = ""
 
         Dim mondocument As New System.IO.StreamReader(monfichier)
+        If mondocument Is Nothing Then Exit Sub
 
         ' Initialisation de la méthode de conversion
 
@@ -223,7 +224,7 @@ Partial Public Class frmMain
 
             ' Recherche nom du livre, du chapitre et du verset (par défaut, présence d'un espace en col 4 - mais les modules Unicode l'ont a la col 5)
 
-            If Mid(ligne, 4, 1) = " " And IsNumeric(Mid(ligne, 5, 1)) Then
+            If Mid(ligne, 4, 1) = " " And IsNumeric(Mid(ligne, 5, 1)) And InStr(ligne, ":") <> 0 Then
                 ligne_scindee = ligne
                 LivreAAdapter = Mid(ligne_scindee, 1, 3)
 
@@ -237,6 +238,7 @@ Partial Public Class frmMain
 
                 Verset = Mid(ligne_scindee, 1, InStr(ligne_scindee, " ") - 1)
                 ligne_scindee = Mid(ligne_scindee, InStr(ligne_scindee, " ") + 1)
+                ligne = ligne_scindee
 
                 ' Conversion Unicode => Bcode (ou le contraire ...)
 
@@ -299,6 +301,7 @@ Partial Public Class frmMain
 
             Dim mondocument As New System.IO.StreamReader(monfichier)
 
+            Try
             ' Traitement
 
             While mondocument.Peek <> -1
@@ -315,6 +318,7 @@ Partial Public Class frmMain
                     ligne = StrReverse(ligne)
 
                     ligneAInserer = Mid(ligne, InStr(ligne, " ") + 1, ligne.Length)
+                    If InStr(ligneAInserer, ":") = 0 Then ligneAInserer = ligne
                     ligneAInserer = Mid(ligneAInserer, 1, InStr(ligneAInserer, ":") - 1)
 
                     Chapitre = Mid(ligne, InStr(ligne, ":") + 1, ligne.Length)
@@ -351,7 +355,7 @@ Partial Public Class frmMain
                     DecodeAbrev(Livre, LivreTB)
 
                     If InStr(ligneAInserer, ")") <> 0 Or InStr(ligneAInserer, " ") <> 0 Then
-                        ligneAInserer = Mid(ligneAInserer, 1, InStr(ligneAInserer, " ") - 1)
+                        If InStr(ligneAInserer, " ") <> 0 Then ligneAInserer = Mid(ligneAInserer, 1, InStr(ligneAInserer, " ") - 1)
                         ligneAInserer = Replace(ligneAInserer, ")", "")
                     End If
 
@@ -373,7 +377,9 @@ Partial Public Class frmMain
 
             End While
 
-            mondocument.Close()
+            Finally
+                mondocument.Close()
+            End Try
 
             ' The result goes to the clipboard only. No file is written by this action.
             Clipboard.Clear()
