@@ -232,8 +232,8 @@ Partial Public Class frmMain
 
         Loop
         S_.Close()
-        ' SetText needs at least one matching line, since it does not accept an empty string.
-        Clipboard.SetText(Texte)
+        ' SetText does not accept an empty string, so it is called only when a line matched.
+        If Texte <> "" Then Clipboard.SetText(Texte)
 
         MessageBox.Show("Fini : résultats copiés dans le Presse Papier", "", MessageBoxButtons.OK, MessageBoxIcon.Information)
         Info.Text = ("")
@@ -360,7 +360,7 @@ Partial Public Class frmMain
 
 
         OuvrirCeFichier = My.Application.Info.DirectoryPath & "\tools\sql\" & Titre & ".txt"
-        Texte_Corpus = "VerseID" & vbTab & "Reference" & vbTab & "Livre" & vbTab & "Chapitre" & vbTab & "Verset" & vbTab & "Corpus" & vbTab & "Passage" & vbCrLf & Texte_Corpus
+        Texte_Corpus = "VerseID" & vbTab & "Reference" & vbTab & "Livre" & vbTab & "Chapitre" & vbTab & "Verset" & vbTab & "Corpus" & vbTab & "Passage" & vbCr & Texte_Corpus
         EnregistreCeDocument(Texte_Corpus, OuvrirCeFichier)
 
         MessageBox.Show("La conversion a réussi." & vbCrLf & "Fichier créé : " & My.Application.Info.DirectoryPath & "\tools\sql\" & Titre & ".txt" _
@@ -404,9 +404,9 @@ Partial Public Class frmMain
         Dim ID As Integer = 0
         S_ = New IO.StreamReader(fichierOuvert.FileName)
 
-        ' Any error from here on jumps straight to L1. Reading stops at the first bad line and
-        ' only the rows already built are saved. The tab-separated converter skips bad lines
-        ' instead.
+        ' Any error from here on jumps straight to L1 and only the rows already built are saved.
+        ' Lines without a colon, or with nothing after the verse number, are skipped, as in the
+        ' tab-separated converter.
         On Error GoTo L1
         Do While S_.Peek <> -1
             ligneFichier = S_.ReadLine()
@@ -417,6 +417,7 @@ Partial Public Class frmMain
 
             txtAbrevComplet = Mid(ligneFichier, 1, 3)
             ligneFichier = Mid(ligneFichier, 4, ligneFichier.Length)
+            If InStr(ligneFichier, ":") = 0 Then Continue Do
             txtChapitre = Mid(ligneFichier, 1, InStr(ligneFichier, ":") - 1)
 
             ligneFichier = Trim(ligneFichier)
@@ -425,8 +426,8 @@ Partial Public Class frmMain
             ligneFichier = Mid(ligneFichier, InStr(ligneFichier, ":") + 1, ligneFichier.Length)
             ligneFichier = Trim(ligneFichier)
             If ligneFichier.Length < 3 Then Continue Do
-            ' If nothing follows the verse number, there is no space, so the length is -1 and Mid
-            ' raises an error. That error ends the whole loop through L1.
+            ' If nothing follows the verse number, there is no space, and the line is skipped.
+            If InStr(ligneFichier, " ") = 0 Then Continue Do
             txtVerset = Mid(ligneFichier, 1, InStr(ligneFichier, " ") - 1)
 
             ligneFichier = Mid(ligneFichier, InStr(ligneFichier, " ") + 1, ligneFichier.Length)
@@ -451,6 +452,10 @@ Partial Public Class frmMain
         Loop
 L1:
         S_.Close()
+        If Texte_Corpus = "" Then
+            Info.Text = ("Aucun verset valide trouvé.")
+            Exit Sub
+        End If
         ' Each row ends with "," plus vbCrLf, which is three characters, so cutting three turns
         ' the last "),\r\n" into ")" before ";" closes the statement. This needs at least one row
         ' to have been written.
@@ -552,6 +557,7 @@ L1:
                     ' From `#*LSG_Jn3:16">x`, this keeps `Jn3:16"` up to ">", and the quote is
                     ' removed next. A trailing "-" is dropped after that.
                     tout = Mid(tout, InStr(tout, "_") + 1)
+                    If InStr(tout, ">") = 0 Then Continue For
                     tout = Mid(tout, 1, InStr(tout, ">") - 1)
                     tout = Replace(tout, Chr(34), "")
                     If Microsoft.VisualBasic.Strings.Right(tout, 1) = "-" Then tout = Mid(tout, 1, tout.Length - 1)
@@ -567,11 +573,12 @@ L1:
             Next
 
         Catch ex As Exception
+            fctGestionDesErreurs.BP_Log("frmMain.CréerFichierRéférencesRegExThèmesBibliquesToolStripMenuItem_Click : " & ex.Message & vbCrLf & ex.StackTrace)
         End Try
 
 
         Clipboard.Clear()
-        Clipboard.SetText(tout2)
+        If tout2 <> "" Then Clipboard.SetText(tout2)
         MsgBox("Fini")
         refs = tout2
 
