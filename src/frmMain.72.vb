@@ -24,6 +24,7 @@ Partial Public Class frmMain
 				' "|Gen 1:1" and code "Gen".
 				MaRef = Mid(MonTexte, 2)
 				MaRef = Mid(MaRef, 1, 3)
+				NewRef = MaRef
 				Conversion_LS_BW(MaRef, NewRef)
 				MaRefAvecBalise = MonTexte
 				MonTexte = Replace(MonTexte, MaRef, NewRef & " ", 1, -1, CompareMethod.Binary)
@@ -36,6 +37,7 @@ Partial Public Class frmMain
 		Catch ex As Exception
 
 		End Try
+		MonStreamReader.Close()
 
 		Clipboard.Clear()
 		Clipboard.SetText(ContenuTemp)
@@ -60,6 +62,7 @@ Partial Public Class frmMain
 		Dim MaRefAconvertir As String = ""
 		For Index As Integer = LBound(Contenu_Separateur) To UBound(Contenu_Separateur)
 			Contenu = Contenu_Separateur(Index)
+			If InStr(Contenu, ";", CompareMethod.Binary) = 0 Then Continue For
 			Code_Abrev = Mid(Contenu, 1, InStr(Contenu, ";", CompareMethod.Binary) - 1)
 			Code_Abrev_Convret = Mid(Contenu, InStr(Contenu, ";", CompareMethod.Binary) + 1)
 			' Spaces after 1, 2 and 3 are dropped, so "1 Co" is searched as "1Co".
@@ -93,7 +96,7 @@ Partial Public Class frmMain
 		Dim Contenu_Separateur() As String = Contenu.Split(vbCr)
 		For Index As Integer = LBound(Contenu_Separateur) To UBound(Contenu_Separateur)
 			Contenu = Contenu_Separateur(Index)
-			If Replace(Mid(Contenu, 1, InStr(Contenu, ";", CompareMethod.Binary) - 1), vbLf, "", 1, -1, CompareMethod.Binary).ToLower = ls.ToLower Then
+			If InStr(Contenu, ";", CompareMethod.Binary) <> 0 AndAlso Replace(Mid(Contenu, 1, InStr(Contenu, ";", CompareMethod.Binary) - 1), vbLf, "", 1, -1, CompareMethod.Binary).ToLower = ls.ToLower Then
 				bw = Mid(Contenu, InStr(Contenu, ";", CompareMethod.Binary) + 1)
 				Exit For
 			End If
@@ -207,7 +210,7 @@ Partial Public Class frmMain
 				End If
 			End If
 		Next
-		MsgBox("Fini")
+		MsgBox("Fini" & MaRef)
 	End Sub
 
 	Public Sub PreparerLS()
@@ -241,6 +244,7 @@ Partial Public Class frmMain
 						Resultat = Resultat & vbCrLf & LaLigne
 
 					End If
+				End If
 
 					If Strings.Left(LaLigne, 4) = "<h1>" Then
 						If InStr(LaLigne, "</h1>", CompareMethod.Binary) <> 0 Then
@@ -296,13 +300,12 @@ Partial Public Class frmMain
 							Resultat = Resultat
 						End If
 					End If
-				End If
 			Loop
 
 		Catch ex As Exception
 			BP_Log(ex.Message & ex.StackTrace)
 		End Try
-		MonStreamReader.Close()
+		If MonStreamReader IsNot Nothing Then MonStreamReader.Close()
 
 		Clipboard.Clear()
 		Clipboard.SetText(Resultat)
