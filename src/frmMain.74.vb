@@ -228,6 +228,7 @@ Partial Public Class frmMain
         Catch ex As Exception
 
         End Try
+        lect.Close()
 
         If citations <> "" Then
             'On enlève le premier tiret et l'espace de l'ajout ds la chaîne
@@ -322,6 +323,7 @@ Partial Public Class frmMain
         Catch ex As Exception
 
         End Try
+        lect.Close()
 
         ' Hapax are a subset of the rare words, so when no rare word was found there is no hapax
         ' to lose.
@@ -418,6 +420,7 @@ Partial Public Class frmMain
         Catch ex As Exception
 
         End Try
+        lect.Close()
 
         If mots_rares <> "" Then
             mots_rares = Microsoft.VisualBasic.Mid(mots_rares, InStr(mots_rares, "<"))
@@ -471,6 +474,7 @@ Partial Public Class frmMain
         p = ""
         v = ""
 
+        lect.Close()
         Call ToutLireFichier(266, p)
         Dim vers() As String
         ' Split on CR, and the LF of each CRLF is removed below.
