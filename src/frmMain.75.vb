@@ -48,11 +48,10 @@ Partial Public Class frmMain
                 '#######################################################
                 If (InStr(CurrentLine_EGW_multi, livre & " " & chapitre & ":") <> 0 Or (InStr(CurrentLine_EGW_multi, livre & " ") <> 0 And InStr(CurrentLine_EGW_multi, chapitre & ":") <> 0)) Then
                     ' When the line has no ".", InStr returns 0 and the whole line is kept. When
-                    ' no space remains, the Mid below gets length -1 and throws, and the empty
-                    ' Catch then ends this pass without a result.
+                    ' no space remains, the whole remaining text is taken as the range.
                     CurrentLine_EGW_multi = Mid(CurrentLine_EGW_multi, InStr(CurrentLine_EGW_multi, ".") + 1)
                     CurrentLine_EGW_multi = Replace(CurrentLine_EGW_multi, livre & " ", "")
-                    CurrentLine_EGW_multi = livrecomple & " " & Mid(CurrentLine_EGW_multi, 1, InStr(CurrentLine_EGW_multi, " ") - 1)
+                    CurrentLine_EGW_multi = livrecomple & " " & Mid(CurrentLine_EGW_multi, 1, InStr(CurrentLine_EGW_multi & " ", " ") - 1)
                     VerifSiMonVersetEstDansCeRange(CurrentLine_EGW_multi, pericopeissue_sndcondi, egw_mp_mp_txt, IsOk)
 
                     If IsOk = True Then
@@ -111,7 +110,7 @@ Partial Public Class frmMain
                     If (InStr(CurrentLine_EGW_multi, livre & " ") <> 0 And InStr(CurrentLine_EGW_multi, "-") <> 0) Then
                         CurrentLine_EGW_multi = Mid(CurrentLine_EGW_multi, InStr(CurrentLine_EGW_multi, ".") + 1)
                         CurrentLine_EGW_multi = Replace(CurrentLine_EGW_multi, livre & " ", "")
-                        CurrentLine_EGW_multi = livrecomple & " " & Mid(CurrentLine_EGW_multi, 1, InStr(CurrentLine_EGW_multi, " ") - 1)
+                        CurrentLine_EGW_multi = livrecomple & " " & Mid(CurrentLine_EGW_multi, 1, InStr(CurrentLine_EGW_multi & " ", " ") - 1)
                         VerifSiMonVersetEstDansCeRange(CurrentLine_EGW_multi, pericopeissue_sndcondi, egw_mp_mp_txt, IsOk)
 
                         If IsOk = True Then
@@ -141,6 +140,7 @@ Partial Public Class frmMain
                 End While
             Catch exp As Exception
             End Try
+            sr.Close()
 
         End If
         '#######################################################
@@ -195,8 +195,10 @@ Partial Public Class frmMain
             End If
         Next
         System.Windows.Forms.Clipboard.Clear()
-        ' If no line matched, stk is empty and SetText throws ArgumentNullException.
-        System.Windows.Forms.Clipboard.SetText(stk)
+        ' If no line matched, stk is empty and the clipboard is left cleared.
+        If stk <> "" Then
+            System.Windows.Forms.Clipboard.SetText(stk)
+        End If
     End Sub
 
 End Class
