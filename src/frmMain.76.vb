@@ -54,10 +54,9 @@ Partial Public Class frmMain
                 Call DecodeAbrev(livre, abr)
                 final = "<a href = '#*VERSION(LSG) " & abr & " " & chapitre & "'>&raquo; <b>" & Line_Texte & "</b></a>"
 
-                ' InStr returns a position, and any nonzero value counts as True. The whole anchor
-                ' is searched, heading text included, so any link that contains the book's name is
-                ' kept.
-                If InStr(final, Line_Searched) Then
+                ' The book parsed from the heading must equal the current book, so a link from
+                ' another book is dropped.
+                If livre = Line_Searched Then
                     pericopes = pericopes & vbNewLine & final & "<br />"
                 End If
 
@@ -79,7 +78,7 @@ Partial Public Class frmMain
                 Call DecodeAbrev(livre, abr)
                 final = "<a href = '#*VERSION(LSG) " & abr & " " & chapitre & "'>" & Line_Texte & "</a>"
 
-                If InStr(final, Line_Searched) Then
+                If livre = Line_Searched Then
                     pericopes = pericopes & vbNewLine & final & "<br />"
                 End If
                 Line_Texte = ""
@@ -98,7 +97,7 @@ Partial Public Class frmMain
                 Call DecodeAbrev(livre, abr)
                 final = "<a href = '#*VERSION(LSG) " & abr & " " & chapitre & "'>" & Line_Texte & "</a>"
 
-                If InStr(final, Line_Searched) Then
+                If livre = Line_Searched Then
                     pericopes = pericopes & vbNewLine & final & "<br />"
                 End If
                 Line_Texte = ""
@@ -119,7 +118,7 @@ Partial Public Class frmMain
                 Call DecodeAbrev(livre, abr)
                 final = "<a href = '#*VERSION(LSG) " & abr & " " & chapitre & "'>" & Line_Texte & "</a>"
 
-                If InStr(final, Line_Searched) Then
+                If livre = Line_Searched Then
                     pericopes = pericopes & vbNewLine & final & "<br />"
                 End If
                 Line_Texte = ""
@@ -139,7 +138,7 @@ Partial Public Class frmMain
                 Call DecodeAbrev(livre, abr)
                 final = "<a href = '#*VERSION(LSG) " & abr & " " & chapitre & "'>&raquo; <b>" & Line_Texte & "</b></a>"
 
-                If InStr(final, Line_Searched) Then
+                If livre = Line_Searched Then
                     pericopes = pericopes & vbNewLine & final & "<br />"
                 End If
                 Line_Texte = ""
@@ -158,11 +157,14 @@ Partial Public Class frmMain
                 Call DecodeAbrev(livre, abr)
                 final = "<a href = '#*VERSION(LSG) " & abr & " " & chapitre & "'>" & Line_Texte & "</a>"
 
-                If InStr(final, Line_Searched) Then
+                If livre = Line_Searched Then
                     pericopes = pericopes & vbNewLine & final & "<br />"
                 End If
                 Line_Texte = ""
                 final = ""
+
+                ' 3308 is the last heading, so 3307 stops after the next one.
+                If Line_Numero = "3307" Then Exit Sub
 
                 compteur_nbr = CInt(Val(Line_Numero) + 2)
 
@@ -177,7 +179,7 @@ Partial Public Class frmMain
                 Call DecodeAbrev(livre, abr)
                 final = "<a href = '#*VERSION(LSG) " & abr & " " & chapitre & "'>" & Line_Texte & "</a>"
 
-                If InStr(final, Line_Searched) Then
+                If livre = Line_Searched Then
                     pericopes = pericopes & vbNewLine & final & "<br />"
                 End If
                 Line_Texte = ""
@@ -198,7 +200,7 @@ Partial Public Class frmMain
                 Call DecodeAbrev(livre, abr)
                 final = "<a href = '#*VERSION(LSG) " & abr & " " & chapitre & "'>" & Line_Texte & "</a>"
 
-                If InStr(final, Line_Searched) Then
+                If livre = Line_Searched Then
                     pericopes = pericopes & vbNewLine & final & "<br />"
                 End If
                 Line_Texte = ""
@@ -217,7 +219,7 @@ Partial Public Class frmMain
                 Call DecodeAbrev(livre, abr)
                 final = "<a href = '#*VERSION(LSG) " & abr & " " & chapitre & "'>" & Line_Texte & "</a>"
 
-                If InStr(final, Line_Searched) Then
+                If livre = Line_Searched Then
                     pericopes = pericopes & vbNewLine & final & "<br />"
                 End If
                 Line_Texte = ""
@@ -236,7 +238,7 @@ Partial Public Class frmMain
                 Call DecodeAbrev(livre, abr)
                 final = "<a href = '#*VERSION(LSG) " & abr & " " & chapitre & "'>&raquo; <b>" & Line_Texte & "</b></a>"
 
-                If InStr(final, Line_Searched) Then
+                If livre = Line_Searched Then
                     pericopes = pericopes & vbNewLine & final & "<br />"
                 End If
                 Line_Texte = ""
@@ -257,7 +259,7 @@ Partial Public Class frmMain
                 Call DecodeAbrev(livre, abr)
                 final = "<a href = '#*VERSION(LSG) " & abr & " " & chapitre & "'>" & Line_Texte & "</a>"
 
-                If InStr(final, Line_Searched) Then
+                If livre = Line_Searched Then
                     pericopes = pericopes & vbNewLine & final & "<br />"
                 End If
                 Line_Texte = ""
@@ -276,7 +278,7 @@ Partial Public Class frmMain
                 Call DecodeAbrev(livre, abr)
                 final = "<a href = '#*VERSION(LSG) " & abr & " " & chapitre & "'>" & Line_Texte & "</a>"
 
-                If InStr(final, Line_Searched) Then
+                If livre = Line_Searched Then
                     pericopes = pericopes & vbNewLine & final & "<br />"
                 End If
                 Line_Texte = ""
@@ -295,7 +297,7 @@ Partial Public Class frmMain
                 Call DecodeAbrev(livre, abr)
                 final = "<a href = '#*VERSION(LSG) " & abr & " " & chapitre & "'>&raquo; <b>" & Line_Texte & "</b></a>"
 
-                If InStr(final, Line_Searched) Then
+                If livre = Line_Searched Then
                     pericopes = pericopes & vbNewLine & final & "<br />"
                 End If
                 Line_Texte = ""
@@ -314,7 +316,7 @@ Partial Public Class frmMain
                 Call DecodeAbrev(livre, abr)
                 final = "<a href = '#*VERSION(LSG) " & abr & " " & chapitre & "'>" & Line_Texte & "</a>"
 
-                If InStr(final, Line_Searched) Then
+                If livre = Line_Searched Then
                     pericopes = pericopes & vbNewLine & final & "<br />"
                 End If
                 Line_Texte = ""
@@ -333,7 +335,7 @@ Partial Public Class frmMain
                 Call DecodeAbrev(livre, abr)
                 final = "<a href = '#*VERSION(LSG) " & abr & " " & chapitre & "'>" & Line_Texte & "</a>"
 
-                If InStr(final, Line_Searched) Then
+                If livre = Line_Searched Then
                     pericopes = pericopes & vbNewLine & final & "<br />"
                 End If
                 Line_Texte = ""
