@@ -76,6 +76,11 @@ Partial Public Class frmMain
                 BP_Log(ex.Message & vbCrLf & ex.StackTrace)
             End Try
             Try
+                th7.Join()
+            Catch ex As Exception
+                BP_Log(ex.Message & vbCrLf & ex.StackTrace)
+            End Try
+            Try
                 th8.Join()
             Catch ex As Exception
                 BP_Log(ex.Message & vbCrLf & ex.StackTrace)
@@ -110,6 +115,7 @@ Partial Public Class frmMain
     End Sub
     Public Sub Commentaires_Thread1()
         'Préparation pour le threading
+        Try
 
         Dim nomFichier As String = ""
         EmplacementDuFichier(934, nomFichier)
@@ -120,7 +126,7 @@ Partial Public Class frmMain
 
         Dim versetVar As String = result
         ' If the text has no ":" or no space, InStr returns 0 and Mid receives a length of -1,
-        ' which throws. This parsing is not inside a Try.
+        ' which throws. The exception is caught and logged at the end of this method.
         versetVar = Mid(versetVar, 1, InStr(versetVar, ":") - 1)
         result = Mid(result, InStr(result, ":") + 1, result.Length)
 
@@ -277,6 +283,9 @@ Partial Public Class frmMain
             End Try
         End If
 
+        Catch ex As Exception
+            BP_Log(ex.Message & vbCrLf & ex.StackTrace)
+        End Try
 
     End Sub
 
@@ -472,7 +481,7 @@ Quitter:
                 Try
                     ' Here the status update is inside the Try, so if Invoke fails, the source is
                     ' skipped and the failure is logged. In Commentaires_Thread1, a failing Invoke
-                    ' escapes the thread instead.
+                    ' skips all remaining sources of that thread instead.
                     Me.Invoke(New MethodInvoker(Sub()
                                                     Info.Text = "Consultation des commentaires : Alford, The Greek Testament"
                                                 End Sub))
