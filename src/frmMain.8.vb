@@ -109,7 +109,7 @@ Partial Public Class frmMain
 
         ' Result windows are recognised by a "[" in their title, and searching from them is
         ' refused.
-        If InStr(actfe.Text, "[") Then
+        If actfe IsNot Nothing AndAlso InStr(actfe.Text, "[") Then
             MessageBox.Show("Vous ne pouvez pas lancer une recherche depuis une fenêtre de résultats.", "Concordance", MessageBoxButtons.OK, MessageBoxIcon.Information)
             Exit Sub
         End If
