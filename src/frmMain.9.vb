@@ -172,7 +172,7 @@ Partial Public Class frmMain
                     End If
                 End If
             Catch ex As Exception
-
+                fctGestionDesErreurs.BP_Log(ex.Message & ex.StackTrace)
             End Try
         End If
 #End Region
@@ -211,7 +211,7 @@ Partial Public Class frmMain
                         ' and the whole search ends.
                         If Not InStr(base, "@") = 0 Then Exit While
                         verseTRE = Mid(base, 1, 20)
-                    Loop Until Mid(base, 1, 1) = "[" And Not InStr(verseTRE, verset1) = 0
+                    Loop Until Mid(base, 1, 1) = "[" And ContientChapitreVerset(verseTRE, verset1)
                     VersetTRE = True
                     ' Only the first matching entry is used. It is the text after "]" plus the
                     ' following non-empty lines, up to the next "[" line or the end of the file.
@@ -280,6 +280,18 @@ Partial Public Class frmMain
         End Try
 
     End Sub
+
+    ''' <summary>
+    ''' True when cible occurs in texte and is not preceded by a digit.
+    ''' </summary>
+    Private Function ContientChapitreVerset(texte As String, cible As String) As Boolean
+        Dim p As Integer = InStr(texte, cible)
+        While p <> 0
+            If p = 1 OrElse Not Char.IsDigit(texte(p - 2)) Then Return True
+            p = InStr(p + 1, texte, cible)
+        End While
+        Return False
+    End Function
 
 #End Region
 
