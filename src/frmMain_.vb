@@ -44,10 +44,10 @@ Partial Public Class frmMain
                 p_Ligne = lecteur.ReadLine
                 p_Ligne = Trim(p_Ligne)
                 If InStr(p_Ligne, recherche) <> 0 Then
-                    ' This inner loop is left only through Exit Try on a line holding "@". That
+                    ' This inner loop is left through Exit Try on a line holding "@", or at end of file. That
                     ' also ends the outer scan, so only the first section whose header contains
                     ' recherche is read.
-                    While 1 = 1
+                    While lecteur.Peek <> -1
                         p_Ligne = lecteur.ReadLine
                         p_Ligne = Trim(p_Ligne)
                         ' Turns lists into ranges: "Vv. 3, 4." becomes "Vv. 3-4." so the label can
@@ -180,7 +180,7 @@ Partial Public Class frmMain
                 p_Ligne = Trim(p_Ligne)
                 ' Exact match after Trim: only the header of this very verse opens a section.
                 If p_Ligne = recherche Then
-                    While True
+                    While lecteur.Peek <> -1
                         p_Ligne = lecteur.ReadLine
                         ' Tested before Trim. Exit Try ends the whole scan at the next header, so
                         ' only one section is kept.
@@ -305,20 +305,26 @@ Partial Public Class frmMain
         ' ====================================  MODIF 4.7.3 End
         Dim p_verset As String = ""
         Dim p_Contenu3 As String = ""         ' pour les renvois autres que juste après le commentaire principal
+        Dim p_Suivante As String = Nothing
         Try
-            While lecteur.Peek <> -1
-                p_Ligne = lecteur.ReadLine
+            While lecteur.Peek <> -1 Or p_Suivante IsNot Nothing
+                If p_Suivante IsNot Nothing Then
+                    p_Ligne = p_Suivante
+                    p_Suivante = Nothing
+                Else
+                    p_Ligne = lecteur.ReadLine
+                End If
                 p_Ligne = Trim(p_Ligne)
                 ' The order of the branches matters. The chapter header and the exact verse header
                 ' are tested before the range test, so an exact verse header never goes through
                 ' the range check.
                 If p_Ligne = recherche Then
                     ' * on teste le commentaire généraliste
-                    While True
+                    While lecteur.Peek <> -1
                         p_Ligne = lecteur.ReadLine
                         ' Exit While, not Exit Try: scanning goes on, so the chapter, verse and
                         ' range sections are all collected in one pass.
-                        If InStr(p_Ligne, "@") <> 0 Then Exit While
+                        If InStr(p_Ligne, "@") <> 0 Then p_Suivante = p_Ligne : Exit While
                         p_Ligne = Trim(p_Ligne)
                         If p_Ligne <> "" Then
                             If p_Ligne <> "" Then
@@ -328,13 +334,13 @@ Partial Public Class frmMain
                     End While
                 ElseIf p_Ligne = l_recherche2 Then
                     ' * on teste les renvois apparaissant juste après le commentaire principal
-                    While True
+                    While lecteur.Peek <> -1
                         p_Ligne = lecteur.ReadLine
                         ' Repeated copies of the verse header inside the section are skipped
                         ' rather than ending it.
                         If InStr(p_Ligne, l_recherche2) <> 0 Then Continue While
 
-                        If InStr(p_Ligne, "@") <> 0 Then Exit While
+                        If InStr(p_Ligne, "@") <> 0 Then p_Suivante = p_Ligne : Exit While
 
                         p_Ligne = Trim(p_Ligne)
 
@@ -363,9 +369,9 @@ Partial Public Class frmMain
                     VerifSiMonVersetEstDansCeRange(p_Ligne, p_verset, fichierRTF, versetPresent_1)
                     If versetPresent_1 Then
 
-                        While True
+                        While lecteur.Peek <> -1
                             p_Ligne = lecteur.ReadLine
-                            If InStr(p_Ligne, "@") <> 0 Then Exit While
+                            If InStr(p_Ligne, "@") <> 0 Then p_Suivante = p_Ligne : Exit While
 
                             p_Ligne = Trim(p_Ligne)
 
@@ -398,9 +404,12 @@ Partial Public Class frmMain
         If p_Contenu2 <> "" Then
             l_recherche2 = "<b><font color = 'green'>&#8212;&#8212;" & _
                 Mid(recherche2, 2, l_recherche2.Length) & "<font color = 'black'></b>"
+            p_Contenu2 = l_recherche2 & p_Contenu2
 
             ' *** On ajoute le tout à p_Contenu2
             If p_Contenu <> "" Then p_Contenu2 = p_Contenu2 & "<br>" & p_Contenu
+        ElseIf p_Contenu <> "" Then
+            p_Contenu2 = p_Contenu
         End If
         ' ****************** Partie 2
         ' ***** Ce qui logiquement suit ne peut venir qu'en dernier ==> 
