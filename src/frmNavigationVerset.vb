@@ -94,7 +94,8 @@ Public Class frmNavigationVerset
         Dim vAbrev As String = ""
         Dim vLivre As String = frmMain.cboLivres.Text
         DecodeAbrev(vLivre, vAbrev)
-        ' Verses are matched under either the abbreviated or the full book name, as in "Abc 3:".
+        If vAbrev = "" Then vAbrev = vLivre
+        ' Lines must start with either the abbreviated or the full book name, as in "Abc 3:".
         ' The verse is the text after the first colon.
         Dim vAbrevChapitre As String = vAbrev & " " & chapitre & ":"
         Dim vLongChapitre As String = vLivre & " " & chapitre & ":"
@@ -105,8 +106,8 @@ Public Class frmNavigationVerset
         Try
             Do While MyFile.Peek <> -1 ' Jusqu'à la fin du fichier
                 vLine = MyFile.ReadLine()
-                If InStr(vLine, vAbrevChapitre, CompareMethod.Text) <> 0 Or _
-                    InStr(vLine, vLongChapitre, CompareMethod.Text) <> 0 Then
+                If InStr(vLine, vAbrevChapitre, CompareMethod.Text) = 1 Or _
+                    InStr(vLine, vLongChapitre, CompareMethod.Text) = 1 Then
                     vVerset = Mid(vLine, InStr(vLine, ":", CompareMethod.Text) + 1, Len(vLine))
                     lstVersets.Items.Add(vVerset)
                 End If
@@ -124,7 +125,11 @@ Public Class frmNavigationVerset
         Dim vImg As String = My.Application.Info.DirectoryPath & "\tools\pics\versions\" & frmMain.txtVersion.Text & ".jpg"
         frmMain.pctVersion.Load(vImg.Replace("\"c, IO.Path.DirectorySeparatorChar))
 
-        frmMain.cboLivres.Text = Me.lstLivres.Text
+        Dim vLivreComplet As String = Me.lstLivres.Text
+        If vLivreComplet = "Cantique" Then vLivreComplet = "Cantique des cantiques"
+        If vLivreComplet = "Prol.du Siracide" Then vLivreComplet = "Prologue du Siracide"
+        If vLivreComplet = "Ps.de Salomon" Then vLivreComplet = "Psaumes de Salomon"
+        frmMain.cboLivres.Text = vLivreComplet
         frmMain.txtChapitre.Text = Me.lstChapitres.Text
         frmMain.txtVerset.Text = Me.lstVersets.Text
 
@@ -150,6 +155,7 @@ Public Class frmNavigationVerset
         Dim vP As New AutoCompleteStringCollection
         ' Si l'utilisateur a entré plus de 4 caractères dans la case de concordance, on suggère les versets qui s'en rapprochent
         If vtxt.Length > 4 Then
+            lstSuggest.Items.Clear()
             SuggereMoiDesPericopes(vtxt)
             txtConcordance.AutoCompleteCustomSource = vP
             txtConcordance.AutoCompleteMode = AutoCompleteMode.Suggest
@@ -223,7 +229,7 @@ Public Class frmNavigationVerset
         If e.KeyCode = Keys.Back Then
             lstSuggest.Items.Clear()
             lstSuggest.Visible = False
-            Me.Height = 493
+            Me.Height = 383
         End If
         ' Escape sends the fields already set to the main window, as picking a verse does.
         If e.KeyCode = Keys.Escape Then
@@ -265,9 +271,9 @@ Public Class frmNavigationVerset
         vRetChap = Mid(vRet, InStr(vRet, "(", CompareMethod.Text) + 1, Len(vRet))
         vRetChap = Mid(vRetChap, 1, InStr(vRetChap, ".", CompareMethod.Text) - 1)
         Dim vRetVers As String = ""
-        ' The verse starts after the first "." of the whole entry and ends before any "-", so
-        ' "(3.5-9)" gives "5" when no earlier "." appears.
-        vRetVers = Mid(vRet, InStr(vRet, ".", CompareMethod.Text) + 1, Len(vRet))
+        ' The verse starts after the first "." that follows the "(" and ends before any "-":
+        ' "(3.5-9)" gives "5".
+        vRetVers = Mid(vRet, InStr(InStr(vRet, "(", CompareMethod.Text), vRet, ".", CompareMethod.Text) + 1, Len(vRet))
         If InStr(vRetVers, "-", CompareMethod.Text) Then
             vRetVers = Mid(vRetVers, 1, InStr(vRetVers, "-", CompareMethod.Text) - 1)
         End If
