@@ -107,16 +107,16 @@ Public Class frmOptions
         ' pas afficher TSKe".
         StringVo = Replace(StringVo, pasok, prefs)
         ' Font names are replaced across the whole text, not just on the font line. Example: a
-        ' prefs ending in "Cardo" turns every "SBL Hebrew" and "Gentium" in the file into "Cardo".
+        ' prefs ending in "Cardo" turns every "SBL Hebrew", "Gentium" and "Ezra SIL" in the file into "Cardo".
         If InStr(prefs, "SBL Hebrew") Then
             StringVo = Replace(StringVo, "Cardo", "SBL Hebrew")
             StringVo = Replace(StringVo, "Gentium", "SBL Hebrew")
-
+            StringVo = Replace(StringVo, "Ezra SIL", "SBL Hebrew")
         End If
         If InStr(prefs, "Cardo") Then
             StringVo = Replace(StringVo, "SBL Hebrew", "Cardo")
             StringVo = Replace(StringVo, "Gentium", "Cardo")
-
+            StringVo = Replace(StringVo, "Ezra SIL", "Cardo")
         End If
         If InStr(prefs, "Ezra SIL") Then
             StringVo = Replace(StringVo, "SBL Hebrew", "Ezra SIL")
@@ -175,7 +175,6 @@ Public Class frmOptions
     Private Sub chkSession_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles chkSession.Click
         Dim prefs As String = ""
         Dim pasok As String = ""
-        cboLangueHebreu.Text = ""
         If chkSession.Checked = True Then
             prefs = "Ouvrir la dernière session"
             pasok = "Ne pas ouvrir la dernière session"
