@@ -39,6 +39,7 @@ Public Class frmPericopes
     Private Sub lstPericopes_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles lstPericopes.SelectedIndexChanged
         Dim strLine As String
         strLine = lstPericopes.Text
+        If strLine = "" Then Exit Sub
         ' Entries have the form "version - book chapter:verse" (see btnEffacer). Reversing the
         ' text lets the parse find the last ":" and the last space, so book names containing
         ' spaces survive. "LXX - 1 Rois 3:5" gives verse "5", chapter "3" and book " 1 Rois",
