@@ -73,8 +73,7 @@ Public Class frmPersonnaliser
             ' This must stay the same file that Load read into lst_Pref (855 here, 857 below), or
             ' the saved list lands elsewhere.
             EmplacementDuFichier(855, Chemin)
-        End If
-        If Text = "Personnaliser Bible Parser : Commentaires" Then
+        Else
             EmplacementDuFichier(857, Chemin)
         End If
 
@@ -113,7 +112,7 @@ Public Class frmPersonnaliser
 
         Else
             Dim Chemin As String = ""
-            EmplacementDuFichier(854, Chemin)
+            EmplacementDuFichier(856, Chemin)
             lst_Pref.Items.Clear()
             Dim AddTo() As String = System.IO.File.ReadAllLines(Chemin)
             lst_Pref.Items.AddRange(AddTo)
