@@ -122,9 +122,8 @@ PEH:
     End Sub
     Private Sub RacineToolStripMenuItem1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Derives.Click
 
-        ' Any failure moves on to the next statement, so later steps can run with empty values and
-        ' still open a window.
-        On Error Resume Next
+        ' Any failure stops the search and is reported; no report is saved or shown.
+        On Error GoTo EchecRecherche
 
         Dim MotCherche As String
         Dim Lemme As String = ""
@@ -183,16 +182,16 @@ PEH:
 
         ' Here whole words are matched because the test pads with spaces.
         For Each MotCherche In strArrayA
-            If InStr(UniqueLemm, " " & MotCherche & " ") = 0 Then UniqueLemm = UniqueLemm & " " & MotCherche
+            If InStr(UniqueLemm & " ", " " & MotCherche & " ") = 0 Then UniqueLemm = UniqueLemm & " " & MotCherche
         Next
 
         UniqueLemm = Trim(UniqueLemm)
 
         If Incident > 0 Then
             ' Mid from position 3 drops the first two characters of the search report.
-            TemoinIncident = "<font face = 'Gentium' size = '4'><b>" & Incident.ToString & " lemmes connus (NT+LXX)</b> : " & CheminEmplacement & "<br><b>Mots cherchés</b> : " & UniqueLemm & "<br><br>" & Mid(TemoinIncident, 3, TemoinIncident.Length)
+            TemoinIncident = "<font face = 'Gentium' size = '4'><b>" & Incident.ToString & " lemmes connus (NT+LXX)</b> : " & CheminEmplacement & "<br><b>Mots cherchés</b> : " & UniqueLemm & "<br><br>" & Mid(TemoinIncident, 3, Len(TemoinIncident))
         Else
-            TemoinIncident = "<font face = 'Gentium' size = '4'><b>Pas de dérivés connus</b>. <b>Mots cherchés</b> : " & UniqueLemm & ".<br><br>" & Mid(TemoinIncident, 3, TemoinIncident.Length)
+            TemoinIncident = "<font face = 'Gentium' size = '4'><b>Pas de dérivés connus</b>. <b>Mots cherchés</b> : " & UniqueLemm & ".<br><br>" & Mid(TemoinIncident, 3, Len(TemoinIncident))
         End If
 
         Dim LeFichier As String = ""
@@ -214,6 +213,11 @@ PEH:
 
         ' Runs after Show so the new window is part of the tiling.
         frmMain.LayoutMdi(System.Windows.Forms.MdiLayout.TileVertical)
+        Exit Sub
+
+EchecRecherche:
+        frmMain.Info.Text = "Recherche interrompue."
+        MsgBox(Err.Description, MsgBoxStyle.Exclamation)
 
     End Sub
 
