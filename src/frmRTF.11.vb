@@ -13,8 +13,8 @@ Partial Public Class frmRTF
         ' their outputs.
         On Error Resume Next
         Dim Definir_Lemme_Hebreu As String = ""
-        mot = Replace(mot, vbLf, "")
         mot = Replace(mot, vbCrLf, "")
+        mot = Replace(mot, vbLf, "")
 
         Dim Definition As String = ""
         ' The caption is set before the early exits, so it follows the clicked word even when the
@@ -454,7 +454,7 @@ Etape_Hebreu:
                 Equivalents.ToolTipText = mot.ToString
                 Equivalents.DropDownItems.Clear()
 
-                If InStr(action, "Ne pas") <> 0 Then
+                If InStr(action, "Ne pas") = 0 Then
                     Call MiseAJour_EquivalentsFrancais() 'Mettre a jours
                 End If
 
