@@ -53,6 +53,8 @@ Partial Public Class frmRTF
             cheminiDesVERSIONS.Close()
         End Try
 
+        If Not trouve Then Exit Sub
+
         ' A missing ";" makes Mid get a length of -1 and throw. The catch only logs, so every
         ' ByRef output not yet assigned keeps the value the caller passed in. In particular,
         ' path_url still holds the versions file path.
@@ -327,6 +329,7 @@ Partial Public Class frmRTF
         'Récupérer le total de résultats
         Dim myRTF As New IO.StreamReader(My.Application.Info.DirectoryPath & "\tools\tmp\tmp.txt")
         vStrResultats = myRTF.ReadToEnd
+        myRTF.Close()
 
         ' The file must start with a count followed by a space, e.g. "42 résultats" gives 42 and
         ' enables both buttons. Text that Val cannot read gives 0 and disables them. With no space
@@ -474,6 +477,7 @@ Partial Public Class frmRTF
             fctNavigationGenerale.EmplacementDuFichier(121, vs_fmemos)
             Dim myRTF As New IO.StreamReader(vs_fmemos)
             Dim input As String = myRTF.ReadToEnd
+            myRTF.Close()
 
             frmMsg.txtMsg.Text = input.ToString
             frmMsg.btnNon.Visible = False
