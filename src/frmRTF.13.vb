@@ -457,9 +457,12 @@ Partial Public Class frmRTF
                     contenu = Replace(contenu, vbLf, "")
                     rq = Mid(contenu, 1, InStr(contenu, " ") - 1)
                     rq = StrReverse(rq)
-                    If IsNumeric(Val(rq)) Then
+                    If IsNumeric(rq) Then
                         contenu = StrReverse(contenu)
                         contenu = Replace(contenu, rq, "")
+                    Else
+                        contenu = StrReverse(contenu)
+                        rq = ""
                     End If
                     ' p gets one "word,count" entry per line for the saved file, and im holds the
                     ' same entries joined with "|" for the clipboard.
@@ -468,6 +471,8 @@ Partial Public Class frmRTF
                 Next
             End If
         Catch ex As Exception
+            fctGestionDesErreurs.BP_Log(ex.Message & ex.StackTrace.ToString)
+            p = ""
         End Try
 
         If p <> "" Then
@@ -524,7 +529,7 @@ suite:
         strong = Mid(strong, 2, strong.Length)
 
         'Si strong = H ou G on est dans les questions d'homographie strong
-        If strong = "H" Or strong = "G" Then
+        If tp & strong = "H" Or tp & strong = "G" Then
             MessageBox.Show("Aucune analyse des emplois pour ce mot.", "Emplois", MessageBoxButtons.OK, MessageBoxIcon.Information)
             Exit Sub
         End If
@@ -549,8 +554,8 @@ suite:
             ' of its own, and runs up to the next "@".
             If InStr(contenu, "@" & tp & strong & vbNewLine) <> 0 Then
                 contenu = Mid(contenu, InStr(contenu, "@" & tp & strong & vbNewLine), contenu.Length)
-                contenu = Mid(contenu, strong.Length, contenu.Length)
-                contenu = Mid(contenu, 1, InStr(contenu, "@"))
+                contenu = Mid(contenu, ("@" & tp & strong & vbNewLine).Length + 1, contenu.Length)
+                If InStr(contenu, "@") <> 0 Then contenu = Mid(contenu, 1, InStr(contenu, "@"))
 
                 tabl_mots1 = contenu.Split(vbCr)
 
@@ -568,6 +573,8 @@ suite:
                 Next
             End If
         Catch ex As Exception
+            fctGestionDesErreurs.BP_Log(ex.Message & ex.StackTrace.ToString)
+            re = ""
         End Try
 
         If re <> "" Then
