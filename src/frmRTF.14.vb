@@ -557,6 +557,7 @@ Partial Public Class frmRTF
             Catch ex As Exception
                 fctGestionDesErreurs.BP_Log("frmRTF.AfficherNotesBJC : " & ex.Message & vbCrLf & ex.StackTrace)
             End Try
+            Buffer_Fichier.Close()
 
         End If
 
