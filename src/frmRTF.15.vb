@@ -193,7 +193,10 @@ Partial Public Class frmRTF
             frmWeb.MdiParent = frmMain
             ' A missing icon file throws here, after navigation but before the window is shown.
             Dim ico_frmWeb As New System.Drawing.Icon(My.Application.Info.DirectoryPath & "\tools\pics\icopng\references.ico")
+            Static ico_precedente As System.Drawing.Icon
             frmWeb.Icon = ico_frmWeb
+            If ico_precedente IsNot Nothing Then ico_precedente.Dispose()
+            ico_precedente = ico_frmWeb
             frmWeb.Text = "Dictionnaire de Grec Biblique : " & mot
             frmWeb.Show()
             ' Tiles every MDI child window, not only the viewer.
@@ -265,7 +268,7 @@ Partial Public Class frmRTF
             definition = Replace(definition, "</b>", "", 1, -1, CompareMethod.Binary)
             definition = Replace(definition, "<b>", "", 1, -1, CompareMethod.Binary)
             If def_bailly <> "" And definition = "" And Not repli_bailly_fait Then
-                definition = Mid(def_bailly, InStr(def_bailly, "<br>", CompareMethod.Binary), def_bailly.Length)
+                definition = Mid(def_bailly, Math.Max(1, InStr(def_bailly, "<br>", CompareMethod.Binary)), def_bailly.Length)
                 repli_bailly_fait = True
             Else
                 Exit Do
