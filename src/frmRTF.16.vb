@@ -189,7 +189,7 @@ Partial Public Class frmRTF
         ' character.
         For lngPreviousSpacePos = lngCursorPosition To 1 Step -1
             If Mid(strText, lngPreviousSpacePos, 1) = " " _
-                    Or Mid(strText, lngPreviousSpacePos, 2) = vbCrLf Then Exit For
+                    Or (lngPreviousSpacePos > 1 AndAlso Mid(strText, lngPreviousSpacePos - 1, 2) = vbCrLf) Then Exit For
         Next lngPreviousSpacePos
 
         GetWord = Mid(strText, lngPreviousSpacePos + 1, lngNextSpacePos - lngPreviousSpacePos - 1)
@@ -212,11 +212,13 @@ Partial Public Class frmRTF
             ' Si c'est une version sans les notes du saint-nom, alors peut-être sommes-nous dans SHY en train de demander le pourquoi d'un nombre
             If frmMain.txtVersion.Text = "SHY" And IsNumeric(strSelectedText) = True Then
                 Afficher_NotesSHY(strSelectedText)
+                Me.Cursor = Cursors.Default
                 Exit Sub
             End If
 
             If frmMain.txtVersion.Text = "BJC" And strSelectedText <> "" Then
                 Afficher_NotesBJC(strSelectedText)
+                Me.Cursor = Cursors.Default
                 Exit Sub
             End If
 
@@ -225,7 +227,7 @@ Partial Public Class frmRTF
             If strSelectedText.Length <= 4 Then
                 Dim result As DialogResult
                 result = MessageBox.Show("Êtes-vous sûr de vouloir rechercher '" & strSelectedText & "' ?", "Concordance/Mot court", MessageBoxButtons.YesNo, MessageBoxIcon.Question)
-                If result = Windows.Forms.DialogResult.No Then Exit Sub
+                If result = Windows.Forms.DialogResult.No Then Me.Cursor = Cursors.Default : Exit Sub
             End If
 
             ' The version code comes from the active child window's title, so a title without " -
@@ -240,7 +242,7 @@ Partial Public Class frmRTF
                 Dim MotTraduction$ = frmMain.ActiveMdiChild.Text.ToString
                 ' Keeps the text before the first "-", for example "NA27 - Jean" gives "NA27".
                 If InStr(MotTraduction, "-") <> 0 Then MotTraduction = Mid(MotTraduction, 1, InStr(MotTraduction, "-") - 1)
-                If InStr(MotTraduction, "BHS_C") <> 0 Then Call MessageBloquant("BHSNC") : Exit Sub
+                If InStr(MotTraduction, "BHS_C") <> 0 Then Me.Cursor = Cursors.Default : Call MessageBloquant("BHSNC") : Exit Sub
 
                 MotTraduction = Trim(MotTraduction)
 
