@@ -76,9 +76,8 @@ Partial Public Class frmRTF
 
                 If (InStr(line, motcherche) <> 0) Or (line.Contains(motcherche)) Then
                     CompteurDOccurences += 1
-                    ' A matching line shorter than 15 characters throws here, which ends the scan
-                    ' through the Catch.
-                    Infos_Du_Mot_Ligne = line.Substring(0, 15)
+                    ' A matching line shorter than 15 characters is kept whole.
+                    Infos_Du_Mot_Ligne = Mid(line, 1, 15)
                     IncrementationStats(lineStrongLinkiNO_RTF, LivreprotoCourant, abrevStrong, togglecompteur, statsTexte)
                     ConstitutionListeVersetsTrouves(lineStrongLinkiNO_RTF, LivreprotoCourant, abrevStrong, textestats)
 
@@ -160,7 +159,7 @@ Partial Public Class frmRTF
 
                 End If
 
-                Fichiertotal &= doc
+                Fichiertotal = My.Application.Info.DirectoryPath & doc
                 reader = New IO.StreamReader(Fichiertotal)
                 Dim versionBACK As String = ""
                 Dim UNICODEtps As Boolean = False
@@ -184,7 +183,7 @@ Partial Public Class frmRTF
 
                     If (InStr(line, motcherche) <> 0) Or (line.Contains(motcherche)) Then
                         CompteurDOccurences += 1
-                        Infos_Du_Mot_Ligne = line.Substring(0, 15)
+                        Infos_Du_Mot_Ligne = Mid(line, 1, 15)
 
                         IncrementationStats(lineStrongLinkiNO_RTF, LivreprotoCourant, abrevStrong, togglecompteur, statsTexte)
 
