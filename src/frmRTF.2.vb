@@ -33,7 +33,7 @@ Partial Public Class frmRTF
                     'alors on ne demande pas si on veut afficher la concordance
                 Else
                     'sinon on demande avant d'afficher la concordance
-                    If MessageBox.Show("Êtes-vous sûr de vouloir rechercher '" & MoA & "' ?", "Concordance/Mot court", MessageBoxButtons.YesNo, MessageBoxIcon.Question) = DialogResult.No Then Exit Sub
+                    If MessageBox.Show("Êtes-vous sûr de vouloir rechercher '" & MoA & "' ?", "Concordance/Mot court", MessageBoxButtons.YesNo, MessageBoxIcon.Question) = DialogResult.No Then Me.Cursor = Cursors.Default : Exit Sub
                 End If
 
                 'on vérifie qu'on est bien dans un passage et pas autre chose.
@@ -53,6 +53,7 @@ Partial Public Class frmRTF
                     End If
                     If InStr(VersetEtVersionActifBoucle, "BHS_C") Then
                         Call MessageBloquant("BHSNC")
+                        Me.Cursor = Cursors.Default
                         Exit Sub
                     End If
 
@@ -118,8 +119,8 @@ Partial Public Class frmRTF
                         End Select
                     End If
                 End If
-                Me.Cursor = Cursors.Default
             End If
+            Me.Cursor = Cursors.Default
         Else
             'si la zone de texte est vide alors ...
         End If
