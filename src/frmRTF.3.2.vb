@@ -490,8 +490,8 @@ fin:
         Dim trouve As Boolean = False
 
         Dim ligneTexte As String = ""
-        ' Built before the "que" ending is cut below, so the file lookup uses the full word while
-        ' the window shows the shortened one.
+        ' Rebuilt once the "que" ending is cut below, so the file lookup and the window both use
+        ' the shortened word.
         Dim recherche As String = "*" & mot
         Dim texteMiniscule As String = ""
 
@@ -500,6 +500,7 @@ fin:
         'Le mot est au pluriel, supprimer le pluriel pour avoir l'analyse grammaticale
         If Microsoft.VisualBasic.Right(mot, 3) = "que" Then
             mot = Mid(mot, 1, mot.Length - 3)
+            recherche = "*" & mot
         End If
 
         '------------------------------
