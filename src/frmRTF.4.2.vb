@@ -261,8 +261,8 @@ Partial Public Class frmRTF
         code = Replace(code, "present", "présent")
         code = Replace(code, "aorist", "aoriste")
         code = Replace(code, "future", "futur")
-        code = Replace(code, "perfect", "parfait")
         code = Replace(code, "pluperfect", "p-q-p")
+        code = Replace(code, "perfect", "parfait")
         code = Replace(code, "indicative", "indicatif")
         code = Replace(code, "imperative", "imperatif")
         code = Replace(code, "subjunctive", "subjonctif")
@@ -272,7 +272,7 @@ Partial Public Class frmRTF
         code = Replace(code, "particle", "particule")
         code = Replace(code, "conjunction", "conjonction ")
         code = Replace(code, "indefinite", "indéfini")
-        code = Replace(code, "attic form", "(forme attique)")
+        code = Replace(code, "attic form", "(form attique)")
         code = Replace(code, "contracted", "contracte")
         code = Replace(code, "inpure", "impropre")
         code = Replace(code, "irregular", "irrégulière")
@@ -307,7 +307,7 @@ Partial Public Class frmRTF
                 InStr(F.Text, "WLC") <> 0 Then
                 mot = " " & mot & " "
             End If
-            pos_du_mot = RTF.Find(mot)
+            pos_du_mot = RTF.Find(mot, Math.Max(0, RTF.SelectionStart - mot.Length), RichTextBoxFinds.None)
 
             'recuperer le numéro du verset non point
             Dim rtxt As String = ""
@@ -354,8 +354,8 @@ Partial Public Class frmRTF
         pos_du_mot = RTF.Find(mot)
         If texte <> "" Then
             Try
-                ' If the verse number is not found, Mid throws and the Catch leaves pos_du_mot as
-                ' the character offset returned by Find.
+                ' If the verse number is not found, Mid throws and the Catch sets pos_du_mot to 0,
+                ' which selects no word.
                 texte = Mid(texte, InStr(texte, verset_du_mot & " "), texte.Length)
                 texte = Replace(texte, vbTab, "") 'fait problème dans le calcul il faut donc l'eliminer
                 texte = Mid(texte, InStr(texte, " ") + 1, texte.Length) 'supprime le numéro du verset comme problème à retourner la position
@@ -374,6 +374,7 @@ Partial Public Class frmRTF
                 Next compteur
                 pos_du_mot = pos_du_mot + 1
             Catch
+                pos_du_mot = 0
             End Try
         End If
     End Sub
