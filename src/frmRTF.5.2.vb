@@ -32,13 +32,13 @@ Partial Public Class frmRTF
         fctAnalyseMorphologique.AnalyseMotGrec_Strong_New(mot, lemmegrec_calc, lemmedef_calc, lemmebeta, strongbeta, code_decode, definition, analyse_calc)
         ' The caller's analyse is always replaced by the computed analysis.
         analyse = analyse_calc
-        fctAnalyseMorphologique.Strong_To_Uni("grec", lemmebeta, lemmegrec)
 
         ' When the analysis gives no lemma ("-"), the lemma and definition are looked up again
         ' from the Strong number.
         If lemmebeta = "-" Then
             fctNavigationGenerale.Strong_Depuis_Livre_BaseTauberBeta(strongbeta, adresse, lemmebeta, definition)
         End If
+        fctAnalyseMorphologique.Strong_To_Uni("grec", lemmebeta, lemmegrec)
 
         ' Keeps the untrimmed definition so that the Finally block can restore it.
         lemmedef = definition
@@ -62,7 +62,7 @@ Partial Public Class frmRTF
             If definition = "" Then definition = lemmedef
         End Try
 
-        If lemmebeta <> "" Or lemmebeta <> "-" Then
+        If lemmebeta <> "" AndAlso lemmebeta <> "-" Then
             fctNavigationGenerale.Definition_AMGL(lemmebeta, definition_amgl)
         End If
 
