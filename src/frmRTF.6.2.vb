@@ -275,6 +275,7 @@ gotoFR:
         Finally
             sr.Close()
         End Try
+        If Not ligne_trouvee Then Exit Sub
 
         Try
             ' Tabs are stripped so that padded flag fields still compare equal to "O" and "N".
