@@ -17,8 +17,8 @@ Partial Public Class frmRTF
         code = Replace(code, "relative adjective", "adjectif relatif")
         code = Replace(code, "demonstrative adjective", "adjectif démonstratif")
         code = Replace(code, "reflexive adjective", "adjectif réfléchi")
-        code = Replace(code, "definite article", "article défini")
         code = Replace(code, "indefinite article", "article indéfini")
+        code = Replace(code, "definite article", "article défini")
         code = Replace(code, "disjunctive particle", "particule disjonctive")
         code = Replace(code, "adjective", "adjectif")
         code = Replace(code, "noun", "nom")
@@ -53,8 +53,8 @@ Partial Public Class frmRTF
         code = Replace(code, "present", "présent")
         code = Replace(code, "aorist", "aoriste")
         code = Replace(code, "future", "futur")
-        code = Replace(code, "perfect", "parfait")
         code = Replace(code, "pluperfect", "p-q-p")
+        code = Replace(code, "perfect", "parfait")
         code = Replace(code, "indicative", "indicatif")
         code = Replace(code, "imperative", "imperatif")
         code = Replace(code, "subjunctive", "subjonctif")
@@ -71,6 +71,7 @@ Partial Public Class frmRTF
         ' The surrounding spaces keep the "or" inside words such as "form" from being replaced.
         code = Replace(code, " or ", " ou ")
         code = Replace(code, "form", "forme")
+        code = Replace(code, "formee", "forme")
         code = Replace(code, "negative", "négatif")
         code = Replace(code, "indeclinable", "indéclinable")
         code = Replace(code, "definite", "défini")
@@ -165,8 +166,9 @@ Partial Public Class frmRTF
                 Next
                 pos_du_mot = pos_du_mot + 1
 
-            Catch
-
+            Catch err_log As Exception
+                BP_Log(err_log.Message & err_log.StackTrace & vbNewLine & err_log.StackTrace)
+                pos_du_mot = 0
             End Try
         End If
     End Sub
@@ -210,7 +212,7 @@ Partial Public Class frmRTF
             If definition_en = "" Then definition_en = definition_en_sauvegarde
         End Try
 
-        If strong <> "" Or strong <> "-" Then fctNavigationGenerale.Definition_AMGL(strong, lemme_Strong)
+        If strong <> "" And strong <> "-" Then fctNavigationGenerale.Definition_AMGL(strong, lemme_Strong)
         Dim mot_lemme_def As String = mot_copy & vbNewLine & "Lemme : " & lemme_unicode & vbNewLine & "Strong : " & strong & vbNewLine & "Analyse : " & analyse & vbNewLine & "Définition : " & Trim(definition_en)
 
         frmAnalyseMorphologique_Grec.RTF.Font = New Font("SBL Greek", 14)
