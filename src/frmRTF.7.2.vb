@@ -33,7 +33,7 @@ Partial Public Class frmRTF
             ' The length InStr("-") - 1, counted from position 2, also takes in the "-" itself,
             ' which is why the next lines strip both "." and "-". For a text "(12.1-12.5" this
             ' gives "12.1-", then "121"; the end value becomes "125".
-            strongdéb_1 = Mid(sender_txtdom, 2, InStr(sender_txtdom, "-") - 1)
+            strongdéb_1 = Mid(sender_txtdom, 2, If(InStr(sender_txtdom, "-") > 0, InStr(sender_txtdom, "-") - 1, sender_txtdom.Length))
             strongfin_1 = Mid(sender_txtdom, InStr(sender_txtdom, "-") + 1, sender_txtdom.Length)
             strongdéb_1 = Replace(strongdéb_1, ".", "")
             strongdéb_1 = Replace(strongdéb_1, "-", "")
@@ -169,6 +169,7 @@ Partial Public Class frmRTF
         Dim fic As String = My.Application.Info.DirectoryPath & "\tools\tmp\tmp.txt"
         Dim lfic As New StreamReader(fic)
         resultat = lfic.ReadToEnd()
+        lfic.Close()
         'Gestion du compteur dans le menu
         Dim chif As Integer = CInt(Val(Mid(resultat, 1, InStr(resultat, " ") - 1)))
         If chif > 0 Then
@@ -257,6 +258,7 @@ Partial Public Class frmRTF
             Dim ligne As String
             Dim lfic As New System.IO.StreamReader(emplacement_du_fichier)
             ligne = lfic.ReadToEnd()
+            lfic.Close()
             frmMsg.txtMsg.Text = ligne.ToString
             frmMsg.btnNon.Visible = False
             frmMsg.btnOui.Visible = False
@@ -419,7 +421,9 @@ Partial Public Class frmRTF
             Dim emplacement_du_fichier As String = ""
             EmplacementDuFichier(121, emplacement_du_fichier)
             Dim ligne As String
-            ligne = New System.IO.StreamReader(emplacement_du_fichier).ReadToEnd()
+            Using lecteur As New System.IO.StreamReader(emplacement_du_fichier)
+                ligne = lecteur.ReadToEnd()
+            End Using
             ' Texts up to 150 characters are kept whole. Longer ones are cut to 100 characters
             ' plus "...": a 200-character text is shown as 100 characters and "...".
             If ligne.Length > 150 Then ligne = Mid(ligne, 1, 100) & "..."
