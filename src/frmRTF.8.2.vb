@@ -179,7 +179,7 @@ aller_au_on_erreur_resume_next:
         Dim debut_lettre As String = Mid(strong, 1, 1)
         strong = Mid(strong, 2, strong.Length)
 
-        If strong = "H" Or strong = "G" Then
+        If debut_lettre & strong = "H" Or debut_lettre & strong = "G" Then
             MessageBox.Show("Aucune analyse des emplois pour ce mot.", "Emplois", MessageBoxButtons.OK, MessageBoxIcon.Information)
             Exit Sub
         End If
@@ -197,12 +197,13 @@ aller_au_on_erreur_resume_next:
             ' ----------------STATS--------------
             If InStr(lect_Fichier_Dates, "@" & debut_lettre & strong & vbNewLine) Then
                 lect_Fichier_Dates = Mid(lect_Fichier_Dates, InStr(lect_Fichier_Dates, "@" & debut_lettre & strong & vbNewLine), lect_Fichier_Dates.Length)
-                lect_Fichier_Dates = Mid(lect_Fichier_Dates, strong.Length, lect_Fichier_Dates.Length)
+                lect_Fichier_Dates = Mid(lect_Fichier_Dates, strong.Length + 3, lect_Fichier_Dates.Length)
                 ' Only text up to the next "@" is kept, so an entry is read only when another "@"
                 ' entry follows it.
                 lect_Fichier_Dates = Mid(lect_Fichier_Dates, 1, InStr(lect_Fichier_Dates, "@"))
                 Tableau = lect_Fichier_Dates.Split(vbCr)
                 For Each lect_Fichier_Dates In Tableau
+                    lect_Fichier_Dates = Replace(lect_Fichier_Dates, vbLf, "")
                     ' Keeps only lines with a comma that end in a digit and have no "_" or ":".
                     ' The "@" header line has no comma, so it is dropped.
                     If InStr(lect_Fichier_Dates, "_") = 0 And InStr(lect_Fichier_Dates, ",") <> 0 And IsNumeric(Strings.Right(lect_Fichier_Dates, 1)) And InStr(lect_Fichier_Dates, ":") = 0 Then
@@ -428,6 +429,7 @@ aller_au_on_erreur_resume_next:
             Catch ex As Exception
                 BP_Log("frmRTF.AfficherNotesBJC : " & ex.Message & vbNewLine & ex.StackTrace)
             End Try
+            sr.Close()
         End If
         If Afficher_Note <> "" Then
             frmMsg.txtMsg.Text = Afficher_Note.ToString
