@@ -293,7 +293,7 @@ Partial Public Class frmRTF
                 Dim TranslitterationHTML As String = ""
                 Call AnalyseMotGrec_Strong(MotisoleReconnu, "", "", Nombre_Pour_Strong, TranslitterationHTML, "", InfosMesuresAAfficher)
                 If IsNothing(InfosMesuresAAfficher) Then Exit Sub
-                If InStr(InfosMesuresAAfficher, Chr(44)) Then InfosMesuresAAfficher = Mid$(InfosMesuresAAfficher, 1, InStr(InfosMesuresAAfficher, Chr(44)) - 1)
+                If InStr(InfosMesuresAAfficher, Chr(44)) > 0 AndAlso InStr(InfosMesuresAAfficher, ", -") = 0 Then InfosMesuresAAfficher = Mid$(InfosMesuresAAfficher, 1, InStr(InfosMesuresAAfficher, Chr(44)) - 1)
 
                 Call UniHTMLtoUniRTF(TranslitterationHTML, Translitteration)
 
