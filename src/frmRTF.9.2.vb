@@ -325,7 +325,7 @@ Partial Public Class frmRTF
       definition = Mid(definition, 1, definition.Length - 1)
     End If
 
-    ' Each pass cleans the text further. A pass that ends empty while a Bailly entry exists
+    ' Each pass cleans the text further. The first pass that ends empty while a Bailly entry exists
     ' restarts from the Bailly text, and any other pass leaves the loop.
     While True
 
@@ -352,9 +352,10 @@ Partial Public Class frmRTF
 
       If def_bailly <> "" And definition = "" Then
         'on détermine le mot racine, et là, on peut tenter de reperer le mot dans la def du Bailly...
-        Dim premiere_reponse As String = Mid(def_bailly, InStr(def_bailly, "<br>"), def_bailly.Length)
+        Dim premiere_reponse As String = Mid(def_bailly, Math.Max(1, InStr(def_bailly, "<br>")), def_bailly.Length)
 
         definition = premiere_reponse
+        def_bailly = ""
       Else
         Exit While
       End If
