@@ -217,7 +217,8 @@ Partial Public Class frmRTF
             strCurrent = Mid(strText, lngI, 1)
             ' Revoyez les espaces et les retours chariot.
             If strCurrent = " " Or _
-                    Mid(strText, lngI, 2) = vbCrLf Then
+                    Mid(strText, lngI, 2) = vbCrLf Or _
+                    (strCurrent = vbLf AndAlso lngI > 1 AndAlso Mid(strText, lngI - 1, 2) = vbCrLf) Then
                 Exit For
             End If
         Next lngI
