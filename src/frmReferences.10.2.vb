@@ -37,7 +37,7 @@ Partial Public Class frmReferences
         End Try
         sr.Close()
         If str_passages <> "" Then
-            str_passages = Trim(Mid(str_passages, 2))
+            str_passages = Trim(Mid(str_passages, 4))
         End If
 
         Dim str_post As String
@@ -197,7 +197,7 @@ Partial Public Class frmReferences
         ' Line feeds become "@" so line boundaries survive as markers, which the parsing below
         ' cuts on.
         lst_passages = Replace(lst_passages, vbLf, "@")
-        lst_passages = Replace(lst_passages, vbCrLf, "")
+        lst_passages = Replace(lst_passages, vbCr, "")
 
         lst_passages = Trim(lst_passages)
 
@@ -216,7 +216,7 @@ Partial Public Class frmReferences
             ' Pour avoir le nbre de formes aussi en grec je me base sur les formes hébraiques.
             ' Puisque dans le RMac c'est stocké sur la base de la word-analysis pour tous les textes bibliques (grecs et hébreux confondus)
             lst_formes = Mid(lst_passages, 1, InStr(lst_passages, "@") - 1)
-            ' The +2 skips the "@" marker and the character after it.
+            ' The +2 skips the "@" marker and the space that opens the passage line.
             lst_passages = Mid(lst_passages, InStr(lst_passages, "@") + 2, lst_passages.Length())
 
             lst_passages = Replace(lst_passages, "@", "")
@@ -425,6 +425,7 @@ Partial Public Class frmReferences
             If k = 3 Then
                 Exit For
             End If
+            k = k + 1
         Next
         If synonymes_hebreu <> "" Then
             ' Mid from 2 drops the leading space.
