@@ -311,6 +311,7 @@ tartinoumetout:
                     nbre_ligne = nbre_ligne + 1
                 End If
             End While
+            lect.Close()
         Catch ex As Exception
 
         End Try
@@ -336,6 +337,7 @@ tartinoumetout:
                         nbre_ligne = nbre_ligne + 1
                     End If
                 End While
+                lect1.Close()
             Catch ex As Exception
 
             End Try
@@ -381,6 +383,7 @@ tartinoumetout:
                     nbre_ligne = nbre_ligne + 1
                 End If
             End While
+            lect.Close()
         Catch ex As Exception
 
         End Try
@@ -389,6 +392,7 @@ tartinoumetout:
         If nbre_ligne = 0 Then
             'Voir avec le nombre après
             mot_str = CInt(Val(mot_str) + 1).ToString
+            mot = "G" & mot_str
 
             Try
                 Dim lect1 As New StreamReader(My.Application.Info.DirectoryPath & _
@@ -406,6 +410,7 @@ tartinoumetout:
                         nbre_ligne = nbre_ligne + 1
                     End If
                 End While
+                lect1.Close()
             Catch ex As Exception
 
             End Try
@@ -419,7 +424,7 @@ tartinoumetout:
 
     End Sub
 
-    Private Sub NettoieLigne(ByVal ligne As String)
+    Private Sub NettoieLigne(ByRef ligne As String)
         ligne = Replace(ligne, vbTab, " ")
         ligne = Replace(ligne, "  ", " ")
     End Sub
@@ -427,7 +432,7 @@ tartinoumetout:
     ''' <summary>
     ''' Keeps the first occurrence of each comma-separated entry, in order.
     ''' </summary>
-    Private Sub SuppressionDoublon(ByVal lst_strong)
+    Private Sub SuppressionDoublon(ByRef lst_strong)
 
         Try
             'Suppression des doublons
