@@ -185,7 +185,6 @@ Partial Public Class frmReferences
                 txt_concordance = txt_concordance & " <b><font color = 'red'>Pseudépigraphe grecs de l'Ancien Testament<font color = 'black'></b> : <b> " & MaConcordance
                 concordance_ANTHO_res = MaConcordance
             End If
-            txt_concordance = Replace(txt_concordance, vbCrLf & "1 verset", vbCrLf & "1 verset</b> ")
             txt_concordance = Replace(txt_concordance, vbLf & "1 verset", vbLf & "1 verset</b> ")
             txt_concordance = Replace(txt_concordance, vbCr & "1 verset", vbCrLf & "1 verset</b> ")
 
@@ -275,7 +274,7 @@ Partial Public Class frmReferences
             writer.Write(Stats_Term)
             writer.Close()
             Dim StatsRef() As String
-            StatsRef = Stats_Term.Split(vbCrLf)
+            StatsRef = Stats_Term.Split(New String() {vbCrLf}, StringSplitOptions.None)
             frmStats.AfficherStats_Personnalise(StatsRef, "corpus", "", False)
         End If
     End Sub
@@ -326,6 +325,8 @@ Partial Public Class frmReferences
                     nogrk = Mid(nogrk, 2, nogrk.Length)
                     If buf_ligne = "G" Then
                         buf_ligne = "grec"
+                        police = "Gentium"
+                        policenombre = "3"
                     Else
                         buf_ligne = "hébreu"
                         police = "SBL Hebrew"
