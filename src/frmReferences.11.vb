@@ -24,9 +24,9 @@ Partial Public Class frmReferences
         Dim resultatsdico As String = ""
         Dim Infobullecle1 As String = "Ouvrir cet ouvrage"
 
-        ' Words are split on single spaces. Consecutive spaces yield empty words, and an empty
-        ' word matches every title line.
-        Dim motsuivants As String() = mots.Split(" ")
+        ' Words are split on single spaces. Empty words from consecutive or trailing spaces
+        ' are dropped.
+        Dim motsuivants As String() = mots.Split(New Char() {" "c}, StringSplitOptions.RemoveEmptyEntries)
         Dim motencoursdetraitement As String = ""
         Dim mottransforme As String = ""
 
@@ -47,7 +47,7 @@ Partial Public Class frmReferences
                     If recup1.Contains(mottransforme) And InStr(recup1, "\") = 0 Then
 
                         ' Keeps the unbolded title for the link target and the tooltip.
-                        tempresponse = ligne
+                        tempresponse = Replace(ligne, "'", "&#39;")
                         ' Bolds the word as typed, then with a capital first letter, then in
                         ' capitals; "grace" bolds "grace", "Grace" and "GRACE" but not "gRACE".
                         ligne = Replace(ligne, motencoursdetraitement, "<b>" & motencoursdetraitement & "</b>")
@@ -64,9 +64,10 @@ Partial Public Class frmReferences
                             url = My.Application.Info.DirectoryPath & url
                         End If
 
-                        ' When the file is not there, only the part after the last backslash is
-                        ' kept and passed to EmplacementBibliotheque to be located again.
-                        If File.Exists(url) = False Then
+                        ' When the file is not there and the location holds a backslash, only the
+                        ' part after the last backslash is kept and passed to EmplacementBibliotheque
+                        ' to be located again.
+                        If File.Exists(url) = False And InStr(url, "\") <> 0 Then
                             url = StrReverse(url)
                             url = Mid(url, 1, InStr(url, "\") - 1)
                             url = StrReverse(url)
@@ -106,6 +107,7 @@ Partial Public Class frmReferences
                         ' is saved.
                         Sortie = Sortie & " " & resultatsdico
                         resultats = resultats & "<p><img src='ferme.jpg' border='0' /> " & resultatsdico
+                        Exit For
 
                     End If
 
@@ -235,9 +237,10 @@ Partial Public Class frmReferences
             Do While fluxDeDonnees.Peek <> -1
                 ligneacopier = fluxDeDonnees.ReadLine
 
-                ' When no line matches, ligneacopier keeps the last line read.
+                ' When no line matches, ligneacopier is emptied after the loop.
                 If Microsoft.VisualBasic.Left(ligneacopier, motrecherche.Length) = motrecherche Then Exit Do
             Loop
+            If Microsoft.VisualBasic.Left(ligneacopier, motrecherche.Length) <> motrecherche Then ligneacopier = ""
         Catch exception As Exception
             fctGestionDesErreurs.BP_Log(exception.Message & exception.StackTrace)
         End Try
