@@ -155,12 +155,12 @@ Partial Public Class frmReferences
         frmMain.Refresh()
         Ajouter_Kitto(mot)
 
-        'Pour regarder dans la bibliothèque de Bible Parser
-        Ajouter_Bibli(mot)
-
         'Indique sur la barre de status la recherche dans le fichier Bibliothèque
         frmMain.Info.Text = "Recherche dans : Bibliothèque"
         frmMain.Refresh()
+
+        'Pour regarder dans la bibliothèque de Bible Parser
+        Ajouter_Bibli(mot)
 
         ' Resultat collects the pages with entries, Titre the pages without, and Cpt the number of
         ' sources that had entries.
@@ -497,12 +497,12 @@ Partial Public Class frmReferences
             Bouton = Bouton & " <a title = 'Péricopes' href = '#pericopes'><img src='" & emplacement & "' border='0' width='38' height='57' /></a>"
         End If
 
-        If InStr(Titre, "atlas") = 0 Then
+        If Atlas = True AndAlso InStr(Titre, "atlas") = 0 Then
             EmplacementDuFichier(190, emplacement)
             Bouton = Bouton & " <a title = 'Atlas géographique' href = '#atlas'><img src='" & emplacement & "' border='0' width='38' height='57' /></a>"
         End If
 
-        If InStr(Titre, "visuels") = 0 Then
+        If visuels = True AndAlso InStr(Titre, "visuels") = 0 Then
             EmplacementDuFichier(194, emplacement)
             Bouton = Bouton & " <a title = 'Visuels' href = '#visuels'><img src='" & emplacement & "' border='0' width='38' height='57' /></a>"
         End If
@@ -600,7 +600,7 @@ Partial Public Class frmReferences
         ' Cpt is the number of sources that had an entry, not the number of entries. Replace swaps
         ' every "@" in Html, so mot, which sits before the placeholder, must not contain one.
         If Cpt > 0 Then
-            Html = Replace(Html, "@", Bouton) & "<b><table width='' border='0'>  <tr>    <td width='10'>&nbsp;</td>    <td width=''><b><font face = 'Gentium' size '3'>" & Cpt.ToString & "</b> références.</td>  </tr></table><hr></b>"
+            Html = Replace(Html, "@", Bouton) & "<b><table width='' border='0'>  <tr>    <td width='10'>&nbsp;</td>    <td width=''><b><font face = 'Gentium' size = '3'>" & Cpt.ToString & "</b> références.</td>  </tr></table><hr></b>"
         Else
             Html = Replace(Html, "@", Bouton) & "<b><font face = 'Gentium'>Aucun résultat</b>."
         End If
