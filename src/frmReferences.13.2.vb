@@ -244,19 +244,22 @@ Partial Public Class frmReferences
         Dim sub_display As String = ""
 
         Try
+            Dim ligne_en_attente As Boolean = False
 
-            While csc.Peek <> -1
-                ligne = csc.ReadLine
+            While ligne_en_attente OrElse csc.Peek <> -1
+                If Not ligne_en_attente Then ligne = csc.ReadLine
+                ligne_en_attente = False
                 If InStr(ligne, terme, vbBinaryCompare) <> 0 Then
                     titre_sub = Mid(ligne, 2, ligne.Length).ToUpper
 
-                    ' The "@" line that ends the body is consumed here, so the outer loop never
-                    ' tests that line against terme.
+                    ' The "@" line that ends the body is kept, so the outer loop tests that line
+                    ' against terme.
                     Do
                         ligne = csc.ReadLine
                         If ligne Is Nothing OrElse InStr(ligne, "@", vbBinaryCompare) <> 0 Then Exit Do
                         sub_display = sub_display & vbCrLf & "<br>" & ligne
                     Loop
+                    ligne_en_attente = ligne IsNot Nothing
                     sous = sous & vbCrLf & "<b>" & titre_sub & "</b>" & "<br>" & sub_display
 
                     sub_display = ""
@@ -419,8 +422,10 @@ Partial Public Class frmReferences
         Dim sub_display As String = ""
 
         Try
-            While hbd.Peek <> -1
-                ligne = hbd.ReadLine
+            Dim ligne_en_attente As Boolean = False
+            While ligne_en_attente OrElse hbd.Peek <> -1
+                If Not ligne_en_attente Then ligne = hbd.ReadLine
+                ligne_en_attente = False
                 ' The lower-cased test makes the match case-insensitive, anywhere in the line.
                 If InStr(ligne, terme, vbBinaryCompare) <> 0 Or InStr(ligne.ToLower, terme.ToLower, vbBinaryCompare) <> 0 Then
                     titre_sub = Mid(ligne, 2, ligne.Length).ToUpper
@@ -432,6 +437,7 @@ Partial Public Class frmReferences
                         ' replacement below.
                         sub_display = sub_display & vbCrLf & ligne
                     Loop
+                    ligne_en_attente = ligne IsNot Nothing
                     sous = sous & vbCrLf & "<b>" & titre_sub & "</b>" & "<br>" & sub_display
 
                     sub_display = ""
@@ -678,7 +684,7 @@ Partial Public Class frmReferences
     End Sub
 
     ''' <summary>
-    ''' Returns through def_hbd the body of the first entry whose heading line equals the word.
+    ''' Returns through def_hbd the body of the first entry whose heading line equals "@" and the word.
     ''' </summary>
     Public Sub Definition_HBD(ByVal mot As String, ByRef def_hbd As String)
 
@@ -698,9 +704,9 @@ Partial Public Class frmReferences
             While hbd.Peek <> -1
                 ligne = hbd.ReadLine
                 ligne = Trim(ligne)
-                ' The trimmed line is compared with the bare word, not with "@" and the word, so a
-                ' heading written as "@Word" does not equal it.
-                If ligne.ToLower = mot.ToLower Then
+                ' The trimmed line is compared with "@" and the word, in any case, so a heading
+                ' written as "@Word" equals it.
+                If ligne.ToLower = terme.ToLower Then
                     Do
                         ligne = hbd.ReadLine
                         If ligne Is Nothing Then Exit While
