@@ -34,8 +34,8 @@ Partial Public Class frmReferences
 
         reader.Close()
         If verset_final <> "" Then
-            ' Only the first character of the leading separator is dropped here.
-            verset_final = Trim(Mid(verset_final, 2))
+            ' The leading separator (CRLF, comma and space) is dropped here.
+            verset_final = Trim(Mid(verset_final, Len(vbCrLf & ", ") + 1))
         End If
 
         Dim zone_script As String = vbCrLf & "<script>" & vbCrLf & "function InvokeVerse(txtverset) {" & vbCrLf & "window.external.afficheLSG(txtverset);" & vbCrLf & "}" & vbCrLf & "</script>"
