@@ -186,17 +186,17 @@ pas_la_peine:
             While (objIn.Peek() <> -1)
                 Ligne = objIn.ReadLine
 
-                If InStr(Ligne, mot_definition) <> 0 Then
+                Do While InStr(Ligne, mot_definition) <> 0
                     ' Takes the text between the first ":" and the first "]", so
                     ' "[[@Headword:ABEL]]" gives "ABEL". A matching line without "]" makes Mid
                     ' throw, which the Try logs, and reading stops.
                     strTitre = Mid(Ligne, InStr(Ligne, ":") + 1, Ligne.Length)
                     strTitre = Mid(strTitre, 1, InStr(strTitre, "]") - 1)
-
+                    Ligne = ""
                     While (objIn.Peek() <> -1)
                         Ligne = objIn.ReadLine
-                        ' The line holding "@" is consumed here, so the outer loop never tests it
-                        ' as a headword; an "@" anywhere in body text also ends the entry.
+                        ' The line holding "@" ends the entry and is tested again as a
+                        ' headword; an "@" anywhere in body text also ends the entry.
                         If InStr(Ligne, "@") <> 0 Then GoTo 462
                         strDef = strDef & vbCrLf & Ligne
                     End While
@@ -204,7 +204,7 @@ pas_la_peine:
                     strTemp_ISBE = strTemp_ISBE & vbCrLf & "<b>" & strTitre & "</b><br>" & strDef
                     ' Reset so the next matching entry starts its own body.
                     strDef = ""
-                End If
+                Loop
             End While
 
         Catch ex As Exception
@@ -325,10 +325,10 @@ prochaine_entree:
             While (objIn.Peek() <> -1)
                 Ligne = objIn.ReadLine
 
-                If InStr(Ligne, mot_definition) <> 0 Then
+                Do While InStr(Ligne, mot_definition) <> 0
                     strTitre = Mid(Ligne, InStr(Ligne, ":") + 1, Ligne.Length)
                     strTitre = Mid(strTitre, 1, InStr(strTitre, "]") - 1)
-
+                    Ligne = ""
                     While (objIn.Peek() <> -1)
                         Ligne = objIn.ReadLine
                         ' Lines here are neither trimmed nor filtered, so blank lines stay in the
@@ -339,7 +339,7 @@ prochaine_entree:
 9462:
                     strTemp_ISBE = strTemp_ISBE & vbCrLf & "<b>" & strTitre & "</b><br>" & strDef
                     strDef = ""
-                End If
+                Loop
             End While
 
         Catch ex As Exception
@@ -445,10 +445,10 @@ prochaine_entree:
             While (objIn.Peek() <> -1)
                 Ligne = objIn.ReadLine
 
-                If InStr(Ligne, mot_definition) <> 0 Then
+                Do While InStr(Ligne, mot_definition) <> 0
                     strTitre = Mid(Ligne, InStr(Ligne, ":") + 1, Ligne.Length)
                     strTitre = Mid(strTitre, 1, InStr(strTitre, "]") - 1)
-
+                    Ligne = ""
                     While (objIn.Peek() <> -1)
                         Ligne = objIn.ReadLine
                         If InStr(Ligne, "@") <> 0 Then GoTo 9462
@@ -457,7 +457,7 @@ prochaine_entree:
 9462:
                     strTemp_ISBE = strTemp_ISBE & vbCrLf & "<b>" & strTitre & "</b><br>" & strDef
                     strDef = ""
-                End If
+                Loop
             End While
 
         Catch ex As Exception
