@@ -47,7 +47,7 @@ Partial Public Class frmReferences
             End If
 
             'keeping the text up to the next entry
-            chaine = Mid(chaine, 1, InStr(chaine, "@") - 1)
+            If InStr(chaine, "@") <> 0 Then chaine = Mid(chaine, 1, InStr(chaine, "@") - 1)
 
             'concordance titre
             ref_c = Mid(chaine, 2)
@@ -80,7 +80,7 @@ Partial Public Class frmReferences
             SeptanteHTML = Mid(SeptanteHTML, InStr(SeptanteHTML, vbCrLf) + 1, SeptanteHTML.Length)
 
             'keeping the text up to the next entry
-            SeptanteHTML = Mid(SeptanteHTML, 1, InStr(SeptanteHTML, "@") - 1)
+            If InStr(SeptanteHTML, "@") <> 0 Then SeptanteHTML = Mid(SeptanteHTML, 1, InStr(SeptanteHTML, "@") - 1)
 
             'concordance titre
             ref_c = Mid(SeptanteHTML, 2)
@@ -104,7 +104,7 @@ Partial Public Class frmReferences
             ApostoliqueHTML = Mid(ApostoliqueHTML, InStr(ApostoliqueHTML, vbCrLf) + 1, ApostoliqueHTML.Length)
 
             'keeping the text up to the next entry
-            ApostoliqueHTML = Mid(ApostoliqueHTML, 1, InStr(ApostoliqueHTML, "@") - 1)
+            If InStr(ApostoliqueHTML, "@") <> 0 Then ApostoliqueHTML = Mid(ApostoliqueHTML, 1, InStr(ApostoliqueHTML, "@") - 1)
 
             'concordance titre
             ref_c = Mid(ApostoliqueHTML, 2)
@@ -128,7 +128,7 @@ Partial Public Class frmReferences
             JosephHTML = Mid(JosephHTML, InStr(JosephHTML, vbCrLf) + 1, JosephHTML.Length)
 
             'keeping the text up to the next entry
-            JosephHTML = Mid(JosephHTML, 1, InStr(JosephHTML, "@") - 1)
+            If InStr(JosephHTML, "@") <> 0 Then JosephHTML = Mid(JosephHTML, 1, InStr(JosephHTML, "@") - 1)
 
             'concordance titre
             ref_c = Mid(JosephHTML, 2)
@@ -152,7 +152,7 @@ Partial Public Class frmReferences
             PhilonHTML = Mid(PhilonHTML, InStr(PhilonHTML, vbCrLf) + 1, PhilonHTML.Length)
 
             'keeping the text up to the next entry
-            PhilonHTML = Mid(PhilonHTML, 1, InStr(PhilonHTML, "@") - 1)
+            If InStr(PhilonHTML, "@") <> 0 Then PhilonHTML = Mid(PhilonHTML, 1, InStr(PhilonHTML, "@") - 1)
 
             'concordance titre
             ref_c = Mid(PhilonHTML, 2)
@@ -176,7 +176,7 @@ Partial Public Class frmReferences
             ApocryphesAT = Mid(ApocryphesAT, InStr(ApocryphesAT, vbCrLf) + 1, ApocryphesAT.Length)
 
             'keeping the text up to the next entry
-            ApocryphesAT = Mid(ApocryphesAT, 1, InStr(ApocryphesAT, "@") - 1)
+            If InStr(ApocryphesAT, "@") <> 0 Then ApocryphesAT = Mid(ApocryphesAT, 1, InStr(ApocryphesAT, "@") - 1)
 
             'concordance titre
             ref_c = Mid(ApocryphesAT, 2)
@@ -377,6 +377,8 @@ ligne_suivante:
                     ' The ID starts with "G" for Greek; any other letter is treated as Hebrew.
                     If ligne = "G" Then
                         ligne = "grec"
+                        str_ft = "Gentium"
+                        str_fs = "3"
                     Else
                         ligne = "hébreu"
                         str_ft = "SBL Hebrew"
