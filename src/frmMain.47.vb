@@ -137,6 +137,7 @@ Partial Public Class frmMain
                             apf_sans_chapitre_holmes = apf_sans_chapitre_holmes & ", " & Mid(f_fichier_apf, 1, InStr(f_fichier_apf, ";") - 1) & "*"
                             Exit For
                         ElseIf InStr(ligne, "-") Then
+                            trad_LXX = False
                             If InStr(ligne, "LXX") <> 0 Then
                                 ' The range check gets the bare range. The LXX mark is kept aside
                                 ' and added back to the output.
@@ -160,7 +161,7 @@ Partial Public Class frmMain
                 End If
             Next
         Catch ex As Exception
-
+            Call BP_Log("frmMain.Paralleles_APF_New : " & ex.Message & vbCrLf & ex.StackTrace)
         End Try
 
         ' apf_final is the plain-text list taken before apf is turned into HTML. With apf = ", X,
@@ -289,7 +290,7 @@ Partial Public Class frmMain
                         ' Stopping here keeps tampon_chroniques on the matching line.
                         If unverset = True Then Exit While
                     Catch ex As Exception
-                        code_bible_verset = Err.Description
+                        Call BP_Log("frmMain.Paralleles_SamuelChroniquesRois : " & ex.Message & vbCrLf & ex.StackTrace)
                     End Try
                 End If
 
@@ -302,7 +303,7 @@ Partial Public Class frmMain
                         If code_bible_chapitre & chapitre & ":" & verset = ligne_chroniques Then unverset = True
                         If unverset = True Then Exit While
                     Catch ex As Exception
-                        code_bible_verset = Err.Description
+                        Call BP_Log("frmMain.Paralleles_SamuelChroniquesRois : " & ex.Message & vbCrLf & ex.StackTrace)
                     End Try
                 End If
             End While
