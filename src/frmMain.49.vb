@@ -157,11 +157,11 @@ Partial Public Class frmMain
 suite1:
                 strOTP1_Resultat = Mid(lstOTP1, (InStr(lstOTP1, " ") + 1), lstOTP1.Length)
                 Do
-                    ' Following lines that still contain the verse are appended with " ; ". If the
-                    ' book's section runs to the end of the array, i goes past it and the
-                    ' exception is caught, keeping what was gathered.
+                    ' Following lines for the same verse (or a range starting at it) are appended
+                    ' with " ; ". If the book's section runs to the end of the array, i goes past
+                    ' it and the exception is caught, keeping what was gathered.
                     i = i + 1 : lstOTP1 = lstLignesOTP1(i) : lstOTP1 = Replace(lstOTP1, vbLf, "")
-                    If InStr(lstOTP1, j) = 0 Then Exit Do
+                    If Not (Split(lstOTP1 & " ", " ")(0) = j Or InStr(Split(lstOTP1 & " ", " ")(0), j & "-") <> 0) Then Exit Do
                     strOTP1_Resultat = strOTP1_Resultat & " ; " & Mid(lstOTP1, (InStr(lstOTP1, " ") + 1), lstOTP1.Length)
                 Loop
                 Exit For
@@ -357,7 +357,7 @@ suite:
                 If InStr(strLignes, "<" & unseulstrong & ">") Then
                     ' Cuts just before the tag and the character ahead of it, then reverses so the
                     ' last word comes first. For "le roi <4428>" this yields "roi".
-                    strLignes = Mid(strLignes, 1, (InStr(strLignes, unseulstrong) - 2))
+                    strLignes = Mid(strLignes, 1, (InStr(strLignes, "<" & unseulstrong & ">") - 1))
                     strLignes = StrReverse(strLignes)
                     strLignes = Trim(strLignes)
                     If InStr(strLignes, " ") <> 0 Then strLignes = Mid(strLignes, 1, (InStr(strLignes, " ") - 1))
