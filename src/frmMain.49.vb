@@ -198,7 +198,7 @@ suite:
                 Do
                     i = i + 1 : lstOTP1 = lstOTP1ANouveau(i)
                     lstOTP1 = Replace(lstOTP1, vbLf, "")
-                    If InStr(lstOTP1, j) = 0 Then
+                    If Not (Split(lstOTP1 & " ", " ")(0) = j Or InStr(Split(lstOTP1 & " ", " ")(0), j & "-") <> 0) Then
                         Exit Do
                     Else
                         strOTP1_Resultat = strOTP1_Resultat & " ; " & Mid(lstOTP1, (InStr(lstOTP1, " ") + 1), lstOTP1.Length)
