@@ -263,8 +263,8 @@ Partial Public Class frmMain
             If InStr(xdfd, vbTab) <> 0 Then xdfd = Mid(xdfd, 1, InStr(xdfd, vbTab) - 1)
             xdfd = Trim(xdfd)
 
-            ry = Replace(ry, "_", "")
             ry = Replace(ry, "_-", "")
+            ry = Replace(ry, "_", "")
             ry = Replace(ry, vbTab, "")
 
 
