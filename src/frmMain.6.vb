@@ -22,12 +22,13 @@ Partial Public Class frmMain
     Sub DecodeAbrev_AbrevVersLivre(ByRef livre As String, ByRef abrev As String)
         Dim FilePath As String = ""
         EmplacementDuFichier(2, FilePath)
+        If System.IO.File.Exists(FilePath) = False Then
+            BP_Log("Fichier manquant  / DecodeAbrev_AbrevVersLivre: " & FilePath & " n'existe pas.")
+            Exit Sub
+        End If
         Dim objReader As New System.IO.StreamReader(FilePath)
         Dim s As String
         Dim flag As Boolean = False
-        If System.IO.File.Exists(FilePath) = False Then
-            BP_Log("Fichier manquant  / DecodeAbrev_AbrevVersLivre: " & FilePath & " n'existe pas.")
-        End If
         Try
 
 
