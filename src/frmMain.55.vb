@@ -263,6 +263,7 @@ Partial Public Class frmMain
                             ' The checks run A, B, C in order, so a label holding several letters
                             ' gets the last one's wording. The letters are then stripped so only
                             ' the paragraph number follows "§".
+                            type_de_parallele = ""
                             If InStr(abrev_thomas, "A") <> 0 Then type_de_parallele = " (Parallèle proche)"
                             If InStr(abrev_thomas, "B") <> 0 Then type_de_parallele = " (Similitude)"
                             If InStr(abrev_thomas, "C") <> 0 Then type_de_parallele = " (Parallèles multiples)"
