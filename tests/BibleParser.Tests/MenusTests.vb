@@ -156,6 +156,20 @@ Public Class MenusTests
         End Try
     End Sub
 
+    ''' <summary>With no log at all, the last error shows without an exception.</summary>
+    <Fact>
+    Public Sub B8_Aide_SansJournal_DerniereErreurSansErreur()
+        Dim f = Principal()
+        Dim journal = Path.Combine(Dossier, "tools", "log", "BP_evenements.log")
+        Dim avant = File.ReadAllText(journal)
+        File.Delete(journal)
+        Try
+            Assert.Null(Record.Exception(Sub() f.AfficherLaDernièreErreurToolStripMenuItem.PerformClick()))
+        Finally
+            File.WriteAllText(journal, avant & If(File.Exists(journal), File.ReadAllText(journal), ""))
+        End Try
+    End Sub
+
     Private Shared Function Preferences() As String()
         Return File.ReadAllLines(Path.Combine(Dossier, "tools", "lst", "lst_Preferences.bpf"))
     End Function
