@@ -187,6 +187,22 @@ Public Class RechercheTests
         End Try
     End Sub
 
+    ' With no window open, Rechercher searches the word in the toolbar's version.
+    <Fact>
+    Public Sub C4_RechercherSansFenetreOuverte()
+        Dim f = Principal()
+        f.txtVersion.Text = "LSG"
+        For Each c In f.MdiChildren
+            c.Close()
+        Next
+        Attendre()
+        f.btnSearchConcordance.ToolTipText = "Rechercher : lumière" & vbCrLf & "Clic droit pour une recherche lemmatique de la sélection (LSG)"
+        f.btnSearchConcordance.PerformClick()
+        Dim resultat = CType(f.MdiChildren.Single, frmRTF)
+        Assert.Contains("Genèse 1:3 Dieu dit: Que la lumière soit!", resultat.RTF.Text)
+        resultat.Close()
+    End Sub
+
     <Fact>
     Public Sub C7_MethodePericope_LaSaisieProposeLesPericopes()
         Dim f = Principal()
