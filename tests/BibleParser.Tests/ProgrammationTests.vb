@@ -163,6 +163,20 @@ Public Class ProgrammationTests
         Assert.Equal(2, vus.Count)
     End Sub
 
+    ' A TheWord header without the version ("(Actes des Apôtres 2:4"), and a file with no verse
+    ' for the SQL converter, end their conversion without an exception.
+    <Fact>
+    Public Sub H1_TheWordEnTeteSansVersion_SQLSansVerset()
+        Dim f = OutilsProg()
+        Dim fichier = Path.Combine(Path.GetTempPath(), "bp_prog_actes.bpf")
+        File.WriteAllText(fichier, "(Actes des Apôtres 2:4" & vbCrLf & "Ils furent tous remplis du Saint-Esprit." & vbCrLf)
+        Repondre(Sub() f.ConvertirUnModuleTheWordToolStripMenuItem1.PerformClick(), fichier, "OK")
+        Assert.Equal(vbCrLf & "Act 2:4 Ils furent tous remplis du Saint-Esprit.", Clipboard.GetText())
+
+        Repondre(Sub() f.ConvertirUneVersionEnSQLToolStripMenuItem1.PerformClick(), Entree("vide.bpf"))
+        Assert.Equal("Aucun verset valide trouvé.", f.Info.Text)
+    End Sub
+
     <Fact>
     Public Sub H1_BetaCodeVersUnicodeEtRetour()
         Dim f = OutilsProg()
