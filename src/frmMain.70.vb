@@ -45,6 +45,7 @@ Partial Public Class frmMain
         Dim LivreAAdapter As String = ""
 
         Dim mondocument As New System.IO.StreamReader(monfichier)
+        If mondocument Is Nothing Then Exit Sub
 
         ' Initialisation de la méthode de conversion
 
@@ -89,10 +90,10 @@ Partial Public Class frmMain
 
             ' Recherche nom du livre, du chapitre et du verset (par défaut, présence d'un espace en col 4 - mais les modules Unicode l'ont a la col 5)
 
-            If Mid(ligne, 4, 1) = " " And IsNumeric(Mid(ligne, 5, 1)) Then
-                ' Reached only when column 4 is a space and column 5 a digit, e.g. "Gen 1:1 Au
-                ' commencement". Blank lines, headers and any other line are left out of the
-                ' output.
+            If Mid(ligne, 4, 1) = " " And IsNumeric(Mid(ligne, 5, 1)) And InStr(ligne, ":") <> 0 Then
+                ' Reached only when column 4 is a space, column 5 a digit and the line has a colon,
+                ' e.g. "Gen 1:1 Au commencement". Blank lines, headers and any other line are left out
+                ' of the output.
                 ligne_scindee = ligne
                 LivreAAdapter = Mid(ligne_scindee, 1, 3)
 
@@ -110,6 +111,7 @@ Partial Public Class frmMain
 
                 Verset = Mid(ligne_scindee, 1, InStr(ligne_scindee, " ") - 1)
                 ligne_scindee = Mid(ligne_scindee, InStr(ligne_scindee, " ") + 1)
+                ligne = ligne_scindee
 
                 ' Conversion Unicode => Bcode (ou le contraire ...)
 
