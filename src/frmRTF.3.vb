@@ -102,9 +102,8 @@ Partial Public Class frmRTF
                     count = count + 1
 
                     Dim VersVerset As String = ""
-                    ' A matching line shorter than 15 characters throws here. Control then jumps
-                    ' to the Catch and the rest of the file is not read.
-                    VersVerset = LigneVersetCible.Substring(0, 15)
+                    ' A matching line shorter than 15 characters is kept whole.
+                    VersVerset = Mid(LigneVersetCible, 1, 15)
 
                     ' These two calls run before the Unicode block below. TestOnTextID therefore
                     ' still holds the value set for the previous hit, and is empty on the first
@@ -233,7 +232,7 @@ Partial Public Class frmRTF
                         count = count + 1
 
                         Dim VersVerset As String = ""
-                        VersVerset = LigneVersetCible.Substring(0, 15)
+                        VersVerset = Mid(LigneVersetCible, 1, 15)
 
                         IncrementationStats(LigneCible, nomversion, TestOnTextID, CompteurStats, StatsResultDuVers)
                         ConstitutionListeVersetsTrouves(LigneCible, nomversion, TestOnTextID, ListeVersetsTrouvant)
