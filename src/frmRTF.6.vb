@@ -101,7 +101,7 @@ Partial Public Class frmRTF
             If InStr(frmMain.ActiveMdiChild.Text, "BHS") <> 0 Or InStr(frmMain.ActiveMdiChild.Text, "WLC") <> 0 Then
                 mot = " " & mot & " "
             End If
-            pos_du_mot = RTF.Find(mot)
+            pos_du_mot = RTF.Find(mot, Math.Max(0, RTF.SelectionStart - mot.Length), RichTextBoxFinds.None)
 
 
             texte = RTF.Text
