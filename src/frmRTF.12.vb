@@ -133,10 +133,10 @@ Partial Public Class frmRTF
         Else
             domaineensemantique = Mid(domaineensemantique, InStr(domaineensemantique, "("))
             domaineensemantique = Mid(domaineensemantique, 1, InStr(domaineensemantique, ")") - 1)
-            ' The menu text must contain "(", then "-" and ")" after it, or Mid gets a negative
-            ' length and throws; nothing here catches it. Example "(12.3-4.5)": graphe "12.3-"
-            ' becomes "123", morphologie "4.5" becomes "45".
-            graphe = Mid(domaineensemantique, 2, InStr(domaineensemantique, "-") - 1)
+            ' The menu text must contain "(" and ")" after it, or Mid gets a negative length and
+            ' throws; nothing here catches it. Example "(12.3-4.5)": graphe "12.3-" becomes "123",
+            ' morphologie "4.5" becomes "45". A single number, "(12.3)", is kept whole in graphe.
+            graphe = Mid(domaineensemantique, 2, If(InStr(domaineensemantique, "-") > 0, InStr(domaineensemantique, "-") - 1, domaineensemantique.Length))
             morphologie = Mid(domaineensemantique, InStr(domaineensemantique, "-") + 1, domaineensemantique.Length)
             graphe = Replace(graphe, ".", "")
             graphe = Replace(graphe, "-", "")
