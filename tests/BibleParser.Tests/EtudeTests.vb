@@ -430,4 +430,42 @@ Public Class EtudeTests
         End Try
     End Sub
 
+    ''' <summary>Every index entry of the verse reaches the tooltip: two Josephus and Philo passages, a
+    ''' range on the chapter's first line (Eusebius, Justin), the whole chapter's Bonsirven reference
+    ''' beside the verse's.</summary>
+    <Fact>
+    Public Sub InfosContextuelles_IndexAnciens_ToutesLesEntreesDuVerset()
+        Dim f = Principal()
+        Dim prefs As String = "", josephe As String = "", eusebe As String = "", bonsirven As String = ""
+        Dim philon As String = "", justin As String = ""
+        EmplacementDuFichier(22, prefs)
+        EmplacementDuFichier(983, josephe)
+        EmplacementDuFichier(774, eusebe)
+        EmplacementDuFichier(1292, bonsirven)
+        EmplacementDuFichier(982, philon)
+        EmplacementDuFichier(769, justin)
+        Dim fichiers = {prefs, josephe, eusebe, bonsirven, philon, justin}
+        Dim avant = fichiers.Select(Function(x) File.ReadAllBytes(x)).ToArray()
+        Dim lignes = File.ReadAllLines(prefs)
+        lignes(19) = "#ICO#"
+        File.WriteAllLines(prefs, lignes)
+        File.WriteAllLines(josephe, {"Ant 1.27;Gen 1:2", "Ant 1.29;Gen 1:2", "Ant 1.34;Gen 2:7"})
+        File.WriteAllLines(eusebe, {"Gen 1:1-3;III_5.2", "Gen 1:20;IV_1.1"})
+        File.WriteAllLines(bonsirven, {"Gen 1:0;Ber 1a", "Gen 1:2;Yeb 6,6"})
+        File.WriteAllLines(philon, {"Opif 29;Gen 1:2", "Leg 1:5;Gen 1:2"})
+        File.WriteAllLines(justin, {"Gen 1:1-3;D12", "Gen 1:20;D15"})
+        Try
+            Dim bulle = InfosContextuelles(f, "Genèse 1:2")
+            Assert.Contains("Flavius Josèphe (37 - 100 AD) : Ant 1.27 Ant 1.29", bulle)
+            Assert.Contains("Histoire Ecclésiastique III_5.2", bulle)
+            Assert.DoesNotContain("IV_1.1", bulle)
+            Assert.Contains("Bonsirven 1955, Ber 1a,Yeb 6,6", bulle)
+            Assert.Contains("Philon d'Alexeandrie (-25-50 AD) : Opif 29 Leg 1:5", bulle)
+            Assert.Contains("Dialogue avec Tryphon §12", bulle)
+            Assert.DoesNotContain("§15", bulle)
+        Finally
+            For i = 0 To fichiers.Length - 1 : File.WriteAllBytes(fichiers(i), avant(i)) : Next
+        End Try
+    End Sub
+
 End Class
