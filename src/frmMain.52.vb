@@ -341,8 +341,7 @@ Partial Public Class frmMain
                 Ligne = lecteur.ReadLine
 
                 If Strings.Right(Ligne, versetNorme.Length) = versetNorme Then
-                    ' An exact match replaces whatever earlier lines added.
-                    philon = "," & Mid(Ligne, 1, InStr(Ligne, ";") - 1)
+                    philon = philon & "," & Mid(Ligne, 1, InStr(Ligne, ";") - 1)
                 Else
                     If InStr(Ligne, chapitreverset) <> 0 And InStr(Ligne, "-") <> 0 Then
                         Dim a_verifier As String = Mid(Ligne, InStr(Ligne, ";") + 1)
@@ -447,7 +446,7 @@ Partial Public Class frmMain
                 ' Also matches a reference followed by ";" inside the line; the added ";" keeps
                 ' verse 1 from matching verse 10 or 11.
                 If Strings.Right(Ligne, versetNorme.Length) = versetNorme Or InStr(Ligne, versetNorme & ";") <> 0 Then
-                    apf = "," & Mid(Ligne, 1, InStr(Ligne, ";") - 1)
+                    apf = apf & "," & Mid(Ligne, 1, InStr(Ligne, ";") - 1)
                 Else
                     If InStr(Ligne, chapitreverset) <> 0 And InStr(Ligne, "-") <> 0 Then
                         Dim a_verifier As String = Mid(Ligne, InStr(Ligne, ";") + 1)
