@@ -186,12 +186,16 @@ Partial Public Class frmMain
                 If InStr(Ligne, chapitreverset) <> 0 Then
                     If Strings.Left(Ligne, chapitreNorme.Length) = chapitreNorme Then
                         ' Assigns rather than appends, so a chapter or exact verse line starts the
-                        ' list afresh; only lines read by the inner loop below are appended.
+                        ' list afresh; a range on this line and the lines of the inner loop below
+                        ' are appended.
                         justin = "," & Mid(Ligne, InStr(Ligne, ";") + 1, Ligne.Length)
                     End If
 
                     If Strings.Left(Ligne, versetNorme.Length) = versetNorme Then
                         justin = "," & Mid(Ligne, InStr(Ligne, ";") + 1, Ligne.Length)
+                    ElseIf InStr(Ligne, "-") <> 0 Then
+                        VerifSiMonVersetEstDansCeRange(Mid(Ligne, 1, InStr(Ligne, ";") - 1), Replace(versetNorme, ";", ""), contenuverset, DansRange)
+                        If DansRange = True Then justin = justin & "," & Mid(Ligne, InStr(Ligne, ";") + 1, Ligne.Length) : DansRange = False
                     End If
 
 
