@@ -560,7 +560,7 @@ suite:
                 tabl_mots1 = contenu.Split(vbCr)
 
                 For i = LBound(tabl_mots1) To UBound(tabl_mots1)
-                    contenu = tabl_mots1(i)
+                    contenu = Replace(tabl_mots1(i), vbLf, "")
                     'Si le résultat contient _ alors il contient un index mot
                     If InStr(contenu, "_") = 0 And InStr(contenu, ",") <> 0 And IsNumeric(Microsoft.VisualBasic.Right(contenu, 1)) And InStr(contenu, ":") = 0 Then
                         If Trim(contenu) <> "" Then
