@@ -158,9 +158,9 @@ Partial Public Class frmReferences
 
         reader.Close()
         ' Line feeds become "@" markers so the header lines stay separable once the text is
-        ' flattened; carriage returns are not touched here.
+        ' flattened; carriage returns are dropped.
         lst_passages = Replace(lst_passages, Chr(10), "@")
-        lst_passages = Replace(lst_passages, vbCrLf, "")
+        lst_passages = Replace(lst_passages, vbCr, "")
         lst_passages = Trim(lst_passages)
 
         Try
@@ -375,7 +375,7 @@ Partial Public Class frmReferences
             Call HebreuUni_BetaSansAccents(hebreu_mot)
             Call OLBHEBtoUniRTF(hebreu_mot, hebreu_mot)
             synonymes_hebreu = synonymes_hebreu & " " & "<font face = 'SBL Hebrew' size = '4'>" & hebreu_mot & "<font face = 'Gentium' size = '3'>"
-            If LBound(lst_strong_separes) = 3 Then
+            If x = 3 Then
                 Exit For
             End If
         Next
