@@ -115,8 +115,8 @@ Partial Public Class frmReferences
             frmMain.Info.Text = "Recherche dans : Kitto A Popular Cyclopedia of Biblical Literature" : frmMain.Refresh()
             Call Ajouter_Kitto(mot)
 
-            Call Ajouter_Bibli(mot)
             frmMain.Info.Text = "Recherche dans : Bibliothèque" : frmMain.Refresh()
+            Call Ajouter_Bibli(mot)
 
 
             'Fusion des fichiers English
@@ -438,13 +438,13 @@ Partial Public Class frmReferences
                 MenuImg_EN = MenuImg_EN + " <a title = 'Péricopes' href = '#pericopes'><img src='" + Picto + "' border='0' width='38' height='57' /></a>"
             End If
 
-            If InStr(Result_References_EN_VIDE, "atlas") = 0 Then
+            If fichier_existe = True AndAlso InStr(Result_References_EN_VIDE, "atlas") = 0 Then
                 Call EmplacementDuFichier(190, Picto)
                 MenuImg_EN = MenuImg_EN + " <a title = 'Atlas géographique' href = '#atlas'><img src='" + Picto + "' border='0' width='38' height='57' /></a>"
             End If
 
 
-            If InStr(Result_References_EN_VIDE, "visuels") = 0 Then
+            If fichier_images_existeEN = True AndAlso InStr(Result_References_EN_VIDE, "visuels") = 0 Then
                 Call EmplacementDuFichier(194, Picto)
                 MenuImg_EN = MenuImg_EN + " <a title = 'Visuels' href = '#visuels'><img src='" + Picto + "' border='0' width='38' height='57' /></a>"
             End If
@@ -549,7 +549,7 @@ Partial Public Class frmReferences
             ' With no source counted, "Aucun résultat" replaces the count line, but the icon menu
             ' is still inserted.
             If compteur > 0 Then
-                MenuRef_EN = Replace(MenuRef_EN, "@", MenuImg_EN) + "<b><table width='' border='0'>  <tr>    <td width='10'>&nbsp;</td>    <td width=''><b><font face = 'Gentium' size '3'>" + compteur.ToString + "</b> références.</td>  </tr></table><hr></b>"
+                MenuRef_EN = Replace(MenuRef_EN, "@", MenuImg_EN) + "<b><table width='' border='0'>  <tr>    <td width='10'>&nbsp;</td>    <td width=''><b><font face = 'Gentium' size = '3'>" + compteur.ToString + "</b> références.</td>  </tr></table><hr></b>"
 
             Else
                 MenuRef_EN = Replace(MenuRef_EN, "@", MenuImg_EN) + "<b><font face = 'Gentium'>Aucun résultat</b>."
