@@ -173,7 +173,7 @@ Partial Public Class frmReferences
         Try
             While fichierLecture.Peek <> -1
                 ligneLue = fichierLecture.ReadLine
-                If InStr(ligneLue, Cle_debut) Then
+                Do While InStr(ligneLue, Cle_debut)
                     mot_parfaitement_ecritCSC = Mid(ligneLue, 2, ligneLue.Length).ToUpper
                     Do
                         ligneLue = fichierLecture.ReadLine
@@ -184,7 +184,7 @@ Partial Public Class frmReferences
                     Loop
                     ensemble_extension = ensemble_extension & vbCrLf & "<b>" & mot_parfaitement_ecritCSC & "</b><br>" & motAjoute
                     motAjoute = ""
-                End If
+                Loop
             End While
         Catch ex As Exception
             BP_Log(ex.Message + ex.StackTrace)
@@ -306,7 +306,7 @@ Partial Public Class frmReferences
                 ligneLue = fichierLecture.ReadLine
                 ' Either test being non-zero counts as a match. The second alone already covers
                 ' any casing.
-                If InStr(ligneLue, Cle_debut) Or InStr(ligneLue.ToLower, Cle_debut.ToLower) Then
+                Do While InStr(ligneLue, Cle_debut) Or InStr(LCase(ligneLue), Cle_debut.ToLower)
                     mot_parfaitement_ecritHBD = Mid(ligneLue, 2, ligneLue.Length).ToUpper
                     Do
                         ligneLue = fichierLecture.ReadLine
@@ -318,7 +318,7 @@ Partial Public Class frmReferences
                     Loop
                     ensemble_extension = ensemble_extension & vbCrLf & "<b>" & mot_parfaitement_ecritHBD & "</b><br>" & motAjoute
                     motAjoute = ""
-                End If
+                Loop
             End While
         Catch ex As Exception
             BP_Log(ex.Message + ex.StackTrace)
@@ -514,9 +514,9 @@ Partial Public Class frmReferences
             While fichierLecture.Peek <> -1
                 ligneLue = fichierLecture.ReadLine
                 ligneLue = Trim(ligneLue)
-                ' The entry starts at a line whose trimmed text equals the word, ignoring case,
-                ' with no "@" added.
-                If ligneLue.ToLower = mot.ToLower Then
+                ' The entry starts at a line whose trimmed text equals "@" and the word, ignoring
+                ' case.
+                If ligneLue.ToLower = Cle_debut.ToLower Then
                     Do
                         ligneLue = fichierLecture.ReadLine
                         If ligneLue Is Nothing Then Exit While
