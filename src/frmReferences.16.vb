@@ -174,7 +174,7 @@ Partial Public Class frmReferences
         Try
             While (Sr_Dictionnaire.Peek() <> -1)
                 ligne = Sr_Dictionnaire.ReadLine()
-                If InStr(ligne, chaine_recherchee) <> 0 Then
+                Do While InStr(ligne, chaine_recherchee) <> 0
                     ' Takes the text between the first ":" and the first "]". For example,
                     ' "[[@Headword:ABEL]]" gives "ABEL]]" here and "ABEL" on the next line.
                     zzzz = Mid(ligne, InStr(ligne, ":") + 1, ligne.Length)
@@ -193,7 +193,7 @@ Partial Public Class frmReferences
                     definition_affichee = definition_affichee & vbNewLine & "<b>" & zzzz & "</b><br>" & definition_lue
                     definition_lue = ""
 
-                End If
+                Loop
             End While
         Catch ex As Exception
             BP_Log(ex.Message & ex.StackTrace)
@@ -316,7 +316,7 @@ Partial Public Class frmReferences
         Try
             While (Sr_Dictionnaire.Peek() <> -1)
                 ligne = Sr_Dictionnaire.ReadLine()
-                If InStr(ligne, chaine_recherchee) <> 0 Then
+                Do While InStr(ligne, chaine_recherchee) <> 0
                     zzzz = Mid(ligne, InStr(ligne, ":") + 1, ligne.Length)
                     zzzz = Mid(zzzz, 1, InStr(zzzz, "]") - 1)
                     While (1)
@@ -330,7 +330,7 @@ Partial Public Class frmReferences
                     definition_affichee = definition_affichee & vbNewLine & "<b>" & zzzz & "</b><br>" & definition_lue
                     definition_lue = ""
 
-                End If
+                Loop
             End While
         Catch ex As Exception
             BP_Log(ex.Message & ex.StackTrace)
@@ -433,7 +433,7 @@ Partial Public Class frmReferences
         Try
             While (Sr_Dictionnaire.Peek() <> -1)
                 ligne = Sr_Dictionnaire.ReadLine()
-                If InStr(ligne, chaine_recherchee) <> 0 Then
+                Do While InStr(ligne, chaine_recherchee) <> 0
                     zzzz = Mid(ligne, InStr(ligne, ":") + 1, ligne.Length)
                     zzzz = Mid(zzzz, 1, InStr(zzzz, "]") - 1)
                     While (1)
@@ -447,7 +447,7 @@ Partial Public Class frmReferences
                     definition_affichee = definition_affichee & vbNewLine & "<b>" & zzzz & "</b><br>" & definition_lue
                     definition_lue = ""
 
-                End If
+                Loop
             End While
         Catch ex As Exception
             BP_Log(ex.Message & ex.StackTrace)
