@@ -121,6 +121,15 @@ Public Class ReferencesTests
         Assert.Contains("pluriel de majesté", Page(198))
     End Sub
 
+    ''' <summary>A word that the lexicon lacks opens no definition, not that of the lexicon's last word.</summary>
+    <Fact>
+    Public Sub Dictionnaires_MotAbsentDuLexique_AucuneDefinition()
+        Dim f = Principal()
+        Ouvrir("Langues", Sub(r) r.txtMot.Text = "xyz, אבג ")
+        Attendre()
+        Assert.DoesNotContain(f.MdiChildren, Function(x) x.Text.StartsWith("Dictionnaire d"))
+    End Sub
+
     <Fact>
     Public Sub Dictionnaires_Entree_UnSeulRapportFrancaisALaFois()
         Dim f = Principal()
