@@ -419,6 +419,8 @@ Partial Public Class frmMain
             nomLivreAndChapter = Mid(temp, 1, 3)
             temp = Mid(temp, 4)
             temp = Trim(temp)
+            versets_Stream_Texte = ""
+            temp_read_Verset_end = ""
             Try
                 'pour ne pas récupérer des termes inutile entre le verset et le texte
                 'on récupère ici le numéro de chapitre, tel quel.
