@@ -61,7 +61,7 @@ Partial Public Class frmMain
             abrev = ""
         End While
         sr.Close()
-        Clipboard.SetText(chaine)
+        If chaine <> "" Then Clipboard.SetText(chaine)
         MessageBox.Show("Fini : résultats copiés dans le Presse Papier", "", MessageBoxButtons.OK, MessageBoxIcon.Information)
         Info.Text = ""
         Refresh()
