@@ -309,19 +309,15 @@ Partial Public Class frmMain
             End While
         Catch ex As Exception
             MessageBox.Show("Une erreur est survenue : " & contenus_Fichier_orig.ToString())
-            EmplacementDuFichier(23, path)
-            EnregistreCeDocument(resultat, path)
+            Exit Sub
         Finally
             chaine_deCaracteres.Close()
-            ' Finally also runs after the Catch, and execution then continues past End Try. The
-            ' same result is therefore saved again here and once more at the end.
+            ' Finally also runs after the Catch, so the result is saved once in both cases.
             EmplacementDuFichier(23, path)
             EnregistreCeDocument(resultat, path) 'crée le document avec uniquement le contenu
         End Try
 
         MessageBox.Show("Terminé")
-        EmplacementDuFichier(23, path)
-        EnregistreCeDocument(resultat, path) 'crée le document avec uniquement le contenu
     End Sub
 
 
