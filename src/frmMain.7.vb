@@ -48,7 +48,7 @@ Partial Public Class frmMain
 #Region "Conversion 1 car, pour éditeur simple"
 
     ' Conversion de l'hébreu (betacode --> Unicode !)
-    Private Sub ConversionHebreuBeta_Uni(ByVal line As String)
+    Private Sub ConversionHebreuBeta_Uni(ByRef line As String)
         line = Replace(line, "a", "א")
         line = Replace(line, "b", "ב")
         line = Replace(line, "g", "ג")
