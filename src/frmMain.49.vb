@@ -22,7 +22,7 @@ Partial Public Class frmMain
         ' If a window for this exact passage is already open, nothing is started again.
         Dim ff As Form
         For Each ff In MdiChildren
-            If InStr(ff.Text, strTitreDeCetteRecherche) Then
+            If ff.Text = strTitreDeCetteRecherche Then
                 Exit Sub
             End If
         Next ff
@@ -253,7 +253,7 @@ suite:
 
         Dim ff As Form
         For Each ff In MdiChildren
-            If InStr(ff.Text, strTitreDeCetteRecherche) Then
+            If ff.Text = strTitreDeCetteRecherche Then
                 Exit Sub
             End If
         Next ff
