@@ -31,9 +31,9 @@ Partial Public Class frmMain
             strNomInt = StrReverse(FichierTSK)
             strMots = "TSK" & " - " & strNomInt & " " & strNomAbr & ":" & strBooleen
             For Each i As Form In Me.MdiChildren
-                ' The page is not rebuilt when an MDI child's title already contains "TSK - name
+                ' The page is not rebuilt when an MDI child's title is already "TSK - name
                 ' chapter:verse".
-                If InStr(i.Text, strMots) <> 0 Then Exit Sub
+                If i.Text = strMots Then Exit Sub
             Next
             Afficher_CrossRefs_Threading()
         Catch ex As Exception
