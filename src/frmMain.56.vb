@@ -398,7 +398,7 @@ sortir:
 		TextTSK = Replace(TextTSK, ".", "")
 		TextTSK = Replace(TextTSK, ",", "")
 		TextTSK = Replace(TextTSK, ";", "")
-		TextTSK = TextTSK
+		TextTSK = Replace(TextTSK, vbCrLf, " ")
 
 		If TextTSK = "" Or IsNothing(TextTSK) Then
 			MessageBox.Show("Pas de références croisées pour ce passage.", _
@@ -416,8 +416,8 @@ sortir:
 					ligne = Mid(ligne, 1, InStr(ligne, " ") - 1)
 				End If
 
-				' A token can span two joined lines, for example "Gen_1:28" & vbCrLf & "see". Only
-				' the part before the line break is kept.
+				' Line breaks are turned into spaces before the split. If one remained, only the
+				' part before it would be kept.
 				If InStr(ligne, vbCrLf) Then
 					ligne = Mid(ligne, 1, InStr(ligne, vbCrLf) - 1)
 				End If
