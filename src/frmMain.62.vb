@@ -2103,7 +2103,7 @@ Partial Public Class frmMain
             "<table width='' border='0'>" & _
             "  <tr>" & _
             "    <td width='10'>&nbsp;</td>" & _
-            "    <td width=''><b><font face = 'Gentium' size '3'>" & NumeroCommentaire.ToString & "</b> références.</td>" & _
+            "    <td width=''><b><font face = 'Gentium' size = '3'>" & NumeroCommentaire.ToString & "</b> références.</td>" & _
             "  </tr>" & _
             "</table><hr></b>"
         Else
