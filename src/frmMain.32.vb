@@ -824,7 +824,7 @@ Partial Public Class frmMain
             If InStr(Exe_2, "Personnages") = 0 Then
                 Dim fichiers As String = ""
                 EmplacementDuFichier(428, fichiers)
-                Puce = Puce & " <a title = 'Visuels' href = '#Personnages'><img src='" & fichiers & "' border='0' width='38' height='57' /></a>"
+                Puce = Puce & " <a title = 'Personnages Bibliques' href = '#Personnages'><img src='" & fichiers & "' border='0' width='38' height='57' /></a>"
             End If
         End If
         '========Aux temps bibliques
@@ -1031,7 +1031,7 @@ Partial Public Class frmMain
         ' The "@" cell in PasVide is where the icon strip goes. For example, with three modules
         ' found, the banner shows the icons followed by "3 références."
         If i2 > 0 Then '======Ajouter un résumé avec une bannière
-            PasVide = Replace(PasVide, "@", Puce) & "<b><table width='' border='0'>  <tr>    <td width='10'>&nbsp;</td>    <td width=''><b><font face = 'Gentium' size '3'>" & i2.ToString & "</b> références.</td>  </tr></table><hr></b>"
+            PasVide = Replace(PasVide, "@", Puce) & "<b><table width='' border='0'>  <tr>    <td width='10'>&nbsp;</td>    <td width=''><b><font face = 'Gentium' size = '3'>" & i2.ToString & "</b> références.</td>  </tr></table><hr></b>"
         Else
             ' With nothing found, the icons found above, if any, are still placed, followed by
             ' "Aucun résultat".
