@@ -2581,7 +2581,7 @@ Partial Public Class frmReferences
         If lgnbrs > 0 Then
             ' Replace swaps every "@" in EnteteMenu. A book name or passage containing "@" would
             ' therefore receive the icon row as well.
-            EnteteMenu = Replace(EnteteMenu, "@", Resultats) & "<b><table width='' border='0'>  <tr>    <td width='10'>&nbsp;</td>    <td width=''><b><font face = 'Gentium' size '3'>" & lgnbrs.ToString & "</b> références.</td>  </tr></table><hr></b>"
+            EnteteMenu = Replace(EnteteMenu, "@", Resultats) & "<b><table width='' border='0'>  <tr>    <td width='10'>&nbsp;</td>    <td width=''><b><font face = 'Gentium' size = '3'>" & lgnbrs.ToString & "</b> références.</td>  </tr></table><hr></b>"
         Else
             EnteteMenu = Replace(EnteteMenu, "@", Resultats) & "<b><font face = 'Gentium'>Aucun résultat</b>."
         End If
