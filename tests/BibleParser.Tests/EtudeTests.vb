@@ -244,6 +244,61 @@ Public Class EtudeTests
         Assert.Contains("commencement", Page(461))
     End Sub
 
+    ''' <summary>Waits for the child window titled exactly 'titre'.</summary>
+    Private Shared Function AttenteExacte(f As frmMain, titre As String) As Form
+        Dim fin = Date.Now.AddSeconds(15)
+        Do While Not f.MdiChildren.Any(Function(x) x.Text = titre) AndAlso Date.Now < fin
+            Attendre(100)
+        Loop
+        Dim w = f.MdiChildren.FirstOrDefault(Function(x) x.Text = titre)
+        Assert.NotNull(w)
+        Return w
+    End Function
+
+    ''' <summary>The window of Genèse 1:10 open, the French versions of 1:1 still open.</summary>
+    <Fact>
+    Public Sub VersionsFrancaises_Verset1ApresVerset10()
+        Dim f = Aller("Genèse", "1", "10")
+        f.btnVersionsFR.PerformClick()
+        Dim dix = AttenteExacte(f, "VVF - Versions françaises : Genèse 1:10")
+        Try
+            f = Aller("Genèse", "1", "1")
+            f.btnVersionsFR.PerformClick()
+            AttenteExacte(f, "VVF - Versions françaises : Genèse 1:1").Close()
+            Assert.Contains("commencement", Page(461))
+        Finally
+            dix.Close()
+        End Try
+    End Sub
+
+    ''' <summary>TSK of Genèse 1:1 with that of 1:10 open: its page is built, keeps the reference
+    ''' that opens a line, and its parallels are those of 1:1, not of its last reference.</summary>
+    <Fact>
+    Public Sub ReferencesCroisees_Verset1ApresVerset10_DebutDeLigneEtParalleles()
+        Dim lst = Path.Combine(Dossier, "tools", "lst", "lst_Locations.bpf")
+        Dim paralleles As String = "" : EmplacementDuFichier(530, paralleles)
+        Dim avantLst = File.ReadAllBytes(lst), avantParalleles = File.ReadAllBytes(paralleles)
+        File.WriteAllLines(Path.Combine(Dossier, "tools", "tmp", "tske.bpf"), {"@Genesis 1:10", "mers: Gen_2:2", "@Genesis 1:1", "Gen_2:4 commencement: Gen_2:1", "@fin"})
+        File.WriteAllText(lst, File.ReadAllText(lst).Replace("#431;\ref\tsk\tske.bpf", "#431;\tools\tmp\tske.bpf"))
+        File.WriteAllText(paralleles, "Création|Gen 1:1|Psa 33:6" & vbCrLf & "Repos|Gen 2:1|Psa 95:5" & vbCrLf)
+        Dim dix As Form = Nothing
+        Try
+            Dim f = Aller("Genèse", "1", "10")
+            f.btnTSK.PerformClick()
+            dix = AttenteExacte(f, "TSK - Genèse 1:10")
+            f = Aller("Genèse", "1", "1")
+            f.btnTSK.PerformClick()
+            AttenteExacte(f, "TSK - Genèse 1:1").Close()
+            Assert.Contains("#*LSG_Gen_2:4", Page(60))
+            Assert.Contains("Psa 33:6", Page(532))
+            Assert.DoesNotContain("Psa 95:5", Page(532))
+        Finally
+            If dix IsNot Nothing Then dix.Close()
+            File.WriteAllBytes(lst, avantLst)
+            File.WriteAllBytes(paralleles, avantParalleles)
+        End Try
+    End Sub
+
     <Fact>
     Public Sub InterlinearParser_DuVerset()
         Dim f = Aller("Genèse", "1", "1")

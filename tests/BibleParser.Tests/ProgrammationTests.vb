@@ -199,6 +199,20 @@ Public Class ProgrammationTests
         Assert.Equal(vbCrLf & "Gen 1:1" & vbCrLf & "Gen 1:2" & vbCrLf & "Exo 1:1", Clipboard.GetText())
     End Sub
 
+    ''' <summary>An empty module: the titles tool copies nothing and raises nothing. A line without
+    ''' a reference: the BetaCode converter gives it none of the line before it.</summary>
+    <Fact>
+    Public Sub H1_TamponTitresModuleVide_BetaCodeLigneSansReference()
+        Dim f = OutilsProg()
+        Dim vide = Path.Combine(Path.GetTempPath(), "bp_prog_vide.bpf")
+        File.WriteAllText(vide, "")
+        Assert.Equal(2, Repondre(Sub() f.CréerUnTamponDeRéférencestitresToolStripMenuItem1.PerformClick(), vide, "OK").Count)
+        Dim beta = Path.Combine(Path.GetTempPath(), "bp_prog_beta_titre.bpf")
+        File.WriteAllText(beta, "Joh 1:1 lo/gos" & vbCrLf & "Joh titre" & vbCrLf)
+        SansVisionneuse(Sub() Repondre(Sub() f.ConvertirUnModuleBetaCodeEnUnicodeToolStripMenuItem1.PerformClick(), beta, "OK"))
+        Assert.Equal(1, File.ReadAllText(Cle("23")).Split({"Joh 1:1"}, StringSplitOptions.None).Length - 1)
+    End Sub
+
     <Fact>
     Public Sub H1_ReferencesRegExThemes_SectionEtReference()
         Dim f = OutilsProg()
