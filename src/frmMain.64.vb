@@ -87,11 +87,10 @@ Partial Public Class frmMain
                 If Strings.Left(NPVersetEnAnglais, verset_english.Length) = verset_english Then
 
                     Try
-                        verset_english = Replace(verset_english, ";", "")
                         ' Takes the text after the next "#" that follows ".reference#" in the
                         ' index, up to the end of that line. An exception here is swallowed, and
                         ' Test_Irenee_DVue keeps whatever the earlier steps assigned.
-                        Test_Irenee_DVue = Mid$(contenu_dest, InStr(contenu_dest, "." & verset_english & "#") + 1, contenu_dest.Length)
+                        Test_Irenee_DVue = Mid$(contenu_dest, InStr(contenu_dest, "." & Replace(verset_english, ";", "") & "#") + 1, contenu_dest.Length)
                         Test_Irenee_DVue = Mid$(Test_Irenee_DVue, InStr(Test_Irenee_DVue, "#") + 1, Test_Irenee_DVue.Length)
                         Test_Irenee_DVue = Mid$(Test_Irenee_DVue, 1, InStr(Test_Irenee_DVue, vbCrLf) - 1)
                     Catch ex As Exception
