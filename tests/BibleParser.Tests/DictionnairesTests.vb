@@ -169,6 +169,23 @@ Public Class DictionnairesTests
                  End Sub)
     End Sub
 
+    ''' <summary>Without the site list, every encyclopedia kept after the first is listed as its line
+    ''' reads, without a line feed before it.</summary>
+    <Fact>
+    Public Sub D2_Encyclopedies_SansLesSitesAbsents_PlusieursGardees()
+        Dim liste As String = ""
+        Bible_Parser.fctNavigationGenerale.EmplacementDuFichier(865, liste)
+        Dim avant = File.ReadAllBytes(liste)
+        File.AppendAllText(liste, "Vigouroux, Dictionnaire de la Bible" & vbCrLf)
+        Try
+            AvecDico(Principal().EncyclopédiesBibliquesToolStripMenuItem,
+                     Sub(d) Assert.Equal({"Westphal, Dictionnaire Encyclopédique de la Bible (2 vol.)", "Vigouroux, Dictionnaire de la Bible"},
+                                         d.cboDicos.Items.Cast(Of String)().ToArray()))
+        Finally
+            File.WriteAllBytes(liste, avant)
+        End Try
+    End Sub
+
     <Fact>
     Public Sub D3_DictionnaireGrecEtConvertisseurUnicode()
         Dim f = Principal()

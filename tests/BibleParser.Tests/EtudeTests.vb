@@ -75,6 +75,28 @@ Public Class EtudeTests
         Assert.Equal(avant, Journal())
     End Sub
 
+    ''' <summary>The Josephus lines of Genèse 1:10 follow those of 1:1: they are no lines of 1:1.</summary>
+    <Fact>
+    Public Sub ReferencesCroisees_Josephe_PasLesLignesDuVerset10()
+        Dim cab As String = "", index As String = ""
+        EmplacementDuFichier(437, cab)
+        EmplacementDuFichier(441, index)
+        Dim avantCab = File.ReadAllBytes(cab), avantIndex = File.ReadAllBytes(index)
+        File.AppendAllText(cab, "Gen 1:10;Ant. 1.31" & vbCrLf)
+        File.AppendAllText(index, "Ant.Gen 1:10#1-31" & vbCrLf)
+        Try
+            Dim f = Aller("Genèse", "1", "1")
+            f.btnTSK.PerformClick()
+            Fenetre(f, "TSK - Genèse 1:1")
+            Dim html = Page(60)
+            Assert.Contains(">Ant. 1.27</a>", html)
+            Assert.DoesNotContain("Ant. 1.31", html)
+        Finally
+            File.WriteAllBytes(cab, avantCab)
+            File.WriteAllBytes(index, avantIndex)
+        End Try
+    End Sub
+
     <Fact>
     Public Sub InformationsChapitre_ClicDroitSurThemes()
         Dim avant = Journal()
