@@ -485,7 +485,7 @@ tartinoumetout:
         Dim lst_nt As String = ""
         Dim passage_com As String = ""
         lien = " onmouseover=" & """" & "window.external.JS_Verse_IN_Grec('xxx')" & """" & " onmouseout = " & """" & _
-                             "window.external.JS_Verse_OUT(void)" & """"
+                             "window.external.JS_Verse_OUT('')" & """"
 
         Dim lect As New StreamReader(concnt_bhs)
 
