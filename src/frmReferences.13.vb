@@ -23,7 +23,7 @@ Partial Public Class frmReferences
                 verset = Replace(verset, vbCrLf, "")
                 ' Blank lines produce no link.
                 If verset <> "" Then
-                    segment = vbCrLf & ", " & "<a href = '#' onmouseover=" & """window.external.JS_Verse_IN_Grec('" & Trim(verset) & "')"" " & "onmouseout = ""window.external.JS_Verse_OUT(void)"">" & Trim(verset) & "</a>"
+                    segment = vbCrLf & ", " & "<a href = '#' onmouseover=" & """window.external.JS_Verse_IN_Grec('" & Trim(verset) & "')"" " & "onmouseout = ""window.external.JS_Verse_OUT('')"">" & Trim(verset) & "</a>"
                     verset_final = verset_final & segment
                     segment = ""
                 End If
