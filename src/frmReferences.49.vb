@@ -306,7 +306,7 @@ sortie:
                         If InStr(nouveauLienLSG2, "Gen 1:26") <> 0 Then
                             nouveauLienLSG2 = nouveauLienLSG2
                         End If
-                        nouveauLienLSG1 = "<a href = '#' onmouseover='window.external.JS_Verse_IN(" & Chr(34) & "" & nouveauLienLSG2 & "" & Chr(34) & ")' onmouseout='window.external.JS_Verse_OUT(void)'>" & Trim(contenuDeMot) & "</a>"
+                        nouveauLienLSG1 = "<a href = '#' onmouseover='window.external.JS_Verse_IN(" & Chr(34) & "" & nouveauLienLSG2 & "" & Chr(34) & ")' onmouseout='window.external.JS_Verse_OUT(" & Chr(34) & Chr(34) & ")'>" & Trim(contenuDeMot) & "</a>"
                         If InStr(nouveauLienLSG2, "Deu") <> 0 Then
                             nouveauLienLSG2 = nouveauLienLSG2
                         End If
