@@ -111,7 +111,7 @@ Partial Public Class frmReferences
                     "<font face = 'Gentium' size = '3'><br><b><font face = 'SBL Hebrew' size = '6'><a title = 'Targums (CAL)'>CAL</a> : </b>" & original_latin &
                     "<font face = 'Gentium' size = '3'><br><br><b><a title = 'Septante'>LXX</a> : </b><font face = 'Gentium' size = '3'>" & greek_text &
                     "<font face = 'Gentium' size = '3'><br><b><a title = 'New English Translation of the Septuagint'>NETS</a> : </b><font face = 'Gentium' size = '3'>" & net_gr &
-                    "<font face = 'Gentium' size = '3'><br><b><a title = 'Brenton's translation of the Septuagint'>BRE</a> : </b><font face = 'Gentium' size = '3'>" & bre_gr &
+                    "<font face = 'Gentium' size = '3'><br><b><a title = 'Brenton&#39;s translation of the Septuagint'>BRE</a> : </b><font face = 'Gentium' size = '3'>" & bre_gr &
                     "<font face = 'Gentium' size = '3'><br><b><a title = 'Vulgate'>VUL</a> : </b><font face = 'Gentium' size = '3'>" & latin_text &
                     "<font face = 'Gentium' size = '3'><br>"
             Else
@@ -126,7 +126,7 @@ Partial Public Class frmReferences
                     "<font face = 'Gentium' size = '3'><br><br><b><a title = 'Septante'>LXX</a> : </b><font face = 'Gentium' size = '3'>" & greek_text &
                     "<font face = 'Gentium' size = '3'><br><b><a title = 'Giguet'>GIG</a> : </b><font face = 'Gentium' size = '3'>" & gig_text &
                     "<font face = 'Gentium' size = '3'><br><b><a title = 'New English Translation of the Septuagint'>NETS</a> : </b><font face = 'Gentium' size = '3'>" & net_gr &
-                    "<font face = 'Gentium' size = '3'><br><b><a title = 'Brenton's translation of the Septuagint'>BRE</a> : </b><font face = 'Gentium' size = '3'>" & bre_gr &
+                    "<font face = 'Gentium' size = '3'><br><b><a title = 'Brenton&#39;s translation of the Septuagint'>BRE</a> : </b><font face = 'Gentium' size = '3'>" & bre_gr &
                     "<font face = 'Gentium' size = '3'><br><b><a title = 'Vulgate'>VUL</a> : </b><font face = 'Gentium' size = '3'>" & latin_text &
                     "<font face = 'Gentium' size = '3'><br>"
             End If
