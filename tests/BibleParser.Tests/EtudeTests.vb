@@ -75,6 +75,35 @@ Public Class EtudeTests
         Assert.Equal(avant, Journal())
     End Sub
 
+    ''' <summary>OK with the TSK version reopens the open TSK window of the verse: its page is built
+    ''' with no error, with the reference that starts a line of the entry and with the parallels.</summary>
+    <Fact>
+    Public Sub ReferencesCroisees_RouvertesParOK()
+        Dim tske As String = "" : EmplacementDuFichier(431, tske)
+        Dim avantTske = File.ReadAllBytes(tske)
+        File.WriteAllText(tske, File.ReadAllText(tske).Replace("@Genesis 1:1" & vbCrLf, "@Genesis 1:1" & vbCrLf & "Gen_2:2" & vbCrLf))
+        Try
+            Dim f = Aller("Genèse", "1", "1")
+            f.btnTSK.PerformClick()
+            Attente(f, "TSK - Genèse 1:1")
+            Dim avant = Journal()
+            f.txtVersion.Text = "TSK"
+            f.btnGo.PerformClick()
+            Attendre()
+            For Each w In f.MdiChildren
+                w.Close()
+            Next
+            f.txtVersion.Text = "LSG"
+            Assert.DoesNotContain("Strings.Mid", Journal().Substring(avant.Length))
+            Dim html = Page(60)
+            Assert.Contains("#*LSG_Gen_2:2", html)
+            Assert.Contains("#*LSG_Gen_2:4", html)
+            Assert.Contains("Parallèles Bibliques", html)
+        Finally
+            File.WriteAllBytes(tske, avantTske)
+        End Try
+    End Sub
+
     ''' <summary>The Josephus lines of Genèse 1:10 follow those of 1:1: they are no lines of 1:1.</summary>
     <Fact>
     Public Sub ReferencesCroisees_Josephe_PasLesLignesDuVerset10()
