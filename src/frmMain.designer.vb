@@ -247,7 +247,7 @@ Partial Class frmMain
         '
         Me.ParallèlesSamuelChroniquesRoisToolStripMenuItem.Image = CType(resources.GetObject("ParallèlesSamuelChroniquesRoisToolStripMenuItem.Image"), System.Drawing.Image)
         Me.ParallèlesSamuelChroniquesRoisToolStripMenuItem.Name = "ParallèlesSamuelChroniquesRoisToolStripMenuItem"
-        Me.ParallèlesSamuelChroniquesRoisToolStripMenuItem.ShortcutKeys = CType((System.Windows.Forms.Keys.Control Or System.Windows.Forms.Keys.P), System.Windows.Forms.Keys)
+        Me.ParallèlesSamuelChroniquesRoisToolStripMenuItem.ShortcutKeys = CType(((System.Windows.Forms.Keys.Control Or System.Windows.Forms.Keys.Shift) Or System.Windows.Forms.Keys.P), System.Windows.Forms.Keys)
         Me.ParallèlesSamuelChroniquesRoisToolStripMenuItem.Size = New System.Drawing.Size(365, 26)
         Me.ParallèlesSamuelChroniquesRoisToolStripMenuItem.Text = "Parallèles Samuel, Chroniques, Rois"
         '
