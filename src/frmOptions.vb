@@ -52,8 +52,6 @@ Public Class frmOptions
         If InStr(StringVo, "#ICO#") Then chkIC.Checked = True Else chkIC.Checked = False
         If InStr(StringVo, "#JOS#") Then chkJOS.Checked = True Else chkJOS.Checked = False
         If InStr(StringVo, "#CFO#") Then chkFermeture.Checked = True Else chkFermeture.Checked = False
-        ' The chkRBO handler clears cboLangueHebreu.Text. The font lines come after this one, so a
-        ' font read from the file is not wiped by it.
         If InStr(StringVo, "#RBO#") Then chkRBO.Checked = True Else chkRBO.Checked = False
         If InStr(StringVo, "#CCO#") Then chk_ReferenceCompletes.Checked = True Else chk_ReferenceCompletes.Checked = False
         If InStr(StringVo, "#BND#") Then chkBibli.Checked = True Else chkBibli.Checked = False
@@ -548,7 +546,6 @@ Public Class frmOptions
     Private Sub chkRBO_CheckedChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles chkRBO.CheckedChanged
         Dim prefs As String = ""
         Dim pasok As String = ""
-        cboLangueHebreu.Text = ""
         If chkRBO.Checked = True Then
             prefs = "#RBO#"
             pasok = "#RBN#"
