@@ -210,7 +210,7 @@ VerifierEntete:
                     ElseIf Trim(UneLigne) = ChapitreCDMotEntier Then
 
                     ElseIf InStr(UneLigne, "@") Then
-                        Exit Do
+                        GoTo VerifierEntete
                     Else
                         UneLigne = Trim(UneLigne)
                         If UneLigne <> "" Then
@@ -277,11 +277,12 @@ Suivant:
         End If
         If ResultText <> "" Then
             ChapitreCDMotEntier = "<b><font color = 'green'>&#8212;&#8212;" & Mid(ChapitreCDMot, 2, ChapitreCDMotEntier.Length) & "<font color = 'black'></b>"
-            ' The chapter introduction is kept only when the verse itself has text; on its own it
-            ' is dropped.
+            ResultText = ChapitreCDMotEntier & ResultText
             If LeMotEntier <> "" Then
                 ResultText = ResultText & "<br>" & LeMotEntier
             End If
+        Else
+            ResultText = LeMotEntier
         End If
         ' Range entries are appended after the verse and introduction, and are kept even when no
         ' verse text was found.
@@ -482,9 +483,12 @@ Prochain:
         End If
         If ResultText <> "" Then
             ChapitreCDMotEntier = "<b><font color = 'green'>&#8212;&#8212;" & Mid(ChapitreCDMot, 2, ChapitreCDMotEntier.Length) & "<font color = 'black'></b>"
+            ResultText = ChapitreCDMotEntier & ResultText
             If LeMotEntier <> "" Then
                 ResultText = ResultText & "<br>" & LeMotEntier
             End If
+        Else
+            ResultText = LeMotEntier
         End If
 
         If ResultText <> "" Then
