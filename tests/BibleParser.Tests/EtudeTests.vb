@@ -267,6 +267,27 @@ Public Class EtudeTests
             End Sub)
     End Sub
 
+    ''' <summary>Cambridge Greek added to the chosen commentaries: verse 1:1 has no note of its own
+    ''' but its chapter introduction, which follows the notes of verse 1:2 under their heading.</summary>
+    <Fact>
+    Public Sub Commentaires_CambridgeGreek_IntroductionSeule()
+        AvecCommentaires({"#349;\tools\tmp\cgs.bpf", "#350;\tools\tmp\cgs.htm", "#351;\tools\tmp\cgs.png"}, {"Cambridge Greek"},
+                         New Dictionary(Of String, String()) From {{"cgs.bpf", {"@Matthew 1:2", "Note deux", "@Matthew 1", "Intro du chapitre"}}},
+            Sub()
+                Dim f = Aller("Matthieu", "1", "1")
+                f.btnCommentaires.PerformClick()
+                Fenetre(f, "Commentaires : Matthieu 1:1")
+                Assert.Contains("Intro du chapitre", Page(350))
+                Assert.DoesNotContain("Note deux", Page(350))
+                f = Aller("Matthieu", "1", "2")
+                f.btnCommentaires.PerformClick()
+                Fenetre(f, "Commentaires : Matthieu 1:2")
+                Dim html = Page(350)
+                Assert.Contains("&#8212;&#8212;Matthew 1:2", html)
+                Assert.Contains("Intro du chapitre", html)
+            End Sub)
+    End Sub
+
     ''' <summary>MacLaren (thread 4) and Rashi (thread 3) added to the chosen commentaries: the
     ''' verse's MacLaren entry ends its file, and its Rashi note names a Hebrew word.</summary>
     <Fact>
