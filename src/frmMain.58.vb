@@ -448,7 +448,7 @@ Partial Public Class frmMain
 
         sListe_Ref_Attribut_Sens_Verbe = Replace(sListe_Ref_Attribut_Sens_Verbe, " |", "|")
 
-        Clipboard.Clear() : Clipboard.SetText(sListe_Ref_Attribut_Sens_Verbe)
+        Clipboard.Clear() : If sListe_Ref_Attribut_Sens_Verbe <> "" Then Clipboard.SetText(sListe_Ref_Attribut_Sens_Verbe)
     End Sub
 
 End Class
