@@ -150,8 +150,7 @@ Partial Public Class frmMain
 
     Private Sub MaFoncTemp3()
         Dim ligne As String = ""
-        ' liste is never cleared between rounds, so each refs file also holds the lines of earlier
-        ' rounds.
+        ' liste is cleared for each round, so each refs file holds only the lines of its round.
         Dim liste As String = ""
         Dim nbFichiers As Integer = 0
         Dim dossier As String = "D:\temp\TJEF"
@@ -169,6 +168,7 @@ Partial Public Class frmMain
             End If
 
             Dim erreurs As String = ""
+            liste = ""
             For k As Integer = 0 To nbFichiers - 1
                 fichier = fichiers(k)
                 Dim lecteur As New StreamReader(fichier)
