@@ -94,7 +94,7 @@ Partial Public Class frmMain
                 ' Each entry is written as "word, number", for example "lumière, 5457". The
                 ' readers match on the ", " before the number.
                 Entree2 = tmpTextDocMot & ", " & DataStrong
-                Strong = Strong & "@" & Entree2
+                If tmpTextDocMot <> "" Then Strong = Strong & "@" & Entree2
                 tmpTexteEntreeMot = tmpTextDocMot
             Next RContenu
         End If
