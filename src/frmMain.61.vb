@@ -486,11 +486,11 @@ Partial Public Class frmMain
             Dim tmpLivre As String = StrReverse(strT)
 
             Dim stitle As String = "Commentaires : " & tmpLivre & " " & chapitre & ":" & verset
-            For Each currentForm As Form In Me.MdiChildren
+            For Each titre As String In CType(Me.Invoke(New Func(Of String())(Function() Me.MdiChildren.Select(Function(x) x.Text).ToArray())), String())
                 ' Matching on a part of the title lets a window titled with extra text still count
                 ' as already open.
-                Dim posTitre As Integer = InStr(currentForm.Text, stitle)
-                If posTitre <> 0 AndAlso Not IsNumeric(Mid(currentForm.Text, posTitre + stitle.Length, 1)) Then
+                Dim posTitre As Integer = InStr(titre, stitle)
+                If posTitre <> 0 AndAlso Not IsNumeric(Mid(titre, posTitre + stitle.Length, 1)) Then
                     ' La note est deja affichee
                     Exit Sub
                 End If
