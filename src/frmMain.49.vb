@@ -160,8 +160,8 @@ suite1:
                     ' Following lines for the same verse (or a range starting at it) are appended
                     ' with " ; ". If the book's section runs to the end of the array, i goes past
                     ' it and the exception is caught, keeping what was gathered.
-                    i = i + 1 : lstOTP1 = lstLignesOTP1(i) : lstOTP1 = Replace(lstOTP1, vbLf, "")
-                    If Not (Split(lstOTP1 & " ", " ")(0) = j Or InStr(Split(lstOTP1 & " ", " ")(0), j & "-") <> 0) Then Exit Do
+                    i = i + 1 : lstOTP1 = lstLignesOTP1(i) : lstOTP1 = Replace(lstOTP1, vbLf, "") : fichierOTP1liste = Split(lstOTP1 & " ", " ")(0)
+                    If Not (fichierOTP1liste = j Or InStr(fichierOTP1liste, j & "-") <> 0) Then Exit Do
                     strOTP1_Resultat = strOTP1_Resultat & " ; " & Mid(lstOTP1, (InStr(lstOTP1, " ") + 1), lstOTP1.Length)
                 Loop
                 Exit For
@@ -197,8 +197,8 @@ suite:
                 strOTP1_Resultat = Mid(lstOTP1, (InStr(lstOTP1, " ") + 1), lstOTP1.Length)
                 Do
                     i = i + 1 : lstOTP1 = lstOTP1ANouveau(i)
-                    lstOTP1 = Replace(lstOTP1, vbLf, "")
-                    If Not (Split(lstOTP1 & " ", " ")(0) = j Or InStr(Split(lstOTP1 & " ", " ")(0), j & "-") <> 0) Then
+                    lstOTP1 = Replace(lstOTP1, vbLf, "") : fichierOTP2liste = Split(lstOTP1 & " ", " ")(0)
+                    If Not (fichierOTP2liste = j Or InStr(fichierOTP2liste, j & "-") <> 0) Then
                         Exit Do
                     Else
                         strOTP1_Resultat = strOTP1_Resultat & " ; " & Mid(lstOTP1, (InStr(lstOTP1, " ") + 1), lstOTP1.Length)
