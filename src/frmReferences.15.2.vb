@@ -10,10 +10,10 @@ Partial Public Class frmReferences
         ' is returned.
         Dim mon_emplacement As String = ""
         fctNavigationGenerale.EmplacementDuFichier(CStr(300), mon_emplacement)
-        ' The encyclopedia is split in two files by first letter. This test is case-sensitive:
-        ' only a lower-case a to l selects "_1.bpf". An upper-case letter, a digit or an empty
+        ' The encyclopedia is split in two files by first letter. The word is lower-cased before
+        ' the test, so a to l in either case selects "_1.bpf". A digit or an empty
         ' word selects "_2.bpf".
-        Select Case Mid(mot, 1, 1)
+        Select Case Mid(mot.ToLower, 1, 1)
             Case "a", "b", "c", "d", "e", "f", "g", "h", "i", "j", "k", "l"
                 mon_emplacement &= "_1.bpf"
             Case Else
@@ -35,7 +35,7 @@ Partial Public Class frmReferences
         Try
             Do While lecture.Peek <> -1
                 ligne = lecture.ReadLine
-                If InStr(ligne, recherche, CompareMethod.Binary) <> 0 Then
+                Do While InStr(ligne, recherche, CompareMethod.Binary) <> 0
                     ' Takes the text between the first ":" and the first "]". "[[@Headword:Abel]]"
                     ' gives "Abel]]", then "Abel". If no "]" follows, the length is -1 and Mid
                     ' throws, so the Catch below ends the scan and keeps what was gathered so far.
@@ -52,7 +52,7 @@ Partial Public Class frmReferences
                     Loop
                     resultat &= Chr(13) & Chr(10) & "<b>" & titre & "</b><br>" & corps
                     corps = ""
-                End If
+                Loop
             Loop
         Catch ex As Exception
             fctGestionDesErreurs.BP_Log(ex.Message & Chr(13) & Chr(10) & ex.Message & Chr(13) & Chr(10) & ex.StackTrace)
@@ -175,7 +175,7 @@ Partial Public Class frmReferences
         Try
             Do While lecture.Peek <> -1
                 ligne = lecture.ReadLine
-                If InStr(ligne, recherche, CompareMethod.Binary) <> 0 Then
+                Do While InStr(ligne, recherche, CompareMethod.Binary) <> 0
                     titre = Mid(ligne, InStr(ligne, ":", CompareMethod.Binary) + 1, ligne.Length)
                     titre = Mid(titre, 1, InStr(titre, "]", CompareMethod.Binary) - 1)
                     Do
@@ -187,7 +187,7 @@ Partial Public Class frmReferences
                     Loop
                     resultat &= Chr(13) & Chr(10) & "<b>" & titre & "</b><br>" & corps
                     corps = ""
-                End If
+                Loop
             Loop
         Catch ex As Exception
             fctGestionDesErreurs.BP_Log(ex.Message & Chr(13) & Chr(10) & ex.Message & Chr(13) & Chr(10) & ex.StackTrace)
@@ -240,7 +240,7 @@ Partial Public Class frmReferences
         Try
             Do While lecture.Peek <> -1
                 ligne = lecture.ReadLine
-                If InStr(ligne, recherche, CompareMethod.Binary) <> 0 Then
+                Do While InStr(ligne, recherche, CompareMethod.Binary) <> 0
                     titre = Mid(ligne, InStr(ligne, ":", CompareMethod.Binary) + 1, ligne.Length)
                     titre = Mid(titre, 1, InStr(titre, "]", CompareMethod.Binary) - 1)
                     Do
@@ -252,7 +252,7 @@ Partial Public Class frmReferences
                     Loop
                     resultat &= Chr(13) & Chr(10) & "<b>" & titre & "</b><br>" & corps
                     corps = ""
-                End If
+                Loop
             Loop
         Catch ex As Exception
             fctGestionDesErreurs.BP_Log(ex.Message & Chr(13) & Chr(10) & ex.Message & Chr(13) & Chr(10) & ex.StackTrace)
@@ -305,7 +305,7 @@ Partial Public Class frmReferences
         Try
             Do While lecture.Peek <> -1
                 ligne = lecture.ReadLine
-                If InStr(ligne, recherche, CompareMethod.Binary) <> 0 Then
+                Do While InStr(ligne, recherche, CompareMethod.Binary) <> 0
                     titre = Mid(ligne, InStr(ligne, ":", CompareMethod.Binary) + 1, ligne.Length)
                     titre = Mid(titre, 1, InStr(titre, "]", CompareMethod.Binary) - 1)
                     Do
@@ -317,7 +317,7 @@ Partial Public Class frmReferences
                     Loop
                     resultat &= Chr(13) & Chr(10) & "<b>" & titre & "</b><br>" & corps
                     corps = ""
-                End If
+                Loop
             Loop
         Catch ex As Exception
             fctGestionDesErreurs.BP_Log(ex.Message & Chr(13) & Chr(10) & ex.Message & Chr(13) & Chr(10) & ex.StackTrace)
@@ -370,7 +370,7 @@ Partial Public Class frmReferences
         Try
             Do While lecture.Peek <> -1
                 ligne = lecture.ReadLine
-                If InStr(ligne, recherche, CompareMethod.Binary) <> 0 Then
+                Do While InStr(ligne, recherche, CompareMethod.Binary) <> 0
                     titre = Mid(ligne, InStr(ligne, ":", CompareMethod.Binary) + 1, ligne.Length)
                     titre = Mid(titre, 1, InStr(titre, "]", CompareMethod.Binary) - 1)
                     Do
@@ -382,7 +382,7 @@ Partial Public Class frmReferences
                     Loop
                     resultat &= Chr(13) & Chr(10) & "<b>" & titre & "</b><br>" & corps
                     corps = ""
-                End If
+                Loop
             Loop
         Catch ex As Exception
             fctGestionDesErreurs.BP_Log(ex.Message & Chr(13) & Chr(10) & ex.Message & Chr(13) & Chr(10) & ex.StackTrace)
