@@ -27,7 +27,7 @@ Partial Public Class frmReferences
                 ' This is a substring test, not an exact match. Any heading containing the search
                 ' text is collected, so "@Faith" also picks up "@Faithful", and several entries
                 ' may be appended to Resultat.
-                If InStr(ligne, recherche) <> 0 Then
+                Do While InStr(ligne, recherche) <> 0
                     titre = Mid(ligne, 2, ligne.Length)
                     Do
                         ligne = os.ReadLine
@@ -52,7 +52,7 @@ Partial Public Class frmReferences
                     ' so the next matching heading starts empty.
                     Resultat = Resultat & vbCrLf & "<b>" & titre & "</b>" & Source
                     Source = ""
-                End If
+                Loop
             Loop
         Catch exp As Exception
             ' An error partway through the scan keeps whatever was collected so far. That partial
@@ -149,7 +149,7 @@ Partial Public Class frmReferences
             Do While os.Peek <> -1
                 ligne = os.ReadLine
 
-                If InStr(ligne, recherche) <> 0 Then
+                Do While InStr(ligne, recherche) <> 0
                     ' Titles are upper-cased here. Body lines are kept untrimmed and unformatted,
                     ' apart from the global replacements below.
                     titre = Mid(ligne, 2, ligne.Length).ToUpper()
@@ -162,7 +162,7 @@ Partial Public Class frmReferences
 
                     Resultat = Resultat & vbCrLf & "<b>" & titre & "</b><br>" & Source
                     Source = ""
-                End If
+                Loop
             Loop
         Catch exp As Exception
             BP_Log(exp.Message & vbCrLf & exp.Message & vbCrLf & exp.StackTrace)
@@ -228,7 +228,7 @@ Partial Public Class frmReferences
             Do While os.Peek <> -1
                 ligne = os.ReadLine
 
-                If InStr(ligne, recherche) <> 0 Then
+                Do While InStr(ligne, recherche) <> 0
                     titre = Mid(ligne, 2, ligne.Length).ToUpper()
                     Do
                         ligne = os.ReadLine
@@ -239,7 +239,7 @@ Partial Public Class frmReferences
 
                     Resultat = Resultat & vbCrLf & "<b>" & titre & "</b><br>" & Source
                     Source = ""
-                End If
+                Loop
             Loop
         Catch exp As Exception
             BP_Log(exp.Message & vbCrLf & exp.Message & vbCrLf & exp.StackTrace)
@@ -299,7 +299,7 @@ Partial Public Class frmReferences
             Do While os.Peek <> -1
                 ligne = os.ReadLine
 
-                If InStr(ligne, recherche) <> 0 Then
+                Do While InStr(ligne, recherche) <> 0
                     titre = Mid(ligne, 2, ligne.Length).ToUpper()
                     Do
                         ligne = os.ReadLine
@@ -310,7 +310,7 @@ Partial Public Class frmReferences
 
                     Resultat = Resultat & vbCrLf & "<b>" & titre & "</b><br>" & Source
                     Source = ""
-                End If
+                Loop
             Loop
         Catch exp As Exception
             BP_Log(exp.Message & vbCrLf & exp.Message & vbCrLf & exp.StackTrace)
@@ -370,7 +370,7 @@ Partial Public Class frmReferences
             Do While os.Peek <> -1
                 ligne = os.ReadLine
 
-                If InStr(ligne, recherche) <> 0 Then
+                Do While InStr(ligne, recherche) <> 0
                     titre = Mid(ligne, 2, ligne.Length).ToUpper()
                     Do
                         ligne = os.ReadLine
@@ -381,7 +381,7 @@ Partial Public Class frmReferences
 
                     Resultat = Resultat & vbCrLf & "<b>" & titre & "</b><br>" & Source
                     Source = ""
-                End If
+                Loop
             Loop
         Catch exp As Exception
             BP_Log(exp.Message & vbCrLf & exp.Message & vbCrLf & exp.StackTrace)
@@ -441,7 +441,7 @@ Partial Public Class frmReferences
             Do While os.Peek <> -1
                 ligne = os.ReadLine
 
-                If InStr(ligne, recherche) <> 0 Then
+                Do While InStr(ligne, recherche) <> 0
                     titre = Mid(ligne, 2, ligne.Length).ToUpper()
                     Do
                         ligne = os.ReadLine
@@ -452,7 +452,7 @@ Partial Public Class frmReferences
 
                     Resultat = Resultat & vbCrLf & "<b>" & titre & "</b><br>" & Source
                     Source = ""
-                End If
+                Loop
             Loop
         Catch exp As Exception
             BP_Log(exp.Message & vbCrLf & exp.Message & vbCrLf & exp.StackTrace)
@@ -513,7 +513,7 @@ Partial Public Class frmReferences
             Do While os.Peek <> -1
                 ligne = os.ReadLine
 
-                If InStr(ligne, recherche) <> 0 Then
+                Do While InStr(ligne, recherche) <> 0
                     titre = Mid(ligne, 2, ligne.Length).ToUpper()
                     Do
                         ligne = os.ReadLine
@@ -529,7 +529,7 @@ Partial Public Class frmReferences
 
                     Resultat = Resultat & vbCrLf & "<b>" & titre & "</b><br>" & Source
                     Source = ""
-                End If
+                Loop
             Loop
         Catch exp As Exception
             BP_Log(exp.Message & vbCrLf & exp.Message & vbCrLf & exp.StackTrace)
