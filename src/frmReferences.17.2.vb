@@ -27,6 +27,7 @@ Partial Public Class frmReferences
                 ' "love" also picks up a header such as "@Lovely". An empty word matches every
                 ' header.
                 If InStr(Ligne_Lexique.ToLower, Je_Cherche_ce_mot_SOT.ToLower) Then  'C Bon
+Entree_SOT:
                     Mot_SOT = Mid$(Ligne_Lexique, 2, Ligne_Lexique.Length).ToUpper
 
                     'AJOUTER GRECLEX A LA FIN
@@ -48,6 +49,8 @@ Afficher_Greclex:
                     SOT_a_ecrire = SOT_a_ecrire + ControlChars.NewLine + "<b>" + Mot_SOT + "</b><br>" + Scripture_Apres
 
                     Scripture_Apres = ""
+
+                    If Ligne_Lexique IsNot Nothing AndAlso InStr(Ligne_Lexique.ToLower, Je_Cherche_ce_mot_SOT.ToLower) > 0 Then GoTo Entree_SOT
 
                 End If
             Loop
@@ -101,7 +104,7 @@ Afficher_Greclex:
             fctNavigationGenerale.EnregistreCeDocument(SOT_a_ecrire, emplacement_includes)  'enregistrer ce document
 
         Catch ex As Exception
-
+            Call fctGestionDesErreurs.BP_Log(ex.Message + ControlChars.NewLine + ex.StackTrace)
         End Try
     End Sub
 
@@ -141,10 +144,12 @@ Afficher_Greclex:
         Dim SBLGreek As String = ""
         Dim Taille_Schema_Strongs_Strongs As String = "4"
         Dim entree_trouvee As Boolean = False
+        Dim Ligne_En_Attente As String = Nothing
 
         Try
-            Do Until sr_FF.Peek = -1
-                ScriptureAvant = sr_FF.ReadLine
+            Do Until sr_FF.Peek = -1 AndAlso Ligne_En_Attente Is Nothing
+                If Ligne_En_Attente Is Nothing Then ScriptureAvant = sr_FF.ReadLine Else ScriptureAvant = Ligne_En_Attente
+                Ligne_En_Attente = Nothing
                 ScriptureAvant.ToLower()
 
                 ' A line starting with a digit and holding ". " becomes the current
@@ -158,8 +163,8 @@ Afficher_Greclex:
                 If Mid$(ScriptureAvant, 2, 1) = "." And Mid$(ScriptureAvant, 3, 1) <> " " Then 'On a un entree MHC
                     Entree = "<br>" + ScriptureAvant + "<br>"
                     ' Takes the text before the first space, with dots removed. With no space the
-                    ' length is -1, Mid$ throws, and the whole scan ends in the empty Catch.
-                    Mot_hebreu_Grec = Mid$(ScriptureAvant, 1, InStr(ScriptureAvant, " ") - 1)
+                    ' whole line is used.
+                    If InStr(ScriptureAvant, " ") > 0 Then Mot_hebreu_Grec = Mid$(ScriptureAvant, 1, InStr(ScriptureAvant, " ") - 1) Else Mot_hebreu_Grec = ScriptureAvant
                     Mot_hebreu_Grec = Replace(Mot_hebreu_Grec, ".", "")
                 End If
 
@@ -175,6 +180,7 @@ Afficher_Greclex:
                             ' At end of file ReadLine gives Nothing, which Trim turns into "", so
                             ' the list ends as on a blank line.
                             ScriptureAvant = sr_FF.ReadLine
+                            Ligne_En_Attente = ScriptureAvant
                             ScriptureAvant = Trim(ScriptureAvant)
 
                             If ScriptureAvant = "" Then Exit Do
@@ -197,6 +203,7 @@ Afficher_Greclex:
                             Num_strong = Mid$(ScriptureAvant, 3, ScriptureAvant.Length)
                             If IsNumeric(Num_strong) Then
                                 Call Definition_Strong_Simplifiee(Mot_hebreu_Grec, Num_strong, Def_Hebreu_Grec, Strongs_Definition, False)
+                                Ligne_En_Attente = Nothing
 
                                 FLO_a_ecrire = FLO_a_ecrire + ", <a href = '#*STR_" + Mid$(ScriptureAvant, 2, 1) + Num_strong + "' title = '" + Strongs_Definition + ControlChars.NewLine + "Cliquer pour une Etude de Mot'><font face = '" + SBLGreek + "' size = '" + Taille_Schema_Strongs_Strongs + "'>" + Def_Hebreu_Grec + "</a><font face = 'Gentium' size = '3'>"
                             Else
@@ -207,7 +214,7 @@ Afficher_Greclex:
                 End If
             Loop
         Catch ex As Exception
-
+            Call fctGestionDesErreurs.BP_Log(ex.Message + ControlChars.NewLine + ex.StackTrace)
         End Try
 
         ' Runs after the Try, so the reader is closed even when the scan stopped on an exception.
@@ -220,7 +227,7 @@ Afficher_Greclex:
             fctNavigationGenerale.EmplacementDuFichier(338, Chemin_Image)
 
             Dim Entete As String = "<a name = 'FAU'><a href = '#menu'><img alt = 'Faune & Flore de la Bible' src='" + Chemin_Image + "' width='38' height='57' border = '0' /></a><b><font size = '4'>  Faune & Flore de la Bible</font><font face = 'Gentium' size = '3'></b> "
-            If arrow_trouve = False Then FLO_a_ecrire = "<br>Aucune entr" + ChrW(233) + "e."
+            If arrow_trouve = False OrElse FLO_a_ecrire = "" Then FLO_a_ecrire = "<br>Aucune entr" + ChrW(233) + "e."
             FLO_a_ecrire = Entete + FLO_a_ecrire
 
             FLO_a_ecrire = Replace(FLO_a_ecrire, "<br>,", "<br>")
@@ -235,7 +242,7 @@ Afficher_Greclex:
             fctNavigationGenerale.EnregistreCeDocument(FLO_a_ecrire, emplacement_includes)  'enregistrer ce document
 
         Catch ex As Exception
-
+            Call fctGestionDesErreurs.BP_Log(ex.Message + ControlChars.NewLine + ex.StackTrace)
         End Try
 
     End Sub
