@@ -51,6 +51,7 @@ Partial Public Class frmReferences
                     'Lecture de la définition.
                     Do
                         La_ligne_Originale = Objet_Lecture.ReadLine
+                        If La_ligne_Originale Is Nothing Then Exit Do
                         If InStr(La_ligne_Originale, "@") = 0 Then
                             La_ligne_modifiee = La_ligne_Originale
                             La_definition &= vbCrLf & La_ligne_modifiee
@@ -87,8 +88,8 @@ Partial Public Class frmReferences
             Ligne_du_Dictionnaire = ""
         End If
         Dim emplacement_image As String = ""
-        ' Errors while building or saving the page are swallowed without a log entry, unlike the
-        ' read errors above, which go to BP_Log.
+        ' Errors while building or saving the page are logged with BP_Log, like the read errors
+        ' above, and not raised.
         Try
             EmplacementDuFichier(CStr(299), emplacement_image)
             Dim le_header = "<a name = 'TCE'><a href = '#menu'><img alt = 'The Catholic Encyclopedia' src='" & emplacement_image & "' width='38' height='57' border = '0' /></a><b><font size = '4'>  The Catholic Encyclopedia</font><font face = 'Gentium' size = '3'></b> "
@@ -108,6 +109,7 @@ Partial Public Class frmReferences
             ' The page is written even when nothing matched, showing "Aucune entrée.".
             EnregistreCeDocument(Toutes_les_definitions, chemin_ref_TCE)
         Catch ex As Exception
+            BP_Log(ex.Message & ex.StackTrace)
         End Try
     End Sub
     ''' <summary>
@@ -147,6 +149,7 @@ Partial Public Class frmReferences
                     'Lecture de la définition.
                     Do
                         ligne_orig = Objet_Lecture.ReadLine
+                        If ligne_orig Is Nothing Then Exit While
                         ligne_orig = Trim(ligne_orig)
                         ' Any line containing "[[@" is taken as the start of the next entry.
                         If InStr(ligne_orig, "[[@") <> 0 Then
@@ -205,6 +208,7 @@ Partial Public Class frmReferences
                     'Lecture de la définition.
                     Do
                         La_ligne_Originale = Objet_Lecture.ReadLine
+                        If La_ligne_Originale Is Nothing Then Exit Do
                         If InStr(La_ligne_Originale, "@") = 0 Then
                             La_definition &= vbCrLf & La_ligne_Originale
                         Else
@@ -248,6 +252,7 @@ Partial Public Class frmReferences
             EmplacementDuFichier(CStr(301), chemin_ref_paroles)
             EnregistreCeDocument(Toutes_les_def, chemin_ref_paroles)
         Catch ex As Exception
+            BP_Log(ex.Message & ex.StackTrace)
         End Try
     End Sub
     ''' <summary>
@@ -274,6 +279,7 @@ Partial Public Class frmReferences
                     'Lecture de la définition.
                     Do
                         La_ligne_Originale = Objet_Lecture.ReadLine
+                        If La_ligne_Originale Is Nothing Then Exit Do
                         If InStr(La_ligne_Originale, "@") = 0 Then
                             La_definition &= vbCrLf & La_ligne_Originale
                         Else
@@ -317,6 +323,7 @@ Partial Public Class frmReferences
             EmplacementDuFichier(CStr(304), chemin_ref_paroles)
             EnregistreCeDocument(Toutes_les_def, chemin_ref_paroles)
         Catch ex As Exception
+            BP_Log(ex.Message & ex.StackTrace)
         End Try
     End Sub
     ''' <summary>
@@ -343,6 +350,7 @@ Partial Public Class frmReferences
                     'Lecture de la définition.
                     Do
                         La_ligne_Originale = Objet_Lecture.ReadLine
+                        If La_ligne_Originale Is Nothing Then Exit Do
                         If InStr(La_ligne_Originale, "@") = 0 Then
                             La_definition &= vbCrLf & La_ligne_Originale
                         Else
@@ -386,6 +394,7 @@ Partial Public Class frmReferences
             EmplacementDuFichier(CStr(307), chemin_ref_paroles)
             EnregistreCeDocument(Toutes_les_def, chemin_ref_paroles)
         Catch ex As Exception
+            BP_Log(ex.Message & ex.StackTrace)
         End Try
     End Sub
     ''' <summary>
@@ -412,6 +421,7 @@ Partial Public Class frmReferences
                     'Lecture de la définition.
                     Do
                         La_ligne_Originale = Objet_Lecture.ReadLine
+                        If La_ligne_Originale Is Nothing Then Exit Do
                         If InStr(La_ligne_Originale, "@") = 0 Then
                             La_definition &= vbCrLf & La_ligne_Originale
                         Else
@@ -460,6 +470,7 @@ Partial Public Class frmReferences
             EmplacementDuFichier(CStr(310), chemin_ref_paroles)
             EnregistreCeDocument(le_style & Toutes_les_def, chemin_ref_paroles)
         Catch ex As Exception
+            BP_Log(ex.Message & ex.StackTrace)
         End Try
     End Sub
 End Class
