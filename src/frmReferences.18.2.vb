@@ -137,9 +137,9 @@ Partial Public Class frmReferences
         End If
         ' 10. GODET : Commentaires (1 volume / langue = ancien intitulé => " Godet ")
         If InStr(sCommentaires, "Godet") <> 0 AndAlso Ou = "NT" AndAlso (i = "Luc" Or i = "Jean" Or i = "Romains" Or i = "1 Corinthiens") Then
+            frmMain.Info.Text = "Recherche dans : Godet, Commentaires (Luc, Jean, Romains, 1 Corinthiens)"
             frmMain.Refresh()
             Try : Ajouter_Godet_Commentaires(passage) : Catch ex As Exception : End Try
-            frmMain.Info.Text = "Recherche dans : Godet, Commentaires (Luc, Jean, Romains, 1 Corinthiens)"
         End If
         ' 26. TRESMONTANT : Notes (11 volume / langue = Ancien Testament, Nouveau Testement.
         If InStr(sCommentaires, "Tresmontant") <> 0 Then
@@ -161,18 +161,18 @@ Partial Public Class frmReferences
         If InStr(sCommentaires, "Alford") <> 0 Then
             ' NT only. The read pass and the menu both repeat Ou = "NT" for Alford.
             If Ou = "NT" Then
+                frmMain.Info.Text = "Recherche dans : Alford, The Greek Testament"
                 frmMain.Refresh()
                 Try : Ajouter_Alford2(passage) : Catch ex As Exception : End Try
-                frmMain.Info.Text = "Recherche dans : Alford, The Greek Testament"
             End If
         End If
         ' 1. OWEN : Commentary of Hebrews (4 vol.)
         If InStr(sCommentaires, "Owen") <> 0 Then
             ' Owen applies to Hébreux alone. The read and the menu use the same book test.
             If i = "Hébreux" Then
+                frmMain.Info.Text = "Recherche dans : Owen, Commentary on the Epistle to the Hebrews"
                 frmMain.Refresh()
                 Try : Ajouter_OWEN(passage) : Catch ex As Exception : End Try
-                frmMain.Info.Text = "Recherche dans : Owen, Commentary on the Epistle to the Hebrews"
             End If
         End If
         ' 2. INTERNATIONAL CRITICAL COMMENTARY NT
@@ -1076,7 +1076,7 @@ Partial Public Class frmReferences
         End If
 
         ' 2. EXELL : BIBLICAL ILLUSTRATOR ( 56 vol.)
-        If InStr(sCommentaires, "Exell") <> 0 Then
+        If InStr(sCommentaires, "Illustrator") <> 0 Then
             nSource = 737
 
             ' On lit le fichier de résultats.
@@ -2056,7 +2056,7 @@ Partial Public Class frmReferences
             End If
         End If
         ' 2. EXELL : BIBLICAL ILLUSTRATOR ( 56 vol.)
-        If InStr(sCommentaires, "Exell") <> 0 Then
+        If InStr(sCommentaires, "Illustrator") <> 0 Then
             If InStr(Sources, "EBI") = 0 Then
                 EmplacementDuFichier(738, smallPicture)
                 titres1 = titres1 + " <a title = 'Exell, Biblical Illustrator (56 vol.) ' href = '#EBI'>" + "<img src='" + smallPicture + "' border='0' width='38' height='57' /></a>"
@@ -2216,7 +2216,7 @@ Partial Public Class frmReferences
         If InStr(sCommentaires, "Thomas") <> 0 Then
             ' AndAlso puts the book test first, so the Sources search is skipped for any other
             ' book.
-            If (i = "Matthieu" Or i = "Marc" Or i = "Luc" Or i = "Jean") AndAlso InStr(Sources, "CAT") = 0 Then
+            If (i = "Matthieu" Or i = "Marc" Or i = "Luc" Or i = "Jean") AndAlso InStr(Replace(Sources, "eCAT", ""), "CAT") = 0 Then
                 EmplacementDuFichier(653, smallPicture)
                 titres1 = titres1 + " <a title = 'Thomas d''Aquin, Catena Aurea ' href = '#CAT'>" + "<img src='" + smallPicture + "' border='0' width='38' height='57' /></a>"
             End If
