@@ -37,15 +37,16 @@ Partial Public Class frmReferences
                 UneLigne = LeFichier.ReadLine()
 
                 ' InStr is a substring test, so "@Abba" also matches a header such as "@Abbadon".
-                If InStr(UneLigne, motRecherche) <> 0 Then
+                Do While InStr(UneLigne, motRecherche) <> 0
                     ' Drops the first character, the "@" marker, so a header must start with it.
                     entréeHeb = Mid(UneLigne, 2, UneLigne.Length)
 
-                    ' The body ends at the next line containing "@". That line is the following
-                    ' header, and it is consumed here without being tested against motRecherche,
-                    ' so a matching entry directly after another match is not picked up.
+                    ' The body ends at the next line containing "@", or at the end of the file.
+                    ' That line is the following header, and it is tested against motRecherche in
+                    ' turn, so a matching entry directly after another match is picked up too.
                     Do
                         UneLigne = LeFichier.ReadLine
+                        If UneLigne Is Nothing Then Exit Do
                         UneLigne = Trim(UneLigne)
                         If InStr(UneLigne, "@") <> 0 Then
                             Exit Do
@@ -70,7 +71,7 @@ Partial Public Class frmReferences
 
                     mSousListe = ""
 
-                End If
+                Loop
 
             Loop
 
@@ -188,13 +189,14 @@ Partial Public Class frmReferences
 
                 UneLigne = LeFichier.ReadLine()
 
-                If InStr(UneLigne, motRecherche) <> 0 Then
+                Do While InStr(UneLigne, motRecherche) <> 0
                     entréeHeb = Mid(UneLigne, 2, UneLigne.Length).ToUpper
 
                     Do
                         ' Body lines are appended untrimmed and empty ones are kept, and each adds
                         ' its own "<br>".
                         UneLigne = LeFichier.ReadLine
+                        If UneLigne Is Nothing Then Exit Do
 
                         If InStr(UneLigne, "@") <> 0 Then
                             Exit Do
@@ -208,7 +210,7 @@ Partial Public Class frmReferences
                     sPRLn = sPRLn & vbCrLf & "<b>" & entréeHeb & "</b><br>" & mSousListe
                     mSousListe = ""
 
-                End If
+                Loop
 
             Loop
 
@@ -292,11 +294,12 @@ Partial Public Class frmReferences
 
                 UneLigne = LeFichier.ReadLine()
 
-                If InStr(UneLigne, motRecherche) <> 0 Then
+                Do While InStr(UneLigne, motRecherche) <> 0
                     entréeHeb = Mid(UneLigne, 2, UneLigne.Length).ToUpper
 
                     Do
                         UneLigne = LeFichier.ReadLine
+                        If UneLigne Is Nothing Then Exit Do
 
                         If InStr(UneLigne, "@") <> 0 Then
                             Exit Do
@@ -308,7 +311,7 @@ Partial Public Class frmReferences
                     sPRLn = sPRLn & vbCrLf & "<b>" & entréeHeb & "</b><br>" & mSousListe
                     mSousListe = ""
 
-                End If
+                Loop
 
             Loop
 
@@ -390,11 +393,12 @@ Partial Public Class frmReferences
 
                 UneLigne = LeFichier.ReadLine()
 
-                If InStr(UneLigne, motRecherche) <> 0 Then
+                Do While InStr(UneLigne, motRecherche) <> 0
                     entréeHeb = Mid(UneLigne, 2, UneLigne.Length).ToUpper
 
                     Do
                         UneLigne = LeFichier.ReadLine
+                        If UneLigne Is Nothing Then Exit Do
 
                         If InStr(UneLigne, "@") <> 0 Then
                             Exit Do
@@ -406,7 +410,7 @@ Partial Public Class frmReferences
                     sPRLn = sPRLn & vbCrLf & "<b>" & entréeHeb & "</b><br>" & mSousListe
                     mSousListe = ""
 
-                End If
+                Loop
 
             Loop
 
@@ -486,11 +490,12 @@ Partial Public Class frmReferences
 
                 UneLigne = LeFichier.ReadLine()
 
-                If InStr(UneLigne, motRecherche) <> 0 Then
+                Do While InStr(UneLigne, motRecherche) <> 0
                     entréeHeb = Mid(UneLigne, 2, UneLigne.Length).ToUpper
 
                     Do
                         UneLigne = LeFichier.ReadLine
+                        If UneLigne Is Nothing Then Exit Do
 
                         If InStr(UneLigne, "@") <> 0 Then
                             Exit Do
@@ -502,7 +507,7 @@ Partial Public Class frmReferences
                     sPRLn = sPRLn & vbCrLf & "<b>" & entréeHeb & "</b><br>" & mSousListe
                     mSousListe = ""
 
-                End If
+                Loop
 
             Loop
 
@@ -582,11 +587,12 @@ Partial Public Class frmReferences
 
                 UneLigne = LeFichier.ReadLine()
 
-                If InStr(UneLigne, motRecherche) <> 0 Then
+                Do While InStr(UneLigne, motRecherche) <> 0
                     entréeHeb = Mid(UneLigne, 2, UneLigne.Length).ToUpper
 
                     Do
                         UneLigne = LeFichier.ReadLine
+                        If UneLigne Is Nothing Then Exit Do
 
                         If InStr(UneLigne, "@") <> 0 Then
                             Exit Do
@@ -598,7 +604,7 @@ Partial Public Class frmReferences
                     sPRLn = sPRLn & vbCrLf & "<b>" & entréeHeb & "</b><br>" & mSousListe
                     mSousListe = ""
 
-                End If
+                Loop
 
             Loop
 
@@ -678,13 +684,13 @@ Partial Public Class frmReferences
 
                 UneLigne = LeFichier.ReadLine()
 
-                If InStr(UneLigne, motRecherche) <> 0 Then
+                Do While InStr(UneLigne, motRecherche) <> 0
                     entréeHeb = Mid(UneLigne, 2, UneLigne.Length).ToUpper
 
                     Do
                         UneLigne = LeFichier.ReadLine
 
-                        If InStr(UneLigne, "@") <> 0 Then
+                        If UneLigne Is Nothing OrElse InStr(UneLigne, "@") <> 0 Then
                             Exit Do
                         ElseIf (InStr(UneLigne, "_") <> 0) And (InStr(UneLigne, ":") <> 0) Then
                             'On ne formate pas cette ligne
@@ -701,7 +707,7 @@ Partial Public Class frmReferences
                     sPRLn = sPRLn & vbCrLf & "<b>" & entréeHeb & "</b><br>" & mSousListe
                     mSousListe = ""
 
-                End If
+                Loop
 
             Loop
 
