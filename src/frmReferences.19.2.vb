@@ -61,7 +61,7 @@ Partial Public Class frmReferences
                     ' the range test below still sees it in this same pass.
                     Do
                         BLoc = PREC_.ReadLine
-                        If InStr(BLoc, "@") <> 0 Then
+                        If BLoc Is Nothing OrElse InStr(BLoc, "@") <> 0 Then
                             Exit Do
                         Else
                             ref2 = ref2 + vbCrLf + BLoc
@@ -84,7 +84,7 @@ Partial Public Class frmReferences
                         ref2 = ref2 + "<br /><br /><font color = 'green'><b>" + Mid(BLoc, InStr(BLoc, "]") + 2, BLoc.Length)
                         Do
                             BLoc = PREC_.ReadLine
-                            If InStr(BLoc, "@") <> 0 Then
+                            If BLoc Is Nothing OrElse InStr(BLoc, "@") <> 0 Then
                                 Exit Do
                             Else
                                 ref2 = ref2 + vbCrLf + BLoc
@@ -166,6 +166,7 @@ Partial Public Class frmReferences
             EnregistreCeDocument(ref2, sFichierHTML)
 
         Catch ex As Exception
+            fctGestionDesErreurs.BP_Log(ex.Message + vbCrLf + ex.Message + vbCrLf + ex.StackTrace)
         End Try
     End Sub
 
@@ -198,7 +199,7 @@ Partial Public Class frmReferences
 Sepes:
                     Do
                         ligne1 = Prec_.ReadLine
-                        If InStr(ligne1, "@") = 0 Then
+                        If ligne1 IsNot Nothing AndAlso InStr(ligne1, "@") = 0 Then
                             verset = verset + vbCrLf + ligne1
                             ' For "Rom 3:16", the header key is "@Rom 3:" and chapitre holds "16".
                             ' A note starts on a line beginning "16. " or "16.] ".
@@ -212,10 +213,13 @@ Sepes:
                                 ' This is assignment, not append, so a later matching line
                                 ' replaces any earlier note.
                                 ref1 = ligne1
-                                ' This loop does not stop at "@" lines, so a following header can
-                                ' end up in ref1. It is cut off after the read.
+                                ' This loop stops at the next "@" header or at end of file, and
+                                ' then leaves the section.
                                 Do
                                     ligne1 = Prec_.ReadLine
+                                    If ligne1 Is Nothing OrElse InStr(ligne1, "@") <> 0 Then
+                                        Exit Do
+                                    End If
                                     ' A line starting with a digit ends the note. Jumping back
                                     ' reads the line after it, so that numbered line is never
                                     ' tested itself.
@@ -229,6 +233,7 @@ Sepes:
                                         ref1 = ref1 + vbCrLf + ligne1
                                     End If
                                 Loop
+                                Exit Do
                             End If
                         Else
                             Exit Do
@@ -314,7 +319,7 @@ Sepes:
                     ' lecture du mot
                     Do
                         ligne1 = Prec_.ReadLine
-                        If InStr(ligne1, "@") <> 0 Then
+                        If ligne1 Is Nothing OrElse InStr(ligne1, "@") <> 0 Then
                             Exit Do
                         Else
                             ref2 = ref2 + vbCrLf + ligne1
@@ -402,7 +407,7 @@ Sepes:
 Sepes:
                     Do
                         ligne1 = Prec_.ReadLine
-                        If InStr(ligne1, "@") = 0 Then
+                        If ligne1 IsNot Nothing AndAlso InStr(ligne1, "@") = 0 Then
                             If Left(ligne1, (chapitre.Length + 2)) = chapitre + ". " Or Left(ligne1, (chapitre.Length + 3)) = chapitre + ".] " Then
                                 If InStr(ligne1, "]") <> 0 Then
                                     ligne1 = "<font color = 'green'><b>" + ligne1
@@ -420,6 +425,9 @@ Sepes:
                                         If ligne1 = Nothing Then
                                             GoTo Novi
                                         End If
+                                        If InStr(ligne1, "@") <> 0 Then
+                                            Exit Do
+                                        End If
                                         If InStr(ligne1, "]") <> 0 Then
                                             ligne1 = "<font color = 'green'><b>" + ligne1
                                         End If
@@ -427,6 +435,7 @@ Sepes:
                                         ref1 = ref1 + vbCrLf + ligne1
                                     End If
                                 Loop
+                                Exit Do
                             End If
                         Else
                             Exit Do
