@@ -26,7 +26,7 @@ Partial Public Class frmReferences
 
                 ' This is a substring match, so a heading that merely contains the word is
                 ' collected too.
-                If InStr(lire.ToLower, Reste.ToLower) <> 0 Then
+                Do While lire IsNot Nothing AndAlso InStr(lire.ToLower, Reste.ToLower) <> 0
 
                     ' This drops the leading "@" so the heading is shown without it.
                     Mot_Section = Mid$(lire, 2, lire.Length).ToUpper
@@ -45,7 +45,7 @@ Partial Public Class frmReferences
                     Determinations &= vbCrLf & "<b>" & Mot_Section & "</b><br>" & Conclusion
                     Conclusion = ""
 
-                End If
+                Loop
 
             Loop
 
@@ -100,6 +100,7 @@ Partial Public Class frmReferences
 
         Dim fichier_Source As New StreamReader(Emplacement_FauneFlore)
         Dim lire_Fichier As String = ""
+        Dim Relue As String = Nothing
 
         Dim Trouve As Boolean = False
 
@@ -118,9 +119,9 @@ Partial Public Class frmReferences
 
         Try
 
-            Do While fichier_Source.Peek <> -1
+            Do While fichier_Source.Peek <> -1 OrElse Relue IsNot Nothing
 
-                lire_Fichier = fichier_Source.ReadLine : lire_Fichier.ToLower
+                If Relue IsNot Nothing Then lire_Fichier = Relue : Relue = Nothing Else lire_Fichier = fichier_Source.ReadLine : lire_Fichier.ToLower
 
                 'Tête de fiche
                 If IsNumeric(Mid(lire_Fichier, 1, 1)) And InStr(lire_Fichier, ". ") <> 0 Then
@@ -130,10 +131,10 @@ Partial Public Class frmReferences
                 End If
 
                 'Définition ligne Mot
-                If Mid$(lire_Fichier, 2, 1) = "." And Mid$(lire_Fichier, 3, 1) <> " " Then
+                If IsNumeric(Mid$(lire_Fichier, 1, Math.Max(InStr(lire_Fichier, ".") - 1, 0))) And Mid$(lire_Fichier, InStr(lire_Fichier, ".") + 1, 1) <> " " Then
 
                     Dim MotChercher As String = "<br>" & lire_Fichier & "<br>"
-                    ' Example: "12.Brebis ..." gives "12" once the dots are removed.
+                    ' Example: "1.2 Agneau ..." gives "12" once the dots are removed.
                     Mot_Fiche = Mid$(lire_Fichier, 1, InStr(lire_Fichier, " ") - 1)
                     Mot_Fiche = Replace(Mot_Fiche, ".", "")
 
@@ -174,7 +175,7 @@ Partial Public Class frmReferences
                                 ' shows Definition_Morphologie.
                                 Conclusion &= ", <a href = '#*STR_" & Mid$(lire_Fichier, 2, 1) & Numero_Fiche & "' title = '" & Definition_Morphologie & vbCrLf & "Cliquer pour une Etude de Mot'><font face = '" & Font & "' size = '" & Taille & "'>" & Code_Morphologie & "</a><font face = 'Gentium' size = '3'>"
 
-                            Else : Exit Do
+                            Else : Relue = lire_Fichier : Exit Do
                             End If
 
                         Loop
@@ -186,7 +187,7 @@ Partial Public Class frmReferences
 
             Loop
 
-        Catch ex As Exception
+        Catch ex As Exception : BP_Log(ex.Message & ex.StackTrace)
 
         End Try
 
