@@ -28,11 +28,11 @@ Partial Public Class frmReferences
         If InStr(mot, "’") <> 0 Then mot = Mid(mot, InStr(mot, "’") + 1, mot.Length)
         If InStr(mot, "'") <> 0 Then mot = Mid(mot, InStr(mot, "'") + 1, mot.Length)
 
-        Call Ajouter_Pericopes(mot)
+        Call Ajouter_Pericopes(Replace(mot, "!", ""))
         frmMain.Info.Text = "Recherche dans : Péricopes"
         frmMain.Refresh()
 
-        Call Ajouter_Synopse(mot)
+        Call Ajouter_Synopse(Replace(mot, "!", ""))
         frmMain.Info.Text = "Recherche dans : Synopse"
         frmMain.Refresh()
 
@@ -52,9 +52,8 @@ Partial Public Class frmReferences
                 bAtlas = True
             End If
 
-            mot = Replace(mot, "!", "")
-
         End If
+        mot = Replace(mot, "!", "")
 
         Dim sVisuels As String : sVisuels = ""
         Call EmplacementDuFichier(chemins.Visuels, sVisuels)
@@ -506,7 +505,7 @@ Partial Public Class frmReferences
             Do While reader.Peek <> -1
                 sLecture = reader.ReadLine
                 sLectureP = sLecture
-                If sLecture.ToLower.Contains(sMot) Then
+                If sMot <> "" AndAlso sLecture.ToLower.Contains(sMot) Then
                     sDefOccurrences = sDefOccurrences & "|" & Trim(sLecture)
                     ' The text after the first ":" and then after the next space is the title, and
                     ' what is left before it is the reference. Example: "Gn 1:1 La création" gives
