@@ -381,7 +381,7 @@ Partial Public Class frmReferences
         ' "@" is a placeholder for the icon row, replaced below. Replace substitutes every "@",
         ' including one typed in the search word. The word is shown with only its first letter
         ' upper-case, so "ARCHE" becomes "Arche". An empty word leaves the heading blank.
-        menu = "<a name = 'menu'><table width='' border='0'><font face = 'Gentium' size = '6' color = 'blue'>" & Mid(mot, 1, 1).ToUpper & Mid(mot, 2).ToLower & "</font>  <tr>    <td width='10'>&nbsp;</td>    <td width=''>@</td>  </tr></table>"
+        menu = "<a name = 'menu'><table width='' border='0'><font face = 'Gentium' size = '6' color = 'blue'>" & System.Net.WebUtility.HtmlEncode(Mid(mot, 1, 1).ToUpper & Mid(mot, 2).ToLower) & "</font>  <tr>    <td width='10'>&nbsp;</td>    <td width=''>@</td>  </tr></table>"
         ' An icon is added unless its keyword appears in the text of the empty catalogues. The
         ' match is case-sensitive, and a keyword missing from a catalogue's empty-result text
         ' makes its icon appear in every case.
