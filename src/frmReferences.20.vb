@@ -86,7 +86,7 @@ Partial Public Class frmReferences
         ' Lancer la recherche dans : Nouvelle Bible Segond, Notes
         Titre = "Commentaires : " & Livre & Mid(passage, InStr(passage, " "), passage.Length)
         For Each leform As Form In frmMain.MdiChildren
-            If InStr(leform.Text, Titre) Then
+            If leform.Text = Titre OrElse leform.Text.StartsWith(Titre & " ~ ", StringComparison.Ordinal) Then
                 GoTo Fin_Commentaires
             End If
         Next
