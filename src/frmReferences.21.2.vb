@@ -109,6 +109,7 @@ Partial Public Class frmReferences
             EmplacementDuFichier("359", nomDuFichier)
             EnregistreCeDocument(entree, nomDuFichier)
         Catch ex As Exception
+            BP_Log("frmReferences.Ajouter_BCB : " & ex.Message & vbNewLine & ex.StackTrace)
         End Try
     End Sub
 
@@ -201,6 +202,7 @@ Partial Public Class frmReferences
             EmplacementDuFichier("362", nomDuFichier)
             EnregistreCeDocument(entree, nomDuFichier)
         Catch ex As Exception
+            BP_Log("frmReferences.Ajouter_JFB : " & ex.Message & vbNewLine & ex.StackTrace)
         End Try
     End Sub
     ''' <summary>
@@ -286,6 +288,7 @@ Partial Public Class frmReferences
             EmplacementDuFichier("676", nomDuFichier)
             EnregistreCeDocument(entree, nomDuFichier)
         Catch ex As Exception
+            BP_Log("frmReferences.Ajouter_Burkitt : " & ex.Message & vbNewLine & ex.StackTrace)
         End Try
     End Sub
     ''' <summary>
@@ -421,7 +424,7 @@ Partial Public Class frmReferences
             EmplacementDuFichier("682", nomDuFichier)
             EnregistreCeDocument(entree, nomDuFichier)
         Catch ex As Exception
-            ' Only this page logs a failure while building. The page is then not saved.
+            ' A failure while building is logged. The page is then not saved.
             BP_Log("frmReferences.Ajouter_Horae : " & ex.Message & vbNewLine & ex.StackTrace)
         End Try
     End Sub
