@@ -6,7 +6,7 @@ Partial Class frmReferences
         EmplacementDuFichier(851, Source)
         ' The reader is opened outside the Try, so a missing commentary file throws out of the
         ' method and no page is saved.
-        Dim MonStreamReader As New System.IO.StreamReader(Source)
+        Dim MonStreamReader As System.IO.StreamReader
         Dim MaLigne As String = ""
         Dim LeNomDuLivre As String = ""
         Dim LeNomDuLivre2 As String = Mid(mot, 1, 3)
@@ -35,6 +35,7 @@ Partial Class frmReferences
         MonStreamReader2.Close()
         Dim MonVersetDeBaseDansCeRange As Boolean = False
         Dim MonVersetAvecLeNumeroDeLaBibleDeReference As String = ""
+        MonStreamReader = New System.IO.StreamReader(Source)
         Try
             Do While MonStreamReader.Peek <> -1
                 MaLigne = MonStreamReader.ReadLine()
@@ -159,7 +160,7 @@ TraitementFin:
     Private Sub Ajouter_Benson(ByVal mot As String)
         Dim Source As String = ""
         EmplacementDuFichier(663, Source)
-        Dim MonStreamReader As New System.IO.StreamReader(Source)
+        Dim MonStreamReader As System.IO.StreamReader
         Dim MaLigne As String = ""
         Dim LeNomDuLivre As String = ""
         Dim LeNomDuLivre2 As String = Mid(mot, 1, 3)
@@ -180,6 +181,7 @@ TraitementFin:
         MonStreamReader2.Close()
         Dim MonVersetDeBaseDansCeRange As Boolean = False
         Dim MonVersetAvecLeNumeroDeLaBibleDeReference As String = ""
+        MonStreamReader = New System.IO.StreamReader(Source)
         Try
             Do While MonStreamReader.Peek <> -1
                 MaLigne = MonStreamReader.ReadLine()
@@ -288,7 +290,7 @@ TraitementFin:
     Private Sub Ajouter_Fairbairn(ByVal mot As String)
         Dim Source As String = ""
         EmplacementDuFichier(750, Source)
-        Dim MonStreamReader As New System.IO.StreamReader(Source)
+        Dim MonStreamReader As System.IO.StreamReader
         Dim MaLigne As String = ""
         Dim LeNomDuLivre As String = ""
         Dim LeNomDuLivre2 As String = Mid(mot, 1, 3)
@@ -310,14 +312,16 @@ TraitementFin:
         Dim MonVersetDeBaseDansCeRange As Boolean = False
         Dim MonVersetAvecLeNumeroDeLaBibleDeReference As String = ""
         Dim MonCommentairePréliminaire As String = ""
+        MonStreamReader = New System.IO.StreamReader(Source)
         Try
             Do While MonStreamReader.Peek <> -1
                 MaLigne = MonStreamReader.ReadLine()
+TesteLaLigne:
                 MaLigne = Trim(MaLigne)
-                ' Unlike the other two readers, a header only needs to contain the verse, so "@X
-                ' 1:3" also matches "@X 1:30" or "@X 1:3-5" and each such entry is gathered into
-                ' the preliminary text.
-                If MaLigne = MonVerset Or InStr(MaLigne, MonVerset) <> 0 Then
+                ' Unlike the other two readers, a header only needs to contain the verse not
+                ' followed by another digit, so "@X 1:3" also matches "@X 1:3-5" but not "@X 1:30",
+                ' and each such entry is gathered into the preliminary text.
+                If MaLigne = MonVerset Or (InStr(MaLigne, MonVerset) <> 0 AndAlso Not IsNumeric(Mid(MaLigne, InStr(MaLigne, MonVerset) + MonVerset.Length, 1))) Then
                     Do
 RetourDeLaLigneSuivante0:
                         MaLigne = MonStreamReader.ReadLine()
@@ -349,9 +353,9 @@ RetourDeLaLigneSuivante0:
                         Do
 RetourDeLaLigneSuivante1:
                             MaLigne = MonStreamReader.ReadLine()
-                            ' Exit Do instead of GoTo keeps the file scan going, so several
-                            ' matching ranges can each add their text. The "@" line that ends a
-                            ' range is used up here and is not itself tested as a header.
+                            ' Exit Do and the jump to TesteLaLigne keep the file scan going, so
+                            ' several matching ranges can each add their text. The "@" line that
+                            ' ends a range is then itself tested as a header.
                             If MaLigne Is Nothing Then Exit Do
                             If InStr(MaLigne, "@") = 0 Then
                                 MaLigne = Trim(MaLigne)
@@ -359,7 +363,7 @@ RetourDeLaLigneSuivante1:
                                     MonCommentaire = MonCommentaire & vbCrLf & MaLigne
                                 End If
                             Else
-                                Exit Do
+                                GoTo TesteLaLigne
                             End If
                         Loop
                     End If
