@@ -56,7 +56,7 @@ Partial Public Class frmReferences
                         ligneDuFichier = streamFichier.ReadLine
                         ' Reaching the next "@" header ends the whole scan, not just this entry,
                         ' so no range header after the exact entry is examined.
-                        If InStr(ligneDuFichier, "@") Then
+                        If ligneDuFichier Is Nothing OrElse InStr(ligneDuFichier, "@") <> 0 Then
                             Exit While
                         End If
                         ' A line that ends in a digit and contains ":" is taken as the next
@@ -91,7 +91,7 @@ Partial Public Class frmReferences
                     If boolIsInRange = True Then
                         Do 'Pour boucler tant qu'il n'y a pas de @
                             ligneDuFichier = streamFichier.ReadLine
-                            If InStr(ligneDuFichier, "@") Then
+                            If ligneDuFichier Is Nothing OrElse InStr(ligneDuFichier, "@") <> 0 Then
                                 Exit While
                             End If
                             ligneDuFichier = Trim(ligneDuFichier)
@@ -232,7 +232,7 @@ Partial Public Class frmReferences
                         ligneDuFichier = streamFichier.ReadLine
                         ' The next entry header is recognised by " --" together with ":". Reaching
                         ' it ends the whole scan.
-                        If InStr(ligneDuFichier, " --") <> 0 And InStr(ligneDuFichier, ":") <> 0 Then
+                        If ligneDuFichier Is Nothing OrElse (InStr(ligneDuFichier, " --") <> 0 And InStr(ligneDuFichier, ":") <> 0) Then
                             Exit While
                         End If
 
@@ -278,7 +278,7 @@ Partial Public Class frmReferences
                         Do
                             ligneDuFichier = streamFichier.ReadLine
 
-                            If InStr(ligneDuFichier, " --") <> 0 And InStr(ligneDuFichier, ":") <> 0 Then
+                            If ligneDuFichier Is Nothing OrElse (InStr(ligneDuFichier, " --") <> 0 And InStr(ligneDuFichier, ":") <> 0) Then
                                 Exit While
                             End If
 
@@ -410,7 +410,7 @@ Partial Public Class frmReferences
                 If ligneDuFichier = strLigneAlire Then
                     Do 'Pour boucler tant qu'il n'y a pas de @
                         ligneDuFichier = streamFichier.ReadLine
-                        If InStr(ligneDuFichier, "@") Then
+                        If ligneDuFichier Is Nothing OrElse InStr(ligneDuFichier, "@") <> 0 Then
                             Exit While
                         End If
 
@@ -437,7 +437,7 @@ Partial Public Class frmReferences
                             ' "@"; the first is discarded.
                             ligneDuFichier = streamFichier.ReadLine 'on saute une ligne
                             ligneDuFichier = streamFichier.ReadLine
-                            If InStr(ligneDuFichier, "@") Then
+                            If ligneDuFichier Is Nothing OrElse InStr(ligneDuFichier, "@") <> 0 Then
                                 Exit While
                             End If
                             ligneDuFichier = Trim(ligneDuFichier)
