@@ -121,7 +121,7 @@ Partial Public Class frmReferences
             fctNavigationGenerale.EnregistreCeDocument(somethingtoWrite, cheminFichier_HTML)
 
         Catch ex As Exception
-
+            fctGestionDesErreurs.BP_Log("frmReferences.Ajouter_BCB : " & ex.Message & vbNewLine & ex.StackTrace)
         End Try
 
     End Sub
@@ -223,7 +223,7 @@ Partial Public Class frmReferences
             fctNavigationGenerale.EnregistreCeDocument(somethingtoWrite, cheminFichier_HTML)
 
         Catch ex As Exception
-
+            fctGestionDesErreurs.BP_Log("frmReferences.Ajouter_JFB : " & ex.Message & vbNewLine & ex.StackTrace)
         End Try
 
     End Sub
@@ -317,7 +317,7 @@ Partial Public Class frmReferences
             fctNavigationGenerale.EnregistreCeDocument(somethingtoWrite, cheminFichier_HTML)
 
         Catch ex As Exception
-
+            fctGestionDesErreurs.BP_Log("frmReferences.Ajouter_Burkitt : " & ex.Message & vbNewLine & ex.StackTrace)
         End Try
 
     End Sub
