@@ -48,9 +48,8 @@ Partial Public Class frmReferences
                 Lecture = Trim(Lecture)
 
                 If Lecture = VersetSuivant Then
-                    ' The line right after the matching header is read and dropped without any
-                    ' check, so the first line of an entry never appears on the page.
-                    Lecture = mySr.ReadLine
+                    ' Reading goes on with the line right after the matching header, so the first
+                    ' line of an entry appears on the page.
 
                     While True
 
@@ -204,10 +203,12 @@ Partial Public Class frmReferences
         Dim MotGrecTrouve As Boolean = False
 
         Dim LIGNEff As String = ""
+        Dim Reprendre As Boolean = False
 
         Try
-            While mySr.Peek <> -1
-                Lecture = mySr.ReadLine
+            While Reprendre OrElse mySr.Peek <> -1
+                If Not Reprendre Then Lecture = mySr.ReadLine
+                Reprendre = False
                 Lecture = Trim(Lecture)
 
                 If Lecture = VersetSuivant Then
@@ -219,6 +220,7 @@ Partial Public Class frmReferences
                             ' Exit While ends only this entry, so the scan goes on, and one pass
                             ' can gather the chapter entry, the verse entry and every matching
                             ' range.
+                            Reprendre = Lecture IsNot Nothing
                             Exit While
                         End If
 
@@ -243,6 +245,7 @@ Partial Public Class frmReferences
 
                         Lecture = mySr.ReadLine
                         If Lecture Is Nothing OrElse InStr(Lecture, "@") <> 0 Then
+                            Reprendre = Lecture IsNot Nothing
                             Exit While
                         End If
 
@@ -288,6 +291,7 @@ Partial Public Class frmReferences
 
                             Lecture = mySr.ReadLine
                             If Lecture Is Nothing OrElse InStr(Lecture, "@") <> 0 Then
+                                Reprendre = Lecture IsNot Nothing
                                 Exit While
                             End If
 
@@ -430,10 +434,12 @@ Partial Public Class frmReferences
         Dim MotGrecTrouve As Boolean = False
 
         Dim LIGNEff As String = ""
+        Dim Reprendre As Boolean = False
 
         Try
-            While mySr.Peek <> -1
-                Lecture = mySr.ReadLine
+            While Reprendre OrElse mySr.Peek <> -1
+                If Not Reprendre Then Lecture = mySr.ReadLine
+                Reprendre = False
                 Lecture = Trim(Lecture)
 
                 If Lecture = VersetSuivant Then
@@ -442,6 +448,7 @@ Partial Public Class frmReferences
 
                         Lecture = mySr.ReadLine
                         If Lecture Is Nothing OrElse InStr(Lecture, "@") <> 0 Then
+                            Reprendre = Lecture IsNot Nothing
                             Exit While
                         End If
 
@@ -465,6 +472,7 @@ Partial Public Class frmReferences
 
                         Lecture = mySr.ReadLine
                         If Lecture Is Nothing OrElse InStr(Lecture, "@") <> 0 Then
+                            Reprendre = Lecture IsNot Nothing
                             Exit While
                         End If
 
@@ -502,6 +510,7 @@ Partial Public Class frmReferences
 
                             Lecture = mySr.ReadLine
                             If Lecture Is Nothing OrElse InStr(Lecture, "@") <> 0 Then
+                                Reprendre = Lecture IsNot Nothing
                                 Exit While
                             End If
 
