@@ -41,15 +41,17 @@ Partial Public Class frmReferences
         srBP_Text.Close()
         Dim EsclaveRangeExiste As Boolean = False
         Dim EsclaveVerse$ = "", single_info$ = ""
+        Dim Reprise As Boolean = False
         Try
-            While sr1.Peek <> -1
-                V1 = sr1.ReadLine
+            While sr1.Peek <> -1 Or Reprise
+                If Not Reprise Then V1 = sr1.ReadLine
+                Reprise = False
                 V1 = Trim(V1)
                 If V1 = Cu Then
                     Do
                         V1 = sr1.ReadLine
                         If V1 Is Nothing Then Exit Do
-                        If InStr(V1, "@") <> 0 Then Exit Do
+                        If InStr(V1, "@") <> 0 Then Reprise = True : Exit Do
                         V1 = Trim(V1)
                         If V1 <> "" Then
                             If V1 <> "" Then Citation &= vbCrLf & V1
@@ -62,7 +64,7 @@ Partial Public Class frmReferences
                         ' A line that repeats the verse heading is skipped. It does not end the
                         ' block, even though it contains "@".
                         If InStr(V1, Cub) = 0 Then
-                            If InStr(V1, "@") <> 0 Then Exit Do
+                            If InStr(V1, "@") <> 0 Then Reprise = True : Exit Do
                             V1 = Trim(V1)
                             If V1 <> "" Then
                                 If InStr(V1, "]") <> 0 Then V1 = "<b><font color = 'green'>" & V1
@@ -84,7 +86,7 @@ Partial Public Class frmReferences
                         Do
                             V1 = sr1.ReadLine
                             If V1 Is Nothing Then Exit Do
-                            If InStr(V1, "@") <> 0 Then Exit Do
+                            If InStr(V1, "@") <> 0 Then Reprise = True : Exit Do
                             V1 = Trim(V1)
                             If V1 <> "" Then
                                 If InStr(V1, "]") <> 0 Then V1 = "<b><font color = 'green'>" & V1
@@ -191,15 +193,17 @@ Partial Public Class frmReferences
         srBP_Text.Close()
         Dim EsclaveRangeExiste As Boolean = False
         Dim EsclaveVerse$ = "", single_info$ = ""
+        Dim Reprise As Boolean = False
         Try
-            While sr1.Peek <> -1
-                V1 = sr1.ReadLine
+            While sr1.Peek <> -1 Or Reprise
+                If Not Reprise Then V1 = sr1.ReadLine
+                Reprise = False
                 V1 = Trim(V1)
                 If V1 = Cu Then
                     Do
                         V1 = sr1.ReadLine
                         If V1 Is Nothing Then Exit Do
-                        If InStr(V1, "@") <> 0 Then Exit Do
+                        If InStr(V1, "@") <> 0 Then Reprise = True : Exit Do
                         V1 = Trim(V1)
                         If V1 <> "" Then
                             If V1 <> "" Then Citation &= vbCrLf & V1
@@ -210,7 +214,7 @@ Partial Public Class frmReferences
                         V1 = sr1.ReadLine
                         If V1 Is Nothing Then Exit Do
                         If InStr(V1, Cub) = 0 Then
-                            If InStr(V1, "@") <> 0 Then Exit Do
+                            If InStr(V1, "@") <> 0 Then Reprise = True : Exit Do
                             V1 = Trim(V1)
                             If V1 <> "" Then
                                 If InStr(V1, "]") <> 0 Then V1 = "<b><font color = 'green'>" & V1
@@ -230,7 +234,7 @@ Partial Public Class frmReferences
                         Do
                             V1 = sr1.ReadLine
                             If V1 Is Nothing Then Exit Do
-                            If InStr(V1, "@") <> 0 Then Exit Do
+                            If InStr(V1, "@") <> 0 Then Reprise = True : Exit Do
                             V1 = Trim(V1)
                             If V1 <> "" Then
                                 If InStr(V1, "]") <> 0 Then V1 = "<b><font color = 'green'>" & V1
