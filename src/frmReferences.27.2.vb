@@ -399,11 +399,11 @@ Partial Public Class frmReferences
 
                 If Mid(strLine, 1, recherche2.Length) = recherche2 Then
 
-                    Do
+                    ' The heading line itself is added first, uncoloured, and its "_" later
+                    ' becomes a space.
+                    Texte &= vbCrLf & strLine
 
-                        ' The heading line itself is added first, uncoloured, and its "_" later
-                        ' becomes a space.
-                        Texte &= vbCrLf & strLine
+                    Do
 
                         strLine = MonStreamReader.ReadLine()
                         If strLine Is Nothing Then Exit Try
