@@ -56,10 +56,9 @@ Partial Public Class frmReferences
                     ligne = Mid(ligne, InStr(ligne, " ") + 1, ligne.Length)
                     liste = liste & ", " & ligne
                     ' The theme key is the first word of the lowercased line, so "Abc def" gives
-                    ' "abc". A matching line with no space makes the length -1 and Mid throws. The
-                    ' Try below then ends the scan, but the entry was already added to liste
-                    ' above.
-                    thèmes = Mid(mot1, 1, InStr(mot1, " ") - 1)
+                    ' "abc". A matching line with no space uses the whole lowercased line as its
+                    ' key.
+                    thèmes = Mid(mot1, 1, If(InStr(mot1, " ") > 0, InStr(mot1, " ") - 1, mot1.Length))
                     ' Replace here is case-sensitive, so only the exact form of mot and its
                     ' capitalised form are bolded. A line found through the lowercase Contains
                     ' test in another casing stays unbolded.
