@@ -190,7 +190,6 @@ Partial Public Class frmReferences
         Dim empFichier As String = ""
         EmplacementDuFichier(baseThemesFR, empFichier)
 
-        Dim sr As StreamReader = New StreamReader(empFichier)
         Dim txt As String = ""
 
         'création d'un objet dynamique Picturebox 
@@ -228,6 +227,8 @@ Partial Public Class frmReferences
         Dim sr2 As StreamReader = New StreamReader(empFichier2)
         lexique = sr2.ReadToEnd
         sr2.Close()
+
+        Dim sr As StreamReader = New StreamReader(empFichier)
 
         Try
             Do While sr.Peek <> -1
@@ -375,7 +376,7 @@ Partial Public Class frmReferences
                     ' bold.
                     txt = Replace(txt, MotComplet.ToUpper, "<b>" & MotComplet.ToUpper & "</b>")
 
-                    hom = "<a title = 'Consulter cette entrée ' href = '#*PDB_" & Actuel & "'>" & Trim(txt) & "</a>"
+                    hom = "<a title = 'Consulter cette entrée ' href = '#*PDB_" & Replace(Actuel, "'", "&#39;") & "'>" & Trim(txt) & "</a>"
 
                     Definition_PDB(Actuel, strDefinition)
                     strDefinition = "<p align = 'justify'><table width='' border='0'>" & _
@@ -497,10 +498,9 @@ Partial Public Class frmReferences
                     Definition_Westphal(Actuel, strDefinition)
 
                     ' An entry whose definition comes back empty is left off the page but stays in
-                    ' bibleini. The icon can then appear while the page shows only the header,
-                    ' without "Aucune entrée."
+                    ' bibleini, so the hover text can still list it.
                     If strDefinition <> "" Then
-                        hom = "<a title = 'Consulter cette entrée ' href = '#*DEB_" & Actuel & "'>" & Trim(txt) & "</a>"
+                        hom = "<a title = 'Consulter cette entrée ' href = '#*DEB_" & Replace(Actuel, "'", "&#39;") & "'>" & Trim(txt) & "</a>"
                         strDefinition = "<p align = 'justify'><table width='' border='0'>" & _
                             "  <tr>" & _
                             "    <td width='10'>&nbsp;</td>" & _
@@ -517,7 +517,7 @@ Partial Public Class frmReferences
 
         sr.Close()
 
-        If bibleini <> "" Then
+        If homonymies <> "" Then
 
             bibleini = Mid(bibleini, 2, bibleini.Length)
             bibleini = Replace(bibleini, "|", vbNewLine)
@@ -550,7 +550,7 @@ Partial Public Class frmReferences
                                  "' width='38' height='57' border = '0' /></a><b><font size = '4'>  " & "Westphal, Dictionnaire Encyclopédique de la Bible" & _
                                  "</font><font face = 'Gentium' size = '3'></b> "
 
-            If bibleini = "" Then
+            If homonymies = "" Then
                 homonymies = "<br>Aucune entrée."
             End If
 
