@@ -54,6 +54,7 @@ Partial Public Class frmReferences
                 If ligne = debutService Then
                     Do
                         ligne = FichierGaebelein.ReadLine
+                        If ligne Is Nothing Then Exit Try
                         ' Any "@" marks the next entry. Exit Try ends the whole search, so only
                         ' the first matching entry is collected.
                         If InStr(ligne, "@") Then Exit Try
@@ -88,6 +89,7 @@ Partial Public Class frmReferences
                     If resultatComparaisonRange = True Then
                         Do
                             ligne = FichierGaebelein.ReadLine
+                            If ligne Is Nothing Then Exit Try
                             If InStr(ligne, "@") Then Exit Try
                             ligne = Trim(ligne)
                             If ligne <> "" Then
@@ -202,6 +204,7 @@ Partial Public Class frmReferences
                 If ligne = debutService Then
                     Do
                         ligne = FichierCMC.ReadLine
+                        If ligne Is Nothing Then Exit Try
                         If InStr(ligne, "@") Then Exit Try
                         If IsNumeric(Right(ligne, 1)) And InStr(ligne, ":") And ligne <> "" Then Exit Do
                         ligne = Trim(ligne)
@@ -223,6 +226,7 @@ Partial Public Class frmReferences
                     If resultatComparaisonRange = True Then
                         Do
                             ligne = FichierCMC.ReadLine
+                            If ligne Is Nothing Then Exit Try
                             If InStr(ligne, "@") Then Exit Try
                             ligne = Trim(ligne)
                             If ligne <> "" Then
@@ -324,6 +328,7 @@ Partial Public Class frmReferences
                 If ligne = debutService Then
                     Do
                         ligne = FichierBCP.ReadLine
+                        If ligne Is Nothing Then Exit Try
                         If InStr(ligne, "@") Then Exit Try
                         ligne = Trim(ligne)
                         If ligne <> "" Then
@@ -343,6 +348,7 @@ Partial Public Class frmReferences
                     If resultatComparaisonRange = True Then
                         Do
                             ligne = FichierBCP.ReadLine
+                            If ligne Is Nothing Then Exit Try
                             If InStr(ligne, "@") Then Exit Try
                             ligne = Trim(ligne)
                             If ligne <> "" Then
