@@ -49,12 +49,12 @@ Partial Public Class frmReferences
                 ' colon ends only this entry, and scanning resumes from that line, so a range
                 ' entry further down can still add text.
                 If s = cherche Then
-                    While True
+                    While leFichSUTt.Peek <> -1
                         s = leFichSUTt.ReadLine
                         If InStr(s, "@") <> 0 Then
                             GoTo Bye
                         End If
-                        If IsNumeric(Microsoft.VisualBasic.Right(s, 1)) And InStr(s, ":") <> 0 And s <> "" Then
+                        If IsNumeric(Microsoft.VisualBasic.Right(s.TrimEnd(), 1)) And InStr(s, ":") <> 0 And s <> "" Then
                             Exit While
                         Else
                             s = Trim(s)
@@ -83,7 +83,7 @@ Partial Public Class frmReferences
 
                     frmMain.VerifSiMonVersetEstDansCeRange(s, MotAvant, TheBible, derniereLine)
                     If derniereLine = True Then
-                        While True
+                        While leFichSUTt.Peek <> -1
                             s = leFichSUTt.ReadLine
                             If InStr(s, "@") <> 0 Then
                                 GoTo Bye
@@ -200,7 +200,7 @@ Bye:
                 ' An exact entry stops at an "@" line, which ends the search, or at a line ending
                 ' in a digit with a colon, after which scanning continues.
                 If s = cherche Then
-                    While True
+                    While leFichSUTt.Peek <> -1
                         s = leFichSUTt.ReadLine
                         If InStr(s, "@") <> 0 Then
                             GoTo Bye
@@ -229,7 +229,7 @@ Bye:
 
                     frmMain.VerifSiMonVersetEstDansCeRange(s, MotAvant, TheBible, derniereLine)
                     If derniereLine = True Then
-                        While True
+                        While leFichSUTt.Peek <> -1
                             s = leFichSUTt.ReadLine
                             If InStr(s, "@") <> 0 Then
                                 GoTo Bye
@@ -340,7 +340,7 @@ Bye:
                 s = Trim(s)
                 If s = cherche Then
                     trouvecbc = True
-                    While True
+                    While leFichCBCt.Peek <> -1
                         s = leFichCBCt.ReadLine
                         If InStr(s, "@") <> 0 Then
                             GoTo Bye
@@ -367,7 +367,7 @@ Bye:
 
                     frmMain.VerifSiMonVersetEstDansCeRange(s, MotAvant, TheBible, derniereLine)
                     If derniereLine = True Then
-                        While True
+                        While leFichCBCt.Peek <> -1
                             s = leFichCBCt.ReadLine
                             If InStr(s, "@") <> 0 Then
                                 GoTo Bye
