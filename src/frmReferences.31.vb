@@ -101,7 +101,7 @@ Partial Public Class frmReferences
 
                         Do
                             texte = SR.ReadLine
-                            If InStr(texte, "@") <> 0 Then
+                            If texte Is Nothing OrElse InStr(texte, "@") <> 0 Then
                                 Exit While
                             End If
 
@@ -236,7 +236,7 @@ Partial Public Class frmReferences
                     ' next "@" header.
                     Do
                         texte = SR.ReadLine
-                        If InStr(texte, "@") <> 0 Then
+                        If texte Is Nothing OrElse InStr(texte, "@") <> 0 Then
                             ' The next header ends the scan, so only the first matching entry is
                             ' kept.
                             Exit While
@@ -266,7 +266,7 @@ Partial Public Class frmReferences
 
                         Do
                             texte = SR.ReadLine
-                            If InStr(texte, "@") <> 0 Then
+                            If texte Is Nothing OrElse InStr(texte, "@") <> 0 Then
                                 Exit While
                             End If
 
@@ -424,7 +424,7 @@ Partial Public Class frmReferences
 
                         Do
                             texte = SR.ReadLine
-                            If InStr(texte, "@") <> 0 Then
+                            If texte Is Nothing OrElse InStr(texte, "@") <> 0 Then
                                 Exit While
                             End If
 
