@@ -50,27 +50,28 @@ Partial Public Class frmReferences
                         'A partir de maintenant, c'est là que je commence la boucle.
                         Do
                             ligneCatenaIndexe = objReaderCatenaIndexe.ReadLine
-                            If InStr(ligneCatenaIndexe, "@") Then
+                            If ligneCatenaIndexe Is Nothing OrElse InStr(ligneCatenaIndexe, "@") <> 0 Then
 
                                 ' Exit Try leaves both loops and skips the Catch. Only the first
                                 ' matching entry is collected, ending at the next '@' line.
                                 Exit Try
                             End If
                             If ligneCatenaIndexe <> "" Then
+                                Dim ligneVer As Boolean = (Mid(ligneCatenaIndexe, 1, 4) = "Ver ")
                                 ' Lines starting 'Ver ' go grey italic and are kept out of the two
                                 ' green-prefix steps below.
                                 If Mid(ligneCatenaIndexe, 1, 4) = "Ver " Then
                                     ligneCatenaIndexe = "<font color = 'grey'><i>" & ligneCatenaIndexe & "</i><font color = 'black'>"
                                 End If
-                                If InStr(ligneCatenaIndexe, ":") <> 0 And Mid(ligneCatenaIndexe, 1, 4) <> "Ver " Then
-                                    versetIdentifié = "</i><font color = 'green'>" & Mid(ligneCatenaIndexe, 1, InStr(ligneCatenaIndexe, ":")) & "<font black>"
+                                If InStr(ligneCatenaIndexe, ":") <> 0 And Not ligneVer Then
+                                    versetIdentifié = "</i><font color = 'green'>" & Mid(ligneCatenaIndexe, 1, InStr(ligneCatenaIndexe, ":")) & "<font color = 'black'>"
                                     ligneCatenaIndexe = versetIdentifié & Mid(ligneCatenaIndexe, InStr(ligneCatenaIndexe, ":") + 1, ligneCatenaIndexe.Length)
                                 End If
                                 ' This step works on the line the colon step may already have
                                 ' wrapped. The inserted tags hold no period, so it wraps
                                 ' everything before the first source period, including the green
                                 ' colon prefix.
-                                If InStr(ligneCatenaIndexe, ".") <> 0 And Mid(ligneCatenaIndexe, 1, 4) <> "Ver " Then
+                                If InStr(ligneCatenaIndexe, ".") <> 0 And Not ligneVer Then
                                     versetIdentifié = "</i><font color = 'green'>" & Mid(ligneCatenaIndexe, 1, InStr(ligneCatenaIndexe, ".")) & "<font black>"
                                     ligneCatenaIndexe = versetIdentifié & Mid(ligneCatenaIndexe, InStr(ligneCatenaIndexe, ".") + 1, ligneCatenaIndexe.Length)
                                 End If
@@ -116,8 +117,7 @@ Partial Public Class frmReferences
         End If
 
         Dim EmplacementCatenaLogo As String = ""
-        ' Failures while building or saving the page fall into an empty Catch and are not logged,
-        ' unlike read errors.
+        ' Failures while building or saving the page are logged, as read errors are.
         Try
             fctNavigationGenerale.EmplacementDuFichier(653, EmplacementCatenaLogo)
             ' The logo links back to the '#menu' anchor; 'CAT' is the anchor this section is
@@ -138,7 +138,7 @@ Partial Public Class frmReferences
             fctNavigationGenerale.EnregistreCeDocument(textenéophyte, EmplacementWre)
 
         Catch eCatena1 As Exception
-
+            fctGestionDesErreurs.BP_Log("frmReferences.Ajouter_Catena : " & eCatena1.Message & vbCrLf & eCatena1.StackTrace)
         End Try
 
     End Sub
@@ -174,7 +174,7 @@ Partial Public Class frmReferences
                         ligne = objReader.ReadLine
                         ' Any '@' line ends the entry, and Exit Try stops the whole read after the
                         ' first match.
-                        If InStr(ligne, "@") <> 0 Then
+                        If ligne Is Nothing OrElse InStr(ligne, "@") <> 0 Then
 
                             Exit Try
                         End If
@@ -247,7 +247,7 @@ Partial Public Class frmReferences
             fctNavigationGenerale.EnregistreCeDocument(texteaffiche, EmplacementWre)
 
         Catch eVins1 As Exception
-
+            fctGestionDesErreurs.BP_Log("frmReferences.Ajouter_VWS : " & eVins1.Message & vbCrLf & eVins1.StackTrace)
         End Try
 
     End Sub
@@ -279,7 +279,7 @@ Partial Public Class frmReferences
                 If InStr(ligne, recherche) <> 0 Then
                     Do
                         ligne = objReader.ReadLine
-                        If InStr(ligne, "@") <> 0 Then
+                        If ligne Is Nothing OrElse InStr(ligne, "@") <> 0 Then
                             Exit Try
                         End If
                         ' A line containing ' <' also ends the entry.
@@ -384,7 +384,7 @@ Partial Public Class frmReferences
                         ligne = objReader.ReadLine
                         ' Reaching the next '#' heading before the verse ends the search with no
                         ' entry.
-                        If InStr(ligne, "#") <> 0 Then
+                        If ligne Is Nothing OrElse InStr(ligne, "#") <> 0 Then
 
                             Exit Try
                         End If
