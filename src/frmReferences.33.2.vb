@@ -83,6 +83,7 @@ Partial Public Class frmReferences
                     str2 = t(lg)
                     If InStr(str2, texteATrouverA) <> 0 Then 'repérage du nom du livre et du chapitre
                         Do While True
+                            If lg >= UBound(t) Then Exit For
                             lg = lg + 1
                             str2 = t(lg)
                             If InStr(str2, "@") <> 0 Then
@@ -99,6 +100,7 @@ Partial Public Class frmReferences
                         Loop
 
                         Do While True
+                            If lg >= UBound(t) Then Exit For
                             lg = lg + 1
                             str2 = t(lg)
                             If InStr(str2, """nm""") <> 0 Then
@@ -339,8 +341,8 @@ Sortie:
         Dim str As New StreamReader(fichier) 'instanciation du StreamReader
         Dim str2 As String = ""
         ' The key is "@", the abbreviation as rewritten by LivresFRtoEN, then mot from its fourth
-        ' character. The match is on prefix, so a key ending "8:2" also accepts a line for verse
-        ' 20; the first match wins.
+        ' character. The match is on prefix, but a key ending "8:2" does not accept a line for
+        ' verse 20; the first match wins.
         Dim oldMot As String = "@" & Abrev & Mid(mot, 4, mot.Length)
         Dim containseCAT As String = ""
         Dim RésultatseCAT As String = ""
@@ -353,7 +355,7 @@ Sortie:
             Do While str.Peek <> -1
                 str2 = str.ReadLine()
                 str2 = Trim(str2)
-                If Strings.Left(str2, oldMot.Length) = oldMot Then
+                If Strings.Left(str2, oldMot.Length) = oldMot AndAlso Not (str2.Length > oldMot.Length AndAlso Char.IsDigit(str2(oldMot.Length))) Then
                     ' Non-empty lines alternate: the first after the key and every second one
                     ' after it get the icon in bold, those between are indented grey italics.
                     ' Lines containing "http" are skipped and do not flip the alternation.
@@ -443,7 +445,7 @@ Sortie:
             Do While str.Peek <> -1
                 str2 = str.ReadLine()
                 str2 = Trim(str2)
-                If Strings.Left(str2, oldMot.Length) = oldMot Then
+                If Strings.Left(str2, oldMot.Length) = oldMot AndAlso Not (str2.Length > oldMot.Length AndAlso Char.IsDigit(str2(oldMot.Length))) Then
                     Do While True
                         str2 = str.ReadLine 'mot
                         If str2 Is Nothing Then Exit Do
