@@ -362,19 +362,20 @@ Partial Public Class frmReferences
                             If ligne <> "" Then
                                 ' Tested on the untrimmed line, so an indented "Ver " line is
                                 ' treated as ordinary text.
+                                Dim estLigneVer As Boolean = (Mid(ligne, 1, 4) = "Ver ")
                                 If Mid(ligne, 1, 4) = "Ver " Then
                                     ligne = "<font color = 'grey'><i>" & ligne & "</i><font color = 'black'>"
                                 End If
 
-                                If InStr(ligne, ":") <> 0 And Mid(ligne, 1, 4) <> "Ver " Then
-                                    versetrange = "</i><font color = 'green'>" & Mid(ligne, 1, InStr(ligne, ":")) & "<font black>"
+                                If InStr(ligne, ":") <> 0 And Not estLigneVer Then
+                                    versetrange = "</i><font color = 'green'>" & Mid(ligne, 1, InStr(ligne, ":")) & "<font color = 'black'>"
                                     ligne = versetrange & (Mid(ligne, InStr(ligne, ":") + 1, ligne.Length))
                                 End If
 
                                 ' Runs on the line as rewritten above. For a line with both ':'
                                 ' and '.', the green part ends at the first '.' of the rewritten
                                 ' text, tags included.
-                                If InStr(ligne, ".") <> 0 And Mid(ligne, 1, 4) <> "Ver " Then
+                                If InStr(ligne, ".") <> 0 And Not estLigneVer Then
                                     versetrange = "</i><font color = 'green'>" & Mid(ligne, 1, InStr(ligne, ".")) & "<font black>"
                                     ligne = versetrange & (Mid(ligne, InStr(ligne, ".") + 1, ligne.Length))
                                 End If
@@ -421,7 +422,7 @@ Partial Public Class frmReferences
         Dim Catena_emplacement As String = ""
 
         Try
-            ' Errors here are swallowed without logging, and this page gets no Scripturize pass.
+            ' Errors here are logged, and this page gets no Scripturize pass.
             EmplacementDuFichier(CStr(653), Catena_emplacement)
             Dim EnteteCatena As String = "<a name = 'CAT'><a href = '#menu'><img alt = 'Thomas d''Aquin, Catena Aurea' src='" & Catena_emplacement & "' width='38' height='57' border = '0' /></a><b><font size = '4'>  Thomas d'Aquin, Catena Aurea</font><font face = 'Gentium' size = '3'></b> "
             If mot_resultat = "" Then mot_commentaire = "<br>Aucune entrée."
@@ -430,7 +431,7 @@ Partial Public Class frmReferences
             EmplacementDuFichier(CStr(652), CatenaAureaFichiertemp_emplacement)
             EnregistreCeDocument(mot_commentaire, CatenaAureaFichiertemp_emplacement)
         Catch ex As Exception
-
+            BP_Log("frmReferences.Ajouter_Catena : " & ex.Message & vbNewLine & ex.StackTrace)
         End Try
     End Sub
 
@@ -524,7 +525,7 @@ Partial Public Class frmReferences
             EnregistreCeDocument(mot_commentaire, emplacement_Fichier_Resultat_vine)
 
         Catch ex As Exception
-
+            BP_Log("frmReferences.Ajouter_VWS : " & ex.Message & vbNewLine & ex.StackTrace)
         End Try
 
     End Sub
