@@ -237,13 +237,12 @@ Partial Public Class frmReferences
 
             EmplacementDuFichier(389, pied_de_notes) '//\Images\haut_nbs.gif
             Dim nbs_debut As String = "<a name = 'NBSNOTES'><a href = '#menu'><img alt = 'Nouvelle Bible Segond, Notes' src='" & pied_de_notes & "' width='38' height='57' border = '0' /></a><b><font size = '4'>  Nouvelle Bible Segond, Notes</font><font face = 'Gentium' size = '3'></b> "
-            résultats = nbs_debut & "<br><font face= 'Gentium' size = '3'>" & résultats & "</b><font color = 'black'>"
-
-            ' This check runs after the heading was prepended, so an empty result replaces the
-            ' heading as well.
+            ' The placeholder is set before the heading is prepended, so the heading still shows
+            ' when nothing was found.
             If lien_vers_suivante = "" Then
                 résultats = "<br>Aucune entrée."
             End If
+            résultats = nbs_debut & "<br><font face= 'Gentium' size = '3'>" & résultats & "</b><font color = 'black'>"
 
             Dim tempo As String = ""
             Try
@@ -281,9 +280,8 @@ Partial Public Class frmReferences
             ' line strips the dot to give "12".
             image_concerne = Mid(image_concerne, 2, InStr(image_concerne, ".") - 1)
             image_concerne = Replace(image_concerne, ".", "")
-            ' Every occurrence of that number in the line is replaced by the linked picture, not
-            ' only the one after the marker.
-            ligne = Replace(ligne, image_concerne, image)
+            ' Only the number after the marker is replaced by the linked picture.
+            ligne = Replace(ligne, "<br> " & image_concerne, "<br> " & image)
             ligne = ligne
         Catch ex As Exception
         End Try
@@ -323,7 +321,7 @@ Partial Public Class frmReferences
             While srContenu.Peek <> -1
                 Ligne = srContenu.ReadLine
                 Ligne = Trim(Ligne)
-                If Strings.Left(Ligne, mot_find.Length) = mot_find Then
+                If Strings.Left(Ligne, mot_find.Length) = mot_find AndAlso Not (Ligne.Length > mot_find.Length AndAlso Char.IsDigit(Ligne(mot_find.Length))) Then
 
                     While srContenu.Peek <> -1
                         Ligne = srContenu.ReadLine
@@ -425,7 +423,7 @@ Partial Public Class frmReferences
             While srContenu.Peek <> -1
                 Ligne = srContenu.ReadLine
                 Ligne = Trim(Ligne)
-                If Strings.Left(Ligne, mot_find.Length) = mot_find Then
+                If Strings.Left(Ligne, mot_find.Length) = mot_find AndAlso Not (Ligne.Length > mot_find.Length AndAlso Char.IsDigit(Ligne(mot_find.Length))) Then
 
                     While srContenu.Peek <> -1
                         Ligne = srContenu.ReadLine
