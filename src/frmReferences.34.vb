@@ -346,6 +346,7 @@ Partial Public Class frmReferences
                             ' lines already consumed. Exit For keeps only the first matching
                             ' verse.
                             i = i + 1
+                            If i > UBound(Motcle) Then Exit For
                             leCommentaire = Motcle(i)
 
                             If InStr(leCommentaire, "@") <> 0 Then doc = doc & ""
@@ -357,6 +358,7 @@ Partial Public Class frmReferences
                         Loop Until InStr(leCommentaire, """nm""") <> 0
                         Do
                             i = i + 1
+                            If i > UBound(Motcle) Then Exit For
                             leCommentaire = Motcle(i)
                             If InStr(leCommentaire, """nm""") <> 0 Then Exit For
                             doc = doc & " " & leCommentaire
