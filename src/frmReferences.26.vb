@@ -48,7 +48,7 @@ Partial Public Class frmReferences
                         Verset = truc.ReadLine
                         ' Any line containing "@" starts another entry and ends the whole scan. If
                         ' this block ends that way, a range entry later in the file is never read.
-                        If InStr(Verset, "@") <> 0 Then Exit While
+                        If Verset Is Nothing OrElse InStr(Verset, "@") <> 0 Then Exit While
                         ' A line without "@" that ends in a digit and contains a colon ends this
                         ' entry and is not added. It has no "@", so the range test below cannot
                         ' match it, and scanning resumes on the next line.
@@ -85,7 +85,7 @@ Partial Public Class frmReferences
                     Else
                         Do
                             Verset = truc.ReadLine
-                            If InStr(Verset, "@") <> 0 Then Exit While
+                            If Verset Is Nothing OrElse InStr(Verset, "@") <> 0 Then Exit While
                             Verset = Trim(Verset)
                             If Verset = "" Then
                             Else
@@ -186,7 +186,7 @@ Partial Public Class frmReferences
                 If Verset = MonNotesBook Then
                     Do
                         Verset = truc.ReadLine
-                        If InStr(Verset, "@") <> 0 Then Exit While
+                        If Verset Is Nothing OrElse InStr(Verset, "@") <> 0 Then Exit While
                         If IsNumeric(Microsoft.VisualBasic.Right(Verset, 1)) = True _
                             And InStr(Verset, ":") <> 0 _
                             And Verset <> "" Then
@@ -212,7 +212,7 @@ Partial Public Class frmReferences
                     Else
                         Do
                             Verset = truc.ReadLine
-                            If InStr(Verset, "@") <> 0 Then Exit While
+                            If Verset Is Nothing OrElse InStr(Verset, "@") <> 0 Then Exit While
                             Verset = Trim(Verset)
                             If Verset = "" Then
                             Else
@@ -298,7 +298,7 @@ Partial Public Class frmReferences
                 If Verset = MonNotesBook Then
                     Do
                         Verset = truc.ReadLine
-                        If InStr(Verset, "@") <> 0 Then Exit While
+                        If Verset Is Nothing OrElse InStr(Verset, "@") <> 0 Then Exit While
                         If IsNumeric(Microsoft.VisualBasic.Right(Verset, 1)) = True _
                             And InStr(Verset, ":") <> 0 _
                             And Verset <> "" Then
@@ -332,7 +332,7 @@ Partial Public Class frmReferences
                     Else
                         Do
                             Verset = truc.ReadLine
-                            If InStr(Verset, "@") <> 0 Then Exit While
+                            If Verset Is Nothing OrElse InStr(Verset, "@") <> 0 Then Exit While
                             Verset = Trim(Verset)
                             If Verset = "" Then
                             Else
