@@ -426,9 +426,9 @@ Partial Public Class frmReferences
                 If Mid(strLigneAnalyse, 1, strRefMontant.Length) = strRefMontant Then
 
 
+                    ' The matching header line itself is added once, before its text.
+                    Commentaire &= vbCrLf & strLigneAnalyse
                     While objStream.Peek <> -1
-                        ' On the first pass this adds the matching header line itself to the text.
-                        Commentaire &= vbCrLf & strLigneAnalyse
 
                         strLigneAnalyse = objStream.ReadLine
                         ' A line starting with '<abbr>_' is the next entry and ends the search. It
