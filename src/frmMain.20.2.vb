@@ -353,8 +353,8 @@ Partial Public Class frmMain
                 If Mid(MaLigneBiblique, 1, ChapitreEtVerset.Length) = ChapitreEtVerset Then
                     ' The heading line itself is added first, trimmed but uncoloured. ReadLine
                     ' returns Nothing at end of file, which ends the scan.
+                    NomControleTrouve = NomControleTrouve & vbCr & vbLf & MaLigneBiblique
                     Do While 1 = 1
-                        NomControleTrouve = NomControleTrouve & vbCr & vbLf & MaLigneBiblique
                         MaLigneBiblique = SR.ReadLine
                         If MaLigneBiblique Is Nothing Then Exit Try
 
