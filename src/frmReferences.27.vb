@@ -178,6 +178,7 @@ CI_DESSOUS:
             While monfichier_CBS.Peek <> -1
 
                 ligne_EN_COURS = monfichier_CBS.ReadLine
+VerifierEntete:
                 ligne_EN_COURS = Trim(ligne_EN_COURS)
 
                 ' The chapter, verse and range tests are exclusive for one line. A line equal to
@@ -193,11 +194,10 @@ SOUSMODULE_FIN:
 PROCHAINLIGNE:
                     ligne_EN_COURS = monfichier_CBS.ReadLine
 
-                    ' Continue While goes back to the outer loop. The "@" line that ended this
-                    ' block has already been consumed and is not tested there, so a matching
-                    ' header placed directly after a collected block is skipped.
+                    ' The "@" line that ends this block goes back to the header tests of the outer
+                    ' loop, so a matching header placed directly after a collected block is read.
                     If ligne_EN_COURS Is Nothing Then Continue While
-                    If InStr(ligne_EN_COURS, "@") Then Continue While
+                    If InStr(ligne_EN_COURS, "@") Then GoTo VerifierEntete
                     ligne_EN_COURS = Trim(ligne_EN_COURS)
                     If ligne_EN_COURS = "" Then GoTo PROCHAINLIGNE
                     If ligne_EN_COURS = "" Then GoTo PROCHAINLIGNE
@@ -213,7 +213,7 @@ PROCHAINLIGNE_2EME_PASSE:
                     'On lit chaque ligne du fichier... tt le fichier... 
                     'jusqu'à la prochaine lettre @
                     If ligne_EN_COURS Is Nothing Then Continue While
-                    If InStr(ligne_EN_COURS, "@") Then Continue While
+                    If InStr(ligne_EN_COURS, "@") Then GoTo VerifierEntete
                     ligne_EN_COURS = Trim(ligne_EN_COURS)
                     If ligne_EN_COURS = "" Then GoTo PROCHAINLIGNE_2EME_PASSE
                     ' A line holding "]" opens bold green. The Replace of "]" further down closes
@@ -244,7 +244,7 @@ PROCHAINLIGNE_2EME_PASSE:
 SPECIAL_LOOP:
                         ligne_EN_COURS = monfichier_CBS.ReadLine
                         If ligne_EN_COURS Is Nothing Then Continue While
-                        If InStr(ligne_EN_COURS, "@") Then Continue While
+                        If InStr(ligne_EN_COURS, "@") Then GoTo VerifierEntete
                         ligne_EN_COURS = Trim(ligne_EN_COURS)
                         ' Blank lines are skipped here without leaving the loop. Range notes are
                         ' added to the chapter-note text, not to the verse text.
@@ -282,13 +282,10 @@ FIN:
 
         If VERSET_COMPLET_CBS <> "" Then
             VERSETCOMPLET = "<b><font color = 'green'>&#8212;&#8212;" & Mid(MONMOTfirst, 2, VERSETCOMPLET.Length) & "<font color = 'black'></b>"
-            If IL_Y_A_AU_MOINS_UN_TEXTE <> "" Then
-                ' Chapter and range notes are shown only after verse notes. If no verse block was
-                ' found, VERSET_COMPLET_CBS stays empty and the page says "Aucune entrée." even
-                ' when chapter notes exist.
-                VERSET_COMPLET_CBS &= "<br>" & IL_Y_A_AU_MOINS_UN_TEXTE
-            End If
+            VERSET_COMPLET_CBS = VERSETCOMPLET & VERSET_COMPLET_CBS
         End If
+        ' Chapter and range notes follow any verse notes, which get their own heading.
+        If IL_Y_A_AU_MOINS_UN_TEXTE <> "" Then VERSET_COMPLET_CBS &= "<br>" & IL_Y_A_AU_MOINS_UN_TEXTE
 
         If VERSET_COMPLET_CBS <> "" Then
             ENTREE = "x"
@@ -398,7 +395,7 @@ SOUSMODULE_FIN:
 PROCHAINLIGNE:
                     ligne_EN_COURS = monfichier_ICCNT.ReadLine
 
-                    ' Unlike Ajouter_CBS, the header that ends a block goes back to the header tests
+                    ' As in Ajouter_CBS, the header that ends a block goes back to the header tests
                     ' of the outer loop.
                     If ligne_EN_COURS Is Nothing Then Continue While
                     If InStr(ligne_EN_COURS, "@") Then GoTo VerifierEntete
@@ -471,8 +468,8 @@ FIN:
         If IL_Y_A_AU_MOINS_UN_TEXTE <> "" Then
 
             monmot = Mid(monmot, 2, monmot.Length)
-            ' Chapter notes get their own heading and are appended after the verse and range text
-            ' only when that text is not empty.
+            ' Chapter notes get their own heading and are appended after the verse and range text,
+            ' or stand alone when that text is empty.
             IL_Y_A_AU_MOINS_UN_TEXTE = "<b><br><font color = 'green'>&#8212;&#8212;" & monmot & "</b><br><font color = 'black'>" & IL_Y_A_AU_MOINS_UN_TEXTE
 
         End If
@@ -480,9 +477,12 @@ FIN:
 
         If VERSET_COMPLET_CBS <> "" Then
             VERSETCOMPLET = "<b><font color = 'green'>&#8212;&#8212;" & Mid(MONMOTfirst, 2, VERSETCOMPLET.Length) & "<font color = 'black'></b>"
+            VERSET_COMPLET_CBS = VERSETCOMPLET & VERSET_COMPLET_CBS
             If IL_Y_A_AU_MOINS_UN_TEXTE <> "" Then
                 VERSET_COMPLET_CBS &= "<br>" & IL_Y_A_AU_MOINS_UN_TEXTE
             End If
+        Else
+            VERSET_COMPLET_CBS = IL_Y_A_AU_MOINS_UN_TEXTE
         End If
 
         If VERSET_COMPLET_CBS <> "" Then
