@@ -156,11 +156,13 @@ VerifierEntete:
     End If
     If texte <> "" Then 'on verifie si on a un libelle quelquonque pour le chapitre dont il s'agit
       texte4 = "<b><font color = 'green'>&#8212;&#8212;" & Mid(texte2, 2, texte4.Length) & "<font color = 'black'></b>"
-      ' Chapter notes are appended only when exact-verse notes exist. With no verse notes they are
-      ' dropped, and only range notes can show.
+      ' Chapter notes follow the exact-verse notes under their heading, or stand alone.
+      texte = texte4 & texte
       If textecomplet <> "" Then 'on verifie si on a un libelle quelquonque pour le livre dont il s'agit
         texte = texte & "<br>" & textecomplet
       End If
+    Else
+      texte = textecomplet
     End If
 
     ' Order on the page: verse notes, then chapter notes, then range notes.
@@ -365,9 +367,12 @@ VerifierEntete:
     End If
     If texte <> "" Then 'on verifie si on a un libelle quelquonque pour le chapitre dont il s'agit
       texte4 = "<b><font color = 'green'>&#8212;&#8212;" & Mid(texte2, 2, texte4.Length) & "<font color = 'black'></b>"
+      texte = texte4 & texte
       If textecomplet <> "" Then 'on verifie si on a un libelle quelquonque pour le livre dont il s'agit
         texte = texte & "<br>" & textecomplet
       End If
+    Else
+      texte = textecomplet
     End If
 
     ' Order on the page: verse notes, then chapter notes, then range notes.
@@ -469,6 +474,7 @@ VerifierEntete:
 
       While (sr1.Peek <> -1)
         ligne = sr1.ReadLine
+VerifierEntete:
         ligne = Trim(ligne)
         ' This matches the exact verse header, where the other two methods first match the chapter
         ' header.
@@ -478,10 +484,9 @@ VerifierEntete:
             'on continue jusquau prochain@
             ligne = sr1.ReadLine
             If InStr(ligne, "@") <> 0 Then
-              ' Exit While leaves the outer While, not this Do loop. So the first line holding "@"
-              ' after the verse header ends the scan of the whole file, and later range headers
-              ' are never tested.
-              Exit While
+              ' The next header goes back to the header tests of the outer loop, so later range
+              ' headers are still tested.
+              GoTo VerifierEntete
             Else
               ' A line ending in a digit and holding ":" (for example "1:2") is taken as a verse
               ' locator. The Do loop stops without keeping it, and the untrimmed line is then
@@ -519,8 +524,8 @@ VerifierEntete:
               'on continue jusquau prochain@
               ligne = sr1.ReadLine
               If InStr(ligne, "@") <> 0 Then
-                ' As above, Exit While ends the whole file scan at the next line holding "@".
-                Exit While
+                ' As above, the next header goes back to the header tests.
+                GoTo VerifierEntete
               Else
                 'on prends la string reponse
                 ligne = Trim(ligne)
