@@ -61,7 +61,7 @@ Partial Public Class frmReferences
                         ' An "@" line is the next header, so it ends the whole scan. The check
                         ' comes before the verse-line test so a header is never read as part of
                         ' the entry.
-                        If InStr(texte, "@") <> 0 Then
+                        If texte Is Nothing OrElse InStr(texte, "@") <> 0 Then
                             Exit While
                         End If
                         ' A line ending in a digit and holding a colon closes the entry. The scan
@@ -384,7 +384,7 @@ Partial Public Class frmReferences
 
                     Do
                         texte = SR.ReadLine
-                        If InStr(texte, "@") <> 0 Then
+                        If texte Is Nothing OrElse InStr(texte, "@") <> 0 Then
                             Exit While
                         End If
                         If IsNumeric(Microsoft.VisualBasic.Right(texte, 1)) And InStr(texte, ":") <> 0 And texte <> "" Then
