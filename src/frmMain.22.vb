@@ -48,6 +48,7 @@ Partial Public Class frmMain
             'On cherche la phrase
             Do While FichierATraiter.Peek <> -1
                 ligne = FichierATraiter.ReadLine
+VerifierEntete:
                 ligne = Trim(ligne)
                 If ligne = phraseAChercher Then
                     'On prend toutes les reponses jusqu'à la prochaine formule
@@ -56,10 +57,12 @@ Partial Public Class frmMain
                         ' Right is taken from the untrimmed line, so a trailing space keeps a
                         ' verse line such as "2:1" from ending the block.
                         Dim encore As String = Microsoft.VisualBasic.Right(ligne, 1)
-                        If ligne Is Nothing OrElse InStr(ligne, "@") <> 0 Then
-                            ' The first "@" header after a matched entry ends the whole scan, so
-                            ' later entries in the file are never gathered.
+                        If ligne Is Nothing Then
                             GoTo ResumeEtude
+                        ElseIf InStr(ligne, "@") <> 0 Then
+                            ' The "@" header after a matched entry goes back to the header tests,
+                            ' so a later range entry that holds the verse is still gathered.
+                            GoTo VerifierEntete
                         ElseIf IsNumeric(encore) = True And InStr(ligne, ":") <> 0 And ligne <> "" Then
                             'Case des verset de début de chapitre
                             Exit Do
@@ -88,8 +91,10 @@ Partial Public Class frmMain
                         'On prend toutes les reponses jusqu'à la prochaine formule
                         Do While True
                             ligne = FichierATraiter.ReadLine
-                            If ligne Is Nothing OrElse InStr(ligne, "@") <> 0 Then
+                            If ligne Is Nothing Then
                                 GoTo ResumeEtude
+                            ElseIf InStr(ligne, "@") <> 0 Then
+                                GoTo VerifierEntete
                             Else
                                 ligne = Trim(ligne)
                                 If ligne <> "" Then
@@ -190,6 +195,7 @@ ResumeEtude:
                 'On cherche la phrase
                 Do While j.Peek <> -1
                     ligne = j.ReadLine
+VerifierEntete:
                     ligne = Trim(ligne)
                     If ligne = phraseAChercher Then
                         'On prend toutes les reponses jusqu'à la prochaine formule
@@ -215,8 +221,10 @@ ResumeEtude:
                     If ligne = songAChercher2 Then
                         Do While True
                             ligne = j.ReadLine
-                            If ligne Is Nothing OrElse InStr(ligne, "@") <> 0 Then
+                            If ligne Is Nothing Then
                                 Exit Do
+                            ElseIf InStr(ligne, "@") <> 0 Then
+                                GoTo VerifierEntete
                             Else
                                 ligne = Trim(ligne)
                                 If ligne <> "" Then
@@ -240,8 +248,10 @@ ResumeEtude:
                             'On prend toutes les reponses jusqu'à la prochaine formule
                             Do While True
                                 ligne = j.ReadLine
-                                If ligne Is Nothing OrElse InStr(ligne, "@") <> 0 Then
+                                If ligne Is Nothing Then
                                     Exit Do
+                                ElseIf InStr(ligne, "@") <> 0 Then
+                                    GoTo VerifierEntete
                                 Else
                                     ligne = Trim(ligne)
                                     If ligne <> "" Then
