@@ -145,13 +145,16 @@ Partial Public Class frmMain
 
         If presence_entree <> "" Then
             reference_chapitre_b = "<b><font color = 'green'>&#8212;&#8212;" & Mid(reference_chapitre, 2, reference_chapitre_b.Length) & "<font color = 'black'></b>"
+            presence_entree = reference_chapitre_b & presence_entree
 
             If Passage_complet <> "" Then
-                ' The chapter-level text follows the verse entry. Matching range entries are added
-                ' after both.
+                ' The chapter-level text follows the verse entry, or stands alone. Matching range
+                ' entries are added after both.
                 presence_entree &= "<br>" & Passage_complet
             End If
 
+        Else
+            presence_entree = Passage_complet
         End If
 
         presence_entree += Ligneencours2
