@@ -250,6 +250,28 @@ Public Class EtudeTests
             End Sub)
     End Sub
 
+    ''' <summary>Cambridge Bible and Hampton added to the chosen commentaries: in each file the
+    ''' entry of a range holding verse 1:1 comes just before the verse's own entry, which is still
+    ''' read.</summary>
+    <Fact>
+    Public Sub Commentaires_PlageAvantLeVerset_EntreeDuVersetLue()
+        AvecCommentaires({"#724;\tools\tmp\cbs.bpf", "#725;\tools\tmp\cbs.htm", "#726;\tools\tmp\cbs.png",
+                          "#717;\tools\tmp\hpt.bpf", "#718;\tools\tmp\hpt.htm", "#719;\tools\tmp\hpt.png"},
+                         {"Cambridge Bible", "Hampton"},
+                         New Dictionary(Of String, String()) From {
+                             {"cbs.bpf", {"@Genesis 1:1-2", "Plage de Cambridge", "@Genesis 1:1", "Verset de Cambridge"}},
+                             {"hpt.bpf", {"@Genesis 1:1-2", "Plage de Hampton", "@Genesis 1:1", "Verset de Hampton"}}},
+            Sub()
+                Dim f = Aller("Genèse", "1", "1")
+                f.btnCommentaires.PerformClick()
+                Fenetre(f, "Commentaires : Genèse 1:1")
+                Dim html = Page(168)
+                For Each note In {"Plage de Cambridge", "Verset de Cambridge", "Plage de Hampton", "Verset de Hampton"}
+                    Assert.Contains(note, html)
+                Next
+            End Sub)
+    End Sub
+
     ''' <summary>Alford added to the chosen commentaries: the entry of verse 1:1 ends at the
     ''' heading of 1:10, and the chapter entry that follows is still read.</summary>
     <Fact>
@@ -264,6 +286,21 @@ Public Class EtudeTests
                 Assert.Contains("Note un", html)
                 Assert.Contains("Intro", html)
                 Assert.DoesNotContain("Note dix", html)
+            End Sub)
+    End Sub
+
+    ''' <summary>Alford added to the chosen commentaries: verse 1:1 has no note of its own but its
+    ''' chapter introduction, which is shown.</summary>
+    <Fact>
+    Public Sub Commentaires_Alford_IntroductionSeule()
+        AvecCommentaires({"#723;\tools\tmp\alf.bpf", "#344;\tools\tmp\alf.htm"}, {"Alford"},
+                         New Dictionary(Of String, String()) From {{"alf.bpf", {"@Matthew 1:2", "Note deux", "@Matthew 1", "Intro du chapitre"}}},
+            Sub()
+                Dim f = Aller("Matthieu", "1", "1")
+                f.btnCommentaires.PerformClick()
+                Fenetre(f, "Commentaires : Matthieu 1:1")
+                Assert.Contains("Intro du chapitre", Page(344))
+                Assert.DoesNotContain("Note deux", Page(344))
             End Sub)
     End Sub
 
