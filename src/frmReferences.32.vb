@@ -70,9 +70,9 @@ Partial Public Class frmReferences
 
                         ' A line ending in a digit and holding ":" (e.g. "5:4") ends the block and
                         ' is not added. Scanning then goes on, so a later range heading can still
-                        ' add text. The test runs on the untrimmed line, so a trailing space hides
-                        ' the boundary.
-                        If IsNumeric(Microsoft.VisualBasic.Right(sLine, 1)) And InStr(sLine, ":") <> 0 And sLine <> "" Then Exit Do
+                        ' add text. The test looks at the last character before any trailing
+                        ' whitespace.
+                        If IsNumeric(Microsoft.VisualBasic.Right(sLine.TrimEnd(), 1)) And InStr(sLine, ":") <> 0 And sLine <> "" Then Exit Do
 
                         sLine = Trim(sLine)
                         If sLine <> "" Then
@@ -362,7 +362,7 @@ Partial Public Class frmReferences
                         If InStr(sLine, "@") Then Exit While
 
                         ' Same boundary rule as in Ajouter_CMC.
-                        If IsNumeric(Microsoft.VisualBasic.Right(sLine, 1)) And InStr(sLine, ":") <> 0 And sLine <> "" Then Exit Do
+                        If IsNumeric(Microsoft.VisualBasic.Right(sLine.TrimEnd(), 1)) And InStr(sLine, ":") <> 0 And sLine <> "" Then Exit Do
 
                         sLine = Trim(sLine)
                         If sLine <> "" Then
