@@ -247,7 +247,7 @@ Partial Public Class frmMain
                             Exit Try
                         End If
                         ' la ne lis pas les lignes avec @? ou @Ge? 
-                        If IsNumeric(Microsoft.VisualBasic.Right(reclecture, 1)) And InStr(reclecture, ":") <> 0 And reclecture <> "" Then
+                        If IsNumeric(Microsoft.VisualBasic.Right(reclecture.TrimEnd(), 1)) And InStr(reclecture, ":") <> 0 And reclecture <> "" Then
                             Exit Do
                         End If
                         reclecture = Trim(reclecture)

@@ -195,6 +195,24 @@ Public Class EtudeTests
         End Try
     End Sub
 
+    ' A verse line of the Sutcliffe file that ends in a space still ends the note before it.
+    <Fact>
+    Public Sub Commentaires_LigneDeVersetSuivieDUnEspace()
+        File.WriteAllLines(Path.Combine(Dossier, "tools", "tmp", "sutcliffe.txt"), {"@Genesis 1:1", "Note un", "Genesis 1:2 ", "Note deux", "@Genesis 2:4", "Autre"})
+        Dim lst = Path.Combine(Dossier, "tools", "lst", "lst_Locations.bpf")
+        Dim avant = File.ReadAllBytes(lst)
+        File.WriteAllText(lst, File.ReadAllText(lst).Replace("#669;\ref\notes\Sutcliffe.txt", "#669;\tools\tmp\sutcliffe.txt"))
+        Try
+            Dim f = Aller("Genèse", "1", "1")
+            f.btnCommentaires.PerformClick()
+            Fenetre(f, "Commentaires : Genèse 1:1")
+            Assert.Contains("Note un", Page(168))
+            Assert.DoesNotContain("Note deux", Page(168))
+        Finally
+            File.WriteAllBytes(lst, avant)
+        End Try
+    End Sub
+
     ''' <summary>Adds commentary sources for the time of a test: their keys to the locations list,
     ''' their names to the chosen commentaries (#857), their files to tools\tmp; then puts both
     ''' lists back.</summary>
