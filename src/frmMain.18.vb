@@ -306,10 +306,9 @@ entreDansLeVerset:
                     If ligneBrute Is Nothing Then GoTo quittonsLaFichier
                     If InStr(ligneBrute, "@") Then GoTo quittonsLaFichier
                     ' In this file a line that ends in a digit and contains a colon also ends the
-                    ' entry. The test runs before Trim, so trailing spaces hide the digit. It
-                    ' leaves the scan the same way as a line holding "@", so no later header can
-                    ' add text.
-                    If IsNumeric(Microsoft.VisualBasic.Right(ligneBrute, 1)) And InStr(ligneBrute, ":") <> 0 And ligneBrute <> "" Then
+                    ' entry, trailing spaces aside. It leaves the scan the same way as a line
+                    ' holding "@", so no later header can add text.
+                    If IsNumeric(Microsoft.VisualBasic.Right(ligneBrute.TrimEnd(), 1)) And InStr(ligneBrute, ":") <> 0 And ligneBrute <> "" Then
                         GoTo quittonsLaFichier
                     End If
                     ligneBrute = Trim(ligneBrute)
