@@ -473,9 +473,9 @@ Partial Public Class frmMain
                         If InStr(ligne, "@") <> 0 Then Exit While
 
 
-                        ' A reference-like line, checked before trimming, ends the single-verse
+                        ' A reference-like line, trailing spaces aside, ends the single-verse
                         ' entry.
-                        If IsNumeric(Strings.Right(ligne, 1)) And InStr(ligne, ":") <> 0 And ligne <> "" Then
+                        If IsNumeric(Strings.Right(ligne.TrimEnd(), 1)) And InStr(ligne, ":") <> 0 And ligne <> "" Then
 
                             Exit Do
 
