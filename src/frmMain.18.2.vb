@@ -57,7 +57,7 @@ Partial Public Class frmMain
                         ' Exit Do leaves str_TEMP holding this untrimmed verse line, so the range
                         ' test below still runs on it. A line ending in a digit and holding a
                         ' colon is taken as the first verse heading after the introduction.
-                        If IsNumeric(Microsoft.VisualBasic.Right(str_TEMP, 1)) And InStr(str_TEMP, ":") <> 0 And str_TEMP <> "" Then Exit Do
+                        If IsNumeric(Microsoft.VisualBasic.Right(str_TEMP.TrimEnd(), 1)) And InStr(str_TEMP, ":") <> 0 And str_TEMP <> "" Then Exit Do
                         str_TEMP = Trim(str_TEMP)
                         If str_TEMP <> "" Then
                             'On cherche les RC dans le document
