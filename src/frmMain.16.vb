@@ -390,7 +390,7 @@ Terminer:
             EmplacementDuFichier(365, NomDuDoc)
             EnregistreCeDocument(EntreeTrouvee, NomDuDoc)
         Catch ex As Exception
-
+            BP_Log("frmMain.Ajouter_VWS_Threading : " & ex.Message & vbNewLine & ex.StackTrace)
         End Try
     End Sub
 
@@ -443,7 +443,7 @@ Terminer:
                                     ' Text up to the first colon turns green. The next block does
                                     ' the same up to the first full stop, measured on the line
                                     ' already rebuilt here.
-                                    Rangeverset = "</i><font color = 'green'>" & Mid(LigneFichier, 1, InStr(LigneFichier, ":")) & "<font black>"
+                                    Rangeverset = "</i><font color = 'green'>" & Mid(LigneFichier, 1, InStr(LigneFichier, ":")) & "<font color = 'black'>"
                                     LigneFichier = Rangeverset & Mid(LigneFichier, InStr(LigneFichier, ":") + 1, LigneFichier.Length)
                                 End If
                                 If InStr(LigneFichier, ".") <> 0 And Mid(LigneFichier, 1, 4) <> "Ver " Then
@@ -500,7 +500,7 @@ Terminer:
             EmplacementDuFichier(652, NomDuDoc)
             EnregistreCeDocument(EntreeTrouvee, NomDuDoc)
         Catch ex As Exception
-
+            BP_Log("frmMain.Ajouter_Catena_Threading : " & ex.Message & vbNewLine & ex.StackTrace)
         End Try
 
     End Sub
