@@ -95,7 +95,7 @@ Partial Public Class frmMain
                                     ' The text up to and including the first colon, such as
                                     ' "Augustine:", is coloured green, and the remainder follows
                                     ' after it.
-                                    vers_trouver = "</i><font color = 'green'>" + Mid(ligne, 1, InStr(ligne, ":")) + "<font black>"
+                                    vers_trouver = "</i><font color = 'green'>" + Mid(ligne, 1, InStr(ligne, ":")) + "<font color = 'black'>"
                                     ligne = vers_trouver & Mid(ligne, InStr(ligne, ":") + 1, ligne.Length)
 
                                 End If
