@@ -30,8 +30,8 @@ Partial Public Class frmReferences
                 psLigneEnCours = srLectureFichier.ReadLine 'lecture ligne
                 psLigneEnCours = Trim(psLigneEnCours) 'on chasse les blancs
                 ' Only the start of the trimmed line is compared, so anything after the key on the
-                ' heading line is ignored.
-                If Strings.Left(psLigneEnCours, psMotAChercher.Length) = psMotAChercher Then
+                ' heading line is ignored, but a digit that would make it another verse.
+                If Strings.Left(psLigneEnCours, psMotAChercher.Length) = psMotAChercher AndAlso Not IsNumeric(Mid(psLigneEnCours, psMotAChercher.Length + 1, 1)) Then
                     'mot trouvé , traitement
                     bInverseStyle = True
                     Do Until srLectureFichier.Peek = -1
@@ -130,7 +130,7 @@ Sortie2:
             Do Until srLectureFichier.Peek = -1
                 psLigneEnCours = srLectureFichier.ReadLine 'lecture ligne
                 psLigneEnCours = Trim(psLigneEnCours) 'on chasse les blancs
-                If Strings.Left(psLigneEnCours, psMotAChercher.Length) = psMotAChercher Then
+                If Strings.Left(psLigneEnCours, psMotAChercher.Length) = psMotAChercher AndAlso Not IsNumeric(Mid(psLigneEnCours, psMotAChercher.Length + 1, 1)) Then
                     'mot trouvé , traitement
                     Do Until srLectureFichier.Peek = -1
                         psLigneEnCours = srLectureFichier.ReadLine 'lecture ligne
