@@ -441,9 +441,8 @@ Sortie_NBS:
             ' so Mid(…, 2, 3) gives "12." and removing the dot leaves "12".
             NomImage = Mid(NomImage, 2, InStr(NomImage, ".") - 1)
             NomImage = Replace(NomImage, ".", "")
-            ' Every occurrence of that number in the line is replaced by the link, not only the
-            ' one after the marker.
-            ligne = Replace(ligne, NomImage, lien)
+            ' Only the number after the marker is replaced by the link.
+            ligne = Replace(ligne, "<br> " & NomImage, "<br> " & lien)
             ligne = ligne & ""
         Catch ex As Exception
 
