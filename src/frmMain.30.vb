@@ -211,11 +211,8 @@ Partial Public Class frmMain
 
             EmplacementDuFichier(389, emplacement_du_fond_image)
 
-            nbsnotes = "<a name = 'NBSNOTES'><a href = '#menu'><img alt = 'Nouvelle Bible Segond, Notes' src='" & emplacement_du_fond_image & "' width='38' height='57' border = '0' /></a><b><font size = '4'>  Nouvelle Bible Segond, Notes</font><font face = 'Gentium' size = '3'></b> " & "<br><font face= 'Gentium' size = '3'>" & nbsnotes & "</b><font color = 'black'>"
-
-            ' Unlike the NET page, this replaces the whole text, header included, when there is no
-            ' entry.
             If ajout = "" Then nbsnotes = "<br>Aucune entrée."
+            nbsnotes = "<a name = 'NBSNOTES'><a href = '#menu'><img alt = 'Nouvelle Bible Segond, Notes' src='" & emplacement_du_fond_image & "' width='38' height='57' border = '0' /></a><b><font size = '4'>  Nouvelle Bible Segond, Notes</font><font face = 'Gentium' size = '3'></b> " & "<br><font face= 'Gentium' size = '3'>" & nbsnotes & "</b><font color = 'black'>"
 
             Dim emplacement_du_fichier_notes As String = ""
             Try
