@@ -45,9 +45,10 @@ Partial Public Class frmReferences
                 Reference = Trim$(Reference)
 
                 ' This is a prefix match, so a header that only begins with strRecherche also
-                ' matches, and the first such line in file order is the one copied. Ajouter_CSN,
+                ' matches, unless a digit follows (another verse), and the first such line in file
+                ' order is the one copied. Ajouter_CSN,
                 ' Ajouter_AlexanderEsaie and Ajouter_TRA compare the whole line instead.
-                If Strings.Left(Reference, strRecherche.Length) = strRecherche Then
+                If Strings.Left(Reference, strRecherche.Length) = strRecherche AndAlso Not IsNumeric(Mid(Reference, strRecherche.Length + 1, 1)) Then
 
                     'Recopie de l'article recherché
                     Do
@@ -191,7 +192,7 @@ Partial Public Class frmReferences
                 Reference = objReader.ReadLine()
                 Reference = Trim$(Reference)
 
-                If Strings.Left(Reference, strRecherche.Length) = strRecherche Then
+                If Strings.Left(Reference, strRecherche.Length) = strRecherche AndAlso Not IsNumeric(Mid(Reference, strRecherche.Length + 1, 1)) Then
 
                     'Recopie de l'article recherché
                     Do
