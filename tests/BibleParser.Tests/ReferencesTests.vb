@@ -85,6 +85,16 @@ Public Class ReferencesTests
         Assert.Contains("Aucune entrée", Page(162))
     End Sub
 
+    ''' <summary>A Westphal entry without an article (Abiram) gives no Westphal section.</summary>
+    <Fact>
+    Public Sub Rapport_EntreeWestphalSansArticle_SansSection()
+        Dim f = Principal()
+        Dim sugg As String = ""
+        Rechercher(f, "abiram", sugg)
+        Assert.DoesNotContain("<a name = 'Westphal'>", Page(168))
+        Assert.Contains("Aucune entrée", Page(1314))
+    End Sub
+
     ' --- Mode "Dictionnaires linguistiques" (frmNew > Langues) ---
 
     <Fact>
