@@ -240,9 +240,9 @@ Partial Public Class frmReferences
                     txt = Mid(txt, InStr(txt, " ") + 1, txt.Length)
                     bibleini = bibleini & ", " & txt
                     ' The key is the first word of the lower-cased line, so theme keys and link
-                    ' targets are always lower case. A matching line with no space makes Mid throw
-                    ' here, and the catch then ends the scan for all later lines.
-                    Actuel = Mid(lien, 1, InStr(lien, " ") - 1)
+                    ' targets are always lower case. A matching line with no space uses the whole
+                    ' lower-cased line as its key.
+                    Actuel = Mid(lien, 1, InStr(lien & " ", " ") - 1)
                     txt = Replace(txt, MotComplet, "<b>" & MotComplet & "</b>")
                     txt = Replace(txt, Mid(MotComplet, 1, 1).ToUpper & Mid(MotComplet, 2, MotComplet.Length), "<b>" & Mid(MotComplet, 1, 1).ToUpper & Mid(MotComplet, 2, MotComplet.Length) & "</b>")
 
