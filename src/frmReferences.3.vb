@@ -26,8 +26,6 @@ Partial Public Class frmReferences
         Dim emp As String = ""
         EmplacementDuFichier(IcoPericopes, emp)
 
-        ' An empty mot matches every line, because Contains("") is always true. The bolding passes
-        ' then leave the text unchanged.
         Dim MotComplet As String = mot
         Dim MotMinimum As String = MotComplet.ToLower
         Dim bibleini As String = ""
@@ -46,7 +44,7 @@ Partial Public Class frmReferences
                 ' The match ignores case, but the bolding below only catches the word as typed and
                 ' with its first letter raised or lowered. Other casings, such as all capitals,
                 ' are listed but not bolded.
-                If txt.ToLower.Contains(MotMinimum) Then
+                If MotMinimum <> "" AndAlso txt.ToLower.Contains(MotMinimum) Then
                     ' Lines are joined with "|", and the leading separator is dropped later. A "|"
                     ' inside a database line also becomes a line break in the hover text.
                     bibleini = bibleini & "|" & Trim(txt)
