@@ -49,11 +49,11 @@ Partial Public Class frmReferences
             mot = Mid(mot, InStr(mot, "'") + 1, mot.Length)
         End If
         'recherche des péricopes
-        Ajouter_Pericopes(mot)
+        Ajouter_Pericopes(Replace(mot, "!", ""))
         ' Each status label is set only after its search call has returned.
         frmMain.Info.Text = "Recherche dans : Péricopes"
         frmMain.Refresh()
-        Ajouter_Synopse(mot)
+        Ajouter_Synopse(Replace(mot, "!", ""))
         frmMain.Info.Text = "Recherche dans : Synopse"
         frmMain.Refresh()
         'recherche de l'atlas
@@ -63,8 +63,6 @@ Partial Public Class frmReferences
         Dim pointeur5 As Integer = 134
         Dim EmplacementDuFichierdanslequel5 As String = ""
         EmplacementDuFichier(pointeur5, EmplacementDuFichierdanslequel5)
-        ' Without the atlas file, "!" is never removed, so it stays in mot for all the following
-        ' sources and for the window title.
         If File.Exists(EmplacementDuFichierdanslequel5) Then
             Ajouter_Atlas(mot)
             frmMain.Info.Text = "Recherche dans : Atlas"
@@ -77,8 +75,8 @@ Partial Public Class frmReferences
             Else
                 montratlas1 = True
             End If
-            mot = Replace(mot, "!", "")
         End If
+        mot = Replace(mot, "!", "")
         'recherche des visuels
         Dim pointeur6 As Integer = 133
         Dim EmplacementDuFichierdanslequel6 As String = ""
