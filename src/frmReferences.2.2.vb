@@ -321,7 +321,7 @@ Partial Public Class frmReferences
         End If
 
         ' "@" is the slot that is later replaced by the row of icon anchors.
-        sMenu = "<a name = 'menu'><table width='' border='0'><font face = 'Gentium' size = '6' color = 'blue'>" & mot & "</font>  <tr>    <td width='10'>&nbsp;</td>    <td width=''>@</td>  </tr></table>"
+        sMenu = "<a name = 'menu'><table width='' border='0'><font face = 'Gentium' size = '6' color = 'blue'>" & System.Net.WebUtility.HtmlEncode(mot) & "</font>  <tr>    <td width='10'>&nbsp;</td>    <td width=''>@</td>  </tr></table>"
 
         ' An icon is dropped only when a keyword is found in sBarre, the text of the empty
         ' fragments. Each keyword must appear in its section's empty fragment, as the anchor name
