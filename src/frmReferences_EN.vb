@@ -425,7 +425,7 @@ Partial Public Class frmReferences
 
             ' "@" is a placeholder that later receives the icon menu. Replace substitutes every
             ' "@", including one typed in the word itself.
-            MenuRef_EN = "<a name = 'menu'><table width='' border='0'><font face = 'Gentium' size = '6' color = 'blue'>" + mot + "</font>  <tr>    <td width='10'>&nbsp;</td>    <td width=''>@</td>  </tr></table>"
+            MenuRef_EN = "<a name = 'menu'><table width='' border='0'><font face = 'Gentium' size = '6' color = 'blue'>" + System.Net.WebUtility.HtmlEncode(mot) + "</font>  <tr>    <td width='10'>&nbsp;</td>    <td width=''>@</td>  </tr></table>"
 
             ' An icon is added when its keyword is absent from the empty-result texts. Each
             ' keyword must therefore appear in its own source's "Aucune entrée" text and in no
