@@ -486,7 +486,7 @@ Partial Public Class frmReferences
 
         ' CONSTRUCTION DU TITRE
 
-        Html = "<a name = 'menu'><table width='' border='0'><font face = 'Gentium' size = '6' color = 'blue'>" & mot & "</font>  <tr>    <td width='10'>&nbsp;</td>    <td width=''>@</td>  </tr></table>"
+        Html = "<a name = 'menu'><table width='' border='0'><font face = 'Gentium' size = '6' color = 'blue'>" & System.Net.WebUtility.HtmlEncode(mot) & "</font>  <tr>    <td width='10'>&nbsp;</td>    <td width=''>@</td>  </tr></table>"
 
         ' A source gets an icon only when its keyword is absent from Titre, which holds only the
         ' pages that had no entry. Each keyword must therefore occur in its own source's empty
