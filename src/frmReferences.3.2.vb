@@ -169,7 +169,7 @@ Partial Public Class frmReferences
                     ligne = Replace(ligne, mot, "<b>" & mot & "</b>")
                     ligne = Replace(ligne, Mid(mot, 1, 1).ToUpper & Mid(mot, 2, mot.Length), "<b>" & Mid(mot, 1, 1).ToUpper & Mid(mot, 2, mot.Length) & "</b>")
                     ligne = Replace(ligne, mot.ToUpper, "<b>" & mot.ToUpper & "</b>")
-                    ref = "<a title = 'Consulter cette entrée ' href = '#*PDB_" & entree & "'>" & Trim(ligne) & "</a>"
+                    ref = "<a title = 'Consulter cette entrée ' href = '#*PDB_" & Replace(entree, "'", "&#39;") & "'>" & Trim(ligne) & "</a>"
                     Definition_PDB(entree, htmlTemp)
                     ' Puts the definition in a one-row table after a 10-pixel empty cell, which
                     ' indents it under its link.
@@ -266,7 +266,7 @@ Partial Public Class frmReferences
                     ' still gets every matching line, so the hover text can name entries the page
                     ' leaves out.
                     If htmlTemp <> "" Then
-                        ref = "<a title = 'Consulter cette entrée ' href = '#*DEB_" & premiereEntree & "'>" & Trim(ligne) & "</a>"
+                        ref = "<a title = 'Consulter cette entrée ' href = '#*DEB_" & Replace(premiereEntree, "'", "&#39;") & "'>" & Trim(ligne) & "</a>"
                         htmlTemp = "<p align = 'justify'>" & "<table width='' border='0'>" & _
   "  <tr>" & _
   "    <td width='10'>&nbsp;</td>" & _
@@ -284,7 +284,7 @@ Partial Public Class frmReferences
         End Try
         fichier.Close()
 
-        If liste <> "" Then
+        If html <> "" Then
             liste = Mid(liste, 2, liste.Length)
             liste = Replace(liste, "|", vbNewLine)
             pictureBox1 = New Windows.Forms.PictureBox()
@@ -306,7 +306,7 @@ Partial Public Class frmReferences
             EmplacementDuFichier(149, nomFichierHTML2)
 
             Dim titreHTML As String = "<a name = 'Westphal'><a href = '#menu'><img alt = 'Westphal, Dictionnaire Encyclopédique de la Bible (2 vol.)' src='" & nomFichierHTML2 & "' width='38' height='57' border = '0' /></a><b><font size = '4'>  Westphal, Dictionnaire Encyclopédique de la Bible</font><font face = 'Gentium' size = '3'></b> "
-            If liste = "" Then html = "<br>Aucune entrée."
+            If html = "" Then html = "<br>Aucune entrée."
             html = titreHTML & html
 
             Dim nouveauDoc As String = ""
