@@ -20,7 +20,7 @@ Partial Public Class frmReferences
                 If (a = b) Then
                     While True
                         a = lecteur1.ReadLine
-                        If InStr(a, "@") Then
+                        If a Is Nothing OrElse InStr(a, "@") > 0 Then
                             ' Only the first matching entry is used. The next "@" header ends it,
                             ' and the jump closes the reader.
                             GoTo t100
@@ -105,7 +105,7 @@ t100:
                 If (a = b) Then
                     While True
                         a = lecteur1.ReadLine
-                        If InStr(a, "@") Then
+                        If a Is Nothing OrElse InStr(a, "@") > 0 Then
                             GoTo t100
                         Else
                             a = Trim(a)
@@ -189,6 +189,7 @@ t100:
                 If InStr(a, b) Then
                     Do
                         a = lecteur1.ReadLine
+                        If a Is Nothing Then GoTo t100
                         a = Trim(a)
                         If InStr(a, "@") Then
                             GoTo t100
@@ -274,9 +275,9 @@ t100:
                         ' The "@" line that ends a block is consumed here and never compared with
                         ' e. The outer loop keeps scanning, so every later matching header adds
                         ' its block.
-                        If InStr(a, "@") Then Exit While
+                        If a Is Nothing OrElse InStr(a, "@") > 0 Then Exit While
                         a = Trim(a)
-                        a = Replace(a, "Heb.", "Heb.<font color = 'green' face = 'SBL Hebrew'")
+                        a = Replace(a, "Heb.", "Heb.<font color = 'green' face = 'SBL Hebrew'>")
                         a = Replace(a, ". ", ". <font face = 'Gentium' size = '3' color = 'black'>")
                         ' Each line gets "<br>" plus CRLF, and every CRLF later gains another
                         ' "<br>". Lines therefore end up separated by two breaks.
@@ -367,7 +368,7 @@ t100:
                         a = lecteur1.ReadLine
                         ' A header of another chapter ends the block; a following header of the
                         ' same chapter starts another block to keep.
-                        If InStr(a, "@") <> 0 AndAlso InStr(a, e) = 0 Then
+                        If a Is Nothing OrElse (InStr(a, "@") <> 0 AndAlso InStr(a, e) = 0) Then
                             Exit While
                         ElseIf InStr(a, e) <> 0 Then
                         Else
