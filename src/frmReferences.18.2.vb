@@ -85,7 +85,7 @@ Partial Public Class frmReferences
         ' children, where the commentary window is placed, and it runs after the Bible Annotée
         ' search, so that search has already been made when it jumps to fin.
         For Each oForm As Form In frmMain.MdiChildren
-            If InStr(oForm.Text, titre2) <> 0 Then GoTo fin
+            If oForm.Text = titre2 OrElse oForm.Text.StartsWith(titre2 & " ~ ", StringComparison.Ordinal) Then GoTo fin
         Next
 
 
