@@ -76,7 +76,7 @@ Partial Public Class frmReferences
                         ' Jumping to Terminus ends the whole search. A whole-reference block wins,
                         ' and no range entry after it is read. In the range branch below, the
                         ' first block that passes the check ends the search the same way.
-                        If InStr(s, "@") Then GoTo Terminus
+                        If s Is Nothing OrElse InStr(s, "@") <> 0 Then GoTo Terminus
                         s = Trim(s) 'enlever les espaces avant ou après le verset
                         If s <> "" Then Texte = Texte & vbCrLf & s
                     Loop While True
@@ -99,7 +99,7 @@ Partial Public Class frmReferences
                     If FoundTheVerse Then
                         Do
                             s = objStreamReader.ReadLine
-                            If InStr(s, "@") Then GoTo Terminus
+                            If s Is Nothing OrElse InStr(s, "@") <> 0 Then GoTo Terminus
                             s = Trim(s) 'enlever les espaces avant ou après le verset
                             If s <> "" Then Texte = Texte & vbCrLf & s
                         Loop While True
