@@ -356,9 +356,6 @@ L0:
                 MaLigne = MonStreamReader.ReadLine()
                 MaLigne = Trim(MaLigne)
                 If MaLigne = MonMot Then
-                    ' The line right after the header is read and discarded before collection
-                    ' starts.
-                    MaLigne = MonStreamReader.ReadLine()
                     Do
                         MaLigne = MonStreamReader.ReadLine()
                         If MaLigne Is Nothing OrElse InStr(MaLigne, "@") <> 0 Then GoTo L0
