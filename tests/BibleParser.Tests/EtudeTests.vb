@@ -322,6 +322,22 @@ Public Class EtudeTests
             End Sub)
     End Sub
 
+    ''' <summary>Haupt added to the chosen commentaries: the first line of the verse's entry is
+    ''' shown, and the next entry's is not.</summary>
+    <Fact>
+    Public Sub Commentaires_Haupt_PremiereLigneDeLEntree()
+        AvecCommentaires({"#918;\tools\tmp\hjo.bpf", "#916;\tools\tmp\hjo.htm"}, {"Haupt"},
+                         New Dictionary(Of String, String()) From {{"hjo.bpf", {"@1 John 1:2", "Note deux", "@1 John 1:1", "Note un", "@1 John 1:3", "Note trois"}}},
+            Sub()
+                Dim f = Aller("1 Jean", "1", "1")
+                f.btnCommentaires.PerformClick()
+                Fenetre(f, "Commentaires : 1 Jean 1:1")
+                Dim html = Page(916)
+                Assert.Contains("Note un", html)
+                Assert.DoesNotContain("Note trois", html)
+            End Sub)
+    End Sub
+
     ''' <summary>Cambridge Greek added to the chosen commentaries: verse 1:1 has no note of its own
     ''' but its chapter introduction, which follows the notes of verse 1:2 under their heading.</summary>
     <Fact>
