@@ -41,9 +41,6 @@ Partial Public Class frmReferences
                 ' The header must match the whole trimmed line, so "@Gen 3:15" does not match
                 ' "@Gen 3:15-19".
                 If ligne_EN_COURS = monmot Then
-                    ' The line right after the header is read and dropped. PROCHAINLIGNE reads the
-                    ' next one, so that first line never reaches the output.
-                    ligne_EN_COURS = monfichier_HJO.ReadLine
                     'monmot a été trouvé dans ce fichier. 
                     'On lit chaque ligne du fichier... tt le fichier... 
                     'jusqu'à la prochaine lettre @
