@@ -53,8 +53,6 @@ Partial Public Class frmMain
                 ligne = DocLecture.ReadLine
                 ligne = Trim(ligne)
                 If ligne = motcle_fr Then
-                    ' The line right after the key line is skipped before collecting starts.
-                    ligne = DocLecture.ReadLine
 
                     While True
                         ligne = DocLecture.ReadLine
