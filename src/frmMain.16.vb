@@ -224,7 +224,7 @@ Terminer:
             EmplacementDuFichier(676, NomDuDoc)
             EnregistreCeDocument(EntreeTrouvee, NomDuDoc)
         Catch ex As Exception
-
+            BP_Log("frmMain.Ajouter_Burkitt_Threading : " & ex.Message & vbNewLine & ex.StackTrace)
         End Try
     End Sub
 
