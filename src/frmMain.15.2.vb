@@ -166,7 +166,6 @@ Partial Public Class frmMain
 
     ''' <summary>
     ''' Same as the BCP method but matches only the exact chapter key, with no verse-range lookup.
-    ''' Errors while building or saving the page are not logged.
     ''' </summary>
     Private Sub Ajouter_Burkitt_Threading(ByVal mot As String)
         'Ajoute dans le document active les résultats de recherche
@@ -258,7 +257,7 @@ Partial Public Class frmMain
             fctNavigationGenerale.EnregistreCeDocument(tempo, nom_de_fichier)
 
         Catch ex As Exception
-            ' Random error
+            fctGestionDesErreurs.BP_Log("frmMain.Ajouter_Burkitt_Threading : " & ex.Message & vbCrLf & ex.StackTrace)
         End Try
     End Sub
 
