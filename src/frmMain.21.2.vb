@@ -396,6 +396,7 @@ Partial Public Class frmMain
             Do While sr.Peek <> -1
 
                 ligne = sr.ReadLine
+VerifierEntete:
                 ligne = Trim(ligne)
 
                 'commentaire à l'introduction du livre
@@ -419,7 +420,7 @@ Partial Public Class frmMain
                     ' text share TrouveDansListeDeReference and are joined to it at the end.
                     Do
                         ligne = sr.ReadLine
-                        If ligne Is Nothing OrElse InStr(ligne, "@") <> 0 Then Exit Do
+                        If ligne Is Nothing OrElse InStr(ligne, "@") <> 0 Then GoTo VerifierEntete
                         ligne = Trim(ligne)
                         If ligne <> "" Then
                             If InStr(ligne, "]") Then
@@ -449,7 +450,7 @@ Partial Public Class frmMain
                     If TrouveRange Then
                         Do
                             ligne = sr.ReadLine
-                            If ligne Is Nothing OrElse InStr(ligne, "@") <> 0 Then Exit Do
+                            If ligne Is Nothing OrElse InStr(ligne, "@") <> 0 Then GoTo VerifierEntete
                             ligne = Trim(ligne)
                             If ligne <> "" Then
                                 ' A line holding "]" opens bold green. The "</b>" added to every
