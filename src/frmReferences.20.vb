@@ -155,15 +155,12 @@ Partial Public Class frmReferences
                 ' Godet's commentaries are searched only for these four NT books, and only when
                 ' datas lists "Godet".
                 If Livre = "Luc" Or Livre = "Jean" Or Livre = "Romains" Or Livre = "1 Corinthiens" Then
+                    frmMain.Info.Text = "Recherche dans : Godet, Commentaires (Luc, Jean, Romains, 1 Corinthiens)"
                     frmMain.Refresh()
                     Try
                         Ajouter_Godet_Commentaires(passage)
                     Catch ex As Exception
                     End Try
-                    ' The status text is set after the search returns. During the search, the
-                    ' label still shows the previous source, and the Refresh above repaints that
-                    ' older text. The Alford and Owen steps use the same order.
-                    frmMain.Info.Text = "Recherche dans : Godet, Commentaires (Luc, Jean, Romains, 1 Corinthiens)"
                 End If
             End If
         End If
@@ -194,12 +191,12 @@ Partial Public Class frmReferences
         ' Lancer la recherche dans : Alford
         If InStr(datas, "Alford") Then
             If TestamentLivre = "NT" Then
+                frmMain.Info.Text = "Recherche dans : Alford, The Greek Testament"
                 frmMain.Refresh()
                 Try
                     Ajouter_Alford2(passage)
                 Catch ex As Exception
                 End Try
-                frmMain.Info.Text = "Recherche dans : Alford, The Greek Testament"
             End If
         End If
 
@@ -207,12 +204,12 @@ Partial Public Class frmReferences
         If InStr(datas, "Owen") Then
             ' Owen is limited to Hébreux, so no testament test is needed.
             If Livre = "Hébreux" Then
+                frmMain.Info.Text = "Recherche dans : Owen, Commentary on the Epistle to the Hebrews"
                 frmMain.Refresh()
                 Try
                     Ajouter_OWEN(passage)
                 Catch ex As Exception
                 End Try
-                frmMain.Info.Text = "Recherche dans : Owen, Commentary on the Epistle to the Hebrews"
             End If
         End If
 
@@ -1342,7 +1339,7 @@ Partial Public Class frmReferences
         ' *************************************************************************************
         ' *** Exell, Biblical Illustrator                                           ************
         ' *************************************************************************************
-        If InStr(datas, "Exell") Then
+        If InStr(datas, "Illustrator") Then
             repfu = 737
             EmplacementDuFichier(repfu, repemp)
             Dim myReader As New System.IO.StreamReader(repemp)
@@ -2298,7 +2295,7 @@ Partial Public Class frmReferences
                 Resultats = Resultats & " <a title = 'Alexander MacLaren, Expositions Of Holy Scripture' href = '#MCL'><img src='" & icones & "' border='0' width='38' height='57' /></a>"
             End If
         End If
-        If InStr(datas, "Exell") Then
+        If InStr(datas, "Illustrator") Then
             If InStr(ResultatsCherches, "EBI") = 0 Then
                 EmplacementDuFichier(738, icones)
                 Resultats = Resultats & " <a title = 'Exell, Biblical Illustrator (56 vol.) ' href = '#EBI'><img src='" & icones & "' border='0' width='38' height='57' /></a>"
@@ -2435,7 +2432,7 @@ Partial Public Class frmReferences
         End If
         If InStr(datas, "Thomas") Then
             If (Livre = "Matthieu" Or Livre = "Marc" Or Livre = "Luc" Or Livre = "Jean") = True Then
-                If InStr(ResultatsCherches, "CAT") = 0 Then
+                If InStr(Replace(ResultatsCherches, "eCAT", ""), "CAT") = 0 Then
                     EmplacementDuFichier(653, icones)
                     Resultats = Resultats & " <a title = 'Thomas d''Aquin, Catena Aurea ' href = '#CAT'><img src='" & icones & "' border='0' width='38' height='57' /></a>"
                 End If
