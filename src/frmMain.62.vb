@@ -617,7 +617,7 @@ Partial Public Class frmMain
         End If
 
         'Y a-t-il un commentaire dans Exell ?
-        If InStr(listetitres, "Exell") <> 0 Then
+        If InStr(listetitres, "Illustrator") <> 0 Then
             Emplacement = 737
             EmplacementDuFichier(Emplacement, ITF)
             Dim objReader As New System.IO.StreamReader(ITF)
@@ -1691,7 +1691,7 @@ Partial Public Class frmMain
         End If
 
         'Y a-t-il un commentaire dans Exell ?
-        If InStr(listetitres, "Exell") <> 0 Then
+        If InStr(listetitres, "Illustrator") <> 0 Then
             If InStr(Matrice, "EBI") = 0 Then
                 EmplacementDuFichier(738, LienEnCours)
                 Menu = Menu & " <a title = 'Exell, Biblical Illustrator (56 vol.) ' href = '#EBI'><img src='" & LienEnCours & "' border='0' width='38' height='57' /></a>"
@@ -1897,7 +1897,7 @@ Partial Public Class frmMain
         'Y a-t-il un commentaire dans Catena Aurea ?
         If InStr(listetitres, "Thomas") <> 0 Then
             If LivreATraiter = "Matthieu" Or LivreATraiter = "Marc" Or LivreATraiter = "Luc" Or LivreATraiter = "Jean" Then
-                If InStr(Matrice, "CAT") = 0 Then
+                If InStr(Replace(Matrice, "eCAT", ""), "CAT") = 0 Then
                     EmplacementDuFichier(653, LienEnCours)
                     Menu = Menu & " <a title = 'Thomas d''Aquin, Catena Aurea ' href = '#CAT'><img src='" & LienEnCours & "' border='0' width='38' height='57' /></a>"
 
