@@ -163,6 +163,7 @@ Partial Public Class frmReferences
             fctNavigationGenerale.EmplacementDuFichier(342, StreamToAnalyse)
             EnregistreCeDocument(Kue, StreamToAnalyse)
         Catch ex As Exception
+            BP_Log(ex.Message & ex.StackTrace)
         End Try
 
     End Sub
@@ -187,7 +188,7 @@ Partial Public Class frmReferences
                 If InStr(Ligne, Mot2) <> 0 Then
                     Do
                         Ligne = FReferences.ReadLine
-                        If InStr(Ligne, "@") <> 0 Then Exit Do
+                        If Ligne Is Nothing OrElse InStr(Ligne, "@") <> 0 Then Exit Do
                         ALF_original = ALF_original & vbNewLine & Ligne
                         ' The line must start with "N. " or "N.] ", where N is the verse. With
                         ' verset "1", "1. text" and "1.] text" pass but "11. text" does not. A
@@ -200,6 +201,7 @@ Partial Public Class frmReferences
                         ALF = Ligne
                         Do
                             Ligne = FReferences.ReadLine
+                            If Ligne Is Nothing OrElse InStr(Ligne, "@") <> 0 Then Exit Do
                             ' A line starting with a digit is the next note. The body stops there
                             ' and scanning resumes with the line after it, so that digit line is
                             ' never tested itself.
@@ -208,6 +210,7 @@ Partial Public Class frmReferences
                             Ligne = Replace(Ligne, "]", "]</b><font color = 'black'>")
                             ALF = ALF & vbNewLine & Ligne
                         Loop
+                        Exit Do
 suivant:
                     Loop
                 End If
@@ -293,7 +296,7 @@ suivant:
                 If Ligne = Mot2 Then
                     Do
                         Ligne = FReferences.ReadLine
-                        If InStr(Ligne, "@") <> 0 Then Exit Do
+                        If Ligne Is Nothing OrElse InStr(Ligne, "@") <> 0 Then Exit Do
                         Owen = Owen & vbNewLine & Ligne
                     Loop
                 End If
@@ -371,7 +374,7 @@ suivant:
                 If InStr(Ligne, Mot2) <> 0 Then
                     Do
                         Ligne = FReferences.ReadLine
-                        If InStr(Ligne, "@") <> 0 Then Exit Do
+                        If Ligne Is Nothing OrElse InStr(Ligne, "@") <> 0 Then Exit Do
                         If Strings.Left(Ligne, verset.Length + 2) <> verset & ". " And Strings.Left(Ligne, verset.Length + 3) <> verset & ".] " Then GoTo suivant '1. is a reference to 11. A mettre avant "1.]"
 
                         If InStr(Ligne, "]") <> 0 Then Ligne = "<font color = 'green'><b>" & Ligne
@@ -385,6 +388,8 @@ suivant:
                                 ' This jump leaves every loop and the Try at once, so no note
                                 ' after the first blank line is collected.
                                 GoTo suivant2
+                            ElseIf InStr(Ligne, "@") <> 0 Then
+                                Exit Do
                             ElseIf InStr(Ligne, "]") <> 0 Then
                                 Ligne = "<font color = 'green'><b>" & Ligne
                             End If
@@ -392,6 +397,7 @@ suivant:
                             ICCNT = ICCNT & vbNewLine & Ligne
 
                         Loop
+                        Exit Do
 suivant:
                     Loop
                 End If
