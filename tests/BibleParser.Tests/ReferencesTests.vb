@@ -95,6 +95,43 @@ Public Class ReferencesTests
         Assert.Contains("Aucune entrée", Page(1314))
     End Sub
 
+    ''' <summary>Points the locations list's lines (keys of 'donnees', e.g. "#337;\ref\dico\FauneFlore.txt")
+    ''' at files of tools\tmp holding their values, runs 'test', then puts the list back.</summary>
+    Private Shared Sub AvecDonnees(donnees As Dictionary(Of String, String()), test As Action)
+        Dim lst = Path.Combine(Dossier, "tools", "lst", "lst_Locations.bpf")
+        Dim avant = File.ReadAllBytes(lst)
+        Dim texte = File.ReadAllText(lst)
+        For Each d In donnees
+            Dim nom = d.Key.Substring(d.Key.LastIndexOf("\") + 1)
+            File.WriteAllLines(Path.Combine(Dossier, "tools", "tmp", nom), d.Value)
+            texte = texte.Replace(d.Key, d.Key.Substring(0, d.Key.IndexOf(";") + 1) & "\tools\tmp\" & nom)
+        Next
+        File.WriteAllText(lst, texte)
+        Try
+            test()
+        Finally
+            File.WriteAllBytes(lst, avant)
+        End Try
+    End Sub
+
+    ''' <summary>Faune & Flore: an entry of category 10 gets its own picture (101.png), and the entry
+    ''' that follows its reference list directly is read too.</summary>
+    <Fact>
+    Public Sub Rapport_FauneFlore_Categorie10EtEntreeSuivante()
+        AvecDonnees(New Dictionary(Of String, String()) From {{"#337;\ref\dico\FauneFlore.txt",
+                        {"1. Animaux domestiques (bétail)", "1.2 Agneau : petit de la brebis, offert par Abel (Gen 4:4)", "-H3532", "",
+                         "10. Oiseaux", "10.1 Colombe : lâchée par Noé (Gen 8:8)", "-H3123", "10.2 Corbeau : lâché par Noé avant la colombe (Gen 8:7)", "-H6158", ""}}},
+            Sub()
+                Dim sugg As String = ""
+                Rechercher(Principal(), "colombe", sugg)
+                Dim html = Page(339)
+                Assert.Contains("FF\101.png", html)
+                Assert.Contains("FF\102.png", html)
+                Assert.Contains("lâché par Noé avant la colombe", html)
+                Assert.DoesNotContain("FF\12.png", html)
+            End Sub)
+    End Sub
+
     ' --- Mode "Dictionnaires linguistiques" (frmNew > Langues) ---
 
     <Fact>
@@ -281,6 +318,22 @@ Public Class ReferencesTests
         RechercherEN(f, "azazel", html)
         Assert.Contains("Aucun résultat", html)
         Assert.DoesNotContain("href = '#TPD'", html)
+    End Sub
+
+    ''' <summary>Two neighbouring headings that hold the word each give their entry, and the last
+    ''' entry of a dictionary without an "@" line after it ends at the end of the file.</summary>
+    <Fact>
+    Public Sub RapportAnglais_EntreesVoisinesEtDerniereEntree()
+        AvecDonnees(New Dictionary(Of String, String()) From {
+                        {"#1151;\ref\dico\TPD.txt", {"@Abel", "Slain by his brother Cain (Gen 4:8).", "@Abel-Meholah", "Home of Elisha (1 Kings 19:16).", "@Adam", "The first man.", "@Abel-Mizraim", "Threshing floor of Atad (Gen 50:11)."}},
+                        {"#1160;\ref\dico\BTD.txt", {"@ABEL", "A shepherd.", "@ABEL-MEHOLAH", "Town of Elisha.", "@ADAM", "The head of the race.", "@ABEL-MIZRAIM", "Mourning of the Egyptians."}}},
+            Sub()
+                Dim html As String = ""
+                RechercherEN(Principal(), "abel", html)
+                For Each entree In {"Home of Elisha", "Threshing floor of Atad", "Town of Elisha", "Mourning of the Egyptians"}
+                    Assert.Contains(entree, html)
+                Next
+            End Sub)
     End Sub
 
     <Fact>
