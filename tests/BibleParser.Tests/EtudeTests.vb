@@ -290,6 +290,22 @@ Public Class EtudeTests
             End Sub)
     End Sub
 
+    ''' <summary>The Biblical Illustrator chosen under its old title, without "Exell": its note is
+    ''' shown, with its icon, as well as searched.</summary>
+    <Fact>
+    Public Sub Commentaires_Illustrator_AncienIntitule()
+        AvecCommentaires({"#736;\tools\tmp\ebi.bpf", "#737;\tools\tmp\ebi.htm", "#738;\tools\tmp\ebi.png"}, {"Biblical Illustrator"},
+                         New Dictionary(Of String, String()) From {{"ebi.bpf", {"@Genesis 1:1", "Premiere note du recueil", "@Genesis 1:2", "Autre"}}},
+            Sub()
+                Dim f = Aller("Genèse", "1", "1")
+                f.btnCommentaires.PerformClick()
+                Fenetre(f, "Commentaires : Genèse 1:1")
+                Dim html = Page(168)
+                Assert.Contains("Premiere note du recueil", html)
+                Assert.Contains("href = '#EBI'", html)
+            End Sub)
+    End Sub
+
     ''' <summary>Alford added to the chosen commentaries: the entry of verse 1:1 ends at the
     ''' heading of 1:10, and the chapter entry that follows is still read.</summary>
     <Fact>
