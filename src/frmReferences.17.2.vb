@@ -160,7 +160,7 @@ Afficher_Greclex:
                     Def_Transliteration = "<font color = 'blue'>" + Def_Transliteration
                 End If
 
-                If Mid$(ScriptureAvant, 2, 1) = "." And Mid$(ScriptureAvant, 3, 1) <> " " Then 'On a un entree MHC
+                If IsNumeric(Mid$(ScriptureAvant, 1, Math.Max(InStr(ScriptureAvant, ".") - 1, 0))) And Mid$(ScriptureAvant, InStr(ScriptureAvant, ".") + 1, 1) <> " " Then 'On a un entree MHC
                     Entree = "<br>" + ScriptureAvant + "<br>"
                     ' Takes the text before the first space, with dots removed. With no space the
                     ' whole line is used.
