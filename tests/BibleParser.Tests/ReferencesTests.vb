@@ -311,6 +311,19 @@ Public Class ReferencesTests
         Assert.DoesNotContain("Slain by his brother Cain", html)
     End Sub
 
+    ''' <summary>The last entry of a dictionary (Smith), with no "@" line after it, is read up to
+    ''' the end of the file.</summary>
+    <Fact>
+    Public Sub RapportAnglais_DerniereEntreeDuDictionnaire()
+        Dim f = Principal()
+        Dim html As String = ""
+        ' Without the report coming back, the test process stops instead of hanging.
+        Using garde As New Threading.Timer(Sub(o) Environment.FailFast("The English report does not return."), Nothing, 60000, Threading.Timeout.Infinite)
+            RechercherEN(f, "aaron", html)
+        End Using
+        Assert.Contains("The elder brother of Moses", html)
+    End Sub
+
     <Fact>
     Public Sub RapportAnglais_DUnMotQuAucuneSourceNeTient()
         Dim f = Principal()
