@@ -85,7 +85,7 @@ Partial Public Class frmReferences
             EmplacementDuFichier(334, Emplacement)
             EnregistreCeDocument(Determinations, Emplacement)
 
-        Catch ex As Exception
+        Catch ex As Exception : BP_Log(ex.Message & ex.StackTrace)
         End Try
 
     End Sub
@@ -198,7 +198,7 @@ Partial Public Class frmReferences
         Try
             EmplacementDuFichier(338, Emplacement_Livre)
             Dim Entete As String = "<a name = 'FAU'><a href = '#menu'><img alt = 'Faune & Flore de la Bible' src='" & Emplacement_Livre & "' width='38' height='57' border = '0' /></a><b><font size = '4'>  Faune & Flore de la Bible</font><font face = 'Gentium' size = '3'></b> "
-            If Not Trouve Then Conclusion = "<br>Aucune entrée."
+            If Not Trouve OrElse Conclusion = "" Then Conclusion = "<br>Aucune entrée."
 
             Conclusion = Entete & Conclusion
             ' The reference list begins with ", " right after a "<br>"; this removes that leading
@@ -212,7 +212,7 @@ Partial Public Class frmReferences
             Dim Emplacement As String = ""
             EmplacementDuFichier(339, Emplacement)
             EnregistreCeDocument(Conclusion, Emplacement)
-        Catch ex As Exception
+        Catch ex As Exception : BP_Log(ex.Message & ex.StackTrace)
         End Try
 
     End Sub
