@@ -132,6 +132,17 @@ Public Class ReferencesTests
             End Sub)
     End Sub
 
+    ''' <summary>A word that only a group line of the fauna and flora catalogue holds ("1. Animaux
+    ''' domestiques") shows no empty catalogue section in the report.</summary>
+    <Fact>
+    Public Sub Rapport_MotDUnTitreDeGroupeSeulement_SansSectionFauneFloreVide()
+        Dim f = Principal()
+        Dim sugg As String = ""
+        Rechercher(f, "animaux", sugg)
+        Assert.Contains("Aucune entrée", Page(339))
+        Assert.DoesNotContain("<a name = 'FAU'>", Page(168))
+    End Sub
+
     ' --- Mode "Dictionnaires linguistiques" (frmNew > Langues) ---
 
     <Fact>
