@@ -93,10 +93,11 @@ Partial Public Class frmReferences
                 Scripturize(resultat)
             Catch ex2 As Exception
             End Try
-            ' Any error while locating or saving is dropped by the outer Catch and is not logged.
+            ' Any error while locating or saving is logged by the outer Catch.
             fctNavigationGenerale.EmplacementDuFichier(CStr(298), emplacement)
             fctNavigationGenerale.EnregistreCeDocument(resultat, emplacement)
         Catch ex As Exception
+            fctGestionDesErreurs.BP_Log(ex.Message & Chr(13) & Chr(10) & ex.StackTrace)
         End Try
     End Sub
 
@@ -219,6 +220,7 @@ Partial Public Class frmReferences
             fctNavigationGenerale.EmplacementDuFichier(CStr(301), emplacement)
             fctNavigationGenerale.EnregistreCeDocument(resultat, emplacement)
         Catch ex As Exception
+            fctGestionDesErreurs.BP_Log(ex.Message & Chr(13) & Chr(10) & ex.StackTrace)
         End Try
     End Sub
 
@@ -284,6 +286,7 @@ Partial Public Class frmReferences
             fctNavigationGenerale.EmplacementDuFichier(CStr(304), emplacement)
             fctNavigationGenerale.EnregistreCeDocument(resultat, emplacement)
         Catch ex As Exception
+            fctGestionDesErreurs.BP_Log(ex.Message & Chr(13) & Chr(10) & ex.StackTrace)
         End Try
     End Sub
 
@@ -349,6 +352,7 @@ Partial Public Class frmReferences
             fctNavigationGenerale.EmplacementDuFichier(CStr(307), emplacement)
             fctNavigationGenerale.EnregistreCeDocument(resultat, emplacement)
         Catch ex As Exception
+            fctGestionDesErreurs.BP_Log(ex.Message & Chr(13) & Chr(10) & ex.StackTrace)
         End Try
     End Sub
 
@@ -419,6 +423,7 @@ Partial Public Class frmReferences
             ' sees it.
             fctNavigationGenerale.EnregistreCeDocument(style & resultat, emplacement)
         Catch ex As Exception
+            fctGestionDesErreurs.BP_Log(ex.Message & Chr(13) & Chr(10) & ex.StackTrace)
         End Try
     End Sub
 End Class
