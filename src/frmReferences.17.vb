@@ -44,7 +44,7 @@ Partial Public Class frmReferences
         Try
             While Objet_Lecture.Peek <> -1
                 La_ligne_Originale = Objet_Lecture.ReadLine
-                If InStr(La_ligne_Originale, Le_Headword) <> 0 Then
+                Do While InStr(La_ligne_Originale, Le_Headword) <> 0
                     'On a trouvé le Headword d'une entrée.
                     le_mot = Mid(La_ligne_Originale, InStr(La_ligne_Originale, ":") + 1, La_ligne_Originale.Length)
                     le_mot = Mid(le_mot, 1, InStr(le_mot, "]") - 1)
@@ -62,7 +62,7 @@ Partial Public Class frmReferences
                     Loop
                     Toutes_les_definitions &= vbCrLf & "<b>" & le_mot & "</b><br>" & La_definition
                     La_definition = ""
-                End If
+                Loop
             End While
         Catch ex As Exception
             BP_Log(ex.Message & ex.StackTrace)
@@ -201,7 +201,7 @@ Partial Public Class frmReferences
         Try
             While Objet_Lecture.Peek <> -1
                 La_ligne_Originale = Objet_Lecture.ReadLine
-                If InStr(La_ligne_Originale, Le_Headword) <> 0 Then
+                Do While InStr(La_ligne_Originale, Le_Headword) <> 0
                     'On a trouvé le Headword d'une entrée.
                     le_mot = Mid(La_ligne_Originale, InStr(La_ligne_Originale, ":") + 1, La_ligne_Originale.Length)
                     le_mot = Mid(le_mot, 1, InStr(le_mot, "]") - 1)
@@ -218,7 +218,7 @@ Partial Public Class frmReferences
                     Loop
                     Toutes_les_def &= vbCrLf & "<b>" & le_mot & "</b><br>" & La_definition
                     La_definition = ""
-                End If
+                Loop
             End While
         Catch ex As Exception
             BP_Log(ex.Message & ex.StackTrace)
@@ -272,7 +272,7 @@ Partial Public Class frmReferences
         Try
             While Objet_Lecture.Peek <> -1
                 La_ligne_Originale = Objet_Lecture.ReadLine
-                If InStr(La_ligne_Originale, Le_Headword) <> 0 Then
+                Do While InStr(La_ligne_Originale, Le_Headword) <> 0
                     'On a trouvé le Headword d'une entrée.
                     le_mot = Mid(La_ligne_Originale, InStr(La_ligne_Originale, ":") + 1, La_ligne_Originale.Length)
                     le_mot = Mid(le_mot, 1, InStr(le_mot, "]") - 1)
@@ -289,7 +289,7 @@ Partial Public Class frmReferences
                     Loop
                     Toutes_les_def &= vbCrLf & "<b>" & le_mot & "</b><br>" & La_definition
                     La_definition = ""
-                End If
+                Loop
             End While
         Catch ex As Exception
             BP_Log(ex.Message & ex.StackTrace)
@@ -343,7 +343,7 @@ Partial Public Class frmReferences
         Try
             While Objet_Lecture.Peek <> -1
                 La_ligne_Originale = Objet_Lecture.ReadLine
-                If InStr(La_ligne_Originale, Le_Headword) <> 0 Then
+                Do While InStr(La_ligne_Originale, Le_Headword) <> 0
                     'On a trouvé le Headword d'une entrée.
                     le_mot = Mid(La_ligne_Originale, InStr(La_ligne_Originale, ":") + 1, La_ligne_Originale.Length)
                     le_mot = Mid(le_mot, 1, InStr(le_mot, "]") - 1)
@@ -360,7 +360,7 @@ Partial Public Class frmReferences
                     Loop
                     Toutes_les_def &= vbCrLf & "<b>" & le_mot & "</b><br>" & La_definition
                     La_definition = ""
-                End If
+                Loop
             End While
         Catch ex As Exception
             BP_Log(ex.Message & ex.StackTrace)
@@ -414,7 +414,7 @@ Partial Public Class frmReferences
         Try
             While Objet_Lecture.Peek <> -1
                 La_ligne_Originale = Objet_Lecture.ReadLine
-                If InStr(La_ligne_Originale, Le_Headword) <> 0 Then
+                Do While InStr(La_ligne_Originale, Le_Headword) <> 0
                     'On a trouvé le Headword d'une entrée.
                     le_mot = Mid(La_ligne_Originale, InStr(La_ligne_Originale, ":") + 1, La_ligne_Originale.Length)
                     le_mot = Mid(le_mot, 1, InStr(le_mot, "]") - 1)
@@ -431,7 +431,7 @@ Partial Public Class frmReferences
                     Loop
                     Toutes_les_def &= vbCrLf & "<b>" & le_mot & "</b><br>" & La_definition
                     La_definition = ""
-                End If
+                Loop
             End While
         Catch ex As Exception
             BP_Log(ex.Message & ex.StackTrace)
