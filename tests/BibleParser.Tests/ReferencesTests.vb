@@ -335,6 +335,17 @@ Public Class ReferencesTests
         Assert.Contains("The elder brother of Moses", html)
     End Sub
 
+    ''' <summary>A heading right after a matching entry that also starts with the word (Abel,
+    ''' then Abel-meholah, in Easton and in Watson) keeps its entry.</summary>
+    <Fact>
+    Public Sub RapportAnglais_EntreesVoisinesDuMemeMot()
+        Dim f = Principal()
+        Dim html As String = ""
+        RechercherEN(f, "abel", html)
+        Assert.Contains("Meadow of dancing, the birthplace of Elisha", html)
+        Assert.Contains("The town where Elisha was called", html)
+    End Sub
+
     <Fact>
     Public Sub RapportAnglais_DUnMotQuAucuneSourceNeTient()
         Dim f = Principal()
