@@ -132,7 +132,7 @@ Partial Public Class frmReferences
         End Try
 
         fichierLecture.Close()
-        RefencesImageComplet = "<table width='' border='0'>" & RefencesImageComplet & " </tr></table>"
+        RefencesImageComplet = "<table width='' border='0'><tr>" & RefencesImageComplet & " </tr></table>"
         Dim emplacementimage As String = ""
 
         'Ajout de l'image à la fiche TRI
