@@ -191,7 +191,7 @@ Partial Public Class frmReferences
 
         photos.Close()
 
-        reponses = "<table width='' border='0'>" & reponses & " </tr></table>"
+        reponses = "<table width='' border='0'><tr>" & reponses & " </tr></table>"
 
         'Charger les images
         Dim emp3 As String = ""
