@@ -90,7 +90,7 @@ Partial Public Class frmReferences
             mot = "!" & mot
             Exit Sub
         End If
-        contenu = "<table width='' border='0'>" & contenu & " </tr></table>"
+        contenu = "<table width='' border='0'><tr>" & contenu & " </tr></table>"
         aux_end = ""
 
         Try
