@@ -200,7 +200,7 @@ Partial Public Class frmReferences
             ' With no match, the caller gets mot back prefixed with "!" and no atlas page is
             ' written. contenu_texte is only set inside a match, so it doubles as the found flag.
             If contenu_texte = "" Then mot = "!" & mot : Exit Sub
-            contenu = "<table width='' border='0'>" & contenu & " </tr></table>"
+            contenu = "<table width='' border='0'><tr>" & contenu & " </tr></table>"
 
             Try
                 Call fctNavigationGenerale.EmplacementDuFichier(190, AtlasTitle)
