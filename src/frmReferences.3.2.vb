@@ -358,7 +358,7 @@ Partial Public Class frmReferences
                     ligne = Replace(ligne, mot, "<b>" & mot & "</b>")
                     ligne = Replace(ligne, Mid(mot, 1, 1).ToUpper & Mid(mot, 2, mot.Length), "<b>" & Mid(mot, 1, 1).ToUpper & Mid(mot, 2, mot.Length) & "</b>")
                     ligne = Replace(ligne, mot.ToUpper, "<b>" & mot.ToUpper & "</b>")
-                    ref = "<a title = 'Consulter cette entrée ' href = '#*Calmet_" & entree & "'>" & Trim(ligne) & "</a>"
+                    ref = "<a title = 'Consulter cette entrée ' href = '#*Calmet_" & Replace(entree, "'", "&#39;") & "'>" & Trim(ligne) & "</a>"
                     Definition_Calmet(entree, htmlTemp)
                     htmlTemp = "<p align = 'justify'>" & "<table width='' border='0'>" & _
   "  <tr>" & _
@@ -441,7 +441,7 @@ Partial Public Class frmReferences
                     ligne = Replace(ligne, mot, "<b>" & mot & "</b>")
                     ligne = Replace(ligne, Mid(mot, 1, 1).ToUpper & Mid(mot, 2, mot.Length), "<b>" & Mid(mot, 1, 1).ToUpper & Mid(mot, 2, mot.Length) & "</b>")
                     ligne = Replace(ligne, mot.ToUpper, "<b>" & mot.ToUpper & "</b>")
-                    ref = "<a title = 'Consulter cette entrée ' href = '#*Bost_" & entréeTemp & "'>" & Trim(ligne) & "</a>"
+                    ref = "<a title = 'Consulter cette entrée ' href = '#*Bost_" & Replace(entréeTemp, "'", "&#39;") & "'>" & Trim(ligne) & "</a>"
                     Definition_Bost(entréeTemp, htmlTemp)
                     htmlTemp = "<p align = 'justify'>" & "<table width='' border='0'>" & _
 "  <tr>" & _
@@ -523,7 +523,7 @@ Partial Public Class frmReferences
                     ligne = Replace(ligne, mot, "<b>" & mot & "</b>")
                     ligne = Replace(ligne, Mid(mot, 1, 1).ToUpper & Mid(mot, 2, mot.Length), "<b>" & Mid(mot, 1, 1).ToUpper & Mid(mot, 2, mot.Length) & "</b>")
                     ligne = Replace(ligne, mot.ToUpper, "<b>" & mot.ToUpper & "</b>")
-                    ref = "<a title = 'Consulter cette entrée ' href = '#*DBC_" & entree & "'>" & Trim(ligne) & "</a>"
+                    ref = "<a title = 'Consulter cette entrée ' href = '#*DBC_" & Replace(entree, "'", "&#39;") & "'>" & Trim(ligne) & "</a>"
                     Definition_DBC(entree, htmlTemp)
                     ' Unlike the other sources, the DBC definition is appended as is, without the
                     ' indented table wrapper.

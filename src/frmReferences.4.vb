@@ -219,7 +219,7 @@ Partial Public Class frmReferences
                     currentline = Replace(currentline, Mid(mot, 1, 1).ToUpper & Mid(mot, 2, mot.Length), "<b>" & Mid(mot, 1, 1).ToUpper & Mid(mot, 2, mot.Length) & "</b>")
                     currentline = Replace(currentline, mot.ToUpper, "<b>" & mot.ToUpper & "</b>")
                     ' The anchor target is the raw line saved before bolding.
-                    eto = "<a title = 'Consulter cette entrée ' href = '#*Calmet_" & Replace_String & "'>" & Trim(currentline) & "</a>"
+                    eto = "<a title = 'Consulter cette entrée ' href = '#*Calmet_" & Replace(Replace_String, "'", "&#39;") & "'>" & Trim(currentline) & "</a>"
                     Definition_Calmet(Replace_String, dw__)
                     ' Unlike NDB and BPT, an empty definition is still wrapped and written, which
                     ' leaves an empty table under the link.
@@ -302,7 +302,7 @@ Partial Public Class frmReferences
                     currentline = Replace(currentline, mot, "<b>" & mot & "</b>")
                     currentline = Replace(currentline, Mid(mot, 1, 1).ToUpper & Mid(mot, 2, mot.Length), "<b>" & Mid(mot, 1, 1).ToUpper & Mid(mot, 2, mot.Length) & "</b>")
                     currentline = Replace(currentline, mot.ToUpper, "<b>" & mot.ToUpper & "</b>")
-                    eto = "<a title = 'Consulter cette entrée ' href = '#*Bost_" & ModifMOTSii & "'>" & Trim(currentline) & "</a>"
+                    eto = "<a title = 'Consulter cette entrée ' href = '#*Bost_" & Replace(ModifMOTSii, "'", "&#39;") & "'>" & Trim(currentline) & "</a>"
                     Definition_Bost(ModifMOTSii, dw__)
                     dw__ = "<p align = 'justify'><table width='' border='0'>  <tr>    <td width='10'>&nbsp;</td>    <td width=''>" & dw__ &
                              "</td>  </tr></table></p>"
@@ -378,7 +378,7 @@ Partial Public Class frmReferences
                     currentline = Replace(currentline, mot, "<b>" & mot & "</b>")
                     currentline = Replace(currentline, Mid(mot, 1, 1).ToUpper & Mid(mot, 2, mot.Length), "<b>" & Mid(mot, 1, 1).ToUpper & Mid(mot, 2, mot.Length) & "</b>")
                     currentline = Replace(currentline, mot.ToUpper, "<b>" & mot.ToUpper & "</b>")
-                    definition = "<a title = 'Consulter cette entrée ' href = '#*DBC_" & eto & "'>" & Trim(currentline) & "</a>"
+                    definition = "<a title = 'Consulter cette entrée ' href = '#*DBC_" & Replace(eto, "'", "&#39;") & "'>" & Trim(currentline) & "</a>"
                     Definition_DBC(eto, dw_)
                     MaChaine = MaChaine & "<br><img src='ferme.jpg' border='0' /> " & definition & "<br>" & dw_
                     dw_ = ""
