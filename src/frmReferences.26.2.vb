@@ -110,9 +110,11 @@ Partial Public Class frmReferences
         End If
         If singleEntry <> "" Then
             Cub = "<b><font color = 'green'>&#8212;&#8212;" & Mid(CuG, 2, (Cub.Length)) & "<font color = 'black'></b>"
-            ' Chapter notes are attached only when the verse itself has notes. Otherwise Citation
-            ' is dropped and the page shows range notes only.
+            singleEntry = Cub & singleEntry
+            ' Chapter notes follow the verse notes under their heading, or stand alone.
             If Citation <> "" Then singleEntry &= "<br>" & Citation
+        Else
+            singleEntry = Citation
         End If
         singleEntry &= single_info
         If singleEntry <> "" Then
@@ -255,7 +257,10 @@ Partial Public Class frmReferences
         End If
         If singleEntry <> "" Then
             Cub = "<b><font color = 'green'>&#8212;&#8212;" & Mid(CuG, 2, (Cub.Length)) & "<font color = 'black'></b>"
+            singleEntry = Cub & singleEntry
             If Citation <> "" Then singleEntry &= "<br>" & Citation
+        Else
+            singleEntry = Citation
         End If
         singleEntry &= single_info
         If singleEntry <> "" Then
@@ -327,14 +332,15 @@ Partial Public Class frmReferences
         Try
             While sr1.Peek <> -1
                 V1 = sr1.ReadLine
+VerifierEntete:
                 V1 = Trim(V1)
                 If V1 = Cu Then
                     Do
                         V1 = sr1.ReadLine
-                        ' Here any "@" line ends the whole read, not just this block, so later
-                        ' range headings are never examined.
+                        ' The next "@" line goes back to the heading tests, so later range
+                        ' headings are still examined.
                         If V1 Is Nothing Then Exit While
-                        If InStr(V1, "@") <> 0 Then Exit While
+                        If InStr(V1, "@") <> 0 Then GoTo VerifierEntete
                         ' This test runs before Trim, so trailing spaces hide the final digit and
                         ' the line is collected as text. A line ending in a digit and holding ":"
                         ' ends the verse notes without ending the read.
@@ -356,9 +362,8 @@ Partial Public Class frmReferences
                     If EsclaveRangeExiste Then
                         Do
                             V1 = sr1.ReadLine
-                            ' The read also ends after the first matching range block.
                             If V1 Is Nothing Then Exit While
-                            If InStr(V1, "@") <> 0 Then Exit While
+                            If InStr(V1, "@") <> 0 Then GoTo VerifierEntete
                             V1 = Trim(V1)
                             If V1 <> "" Then single_info &= vbCrLf & V1
                         Loop
