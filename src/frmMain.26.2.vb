@@ -600,12 +600,14 @@ Partial Public Class frmMain
         If MotCleAstuce <> "" Then
 
             BulleBiblique = "<b><font color = 'green'>&#8212;&#8212;" & Mid(CleArticleAlfBase, 2, BuVersetCheck.Length) & "<font color = 'black'></b>"
-
+            MotCleAstuce = BulleBiblique & MotCleAstuce
             If MotCleCommentaireBiblique <> "" Then
                 MotCleAstuce = MotCleAstuce & "<br>" & MotCleCommentaireBiblique
             End If
 
 
+        Else
+            MotCleAstuce = MotCleCommentaireBiblique
         End If
 
         ' Range notes begin with vbNewLine, which becomes a <br> in the replacements below.
