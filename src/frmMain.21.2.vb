@@ -240,6 +240,7 @@ Partial Public Class frmMain
         Try
             Do While sr.Peek <> -1
                 ligne = sr.ReadLine
+VerifierEntete:
                 ligne = Trim(ligne)
 
                 'gen
@@ -248,7 +249,7 @@ Partial Public Class frmMain
                     ' without colouring. Only the later replacements add colour.
                     Do
                         ligne = sr.ReadLine
-                        If ligne Is Nothing OrElse InStr(ligne, "@") <> 0 Then Exit Try
+                        If ligne Is Nothing OrElse InStr(ligne, "@") <> 0 Then GoTo VerifierEntete
                         If IsNumeric(Strings.Right(ligne, 1)) And InStr(ligne, ":") <> 0 And ligne <> "" Then
                             Exit Do
                         Else
@@ -281,7 +282,7 @@ Partial Public Class frmMain
                         Do
                             ligne = sr.ReadLine
                             If ligne Is Nothing OrElse InStr(ligne, "@") <> 0 Then
-                                Exit Try
+                                GoTo VerifierEntete
                             Else
                                 ligne = Trim(ligne)
                                 If ligne <> "" Then
