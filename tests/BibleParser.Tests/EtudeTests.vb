@@ -213,6 +213,24 @@ Public Class EtudeTests
         End Try
     End Sub
 
+    ' A verse with no NBS note but a Sutcliffe note: the page's menu shows no NBS icon.
+    <Fact>
+    Public Sub Commentaires_VersetSansNoteNBS_PasDIconeNBS()
+        File.WriteAllLines(Path.Combine(Dossier, "tools", "tmp", "sutcliffe.txt"), {"@Genesis 1:3", "Note trois", "@"})
+        Dim lst = Path.Combine(Dossier, "tools", "lst", "lst_Locations.bpf")
+        Dim avant = File.ReadAllBytes(lst)
+        File.WriteAllText(lst, File.ReadAllText(lst).Replace("#669;\ref\notes\Sutcliffe.txt", "#669;\tools\tmp\sutcliffe.txt"))
+        Try
+            Dim f = Aller("Genèse", "1", "3")
+            f.btnCommentaires.PerformClick()
+            Fenetre(f, "Commentaires : Genèse 1:3")
+            Assert.Contains("Note trois", Page(168))
+            Assert.DoesNotContain("#NBSNOTES", Page(168))
+        Finally
+            File.WriteAllBytes(lst, avant)
+        End Try
+    End Sub
+
     ''' <summary>Adds commentary sources for the time of a test: their keys to the locations list,
     ''' their names to the chosen commentaries (#857), their files to tools\tmp; then puts both
     ''' lists back.</summary>
