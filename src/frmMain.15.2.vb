@@ -458,7 +458,7 @@ Partial Public Class frmMain
             fctNavigationGenerale.EnregistreCeDocument(tempo, nom_de_fichier)
 
         Catch ex As Exception
-            'random error
+            fctGestionDesErreurs.BP_Log("frmMain.Ajouter_VWS_Threading : " + ex.Message + vbCrLf + ex.StackTrace)
         End Try
     End Sub
 

@@ -196,7 +196,7 @@ Partial Public Class frmMain
             fctNavigationGenerale.EnregistreCeDocument(vers_chercher, chemin_servir_reel)
 
         Catch ex As Exception
-
+            fctGestionDesErreurs.BP_Log("frmMain.Ajouter_Catena_Threading : " + ex.Message + vbCrLf + ex.StackTrace)
         End Try
 
     End Sub
@@ -397,7 +397,7 @@ Partial Public Class frmMain
             fctNavigationGenerale.EnregistreCeDocument(vers_chercher, chemin_servir_reel)
 
         Catch ex As Exception
-            ' Unlike the Catena section, failures to locate or save the output are logged here.
+            ' As in the Catena section, failures to locate or save the output are logged here.
             fctGestionDesErreurs.BP_Log("frmMain.Ajouter_TurnerEphesiens_Threading : " + ex.Message + vbCrLf + ex.StackTrace)
         End Try
 
