@@ -21,9 +21,9 @@ Partial Public Class frmReferences
         Dim La_definition As String
         Dim Toutes_les_definitions As String
         Dim le_mot As String
-        Dim premiere_lettre As String = Mid(mot, 1, 1)
-        ' Entries are split over two files by first letter: lowercase "a" to "l" go to "_1",
-        ' everything else goes to "_2".
+        Dim premiere_lettre As String = Mid(mot.ToLower, 1, 1)
+        ' Entries are split over two files by first letter: "a" to "l", in either case, go to
+        ' "_1", everything else goes to "_2".
         Select Case premiere_lettre
             Case "a", "b", "c", "d", "e", "f", "g", "h", "i", "j", "k", "l"
                 NomDuFichier &= "_1" & ".bpf"

@@ -336,7 +336,8 @@ Public Class ReferencesTests
     End Sub
 
     ''' <summary>A heading right after a matching entry that also starts with the word (Abel,
-    ''' then Abel-meholah, in Easton and in Watson) keeps its entry.</summary>
+    ''' then Abel-meholah, in Easton and in Watson) keeps its entry; the capitalised word is
+    ''' looked up in the Catholic Encyclopedia's first volume (A to L).</summary>
     <Fact>
     Public Sub RapportAnglais_EntreesVoisinesDuMemeMot()
         Dim f = Principal()
@@ -344,6 +345,7 @@ Public Class ReferencesTests
         RechercherEN(f, "abel", html)
         Assert.Contains("Meadow of dancing, the birthplace of Elisha", html)
         Assert.Contains("The town where Elisha was called", html)
+        Assert.Contains("honoured as a just man", html)
     End Sub
 
     <Fact>
