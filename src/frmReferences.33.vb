@@ -363,7 +363,7 @@ Partial Public Class frmReferences
                                 ' Tested on the untrimmed line, so an indented "Ver " line is
                                 ' treated as ordinary text.
                                 Dim estLigneVer As Boolean = (Mid(ligne, 1, 4) = "Ver ")
-                                If Mid(ligne, 1, 4) = "Ver " Then
+                                If estLigneVer Then
                                     ligne = "<font color = 'grey'><i>" & ligne & "</i><font color = 'black'>"
                                 End If
 

@@ -30,7 +30,7 @@ Partial Public Class frmReferences
                 psLigneEnCours = srLectureFichier.ReadLine 'lecture ligne
                 psLigneEnCours = Trim(psLigneEnCours) 'on chasse les blancs
                 ' Only the start of the trimmed line is compared, so anything after the key on the
-                ' heading line is ignored, but a digit that would make it another verse.
+                ' heading line is ignored, except a digit, which would make it another verse.
                 If Strings.Left(psLigneEnCours, psMotAChercher.Length) = psMotAChercher AndAlso Not IsNumeric(Mid(psLigneEnCours, psMotAChercher.Length + 1, 1)) Then
                     'mot trouvé , traitement
                     bInverseStyle = True
