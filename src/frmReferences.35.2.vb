@@ -806,7 +806,7 @@ Partial Public Class frmReferences
                             TitreVolume = "The Fathers of the Third Century (Gregory Thaumaturgus; Dinoysius the Great; Julius Africanus; Anatolius and Minor Writers; Methodius; Arnobius)"
                         End If
                         'affichage du lien hypertexte
-                        ContenuReference = ContenuReference & "<br><a href = " & NoteDeBas & "'><img src='" & EmplacementDeLEspaceWeb & "' border='0' /> " & TitreVolume & "*</a>"
+                        ContenuReference = ContenuReference & "<br><a href = '" & NoteDeBas & "'><img src='" & EmplacementDeLEspaceWeb & "' border='0' /> " & TitreVolume & "*</a>"
                     End If
 
                 Next
