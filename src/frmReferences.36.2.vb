@@ -287,10 +287,10 @@ L1:
                 image = Replace(image, " 2.", ".")
                 image = Replace(image, " 3.", ".")
                 image = Replace(image, " 4.", ".")
-                texte = Replace(texte, " 1", ".")
-                texte = Replace(texte, " 2", ".")
-                texte = Replace(texte, " 3", ".")
-                texte = Replace(texte, " 4", ".")
+                If texte.EndsWith(" 1") Then texte = texte.Substring(0, texte.Length - 2)
+                If texte.EndsWith(" 2") Then texte = texte.Substring(0, texte.Length - 2)
+                If texte.EndsWith(" 3") Then texte = texte.Substring(0, texte.Length - 2)
+                If texte.EndsWith(" 4") Then texte = texte.Substring(0, texte.Length - 2)
 
                 ' contenu du fichier
                 pers = Replace(Replace(contenu, "lien_image", image), "titre_image", texte)
@@ -566,6 +566,9 @@ L1:                 texte = sr.ReadLine
                         Else
                             record = texte
                         End If
+                    Else
+                        elem = ""
+                        record = texte
                     End If
 
                     If InStr(elem, "_") Then
