@@ -76,7 +76,7 @@ Partial Public Class frmReferences
                 ligne = " " & texte
             End If
 
-            Chaine = Chaine & " </b>" & ligne
+            Chaine = Chaine & ligne
 
 
         Next
