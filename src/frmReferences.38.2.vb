@@ -95,6 +95,8 @@ Partial Public Class frmReferences
 
                     End Try
 
+                    reference_verset = reference_verset & ";"
+
                     verset_simplifie = phrase_simplifiee
                     ' The part before the first "-" names the HTML file, and the whole sentence is
                     ' the anchor. For example, "abc-12" gives "complete.abc.html#abc-12".
@@ -144,7 +146,7 @@ Partial Public Class frmReferences
                     chemin_philon = chemin_philon & ajoute_mot
 
                     liste_philon = Mid(mot, InStr(mot, ";") + 1, mot.Length)
-                    liste_philon = Mid(mot, InStr(liste_philon, ";") + 1, liste_philon.Length)
+                    liste_philon = Mid(liste_philon, InStr(liste_philon, ";") + 1, liste_philon.Length)
                     liste_philon = Mid(liste_philon, InStr(liste_philon, ";") + 1, liste_philon.Length)
 
                     entree_philon = entree_philon & ", <a title = '" & ajoute_mot & "' href = '" & chemin_philon & "'>" & liste_philon & "</a>"
@@ -614,6 +616,7 @@ Partial Public Class frmReferences
                     ' The inner loop advances the For index itself, so the outer scan continues
                     ' after the line that ended the block.
                     index = index + 1
+                    If index > UBound(tableau) Then Exit Do
                     ligne_actuelle = tableau(index)
                     If InStr(ligne_actuelle, "#") <> Nothing Then
 
