@@ -95,11 +95,11 @@ Partial Public Class frmReferences
 
         For idx1 = LBound(ar1) To UBound(ar1)
             book = ar1(idx1)
-            ' The theme list is reread from its start for each word.
-            sr1 = New System.IO.StreamReader(txt)
             ' Only words longer than four characters are looked up. "dieu" is skipped and "terre"
             ' is kept.
             If book.Length > 4 Then
+                ' The theme list is reread from its start for each word looked up.
+                sr1 = New System.IO.StreamReader(txt)
                 'chercher la ref du mot avec le FICHIERSDEREFERENCES
                 Do While sr1.Peek <> -1
                     liste = sr1.ReadLine
@@ -113,9 +113,9 @@ Partial Public Class frmReferences
                         If Strings.Left(liste, 1) = "0" Then liste = Mid(liste, 2, liste.Length)
                         If Strings.Left(liste, 1) = "0" Then liste = Mid(liste, 2, liste.Length)
 
-                        ' A number is added only if "," plus the number does not already occur in
-                        ' tx.
-                        If InStr(tx, "," + liste, CompareMethod.Binary) = 0 Then
+                        ' A number is added only if "," plus the number plus "," does not already
+                        ' occur in tx followed by ",".
+                        If InStr(tx + ",", "," + liste + ",", CompareMethod.Binary) = 0 Then
                             tx = tx + "," + liste
                         End If
                     End If
@@ -131,7 +131,7 @@ Partial Public Class frmReferences
             Dim titre As String = ""
             Dim affiche As String = ""
             EmplacementDuFichier(CStr(383), affiche)
-            tx = Mid(tx, 3, tx.Length)
+            tx = Mid(tx, 2, tx.Length)
             temp = tx.Split(","c)
 
             tx = ""
