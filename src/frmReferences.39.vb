@@ -94,12 +94,12 @@ Partial Public Class frmReferences
 
                     Try
 
-                        Recherche_Occurences_JUDAICA_Name = Replace(Recherche_Occurences_JUDAICA_Name, ";", "")
+                        Dim Recherche_Occurences_JUDAICA_Cle As String = Replace(Recherche_Occurences_JUDAICA_Name, ";", "")
                         ' Finds ".<key>#" in the parallel-text index, then takes what follows the
                         ' next "#" up to the end of that line. Any failure in these three steps is
                         ' swallowed, and the ID keeps whatever the last step that succeeded
                         ' produced.
-                        Recherche_Occurences_JUDAICA_IDComplet = Mid(Recherche_Occurences_JUDAICA_DivA, InStr(Recherche_Occurences_JUDAICA_DivA, "." + Recherche_Occurences_JUDAICA_Name + "#") + 1, Recherche_Occurences_JUDAICA_DivA.Length)
+                        Recherche_Occurences_JUDAICA_IDComplet = Mid(Recherche_Occurences_JUDAICA_DivA, InStr(Recherche_Occurences_JUDAICA_DivA, "." + Recherche_Occurences_JUDAICA_Cle + "#") + 1, Recherche_Occurences_JUDAICA_DivA.Length)
                         Recherche_Occurences_JUDAICA_IDComplet = Mid(Recherche_Occurences_JUDAICA_IDComplet, InStr(Recherche_Occurences_JUDAICA_IDComplet, "#") + 1, Recherche_Occurences_JUDAICA_IDComplet.Length)
                         Recherche_Occurences_JUDAICA_IDComplet = Mid(Recherche_Occurences_JUDAICA_IDComplet, 1, InStr(Recherche_Occurences_JUDAICA_IDComplet, vbCrLf) - 1)
 
@@ -161,7 +161,7 @@ Partial Public Class frmReferences
 
                     B = B + Recherche_Occurences_PHILON_ID
                     Recherche_Occurences_PHILON_Change = Mid(mot, InStr(mot, ";") + 1, mot.Length)
-                    Recherche_Occurences_PHILON_Change = Mid(mot, InStr(Recherche_Occurences_PHILON_Change, ";") + 1, Recherche_Occurences_PHILON_Change.Length)
+                    Recherche_Occurences_PHILON_Change = Mid(Recherche_Occurences_PHILON_Change, InStr(Recherche_Occurences_PHILON_Change, ";") + 1, Recherche_Occurences_PHILON_Change.Length)
                     Recherche_Occurences_PHILON_Change = Mid(Recherche_Occurences_PHILON_Change, InStr(Recherche_Occurences_PHILON_Change, ";") + 1, Recherche_Occurences_PHILON_Change.Length)
                     NT_CAB = NT_CAB + ", <a title = '" + Recherche_Occurences_PHILON_ID + "' href = '" + B + "'><b>" + Recherche_Occurences_PHILON_Change + "</b></a>"
 
@@ -290,9 +290,9 @@ Partial Public Class frmReferences
                 If mot.Contains(SegmentRecherche_Recherche_Occurences_QSM_0) Or mot.Contains(SegmentRecherche_Recherche_Occurences_QSM_Emplacement) Then
 
                     ' The search term is the first word after ";", wrapped in quotes for an
-                    ' exact-phrase query. A line lacking ";" or a space keeps the previous
-                    ' matching line's term.
-                    If InStr(mot, ";") <> 0 And InStr(mot, " ") <> 0 Then
+                    ' exact-phrase query. A line lacking ";" or a space after it keeps the
+                    ' previous matching line's term.
+                    If InStr(mot, ";") <> 0 And InStr(Mid(mot, InStr(mot, ";") + 1), " ") <> 0 Then
 
                         Recherche_Occurences_QSM_Terme_Exact = Mid(mot, InStr(mot, ";") + 1, mot.Length)
                         Recherche_Occurences_QSM_Terme_Exact = Mid(Recherche_Occurences_QSM_Terme_Exact, 1, InStr(Recherche_Occurences_QSM_Terme_Exact, " ") - 1)
@@ -438,7 +438,7 @@ Partial Public Class frmReferences
 
         End If
 
-        If NT_CAB <> "" And Recherche_Occurences_PHILON_New_Name <> "" Then
+        If NT_CAB <> "" Then
 
             ' No comma was stripped earlier for this list, so Mid from 3 removes the whole ", ".
             NT_CAB = Mid(NT_CAB, 3, NT_CAB.Length)
@@ -542,7 +542,7 @@ Partial Public Class frmReferences
         End If
 
         ' ExisteCAB records whether any of these rows has content.
-        If AT_CAB <> "" Or NT_CAB <> "" Or Contenu_Forme <> "" Or Recherche_Occurences_QSM <> "" Or ReferenceApotres <> "" Or Recherche_Occurences_BONSIRVEN_TRBD <> "" Or ReferenceJustin <> "" Or ReferenceIrenee <> "" Or ReferenceEusebe <> "" Then
+        If AT_CAB <> "" Or NT_CAB <> "" Or Contenu_Forme <> "" Or Recherche_Occurences_QSM <> "" Or ReferenceApotres <> "" Or Recherche_Occurences_BONSIRVEN_TRBD <> "" Or ReferenceJustin <> "" Or ReferenceIrenee <> "" Or ReferenceEusebe <> "" Or ReferenceTBA <> "" Then
 
             ExisteCAB = "x"
 
