@@ -270,6 +270,7 @@ Consulter_un_sujet:
                                 fctNavigationGenerale.EmplacementDuFichier(172, provisoire)
 
                                 titre_a_afficher = "<img src='" & provisoire & "' width='16' height='16' /> <a title = 'Vous ne possédez pas cet ouvrage : " & ControlChars.NewLine & Id_sujet & "' href = '#*BIBLI_" & Id_sujet & "'>" & Trim(nom_ouvrage) & "</a>"
+                                ligne_a_ajouter = ligne_a_ajouter & " " & titre_a_afficher
                                 lien_complet = lien_complet & "<p><img src='ferme.jpg' border='0' /> " & titre_a_afficher
                             Else
                                 If mot_a_trouver_rech_affinee = "#BND#" Then
@@ -290,7 +291,10 @@ Apres_rech_affinee:
             LDF_rech_affinee.Close()
             ' A themed list replaces the page: the standard and ISBD searches and the section
             ' header are skipped.
-            If bibli_specifique_existe = True Then GoTo Enregistrer_la_page
+            If bibli_specifique_existe = True Then
+                LecteurDeFichier.Close()
+                GoTo Enregistrer_la_page
+            End If
         End If
 
         If frmMain.btnMethodeConcordance.ToolTipText = "Bibliothèque" Then lien_complet = ""
@@ -356,6 +360,7 @@ Effectuer_rech_standart:
                     ' which case the title is skipped.
                     If Not IO.File.Exists(adresse_internet) Or adresse_internet = "" Then
                         If InStr(adresse_internet, "http") = 0 And InStr(adresse_internet, "*") = 0 And InStr(adresse_internet, "//") = 0 Then
+                            fil_ariane = nom_ouvrage
                             If mot_a_trouver_rech_affinee <> "#BND#" Then GoTo Ajouter_lien
                             GoTo Passer_ce_resultat
                         End If
@@ -389,6 +394,7 @@ Ajouter:
 Prepare_redirection:
                     If redirection = True Then
                         titre_a_afficher = "<a title = '" & fil_ariane & "' href = '#*HTTP_" & bibli_specifique & "'>" & Trim(ligne) & "</a>"
+                        ligne_a_ajouter = ligne_a_ajouter & " " & titre_a_afficher
                         redirection = False
                     End If
 
