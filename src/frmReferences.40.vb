@@ -185,7 +185,7 @@ Partial Public Class frmReferences
                         If Strings.Left(ligne_themesFR, 1) = "0" Then ligne_themesFR = Mid(ligne_themesFR, 2, ligne_themesFR.Length)
                         ' Only this per-word pass skips numbers already listed. The final list is
                         ' deduplicated again when the HTML is built.
-                        If InStr(nouveauxthemesFR, "," & ligne_themesFR) = 0 Then
+                        If InStr(nouveauxthemesFR & ",", "," & ligne_themesFR & ",") = 0 Then
 
                                 nouveauxthemesFR = nouveauxthemesFR & "," & ligne_themesFR
                             End If
@@ -193,9 +193,9 @@ Partial Public Class frmReferences
                     End If
 
                 Loop
-                strReader2.Close()
 
             End If
+            strReader2.Close()
 
         Next
 
@@ -210,7 +210,7 @@ Partial Public Class frmReferences
             fctNavigationGenerale.EmplacementDuFichier(383, puce)
 
             'Éclate la liste des titres pour voir un à un
-            nouveauxthemesFR = Mid(nouveauxthemesFR, 3, nouveauxthemesFR.Length)
+            nouveauxthemesFR = Mid(nouveauxthemesFR, 2, nouveauxthemesFR.Length)
             separementheme = nouveauxthemesFR.Split(",")
             nouveauxthemesFR = "" 'Remise à zéro de la liste des thèmes pour réécriture
             For i = LBound(separementheme) To UBound(separementheme)
@@ -307,6 +307,7 @@ Partial Public Class frmReferences
                     'Ligne définissant le thème
                     Do
                         ligne = strReader.ReadLine
+                        If ligne Is Nothing Then Exit Try
                         ' The content ends at the next line that starts with "0", which is the
                         ' next theme's padded number.
                         If Mid(ligne, 1, 1) = "0" Then Exit Try
