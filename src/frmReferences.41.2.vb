@@ -324,7 +324,7 @@ Partial Public Class frmReferences
 
         End If
         pathtitledoc2 = ""
-        ' Failures while locating paths or saving the document are caught here and not reported.
+        ' Failures while locating paths or saving the document are caught here and logged.
         Try
             fctNavigationGenerale.EmplacementDuFichier(456, pathtitledoc2)
 
@@ -342,7 +342,7 @@ Partial Public Class frmReferences
 
             fctNavigationGenerale.EnregistreCeDocument(a, path)
         Catch ex As Exception
-
+            fctGestionDesErreurs.BP_Log(ex.Message & vbCrLf & ex.StackTrace)
         End Try
     End Sub
 
