@@ -45,7 +45,7 @@ Partial Public Class frmReferences
                 If Strings.Right(s1, 1) = "a" Then s1 = Mid(s1, 1, s1.Length - 1)
                 If Strings.Right(s1, 1) = "b" Then s1 = Mid(s1, 1, s1.Length - 1)
                 If Strings.Right(s1, 1) = "c" Then s1 = Mid(s1, 1, s1.Length - 1)
-                If Strings.Right(s1, 1) = "e" Then s1 = Mid(s1, 1, s1.Length - 1)
+                If Strings.Right(s1, 1) = "d" Then s1 = Mid(s1, 1, s1.Length - 1)
                 If Strings.Right(s1, 1) = "e" Then s1 = Mid(s1, 1, s1.Length - 1)
 
                 If s1 = s2 Then  'livre'
@@ -57,7 +57,7 @@ Partial Public Class frmReferences
                         If Strings.Right(s1, 1) = "a" Then s1 = Mid(s1, 1, s1.Length - 1)
                         If Strings.Right(s1, 1) = "b" Then s1 = Mid(s1, 1, s1.Length - 1)
                         If Strings.Right(s1, 1) = "c" Then s1 = Mid(s1, 1, s1.Length - 1)
-                        If Strings.Right(s1, 1) = "e" Then s1 = Mid(s1, 1, s1.Length - 1)
+                        If Strings.Right(s1, 1) = "d" Then s1 = Mid(s1, 1, s1.Length - 1)
                         If Strings.Right(s1, 1) = "e" Then s1 = Mid(s1, 1, s1.Length - 1)
 
                         ' This accepts "chapter:verse;" at the start of the line, or a line that
@@ -71,7 +71,7 @@ Partial Public Class frmReferences
                                 If Strings.Right(s1, 1) = "a" Then s1 = Mid(s1, 1, s1.Length - 1)
                                 If Strings.Right(s1, 1) = "b" Then s1 = Mid(s1, 1, s1.Length - 1)
                                 If Strings.Right(s1, 1) = "c" Then s1 = Mid(s1, 1, s1.Length - 1)
-                                If Strings.Right(s1, 1) = "e" Then s1 = Mid(s1, 1, s1.Length - 1)
+                                If Strings.Right(s1, 1) = "d" Then s1 = Mid(s1, 1, s1.Length - 1)
                                 If Strings.Right(s1, 1) = "e" Then s1 = Mid(s1, 1, s1.Length - 1)
                                 ' The first following line with no ";" ends this verse's entries
                                 ' and the whole scan. Only the first matching block is read.
