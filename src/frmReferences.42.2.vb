@@ -113,7 +113,7 @@ Partial Public Class frmReferences
                                  LXX & "<font face = 'Gentium' size = '3'>" & "<br>" & _
                                "<b><a title = 'New English Translation of the Septuagint'>NETS</a> : </b>" & "<font face = 'Gentium' size = '3'>" & _
                                NETS & "<font face = 'Gentium' size = '3'>" & "<br>" & _
-                            "<b><a title = 'Brenton's translation of the Septuagint'>BRE</a> : </b>" & "<font face = 'Gentium' size = '3'>" & _
+                            "<b><a title = 'Brenton&#39;s translation of the Septuagint'>BRE</a> : </b>" & "<font face = 'Gentium' size = '3'>" & _
                                BRE & "<font face = 'Gentium' size = '3'>" & "<br>" & _
                                "<b><a title = 'Vulgate'>VUL</a> : </b>" & "<font face = 'Gentium' size = '3'>" & _
                                VUL & "<font face = 'Gentium' size = '3'>" & "<br>"
@@ -140,7 +140,7 @@ Partial Public Class frmReferences
                                  GIG & "<font face = 'Gentium' size = '3'>" & "<br>" & _
                                "<b><a title = 'New English Translation of the Septuagint'>NETS</a> : </b>" & "<font face = 'Gentium' size = '3'>" & _
                                NETS & "<font face = 'Gentium' size = '3'>" & "<br>" & _
-                            "<b><a title = 'Brenton's translation of the Septuagint'>BRE</a> : </b>" & "<font face = 'Gentium' size = '3'>" & _
+                            "<b><a title = 'Brenton&#39;s translation of the Septuagint'>BRE</a> : </b>" & "<font face = 'Gentium' size = '3'>" & _
                                BRE & "<font face = 'Gentium' size = '3'>" & "<br>" & _
                                "<b><a title = 'Vulgate'>VUL</a> : </b>" & "<font face = 'Gentium' size = '3'>" & _
                                VUL & "<font face = 'Gentium' size = '3'>" & "<br>"
@@ -245,6 +245,8 @@ Partial Public Class frmReferences
                 End If
             End While
         Catch ex As Exception
+        Finally
+            Srf4.Close()
         End Try
         ' This drops the leading comma. With no French lines, Element is empty and the split
         ' yields a single empty version.
