@@ -83,10 +83,10 @@ Partial Public Class frmReferences
             MonRetour2 = ""
             For Each separateursSBL1 As String In separateursSBL
                 Dim MonRetour2cpr As String = separateursSBL1
-                ' InStr looks for a substring, so a word counts as present if it appears anywhere
-                ' in NA27, even inside a longer word. The binary comparison means case and accents
-                ' must match exactly. If NA27 came back empty, every word is marked red.
-                If InStr(MonRetour3, MonRetour2cpr, CompareMethod.Binary) = 0 Then
+                ' A word counts as present only if it appears in NA27 as a whole word, punctuation
+                ' aside. Case and accents must match exactly. If NA27 came back empty, every word is
+                ' marked red.
+                If Not MotPresent(MonRetour3, MonRetour2cpr) Then
                     ' A marked word has no closing tag. Black is restored by opening a new font
                     ' tag, so the tags keep nesting within the same row.
                     MonRetour2cpr = "<font color = 'red'>" & MonRetour2cpr & "<font color = 'black'>"
@@ -100,7 +100,7 @@ Partial Public Class frmReferences
             MonRetour13 = ""
             For Each separateursWH1 As String In separateursWH
                 Dim MonRetour13cpr As String = separateursWH1
-                If InStr(MonRetour3, MonRetour13cpr, CompareMethod.Binary) = 0 Then
+                If Not MotPresent(MonRetour3, MonRetour13cpr) Then
                     MonRetour13cpr = "<font color = 'red'>" & MonRetour13cpr & "<font color = 'black'>"
                 End If
                 MonRetour13 = MonRetour13 & " " & MonRetour13cpr
@@ -111,7 +111,7 @@ Partial Public Class frmReferences
             MonRetour14 = ""
             For Each separateursTIS1 As String In separateursTIS
                 Dim MonRetour14cpr As String = separateursTIS1
-                If InStr(MonRetour3, MonRetour14cpr, CompareMethod.Binary) = 0 Then
+                If Not MotPresent(MonRetour3, MonRetour14cpr) Then
                     MonRetour14cpr = "<font color = 'red'>" & MonRetour14cpr & "<font color = 'black'>"
                 End If
                 MonRetour14 = MonRetour14 & " " & MonRetour14cpr
@@ -122,7 +122,7 @@ Partial Public Class frmReferences
             MonRetour6 = ""
             For Each separateursALF1 As String In separateursALF
                 Dim MonRetour6cpr As String = separateursALF1
-                If InStr(MonRetour3, MonRetour6cpr, CompareMethod.Binary) = 0 Then
+                If Not MotPresent(MonRetour3, MonRetour6cpr) Then
                     MonRetour6cpr = "<font color = 'red'>" & MonRetour6cpr & "<font color = 'black'>"
                 End If
                 MonRetour6 = MonRetour6 & " " & MonRetour6cpr
@@ -133,7 +133,7 @@ Partial Public Class frmReferences
             MonRetour10 = ""
             For Each separateursVST1 As String In separateursVST
                 Dim MonRetour10cpr As String = separateursVST1
-                If InStr(MonRetour3, MonRetour10cpr, CompareMethod.Binary) = 0 Then
+                If Not MotPresent(MonRetour3, MonRetour10cpr) Then
                     MonRetour10cpr = "<font color = 'red'>" & MonRetour10cpr & "<font color = 'black'>"
                 End If
                 MonRetour10 = MonRetour10 & " " & MonRetour10cpr
@@ -144,7 +144,7 @@ Partial Public Class frmReferences
             MonRetour8 = ""
             For Each separateursSCR1 As String In separateursSCR
                 Dim MonRetour8cpr As String = separateursSCR1
-                If InStr(MonRetour3, MonRetour8cpr, CompareMethod.Binary) = 0 Then
+                If Not MotPresent(MonRetour3, MonRetour8cpr) Then
                     MonRetour8cpr = "<font color = 'red'>" & MonRetour8cpr & "<font color = 'black'>"
                 End If
                 MonRetour8 = MonRetour8 & " " & MonRetour8cpr
@@ -155,7 +155,7 @@ Partial Public Class frmReferences
             MonRetour16 = ""
             For Each separateursGRI1 As String In separateursGRI
                 Dim MonRetour16cpr As String = separateursGRI1
-                If InStr(MonRetour3, MonRetour16cpr, CompareMethod.Binary) = 0 Then
+                If Not MotPresent(MonRetour3, MonRetour16cpr) Then
                     MonRetour16cpr = "<font color = 'red'>" & MonRetour16cpr & "<font color = 'black'>"
                 End If
                 MonRetour16 = MonRetour16 & " " & MonRetour16cpr
@@ -166,7 +166,7 @@ Partial Public Class frmReferences
             MonRetour11 = ""
             For Each separateursSTE1 As String In separateursSTE
                 Dim MonRetour11cpr As String = separateursSTE1
-                If InStr(MonRetour3, MonRetour11cpr, CompareMethod.Binary) = 0 Then
+                If Not MotPresent(MonRetour3, MonRetour11cpr) Then
                     MonRetour11cpr = "<font color = 'red'>" & MonRetour11cpr & "<font color = 'black'>"
                 End If
                 MonRetour11 = MonRetour11 & " " & MonRetour11cpr
@@ -177,7 +177,7 @@ Partial Public Class frmReferences
             MonRetour24 = ""
             For Each separateursBYZ1 As String In separateursBYZ
                 Dim MonRetour24cpr As String = separateursBYZ1
-                If InStr(MonRetour3, MonRetour24cpr, CompareMethod.Binary) = 0 Then
+                If Not MotPresent(MonRetour3, MonRetour24cpr) Then
                     MonRetour24cpr = "<font color = 'red'>" & MonRetour24cpr & "<font color = 'black'>"
                 End If
                 MonRetour24 = MonRetour24 & " " & MonRetour24cpr
@@ -188,7 +188,7 @@ Partial Public Class frmReferences
             MonRetour28 = ""
             For Each separateursBEZ1 As String In separateursBEZ
                 Dim MonRetour28cpr As String = separateursBEZ1
-                If InStr(MonRetour3, MonRetour28cpr, CompareMethod.Binary) = 0 Then
+                If Not MotPresent(MonRetour3, MonRetour28cpr) Then
                     MonRetour28cpr = "<font color = 'red'>" & MonRetour28cpr & "<font color = 'black'>"
                 End If
                 MonRetour28 = MonRetour28 & " " & MonRetour28cpr
@@ -199,7 +199,7 @@ Partial Public Class frmReferences
             MonRetour17 = ""
             For Each separateursGPE1 As String In separateursGPE
                 Dim MonRetour17cpr As String = separateursGPE1
-                If InStr(MonRetour3, MonRetour17cpr, CompareMethod.Binary) = 0 Then
+                If Not MotPresent(MonRetour3, MonRetour17cpr) Then
                     MonRetour17cpr = "<font color = 'red'>" & MonRetour17cpr & "<font color = 'black'>"
                 End If
                 MonRetour17 = MonRetour17 & " " & MonRetour17cpr
@@ -212,7 +212,7 @@ Partial Public Class frmReferences
                 Dim MonRetour18cpr As String = separateursF351
                 ' F35 is checked against NAU, not NA27, so its red words are the ones absent from
                 ' NAU. NAU is read only for this comparison and is never printed.
-                If InStr(MonRetour22, MonRetour18cpr, CompareMethod.Binary) = 0 Then
+                If Not MotPresent(MonRetour22, MonRetour18cpr) Then
                     MonRetour18cpr = "<font color = 'red'>" & MonRetour18cpr & "<font color = 'black'>"
                 End If
                 MonRetour18 = MonRetour18 & " " & MonRetour18cpr
@@ -244,7 +244,7 @@ Partial Public Class frmReferences
                     Dim MonRetour1cpr As String = MonSeparateur1
                     ' The Latin codices are compared against the Vulgate, not the Greek. An empty
                     ' Vulgate leaves every word of a codex marked red.
-                    If InStr(MonRetour5, MonRetour1cpr, CompareMethod.Binary) = 0 Then
+                    If Not MotPresent(MonRetour5, MonRetour1cpr) Then
                         MonRetour1cpr = "<font color = 'red'>" & MonRetour1cpr & "<font color = 'black'>"
                     End If
                     MonRetour1 = MonRetour1 & " " & MonRetour1cpr
@@ -257,7 +257,7 @@ Partial Public Class frmReferences
                 MonRetour9 = ""
                 For Each MonSeparateur1 As String In separateurs
                     Dim MonRetour1cpr As String = MonSeparateur1
-                    If InStr(MonRetour5, MonRetour1cpr, CompareMethod.Binary) = 0 Then
+                    If Not MotPresent(MonRetour5, MonRetour1cpr) Then
                         MonRetour1cpr = "<font color = 'red'>" & MonRetour1cpr & "<font color = 'black'>"
                     End If
                     MonRetour9 = MonRetour9 & " " & MonRetour1cpr
@@ -270,7 +270,7 @@ Partial Public Class frmReferences
                 MonRetour7 = ""
                 For Each MonSeparateur1 As String In separateurs
                     Dim MonRetour1cpr As String = MonSeparateur1
-                    If InStr(MonRetour5, MonRetour1cpr, CompareMethod.Binary) = 0 Then
+                    If Not MotPresent(MonRetour5, MonRetour1cpr) Then
                         MonRetour1cpr = "<font color = 'red'>" & MonRetour1cpr & "<font color = 'black'>"
                     End If
                     MonRetour7 = MonRetour7 & " " & MonRetour1cpr
@@ -283,7 +283,7 @@ Partial Public Class frmReferences
                 MonRetour12 = ""
                 For Each MonSeparateur1 As String In separateurs
                     Dim MonRetour1cpr As String = MonSeparateur1
-                    If InStr(MonRetour5, MonRetour1cpr, CompareMethod.Binary) = 0 Then
+                    If Not MotPresent(MonRetour5, MonRetour1cpr) Then
                         MonRetour1cpr = "<font color = 'red'>" & MonRetour1cpr & "<font color = 'black'>"
                     End If
                     MonRetour12 = MonRetour12 & " " & MonRetour1cpr
@@ -341,12 +341,18 @@ Partial Public Class frmReferences
             Dim memExisteFichier As String = ""
             ' The path for the save comes from EmplacementDuFichier, filled into memExisteFichier.
             EmplacementDuFichier(455, memExisteFichier)
-            ' Any exception in this block is caught without logging, so a failed save leaves no
-            ' trace.
+            ' Any exception in this block is caught and logged.
             EnregistreCeDocument(MonRetour, memExisteFichier)
         Catch ex As Exception
+            fctGestionDesErreurs.BP_Log(ex.Message & ex.StackTrace)
         End Try
     End Sub
+
+    Friend Shared Function MotPresent(ByVal texte As String, ByVal mot As String) As Boolean
+        If String.IsNullOrEmpty(mot) Then Return True
+        If texte Is Nothing Then Return False
+        Return System.Text.RegularExpressions.Regex.IsMatch(texte, "(?<!\w)" & System.Text.RegularExpressions.Regex.Escape(mot) & "(?!\w)")
+    End Function
 
 #End Region
 
