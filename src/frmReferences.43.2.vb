@@ -328,6 +328,9 @@ Partial Public Class frmReferences
                     ' Déplaçons-nous jusqu'au chapitre.
                     Do
                         phrase_trouvee = lecture.ReadLine
+                        If phrase_trouvee Is Nothing Then
+                            Exit Try
+                        End If
                     Loop Until InStr(phrase_trouvee, ch) <> 0
 
                     ' Une fois trouvé le chapitre, trouvons le verset.
@@ -342,6 +345,9 @@ Partial Public Class frmReferences
                         ' Dans ce cas, on doit lire les enregistrements suivants jusqu'à trouver le verset.
                         Do
                             phrase_trouvee = lecture.ReadLine
+                            If phrase_trouvee Is Nothing Then
+                                Exit Try
+                            End If
                             ' A line with "@" starts the next chapter. Exit Try leaves found
                             ' False, so the verse counts as not cited.
                             If InStr(phrase_trouvee, "@") <> 0 Then
@@ -582,7 +588,7 @@ Vers_entree_suivante:
 
                     phr = lect.ReadLine
 
-                    If InStr(phr, "@@") <> 0 Or InStr(phr, ver) <> 0 Then
+                    If phr Is Nothing OrElse InStr(phr, "@@") <> 0 Or InStr(phr, ver) <> 0 Then
                         ' Exit Do also leaves the outer loop, so only the first matching "@@"
                         ' entry is captured. Capture ends at the next "@@" entry or at the next
                         ' verse marker.
