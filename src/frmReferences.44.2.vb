@@ -319,7 +319,7 @@ Partial Public Class frmReferences
                 strReference_TRE_Ligne = objLecteurDeFichier_TRE.ReadLine()
 
                 '*** Reference detectee
-                If strReference_TRE_Ligne = strReference_TRE_Insert Or InStr(strReference_TRE_Ligne, strReference_TRE_TemporaryInsert) <> 0 Then
+                Do While strReference_TRE_Ligne = strReference_TRE_Insert Or InStr(strReference_TRE_Ligne, strReference_TRE_TemporaryInsert) <> 0
                     strSignalementDeContenuTRE = True
                     Do
                         strReference_TRE_Ligne = objLecteurDeFichier_TRE.ReadLine()
@@ -331,7 +331,7 @@ Partial Public Class frmReferences
                         strReference_TRE_Passage_Complet = strReference_TRE_Passage_Complet & "<br>" & vbCrLf & strReference_TRE_Ligne
 
                     Loop
-                End If
+                Loop
             Loop
 
         Catch ex As Exception
@@ -561,7 +561,7 @@ LabelExit_03:
                 strReference_TRE_Ligne = objLecteurDeFichier_TRE.ReadLine()
 
                 '*** Reference detectee
-                If strReference_TRE_Ligne = strReference_TRE_Insert Or InStr(strReference_TRE_Ligne, strReference_TRE_TemporaryInsert) <> 0 Then
+                Do While strReference_TRE_Ligne = strReference_TRE_Insert Or InStr(strReference_TRE_Ligne, strReference_TRE_TemporaryInsert) <> 0
 
                     '***** Correction du texte
 
@@ -586,7 +586,7 @@ LabelExit_03:
 
                         strReference_TRE_Passage_Complet = strReference_TRE_Passage_Complet & "<br>" & vbCrLf & strReference_TRE_Ligne
                     Loop
-                End If
+                Loop
             Loop
 
         Catch ex As Exception
