@@ -122,8 +122,8 @@ Partial Public Class frmReferences
         Catch ex As Exception : fctGestionDesErreurs.BP_Log("Apparat_VonSoden : " & ex.Message.ToString) : End Try
         monstreamreader_bdd_av.Close()
 
-        ' If no line stopped the scan, vst and titre keep the values passed in.
-        If idx = True Then
+        ' If no line stopped the scan, or the first line did, vst and titre keep the values passed in.
+        If idx = True And mot3 <> "" Then
 
             Dim Emplacement_fichier_html_serploptin As String = ""
             Dim Emplacement_fichier_html_sitelib As String = ""
@@ -230,9 +230,9 @@ Partial Public Class frmReferences
             ' a later token such as "RP", " ; " or " - ", and tokens match anywhere as plain
             ' substrings.
             Dim SBL1 = "Brooke Foss Westcott and Fenton John Anthony Hort, The New Testament in the Original Greek, vol. 1: Text; vol. 2: Introduction [and] Appendix (Cambridge: Macmillan, 1881). This justly famous and widely influential nineteenth-century edition of the Greek New Testament was one of the key texts used in the creation of the original Nestle text and was used as the initial basis of comparison in the creation of the United Bible Societies' Greek New Testament."
-            sblhtml = Replace(sblhtml, "WH", "<a title = '" + SBL1 + "'>WH</a>")
+            sblhtml = Replace(sblhtml, "WH", "<a title = '" + Replace(SBL1, "'", "&#39;") + "'>WH</a>")
             Dim SBL2 = "Samuel Prideaux Tregelles, The Greek New Testament, Edited from Ancient Authorities, with their Various Readings in Full, and the Latin Version of Jerome (London: Bagster; Stewart, 1857–1879). Although the fine edition of Tregelles has been overshadowed by that of his close contemporaries Westcott and Hort, his textual judgments reveal a (consistency of view and breadth of appreciation' of all the available textual evidence not always as evident in the work of his major nineteenth-century colleagues, who display (to varying degrees) a tendency toward a preoccupation with the latest 'big discovery' (Ephraemi Rescriptus/04 in the case of Lachmann, Sinaiticus/01 in the case of Tischendorf, and Vaticanus/03 in the case of Westcott and Hort).Tregelles offers a discerning alternative perspective alongside Westcott and Hort."
-            sblhtml = Replace(sblhtml, "Treg", "<a title = '" + SBL2 + "'>Treg</a>")
+            sblhtml = Replace(sblhtml, "Treg", "<a title = '" + Replace(SBL2, "'", "&#39;") + "'>Treg</a>")
             Dim SBL3 = "Richard J. Goodrich and Albert L. Lukaszewski, A Reader’s Greek New Testament (Grand Rapids: Zondervan, 2003). This edition presents the Greek text behind the New International Version as reconstructed by Edward Goodrick and John Kohlenberger III. It thus represents the textual choices made by the Committee on Bible Translation, the international group of scholars responsible for the NIV translation. According to its editors, this edition differs from the United Bible Societies/Nestle-Aland editions of the Greek New Testament at 231 places."
             sblhtml = Replace(sblhtml, "NIV", "<a title = '" + SBL3 + "'>NIV</a>")
             Dim SBL4 = "The New Testament in the Original Greek: Byzantine Textform 2005, compiled and arranged by Maurice A. Robinson and William G. Pierpont (Southborough, Mass.: Chilton, 2005). This edition offers a text that is a reliable representative of the Byzantine textual tradition."
@@ -243,15 +243,15 @@ Partial Public Class frmReferences
             Dim Apparat2 = "Sépare la leçon du texte (et son support) des variantes."
             sblhtml = Replace(sblhtml, " ] ", "<a title = '" + Apparat2 + "'> ] </a>")
             Dim Apparat3 = "Sépare plusieurs variantes au sein d'une seule unité de variation."
-            sblhtml = Replace(sblhtml, " ; ", "<a title = '" + Apparat3 + "'> ; </a>")
+            sblhtml = Replace(sblhtml, " ; ", "<a title = '" + Replace(Apparat3, "'", "&#39;") + "'> ; </a>")
             Dim Apparat4 = "Le texte qui suit a été ajouté par le(s) témoin(s) cité(s)."
             sblhtml = Replace(sblhtml, " + ", "<a title = '" + Apparat4 + "'> + </a>")
             Dim Apparat5 = "Le texte qui suit a été retranché par le(s) témoin(s) cité(s)."
             sblhtml = Replace(sblhtml, " - ", "<a title = '" + Apparat5 + "'> - </a>")
             Dim Apparat6 = "Utilisé par Westcott et Hort pour indiqué un texte qu'ils ne pensaient pas authentiques, mais qu'ils n'estimaient pas devoir supprimer du texte imprimé en raison de son antiquité ou de son intérêt intrinsèque."
-            sblhtml = Replace(sblhtml, " [[", "<a title = '" + Apparat6 + "'> [[</a>")
+            sblhtml = Replace(sblhtml, " [[", "<a title = '" + Replace(Apparat6, "'", "&#39;") + "'> [[</a>")
             Dim Apparat7 = "Utilisé par Westcott et Hort pour indiqué un texte qu'ils ne pensaient pas authentiques, mais qu'ils n'estimaient pas devoir supprimer du texte imprimé en raison de son antiquité ou de son intérêt intrinsèque."
-            sblhtml = Replace(sblhtml, " ]]", "<a title = '" + Apparat7 + "'> ]]</a>")
+            sblhtml = Replace(sblhtml, " ]]", "<a title = '" + Replace(Apparat7, "'", "&#39;") + "'> ]]</a>")
 
             ' The plain-text result is cut the same way as the HTML one.
             sbl = Mid(sbl, vsc.Length, sbl.Length)
@@ -309,17 +309,17 @@ Partial Public Class frmReferences
                             ' are replaced in place.
                             frmMain.ToutLireFichier(193, code_image)
                             code_image = Replace(code_image, "lien_image", MaVariable1) : code_image = Replace(code_image, "titre_image", MaVariable2)
-                            ecriture_erreuvplop4 = code_image : ecriture_erreuvplop4 = code_images1 & ecriture_erreuvplop4
+                            ecriture_erreuvplop4 = code_image : ecriture_erreuvplop4 = code_images1 & ecriture_erreuvplop4 : idx = True
                             ' Reversing and cutting at the first ";" keeps the last field,
                             ' reversed. It only feeds the empty check below. An empty last field
-                            ' (a line ending in ";") ends the whole scan, because Nothing equals
-                            ' "" for strings.
+                            ' (a line ending in ";") stops reading the following lines, because
+                            ' Nothing equals "" for strings.
                             pap_1 = StrReverse(pap_1) : Try : pap_1 = Mid(pap_1, 1, InStr(pap_1, ";") - 1) : Catch : End Try
                             ' The following lines, up to and including the first one containing
                             ' "TRAN", are consumed here, so the outer loop never tests them as
                             ' entries.
                             Do While monstreamreader_bdd_apparatCritique_papiri.Peek() <> -1
-                                If pap_1 = Nothing Then : Exit While : End If
+                                If pap_1 = Nothing Then : Exit Do : End If
                                 pap_1 = monstreamreader_bdd_apparatCritique_papiri.ReadLine() : pap_2 = pap_1
                                 If idx = True And pap_1.Contains("HTTP") = True Then : pap_1 = Mid(pap_1, InStr(pap_1, ";") + 1) : pap_1 = Mid(pap_1, InStr(pap_1, ";") + 1) : ecriture_erreuvplop3 = ecriture_erreuvplop3 & "<a href = '#*HTTP_" & pap_1 & "'>Images*</a>" : End If
                                 If idx = True And pap_1.Contains("TRAN") = True Then : pap_1 = Mid(pap_1, InStr(pap_1, ";") + 1) : pap_1 = Mid(pap_1, InStr(pap_1, ";") + 1) : If pap_1 = "-" Then : Else : ecriture_erreuvplop3 = ecriture_erreuvplop3 & " - " & "<a href = '#*BIBLI_" & pap_1 & "'>Transcription</a>" : End If : End If
