@@ -82,7 +82,7 @@ Partial Public Class frmReferences
 sortie:
 		sr_correspondance.Close()
 
-		If trouve = True Then
+		If trouve = True And ligne_single <> "" Then
 
 			Dim gabarit_codex As String = ""
 			Dim gabarit_image As String = ""
@@ -194,6 +194,8 @@ sortie:
 			Loop
 		Catch ex As Exception
 			fctGestionDesErreurs.BP_Log("NumeroLivreBible:" & ex.Message.ToString)
+		Finally
+			sr_bible.Close()
 		End Try
 
 	End Sub
@@ -368,7 +370,7 @@ sortie:
 sortie:
 		sr_correspondance.Close()
 
-		If trouve = True Then
+		If trouve = True And ligne_single <> "" Then
 
 			Dim gabarit_codex As String = ""
 			Dim gabarit_image As String = ""
@@ -564,7 +566,7 @@ sortie:
 sortie:
 		sr_correspondance.Close()
 
-		If trouve = True Then
+		If trouve = True And ligne_single <> "" Then
 
 			Dim gabarit_codex As String = ""
 			Dim gabarit_image As String = ""
