@@ -30,7 +30,7 @@ Partial Public Class frmReferences
                         lect_Wallace = Wallace.ReadLine
                         ' A line holding "@" is the next entry's header, so it ends this entry and
                         ' is not added.
-                        If InStr(lect_Wallace, "@") <> Nothing Then Exit Do
+                        If lect_Wallace Is Nothing OrElse InStr(lect_Wallace, "@") <> Nothing Then Exit Do
                         lect_Wallace = Trim(lect_Wallace)
                         'transformer les underline en couleurs
                         If Mid(lect_Wallace, 4, 1) = "_" Then
@@ -108,11 +108,11 @@ Partial Public Class frmReferences
 
             EmplacementDuFichier(556, t1)
 
-            ' Any failure in this block skips saving and is not logged.
+            ' Any failure in this block skips saving and is logged.
             EnregistreCeDocument(WallGrec, t1)
 
         Catch ex As Exception
-
+            BP_Log("Ajouter_WallaceRevelation : " & ex.Message & ex.StackTrace)
         End Try
     End Sub
 
@@ -259,7 +259,7 @@ Partial Public Class frmReferences
                         willker_lect = rd_Willker.ReadLine
                         ' Exit While ends the whole scan at the next header, so only the first
                         ' matching entry is taken.
-                        If InStr(willker_lect, "@") <> Nothing Then Exit While
+                        If willker_lect Is Nothing OrElse InStr(willker_lect, "@") <> Nothing Then Exit While
 
                         ' willker is ByRef and appended to, so any text the caller passed in stays
                         ' at the front.
@@ -346,7 +346,7 @@ Partial Public Class frmReferences
             sblhtml = Replace(sblhtml, "WH", "<a title = '" + WH + "'>WH</a>")
 
             Dim Treg As String = "Samuel Prideaux Tregelles, The Greek New Testament, Edited from Ancient Authorities, with their Various Readings in Full, and the Latin Version of Jerome (London: Bagster; Stewart, 1857–1879). Although the fine edition of Tregelles has been overshadowed by that of his close contemporaries Westcott and Hort, his textual judgments reveal a (consistency of view and breadth of appreciation' of all the available textual evidence not always as evident in the work of his major nineteenth-century colleagues, who display (to varying degrees) a tendency toward a preoccupation with the latest 'big discovery' (Ephraemi Rescriptus/04 in the case of Lachmann, Sinaiticus/01 in the case of Tischendorf, and Vaticanus/03 in the case of Westcott and Hort).Tregelles offers a discerning alternative perspective alongside Westcott and Hort."
-            sblhtml = Replace(sblhtml, "Treg", "<a title = '" + Treg + "'>Treg</a>")
+            sblhtml = Replace(sblhtml, "Treg", "<a title = """ + Treg + """>Treg</a>")
 
             Dim NIV As String = "Richard J. Goodrich and Albert L. Lukaszewski, A Reader’s Greek New Testament (Grand Rapids: Zondervan, 2003). This edition presents the Greek text behind the New International Version as reconstructed by Edward Goodrick and John Kohlenberger III. It thus represents the textual choices made by the Committee on Bible Translation, the international group of scholars responsible for the NIV translation. According to its editors, this edition differs from the United Bible Societies/Nestle-Aland editions of the Greek New Testament at 231 places."
             sblhtml = Replace(sblhtml, "NIV", "<a title = '" + NIV + "'>NIV</a>")
@@ -362,7 +362,7 @@ Partial Public Class frmReferences
             sblhtml = Replace(sblhtml, " ] ", "<a title = '" + separer_W_var + "'> ] </a>")
 
             Dim sep_uni_var As String = "Sépare plusieurs variantes au sein d'une seule unité de variation."
-            sblhtml = Replace(sblhtml, " ; ", "<a title = '" + sep_uni_var + "'> ; </a>")
+            sblhtml = Replace(sblhtml, " ; ", "<a title = """ + sep_uni_var + """> ; </a>")
 
             Dim ajout_supp As String = "Le texte qui suit a été ajouté par le(s) témoin(s) cité(s)."
             sblhtml = Replace(sblhtml, " + ", "<a title = '" + ajout_supp + "'> + </a>")
@@ -371,10 +371,10 @@ Partial Public Class frmReferences
             sblhtml = Replace(sblhtml, " - ", "<a title = '" + sup + "'> - </a>")
 
             Dim ajout_soju As String = "Utilisé par Westcott et Hort pour indiqué un texte qu'ils ne pensaient pas authentiques, mais qu'ils n'estimaient pas devoir supprimer du texte imprimé en raison de son antiquité ou de son intérêt intrinsèque."
-            sblhtml = Replace(sblhtml, " [[", "<a title = '" + ajout_soju + "'> [[</a>")
+            sblhtml = Replace(sblhtml, " [[", "<a title = """ + ajout_soju + """> [[</a>")
 
             Dim supp_subju As String = "Utilisé par Westcott et Hort pour indiqué un texte qu'ils ne pensaient pas authentiques, mais qu'ils n'estimaient pas devoir supprimer du texte imprimé en raison de son antiquité ou de son intérêt intrinsèque."
-            sblhtml = Replace(sblhtml, " ]]", "<a title = '" + supp_subju + "'> ]]</a>")
+            sblhtml = Replace(sblhtml, " ]]", "<a title = """ + supp_subju + """> ]]</a>")
 
             sbl = Mid(sbl, sbl_verset.Length, sbl.Length)
 
@@ -502,6 +502,7 @@ Partial Public Class frmReferences
                             code = papyri_img
                             ' The page from location 192 always comes before the image link.
                             code = d + code
+                            verset_valide = True
 
 
                             ' Reversing and cutting at the first ";" keeps the last field, still
