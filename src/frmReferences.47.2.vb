@@ -539,9 +539,8 @@ Partial Public Class frmReferences
                 ligne_selec = donnees_onglet(x)
                 Call fctAnalyseMorphologique.Definition_Strong_Simplifiee("grec", ligne_selec, definition, non_utilisee, False)
                 non_utilisee = Replace(non_utilisee, "'", "`")
-                ' Every link points to the searched Strong number, not to the synonym's own
-                ' number.
-                If ligne_selec <> "" Then syn_trench = syn_trench & ", " & "<a title = '" & non_utilisee & "' href = '#*STR_G" & strong & "'>" & definition & "</a>"
+                ' Every link points to the synonym's own Strong number.
+                If ligne_selec <> "" Then syn_trench = syn_trench & ", " & "<a title = '" & non_utilisee & "' href = '#*STR_G" & ligne_selec & "'>" & definition & "</a>"
                 ' liste_trench uses "," with no space, unlike lst_custer, so dropping one
                 ' character leaves no leading space.
                 liste_trench = liste_trench & "," & definition
