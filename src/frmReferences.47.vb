@@ -60,7 +60,7 @@ Partial Public Class frmReferences
         End Try
         text_bible1.Close()
 
-        If on_est_au_sujet = True Then
+        If on_est_au_sujet = True And prevl <> "" Then
             Dim fich_richtext As String = ""
             Dim fich_html As String = ""
             Dim text_html As String = ""
@@ -138,6 +138,8 @@ Partial Public Class frmReferences
             Loop
         Catch ex As Exception
             BP_Log("NumeroLivreBible:" & ex.Message.ToString)
+        Finally
+            lecture.Close()
         End Try
     End Sub
     ''' <summary>
@@ -272,7 +274,7 @@ Partial Public Class frmReferences
                 End Try
                 text_bible1.Close()
 
-                If on_est_au_sujet = True Then
+                If on_est_au_sujet = True And prevl <> "" Then
                     Dim fich_richtext As String = ""
                     Dim fich_html As String = ""
                     Dim text_html As String = ""
@@ -417,7 +419,7 @@ Partial Public Class frmReferences
                 End Try
                 text_bible1.Close()
 
-                If on_est_au_sujet = True Then
+                If on_est_au_sujet = True And prevl <> "" Then
                     Dim fich_richtext As String = ""
                     Dim fich_html As String = ""
                     Dim text_html As String = ""
