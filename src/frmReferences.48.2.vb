@@ -135,7 +135,7 @@ Partial Public Class frmReferences
                     ' tooltip.
                     fctAnalyseMorphologique.Definition_Strong_Simplifiee(sencourt_principal, ssens, sdomaine, ssencourt, bResultat)
 
-                    sres = ", " & "<font face = 'SBL Hebrew' size = '4'>" & "<a title = '" & ssencourt & "' href = '#*STR_H" & sliste_strong & "'>" & sdomaine & "</font>"
+                    sres = ", " & "<font face = 'SBL Hebrew' size = '4'>" & "<a title = '" & Replace(ssencourt, "'", "&#39;") & "' href = '#*STR_H" & sliste_strong & "'>" & sdomaine & "</a></font>"
                     ' An entry is skipped only when its whole link text, tooltip included, is
                     ' already in the list.
                     If InStr(s_Detail, sres) = 0 Then
@@ -158,7 +158,7 @@ Partial Public Class frmReferences
         Else
             ' Drops the comma in front of the first entry; the space after it stays.
             s_Detail = Mid(s_Detail, 2, s_Detail.Length)
-            s_Detail = "<font face = 'Gentium' face = '1'>" & "<font color = 'gray'> → " & nombre_de_domaine & "<font color = 'black'>" & "<br>" & s_Detail
+            s_Detail = "<font face = 'Gentium' size = '1'>" & "<font color = 'gray'> → " & nombre_de_domaine & "<font color = 'black'>" & "<br>" & s_Detail
         End If
 
         fctNavigationGenerale.EmplacementDuFichier(0 + 3, sfichier)
@@ -221,7 +221,7 @@ Partial Public Class frmReferences
 
                     ' Same link as the Hebrew version, but with the Gentium font and a "G" prefix
                     ' in the target.
-                    sres = ", " & "<font face = 'Gentium' size = '3'>" & "<a title = '" & ssencourt & "' href = '#*STR_G" & sliste_strong & "'>" & sdomaine & "</font>"
+                    sres = ", " & "<font face = 'Gentium' size = '3'>" & "<a title = '" & Replace(ssencourt, "'", "&#39;") & "' href = '#*STR_G" & sliste_strong & "'>" & sdomaine & "</a></font>"
                     If InStr(s_Detail, sres) = 0 Then
                         s_Detail = s_Detail & sres
                     End If
@@ -241,7 +241,7 @@ Partial Public Class frmReferences
             s_Detail = ""
         Else
             s_Detail = Mid(s_Detail, 2, s_Detail.Length)
-            s_Detail = "<font face = 'Gentium' face = '1'>" & "<font color = 'gray'> → " & nombre_de_domaine & "<font color = 'black'>" & "<br>" & s_Detail
+            s_Detail = "<font face = 'Gentium' size = '1'>" & "<font color = 'gray'> → " & nombre_de_domaine & "<font color = 'black'>" & "<br>" & s_Detail
         End If
 
         fctNavigationGenerale.EmplacementDuFichier(0 + 3, sfichier)
@@ -334,6 +334,7 @@ Partial Public Class frmReferences
                 ' by the test below.
                 sbLSG = Replace(sbLSG, "||", "|")
                 slignesTemp = sbLSG.Split("|")
+                Dim liens As New Dictionary(Of String, String)
                 Dim irow As Integer = 0
                 For irow = LBound(slignesTemp) To UBound(slignesTemp)
                     sTemp = slignesTemp(irow)
@@ -352,19 +353,20 @@ Partial Public Class frmReferences
                         ' window.external, so the page's scripting object must expose them. The
                         ' call gets the reference without commas or semicolons; the link text
                         ' keeps them.
-                        s = "<a href = '#' onmouseover='window.external.JS_Verse_IN(""" & ss & """)' onmouseout='window.external.JS_Verse_OUT(void)'>" & Trim(sTemp) & "</a>"
+                        s = "<a href = '#' onmouseover='window.external.JS_Verse_IN(""" & ss & """)' onmouseout='window.external.JS_Verse_OUT("""")'>" & Trim(sTemp) & "</a>"
 
                         If InStr(ss, "Deu") <> 0 Then
                             ss = ss
                         End If
 
-                        ' Replace changes every occurrence at once, and this test stops the same
-                        ' reference being wrapped twice.
+                        ' Each match is replaced once, in a single pass below, unless this exact
+                        ' link is already present.
                         If InStr(ligne, s) = 0 Then
-                            ligne = Replace(ligne, Trim(sTemp), s)
+                            liens(sTemp) = Replace(sTemp, Trim(sTemp), s)
                         End If
                     End If
                 Next
+                ligne = objReader.Replace(ligne, Function(m As Match) If(liens.ContainsKey(m.Value), liens(m.Value), m.Value))
             Catch objException As Exception
                 fctGestionDesErreurs.BP_Log("frmReferences.Scripturize_Deux : " & objException.Message & vbCrLf & objException.Message & vbCrLf & objException.StackTrace)
             End Try
@@ -428,6 +430,7 @@ Partial Public Class frmReferences
                 If sbLSG <> "" And IsNothing(sbLSG) = False Then
                     sbLSG = Replace(sbLSG, "||", "|")
                     slignesTemp = sbLSG.Split("|")
+                    Dim liens As New Dictionary(Of String, String)
                     Dim irow As Integer = 0
                     For irow = LBound(slignesTemp) To UBound(slignesTemp)
                         sTemp = slignesTemp(irow)
@@ -445,13 +448,14 @@ Partial Public Class frmReferences
                             s = "<a href = '#*LSG_" & Trim(ss & "'>" & Trim(ss & "</a>"))
 
                             If InStr(ligne, s) = 0 Then
-                                ' The cleaned reference is what gets replaced, so any comma or
-                                ' semicolon from the match stays outside the link.
-                                ligne = Replace(ligne, Trim(ss), s)
+                                ' The cleaned reference is what gets replaced inside each match, in a
+                                ' single pass below, so any comma or semicolon stays outside the link.
+                                liens(sTemp) = Replace(sTemp, Trim(ss), s)
                             End If
 
                         End If
                     Next
+                    ligne = objReader.Replace(ligne, Function(m As Match) If(liens.ContainsKey(m.Value), liens(m.Value), m.Value))
                 End If
             Catch objException As Exception
                 fctGestionDesErreurs.BP_Log("frmReferences.Scripturize : " & objException.Message & vbCrLf & objException.Message & vbCrLf & objException.StackTrace)
