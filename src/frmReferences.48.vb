@@ -348,7 +348,7 @@ Partial Public Class frmReferences
                 ' stays True, so only the first matching heading is collected.
                 If stc = ref_complete Then
 
-                    Do While fin_dss = False
+                    Do While fin_dss = False And src.Peek <> -1
                         stc = src.ReadLine
                         ' A line with ':' but no '(' is taken as the next verse heading; it ends
                         ' the block and is dropped. Lines with both get a label for their marker,
@@ -660,7 +660,7 @@ Partial Public Class frmReferences
 
                 If ligne <> "" Then syn_custer = syn_custer & ", " & "<a class = 'interface' title = '" & txtdef & "'>" & lemme & "</a>"
 
-                lst_custer = lst_custer & ", " & lemme
+                If ligne <> "" Then lst_custer = lst_custer & ", " & lemme
 
                 lemme = ""
                 txtdef = ""
