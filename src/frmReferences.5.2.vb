@@ -300,6 +300,7 @@ Partial Public Class frmReferences
             End While
         Catch ex As Exception
         End Try
+        FRtoG.Close()
 
         If contenu <> "" Then
             ' Drops the first 8 characters, the "<br><br>" in front of the first entry, so the
@@ -376,6 +377,7 @@ Partial Public Class frmReferences
             End While
         Catch ex As Exception
         End Try
+        GR_FR_to_str.Close()
 
         If contenu <> "" Then
             contenu = Microsoft.VisualBasic.Mid(contenu, 9, contenu.Length)
@@ -440,6 +442,7 @@ Partial Public Class frmReferences
             End While
         Catch ex As Exception
         End Try
+        HB_FR_to_str.Close()
 
         If contenu <> "" Then
             contenu = Microsoft.VisualBasic.Mid(contenu, 9, contenu.Length)
