@@ -111,8 +111,10 @@ Partial Public Class frmReferences
         Else
             '' Décodage du Menu Contextuel
             Call MenuContextuel_frmReferences(src)
-            Me.Refresh()
-            Me.Focus()
+            If Not Me.IsDisposed Then
+                Me.Refresh()
+                Me.Focus()
+            End If
         End If
     End Sub
 
@@ -209,32 +211,31 @@ Partial Public Class frmReferences
                                 Try
                                     lienAAsimiler = Mid(scanLigneTempon, InStr(scanLigneTempon, ";") + 1, scanLigneTempon.Length) '' Le chemin
                                     ' Without ";" InStr gives 0, the length becomes -1 and Mid
-                                    ' throws. The message is shown, and the entry is still
-                                    ' processed with the whole line as its path and the previous
-                                    ' title.
+                                    ' throws. The message is shown, and the line is skipped.
                                     PossedeOuPas = Mid(scanLigneTempon, 1, InStr(scanLigneTempon, ";") - 1)
                                     NomTitre = ""
                                 Catch ex As Exception
                                     MessageBox.Show(ex.Message & ex.StackTrace)
+                                    Continue While
                                 End Try
 
                                 Call frmWeb.EmplacementBibliotheque(lienAAsimiler, NomTitre)
 
                                 If File.Exists(NomTitre) = False And InStr(lienAAsimiler, "http") = False Then
                                     '' Fichier Non Existant
-                                    Dim Ressource_ajout_bouton_jaune As String = ""
-                                    Call fctNavigationGenerale.EmplacementDuFichier(EPS.BPE.Ref_CheminInaccessible, Ressource_ajout_bouton_jaune)
-                                    EP_TexteDOnglet = "<img src='" & Ressource_ajout_bouton_jaune & "' width='16' height='16' /> <a title = 'Vous ne possédez pas cet ouvrage : " & vbNewLine & lienAAsimiler & "' href = '#*BIBLI_" & lienAAsimiler & "'>" & Trim(PossedeOuPas) & "</a>"
-                                    EP_Texte_onglets &= "<p><img src='ferme.jpg' border='0' /> " & EP_TexteDOnglet
-                                Else
-                                    ' Existing or online entries are listed only when preference
-                                    ' 25 is "#BND#". Missing local ones are always listed, with
-                                    ' the inaccessible-path icon.
-                                    If preferencesPage = "#BND#" Then
-                                        EP_TexteDOnglet = "<a title = '" & PossedeOuPas & "' href = '#*BIBLI_" & lienAAsimiler & "'>" & Trim(PossedeOuPas) & "</a>"
-                                        cheminsQueLUtilisateurPossede &= " " & EP_TexteDOnglet
+                                    If preferencesPage <> "#BND#" Then
+                                        Dim Ressource_ajout_bouton_jaune As String = ""
+                                        Call fctNavigationGenerale.EmplacementDuFichier(EPS.BPE.Ref_CheminInaccessible, Ressource_ajout_bouton_jaune)
+                                        EP_TexteDOnglet = "<img src='" & Ressource_ajout_bouton_jaune & "' width='16' height='16' /> <a title = 'Vous ne possédez pas cet ouvrage : " & vbNewLine & lienAAsimiler & "' href = '#*BIBLI_" & lienAAsimiler & "'>" & Trim(PossedeOuPas) & "</a>"
                                         EP_Texte_onglets &= "<p><img src='ferme.jpg' border='0' /> " & EP_TexteDOnglet
                                     End If
+                                Else
+                                    ' Existing or online entries are always listed. Missing local
+                                    ' ones are listed only when preference 25 is not "#BND#", with
+                                    ' the inaccessible-path icon.
+                                    EP_TexteDOnglet = "<a title = '" & PossedeOuPas & "' href = '#*BIBLI_" & lienAAsimiler & "'>" & Trim(PossedeOuPas) & "</a>"
+                                    cheminsQueLUtilisateurPossede &= " " & EP_TexteDOnglet
+                                    EP_Texte_onglets &= "<p><img src='ferme.jpg' border='0' /> " & EP_TexteDOnglet
                                 End If
                             End If
                         End While
@@ -244,7 +245,10 @@ Partial Public Class frmReferences
                 BP_Log(ex.Message & ex.StackTrace.ToString)
             End Try
             lecteur2.Close()
-            If encyclopediesMonters Then GoTo BibliEnCours
+            If encyclopediesMonters Then
+                flux_infos_Bible.Close()
+                GoTo BibliEnCours
+            End If
         End If
 
         If frmMain.btnMethodeConcordance.ToolTipText = "Bibliothèque" Then EP_Texte_onglets = ""
@@ -375,6 +379,7 @@ debut2:
 
         Catch ex As Exception
             '' bug erroné !
+            BP_Log("frmReferences.Ajouter_Bibli : " & ex.Message & vbNewLine & ex.StackTrace)
             Line_Tampon = Line_Tampon
         End Try
 
@@ -469,6 +474,7 @@ BibliEnCours:
             Call fctNavigationGenerale.EnregistreCeDocument(EP_Texte_onglets, uri)
 
         Catch ex As Exception
+            BP_Log("frmReferences.Ajouter_Bibli : " & ex.Message & vbNewLine & ex.StackTrace)
         End Try
     End Sub
     '------------------------------------------------------------------------------------------------
@@ -530,13 +536,14 @@ BibliEnCours:
                         '' [Titre Oeuvre];[Chemin]
                         '' pour le titre :
                         Try
-                            ' A line without ";" throws here. The empty Catch keeps the previous
-                            ' title and path, so that entry repeats the last one.
+                            ' A line without ";" throws here. The Catch logs it and skips that
+                            ' line.
                             PossedeOuPas = Mid(CheminEnCours, 1, InStr(CheminEnCours, ";") - 1)
                             '' Pas du chemin
                             NomTitre = Mid(CheminEnCours, InStr(CheminEnCours, ";") + 1, CheminEnCours.Length)
                         Catch ex As Exception
-
+                            BP_Log("frmReferences.Ajouter_Bibli_Serie : " & ex.Message & vbNewLine & ex.StackTrace)
+                            Continue While
                         End Try
 
                         Call frmWeb.EmplacementBibliotheque(NomTitre, CheminComplet)
@@ -690,7 +697,7 @@ BibliEnCours:
 
                     ' Lines are "expression;reference", and the reference goes into a "#*LSG_"
                     ' link that opens the LSG concordance. A line without ";" makes Mid throw, and
-                    ' the empty Catch ends the scan with the entries found so far.
+                    ' the Catch logs it and ends the scan with the entries found so far.
                     titre = Mid(ligneActuelle, InStr(ligneActuelle, ";") + 1, ligneActuelle.Length)
 
                     ligneActuelle = Mid(ligneActuelle, 1, InStr(ligneActuelle, ";") - 1)
@@ -707,7 +714,7 @@ BibliEnCours:
 
 
         Catch ex As Exception
-
+            BP_Log("frmReferences.Ajouter_DExB : " & ex.Message & vbNewLine & ex.StackTrace)
         End Try
         flux_infos_Bible.Close()
 
