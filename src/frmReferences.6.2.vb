@@ -255,10 +255,10 @@ Partial Public Class frmReferences
         'concordance des corpus grecs
         Afficher_Concordance_CorpusGrecs(strong, AffExamPert, AffOccurrences, AffConcordance)
         Clipboard.Clear()
-        ' Clipboard.SetText throws ArgumentNullException for an empty string, so AffConcordance
-        ' must hold text here. The Clear above also discards whatever the user had on the
-        ' clipboard.
-        Clipboard.SetText(AffConcordance)
+        ' Clipboard.SetText throws ArgumentNullException for an empty string, so it is only
+        ' called when AffConcordance holds text. The Clear above also discards whatever the user
+        ' had on the clipboard.
+        If AffConcordance <> "" Then Clipboard.SetText(AffConcordance)
         MiseEnScript_ConcNT(AffConcordance)
         Ajouter_Bibli_Serie("#Dictionnaires / grec")
         frmStats.Visible = False
@@ -645,12 +645,12 @@ Partial Public Class frmReferences
             MenuCourt = MenuCourt & " <a title = 'Dodson, Greek-English Lexicon of the New Testament' href = '#DOD'><img src='" & picture & "' border='0' width='38' height='57'/></a>"
         End If
 
-        If AffZodhiates <> "" Then
+        If AffZodhiates <> "" And InStr(AffZodhiates, "No Entry") = 0 Then
             EmplacementDuFichier(768, picture)
             MenuCourt = MenuCourt & " <a title = 'Zodhiates, The Complete WordStudy Dictionary - New Testament' href = '#ZOD'><img src='" & picture & "' border='0' width='38' height='57'/></a>"
         End If
 
-        If AffMarsh <> "" Then
+        If AffMarsh <> "" And InStr(AffMarsh, "No Entry") = 0 Then
             EmplacementDuFichier(777, picture)
             MenuCourt = MenuCourt & " <a title = 'Mounce, Concise Dictionary of the New Testament' href = '#MCDNT'><img src='" & picture & "' border='0' width='38' height='57'/></a>"
         End If
@@ -697,7 +697,7 @@ Partial Public Class frmReferences
             MenuCourt = MenuCourt & " <a title = 'Pape, Handwörterbuch der griechischen Sprache' href = '#PAP'><img src='" & picture & "' border='0' width='38' height='57'/></a>"
         End If
 
-        If AffVine <> "" And AffVine <> "-" Then
+        If AffVine <> "" And AffVine <> "No Entry" Then
             EmplacementDuFichier(237, picture)                       'Vines
             MenuCourt = MenuCourt & " <a title = 'Vine`s Expository of New Testament Words' href = '#VIN'><img src='" & picture & "' border='0' width='38' height='57'/></a>"
         End If
@@ -723,7 +723,7 @@ Partial Public Class frmReferences
             MenuCourt = MenuCourt & " <a title = 'Thayer, Greek-English Lexicon of the New Testament' href = '#THA'><img src='" & picture & "' border='0' width='38' height='57'/></a>"
         End If
 
-        If EquivalentsHebreux <> "" Then
+        If EquivalentsHebreux <> "" And strong_V1_DER_CO <> "" Then
             EmplacementDuFichier(449, picture)        'équivalents hébreux
             MenuCourt = MenuCourt & " <a title = 'Equivalents hébreu/grecs (TOV)' href = '#BHSLXX'><img src='" & picture & "' border='0' width='38' height='57'/></a>"
         End If
@@ -815,10 +815,10 @@ Partial Public Class frmReferences
 
         ' synonymes de Vine
         If AffVineSyn <> "" Then
-            ' The Vine synonyms join the Zodhiates line with " ; " unless Zodhiates returned
-            ' exactly "No Entry". In that case a new Synonymes line is started. In the join branch
-            ' AffTemp gets AffVineSyn and AffSynonymes gets AffVineSyn2.
-            If AffSynonyhmes2 <> "No Entry" Then
+            ' The Vine synonyms join the Zodhiates line with " ; " when that line was written.
+            ' Otherwise a new Synonymes line is started. In the join branch AffTemp gets
+            ' AffVineSyn and AffSynonymes gets AffVineSyn2.
+            If AffSynonyhmes2 <> "" And AffSynonyhmes2 <> "No Entry" Then
                 AffTemp = AffTemp & " ; " & AffVineSyn & " (<a href = '#VIN'>V</a>)"
                 AffSynonymes = AffSynonymes & " ; " & AffVineSyn2 & " (<a href = '#VIN'>V</a>)"
             Else
