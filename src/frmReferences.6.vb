@@ -229,6 +229,7 @@ Partial Public Class frmReferences
         ntbl_livre_chap_temps = "|" & livre_chap_verset & " " & chapitre_bible & ":"
 
 
+        fs.Close()
         EmplacementDuFichier(901, fic_img)
         fs = New StreamReader(fic_img)
         While fs.Peek <> -1
@@ -427,6 +428,7 @@ Partial Public Class frmReferences
                 If ligne = "Introduction" Then
 
 1:                  ligne = reader.ReadLine '/// Pour isoler les images du texte de l'Introduction
+                    If ligne Is Nothing Then GoTo end_1
                     If InStr(ligne, "—————") = 0 Then
                         If InStr(ligne, "==> figure") = 0 Then
                             GoTo 1
@@ -452,6 +454,7 @@ Partial Public Class frmReferences
                 ' containing the reference is used.
                 If InStr(ligne, refer) <> 0 Then '/// Isolement du verset jusqu'au symbole macro
 3:                  ligne = reader.ReadLine
+                    If ligne Is Nothing Then GoTo end_1
                     If ligne = "Introduction" Then
                         GoTo 1
                     End If
@@ -700,8 +703,9 @@ end_1:
                         ' Strips the line feed that the carriage-return split leaves at the start
                         ' of each piece.
                         ligne_traitee = Replace(ligne_traitee, vbLf, "") '/// Suppression du lf restant après le découpage
+                        If InStr(ligne_traitee, "_") = 0 Then Continue For
                         ' The key of an image line is the text before its first "_". A line
-                        ' without "_" throws here, and the Catch ends the whole matching.
+                        ' without "_" is skipped.
                         img_RKP_pour_mot = Mid(ligne_traitee, 1, InStr(ligne_traitee, "_") - 1)
                         img_RKP_pour_mot = Replace(img_RKP_pour_mot, vbLf, "")
 
@@ -711,6 +715,9 @@ end_1:
                         If InStr(img_RKP_pour_mot, "-") <> 0 Then
                             domaine_rkp_deb = Mid(img_RKP_pour_mot, 1, InStr(img_RKP_pour_mot, "-") - 1)
                             domaine_rkp_fin = Mid(img_RKP_pour_mot, InStr(img_RKP_pour_mot, "-") + 1)
+                        Else
+                            domaine_rkp_deb = ""
+                            domaine_rkp_fin = ""
                         End If
 
                         If domaine_rkp_deb <> "" Then '/// Cette condition est le type d'entrée global...
