@@ -114,7 +114,7 @@ Partial Public Class frmReferences
             Catch ex As Exception
             End Try
 
-            Dim str_donnees() As String = txt_stats_equiv_tov.Split(vbCrLf)
+            Dim str_donnees() As String = Split(txt_stats_equiv_tov, vbCrLf)
 
             frmStats.AfficherStats_Personnalise(str_donnees, "stats_equiv", "", False)
 
@@ -202,7 +202,7 @@ Partial Public Class frmReferences
             Catch ex As Exception
             End Try
 
-            Dim str_donnees() As String = txt_stats_equiv_tov.Split(vbCrLf)
+            Dim str_donnees() As String = Split(txt_stats_equiv_tov, vbCrLf)
 
             frmStats.AfficherStats_Personnalise(str_donnees, "stats_equiv", "", False)
 
@@ -223,7 +223,7 @@ Partial Public Class frmReferences
 
 
         Try
-            Dim check_str As New StreamReader(My.Application.Info.DirectoryPath & "\modules\[TOV] Parallel BHS LXX\equiv_heb\H" & mot_strong & ".bpf")
+            Using check_str As New StreamReader(My.Application.Info.DirectoryPath & "\modules\[TOV] Parallel BHS LXX\equiv_heb\H" & mot_strong & ".bpf")
 
             Dim lineCheck As String = ""
 
@@ -244,6 +244,7 @@ Partial Public Class frmReferences
 
                 End If
             Loop
+            End Using
 
         Catch ex As Exception
         End Try
@@ -254,7 +255,7 @@ Partial Public Class frmReferences
             mot_strong = CInt(Val(mot_strong) + 1).ToString
             Try
 
-                Dim check_str As New StreamReader(My.Application.Info.DirectoryPath & "\modules\[TOV] Parallel BHS LXX\equiv_heb\H" & mot_strong & ".bpf")
+                Using check_str As New StreamReader(My.Application.Info.DirectoryPath & "\modules\[TOV] Parallel BHS LXX\equiv_heb\H" & mot_strong & ".bpf")
 
                 Dim lineCheck As String = ""
 
@@ -271,6 +272,7 @@ Partial Public Class frmReferences
 
                     End If
                 Loop
+                End Using
 
             Catch ex As Exception
             End Try
@@ -293,7 +295,7 @@ Partial Public Class frmReferences
 
 
         Try
-            Dim check_str As New StreamReader(My.Application.Info.DirectoryPath & "\modules\[TOV] Parallel BHS LXX\equiv_heb\H" & Trim(strong_grec) & ".bpf")
+            Using check_str As New StreamReader(My.Application.Info.DirectoryPath & "\modules\[TOV] Parallel BHS LXX\equiv_heb\H" & Trim(strong_grec) & ".bpf")
 
             Dim lineCheck As String = ""
 
@@ -309,15 +311,17 @@ Partial Public Class frmReferences
 
                 End If
             Loop
+            End Using
 
         Catch ex As Exception
         End Try
 
         If compteur = 0 Then
             mot_strong = CInt(Val(mot_strong) + 1).ToString
+            mot = "G" & mot_strong
             Try
 
-                Dim check_str As New StreamReader(My.Application.Info.DirectoryPath & "\modules\[TOV] Parallel BHS LXX\equiv_heb\H" & Trim(strong_grec) & ".bpf")
+                Using check_str As New StreamReader(My.Application.Info.DirectoryPath & "\modules\[TOV] Parallel BHS LXX\equiv_heb\H" & Trim(strong_grec) & ".bpf")
 
                 Dim lineCheck As String = ""
 
@@ -334,6 +338,7 @@ Partial Public Class frmReferences
 
                     End If
                 Loop
+                End Using
 
             Catch ex As Exception
             End Try
@@ -342,7 +347,7 @@ Partial Public Class frmReferences
         occ = compteur.ToString
         If occ = "0" Then occ = "1"
     End Sub
-    Private Sub NettoieLigne(ByVal ligne As String)
+    Private Sub NettoieLigne(ByRef ligne As String)
         ligne = Replace(ligne, vbTab, " ")
         ligne = Replace(ligne, "  ", " ")
     End Sub
@@ -508,7 +513,7 @@ Partial Public Class frmReferences
         conc = detail_NT
         ' Drops the leading vbCrLf; when the entry is not found, donnees holds one empty string.
         conc = Mid(conc, 3, conc.Length)
-        donnees = conc.Split(vbCrLf)
+        donnees = Split(conc, vbCrLf)
 
 
         '* Enregistrement de "source_8228" dans un fichier temporaire
