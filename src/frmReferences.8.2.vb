@@ -48,7 +48,7 @@ Partial Public Class frmReferences
 
                     ' Lines containing a backslash are never matched as titles, so location lines
                     ' are not listed.
-                    If LigneSansMAJ.Contains(Mot) And InStr(LigneSansMAJ, "\") = 0 Then
+                    If Mot <> "" And LigneSansMAJ.Contains(Mot) And InStr(LigneSansMAJ, "\") = 0 Then
 
                         ClefPage = Ligne
                         ' Bolds only the first occurrence in each of three casings (as typed,
@@ -68,7 +68,7 @@ Partial Public Class frmReferences
                             TitrePage = My.Application.Info.DirectoryPath & TitrePage
                         End If
 
-                        If Not File.Exists(TitrePage) Then
+                        If Not File.Exists(TitrePage) And InStr(TitrePage, "\") > 0 Then
 
                             ' Keeps only the text after the last backslash (e.g.
                             ' "C:\a\b\livre.htm" gives "livre.htm") so frmWeb can look for the
@@ -117,6 +117,7 @@ Partial Public Class frmReferences
                         ' built in DonneesPourTous.
                         LignesPourTous = LignesPourTous & " " & Page
                         DonneesPourTous = DonneesPourTous & "<p><img src='ferme.jpg' border='0' /> " & Page
+                        Exit For
                     End If
 
                 Next
