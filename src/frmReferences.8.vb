@@ -343,6 +343,7 @@ Partial Public Class frmReferences
 
         Catch ex As Exception
         End Try
+        Stream.Close()
 
         If s <> "" Then
             ' Dropping the first 8 characters removes the leading "<br><br>" of the first
@@ -437,6 +438,7 @@ Partial Public Class frmReferences
 
         Catch ex As Exception
         End Try
+        Stream.Close()
 
         If s5 <> "" Then
             s5 = Mid(s5, 9, s5.Length)
@@ -519,6 +521,7 @@ Partial Public Class frmReferences
 
         Catch ex As Exception
         End Try
+        Stream.Close()
 
         If s5 <> "" Then
             s5 = Mid(s5, 9, s5.Length)
