@@ -341,7 +341,7 @@ Partial Public Class frmReferences
             fctNavigationGenerale.EmplacementDuFichier(213, Emplacement_Temps)
             menusup = menusup & " <a title = 'Louw-Nida, Greek-English Lexicon based on semantic domains' href = '#LN'><img src='" + Emplacement_Temps + "' border='0' width='38' height='57'/></a>"
         End If
-        If Synonymes_H <> "" And Not IsNothing(Synonymes_H) Then
+        If Synonymes_H <> "" And Not IsNothing(Synonymes_H) Or NEL_Nelson <> "" Then
             fctNavigationGenerale.EmplacementDuFichier(858, Emplacement_Temps)
             menusup = menusup & " <a title = 'Synonymes hébreux basés sur les équivalents grecs' href = '#SYN'><img src='" + Emplacement_Temps + "' border='0' width='38' height='57'/></a>"
         End If
@@ -372,7 +372,7 @@ Partial Public Class frmReferences
             menusup = menusup & " <a title = 'Jastrow, A Dictionary of the Targumim, the Talmud Babli and Yerushalmi, and the Midrashic Literature' href = '#JAS'><img src='" + Emplacement_Temps + "' border='0' width='38' height='57'/></a>"
         End If
 
-        If Corresp_LXX <> "" Then
+        If Corresp_LXX_BHS <> "" Then
             fctNavigationGenerale.EmplacementDuFichier(449, Emplacement_Temps)
             menusup = menusup & " <a title = 'Equivalents hébreu/grecs (TOV)' href = '#BHSLXX'><img src='" + Emplacement_Temps + "' border='0' width='38' height='57'/></a>"
         End If
