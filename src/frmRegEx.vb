@@ -13,7 +13,7 @@ Public Class frmRegEx
         ' Each item must therefore end with "]".
         texte = Trim(Mid(texte, InStr(texte, "[", vbTextCompare) + 1, texte.Length))
         'On supprime le crochet final
-        texte = Mid(texte, 1, texte.Length - 1)
+        If texte.Length > 0 Then texte = Mid(texte, 1, texte.Length - 1)
         txtExpression.Text += texte
         FocusExpression()
     End Sub
