@@ -154,6 +154,7 @@ Public Class frmRegex_LemmeGrec
 
         frmChoisirMG.Text = "Regex"
         frmChoisirMG.ShowDialog()
+        nToolTip.Dispose()
         ' Closed as btnAdd does: under Mono the hidden window stays disabled after the dialog.
         Me.Close()
     End Sub
@@ -164,6 +165,8 @@ Public Class frmRegex_LemmeGrec
         lstMotsUni.SelectedIndex = Entree
     End Sub
     Private Sub lstMotsUni_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles lstMotsUni.SelectedIndexChanged
+        lstMots.SelectedIndex = lstMotsUni.SelectedIndex
+        lstMotsSansAccents.SelectedIndex = lstMotsUni.SelectedIndex
     End Sub
     ''' <summary>
     ''' Setting txtMot.Text does not raise KeyUp, so this does not start a new search.
