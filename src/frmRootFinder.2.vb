@@ -425,7 +425,7 @@ Public Class frmRootFinder
                 unLemmeContentStrong = Mid(unLemmeContentStrong, 1, InStr(unLemmeContentStrong, "'") - 1)
                 unLemmeContentStrong = StrReverse(unLemmeContentStrong)
             Catch ex As Exception
-
+                Continue For
             End Try
 
             html &= vbNewLine & mot & ";" & unLemmeContentStrong
