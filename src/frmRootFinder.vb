@@ -14,11 +14,11 @@ Partial Public Class frmRootFinder
 
                 ' All four listed versions use this font. The other branch applies only to text
                 ' typed into the combo.
-                txtMot.Font = New Font("SPIonic", 14)
+                If txtMot.Font.OriginalFontName <> "SPIonic" Then txtMot.Font = New Font("SPIonic", 14)
 
             Case Else
 
-                txtMot.Font = New Font("OLBHEB", 14)
+                If txtMot.Font.OriginalFontName <> "OLBHEB" Then txtMot.Font = New Font("OLBHEB", 14)
 
 
         End Select
@@ -47,7 +47,7 @@ Partial Public Class frmRootFinder
         roots = ""
         html = ""
         ' The length is checked before trimming: "a " passes, and the search runs with "a".
-        If txtMot.Text.Length >= 2 Then
+        If txtMot.Text.Length >= 2 AndAlso Trim(Replace(txtMot.Text, "*", "")) <> "" Then
             Dim mot = Trim(txtMot.Text)
             mot = Replace(mot, "*", "")
 
@@ -373,11 +373,12 @@ Partial Public Class frmRootFinder
 
             leMot = arrayDelimitee(i)
 
+            mot = ""
             If InStr(leMot, "'") Then
 
 
                 ' mot is the text between the first two apostrophes. An entry with no apostrophe
-                ' keeps the word from the previous entry.
+                ' has an empty word.
                 mot = Mid(leMot, InStr(leMot, "'") + 1, leMot.Length)
 
                 If InStr(mot, "'") Then
@@ -393,13 +394,14 @@ Partial Public Class frmRootFinder
             Try
                 ' Reversing lets InStr find the last two apostrophes. Example: "x'amo'y'to love'"
                 ' reversed and cut gives "evol ot", and reversed back gives "to love". With fewer
-                ' than two apostrophes the length is -1, Mid throws, and definition keeps the
-                ' previous entry's value.
+                ' than two apostrophes the length is -1, Mid throws, and definition is left
+                ' empty.
                 definition = StrReverse(leMot)
                 definition = Mid(definition, InStr(definition, "'") + 1, definition.Length)
                 definition = Mid(definition, 1, InStr(definition, "'") - 1)
                 definition = StrReverse(definition)
             Catch ex As Exception
+                definition = ""
 
 
             End Try
