@@ -160,6 +160,7 @@ Public Class frmSaisieRequest
             Catch ex As Exception
                 Call fctGestionDesErreurs.BP_Log("frmSaisieRequest.SaisieRequest_Grec : " + ex.Message + vbCrLf + ex.StackTrace)
             End Try
+            lecture.Close()
         End If
 
         ' Mid from 7 removes six characters, the leading vbCrLf (2) and the first "<br>" (4).
@@ -788,6 +789,7 @@ Public Class frmSaisieRequest
 
         If txt = "*" Then
             Me.ctlWeb.Navigate(strb_Morph)
+            lecture.Close()
             Exit Sub
         End If
         Dim Strong_Grec_MT As String = ""
@@ -939,6 +941,7 @@ Public Class frmSaisieRequest
         End If
 
 lecture_finale:
+        lecture.Close()
 
         Call fctNavigationGenerale.EmplacementDuFichier(3, access)
         Dim HTML_CSS As String = "<style>A:link {text-decoration:none; color:black } A:visited {text-decoration:none; color:black } A:hover {text-decoration:none; color:red}</style>"
@@ -1016,11 +1019,12 @@ lecture_finale:
         Dim appel_traduct As String() = Nothing
 
         lstStrong.Items.Clear()
+        Dim txt_lemme As String = txt
         Try
             While (lecture.Peek() <> -1)
                 ligne = lecture.ReadLine()
                 ligne = Replace(ligne, "s,", "j,")
-                If Strings.Left(ligne, txt.Length + 1) = txt + "," Then
+                If Strings.Left(ligne, txt_lemme.Length + 1) = txt_lemme + "," Then
                     ForeignMots = Mid(ligne, InStr(ligne, ",", CompareMethod.Text) + 1, ligne.Length)
                     ForeignMots = Trim(Mid(ForeignMots, InStr(ForeignMots, ",", CompareMethod.Text) + 1, ForeignMots.Length))
                     Call fctAnalyseMorphologique.Definition_Strong_Simplifiee("grec", ForeignMots, Strong, BaseNT_java)
@@ -1105,6 +1109,7 @@ lecture_finale:
         Dim access As String = ""
         fctNavigationGenerale.EmplacementDuFichier(245, access)
         Dim lecture As New System.IO.StreamReader(access)
+        lecture.Close()
 
         Dim ligne As String = ""
         Dim HTML_string As String = ""
@@ -1249,11 +1254,12 @@ lecture_finale:
         lstStrong.Items.Clear()
         Dim bws_strong As String = ""
         Dim strong_synonyme As String() = Nothing
+        Dim txt_lemme As String = txt
         Try
             While (lecture.Peek() <> -1)
                 ligne = lecture.ReadLine()
                 ligne = Replace(ligne, "s,", "j,")
-                If Strings.Left(ligne, txt.Length + 1) = txt + "," Then
+                If Strings.Left(ligne, txt_lemme.Length + 1) = txt_lemme + "," Then
                     ForeignMots = Mid(ligne, InStr(ligne, ",", CompareMethod.Text) + 1, ligne.Length)
                     ForeignMots = Trim(Mid(ForeignMots, InStr(ForeignMots, ",", CompareMethod.Text) + 1, ForeignMots.Length))
                     Call fctAnalyseMorphologique.Definition_Strong_Simplifiee("grec", ForeignMots, Strong, BaseNT_java)
@@ -1330,11 +1336,12 @@ lecture_finale:
         Dim strong_sug As String() = Nothing
         Dim traduct_suggest As String() = Nothing
         Dim ForeignMots_suivant As String = ""
+        Dim txt_lemme As String = txt
         Try
             While (lecture.Peek() <> -1)
                 ligne = lecture.ReadLine()
                 ligne = Replace(ligne, "s,", "j,")
-                If Strings.Left(ligne, txt.Length + 1) = txt + "," Then
+                If Strings.Left(ligne, txt_lemme.Length + 1) = txt_lemme + "," Then
                     ForeignMots = Mid(ligne, InStr(ligne, ",", CompareMethod.Text) + 1, ligne.Length)
                     ForeignMots = Trim(Mid(ForeignMots, InStr(ForeignMots, ",", CompareMethod.Text) + 1, ForeignMots.Length))
                     Call fctAnalyseMorphologique.Definition_Strong_Simplifiee("grec", ForeignMots, Strong, BaseNT_java)
@@ -1811,7 +1818,7 @@ fin_lecture:
         Dim HTML_CSS As String = "<style>A:link {text-decoration:none; color:black } A:visited {text-decoration:none; color:black } A:hover {text-decoration:none; color:red}</style>"
         strb_reponse_html = "<html><body>" + HTML_CSS + vbCrLf + "<font face = 'Gentium' size = '3'>" + strb_reponse_html + "</font></body></html>"
 
-        If strb_reponse_html <> "" Then
+        If strb_counter > 0 Then
             strb_reponse_html = strb_reponse_html + "<br><br></p><p align = 'left'><font face = 'Gentium' face = '3'><b><a href = '#*TOUT'>&#8250; Tout sélectionner </b><sup><font size = '2'>(" + strb_counter.ToString + ")</font></sup></a>"
         Else
             strb_reponse_html = strb_reponse_html + "<br><br><font face = 'Gentium' face = '3'>Pas de résultat."
@@ -1904,7 +1911,7 @@ fin:
         Dim HTML_CSS As String = "<style>A:link {text-decoration:none; color:black } A:visited {text-decoration:none; color:black } A:hover {text-decoration:none; color:red}</style>"
 
         ' Drops the first four characters, which in the "*" listing are the leading "<br>".
-        If Entry <> "" And Entry.Length > 5 Then
+        If Entry <> "" And Entry.Length > 5 And Trim(txt) = "*" Then
             Entry = Mid(Entry, 5, Entry.Length)
         End If
 
