@@ -20,7 +20,7 @@ Public Class frmSaisieRequest
         ' A trailing digit in the Greek mode means an entry was picked with its number appended;
         ' the "/ Hébreu" branch below does nothing.
         If IsNumeric(Microsoft.VisualBasic.Right(mot, 1)) = True Then
-            If InStr(Me.Text, "/ Grec") <> 0 Then
+            If InStr(Me.Text, "/ Grec") <> 0 And InStr(mot, ",") <> 0 Then
                 '9
                 mot = Microsoft.VisualBasic.Mid(mot, 1, InStr(mot, ",") - 1)
                 ' Keeps the text before the first comma, so the text must hold one. Adding a space
@@ -835,6 +835,7 @@ Public Class frmSaisieRequest
         ' The file-628 page is shown as is; its links go through the "MGTOUT_" branch of
         ' timer_Tick.
         If txt = "*" Then
+            monstream.Close()
             ctlWeb.Navigate(ma_forme_grecque_html)
             Exit Sub
 
@@ -997,6 +998,7 @@ Public Class frmSaisieRequest
             End If
         End If
 tati:
+        monstream.Close()
         EmplacementDuFichier(3, emplacement) ' référence au modèle HTML (.\fichiers complémentaires\modèle_html_temporaire.htm)
         Dim mise_en_forme As String = "<style>A:link {text-decoration:none; color:black } A:visited {text-decoration:none; color:black } A:hover {text-decoration:none; color:red}</style>"
         Html_Sortie = "<html><body>" & mise_en_forme & vbCrLf & "<font face = 'Gentium' size = '3'>" & Html_Sortie & "</font></body></html>"
@@ -1175,6 +1177,7 @@ tati:
 
         EmplacementDuFichier(245, emplacement)
         Dim monstream As New StreamReader(emplacement)
+        monstream.Close()
 
         Dim Html_Sortie As String = ""
         Dim horsligne_derivés As String = ""
@@ -1902,13 +1905,12 @@ fin_du_domaine:
         Next
         EmplacementDuFichier(3, emplacement) ' référence au modèle HTML (.\fichiers complémentaires\modèle_html_temporaire.htm)
         Dim mise_en_forme As String = "<style>A:link {text-decoration:none; color:black } A:visited {text-decoration:none; color:black } A:hover {text-decoration:none; color:red}</style>"
-        sous_sous_ligne = "<html><body>" & mise_en_forme & vbCrLf & "<font face = 'Gentium' size = '3'>" & sous_sous_ligne & "</font></body></html>"
-
         If sous_sous_ligne <> "" Then
             sous_sous_ligne &= "<br><br></p><p align = 'left'><font face = 'Gentium' face = '3'><b><a href = '#*TOUT'>&#8250; Tout sélectionner </b><sup><font size = '2'>(" & cpt.ToString & ")</font></sup></a>"
         Else
             sous_sous_ligne &= "<br><br><font face = 'Gentium' face = '3'>Pas de résultat."
         End If
+        sous_sous_ligne = "<html><body>" & mise_en_forme & vbCrLf & "<font face = 'Gentium' size = '3'>" & sous_sous_ligne & "</font></body></html>"
         EnregistreCeDocument(sous_sous_ligne, emplacement)
         ctlWeb.Navigate(emplacement)
 
@@ -1997,8 +1999,8 @@ fin_du_domaine:
 yancy:
         EmplacementDuFichier(3, emplacement) ' référence au modèle HTML (.\fichiers complémentaires\modèle_html_temporaire.htm)
         Dim mise_en_forme As String = "<style>A:link {text-decoration:none; color:black } A:visited {text-decoration:none; color:black } A:hover {text-decoration:none; color:red}</style>"
-        ' Drops the first four characters; the "*" listing starts with "<br>".
-        If Html_Sortie <> "" And Html_Sortie.Length > 5 Then Html_Sortie = Mid(Html_Sortie, 5, Html_Sortie.Length)
+        ' Drops the leading "<br>" that starts the "*" listing.
+        If Html_Sortie <> "" And Html_Sortie.Length > 5 And Microsoft.VisualBasic.Left(Html_Sortie, 4) = "<br>" Then Html_Sortie = Mid(Html_Sortie, 5, Html_Sortie.Length)
         Html_Sortie = "<html><body>" & mise_en_forme & vbCrLf & "<font face = 'Gentium' size = '3'>" & Html_Sortie & "</font></body></html>"
         EnregistreCeDocument(Html_Sortie, emplacement)
         ctlWeb.Navigate(emplacement)
@@ -2095,6 +2097,7 @@ yancy:
                 End If
             Loop
         Catch E As Exception
+            BP_Log("frmSaisieRequest.SaisieRequest_Suggestions : " & E.Message & vbCrLf & E.StackTrace)
         End Try
 
         strmReader.Close()
