@@ -22,6 +22,7 @@ Public Class frmSaveRequest
     End Sub
 
     Private Sub txtMot_MouseClick(sender As Object, e As System.Windows.Forms.MouseEventArgs) Handles txtMot.MouseClick
+        If txtMot.Text = "Veuillez donner un nom à votre recherche" Then txtMot.Clear()
         txtMot.ForeColor = Color.Black
     End Sub
 
@@ -57,12 +58,15 @@ Public Class frmSaveRequest
 
             monStreamReader2.Close()
 
-            ll_valeur2 = ll_valeur1 & vbNewLine & ll_valeur2
+            ll_valeur2 = txtSave & vbNewLine & ll_valeur2
 
             EnregistreCeDocument(ll_valeur2, NomFichier)
 
         Catch ex As Exception
             BP_Log("frmSaveRequest_btnSave : " & ex.Message & vbNewLine & ex.StackTrace)
+            MessageBox.Show("Votre requête n'a pas pu être enregistrée : " & ex.Message, "", _
+                            MessageBoxButtons.OK, MessageBoxIcon.Error)
+            Exit Sub
         End Try
 
         MessageBox.Show("Votre requête a été enregistrée dans : tools > sql > queries > requetes_enregistrees.log", "", _
