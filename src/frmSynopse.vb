@@ -97,8 +97,8 @@ Public Class frmSynopse
                 Exit Sub
 
                 'Citations de l'AT dans le NT
-            ElseIf Me.Text = "Citations de l'Ancien Testament dans le Nouveau Testament" Then
-                ' Only the title without "(AT/NT)" takes this branch. Load accepts both titles.
+            ElseIf Me.Text = "Citations de l'Ancien Testament dans le Nouveau Testament" Or Me.Text = "Citations de l'Ancien Testament dans le Nouveau Testament (AT/NT)" Then
+                ' Both titles take this branch, as in Load.
                 Generer_Quotes()
                 Exit Sub
 
@@ -332,10 +332,6 @@ Public Class frmSynopse
                         leVerset = Mid(leVerset, 1, InStr(leVerset, ";") - 1)
                     End If
 
-                    If InStr(versetFin, " ") Then
-                        versetFin = Trim(Mid(versetFin, 1, InStr(versetFin, " ") - 1))
-                    End If
-
                     'Déterminer le verset de fin                
                     versetFin = leVerset
                     versetFin = Replace(versetFin, "a", "")
@@ -350,6 +346,9 @@ Public Class frmSynopse
                     End If
                     If versetFin2 = "" Then
                         versetFin2 = versetFin
+                    End If
+                    If InStr(versetFin, " ") Then
+                        versetFin = Trim(Mid(versetFin, 1, InStr(versetFin, " ") - 1))
                     End If
 
                     'Déterminer le texte
@@ -393,10 +392,6 @@ Public Class frmSynopse
                         leVerset = Mid(leVerset, 1, InStr(leVerset, ";") - 1)
                     End If
 
-                    If InStr(versetFin, " ") Then
-                        versetFin = Trim(Mid(versetFin, 1, InStr(versetFin, " ") - 1))
-                    End If
-
                     'Déterminer le verset de fin                
                     versetFin = leVerset
                     versetFin = Replace(versetFin, "a", "")
@@ -412,9 +407,14 @@ Public Class frmSynopse
                     If versetFin2 = "" Then
                         versetFin2 = versetFin
                     End If
+                    If InStr(versetFin, " ") Then
+                        versetFin = Trim(Mid(versetFin, 1, InStr(versetFin, " ") - 1))
+                    End If
 
                     'Déterminer le texte
-                    leJeanOriginal = Mid(leJeanOriginal, InStr(leJeanOriginal, Trim(versetFin)), leJeanOriginal.Length)
+                    If Not leJeanOriginal = "" Then
+                        leJeanOriginal = Mid(leJeanOriginal, InStr(leJeanOriginal, Trim(versetFin)), leJeanOriginal.Length)
+                    End If
 
                     'Déterminer la fin du verset
                     If Not versetFin2 = versetFin Then
@@ -449,7 +449,7 @@ Public Class frmSynopse
             Exit Sub
 
             'Citations de l'AT dans le NT
-        ElseIf Me.Text = "Citations de l'Ancien Testament dans le Nouveau Testament" Then
+        ElseIf Me.Text = "Citations de l'Ancien Testament dans le Nouveau Testament" Or Me.Text = "Citations de l'Ancien Testament dans le Nouveau Testament (AT/NT)" Then
             Recherche_Quotes()
             Exit Sub
 
@@ -486,8 +486,12 @@ Public Class frmSynopse
         'Lire la référence de la droite vers la gauche
         leVerset2 = StrReverse(Mid(laReference, 1, InStr(laReference, ":") - 1))
         laReference = Mid(laReference, InStr(laReference, ":") + 1, laReference.Length)
-        ' A reference with ":" but no space before it gives Mid a length of -1. That throws
-        ' outside any Try.
+        ' A reference with ":" but no space before it is refused here, since Mid would get a
+        ' length of -1.
+        If InStr(laReference, " ") = 0 Then
+            MessageBox.Show("Recherche par verset uniquement.", "Synopse", MessageBoxButtons.OK, MessageBoxIcon.Information)
+            Exit Sub
+        End If
         leChapitre = StrReverse(Mid(laReference, 1, InStr(laReference, " ") - 1))
         laReference = StrReverse(Mid(laReference, InStr(laReference, " ") + 1, laReference.Length))
 
@@ -615,6 +619,7 @@ Public Class frmSynopse
         Dim ligne As String = ""
         Dim reader_ListePericope As New System.IO.StreamReader(EmplacementDuFichier)
 
+        Try
         While reader_ListePericope.Peek <> -1
 
             ligne = reader_ListePericope.ReadLine
@@ -625,7 +630,9 @@ Public Class frmSynopse
 
         End While
 
-        reader_ListePericope.Close()
+        Finally
+            reader_ListePericope.Close()
+        End Try
 
     End Sub
 
@@ -639,6 +646,7 @@ Public Class frmSynopse
         Dim reader_ListePericope As New System.IO.StreamReader(EmplacementDuFichier)
         Dim lesPericopesLues As String = " "
 
+        Try
         While reader_ListePericope.Peek <> -1
 
             ligne = reader_ListePericope.ReadLine
@@ -658,7 +666,9 @@ Public Class frmSynopse
 
         End While
 
-        reader_ListePericope.Close()
+        Finally
+            reader_ListePericope.Close()
+        End Try
 
     End Sub
 
@@ -732,6 +742,7 @@ Public Class frmSynopse
                         leVerset_Encours = Mid(leVerset_Encours, 1, InStr(leVerset_Encours, "-") - 1)
                     End If
                     'Déterminer le verset de fin                
+                    leVerset_Encours2 = ""
                     If InStr(leVerset, "-") Then
                         leVerset_Encours2 = Mid(leVerset, InStr(leVerset, "-") + 1, leVerset.Length)
                     End If
@@ -1077,7 +1088,7 @@ Public Class frmSynopse
                         frmMain.LireBible_BW("@W_" & le_verset_src_atnt, le_verset_src_chapitre, le_verset_src_verset, "NA27", le_Verset_grec, "", False)
 
                     ElseIf le_Verset_grec = "" And (languePrimitive = "grec" Or languePrimitive = "hébreu") And AtouNT = "AT" Then
-                        frmMain.LireBible_BW("@W_" & le_verset_src_atnt, leVerset_Jer, leChapitre_hebreu, "LXM", le_Verset_grec, "", False)
+                        frmMain.LireBible_BW("@W_" & le_verset_src_atnt, le_verset_src_chapitre, le_verset_src_verset, "LXM", le_Verset_grec, "", False)
 
                     ElseIf le_Verset_grec = "" Then
                         frmMain.LireBible_BW("@W_" & le_verset_src_atnt, le_verset_src_chapitre, le_verset_src_verset, "JER", le_Verset_grec, "", False)
@@ -1230,6 +1241,11 @@ Public Class frmSynopse
 
         laReference = StrReverse(laReference)
 
+        If InStr(laReference, ":") = 0 OrElse InStr(InStr(laReference, ":"), laReference, " ") = 0 Then
+            MessageBox.Show("Recherche par verset uniquement.", "Synopse", MessageBoxButtons.OK, MessageBoxIcon.Information)
+            Exit Sub
+        End If
+
         'Lire la référence de la droite vers la gauche
         leVerset2 = StrReverse(Mid(laReference, 1, InStr(laReference, ":") - 1))
         laReference = Mid(laReference, InStr(laReference, ":") + 1, laReference.Length)
@@ -1317,7 +1333,10 @@ Public Class frmSynopse
         Dim leVerset As String = ""
 
         laReference = StrReverse(laReference)
-        ' There is no ":" check here. A reference without one gives Mid a length of -1 and throws.
+        If InStr(laReference, ":") = 0 OrElse InStr(InStr(laReference, ":"), laReference, " ") = 0 Then
+            MessageBox.Show("Recherche par verset uniquement.", "Synopse", MessageBoxButtons.OK, MessageBoxIcon.Information)
+            Exit Sub
+        End If
         leVerset = Mid(laReference, 1, InStr(laReference, ":") - 1)
         leVerset = StrReverse(leVerset)
         laReference = Mid(laReference, InStr(laReference, ":") + 1, laReference.Length)
