@@ -103,10 +103,10 @@ Partial Public Class frmReferences
                 Emplacement = Replace(Emplacement, " 3.", ".")
                 Emplacement = Replace(Emplacement, " 4.", ".")
 
-                Ligne = Replace(Ligne, " 1", ".")
-                Ligne = Replace(Ligne, " 2", ".")
-                Ligne = Replace(Ligne, " 3", ".")
-                Ligne = Replace(Ligne, " 4", ".")
+                If Ligne.EndsWith(" 1") Then Ligne = Microsoft.VisualBasic.Left(Ligne, Ligne.Length - 2)
+                If Ligne.EndsWith(" 2") Then Ligne = Microsoft.VisualBasic.Left(Ligne, Ligne.Length - 2)
+                If Ligne.EndsWith(" 3") Then Ligne = Microsoft.VisualBasic.Left(Ligne, Ligne.Length - 2)
+                If Ligne.EndsWith(" 4") Then Ligne = Microsoft.VisualBasic.Left(Ligne, Ligne.Length - 2)
 
                 'pour les images de l'exégèse
                 Dim Contenu3 As String = Replace(Replace(Contenu2, "lien_image", Emplacement), "titre_image", Ligne)
@@ -384,6 +384,7 @@ Exit_Ajouter_PersonnagesExegese:
                     Ligne = Lecteur.ReadLine
                     Do
                         Ligne = Lecteur.ReadLine
+                        If Ligne Is Nothing Then Exit Try
                         Ligne = Trim(Ligne)
 
                         If InStr(Ligne, "@") Then Exit Do
@@ -399,6 +400,7 @@ PASS:
                 If Microsoft.VisualBasic.Left(Ligne, LivreChapVersetALocaliser.Length) = LivreChapVersetALocaliser Then
                     Do
                         Ligne = Lecteur.ReadLine
+                        If Ligne Is Nothing Then Exit Try
                         ' The first "@" line after the verse header ends the whole scan, so only
                         ' one verse block is used.
                         If InStr(Ligne, "@") Then Exit Try
@@ -414,6 +416,9 @@ PASS:
                                 Else
                                     Strong = Ligne
                                 End If
+                            Else
+                                StrongDefinition = ""
+                                Strong = Ligne
                             End If
                             If InStr(StrongDefinition, "_") Then
                                 If InStr(StrongDefinition, ":<") = 0 Then MiseEnForme_TSKe(StrongDefinition)
