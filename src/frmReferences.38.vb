@@ -588,9 +588,7 @@ Prochain:
             Else
                 ligne = " " & Mot
             End If
-            ' Every token, linked or not, is preceded by " </b>". For example, "voir Gen_1:3"
-            ' gives " </b> voir </b> <a ...>".
-            Sortant = Sortant & " </b>" & ligne
+            Sortant = Sortant & ligne
 Futur_Exit_MiseEnFormeTSKE:
 
         Next N
