@@ -256,8 +256,7 @@ suitemvbgkel:
             Else
                 ligne = " " & motencours
             End If
-            ' Every word is prefixed with " </b>" before it is appended.
-            ligne1 = ligne1 & " </b>" & ligne
+            ligne1 = ligne1 & ligne
         Next
         ' The argument is ByRef, so the caller's string is replaced by the formatted line.
         ligne = ligne1
