@@ -93,6 +93,7 @@ continue1:
                     ligneTSKe = srTSKeFRBase.ReadLine()
                     Do
                         ligneTSKe = srTSKeFRBase.ReadLine()
+                        If ligneTSKe Is Nothing Then Exit Try
                         ligneTSKe = Trim(ligneTSKe)
                         ' Any '@' line ends the chapter notes. It stays in ligneTSKe, so the verse
                         ' test below checks that same line without reading another, and a verse
