@@ -38,6 +38,7 @@ Partial Public Class frmReferences
             If ligne = num_dss Then
                 Do
                     i = i + 1
+                    If i > UBound(liste) Then Exit Do
                     ' The following lines are read without stripping. Mid after "#" drops the
                     ' leading vbLf anyway. The first line without "#" ends the block.
                     ligne = liste(i)
