@@ -56,6 +56,26 @@ Public Class EtudeTests
         Fenetre(f, "Exégèse : Genèse 1:3")
     End Sub
 
+    ''' <summary>TSKe of the exegesis: the verse block that ends list 431, with no "@" line after it,
+    ''' is read to the end of the file, and its note line without a label shows its own text.</summary>
+    <Fact>
+    Public Sub Exegese_TSKe_DernierBlocDuFichier_LigneSansEtiquette()
+        Dim tske As String = "" : EmplacementDuFichier(431, tske)
+        Dim avant = File.ReadAllBytes(tske)
+        File.WriteAllLines(tske, {"@@Genesis 1", "Le récit de la création.", "@Genesis 1:2", "informe et vide: Gen_1:9", "Comparer avec Eden"})
+        Try
+            ' Without the page coming back, the test process stops instead of hanging.
+            Using garde As New Threading.Timer(Sub(o) Environment.FailFast("The exegesis does not return."), Nothing, 60000, Threading.Timeout.Infinite)
+                Exegese("Genèse", "1", "2")
+            End Using
+            Dim html = Page(433)
+            Assert.Contains("Comparer avec Eden", html)
+            Assert.Equal(1, html.Split({"informe et vide"}, StringSplitOptions.None).Length - 1)
+        Finally
+            File.WriteAllBytes(tske, avant)
+        End Try
+    End Sub
+
     <Fact>
     Public Sub ReferencesCroisees_DuVerset()
         Dim avant = Journal()
