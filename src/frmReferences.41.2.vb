@@ -113,11 +113,10 @@ Partial Public Class frmReferences
             tableau3 = ""
             For k As Integer = LBound(tableau2) To UBound(tableau2)
                 tableau3 = tableau2(k)
-                ' InStr looks for the word anywhere in the whole NA27 string, not word by word,
-                ' and is case-sensitive. A word is left black whenever it occurs inside any longer
-                ' reference word. For example, "λογο" is found inside "ο λογος", while "λογου" is
-                ' not found and turns red. If A_tout is empty, every word turns red.
-                If InStr(A_tout, tableau3) = 0 Then tableau3 = "<font color = 'red'>" & tableau3 & "<font color = 'black'>"
+                ' The word must stand whole in the NA27 string, punctuation aside, and is
+                ' case-sensitive. For example, "λογο" is not found in "ο λογος" and turns red. If
+                ' A_tout is empty, every word turns red.
+                If Not MotPresent(A_tout, tableau3) Then tableau3 = "<font color = 'red'>" & tableau3 & "<font color = 'black'>"
                 SBL_NT = SBL_NT & " " & tableau3
             Next
             tableau2 = WH.Split(" ")
@@ -125,7 +124,7 @@ Partial Public Class frmReferences
             tableau3 = ""
             For k As Integer = LBound(tableau2) To UBound(tableau2)
                 tableau3 = tableau2(k)
-                If InStr(A_tout, tableau3) = 0 Then tableau3 = "<font color = 'red'>" & tableau3 & "<font color = 'black'>"
+                If Not MotPresent(A_tout, tableau3) Then tableau3 = "<font color = 'red'>" & tableau3 & "<font color = 'black'>"
                 WH = WH & " " & tableau3
             Next
             tableau2 = TIS.Split(" ")
@@ -133,7 +132,7 @@ Partial Public Class frmReferences
             tableau3 = ""
             For k As Integer = LBound(tableau2) To UBound(tableau2)
                 tableau3 = tableau2(k)
-                If InStr(A_tout, tableau3) = 0 Then tableau3 = "<font color = 'red'>" & tableau3 & "<font color = 'black'>"
+                If Not MotPresent(A_tout, tableau3) Then tableau3 = "<font color = 'red'>" & tableau3 & "<font color = 'black'>"
                 TIS = TIS & " " & tableau3
             Next
             tableau2 = antitexte_ALF.Split(" ")
@@ -141,7 +140,7 @@ Partial Public Class frmReferences
             tableau3 = ""
             For k As Integer = LBound(tableau2) To UBound(tableau2)
                 tableau3 = tableau2(k)
-                If InStr(A_tout, tableau3) = 0 Then tableau3 = "<font color = 'red'>" & tableau3 & "<font color = 'black'>"
+                If Not MotPresent(A_tout, tableau3) Then tableau3 = "<font color = 'red'>" & tableau3 & "<font color = 'black'>"
                 antitexte_ALF = antitexte_ALF & " " & tableau3
             Next
             tableau2 = VST.Split(" ")
@@ -149,7 +148,7 @@ Partial Public Class frmReferences
             tableau3 = ""
             For k As Integer = LBound(tableau2) To UBound(tableau2)
                 tableau3 = tableau2(k)
-                If InStr(A_tout, tableau3) = 0 Then tableau3 = "<font color = 'red'>" & tableau3 & "<font color = 'black'>"
+                If Not MotPresent(A_tout, tableau3) Then tableau3 = "<font color = 'red'>" & tableau3 & "<font color = 'black'>"
                 VST = VST & " " & tableau3
             Next
             tableau2 = SCR.Split(" ")
@@ -157,7 +156,7 @@ Partial Public Class frmReferences
             tableau3 = ""
             For k As Integer = LBound(tableau2) To UBound(tableau2)
                 tableau3 = tableau2(k)
-                If InStr(A_tout, tableau3) = 0 Then tableau3 = "<font color = 'red'>" & tableau3 & "<font color = 'black'>"
+                If Not MotPresent(A_tout, tableau3) Then tableau3 = "<font color = 'red'>" & tableau3 & "<font color = 'black'>"
                 SCR = SCR & " " & tableau3
             Next
             tableau2 = GRI.Split(" ")
@@ -165,7 +164,7 @@ Partial Public Class frmReferences
             tableau3 = ""
             For k As Integer = LBound(tableau2) To UBound(tableau2)
                 tableau3 = tableau2(k)
-                If InStr(A_tout, tableau3) = 0 Then tableau3 = "<font color = 'red'>" & tableau3 & "<font color = 'black'>"
+                If Not MotPresent(A_tout, tableau3) Then tableau3 = "<font color = 'red'>" & tableau3 & "<font color = 'black'>"
                 GRI = GRI & " " & tableau3
             Next
             tableau2 = STE.Split(" ")
@@ -173,7 +172,7 @@ Partial Public Class frmReferences
             tableau3 = ""
             For k As Integer = LBound(tableau2) To UBound(tableau2)
                 tableau3 = tableau2(k)
-                If InStr(A_tout, tableau3) = 0 Then tableau3 = "<font color = 'red'>" & tableau3 & "<font color = 'black'>"
+                If Not MotPresent(A_tout, tableau3) Then tableau3 = "<font color = 'red'>" & tableau3 & "<font color = 'black'>"
                 STE = STE & " " & tableau3
             Next
             tableau2 = BYZ.Split(" ")
@@ -181,7 +180,7 @@ Partial Public Class frmReferences
             tableau3 = ""
             For k As Integer = LBound(tableau2) To UBound(tableau2)
                 tableau3 = tableau2(k)
-                If InStr(A_tout, tableau3) = 0 Then tableau3 = "<font color = 'red'>" & tableau3 & "<font color = 'black'>"
+                If Not MotPresent(A_tout, tableau3) Then tableau3 = "<font color = 'red'>" & tableau3 & "<font color = 'black'>"
                 BYZ = BYZ & " " & tableau3
             Next
             tableau2 = BEZ.Split(" ")
@@ -189,7 +188,7 @@ Partial Public Class frmReferences
             tableau3 = ""
             For k As Integer = LBound(tableau2) To UBound(tableau2)
                 tableau3 = tableau2(k)
-                If InStr(A_tout, tableau3) = 0 Then tableau3 = "<font color = 'red'>" & tableau3 & "<font color = 'black'>"
+                If Not MotPresent(A_tout, tableau3) Then tableau3 = "<font color = 'red'>" & tableau3 & "<font color = 'black'>"
                 BEZ = BEZ & " " & tableau3
             Next
             tableau2 = GPE.Split(" ")
@@ -197,7 +196,7 @@ Partial Public Class frmReferences
             tableau3 = ""
             For k As Integer = LBound(tableau2) To UBound(tableau2)
                 tableau3 = tableau2(k)
-                If InStr(A_tout, tableau3) = 0 Then tableau3 = "<font color = 'red'>" & tableau3 & "<font color = 'black'>"
+                If Not MotPresent(A_tout, tableau3) Then tableau3 = "<font color = 'red'>" & tableau3 & "<font color = 'black'>"
                 GPE = GPE & " " & tableau3
             Next
             tableau2 = F35.Split(" ")
@@ -207,7 +206,7 @@ Partial Public Class frmReferences
                 tableau3 = tableau2(k)
                 ' F35 is compared against NAU, not against NA27. NAU is displayed nowhere in this
                 ' section, and GM, PES and SHT are printed without any marking.
-                If InStr(NAU, tableau3) = 0 Then tableau3 = "<font color = 'red'>" & tableau3 & "<font color = 'black'>"
+                If Not MotPresent(NAU, tableau3) Then tableau3 = "<font color = 'red'>" & tableau3 & "<font color = 'black'>"
                 F35 = F35 & " " & tableau3
             Next
 
@@ -264,8 +263,8 @@ Partial Public Class frmReferences
                 For k As Integer = LBound(tableau2) To UBound(tableau2)
                     tableau3 = tableau2(k)
                     ' The Latin witnesses are measured against the Vulgate, with the same
-                    ' substring rule as the Greek loop.
-                    If InStr(antitexte_VULGATE, tableau3) = 0 Then tableau3 = "<font color = 'red'>" & tableau3 & "<font color = 'black'>"
+                    ' whole-word rule as the Greek loop.
+                    If Not MotPresent(antitexte_VULGATE, tableau3) Then tableau3 = "<font color = 'red'>" & tableau3 & "<font color = 'black'>"
                     CB = CB & " " & tableau3
                 Next
             End If
@@ -275,7 +274,7 @@ Partial Public Class frmReferences
                 tableau3 = ""
                 For k As Integer = LBound(tableau2) To UBound(tableau2)
                     tableau3 = tableau2(k)
-                    If InStr(antitexte_VULGATE, tableau3) = 0 Then tableau3 = "<font color = 'red'>" & tableau3 & "<font color = 'black'>"
+                    If Not MotPresent(antitexte_VULGATE, tableau3) Then tableau3 = "<font color = 'red'>" & tableau3 & "<font color = 'black'>"
                     vla = vla & " " & tableau3
                 Next
             End If
@@ -285,7 +284,7 @@ Partial Public Class frmReferences
                 tableau3 = ""
                 For k As Integer = LBound(tableau2) To UBound(tableau2)
                     tableau3 = tableau2(k)
-                    If InStr(antitexte_VULGATE, tableau3) = 0 Then tableau3 = "<font color = 'red'>" & tableau3 & "<font color = 'black'>"
+                    If Not MotPresent(antitexte_VULGATE, tableau3) Then tableau3 = "<font color = 'red'>" & tableau3 & "<font color = 'black'>"
                     vlb = vlb & " " & tableau3
                 Next
             End If
@@ -295,7 +294,7 @@ Partial Public Class frmReferences
                 tableau3 = ""
                 For k As Integer = LBound(tableau2) To UBound(tableau2)
                     tableau3 = tableau2(k)
-                    If InStr(antitexte_VULGATE, tableau3) = 0 Then tableau3 = "<font color = 'red'>" & tableau3 & "<font color = 'black'>"
+                    If Not MotPresent(antitexte_VULGATE, tableau3) Then tableau3 = "<font color = 'red'>" & tableau3 & "<font color = 'black'>"
                     vlk = vlk & " " & tableau3
                 Next
             End If
