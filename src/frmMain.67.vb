@@ -210,10 +210,10 @@ Partial Public Class frmMain
             For i = LBound(texte) To UBound(texte)
                 mot = texte(i)
 
-                ' InStr tests for a substring, not a whole word. A word found anywhere inside the
-                ' NA text, even inside a longer word, counts as matching, and word order and
-                ' repetition are ignored. If apparat_na is empty, every word is marked red.
-                If InStr(apparat_na, mot) = 0 Then
+                ' A word matches only where it stands whole in the NA text, punctuation aside, and
+                ' word order and repetition are ignored. If apparat_na is empty, every word is
+                ' marked red.
+                If Not frmReferences.MotPresent(apparat_na, mot) Then
                     ' Each marked word opens a red font and then a black one without closing
                     ' either. These tags stay open into the text that follows.
                     mot = "<font color = 'red'>" & mot & "<font color = 'black'>"
@@ -232,7 +232,7 @@ Partial Public Class frmMain
             For i = LBound(texte) To UBound(texte)
                 mot = texte(i)
 
-                If InStr(apparat_na, mot) = 0 Then
+                If Not frmReferences.MotPresent(apparat_na, mot) Then
                     mot = "<font color = 'red'>" & mot & "<font color = 'black'>"
                 End If
 
@@ -248,7 +248,7 @@ Partial Public Class frmMain
             For i = LBound(texte) To UBound(texte)
                 mot = texte(i)
 
-                If InStr(apparat_na, mot) = 0 Then
+                If Not frmReferences.MotPresent(apparat_na, mot) Then
                     mot = "<font color = 'red'>" & mot & "<font color = 'black'>"
                 End If
 
@@ -264,7 +264,7 @@ Partial Public Class frmMain
             For i = LBound(texte) To UBound(texte)
                 mot = texte(i)
 
-                If InStr(apparat_na, mot) = 0 Then
+                If Not frmReferences.MotPresent(apparat_na, mot) Then
                     mot = "<font color = 'red'>" & mot & "<font color = 'black'>"
                 End If
 
@@ -280,7 +280,7 @@ Partial Public Class frmMain
             For i = LBound(texte) To UBound(texte)
                 mot = texte(i)
 
-                If InStr(apparat_na, mot) = 0 Then
+                If Not frmReferences.MotPresent(apparat_na, mot) Then
                     mot = "<font color = 'red'>" & mot & "<font color = 'black'>"
                 End If
 
@@ -296,7 +296,7 @@ Partial Public Class frmMain
             For i = LBound(texte) To UBound(texte)
                 mot = texte(i)
 
-                If InStr(apparat_na, mot) = 0 Then
+                If Not frmReferences.MotPresent(apparat_na, mot) Then
                     mot = "<font color = 'red'>" & mot & "<font color = 'black'>"
                 End If
 
@@ -312,7 +312,7 @@ Partial Public Class frmMain
             For i = LBound(texte) To UBound(texte)
                 mot = texte(i)
 
-                If InStr(apparat_na, mot) = 0 Then
+                If Not frmReferences.MotPresent(apparat_na, mot) Then
                     mot = "<font color = 'red'>" & mot & "<font color = 'black'>"
                 End If
 
@@ -328,7 +328,7 @@ Partial Public Class frmMain
             For i = LBound(texte) To UBound(texte)
                 mot = texte(i)
 
-                If InStr(apparat_na, mot) = 0 Then
+                If Not frmReferences.MotPresent(apparat_na, mot) Then
                     mot = "<font color = 'red'>" & mot & "<font color = 'black'>"
                 End If
 
@@ -344,7 +344,7 @@ Partial Public Class frmMain
             For i = LBound(texte) To UBound(texte)
                 mot = texte(i)
 
-                If InStr(apparat_na, mot) = 0 Then
+                If Not frmReferences.MotPresent(apparat_na, mot) Then
                     mot = "<font color = 'red'>" & mot & "<font color = 'black'>"
                 End If
 
@@ -360,7 +360,7 @@ Partial Public Class frmMain
             For i = LBound(texte) To UBound(texte)
                 mot = texte(i)
 
-                If InStr(apparat_na, mot) = 0 Then
+                If Not frmReferences.MotPresent(apparat_na, mot) Then
                     mot = "<font color = 'red'>" & mot & "<font color = 'black'>"
                 End If
 
@@ -376,7 +376,7 @@ Partial Public Class frmMain
             For i = LBound(texte) To UBound(texte)
                 mot = texte(i)
 
-                If InStr(apparat_na, mot) = 0 Then
+                If Not frmReferences.MotPresent(apparat_na, mot) Then
                     mot = "<font color = 'red'>" & mot & "<font color = 'black'>"
                 End If
 
@@ -392,7 +392,7 @@ Partial Public Class frmMain
             For i = LBound(texte) To UBound(texte)
                 mot = texte(i)
 
-                If InStr(apparat_na, mot) = 0 Then
+                If Not frmReferences.MotPresent(apparat_na, mot) Then
                     mot = "<font color = 'red'>" & mot & "<font color = 'black'>"
                 End If
 
@@ -410,7 +410,7 @@ Partial Public Class frmMain
 
                 ' Unlike the other Greek editions, F35 is compared with NAU. NAU is read only for
                 ' this comparison and is never printed.
-                If InStr(apparat_nau, mot) = 0 Then
+                If Not frmReferences.MotPresent(apparat_nau, mot) Then
                     mot = "<font color = 'red'>" & mot & "<font color = 'black'>"
                 End If
 
@@ -475,7 +475,7 @@ Partial Public Class frmMain
                     mot = texte(i)
 
                     ' Latin witnesses are compared with the Vulgate, not with NA.
-                    If InStr(apparat_vul, mot) = 0 Then
+                    If Not frmReferences.MotPresent(apparat_vul, mot) Then
                         mot = "<font color = 'red'>" & mot & "<font color = 'black'>"
                     End If
 
@@ -492,7 +492,7 @@ Partial Public Class frmMain
                 For i = LBound(texte) To UBound(texte)
                     mot = texte(i)
 
-                    If InStr(apparat_vul, mot) = 0 Then
+                    If Not frmReferences.MotPresent(apparat_vul, mot) Then
                         mot = "<font color = 'red'>" & mot & "<font color = 'black'>"
                     End If
 
@@ -509,7 +509,7 @@ Partial Public Class frmMain
                 For i = LBound(texte) To UBound(texte)
                     mot = texte(i)
 
-                    If InStr(apparat_vul, mot) = 0 Then
+                    If Not frmReferences.MotPresent(apparat_vul, mot) Then
                         mot = "<font color = 'red'>" & mot & "<font color = 'black'>"
                     End If
 
@@ -526,7 +526,7 @@ Partial Public Class frmMain
                 For i = LBound(texte) To UBound(texte)
                     mot = texte(i)
 
-                    If InStr(apparat_vul, mot) = 0 Then
+                    If Not frmReferences.MotPresent(apparat_vul, mot) Then
                         mot = "<font color = 'red'>" & mot & "<font color = 'black'>"
                     End If
 
