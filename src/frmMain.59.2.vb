@@ -113,14 +113,14 @@ Partial Public Class frmMain
 
             Dim variants() As String
 
-            ' A word counts as matching when it occurs anywhere in the NA27 text, even inside a
-            ' longer word. When NA27 is empty, every word is marked red. The rebuilt string starts
+            ' A word counts as matching only where it stands whole in the NA27 text, punctuation
+            ' aside. When NA27 is empty, every word is marked red. The rebuilt string starts
             ' with a space, e.g. " w1 w2".
             variants = verset_SBL.Split(CType(" ", Char))
             verset_SBL = ""
             Dim resultat As String = ""
             For Each resultat In variants
-                If InStr(verset_NA27, resultat) = 0 Then
+                If Not frmReferences.MotPresent(verset_NA27, resultat) Then
                     resultat = "<font color = 'red'>" & resultat & "<font color = 'black'>"
                 End If
                 verset_SBL = verset_SBL & " " & resultat
@@ -130,7 +130,7 @@ Partial Public Class frmMain
             verset_WH = ""
             resultat = ""
             For Each resultat In variants
-                If InStr(verset_NA27, resultat) = 0 Then
+                If Not frmReferences.MotPresent(verset_NA27, resultat) Then
                     resultat = "<font color = 'red'>" & resultat & "<font color = 'black'>"
                 End If
                 verset_WH = verset_WH & " " & resultat
@@ -140,7 +140,7 @@ Partial Public Class frmMain
             verset_TIS = ""
             resultat = ""
             For Each resultat In variants
-                If InStr(verset_NA27, resultat) = 0 Then
+                If Not frmReferences.MotPresent(verset_NA27, resultat) Then
                     resultat = "<font color = 'red'>" & resultat & "<font color = 'black'>"
                 End If
                 verset_TIS = verset_TIS & " " & resultat
@@ -150,7 +150,7 @@ Partial Public Class frmMain
             verset_ALF = ""
             resultat = ""
             For Each resultat In variants
-                If InStr(verset_NA27, resultat) = 0 Then
+                If Not frmReferences.MotPresent(verset_NA27, resultat) Then
                     resultat = "<font color = 'red'>" & resultat & "<font color = 'black'>"
                 End If
                 verset_ALF = verset_ALF & " " & resultat
@@ -160,7 +160,7 @@ Partial Public Class frmMain
             verset_VST = ""
             resultat = ""
             For Each resultat In variants
-                If InStr(verset_NA27, resultat) = 0 Then
+                If Not frmReferences.MotPresent(verset_NA27, resultat) Then
                     resultat = "<font color = 'red'>" & resultat & "<font color = 'black'>"
                 End If
                 verset_VST = verset_VST & " " & resultat
@@ -170,7 +170,7 @@ Partial Public Class frmMain
             verset_SCR = ""
             resultat = ""
             For Each resultat In variants
-                If InStr(verset_NA27, resultat) = 0 Then
+                If Not frmReferences.MotPresent(verset_NA27, resultat) Then
                     resultat = "<font color = 'red'>" & resultat & "<font color = 'black'>"
                 End If
                 verset_SCR = verset_SCR & " " & resultat
@@ -180,7 +180,7 @@ Partial Public Class frmMain
             verset_GRI = ""
             resultat = ""
             For Each resultat In variants
-                If InStr(verset_NA27, resultat) = 0 Then
+                If Not frmReferences.MotPresent(verset_NA27, resultat) Then
                     resultat = "<font color = 'red'>" & resultat & "<font color = 'black'>"
                 End If
                 verset_GRI = verset_GRI & " " & resultat
@@ -190,7 +190,7 @@ Partial Public Class frmMain
             verset_STE = ""
             resultat = ""
             For Each resultat In variants
-                If InStr(verset_NA27, resultat) = 0 Then
+                If Not frmReferences.MotPresent(verset_NA27, resultat) Then
                     resultat = "<font color = 'red'>" & resultat & "<font color = 'black'>"
                 End If
                 verset_STE = verset_STE & " " & resultat
@@ -200,7 +200,7 @@ Partial Public Class frmMain
             verset_BYZ = ""
             resultat = ""
             For Each resultat In variants
-                If InStr(verset_NA27, resultat) = 0 Then
+                If Not frmReferences.MotPresent(verset_NA27, resultat) Then
                     resultat = "<font color = 'red'>" & resultat & "<font color = 'black'>"
                 End If
                 verset_BYZ = verset_BYZ & " " & resultat
@@ -210,7 +210,7 @@ Partial Public Class frmMain
             verset_BEZ = ""
             resultat = ""
             For Each resultat In variants
-                If InStr(verset_NA27, resultat) = 0 Then
+                If Not frmReferences.MotPresent(verset_NA27, resultat) Then
                     resultat = "<font color = 'red'>" & resultat & "<font color = 'black'>"
                 End If
                 verset_BEZ = verset_BEZ & " " & resultat
@@ -220,7 +220,7 @@ Partial Public Class frmMain
             verset_GPE = ""
             resultat = ""
             For Each resultat In variants
-                If InStr(verset_NA27, resultat) = 0 Then
+                If Not frmReferences.MotPresent(verset_NA27, resultat) Then
                     resultat = "<font color = 'red'>" & resultat & "<font color = 'black'>"
                 End If
                 verset_GPE = verset_GPE & " " & resultat
@@ -231,7 +231,7 @@ Partial Public Class frmMain
             resultat = ""
             For Each resultat In variants
                 ' F35 is measured against NAU, not NA27 like the other Greek editions.
-                If InStr(verset_NAU, resultat) = 0 Then
+                If Not frmReferences.MotPresent(verset_NAU, resultat) Then
                     resultat = "<font color = 'red'>" & resultat & "<font color = 'black'>"
                 End If
                 verset_F35 = verset_F35 & " " & resultat
@@ -290,7 +290,7 @@ Partial Public Class frmMain
                 verset_CB = ""
                 resultat = ""
                 For Each resultat In variants
-                    If InStr(verset_VUL, resultat) = 0 Then
+                    If Not frmReferences.MotPresent(verset_VUL, resultat) Then
                         resultat = "<font color = 'red'>" & resultat & "<font color = 'black'>"
                     End If
                     verset_CB = verset_CB & " " & resultat
@@ -302,7 +302,7 @@ Partial Public Class frmMain
                 verset_VLA = ""
                 resultat = ""
                 For Each resultat In variants
-                    If InStr(verset_VUL, resultat) = 0 Then
+                    If Not frmReferences.MotPresent(verset_VUL, resultat) Then
                         resultat = "<font color = 'red'>" & resultat & "<font color = 'black'>"
                     End If
                     verset_VLA = verset_VLA & " " & resultat
@@ -314,7 +314,7 @@ Partial Public Class frmMain
                 verset_VLB = ""
                 resultat = ""
                 For Each resultat In variants
-                    If InStr(verset_VUL, resultat) = 0 Then
+                    If Not frmReferences.MotPresent(verset_VUL, resultat) Then
                         resultat = "<font color = 'red'>" & resultat & "<font color = 'black'>"
                     End If
                     verset_VLB = verset_VLB & " " & resultat
@@ -326,7 +326,7 @@ Partial Public Class frmMain
                 verset_VLK = ""
                 resultat = ""
                 For Each resultat In variants
-                    If InStr(verset_VUL, resultat) = 0 Then
+                    If Not frmReferences.MotPresent(verset_VUL, resultat) Then
                         resultat = "<font color = 'red'>" & resultat & "<font color = 'black'>"
                     End If
                     verset_VLK = verset_VLK & " " & resultat
