@@ -85,7 +85,7 @@ Partial Public Class frmReferences
             ' The rebuilt ALE begins with a space, because each word is prefixed with one.
             For k As Integer = LBound(myarr) To UBound(myarr)
                 Element = myarr(k)
-                If InStr(BHC, Element) = 0 Then Element = "<font color = 'red'>" & Element & "<font color = 'black'>"
+                If Not MotPresent(BHC, Element) Then Element = "<font color = 'red'>" & Element & "<font color = 'black'>"
                 ALE = ALE & " " & Element
             Next
             ' Verifier que Giguet a un verset
@@ -155,7 +155,7 @@ Partial Public Class frmReferences
                 ' Reinitialiser les variables
                 For k As Integer = LBound(myarr) To UBound(myarr)
                     Element = myarr(k)
-                    If InStr(BHC, Element) = 0 Then Element = "<font color = 'red'>" & Element & "<font color = 'black'>"
+                    If Not MotPresent(BHC, Element) Then Element = "<font color = 'red'>" & Element & "<font color = 'black'>"
                     PS = PS & " " & Element
                 Next
                 S = Replace(S, "#PS#", "<b><font face = 'SBL Hebrew' size = '6'><a title = 'Pentateuque Samaritain'>PS</a> : </b>" & _
