@@ -80,15 +80,15 @@ Partial Public Class frmReferences
             arrMot = bhc_heb.Split(CChar(" "))
             mot = ""
 
-            ' Each ALE word is looked up as a substring of the whole BHC text. Words not found are
-            ' shown in red, so a word that sits inside a longer BHC word counts as present.
+            ' Each ALE word is looked up as a whole word of the BHC text. Words not found are
+            ' shown in red, so a word that sits only inside a longer BHC word is red too.
             arrMot = ale_heb.Split(CChar(" "))
             ale_heb = ""
 
             mot = ""
             For i As Integer = LBound(arrMot) To UBound(arrMot)
                 mot = arrMot(i)
-                If InStr(bhc_heb, mot) = 0 Then
+                If Not MotPresent(bhc_heb, mot) Then
                     mot = "<font color = 'red'>" & mot & "<font color = 'black'>"
                 End If
                 ' Every word, the first included, gets a leading space.
@@ -138,7 +138,7 @@ Partial Public Class frmReferences
                 ' PS words are checked against BHC the same way as the ALE words at 81.
                 For i As Integer = LBound(arrMot) To UBound(arrMot)
                     mot = arrMot(i)
-                    If InStr(bhc_heb, mot) = 0 Then
+                    If Not MotPresent(bhc_heb, mot) Then
                         mot = "<font color = 'red'>" & mot & "<font color = 'black'>"
                     End If
                     ps = ps & " " & mot
