@@ -125,12 +125,12 @@ Partial Public Class frmMain
             Entree_ALE = ""
             mot = ""
 
-            ' A word is marked red when it does not occur anywhere in BHC as a substring. A word
-            ' found inside a longer BHC word therefore counts as present. Each word gets a leading
-            ' space, so the result starts with a space.
+            ' A word is marked red when it does not stand whole in BHC. A word found only inside
+            ' a longer BHC word is therefore red too. Each word gets a leading space, so the result
+            ' starts with a space.
             For cpt As Integer = LBound(tabmot) To UBound(tabmot)
                 mot = tabmot(cpt)
-                If InStr(Entree_BHC, mot) = 0 Then mot = "<font color = 'red'>" & mot & "<font color = 'black'>"
+                If Not frmReferences.MotPresent(Entree_BHC, mot) Then mot = "<font color = 'red'>" & mot & "<font color = 'black'>"
                 Entree_ALE = Entree_ALE & " " & mot
             Next
 
@@ -175,7 +175,7 @@ Partial Public Class frmMain
                 ' The same red marking against BHC as for ALE is applied to the Samaritan text.
                 For cpt As Integer = LBound(tabmot) To UBound(tabmot)
                     mot = tabmot(cpt)
-                    If InStr(Entree_BHC, mot) = 0 Then mot = "<font color = 'red'>" & mot & "<font color = 'black'>"
+                    If Not frmReferences.MotPresent(Entree_BHC, mot) Then mot = "<font color = 'red'>" & mot & "<font color = 'black'>"
                     Entree_PS = Entree_PS & " " & mot
                 Next
                 Apparat_HEB_Texte_BHS = Replace(Apparat_HEB_Texte_BHS, "#PS#", "<b><font face = 'SBL Hebrew' size = '6'><a title = 'Pentateuque Samaritain'>PS</a> : </b>" & Entree_PS & "<font face = 'Gentium' size = '3'><br>")
