@@ -435,7 +435,7 @@ Partial Public Class frmMain
 
             For E As Integer = LBound(MegaSplit) To UBound(MegaSplit)
                 Lien_Sain = MegaSplit(E)
-                If InStr(Lien_Texte, Lien_Sain) = 0 Then
+                If Not frmReferences.MotPresent(Lien_Texte, Lien_Sain) Then
                     Lien_Sain = "<font color = 'red'>" & Lien_Sain & "<font color = 'black'>"
                 End If
                 Lien_Strunk = Lien_Strunk + " " & Lien_Sain
@@ -505,7 +505,7 @@ Partial Public Class frmMain
                 Lien_Sain = ""
                 For E As Integer = LBound(MegaSplit) To UBound(MegaSplit)
                     Lien_Sain = MegaSplit(E)
-                    If InStr(Lien_Texte, Lien_Sain) = 0 Then
+                    If Not frmReferences.MotPresent(Lien_Texte, Lien_Sain) Then
                         Lien_Sain = "<font color = 'red'>" & Lien_Sain & "<font color = 'black'>"
                     End If
                     CHH = CHH & " " & Lien_Sain
