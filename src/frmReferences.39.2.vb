@@ -330,7 +330,7 @@ Partial Public Class frmReferences
                 liste = sr.ReadLine
                 liste = Trim(liste)
                 ' Trailing suffix letters are stripped in a fixed order: a, then b, then c, then
-                ' up to two e. For example, "12:5b" compares as "12:5".
+                ' d, then e. For example, "12:5b" compares as "12:5".
                 If Strings.Right(liste, 1) = "a" Then
                     liste = Mid(liste, 1, liste.Length - 1)
                 End If
@@ -340,7 +340,7 @@ Partial Public Class frmReferences
                 If Strings.Right(liste, 1) = "c" Then
                     liste = Mid(liste, 1, liste.Length - 1)
                 End If
-                If Strings.Right(liste, 1) = "e" Then
+                If Strings.Right(liste, 1) = "d" Then
                     liste = Mid(liste, 1, liste.Length - 1)
                 End If
                 If Strings.Right(liste, 1) = "e" Then
@@ -361,7 +361,7 @@ Partial Public Class frmReferences
                         If Strings.Right(liste, 1) = "c" Then
                             liste = Mid(liste, 1, liste.Length - 1)
                         End If
-                        If Strings.Right(liste, 1) = "e" Then
+                        If Strings.Right(liste, 1) = "d" Then
                             liste = Mid(liste, 1, liste.Length - 1)
                         End If
                         If Strings.Right(liste, 1) = "e" Then
@@ -382,7 +382,7 @@ Partial Public Class frmReferences
                                 If Strings.Right(liste, 1) = "c" Then
                                     liste = Mid(liste, 1, liste.Length - 1)
                                 End If
-                                If Strings.Right(liste, 1) = "e" Then
+                                If Strings.Right(liste, 1) = "d" Then
                                     liste = Mid(liste, 1, liste.Length - 1)
                                 End If
                                 If Strings.Right(liste, 1) = "e" Then
