@@ -287,8 +287,8 @@ Partial Public Class frmMain
                 lignemir = mir.ReadLine
                 lignemir = Trim(lignemir)
 
-                ' Each suffix is checked once, in the order a, b, c, e, e. "12:3a" becomes "12:3"
-                ' and "12:3ee" becomes "12:3". "12:3ab" only loses the "b", because the "a" check
+                ' Each suffix is checked once, in the order a, b, c, d, e. "12:3a" becomes "12:3"
+                ' and "12:3ed" becomes "12:3". "12:3ab" only loses the "b", because the "a" check
                 ' has already run.
                 If Microsoft.VisualBasic.Right(lignemir, 1) = "a" Then
                     lignemir = Mid(lignemir, 1, lignemir.Length - 1)
@@ -299,7 +299,7 @@ Partial Public Class frmMain
                 If Microsoft.VisualBasic.Right(lignemir, 1) = "c" Then
                     lignemir = Mid(lignemir, 1, lignemir.Length - 1)
                 End If
-                If Microsoft.VisualBasic.Right(lignemir, 1) = "e" Then
+                If Microsoft.VisualBasic.Right(lignemir, 1) = "d" Then
                     lignemir = Mid(lignemir, 1, lignemir.Length - 1)
                 End If
                 If Microsoft.VisualBasic.Right(lignemir, 1) = "e" Then
@@ -326,7 +326,7 @@ Partial Public Class frmMain
                         If Microsoft.VisualBasic.Right(lignemir, 1) = "c" Then
                             lignemir = Mid(lignemir, 1, lignemir.Length - 1)
                         End If
-                        If Microsoft.VisualBasic.Right(lignemir, 1) = "e" Then
+                        If Microsoft.VisualBasic.Right(lignemir, 1) = "d" Then
                             lignemir = Mid(lignemir, 1, lignemir.Length - 1)
                         End If
                         If Microsoft.VisualBasic.Right(lignemir, 1) = "e" Then
@@ -349,7 +349,7 @@ Partial Public Class frmMain
                                 If Microsoft.VisualBasic.Right(lignemir, 1) = "c" Then
                                     lignemir = Mid(lignemir, 1, lignemir.Length - 1)
                                 End If
-                                If Microsoft.VisualBasic.Right(lignemir, 1) = "e" Then
+                                If Microsoft.VisualBasic.Right(lignemir, 1) = "d" Then
                                     lignemir = Mid(lignemir, 1, lignemir.Length - 1)
                                 End If
                                 If Microsoft.VisualBasic.Right(lignemir, 1) = "e" Then
