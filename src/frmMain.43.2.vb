@@ -237,12 +237,12 @@ SuiteT:
             Do While BiX.Peek <> -1
                 Ligne = BiX.ReadLine
                 Ligne = Trim(Ligne)
-                ' A trailing a, b, c or e is dropped before comparing. Each test sees the result
+                ' A trailing a, b, c, d or e is dropped before comparing. Each test sees the result
                 ' of the one before it, so "…ba" loses both letters.
                 If Strings.Right(Ligne, 1) = "a" Then Ligne = Mid(Ligne, 1, Ligne.Length - 1)
                 If Strings.Right(Ligne, 1) = "b" Then Ligne = Mid(Ligne, 1, Ligne.Length - 1)
                 If Strings.Right(Ligne, 1) = "c" Then Ligne = Mid(Ligne, 1, Ligne.Length - 1)
-                If Strings.Right(Ligne, 1) = "e" Then Ligne = Mid(Ligne, 1, Ligne.Length - 1)
+                If Strings.Right(Ligne, 1) = "d" Then Ligne = Mid(Ligne, 1, Ligne.Length - 1)
                 If Strings.Right(Ligne, 1) = "e" Then Ligne = Mid(Ligne, 1, Ligne.Length - 1)
 
                 If Ligne = passage Then
@@ -255,7 +255,7 @@ SuiteT:
                         If Strings.Right(Ligne, 1) = "a" Then Ligne = Mid(Ligne, 1, Ligne.Length - 1)
                         If Strings.Right(Ligne, 1) = "b" Then Ligne = Mid(Ligne, 1, Ligne.Length - 1)
                         If Strings.Right(Ligne, 1) = "c" Then Ligne = Mid(Ligne, 1, Ligne.Length - 1)
-                        If Strings.Right(Ligne, 1) = "e" Then Ligne = Mid(Ligne, 1, Ligne.Length - 1)
+                        If Strings.Right(Ligne, 1) = "d" Then Ligne = Mid(Ligne, 1, Ligne.Length - 1)
                         If Strings.Right(Ligne, 1) = "e" Then Ligne = Mid(Ligne, 1, Ligne.Length - 1)
 
                         ' The semicolon in Reference stops "1:2;" from matching "1:20;". A line
@@ -267,7 +267,7 @@ SuiteT:
                                 If Strings.Right(Ligne, 1) = "a" Then Ligne = Mid(Ligne, 1, Ligne.Length - 1)
                                 If Strings.Right(Ligne, 1) = "b" Then Ligne = Mid(Ligne, 1, Ligne.Length - 1)
                                 If Strings.Right(Ligne, 1) = "c" Then Ligne = Mid(Ligne, 1, Ligne.Length - 1)
-                                If Strings.Right(Ligne, 1) = "e" Then Ligne = Mid(Ligne, 1, Ligne.Length - 1)
+                                If Strings.Right(Ligne, 1) = "d" Then Ligne = Mid(Ligne, 1, Ligne.Length - 1)
                                 If Strings.Right(Ligne, 1) = "e" Then Ligne = Mid(Ligne, 1, Ligne.Length - 1)
                                 ' Every continuation line of an entry contains ";", and the first
                                 ' line without one ends the entry. Lines are joined with no
