@@ -76,13 +76,13 @@ Partial Public Class frmMain
             Do While FichierAppLecture.Peek <> -1
                 lstHitAPP = FichierAppLecture.ReadLine()
                 lstHitAPP = Trim(lstHitAPP)
-                ' Removes one trailing "a", then "b", then "c", then up to two "e", in that order.
+                ' Removes one trailing "a", then "b", then "c", then "d", then "e", in that order.
                 ' A suffixed line such as "1:3b" then compares equal to "1:3". The same stripping
                 ' is repeated on every line read below.
                 If Microsoft.VisualBasic.Right(lstHitAPP, 1) = "a" Then lstHitAPP = Mid(lstHitAPP, 1, lstHitAPP.Length - 1)
                 If Microsoft.VisualBasic.Right(lstHitAPP, 1) = "b" Then lstHitAPP = Mid(lstHitAPP, 1, lstHitAPP.Length - 1)
                 If Microsoft.VisualBasic.Right(lstHitAPP, 1) = "c" Then lstHitAPP = Mid(lstHitAPP, 1, lstHitAPP.Length - 1)
-                If Microsoft.VisualBasic.Right(lstHitAPP, 1) = "e" Then lstHitAPP = Mid(lstHitAPP, 1, lstHitAPP.Length - 1)
+                If Microsoft.VisualBasic.Right(lstHitAPP, 1) = "d" Then lstHitAPP = Mid(lstHitAPP, 1, lstHitAPP.Length - 1)
                 If Microsoft.VisualBasic.Right(lstHitAPP, 1) = "e" Then lstHitAPP = Mid(lstHitAPP, 1, lstHitAPP.Length - 1)
 
 
@@ -95,7 +95,7 @@ Partial Public Class frmMain
                         If Microsoft.VisualBasic.Right(lstHitAPP, 1) = "a" Then lstHitAPP = Mid(lstHitAPP, 1, lstHitAPP.Length - 1)
                         If Microsoft.VisualBasic.Right(lstHitAPP, 1) = "b" Then lstHitAPP = Mid(lstHitAPP, 1, lstHitAPP.Length - 1)
                         If Microsoft.VisualBasic.Right(lstHitAPP, 1) = "c" Then lstHitAPP = Mid(lstHitAPP, 1, lstHitAPP.Length - 1)
-                        If Microsoft.VisualBasic.Right(lstHitAPP, 1) = "e" Then lstHitAPP = Mid(lstHitAPP, 1, lstHitAPP.Length - 1)
+                        If Microsoft.VisualBasic.Right(lstHitAPP, 1) = "d" Then lstHitAPP = Mid(lstHitAPP, 1, lstHitAPP.Length - 1)
                         If Microsoft.VisualBasic.Right(lstHitAPP, 1) = "e" Then lstHitAPP = Mid(lstHitAPP, 1, lstHitAPP.Length - 1)
                         ' A paragraph opens on a line that starts with "Livre:Chapitre;" or is
                         ' exactly "Livre:Chapitre". With Livre "1" and Chapitre "3", "1:3;x;y" and
@@ -108,7 +108,7 @@ Partial Public Class frmMain
                                 If Microsoft.VisualBasic.Right(lstHitAPP, 1) = "a" Then lstHitAPP = Mid(lstHitAPP, 1, lstHitAPP.Length - 1)
                                 If Microsoft.VisualBasic.Right(lstHitAPP, 1) = "b" Then lstHitAPP = Mid(lstHitAPP, 1, lstHitAPP.Length - 1)
                                 If Microsoft.VisualBasic.Right(lstHitAPP, 1) = "c" Then lstHitAPP = Mid(lstHitAPP, 1, lstHitAPP.Length - 1)
-                                If Microsoft.VisualBasic.Right(lstHitAPP, 1) = "e" Then lstHitAPP = Mid(lstHitAPP, 1, lstHitAPP.Length - 1)
+                                If Microsoft.VisualBasic.Right(lstHitAPP, 1) = "d" Then lstHitAPP = Mid(lstHitAPP, 1, lstHitAPP.Length - 1)
                                 If Microsoft.VisualBasic.Right(lstHitAPP, 1) = "e" Then lstHitAPP = Mid(lstHitAPP, 1, lstHitAPP.Length - 1)
 
                                 ' The paragraph goes on only while lines contain ";". The first
