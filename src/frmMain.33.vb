@@ -78,12 +78,12 @@ Partial Public Class frmMain
             While fichFR.Peek <> -1
                 enr = fichFR.ReadLine
                 enr = Trim(enr)
-                ' A trailing a, b, c or e is stripped, with "e" removed up to twice, so a line
+                ' A trailing a, b, c, d or e is stripped, in that order, so a line
                 ' such as "1:3a" compares as "1:3".
                 If Strings.Right(enr, 1) = "a" Then enr = Mid(enr, 1, enr.Length - 1)
                 If Strings.Right(enr, 1) = "b" Then enr = Mid(enr, 1, enr.Length - 1)
                 If Strings.Right(enr, 1) = "c" Then enr = Mid(enr, 1, enr.Length - 1)
-                If Strings.Right(enr, 1) = "e" Then enr = Mid(enr, 1, enr.Length - 1)
+                If Strings.Right(enr, 1) = "d" Then enr = Mid(enr, 1, enr.Length - 1)
                 If Strings.Right(enr, 1) = "e" Then enr = Mid(enr, 1, enr.Length - 1)
                 If enr = lvrclclabrev Then
                     ' Only lines up to the next "@" header belong to the book. Reaching one ends
@@ -94,7 +94,7 @@ Partial Public Class frmMain
                         If Strings.Right(enr, 1) = "a" Then enr = Mid(enr, 1, enr.Length - 1)
                         If Strings.Right(enr, 1) = "b" Then enr = Mid(enr, 1, enr.Length - 1)
                         If Strings.Right(enr, 1) = "c" Then enr = Mid(enr, 1, enr.Length - 1)
-                        If Strings.Right(enr, 1) = "e" Then enr = Mid(enr, 1, enr.Length - 1)
+                        If Strings.Right(enr, 1) = "d" Then enr = Mid(enr, 1, enr.Length - 1)
                         If Strings.Right(enr, 1) = "e" Then enr = Mid(enr, 1, enr.Length - 1)
                         ' The ";" in lvrclclverset keeps "1:3" from matching "1:30". A line that
                         ' is exactly "1:3" once its letter suffix is gone also matches.
@@ -107,7 +107,7 @@ Partial Public Class frmMain
                                 If Strings.Right(enr, 1) = "a" Then enr = Mid(enr, 1, enr.Length - 1)
                                 If Strings.Right(enr, 1) = "b" Then enr = Mid(enr, 1, enr.Length - 1)
                                 If Strings.Right(enr, 1) = "c" Then enr = Mid(enr, 1, enr.Length - 1)
-                                If Strings.Right(enr, 1) = "e" Then enr = Mid(enr, 1, enr.Length - 1)
+                                If Strings.Right(enr, 1) = "d" Then enr = Mid(enr, 1, enr.Length - 1)
                                 If Strings.Right(enr, 1) = "e" Then enr = Mid(enr, 1, enr.Length - 1)
                                 If InStr(enr, ";") = 0 Then GoTo exit_try
                                 lvrclcl &= enr
