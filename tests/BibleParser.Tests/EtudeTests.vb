@@ -626,6 +626,51 @@ Public Class EtudeTests
         End Try
     End Sub
 
+    ''' <summary>The exegesis of a New Testament verse with its tab "Versions anciennes": a word of
+    ''' another edition that NA27 holds only inside a longer word is a variant, in red.</summary>
+    <Fact>
+    Public Sub VersionsGrecques_DepuisExegese_MotDansUnMotPlusLong()
+        Dim onglets As String = "", versions As String = ""
+        EmplacementDuFichier(855, onglets)
+        EmplacementDuFichier(57, versions)
+        Dim avantOnglets = File.ReadAllBytes(onglets), avantVersions = File.ReadAllBytes(versions)
+        Dim sbl = Path.Combine(Dossier, "modules", "[SBL]")
+        File.WriteAllText(onglets, "Versions anciennes")
+        File.WriteAllText(versions, ";SBL;" & vbTab & "SBL Greek New Testament;N;N;lst_Bible_CP.bpf;Gentium;grec;\modules\[SBL]\SBL.bpf;" & vbCrLf & File.ReadAllText(versions))
+        Directory.CreateDirectory(sbl)
+        File.WriteAllText(Path.Combine(sbl, "SBL.bpf"), "Mat 1:2 Ἀβραὰμ ἐγέννησεν τὸ Ἰσαάκ Ἰσαὰκ δὲ" & vbCrLf)
+        Try
+            Exegese("Matthieu", "1", "2")
+            ' NA27 reads "τὸν Ἰσαάκ,": τὸ is a variant, Ἰσαάκ is not.
+            Dim html = Page(455)
+            Assert.Contains("<font color = 'red'>τὸ<font color = 'black'>", html)
+            Assert.DoesNotContain("red'>Ἰσαάκ", html)
+        Finally
+            File.WriteAllBytes(onglets, avantOnglets)
+            File.WriteAllBytes(versions, avantVersions)
+            Directory.Delete(sbl, True)
+        End Try
+    End Sub
+
+    ''' <summary>The exegesis of an Old Testament verse with its tab "Biblia Mirecurensia": the
+    ''' verse key of the apparatus ends with the subdivision letter d.</summary>
+    <Fact>
+    Public Sub Mirecurensia_DepuisExegese_VersetSubdivise()
+        Dim onglets As String = "", mirecurensia As String = ""
+        EmplacementDuFichier(855, onglets)
+        EmplacementDuFichier(451, mirecurensia)
+        Dim avantOnglets = File.ReadAllBytes(onglets), avantMirecurensia = File.ReadAllBytes(mirecurensia)
+        File.WriteAllText(onglets, "Biblia Mirecurensia")
+        File.WriteAllText(mirecurensia, "@Gen" & vbCrLf & "1:2d" & vbCrLf & ";תהו;תהוה;" & vbCrLf & "@Ex" & vbCrLf)
+        Try
+            Exegese("Genèse", "1", "2")
+            Assert.Contains("→ <font color = 'blue'>תהוה", Page(452))
+        Finally
+            File.WriteAllBytes(onglets, avantOnglets)
+            File.WriteAllBytes(mirecurensia, avantMirecurensia)
+        End Try
+    End Sub
+
     ''' <summary>Runs bgw_IC for the verse of file 934 (as the start does) and returns the tooltip.</summary>
     Private Shared Function InfosContextuelles(f As frmMain, reference As String) As String
         Dim courant As String = ""
