@@ -245,6 +245,8 @@ Partial Public Class frmReferences
                 End If
             End While
         Catch ex As Exception
+        Finally
+            fichier.Close()
         End Try
 
         ' Removes the leading comma. If no line matched, the list holds a single empty name.
