@@ -465,9 +465,15 @@ Sortir:
 
                     Do
                         Branchlocator = objReader.ReadLine()
-                        If Branchlocator = Nothing Then
+                        If Branchlocator Is Nothing Then
 
-                            Return
+                            GoTo ESSEULER
+
+                        End If
+
+                        If Microsoft.VisualBasic.Left(Trim(Branchlocator), 1) = "#" Then
+
+                            GoTo ESSEULER
 
                         End If
 
@@ -550,7 +556,7 @@ ESSEULER:
 
                     Do
                         Branchlocator = objReader.ReadLine()
-                        If Branchlocator = Nothing Then
+                        If Branchlocator Is Nothing Then
 
                             GoTo ESSEULER
 
@@ -717,6 +723,9 @@ ESSEULER:
                         ' The passage ends at the next "@@" heading or at the next verse marker.
                         ' An empty codeintro matches any non-empty line, so nothing would be
                         ' collected.
+                        If Bekuibibli Is Nothing Then
+                            GoTo mm
+                        End If
                         If InStr(Bekuibibli, "@@") <> 0 Or InStr(Bekuibibli, codeintro) <> 0 Then
                             GoTo mm
                         End If
