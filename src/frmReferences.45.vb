@@ -303,7 +303,7 @@ Partial Public Class frmReferences
         Catch ex As Exception : MessageBox.Show(ex.Message & ex.StackTrace)
         End Try
 
-        contenu = New StreamReader(PathCommitaires).ReadToEnd
+        contenu = File.ReadAllText(PathCommitaires)
         ' An empty file also passes this test. It then gets the general commentary links and is
         ' treated as having content.
         If InStr(contenu, "Aucune entrée") = 0 Then
@@ -432,7 +432,7 @@ Partial Public Class frmReferences
                         line = monFichier.ReadLine
                         ' Reaching the next "@" marker before the verse is found ends the whole
                         ' scan, so vide stays False and the section reports no entry.
-                        If InStr(line, "@") <> 0 Then Exit While
+                        If line Is Nothing OrElse InStr(line, "@") <> 0 Then Exit While
                         chapverset1 = Mid(line, 1, 20)
 
                     Loop Until Mid(line, 1, 1) = "[" And InStr(chapverset1, chapverset) <> 0
@@ -443,7 +443,7 @@ Partial Public Class frmReferences
                         line = monFichier.ReadLine
                         ' The note ends at the next line starting with "[". Exit While also stops
                         ' the scan, so only the first matching note is kept.
-                        If Mid(line, 1, 1) = "[" Then Exit While
+                        If line Is Nothing OrElse Mid(line, 1, 1) = "[" Then Exit While
                         If line <> "" Then commentaire2 = commentaire2 & "<br>" & vbCrLf & line
                     Loop
                 End If
@@ -512,7 +512,7 @@ Partial Public Class frmReferences
                 If line = critere Or InStr(line, critere2) <> 0 Then
                     Do
                         line = monFichier.ReadLine
-                        If InStr(line, "@") <> 0 Then Exit Do
+                        If line Is Nothing OrElse InStr(line, "@") <> 0 Then Exit Do
                         line = Trim(line)
                         ' A "_" at the fourth character marks a verse heading. The text after its
                         ' first ":" turns green, and every "." switches back to black, so the
