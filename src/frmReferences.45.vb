@@ -357,7 +357,7 @@ Partial Public Class frmReferences
                 ' An entry starts at a line equal to "@" & mot, or at a line containing "@" & mot
                 ' & "-", which matches a range starting at this reference. Its lines run until the
                 ' next line holding "@".
-                If line = critere Or InStr(line, critere2) <> 0 Then
+                Do While line = critere Or InStr(line, critere2) <> 0
                     vide = True
                     Do
                         line = monFichier.ReadLine
@@ -366,7 +366,7 @@ Partial Public Class frmReferences
                         line = Replace(line, versFR, "<font color = 'green'>" & versFR & "<font color = 'black'>")
                         commentaire = commentaire & "<br>" & vbCrLf & line
                     Loop
-                End If
+                Loop
             End While
         Catch ex As Exception : fctGestionDesErreurs.BP_Log(ex.Message & ex.StackTrace)
         End Try
@@ -509,7 +509,7 @@ Partial Public Class frmReferences
         Try
             While monFichier.Peek <> -1
                 line = monFichier.ReadLine
-                If line = critere Or InStr(line, critere2) <> 0 Then
+                Do While line = critere Or InStr(line, critere2) <> 0
                     Do
                         line = monFichier.ReadLine
                         If line Is Nothing OrElse InStr(line, "@") <> 0 Then Exit Do
@@ -523,7 +523,7 @@ Partial Public Class frmReferences
                         End If
                         commentaire = commentaire & "<br>" & vbCrLf & line
                     Loop
-                End If
+                Loop
             End While
         Catch ex As Exception : fctGestionDesErreurs.BP_Log(ex.Message & ex.StackTrace)
         End Try
