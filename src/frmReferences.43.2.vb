@@ -331,6 +331,9 @@ Partial Public Class frmReferences
                         If phrase_trouvee Is Nothing Then
                             Exit Try
                         End If
+                        If Microsoft.VisualBasic.Left(Trim(phrase_trouvee), 1) = "#" Then
+                            Exit Try
+                        End If
                     Loop Until InStr(phrase_trouvee, ch) <> 0
 
                     ' Une fois trouvé le chapitre, trouvons le verset.
@@ -419,10 +422,7 @@ Partial Public Class frmReferences
 
                         phrase_trouvee = lecture.ReadLine
 
-                        ' With '=', an empty string also equals Nothing in Visual Basic, so a
-                        ' blank line ends the search here just as the end of the file does.
-                        ' Grammaire_BDF uses Is, so a blank line there is read past.
-                        If phrase_trouvee = Nothing Then
+                        If phrase_trouvee Is Nothing Then
                             Exit Try
                         End If
 
