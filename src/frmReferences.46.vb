@@ -181,7 +181,7 @@ Partial Public Class frmReferences
         br.Close()
 
         'Toujours travailler avec le résultat -1
-        If Trouve_Ref = True Then
+        If Trouve_Ref = True And br_result <> "" Then
             Dim Vst1 As String = ""
             Dim Vst2 As String = ""
             Dim code As String = ""
@@ -343,7 +343,7 @@ Partial Public Class frmReferences
             Dim WH As String = "Brooke Foss Westcott and Fenton John Anthony Hort, The New Testament in the Original Greek, vol. 1: Text; vol. 2: Introduction [and] Appendix (Cambridge: Macmillan, 1881). This justly famous and widely influential nineteenth-century edition of the Greek New Testament was one of the key texts used in the creation of the original Nestle text and was used as the initial basis of comparison in the creation of the United Bible Societies' Greek New Testament."
             ' Each later Replace also runs over the title text inserted before it. A title must
             ' not contain a later token such as " - " or " ; ", or it gets wrapped again.
-            sblhtml = Replace(sblhtml, "WH", "<a title = '" + WH + "'>WH</a>")
+            sblhtml = Replace(sblhtml, "WH", "<a title = """ + WH + """>WH</a>")
 
             Dim Treg As String = "Samuel Prideaux Tregelles, The Greek New Testament, Edited from Ancient Authorities, with their Various Readings in Full, and the Latin Version of Jerome (London: Bagster; Stewart, 1857–1879). Although the fine edition of Tregelles has been overshadowed by that of his close contemporaries Westcott and Hort, his textual judgments reveal a (consistency of view and breadth of appreciation' of all the available textual evidence not always as evident in the work of his major nineteenth-century colleagues, who display (to varying degrees) a tendency toward a preoccupation with the latest 'big discovery' (Ephraemi Rescriptus/04 in the case of Lachmann, Sinaiticus/01 in the case of Tischendorf, and Vaticanus/03 in the case of Westcott and Hort).Tregelles offers a discerning alternative perspective alongside Westcott and Hort."
             sblhtml = Replace(sblhtml, "Treg", "<a title = """ + Treg + """>Treg</a>")
