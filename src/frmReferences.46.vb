@@ -519,9 +519,9 @@ Partial Public Class frmReferences
                             ' This loop stops after the first line containing "TRAN".
                             Do While papy.Peek <> -1
 
-                                ' An empty last field compares equal to Nothing and jumps past the
-                                ' whole scan to close the file.
-                                If ref_papyri = Nothing Then GoTo 9
+                                ' An empty last field compares equal to Nothing and ends the
+                                ' reading of the following lines.
+                                If ref_papyri = Nothing Then Exit Do
 
                                 'Vérifier s'il y a une traduction anglaise dans les images...
                                 ref_papyri = papy.ReadLine
@@ -570,7 +570,6 @@ Partial Public Class frmReferences
         End Try
 
 
-9:
         papy.Close()
 
         If verset_valide = True And papyri = "" Then
