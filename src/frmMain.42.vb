@@ -557,9 +557,7 @@ Fin_Lecture_Bdf:
 Reconsult_Bdf:
                     Ligne = MyStreamMySabreDB.ReadLine
 
-                    ' Unlike the Grammaire_BDF_Threading lookup, "= Nothing" also matches "", so a
-                    ' blank line inside the book ends the search without a match.
-                    If Ligne = Nothing Then GoTo Fin_Lecture_Bdf
+                    If Ligne Is Nothing Then GoTo Fin_Lecture_Bdf
 
                     If IsNumeric(Mid(Ligne, 1, 1)) = False And Ligne <> "" Then
                         GoTo Fin_Lecture_Bdf
