@@ -46,9 +46,7 @@ Partial Public Class frmMain
                 If temp2 = livre Then
                     Do
                         temp2 = ecrire.ReadLine
-                        ' Comparing a String with = Nothing is also true for an empty string, so a
-                        ' blank line ends the book's block just as end of file does.
-                        If temp2 = Nothing Then Exit Try
+                        If temp2 Is Nothing Then Exit Try
                         ' A non-empty line that does not start with a digit is taken as the next
                         ' book's header, and the verse is reported as not cited.
                         If IsNumeric(Mid(temp2, 1, 1)) = False And temp2 <> "" Then Exit Try
