@@ -243,7 +243,7 @@ Partial Public Class frmMain
                 LigneDuFichier = SR_Godet.ReadLine
                 ' Matches the exact heading or a range that starts at this verse. "@Luc 1:1-" does
                 ' not occur in "@Luc 1:10-12", so verse 10 is not taken for verse 1.
-                If LigneDuFichier = reference_verset Or InStr(LigneDuFichier, reference_verset_suivant) <> 0 Then
+                Do While LigneDuFichier = reference_verset Or InStr(LigneDuFichier, reference_verset_suivant) <> 0
                     bb = True
                     Do
                         LigneDuFichier = SR_Godet.ReadLine
@@ -253,7 +253,7 @@ Partial Public Class frmMain
                         presence_entree_generale &= "<br>" + vbCrLf + LigneDuFichier
 
                     Loop
-                End If
+                Loop
             End While
         Catch ex As Exception
             BP_Log(ex.Message + ex.StackTrace)
