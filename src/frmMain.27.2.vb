@@ -34,14 +34,12 @@ Partial Public Class frmMain
                 entreeContenu = monTreeViewDesEntrees.ReadLine  'Première ligne
                 ' Matches the exact header "@mot" or any line containing "@mot-", a range starting
                 ' at this verse. A nonzero InStr counts as True.
-                If entreeContenu = serachVerse Or InStr(entreeContenu, serachVerse2) Then 'Donc le verset est trouvé...
+                Do While entreeContenu = serachVerse Or InStr(entreeContenu, serachVerse2) 'Donc le verset est trouvé...
                     entreeExiste = True 'Godet possède une entrée pour ce verset
 
                     Do
                         entreeContenu = monTreeViewDesEntrees.ReadLine 'On va chercher à la ligne suivante...
 
-                        ' The "@" line that ends an entry is consumed here, so the outer loop
-                        ' never tests it as a header of its own.
                         If entreeContenu Is Nothing OrElse InStr(entreeContenu, "@") <> 0 Then Exit Do 'Fin
 
                         entreeContenu = Replace(entreeContenu, ligne1, "<font color = 'green'>" & ligne1 & "<font color = 'black'>")
@@ -52,7 +50,7 @@ Partial Public Class frmMain
                         recuperationVersetPrecedent = recuperationVersetPrecedent & "<br>" & vbCrLf & entreeContenu
 
                     Loop
-                End If
+                Loop
             End While
         Catch erreur As Exception
             Call BP_Log(erreur.Message & vbCrLf & erreur.Message & vbCrLf & erreur.StackTrace)
