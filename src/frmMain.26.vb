@@ -186,7 +186,7 @@ Partial Public Class frmMain
                 MaLigneTemp = MonFichierSource.ReadLine
 
                 'Detecte le verset.
-                If MaLigneTemp = MonOngletCourant Or InStr(MaLigneTemp, MonOngletMulti) <> 0 Then
+                Do While MaLigneTemp = MonOngletCourant Or InStr(MaLigneTemp, MonOngletMulti) <> 0
                     Do
                         MaLigneTemp = MonFichierSource.ReadLine
                         If MaLigneTemp Is Nothing OrElse InStr(MaLigneTemp, "@") <> 0 Then Exit Do
@@ -200,7 +200,7 @@ Partial Public Class frmMain
                         End If
                         finalLine = finalLine & "<br>" & vbCrLf & MaLigneTemp
                     Loop
-                End If
+                Loop
             End While
         Catch ex As Exception
             fctGestionDesErreurs.BP_Log(ex.Message & ex.StackTrace)
