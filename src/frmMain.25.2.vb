@@ -291,7 +291,7 @@ Fin_Lecture:
         Try
             While file_reader_rashi.Peek <> -1
                 ligne = file_reader_rashi.ReadLine
-                If ligne = motcle_fr Or InStr(ligne, motcle_fr2, CompareMethod.Binary) <> 0 Then
+                Do While ligne = motcle_fr Or InStr(ligne, motcle_fr2, CompareMethod.Binary) <> 0
                     While True
                         ligne = file_reader_rashi.ReadLine
                         If ligne Is Nothing OrElse InStr(ligne, "@", CompareMethod.Binary) <> 0 Then
@@ -310,7 +310,7 @@ Fin_Lecture:
                         commentaire_frqdm = commentaire_frqdm & "<br>" & vbCrLf & ligne
 
                     End While
-                End If
+                Loop
             End While
         Catch ex As Exception
             BP_Log(ex.Message & vbCrLf & ex.Message & vbCrLf & ex.StackTrace)
