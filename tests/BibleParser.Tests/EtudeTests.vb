@@ -328,6 +328,23 @@ Public Class EtudeTests
             End Sub)
     End Sub
 
+    ''' <summary>Godet added to the chosen commentaries: the range entry that starts at the verse,
+    ''' just after the verse's own entry, is read too.</summary>
+    <Fact>
+    Public Sub Commentaires_Godet_EntreeDePlageApresLEntreeDuVerset()
+        AvecCommentaires({"#549;\tools\tmp\gcz.bpf", "#550;\tools\tmp\gcz.htm", "#551;\tools\tmp\gcz.png"}, {"Godet"},
+                         New Dictionary(Of String, String()) From {{"gcz.bpf", {"@Luk 1:1", "Note du verset", "@Luk 1:1-4", "Note de la plage", "@Luk 1:5", "Cinquieme note"}}},
+            Sub()
+                Dim f = Aller("Luc", "1", "1")
+                f.btnCommentaires.PerformClick()
+                Fenetre(f, "Commentaires : Luc 1:1")
+                Dim html = Page(168)
+                Assert.Contains("Note du verset", html)
+                Assert.Contains("Note de la plage", html)
+                Assert.DoesNotContain("Cinquieme note", html)
+            End Sub)
+    End Sub
+
     ''' <summary>The Biblical Illustrator chosen under its old title, without "Exell": its note is
     ''' shown, with its icon, as well as searched.</summary>
     <Fact>
