@@ -150,8 +150,7 @@ Partial Public Class frmReferences
             ' $$, 11
 
             Dim lst_ligne_donnees() As String
-            ' This splits on CR only, so every item after the first still begins with LF.
-            lst_ligne_donnees = lst_donnees.Split(vbCr)
+            lst_ligne_donnees = Split(lst_donnees, vbCrLf)
 
             'Afficher les stats
             frmStats.AfficherStats_Personnalise(lst_ligne_donnees, "stats_equiv", "", False)
@@ -266,7 +265,7 @@ tartinoumetout:
             ' $$, 11
 
             Dim lst_ligne_donnees() As String
-            lst_ligne_donnees = lst_donnees.Split(vbCr)
+            lst_ligne_donnees = Split(lst_donnees, vbCrLf)
 
             'Afficher les stats
             frmStats.AfficherStats_Personnalise(lst_ligne_donnees, "stats_equiv", "", False)
@@ -605,9 +604,9 @@ tartinoumetout:
         fctNavigationGenerale.EnregistreCeDocument(lst_passages_ntlxx_dev, concGnt)
 
         Dim concGnt_mis_en_script As String = lst_passages_ntlxx_dev
-        ' Skips the leading vbCrLf. The split on CR leaves LF at the start of every later item.
+        ' Skips the leading vbCrLf.
         concGnt_mis_en_script = Mid(concGnt_mis_en_script, 3, concGnt_mis_en_script.Length)
-        donnees = concGnt_mis_en_script.Split(vbCr)
+        donnees = Split(concGnt_mis_en_script, vbCrLf)
 
         'Enregistre les données (ici lst_passages n'est juste qu'une variable de débogage)
         Dim concGnt_cler As String = ""
