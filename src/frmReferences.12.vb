@@ -284,7 +284,7 @@ Partial Public Class frmReferences
         'Partie SynsHéb_New (REECRITE 16.08.2013) - EVO 23.04.2017
         Champ_MM_Detail = Replace(SynsH_New, "@", "")
         ' And binds tighter than Or, so this reads as (SynsH_New non-empty) Or (SynsH_Nelson
-        ' non-empty). The matching top link further down checks SynsH_New alone.
+        ' non-empty).
         If Not SynsH_New = "" And Not IsNothing(SynsH_New) Or Not SynsH_Nelson = "" Then
 
             EmplacementDuFichier(858, Emplacement)
@@ -457,7 +457,7 @@ Partial Public Class frmReferences
             EmplacementDuFichier(213, Emplacement)
             LienHaut = LienHaut & " <a title = 'Louw-Nida, Greek-English Lexicon based on semantic domains' href = '#LN'><img src='" & Emplacement & "' border='0' width='38' height='57'/></a>"
         End If
-        If Not SynsH_New = "" And Not IsNothing(SynsH_New) Then
+        If Not SynsH_New = "" And Not IsNothing(SynsH_New) Or Not SynsH_Nelson = "" Then
             EmplacementDuFichier(858, Emplacement)
             LienHaut = LienHaut & " <a title = 'Synonymes hébreux basés sur les équivalents grecs' href = '#SYN'><img src='" & Emplacement & "' border='0' width='38' height='57'/></a>"
         End If
@@ -492,7 +492,7 @@ Partial Public Class frmReferences
             EmplacementDuFichier(864, Emplacement)
             LienHaut = LienHaut & " <a title = 'Jastrow, A Dictionary of the Targumim, the Talmud Babli and Yerushalmi, and the Midrashic Literature' href = '#JAS'><img src='" & Emplacement & "' border='0' width='38' height='57'/></a>"
         End If
-        If Not LXX_Equiv = "" Then
+        If Not C1 = "" Then
             EmplacementDuFichier(449, Emplacement)
             LienHaut = LienHaut & " <a title = 'Equivalents hébreu/grecs (TOV)' href = '#BHSLXX'><img src='" & Emplacement & "' border='0' width='38' height='57'/></a>"
         End If
