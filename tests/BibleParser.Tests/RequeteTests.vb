@@ -120,6 +120,19 @@ Public Class RequeteTests
     End Sub
 
     <Fact>
+    Public Sub F3_ExpressionReguliere_PlusSansCaractereChoisi_GardeLExpression()
+        AvecRequeteur(Sub(d)
+                          Ajouter(d, "Louis Segond (LSG)", "lumière")
+                          d.btnRegex.PerformClick()
+                          Formes.frmRegEx.txtExpression.Text = "lumière"
+                          ' The single-character box is still empty: its "+" adds nothing.
+                          Formes.frmRegEx.Button1.PerformClick()
+                          Formes.frmRegEx.btnValidationExpression_Click(Nothing, Nothing)
+                          Assert.EndsWith(" AND REGEXP 'lumière'", d.rtfRequete.Text)
+                      End Sub)
+    End Sub
+
+    <Fact>
     Public Sub F2_ChoisirMG_AjouteMotEtCode()
         AvecRequeteur(Sub(d)
                           d.cboVersions.Text = "Nestle-Aland, 27e ed. (NA27)"
@@ -204,6 +217,21 @@ Public Class RequeteTests
                           Formes.frmRegEx.btnLemmeGrec.PerformClick()
                           Formes.frmRegex_LemmeGrec.lstMots.SelectedItem = "lo/goj"
                           Assert.Equal("λόγος", Formes.frmRegex_LemmeGrec.lstMotsUni.Text)
+                          Formes.frmRegex_LemmeGrec.btnAdd.PerformClick()
+                          Formes.frmRegEx.btnValidationExpression_Click(Nothing, Nothing)
+                          Assert.EndsWith(" AND REGEXP 'lo.goj@.'", d.rtfRequete.Text)
+                      End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub F3_LemmeGrec_ChoisiAuClavier_AjouteCeMot()
+        AvecRequeteur(Sub(d)
+                          Ajouter(d, "Nestle-Aland, 27e ed. (NA27)", "lo/goj")
+                          d.btnRegex.PerformClick()
+                          Formes.frmRegEx.btnLemmeGrec.Visible = True
+                          Formes.frmRegEx.btnLemmeGrec.PerformClick()
+                          ' Chosen in the visible list as the arrow keys do, without a click.
+                          Formes.frmRegex_LemmeGrec.lstMotsUni.SelectedItem = "λόγος"
                           Formes.frmRegex_LemmeGrec.btnAdd.PerformClick()
                           Formes.frmRegEx.btnValidationExpression_Click(Nothing, Nothing)
                           Assert.EndsWith(" AND REGEXP 'lo.goj@.'", d.rtfRequete.Text)
