@@ -35,6 +35,7 @@ Partial Public Class frmReferences
                 End If
             Loop
         Catch ex As Exception
+            fctGestionDesErreurs.BP_Log("frmReferences.References_Spicq : " & ex.Message & vbCrLf & ex.StackTrace)
         End Try
 sortie:
         ' The reader is closed on both paths: after a match, and after the loop ends or throws.
@@ -73,6 +74,14 @@ sortie:
     Private Sub frmReferences_FormClosed(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosedEventArgs) Handles Me.FormClosed
     End Sub
 
+    ' Orders a Louw-Nida number by domain, then by section, so that 12.10 comes after 12.9.
+    Private Function LN_Cle(ByVal numero As String) As Double
+        Dim parties() As String = Trim(numero).Split("."c)
+        Dim cle As Double = Val(parties(0)) * 1000000
+        If parties.Length > 1 Then cle = cle + Val(parties(1))
+        Return cle
+    End Function
+
 
     ''' <summary>
     ''' Reads a Louw-Nida range from mot, in the form prefix_start-end. For example, "LN_12.1-12.5"
@@ -110,9 +119,9 @@ sortie:
                 valeurB = Mid(chaine, InStr(chaine, ";") + 1, chaine.Length)
                 If InStr(valeurB, "-") <> 0 Then valeurB = Mid(valeurB, 1, InStr(valeurB, "-") - 1)
 
-                ' Each line is compared numerically with Val. The text after ";" and up to the
-                ' first "-" is tested against both bounds, inclusive.
-                If Val(valeurB) >= Val(valeur) And Val(valeurB) <= Val(resultat) Then
+                ' Each line is compared numerically by domain, then by section. The text after ";"
+                ' and up to the first "-" is tested against both bounds, inclusive.
+                If LN_Cle(valeurB) >= LN_Cle(valeur) And LN_Cle(valeurB) <= LN_Cle(resultat) Then
                     chaineStrong = Mid(chaine, 1, InStr(chaine, ";") - 1)
                     fctAnalyseMorphologique.Definition_Strong_Simplifiee("hébreu", chaineStrong, xxx, TexteStrong, False)
                     ln_heb_Strong = ", <font face = 'SBL Hebrew' size = '4'><a title = '" & TexteStrong & "' href = '#*STR_H" & chaineStrong & "'>" & xxx & "</font>"
@@ -186,7 +195,7 @@ sortie:
                 valeurB = Mid(chaine, InStr(chaine, ";") + 1, chaine.Length)
                 If InStr(valeurB, "-") <> 0 Then valeurB = Mid(valeurB, 1, InStr(valeurB, "-") - 1)
 
-                If Val(valeurB) >= Val(valeur) And Val(valeurB) <= Val(resultat) Then
+                If LN_Cle(valeurB) >= LN_Cle(valeur) And LN_Cle(valeurB) <= LN_Cle(resultat) Then
                     chaineStrong = Mid(chaine, 1, InStr(chaine, ";") - 1)
                     fctAnalyseMorphologique.Definition_Strong_Simplifiee("grec", chaineStrong, xxx, TexteStrong, False)
                     ln_heb_Strong = ", <font face = 'Gentium' size = '3'><a title = '" & TexteStrong & "' href = '#*STR_G" & chaineStrong & "'>" & xxx & "</font>"
@@ -291,6 +300,7 @@ sortie:
 
             listeMot = Replace(listeMot, "||", "|")
 
+            Dim liens As New Dictionary(Of String, String)
             With listeMot
                 Dim strTemp() As String = listeMot.Split(New Char() {"|"c})
                 For i As Integer = LBound(strTemp) To UBound(strTemp)
@@ -311,12 +321,13 @@ sortie:
                             nouveauLienLSG2 = nouveauLienLSG2
                         End If
 
-                        ' Every occurrence of the match text is replaced, unless this exact link
-                        ' is already present.
-                        If InStr(ligne, nouveauLienLSG1) = 0 Then ligne = Replace(ligne, Trim(contenuDeMot), nouveauLienLSG1)
+                        ' Each match is replaced once, in a single pass below, unless this exact
+                        ' link is already present.
+                        If InStr(ligne, nouveauLienLSG1) = 0 Then liens(contenuDeMot) = Replace(contenuDeMot, Trim(contenuDeMot), nouveauLienLSG1)
                     End If
                 Next
             End With
+            ligne = scanVerseListe.Replace(ligne, Function(m As Match) If(liens.ContainsKey(m.Value), liens(m.Value), m.Value))
         Catch ex As Exception
             fctGestionDesErreurs.BP_Log("frmReferences.Scripturize_Deux : " & ex.Message & vbCrLf & ex.StackTrace)
         End Try
@@ -376,6 +387,7 @@ sortie:
             If listeMot <> "" And Not IsNothing(listeMot) Then
                 listeMot = Replace(listeMot, "||", "|")
 
+                Dim liens As New Dictionary(Of String, String)
                 With listeMot
                     Dim strTemp() As String = listeMot.Split(New Char() {"|"c})
                     For i As Integer = LBound(strTemp) To UBound(strTemp)
@@ -391,12 +403,13 @@ sortie:
 
                             nouveauLienLSG1 = "<a href = '#*LSG_" & Trim(nouveauLienLSG2 & "'>" & Trim(nouveauLienLSG2 & "</a>"))
 
-                            ' The search text is the cleaned reference, without commas or
-                            ' semicolons, not the raw match.
-                            If InStr(ligne, nouveauLienLSG1) = 0 Then ligne = Replace(ligne, Trim(nouveauLienLSG2), nouveauLienLSG1)
+                            ' The cleaned reference, without commas or semicolons, is linked inside
+                            ' each match, in a single pass below.
+                            If InStr(ligne, nouveauLienLSG1) = 0 Then liens(contenuDeMot) = Replace(contenuDeMot, Trim(nouveauLienLSG2), nouveauLienLSG1)
                         End If
                     Next
                 End With
+                ligne = scanVerseListe.Replace(ligne, Function(m As Match) If(liens.ContainsKey(m.Value), liens(m.Value), m.Value))
             End If
         Catch ex As Exception
             fctGestionDesErreurs.BP_Log("frmReferences.Scripturize : " & ex.Message & vbCrLf & ex.StackTrace)

@@ -261,6 +261,21 @@ Public Class ReferencesTests
         Assert.DoesNotContain("Str 430", html)
     End Sub
 
+    ''' <summary>The Louw-Nida domain of a Hebrew word (12.1-12.50) lists the words of section 12.6.</summary>
+    <Fact>
+    Public Sub Lien_StrongHebreu_DomaineAvecSectionsADeuxChiffres()
+        AvecDonnees(New Dictionary(Of String, String()) From {{"#104;\lex\dicos\LN_Strong_AT.bpf", {"430;12.1", "433;12.6"}}},
+            Sub()
+                Dim f = Principal()
+                Dim w As New frmWeb With {.MdiParent = f}
+                w.Show()
+                Lien(w, "STR_H430")
+                w.Close()
+                FermerRapport(f, "Dictionnaire d'Hébreu Biblique")
+                Assert.Contains("size = '4'><a title = 'Dieu' href = '#*STR_H433'>", Page(198))
+            End Sub)
+    End Sub
+
     <Fact>
     Public Sub Lien_FichierAbsent_Message()
         Dim f = Principal()
@@ -370,6 +385,17 @@ Public Class ReferencesTests
                 For Each entree In {"Home of Elisha", "Threshing floor of Atad", "Town of Elisha", "Mourning of the Egyptians"}
                     Assert.Contains(entree, html)
                 Next
+            End Sub)
+    End Sub
+
+    ''' <summary>A reference that begins another one (Gen 1:2, Gen 1:26) links each to its own verse.</summary>
+    <Fact>
+    Public Sub RapportAnglais_ReferenceQuiEnCommenceUneAutre()
+        AvecDonnees(New Dictionary(Of String, String()) From {{"#336;\ref\dico\SOT.txt", {"@Abel", "Breath (Gen 1:2, Gen 1:26).", "@"}}},
+            Sub()
+                Dim html As String = ""
+                RechercherEN(Principal(), "abel", html)
+                Assert.Contains("<a href = '#*LSG_Gen 1:2'>Gen 1:2</a>, <a href = '#*LSG_Gen 1:26'>Gen 1:26</a>", html)
             End Sub)
     End Sub
 
