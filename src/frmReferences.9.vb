@@ -382,9 +382,10 @@ Partial Public Class frmReferences
         ' The clipboard carries data between steps here. It is cleared and set to the concordance
         ' count text, then the usage statistics run, and the text read back from it further down
         ' becomes the data for the 'stats_emplois' chart. The user's clipboard content is lost.
-        ' Clipboard.SetText throws ArgumentNullException when nombre_de_resultats is empty.
+        ' Clipboard.SetText throws ArgumentNullException for an empty string, so it is only
+        ' called when nombre_de_resultats holds text.
         System.Windows.Forms.Clipboard.Clear()
-        System.Windows.Forms.Clipboard.SetText(nombre_de_resultats)
+        If nombre_de_resultats <> "" Then System.Windows.Forms.Clipboard.SetText(nombre_de_resultats)
         MiseEnScript_ConcNT(nombre_de_resultats)
         Ajouter_Bibli_Serie("#Dictionnaires / grec")
         ' frmStats is the default form instance. After the Close and Dispose below, the later
@@ -853,13 +854,13 @@ Partial Public Class frmReferences
         End If
 
 
-        If V_Zodhiates <> "" Then
+        If V_Zodhiates <> "" And InStr(V_Zodhiates, "No Entry") = 0 Then
             EmplacementDuFichier(768, Icone)
             AncreMenu1 = AncreMenu1 & " <a title = 'Zodhiates, The Complete WordStudy Dictionary - New Testament' href = '#ZOD'><img src=" & Chr(39) & Icone & Chr(39) & " border='0' width='38' height='57'/></a>"
 
         End If
 
-        If V_MCDNT <> "" Then
+        If V_MCDNT <> "" And InStr(V_MCDNT, "No Entry") = 0 Then
             EmplacementDuFichier(777, Icone)
             AncreMenu1 = AncreMenu1 & " <a title = 'Mounce, Concise Dictionary of the New Testament' href = '#MCDNT'><img src=" & Chr(39) & Icone & Chr(39) & " border='0' width='38' height='57'/></a>"
 
@@ -914,7 +915,7 @@ Partial Public Class frmReferences
 
         End If
 
-        If V_Vine_Def <> "" And V_Vine_Def <> "-" Then
+        If V_Vine_Def <> "" And V_Vine_Def <> "No Entry" Then
             EmplacementDuFichier(237, Icone)
             AncreMenu1 = AncreMenu1 & " <a title = 'Vine`s Expository of New Testament Words' href = '#VIN'><img src=" & Chr(39) & Icone & Chr(39) & " border='0' width='38' height='57'/></a>"
 
@@ -953,7 +954,7 @@ Partial Public Class frmReferences
 
 
 
-        If Def_EQUIV_HEB <> "" Then
+        If Def_EQUIV_HEB <> "" And TitreStatsEquiv <> "" Then
 
 
             EmplacementDuFichier(449, Icone)
@@ -1087,11 +1088,11 @@ Sauter:
 
         End If
 
-        ' When Voysson gave "No Entry", the Vine origin starts its own "Synonymes" line; otherwise
-        ' it is appended to the previous line after " ; ".
+        ' When Voysson gave no synonyms line, the Vine origin starts its own "Synonymes" line;
+        ' otherwise it is appended to that line after " ; ".
         If V_Vine_Origine <> "" Then
 
-            If V_Voysson <> "No Entry" Then
+            If V_Voysson <> "" And V_Voysson <> "No Entry" Then
                 Blockquote_Strong_Synonymes = Blockquote_Strong_Synonymes & " ; " & V_Vine_Origine & " (<a href = '#VIN'>V</a>)"
                 Blockquote_Custer_Synonymes = Blockquote_Custer_Synonymes & " ; " & Resume_Antonymes & " (<a href = '#VIN'>V</a>)"
             Else

@@ -74,6 +74,21 @@ Public Class ReferencesTests
         Assert.Equal({"Dictionnaire d'Hébreu Biblique : הֶבֶל", "Dictionnaire de Grec Biblique : Ἄβελ", "Dictionnaire de Grec Biblique : ἀμνός", "Dictionnaire d'Hébreu Biblique : כֶּבֶשׂ"}, titres)
     End Sub
 
+    ''' <summary>A Greek word found in the Septuagint but not in the New Testament concordance
+    ''' still opens its definition.</summary>
+    <Fact>
+    Public Sub Lien_StrongGrecSansConcordanceNT_OuvreSaDefinition()
+        AvecDonnees(New Dictionary(Of String, String()) From {{"#270;\lex\conc\NT_Strong.bpf", {"@2316", "2 versets", "Joh 1:1,Mat 1:23", "@"}}},
+            Sub()
+                Dim f = Principal()
+                Dim w As New frmWeb With {.MdiParent = f}
+                w.Show()
+                Lien(w, "STR_G3056")
+                w.Close()
+                Assert.Equal("Dictionnaire de Grec Biblique : λόγος", FermerRapport(f, "Dictionnaire de Grec Biblique"))
+            End Sub)
+    End Sub
+
     <Fact>
     Public Sub Rapport_DUnMotQuAucuneSourceNeTient()
         Dim f = Principal()
