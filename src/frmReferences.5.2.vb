@@ -107,8 +107,8 @@ Partial Public Class frmReferences
                 If line.ToLower.Contains(word) Then
                     nbr_info = nbr_info & "|" & Trim(line)
                     ' Each line is "expression;reference". A matching line without ";" gives Mid a
-                    ' length of -1, which throws, and the empty Catch stops the scan with what was
-                    ' gathered so far.
+                    ' length of -1, which throws, and the Catch logs it and stops the scan with what
+                    ' was gathered so far.
                     tiret = Microsoft.VisualBasic.Mid(line, InStr(line, ";") + 1, line.Length)
                     line = Microsoft.VisualBasic.Mid(line, 1, InStr(line, ";") - 1)
                     ' Replace compares case-sensitively, so only the word as typed and its
@@ -124,6 +124,7 @@ Partial Public Class frmReferences
                 End If
             End While
         Catch ex As Exception
+            Call fctGestionDesErreurs.BP_Log("frmReferences.Ajouter_DExB : " & ex.Message & vbCrLf & ex.StackTrace)
         End Try
 
         ExpBLQ.Close()
