@@ -182,8 +182,10 @@ Partial Public Class frmReferences
         Dim adresse As String = web.Url.ToString
         If InStr(adresse, "#*") Then
             MenuContextuel_frmReferences(adresse)
-            Me.Refresh()
-            Me.Focus()
+            If Not Me.IsDisposed Then
+                Me.Refresh()
+                Me.Focus()
+            End If
         End If
     End Sub
 
@@ -252,33 +254,33 @@ Consulter_un_sujet:
                         If ligne <> "" Then
                             Try
                                 ' Without ";" the id becomes the whole line and the title cut
-                                ' throws, so the title keeps the value of the previous entry.
+                                ' throws; the message is shown and the line is skipped.
                                 Id_sujet = Mid(ligne, InStr(ligne, ";") + 1, ligne.Length)
                                 nom_ouvrage = Mid(ligne, 1, InStr(ligne, ";") - 1)
                                 bibli_specifique = ""
                             Catch ex As Exception
                                 MessageBox.Show(ex.Message)
+                                GoTo Consulter_un_sujet
                             End Try
 
                             frmWeb.EmplacementBibliotheque(Id_sujet, bibli_specifique)
 
-                            ' Books that are not on disk and are not web ids get the placeholder
-                            ' icon; books that are present are listed only when preference 25 is
-                            ' "#BND#".
+                            ' Books that are present, or web ids, are always listed; books that are
+                            ' not on disk get the placeholder icon and are listed only when
+                            ' preference 25 is not "#BND#".
                             If Not IO.File.Exists(bibli_specifique) And (InStr(Id_sujet, "http")) = 0 Then
-                                Dim provisoire As String = ""
-                                fctNavigationGenerale.EmplacementDuFichier(172, provisoire)
+                                If mot_a_trouver_rech_affinee <> "#BND#" Then
+                                    Dim provisoire As String = ""
+                                    fctNavigationGenerale.EmplacementDuFichier(172, provisoire)
 
-                                titre_a_afficher = "<img src='" & provisoire & "' width='16' height='16' /> <a title = 'Vous ne possédez pas cet ouvrage : " & ControlChars.NewLine & Id_sujet & "' href = '#*BIBLI_" & Id_sujet & "'>" & Trim(nom_ouvrage) & "</a>"
-                                ligne_a_ajouter = ligne_a_ajouter & " " & titre_a_afficher
-                                lien_complet = lien_complet & "<p><img src='ferme.jpg' border='0' /> " & titre_a_afficher
-                            Else
-                                If mot_a_trouver_rech_affinee = "#BND#" Then
-
-                                    titre_a_afficher = "<a title = '" & nom_ouvrage & "' href = '#*BIBLI_" & Id_sujet & "'>" & Trim(nom_ouvrage) & "</a>"
+                                    titre_a_afficher = "<img src='" & provisoire & "' width='16' height='16' /> <a title = 'Vous ne possédez pas cet ouvrage : " & ControlChars.NewLine & Id_sujet & "' href = '#*BIBLI_" & Id_sujet & "'>" & Trim(nom_ouvrage) & "</a>"
                                     ligne_a_ajouter = ligne_a_ajouter & " " & titre_a_afficher
                                     lien_complet = lien_complet & "<p><img src='ferme.jpg' border='0' /> " & titre_a_afficher
                                 End If
+                            Else
+                                titre_a_afficher = "<a title = '" & nom_ouvrage & "' href = '#*BIBLI_" & Id_sujet & "'>" & Trim(nom_ouvrage) & "</a>"
+                                ligne_a_ajouter = ligne_a_ajouter & " " & titre_a_afficher
+                                lien_complet = lien_complet & "<p><img src='ferme.jpg' border='0' /> " & titre_a_afficher
                             End If
                         End If
                         GoTo Consulter_un_sujet
@@ -406,7 +408,8 @@ Prepare_redirection:
 Passer_ce_resultat:
             Loop
         Catch ex As Exception
-            ' The exception is swallowed; reading stops at the first failure.
+            ' The exception is logged; reading stops at the first failure.
+            fctGestionDesErreurs.BP_Log("frmReferences.Ajouter_Bibli : " & ex.Message & ControlChars.NewLine & ex.StackTrace)
             ligne = ligne
         End Try
 
@@ -480,7 +483,7 @@ Enregistrer_la_page:
             fctNavigationGenerale.EmplacementDuFichier(171, emp_bibli)
             fctNavigationGenerale.EnregistreCeDocument(lien_complet, emp_bibli)
         Catch ex As Exception
-
+            fctGestionDesErreurs.BP_Log("frmReferences.Ajouter_Bibli : " & ex.Message & ControlChars.NewLine & ex.StackTrace)
         End Try
     End Sub
 
@@ -525,12 +528,12 @@ Consulter_un_sujet:
                     If ligne = "" Then GoTo Fin_de_rech_affinee
                     Try
                         ' The part before ";" is shown as the title and the part after it is the
-                        ' link target; a line without ";" throws, and the previous values are
-                        ' kept.
+                        ' link target; a line without ";" throws, and it is logged and skipped.
                         identifiant_sujet = Mid(ligne, 1, InStr(ligne, ";") - 1)
                         nom_sujet = Mid(ligne, InStr(ligne, ";") + 1, ligne.Length)
                     Catch ex As Exception
-
+                        fctGestionDesErreurs.BP_Log("frmReferences.Ajouter_Bibli_Serie : " & ex.Message & ControlChars.NewLine & ex.StackTrace)
+                        GoTo Consulter_un_sujet
                     End Try
 
                     frmWeb.EmplacementBibliotheque(nom_sujet, bibli_specifique)
