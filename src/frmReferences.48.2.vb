@@ -33,6 +33,7 @@ Partial Public Class frmReferences
             Loop
         Catch objException As Exception
             ' Gestion des exceptions
+            fctGestionDesErreurs.BP_Log("frmReferences.References_Spicq : " & objException.Message & vbCrLf & objException.StackTrace)
         End Try
         objReader.Close()
 
@@ -73,6 +74,14 @@ Partial Public Class frmReferences
     Private Sub frmReferences_FormClosed(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosedEventArgs) Handles Me.FormClosed
 
     End Sub
+
+    ' Orders a Louw-Nida number by domain, then by section, so that 12.10 comes after 12.9.
+    Private Function LN_Cle(ByVal numero As String) As Double
+        Dim parties() As String = Trim(numero).Split("."c)
+        Dim cle As Double = Val(parties(0)) * 1000000
+        If parties.Length > 1 Then cle = cle + Val(parties(1))
+        Return cle
+    End Function
 
 
     Public Sub LN_NomDomaine_Detail(ByVal mot As String, ByRef ln_heb As String)
@@ -122,9 +131,9 @@ Partial Public Class frmReferences
                     sNumLigne = Mid(sNumLigne, 1, InStr(sNumLigne, "-") - 1)
                 End If
 
-                ' Val reads the numbers as decimals with "." as separator whatever the culture, so
-                ' "25.20" is 25.2 and entry 25.15 is inside 25.1–25.20 while 25.3 is not.
-                If Val(sNumLigne) >= Val(ligne) And Val(sNumLigne) <= Val(ligne2) Then
+                ' The numbers are compared by domain, then by section, so entries 25.3 and 25.15
+                ' are both inside 25.1–25.20.
+                If LN_Cle(sNumLigne) >= LN_Cle(ligne) And LN_Cle(sNumLigne) <= LN_Cle(ligne2) Then
                     sliste_strong = Mid(sligne, 1, InStr(sligne, ";") - 1)
 
                     Dim sencourt_principal As String = "hébreu"
@@ -209,7 +218,7 @@ Partial Public Class frmReferences
                     sNumLigne = Mid(sNumLigne, 1, InStr(sNumLigne, "-") - 1)
                 End If
 
-                If Val(sNumLigne) >= Val(ligne) And Val(sNumLigne) <= Val(ligne2) Then
+                If LN_Cle(sNumLigne) >= LN_Cle(ligne) And LN_Cle(sNumLigne) <= LN_Cle(ligne2) Then
                     sliste_strong = Mid(sligne, 1, InStr(sligne, ";") - 1)
 
 
