@@ -450,6 +450,7 @@ Partial Public Class frmReferences
 
         ' Runs before the bare "letters" rule further down, so this phrase gets its own wording.
         html = Replace(html, "the letters", "les &eacute;p&icirc;tres")
+        html = Replace(html, "-Revelation", "-R&eacute;v&eacute;lation")
         html = Replace(html, "-Rev", "-R&eacute;v&eacute;lation")
 
         html = Replace(html, "less in", "moins dans")
@@ -546,10 +547,10 @@ Partial Public Class frmReferences
         html = Replace(html, " and ", " et ")
         html = Replace(html, "except", "except&eacute;")
         html = Replace(html, "early", "début")
-        html = Replace(html, "Rev ", " R&eacute;v&eacute;lation")
-        html = Replace(html, "Jam ", " Jacques")
-        html = Replace(html, "Joh ", " Jean")
-        html = Replace(html, "Luk ", " Luc")
+        html = Replace(html, "Rev ", "R&eacute;v&eacute;lation ")
+        html = Replace(html, "Jam ", "Jacques ")
+        html = Replace(html, "Joh ", "Jean ")
+        html = Replace(html, "Luk ", "Luc ")
 
         html = Replace(html, "West", "Occ.")
         ' Handles both the raw ligature and its HTML entity.
