@@ -227,6 +227,7 @@ Partial Public Class frmReferences
                                         Dim Ressource_ajout_bouton_jaune As String = ""
                                         Call fctNavigationGenerale.EmplacementDuFichier(EPS.BPE.Ref_CheminInaccessible, Ressource_ajout_bouton_jaune)
                                         EP_TexteDOnglet = "<img src='" & Ressource_ajout_bouton_jaune & "' width='16' height='16' /> <a title = 'Vous ne possédez pas cet ouvrage : " & vbNewLine & lienAAsimiler & "' href = '#*BIBLI_" & lienAAsimiler & "'>" & Trim(PossedeOuPas) & "</a>"
+                                        cheminsQueLUtilisateurPossede &= " " & EP_TexteDOnglet
                                         EP_Texte_onglets &= "<p><img src='ferme.jpg' border='0' /> " & EP_TexteDOnglet
                                     End If
                                 Else
@@ -325,11 +326,12 @@ Partial Public Class frmReferences
 
 
                     ' A missing local file is dropped when preference 25 is "#BND#". A missing
-                    ' online path is titled "En ligne", and an existing file takes the catalogue
+                    ' online path is titled "En ligne", and any other file takes the catalogue
                     ' title line.
                     If File.Exists(lienAAsimiler) = False Or lienAAsimiler = "" Then
                         '' Fichier Non Existant
                         If InStr(lienAAsimiler, "http") = 0 And InStr(lienAAsimiler, "*") = 0 And InStr(lienAAsimiler, "//") = 0 Then
+                            PossedeOuPas_2 = Archie_NomDuFichier
                             If preferencesPage = "#BND#" Then
                                 '' Je n'ajoute pas si je n'ai pas le mot recherché dans le dictionnaire on ajoute pas !
                                 Continue While
@@ -367,6 +369,7 @@ debut2:
                     If ExisteFichier_HTTP_RepertoireExterieur Then
                         '' J'ai trouvé un fichier dans HTTP, alors je l'ajoute à la liste
                         EP_lien = "<a title = '" & PossedeOuPas_2 & "' href = '#*HTTP_" & NomTitre & "'>" & Trim(Line_Tampon) & "</a>"
+                        cheminsQueLUtilisateurPossede &= " " & EP_lien
                         ' The flag is set only before the jump from the path test. Clearing it
                         ' keeps the next entry from being written as an online link.
                         ExisteFichier_HTTP_RepertoireExterieur = False
@@ -462,9 +465,9 @@ BibliEnCours:
                     "<b><font size = '4'> Bibliothèque</font><font face = 'Gentium' size = '3'></b> "
             End If
 
-            ' Only owned entries, or any personal-library match through "x", fill this string.
-            ' When there are none, the whole text is replaced by "Aucune entrée.", including links
-            ' to missing works and the results header.
+            ' Every listed entry, or any personal-library match through "x", fills this string.
+            ' When there is none, the whole text is replaced by "Aucune entrée.", including the
+            ' results header.
             If cheminsQueLUtilisateurPossede = "" Then
                 EP_Texte_onglets = "<br>Aucune entrée."
             End If
