@@ -142,7 +142,7 @@ Partial Public Class frmMain
                     AGFPhilo = Mid$(AGFPhilo, 1, InStr(AGFPhilo, ";") - 1)
                     ServeurPhilo = ServeurPhilo & AGFPhilo
                     Vue = Mid$(NPVersetEnAnglais, InStr(NPVersetEnAnglais, ";") + 1, NPVersetEnAnglais.Length)
-                    Vue = Mid$(NPVersetEnAnglais, InStr(Vue, ";") + 1, Vue.Length)
+                    Vue = Mid$(Vue, InStr(Vue, ";") + 1, Vue.Length)
                     Vue = Mid$(Vue, InStr(Vue, ";") + 1, Vue.Length)
                     retour_Philo = retour_Philo & ", <a title = '" & AGFPhilo & "' href = '" & ServeurPhilo & "'>" & Vue & "</a>"
                     ServeurPhilo = My.Application.Info.DirectoryPath & "\modules\[COMMENTAIRES] Commentaires\PHILON\HTML\"
