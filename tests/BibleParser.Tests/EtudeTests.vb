@@ -146,6 +146,30 @@ Public Class EtudeTests
         End Try
     End Sub
 
+    ''' <summary>The same through OK with the TSK version, which builds the section itself.</summary>
+    <Fact>
+    Public Sub ReferencesCroisees_ParOK_Josephe_PasLesLignesDuVerset10()
+        Dim cab As String = "", index As String = ""
+        EmplacementDuFichier(437, cab)
+        EmplacementDuFichier(441, index)
+        Dim avantCab = File.ReadAllBytes(cab), avantIndex = File.ReadAllBytes(index)
+        File.AppendAllText(cab, "Gen 1:10;Ant. 1.31" & vbCrLf)
+        File.AppendAllText(index, "Ant.Gen 1:10#1-31" & vbCrLf)
+        Dim f = Aller("Genèse", "1", "1")
+        Try
+            f.txtVersion.Text = "TSK"
+            f.btnGo.PerformClick()
+            Fenetre(f, "TSK - Genèse 1:1")
+            Dim html = Page(60)
+            Assert.Contains(">Ant. 1.27</a>", html)
+            Assert.DoesNotContain("Ant. 1.31", html)
+        Finally
+            f.txtVersion.Text = "LSG"
+            File.WriteAllBytes(cab, avantCab)
+            File.WriteAllBytes(index, avantIndex)
+        End Try
+    End Sub
+
     <Fact>
     Public Sub InformationsChapitre_ClicDroitSurThemes()
         Dim avant = Journal()
