@@ -257,6 +257,35 @@ Public Class ReferencesTests
         End Try
     End Sub
 
+    ''' <summary>The link of the last theme of the themes file, with no line after its text, opens
+    ''' that theme.</summary>
+    <Fact>
+    Public Sub Lien_DernierThemeDuFichier()
+        Dim f = Principal()
+        Dim lst = Path.Combine(Dossier, "tools", "lst", "lst_Locations.bpf"), avant = File.ReadAllBytes(lst)
+        File.WriteAllLines(Path.Combine(Dossier, "tools", "tmp", "themes_fr.txt"), {"00012 \\Abel\\", "Le juste.", "00099 \\Sion\\", "La montagne sainte."})
+        File.WriteAllText(lst, File.ReadAllText(lst).Replace("#175;\ref\dico\ThemesFR_Texte.txt", "#175;\tools\tmp\themes_fr.txt"))
+        Dim w As New frmWeb With {.MdiParent = f}
+        w.Show()
+        Try
+            ' Without the theme coming back, the test process stops instead of hanging.
+            Using garde As New Threading.Timer(Sub(o)
+                                                   File.WriteAllBytes(lst, avant)
+                                                   Environment.FailFast("The theme does not return.")
+                                               End Sub, Nothing, 60000, Threading.Timeout.Infinite)
+                Lien(w, "TMB_99")
+            End Using
+            FermerRapport(f, "Thèmes Bibliques : 00099")
+        Finally
+            File.WriteAllBytes(lst, avant)
+            w.Close()
+            ' The link built the hidden frmReferences, whose browser Mono cannot navigate once
+            ' another browser is closed: the next report gets a new one.
+            Bible_Parser.My.MyProject.Forms.frmReferences.Dispose()
+            Attendre()
+        End Try
+    End Sub
+
     ''' <summary>A Hebrew word that the Swanson dictionary (DBH) lacks gets no Swanson entry,
     ''' not the dictionary's last line (the entry of another word).</summary>
     <Fact>
