@@ -67,6 +67,12 @@ Public Class RechercheTests
     End Sub
 
     <Fact>
+    Public Sub C2_BibliothequeUnOuvrageEnLigneSeulement()
+        Chercher("btnPB", "atlas", Nothing)
+        Assert.Contains("#*HTTP_http://www.bibleatlas.org", Lire(171))
+    End Sub
+
+    <Fact>
     Public Sub C6_StatistiquesDeLaDerniereRecherche_ClicDroitLaListe()
         Dim f = Principal()
         Chercher("btnC3", "Dieu", Nothing)
