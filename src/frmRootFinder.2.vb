@@ -8,9 +8,9 @@ Public Class frmRootFinder
             Case "NT + LXX", "NT", "LXX", "Classiques"
                 ' Every listed corpus is Greek, so they share the Greek font; any other text
                 ' switches to the Hebrew one.
-                txtMot.Font = New Font("SPIonic", 14)
+                If txtMot.Font.OriginalFontName <> "SPIonic" Then txtMot.Font = New Font("SPIonic", 14)
             Case Else
-                txtMot.Font = New Font("OLBHEB", 14)
+                If txtMot.Font.OriginalFontName <> "OLBHEB" Then txtMot.Font = New Font("OLBHEB", 14)
         End Select
     End Sub
 
@@ -44,7 +44,7 @@ Public Class frmRootFinder
 
         ' The length is checked before trimming, so one letter plus the trailing space that fires
         ' the search still passes.
-        If txtMot.Text.Length < 2 Then
+        If txtMot.Text.Length < 2 OrElse Trim(Replace(txtMot.Text, "*", "")) = "" Then
             Exit Sub
         End If
 
