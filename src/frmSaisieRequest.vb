@@ -201,6 +201,7 @@ Public Class frmSaisieRequest
             Catch E As Exception
                 BP_Log("frmSaisieRequest.SaisieRequest_Grec : " & E.Message & vbCrLf & E.StackTrace)
             End Try
+            monstream.Close()
         End If
         ' Each entry starts with vbCrLf and "<br><br>". Starting at character 7 drops the CR, LF
         ' and one "<br>", so "\r\n<br><br><a" becomes "<br><a".
@@ -1068,6 +1069,7 @@ tati:
         Dim racines_grecques As String = ""
         Dim historique As String() = Nothing
         lstStrong.Items.Clear()
+        Dim txt_lemme As String = txt
         Try
             Do Until monstream.Peek = -1
                 '*** 1. lire la ligne
@@ -1075,7 +1077,7 @@ tati:
                 ligne_sortie = Replace(ligne_sortie, "s,", "j,")
 
                 '*** 2.Vérifier si le mot traduit apparaît au début du mot ou au milieu.
-                If Microsoft.VisualBasic.Left(ligne_sortie, txt.Length + 1) = txt & "," Then
+                If Microsoft.VisualBasic.Left(ligne_sortie, txt_lemme.Length + 1) = txt_lemme & "," Then
                     '*** 3. Définir la ligne-code d'écriture.
                     racine = Mid(ligne_sortie, InStr(ligne_sortie, ",") + 1, ligne_sortie.Length)
                     ' Keeps what follows the second comma, trimmed. Example: "abc,x, 25" gives
@@ -1312,6 +1314,7 @@ tati:
         Dim grec_derivés As String = ""
         Dim derivés() As String = Nothing
         lstStrong.Items.Clear()
+        Dim txt_lemme As String = txt
         Try
             Do Until monstream.Peek = -1
 
@@ -1321,7 +1324,7 @@ tati:
 
 
                 '*** 2.Vérifier si le mot traduit apparaît au début du mot ou au milieu.
-                If Microsoft.VisualBasic.Left(ligne_sortie, txt.Length + 1) = txt & "," Then
+                If Microsoft.VisualBasic.Left(ligne_sortie, txt_lemme.Length + 1) = txt_lemme & "," Then
 
                     '*** 3. Définir la ligne-code d'écriture.
                     racine = Mid(ligne_sortie, InStr(ligne_sortie, ",") + 1, ligne_sortie.Length)
@@ -1414,6 +1417,7 @@ tati:
         lstStrong.Items.Clear()
         Dim plusieurs_domaines() As String = Nothing
         Dim plusieurs_derivés() As String = Nothing
+        Dim txt_lemme As String = txt
 
         Try
             Do Until monstream.Peek = -1
@@ -1423,7 +1427,7 @@ tati:
 
                 '*** 2.Vérifier si le mot traduit apparaît au début du mot ou au milieu.
                 ligne_sortie = Replace(ligne_sortie, "s,", "j,")
-                If Microsoft.VisualBasic.Left(ligne_sortie, txt.Length + 1) = txt & "," Then
+                If Microsoft.VisualBasic.Left(ligne_sortie, txt_lemme.Length + 1) = txt_lemme & "," Then
 
                     '*** 3. Définir la ligne-code d'écriture.
                     racine = Mid(ligne_sortie, InStr(ligne_sortie, ",") + 1, ligne_sortie.Length)
