@@ -1816,13 +1816,12 @@ fin_lecture:
         Next
         Call fctNavigationGenerale.EmplacementDuFichier(3, prem_ans)
         Dim HTML_CSS As String = "<style>A:link {text-decoration:none; color:black } A:visited {text-decoration:none; color:black } A:hover {text-decoration:none; color:red}</style>"
-        strb_reponse_html = "<html><body>" + HTML_CSS + vbCrLf + "<font face = 'Gentium' size = '3'>" + strb_reponse_html + "</font></body></html>"
-
         If strb_counter > 0 Then
             strb_reponse_html = strb_reponse_html + "<br><br></p><p align = 'left'><font face = 'Gentium' face = '3'><b><a href = '#*TOUT'>&#8250; Tout sélectionner </b><sup><font size = '2'>(" + strb_counter.ToString + ")</font></sup></a>"
         Else
             strb_reponse_html = strb_reponse_html + "<br><br><font face = 'Gentium' face = '3'>Pas de résultat."
         End If
+        strb_reponse_html = "<html><body>" + HTML_CSS + vbCrLf + "<font face = 'Gentium' size = '3'>" + strb_reponse_html + "</font></body></html>"
 
         Call fctNavigationGenerale.EnregistreCeDocument(strb_reponse_html, prem_ans)
         Me.ctlWeb.Navigate(prem_ans)
@@ -2004,6 +2003,7 @@ fin:
                 End If
             End While
         Catch ex As Exception
+            Call fctGestionDesErreurs.BP_Log("frmSaisieRequest.SaisieRequest_Suggestions : " + ex.Message + vbCrLf + ex.StackTrace)
         End Try
         lecture.Close()
 
