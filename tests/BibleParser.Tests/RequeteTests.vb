@@ -190,6 +190,26 @@ Public Class RequeteTests
                       End Sub)
     End Sub
 
+    ' A click in the name box clears its hint, and the history gets the saved query alone.
+    <Fact>
+    Public Sub F4_EnregistrerUnNomTapeApresUnClic()
+        AvecRequeteur(Sub(d)
+                          Ajouter(d, "Vulgate (VUL)", "lux")
+                          d.btnRechercher.PerformClick()
+                          Dim historique = Path.Combine(Dossier, "tools/sql/queries/historique_requetes.log")
+                          Dim avant = File.ReadAllText(historique)
+                          AvecDialogue(Sub() d.btnSave.PerformClick(), Sub(s)
+                                                                           Dim r = CType(s, frmSaveRequest)
+                                                                           r.txtMot.Select(r.txtMot.TextLength, 0)
+                                                                           DemarrageTests.Evenement(r.txtMot, "OnMouseClick", New MouseEventArgs(MouseButtons.Left, 1, 5, 5, 0))
+                                                                           r.txtMot.SelectedText = "Lux"
+                                                                           AvecDialogue(Sub() r.btnSave.PerformClick(), Nothing)
+                                                                       End Sub)
+                          Assert.StartsWith("Lux;SELECT * FROM VUL WHERE Passage LIKE '%lux%'" & vbCrLf & "La lumière;", File.ReadAllText(Path.Combine(Dossier, "tools/sql/queries/requetes_enregistrees.log")))
+                          Assert.Equal("Lux;SELECT * FROM VUL WHERE Passage LIKE '%lux%'" & vbCrLf & avant, File.ReadAllText(historique))
+                      End Sub)
+    End Sub
+
     <Fact>
     Public Sub F2_SaisieFrancais_UnClicAjouteSonStrong()
         AvecRequeteur(Sub(d)
