@@ -399,6 +399,20 @@ Public Class RequeteTests
                       End Sub)
     End Sub
 
+    ' A Strong number typed in the Greek picker: its digits leave the box as typed, the space finds the word.
+    <Fact>
+    Public Sub F2_SaisieGrec_UnNumeroStrongTape()
+        AvecRequeteur(Sub(d)
+                          d.cboVersions.Text = "Nestle-Aland, 27e ed. (NA27)"
+                          AvecDialogue(Sub() d.txtMot_MouseClick(Nothing, Nothing), Sub(s)
+                                                                                         Dim r = CType(s, frmSaisieRequest)
+                                                                                         r.txtMot.Text = "3056"
+                                                                                         r.txtMot.Text = "3056 "
+                                                                                     End Sub)
+                          Assert.Contains("href = '#*Request_λόγος@G3056'", File.ReadAllText(Path.Combine(Dossier, "tools", "tmp", "modele_html_temporaire.htm")))
+                      End Sub)
+    End Sub
+
     <Fact>
     Public Sub F1_UnMotDansLaBHSPreselectionnee_DonneSesVersetsLusDansLaBHC()
         Dim avant = Journal()
