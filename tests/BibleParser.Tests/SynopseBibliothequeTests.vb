@@ -39,6 +39,42 @@ Public Class SynopseBibliothequeTests
                      End Sub)
     End Sub
 
+    ' A reference typed without the space before its chapter, or without a verse, is refused with a message.
+    <Fact>
+    Public Sub Synopse_ReferenceMalFormee_EstRefusee()
+        Dim f = Principal()
+        Dim messages As New List(Of String)
+        For Each mode In {New Tuple(Of ToolStripMenuItem, String)(f.SynopseToolStripMenuItem, "Luc3:24"),
+                          New Tuple(Of ToolStripMenuItem, String)(f.ParallèlesSamuelChroniquesRoisToolStripMenuItem, "1Sa 31")}
+            AvecDialogue(Sub() mode.Item1.PerformClick(),
+                         Sub(d)
+                             CType(d, frmSynopse).txtRef.Text = mode.Item2
+                             AvecDialogue(Sub() CType(d, frmSynopse).btnRechercher.PerformClick(), Sub(m) messages.Add(m.Text))
+                             CType(d, frmSynopse).txtRef.Text = ""
+                         End Sub)
+        Next
+        Assert.Equal({"Synopse", "Synopse"}, messages)
+    End Sub
+
+    ' A pericope whose John reference has no text in the version read.
+    <Fact>
+    Public Sub Synopse_PericopeSansTexteDeJean()
+        Dim f = Principal()
+        Dim liste As String = "" : EmplacementDuFichier(646, liste)
+        Dim avant = File.ReadAllText(liste)
+        File.WriteAllText(liste, avant & vbCrLf & "4. Épilogue||||Joh 21:25")
+        Try
+            AvecDialogue(Sub() f.SynopseToolStripMenuItem.PerformClick(),
+                         Sub(d)
+                             Dim s = CType(d, frmSynopse)
+                             s.lstPericopes.Text = "4. Épilogue"
+                             Assert.StartsWith("Joh 21:25", s.flow.Controls.OfType(Of RichTextBox)().Single().Text)
+                         End Sub)
+        Finally
+            File.WriteAllText(liste, avant)
+        End Try
+    End Sub
+
     ''' <summary>Opens the Samuel/Chronicles/Kings mode from the menu, selects a pericope and gives the columns' text.</summary>
     Private Shared Function Paralleles(f As frmMain, pericope As String) As List(Of String)
         Dim textes As List(Of String) = Nothing
