@@ -730,7 +730,7 @@ Partial Public Class frmReferences
 
                 txtdef = Replace(txtdef, "'", "`")
 
-                If ligne <> "" Then syn_trench = syn_trench & ", " & "<a title = '" & txtdef & "' href = '#*STR_G" & strong & "'>" & lemme & "</a>"
+                If ligne <> "" Then syn_trench = syn_trench & ", " & "<a title = '" & txtdef & "' href = '#*STR_G" & ligne & "'>" & lemme & "</a>"
                 liste_trench = liste_trench & "," & lemme
 
                 lemme = ""

@@ -286,6 +286,19 @@ Public Class ReferencesTests
         End Try
     End Sub
 
+    ''' <summary>Each Trench synonym of a Greek definition links to its own Strong number.</summary>
+    <Fact>
+    Public Sub Lien_StrongGrec_SynonymesTrenchVersLeurPropreNumero()
+        Dim f = Principal()
+        Dim w As New frmWeb With {.MdiParent = f}
+        w.Show()
+        Lien(w, "STR_G3056")
+        FermerRapport(f, "Dictionnaire de Grec Biblique")
+        w.Close()
+        Attendre()
+        Assert.Contains("href = '#*STR_G4487'>", Page(198))
+    End Sub
+
     ''' <summary>A Hebrew word that the Swanson dictionary (DBH) lacks gets no Swanson entry,
     ''' not the dictionary's last line (the entry of another word).</summary>
     <Fact>
