@@ -484,10 +484,9 @@ Partial Public Class frmReferences
                 ' Apostrophes become backticks so they cannot close the single-quoted title
                 ' attribute.
                 non_utilisee = Replace(non_utilisee, "'", "`")
-                ' Empty entries, such as one after a trailing ';', add no link but still add ", "
-                ' to lst_custer.
+                ' Empty entries, such as one after a trailing ';', add nothing.
                 If ligne_selec <> "" Then syn_custer = syn_custer & ", " & "<a class = 'interface' title = '" & non_utilisee & "'>" & definition & "</a>"
-                lst_custer = lst_custer & ", " & definition
+                If ligne_selec <> "" Then lst_custer = lst_custer & ", " & definition
 
                 definition = ""
                 non_utilisee = ""
@@ -543,7 +542,7 @@ Partial Public Class frmReferences
                 If ligne_selec <> "" Then syn_trench = syn_trench & ", " & "<a title = '" & non_utilisee & "' href = '#*STR_G" & ligne_selec & "'>" & definition & "</a>"
                 ' liste_trench uses "," with no space, unlike lst_custer, so dropping one
                 ' character leaves no leading space.
-                liste_trench = liste_trench & "," & definition
+                If ligne_selec <> "" Then liste_trench = liste_trench & "," & definition
 
                 definition = ""
                 non_utilisee = ""
