@@ -75,7 +75,7 @@ Partial Public Class frmReferences
             Try : Scripturize(morceau_verset) : Catch : End Try
             fctNavigationGenerale.EmplacementDuFichier(556, VOICI_LE_MON_FICHIER_STOCK_AR)
             fctNavigationGenerale.EnregistreCeDocument(morceau_verset, VOICI_LE_MON_FICHIER_STOCK_AR)
-        Catch : End Try
+        Catch ex As Exception : fctGestionDesErreurs.BP_Log("Ajouter_WallaceRevelation : " & ex.Message & ex.StackTrace) : End Try
     End Sub
 
     ''' <summary>Calcule les infos concernant l'apparat critique Von Soden d'un verset demandé. Si le verset demandé n'est pas dans l'apparat critique
