@@ -124,7 +124,7 @@ sortie:
                 If LN_Cle(valeurB) >= LN_Cle(valeur) And LN_Cle(valeurB) <= LN_Cle(resultat) Then
                     chaineStrong = Mid(chaine, 1, InStr(chaine, ";") - 1)
                     fctAnalyseMorphologique.Definition_Strong_Simplifiee("hébreu", chaineStrong, xxx, TexteStrong, False)
-                    ln_heb_Strong = ", <font face = 'SBL Hebrew' size = '4'><a title = '" & TexteStrong & "' href = '#*STR_H" & chaineStrong & "'>" & xxx & "</font>"
+                    ln_heb_Strong = ", <font face = 'SBL Hebrew' size = '4'><a title = '" & Replace(TexteStrong, "'", "&#39;") & "' href = '#*STR_H" & chaineStrong & "'>" & xxx & "</a></font>"
                     ' An identical fragment (same Strong's number, title and word) is appended
                     ' only once.
                     If InStr(resultat_source, ln_heb_Strong) = 0 Then resultat_source = resultat_source & ln_heb_Strong
@@ -150,7 +150,7 @@ sortie:
         End If
         ' Drops the comma that leads the first ", " fragment.
         resultat_source = Mid(resultat_source, 2, resultat_source.Length)
-        resultat_source = "<font face = 'Gentium' face = '1'><font color = 'gray'> " & ChrW(8594) & " " & bbb & "<font color = 'black'><br>" & resultat_source
+        resultat_source = "<font face = 'Gentium' size = '1'><font color = 'gray'> " & ChrW(8594) & " " & bbb & "<font color = 'black'><br>" & resultat_source
         fctNavigationGenerale.EmplacementDuFichier(3, emplacement)
         Dim stylesheet As String = "<style>A:link {text-decoration:none; color:black } A:visited {text-decoration:none; color:black } A:hover {text-decoration:none; color:red}</style>"
 
@@ -198,7 +198,7 @@ sortie:
                 If LN_Cle(valeurB) >= LN_Cle(valeur) And LN_Cle(valeurB) <= LN_Cle(resultat) Then
                     chaineStrong = Mid(chaine, 1, InStr(chaine, ";") - 1)
                     fctAnalyseMorphologique.Definition_Strong_Simplifiee("grec", chaineStrong, xxx, TexteStrong, False)
-                    ln_heb_Strong = ", <font face = 'Gentium' size = '3'><a title = '" & TexteStrong & "' href = '#*STR_G" & chaineStrong & "'>" & xxx & "</font>"
+                    ln_heb_Strong = ", <font face = 'Gentium' size = '3'><a title = '" & Replace(TexteStrong, "'", "&#39;") & "' href = '#*STR_G" & chaineStrong & "'>" & xxx & "</a></font>"
                     If InStr(resultat_source, ln_heb_Strong) = 0 Then resultat_source = resultat_source & ln_heb_Strong
                     compteur = compteur + 1
                 End If
@@ -216,7 +216,7 @@ sortie:
             resultat_source = ""
         Else
             resultat_source = Mid(resultat_source, 2, resultat_source.Length)
-            resultat_source = "<font face = 'Gentium' face = '1'><font color = 'gray'> " & ChrW(8594) & " " & bbb & "<font color = 'black'><br>" & resultat_source
+            resultat_source = "<font face = 'Gentium' size = '1'><font color = 'gray'> " & ChrW(8594) & " " & bbb & "<font color = 'black'><br>" & resultat_source
         End If
 
         fctNavigationGenerale.EmplacementDuFichier(3, emplacement)
