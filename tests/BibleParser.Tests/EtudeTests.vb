@@ -712,6 +712,37 @@ Public Class EtudeTests
         End Try
     End Sub
 
+    ''' <summary>The DSS variants of the file's last verse are read up to the end of the file.</summary>
+    <Fact>
+    Public Sub VariantesDSS_DepuisExegese_DernierVersetDuFichier()
+        Dim onglets As String = "" : EmplacementDuFichier(855, onglets)
+        Dim lst = Path.Combine(Dossier, "tools", "lst", "lst_Locations.bpf")
+        Dim avantOnglets = File.ReadAllBytes(onglets), avantLst = File.ReadAllBytes(lst)
+        File.AppendAllText(onglets, vbCrLf & "Variantes / DSS")
+        ' The variants are a file of the test's own: a loop that never ends keeps it open, and it
+        ' could not be written back.
+        File.WriteAllLines(Path.Combine(Dossier, "tools", "tmp", "variantes_dss.bpf"), {"Gen 1:1", "1QGen (frg 1) vr sub a:b", "Gen 1:2", "4QGen (frg 2) vr plus c:d"})
+        File.WriteAllText(lst, File.ReadAllText(lst).Replace("#139;\ref\contexte\variantes_dss.bpf", "#139;\tools\tmp\variantes_dss.bpf"))
+        Dim remettre = Sub()
+                           File.WriteAllBytes(onglets, avantOnglets)
+                           File.WriteAllBytes(lst, avantLst)
+                       End Sub
+        Try
+            ' Without the exegesis coming back, the test process stops instead of hanging.
+            Using garde As New Threading.Timer(Sub(o)
+                                                   remettre()
+                                                   Environment.FailFast("The DSS variants do not return.")
+                                               End Sub, Nothing, 60000, Threading.Timeout.Infinite)
+                Exegese("Genèse", "1", "2")
+            End Using
+            Dim html = Page(421)
+            Assert.Contains("Addition : 4QGen (frg 2)  c:d", html)
+            Assert.DoesNotContain("1QGen", html)
+        Finally
+            remettre()
+        End Try
+    End Sub
+
     ''' <summary>Runs bgw_IC for the verse of file 934 (as the start does) and returns the tooltip.</summary>
     Private Shared Function InfosContextuelles(f As frmMain, reference As String) As String
         Dim courant As String = ""
