@@ -75,7 +75,7 @@ sortie:
     End Sub
 
     ' Orders a Louw-Nida number by domain, then by section, so that 12.10 comes after 12.9.
-    Private Function LN_Cle(ByVal numero As String) As Double
+    Friend Shared Function LN_Cle(ByVal numero As String) As Double
         Dim parties() As String = Trim(numero).Split("."c)
         Dim cle As Double = Val(parties(0)) * 1000000
         If parties.Length > 1 Then cle = cle + Val(parties(1))

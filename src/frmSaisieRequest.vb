@@ -1765,7 +1765,7 @@ fin_du_domaine:
         Dim emplacement As String = ""
         ' Mot contient le nom du domaine sous la formule abrégée.
         Dim LN_inclut As String = ""
-        ' Example: "LH_5-7" gives bounds "5" and "7".
+        ' Example: "LH_12.1-12.50" gives bounds "12.1" and "12.50".
         LN_inclut = Mid(mot, InStr(mot, "_") + 1, mot.Length)
         LN_inclut = Mid(LN_inclut, 1, InStr(LN_inclut, "-") - 1)
         texte_syllepsique_du_domaine = LN_inclut
@@ -1792,9 +1792,8 @@ fin_du_domaine:
                     mydonnees_bp = Mid(mydonnees_bp, 1, InStr(mydonnees_bp, "-") - 1)
                 End If
 
-                ' Val reads only the leading number. Example: a domain "6-2" is cut to "6", and 6
-                ' lies between 5 and 7. The comparison is numeric, not textual.
-                If Val(mydonnees_bp) >= Val(texte_syllepsique_du_domaine) And Val(mydonnees_bp) <= Val(premier_domaine) Then
+                ' Compared by domain, then by section. Example: 12.6 lies between 12.1 and 12.50.
+                If frmReferences.LN_Cle(mydonnees_bp) >= frmReferences.LN_Cle(texte_syllepsique_du_domaine) And frmReferences.LN_Cle(mydonnees_bp) <= frmReferences.LN_Cle(premier_domaine) Then
 
                     mystrong_Hebreu_lettre_originale = Mid(mydonnees, 1, InStr(mydonnees, ";") - 1)
                     Definition_Strong_Simplifiee("hébreu", mystrong_Hebreu_lettre_originale, myhebreu, mythéstrong, False)

@@ -494,6 +494,22 @@ Public Class RequeteTests
                       End Sub)
     End Sub
 
+    ' A Hebrew domain from 12.1 to 12.50 holds a word of section 12.6.
+    <Fact>
+    Public Sub F2_ChampsSemantiquesHebreux_UnDomaineDonneLesMotsDeSesSections()
+        Dim ln As String = "" : EmplacementDuFichier(104, ln)
+        Dim avant = File.ReadAllBytes(ln)
+        File.WriteAllText(ln, File.ReadAllText(ln).Replace("433;12.1", "433;12.6"))
+        Try
+            AvecRequeteur(Sub(d)
+                              Assert.Contains("href = '#*LH_LH_12.1-12.50'", Saisir(d, "Champs sémantiques hébreux", "*ent ", "#*LH_LH_12.1-12.50"))
+                              Assert.Contains("@H433'>", File.ReadAllText(Path.Combine(Dossier, "tools", "tmp", "modele_html_temporaire.htm")))
+                          End Sub)
+        Finally
+            File.WriteAllBytes(ln, avant)
+        End Try
+    End Sub
+
     <Fact>
     Public Sub F2_MorphologieGrecque_UneFormeAbsenteDe81EstLueDans83()
         AvecRequeteur(Sub(d)
