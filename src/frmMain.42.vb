@@ -139,28 +139,28 @@ PrendreJusquaFinDuFichier:
                         frmWeb.EmplacementBibliotheque(Help_4, Info_Bibli)
 
                         ' If a work is neither found locally nor an http link, it is listed with
-                        ' the icon from slot 172. Found or online works are listed only in "#BND#"
-                        ' mode.
+                        ' the icon from slot 172, unless the mode is "#BND#". Found or online
+                        ' works are always listed.
                         If System.IO.File.Exists(Info_Bibli) = False And InStr(Help_4, "http") = 0 Then
-                            Dim emplacement3 As String
-                            emplacement3 = ""
+                            If ModeDoubleFichier <> "#BND#" Then
+                                Dim emplacement3 As String
+                                emplacement3 = ""
 
-                            fctNavigationGenerale.EmplacementDuFichier(172, emplacement3)
+                                fctNavigationGenerale.EmplacementDuFichier(172, emplacement3)
 
-                            Helper3 = "<img src='" & emplacement3 & "' width='16' height='16' /> <a title = 'Vous ne possédez pas cet ouvrage : " & vbCrLf & Help_4 & "' href = '#*BIBLI_" & Help_4 & "'>" & Trim(Helper2) & "</a>"
-                            Helper5 = Helper5 & " " & Helper3
+                                Helper3 = "<img src='" & emplacement3 & "' width='16' height='16' /> <a title = 'Vous ne possédez pas cet ouvrage : " & vbCrLf & Help_4 & "' href = '#*BIBLI_" & Help_4 & "'>" & Trim(Helper2) & "</a>"
+                                Helper5 = Helper5 & " " & Helper3
 
-                            Helper6 = Helper6 & "<p><img src='ferme.jpg' border='0' /> " & Helper3
+                                Helper6 = Helper6 & "<p><img src='ferme.jpg' border='0' /> " & Helper3
+                            End If
 
                         Else
 
-                            If ModeDoubleFichier = "#BND#" Then
-                                Helper3 = "<a title = '" & Helper2 & "' href = '#*BIBLI_" & Help_4 & "'>" & Trim(Helper2) & "</a>"
-                                ' This branch adds to Helper5. An empty Helper5 later
-                                ' replaces the list with "Aucune entrée."
-                                Helper5 = Helper5 & " " & Helper3
-                                Helper6 = Helper6 & "<p><img src='ferme.jpg' border='0' /> " & Helper3
-                            End If
+                            Helper3 = "<a title = '" & Helper2 & "' href = '#*BIBLI_" & Help_4 & "'>" & Trim(Helper2) & "</a>"
+                            ' This branch adds to Helper5. An empty Helper5 later
+                            ' replaces the list with "Aucune entrée."
+                            Helper5 = Helper5 & " " & Helper3
+                            Helper6 = Helper6 & "<p><img src='ferme.jpg' border='0' /> " & Helper3
 
                         End If
                     End If
