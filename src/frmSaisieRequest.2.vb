@@ -1684,9 +1684,8 @@ fin_lecture:
                     strb_lh_strongInferieur = Mid(strb_lh_strongInferieur, 1, InStr(strb_lh_strongInferieur, "-", CompareMethod.Text) - 1)
                 End If
 
-                ' Val compares numerically, so with bounds "10" and "12" the "11" above is
-                ' included. "9" counts as below "10" even though it sorts after it as text.
-                If Val(strb_lh_strongInferieur) >= Val(temp_mot) And Val(strb_lh_strongInferieur) <= Val(mot_depart) Then
+                ' Compared by domain, then by section. Example: 12.6 lies between 12.1 and 12.50.
+                If frmReferences.LN_Cle(strb_lh_strongInferieur) >= frmReferences.LN_Cle(temp_mot) And frmReferences.LN_Cle(strb_lh_strongInferieur) <= frmReferences.LN_Cle(mot_depart) Then
                     strong = Mid(ligne, 1, InStr(ligne, ";", CompareMethod.Text) - 1)
                     Call fctAnalyseMorphologique.Definition_Strong_Simplifiee("hébreu", strong, strong_ht, design)
 
