@@ -1,6 +1,6 @@
 Imports System.Reflection
 
-' Test of the Greek lemmatic concordance (C5): frmConcordanceGrec as Outils > Concordance lemmatique : Grec opens it.
+' Test of the Greek lemmatic concordance: frmConcordanceGrec as Outils > Concordance lemmatique : Grec opens it.
 Public Class ConcordanceGrecqueTests
 
     Private Shared Function Lire(cle As Integer) As String

@@ -1,6 +1,6 @@
 Imports System.Reflection
 
-' Tests of the start and of reading (jobs A1-A7): the main window, its navigation bar, the version
+' Tests of the start and of reading: the main window, its navigation bar, the version
 ' chooser (frmChoixCorpus, frmNavigationVerset), the concordance box, the history (frmPericopes)
 ' and the session.
 Public Class DemarrageTests

@@ -1,4 +1,4 @@
-' Tests of the dictionaries, encyclopedias and root finder (jobs D1-D4), opened from frmMain's
+' Tests of the dictionaries, encyclopedias and root finder, opened from frmMain's
 ' Outils menu as a user opens them.
 Public Class DictionnairesTests
 

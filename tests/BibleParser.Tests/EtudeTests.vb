@@ -1,4 +1,4 @@
-' Jobs E3-E7, E9, E11, E12: the study buttons of the main toolbar, run through frmMain.
+' Tests of the study buttons of the main toolbar, run through frmMain.
 Public Class EtudeTests
 
     Private Shared Function Aller(livre As String, chapitre As String, verset As String) As frmMain

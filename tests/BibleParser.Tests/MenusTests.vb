@@ -1,4 +1,4 @@
-' Tests of the main window's menus and window tools (jobs B1-B9).
+' Tests of the main window's menus and window tools.
 Public Class MenusTests
 
     Private Shared Function Modale(Of T As Form)(ouvrir As Action) As String

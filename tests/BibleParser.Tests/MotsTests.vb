@@ -1,5 +1,5 @@
-' Job G1: hovering a word of a passage window shows its gloss and morphology in the main window.
-' Job G2: double-clicking a word opens the analysis pop-up; G3: the word's context menu.
+' Hovering a word of a passage window shows its gloss and morphology in the main window.
+' Double-clicking a word opens the analysis pop-up; the word also has a context menu.
 Public Class MotsTests
 
     Private Shared Function Ouvrir(version As String, livre As String) As frmRTF

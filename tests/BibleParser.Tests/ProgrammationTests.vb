@@ -1,6 +1,6 @@
 Imports System.Reflection
 
-' Tests of the programming tools (jobs H1-H3): the hidden menu Outils > Modules Programmation,
+' Tests of the programming tools: the hidden menu Outils > Modules Programmation,
 ' shown by typing "mnuProg" in the concordance box, and the converters and tools it holds. Each
 ' converter is run from its menu item; its file dialog is filled as a user fills it.
 Public Class ProgrammationTests

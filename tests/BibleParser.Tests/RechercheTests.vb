@@ -1,4 +1,4 @@
-' Tests of the search jobs (C1-C7): the concordance box of frmMain and the forms it opens.
+' Tests of the searches: the concordance box of frmMain and the forms it opens.
 Public Class RechercheTests
 
     Private Shared Function Lire(cle As Integer) As String

@@ -1,4 +1,4 @@
-' Jobs E1 (frmReferences from frmNew, the references report) and E2 (links of the result pages).
+' Tests of frmReferences opened from frmNew (the references report) and of the links of the result pages.
 Public Class ReferencesTests
 
     Private Shared Function Page(cle As Integer) As String
@@ -363,7 +363,7 @@ Public Class ReferencesTests
         End Try
     End Sub
 
-    ' Job E1 in its English mode (frmNew's Références anglaises picture), and E2 library links.
+    ' The references report in its English mode (frmNew's Références anglaises picture), and library links.
 
     ''' <summary>Opens frmReferences in its English mode as frmNew does, types the word, then OK;
     ''' returns the report window's title and the report (key 168).</summary>

@@ -1,4 +1,4 @@
-' Tests of the query builder (jobs F1-F4): frmDonnees and its helpers, opened from frmMain.
+' Tests of the query builder: frmDonnees and its helpers, opened from frmMain.
 Public Class RequeteTests
 
     ' Files that the query builder writes beside the exe; each test puts them back.
@@ -258,7 +258,7 @@ Public Class RequeteTests
                       End Sub)
     End Sub
 
-    ' --- Morphology: the word pickers hand a word@code to the query (jobs F2, F3).
+    ' --- Morphology: the word pickers hand a word@code to the query.
 
     ''' <summary>Picks Nominatif and Singulier in frmChoisirMG and builds the code.</summary>
     Private Shared Sub NominatifSingulier(m As Form)

@@ -1,4 +1,4 @@
-' Jobs E8 (frmSynopse) and E10 (frmBibliotheque, frmBibliAjout), run from the main window's menus.
+' Tests of the synopsis (frmSynopse) and of the library (frmBibliotheque, frmBibliAjout), run from the main window's menus.
 Public Class SynopseBibliothequeTests
 
     Private Shared Function Page(cle As Integer) As String
