@@ -100,7 +100,7 @@ Public Class DictionnairesTests
                      Assert.Contains("aimer, chérir", Page("3"))
                      Assert.Equal("amo", d.lstMots.Text)
                      d.txtMot.Text = "dom "
-                     Assert.Contains("#*MLS_dominus", Page("1111"))
+                     Assert.Contains("#*MLS_dominus", Page(Enumerations.CodeHTM.TEXTEHTML_TEMP))
                  End Sub)
     End Sub
 

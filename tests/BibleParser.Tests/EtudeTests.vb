@@ -810,7 +810,7 @@ Public Class EtudeTests
         EmplacementDuFichier(22, prefs)
         EmplacementDuFichier(983, josephe)
         EmplacementDuFichier(774, eusebe)
-        EmplacementDuFichier(1292, bonsirven)
+        EmplacementDuFichier(Fichiers_Donnees.Bonsirven, bonsirven)
         EmplacementDuFichier(982, philon)
         EmplacementDuFichier(769, justin)
         Dim fichiers = {prefs, josephe, eusebe, bonsirven, philon, justin}

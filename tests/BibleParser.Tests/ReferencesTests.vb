@@ -107,7 +107,7 @@ Public Class ReferencesTests
         Dim sugg As String = ""
         Rechercher(f, "abiram", sugg)
         Assert.DoesNotContain("<a name = 'Westphal'>", Page(168))
-        Assert.Contains("Aucune entrée", Page(1314))
+        Assert.Contains("Aucune entrée", Page(Onglet_DEB))
     End Sub
 
     ''' <summary>Points the locations list's lines (keys of 'donnees', e.g. "#337;\ref\dico\FauneFlore.txt")
