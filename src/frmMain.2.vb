@@ -185,7 +185,7 @@ Partial Public Class frmMain
                 Info.Text = "Fichier enregistré."
             Catch ex As Exception
                 Info.Text = "Erreur lors de l'enregistrement."
-                fctGestionDesErreurs.BP_Log(ex.Message & ex.StackTrace.ToString)
+                fctGestionDesErreurs.BP_Log(ex.Message & ex.StackTrace)
             End Try
         End If
 

@@ -362,8 +362,8 @@ Partial Public Class frmMain
                 End If
             Loop
         Catch ex As Exception
-            BP_Log("frmMain.CreerMis : " & ex.Message.ToString)
-            MsgBox("Lecture interrompue : " & ex.Message.ToString)
+            BP_Log("frmMain.CreerMis : " & ex.Message)
+            MsgBox("Lecture interrompue : " & ex.Message)
         End Try
         lecteur.Close()
 

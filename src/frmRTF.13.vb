@@ -471,7 +471,7 @@ Partial Public Class frmRTF
                 Next
             End If
         Catch ex As Exception
-            fctGestionDesErreurs.BP_Log(ex.Message & ex.StackTrace.ToString)
+            fctGestionDesErreurs.BP_Log(ex.Message & ex.StackTrace)
             p = ""
         End Try
 
@@ -573,7 +573,7 @@ suite:
                 Next
             End If
         Catch ex As Exception
-            fctGestionDesErreurs.BP_Log(ex.Message & ex.StackTrace.ToString)
+            fctGestionDesErreurs.BP_Log(ex.Message & ex.StackTrace)
             re = ""
         End Try
 
