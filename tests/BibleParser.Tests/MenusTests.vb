@@ -133,12 +133,12 @@ Public Class MenusTests
     Public Sub B8_Aide_DerniereErreurJournalEtAPropos()
         Dim f = Principal()
         Dim journal = Path.Combine(Dossier, "tools", "log", "BP_evenements.log")
-        fctGestionDesErreurs.BP_Log("Erreur de test B8")
+        fctGestionDesErreurs.BP_Log("Erreur de test des menus")
         Dim vus = DemarrageTests.Repondre(Sub() f.AfficherLaDernièreErreurToolStripMenuItem.PerformClick(), "OK")
-        Assert.Contains("Erreur de test B8", vus(0))
+        Assert.Contains("Erreur de test des menus", vus(0))
         f.AfficherLeFichierDévénementsToolStripMenuItem.PerformClick()
         Attendre()
-        Assert.Contains(f.MdiChildren.OfType(Of frmRTF)(), Function(x) x.RTF.Text.Contains("Erreur de test B8"))
+        Assert.Contains(f.MdiChildren.OfType(Of frmRTF)(), Function(x) x.RTF.Text.Contains("Erreur de test des menus"))
         Modale(Of frmAbout)(Sub() f.AboutToolStripMenuItem.PerformClick())
     End Sub
 
