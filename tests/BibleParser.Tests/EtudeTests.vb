@@ -540,7 +540,6 @@ Public Class EtudeTests
     <Fact>
     Public Sub InterlinearParser_DuVerset()
         Dim f = Aller("Genèse", "1", "1")
-        Dim avant = f.MdiChildren.Length
         f.InterlinearParserToolStripMenuItem.PerformClick()
         Attendre()
         Dim html = Page(3)

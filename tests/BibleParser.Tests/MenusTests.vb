@@ -132,7 +132,6 @@ Public Class MenusTests
     <Fact>
     Public Sub B8_Aide_DerniereErreurJournalEtAPropos()
         Dim f = Principal()
-        Dim journal = Path.Combine(Dossier, "tools", "log", "BP_evenements.log")
         fctGestionDesErreurs.BP_Log("Erreur de test des menus")
         Dim vus = DemarrageTests.Repondre(Sub() f.AfficherLaDernièreErreurToolStripMenuItem.PerformClick(), "OK")
         Assert.Contains("Erreur de test des menus", vus(0))
