@@ -70,7 +70,7 @@ Partial Module fctAnalyseMorphologique
         ' replace only reaches words followed by a space, so the next line handles the last word:
         ' "logos theos" becomes "logoj theoj".
         mots = Replace(mots, "s ", "j ", , , CompareMethod.Text)
-        If Right(mots, 1) = "s" Then : mots = CStr(Mid(mots, 1, mots.Length - 1)) & "j" : End If
+        If Right(mots, 1) = "s" Then : mots = Mid(mots, 1, mots.Length - 1) & "j" : End If
         laCoupure = Split(mots, " ", , CompareMethod.Text)
         VersetTrouve = False
         Dim Verset_Corr2 As String = "", Lemmes_Corr2 As String = "", Formes_Corr2 As String = "", LemmesTrouvés As String = "", tempFormes_Dérivées As String = ""
@@ -240,7 +240,7 @@ NEM:
         Dim lemmes() As String
         Dim motcourt As String = ""
         mots = Replace(mots, "s ", "j ", , , CompareMethod.Text)
-        If Right(mots, 1) = "s" Then : mots = CStr(Mid(mots, 1, mots.Length - 1)) & "j" : End If
+        If Right(mots, 1) = "s" Then : mots = Mid(mots, 1, mots.Length - 1) & "j" : End If
         laCoupure = Split(mots, " ", , CompareMethod.Text)
         VersetTrouve = False
         Dim Verset_Corr2 As String = "", Lemmes_Corr2 As String = "", Formes_Corr2 As String = "", LemmesTrouvés As String = ""
