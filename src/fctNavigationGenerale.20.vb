@@ -327,7 +327,7 @@ Partial Module fctNavigationGenerale
                 If Left(bufferLectureFichier, CInt(mot.Length + 1)) = mot & ";" Then
                     ' Takes everything after the first ";" of the original line, and Mid accepts a
                     ' length past the end. For example, "logos;word" gives "word".
-                    def = Mid(bufferLectureFichierOriginal, CInt(InStr(bufferLectureFichierOriginal, ";") + 1), CInt(bufferLectureFichierOriginal.Length))
+                    def = Mid(bufferLectureFichierOriginal, InStr(bufferLectureFichierOriginal, ";") + 1, bufferLectureFichierOriginal.Length)
                     Trouver = True
                     Exit Do
                 End If
@@ -367,10 +367,10 @@ Partial Module fctNavigationGenerale
                 If Left(bufferLectureFichier, CInt(mot.Length + 1)) = mot & ";" Or Left(bufferLectureFichier, CInt(mot.Length + 1)) = mot & "," Then
                     ' Drops the first field. For example, "logos;x;def" gives "x;def" here and
                     ' "def" on the next line.
-                    lsj = Mid(bufferLectureFichierOriginal, CInt(InStr(bufferLectureFichierOriginal, ";") + 1), CInt(bufferLectureFichierOriginal.Length))
+                    lsj = Mid(bufferLectureFichierOriginal, InStr(bufferLectureFichierOriginal, ";") + 1, bufferLectureFichierOriginal.Length)
                     ' If no further ";" exists, InStr gives 0 and Mid starts at 1, so lsj keeps
                     ' the whole remainder.
-                    lsj = Mid(lsj, CInt(InStr(lsj, ";") + 1), CInt(bufferLectureFichierOriginal.Length))
+                    lsj = Mid(lsj, InStr(lsj, ";") + 1, bufferLectureFichierOriginal.Length)
                     Trouver = True
                     Exit Do
                 End If
