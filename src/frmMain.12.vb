@@ -384,7 +384,7 @@ Partial Public Class frmMain
                         ' Series is the text after the first space up to the next ";". The file
                         ' name is everything after the second ";". The title file name is that
                         ' text before "#".
-                        ecfSerie = Mid(mot, InStr(mot, CStr(" ")) + 1, mot.Length)
+                        ecfSerie = Mid(mot, InStr(mot, " ") + 1, mot.Length)
                         ecfSerie = Mid(ecfSerie, 1, InStr(ecfSerie, ";") - 1)
                         mot = Mid(mot, InStr(mot, ";") + 1, mot.Length)
                         mot = Mid(mot, InStr(mot, ";") + 1, mot.Length)
