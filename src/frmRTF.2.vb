@@ -45,7 +45,7 @@ Partial Public Class frmRTF
                     Me.Cursor = Cursors.Default
                     Exit Sub
                 Else
-                    Dim VersetEtVersionActifBoucle As String = frmMain.ActiveMdiChild.Text.ToString
+                    Dim VersetEtVersionActifBoucle As String = frmMain.ActiveMdiChild.Text
                     If InStr(VersetEtVersionActifBoucle, "-") <> 0 Then
                         ' Passage window titles read "VERSION - ...", so the text before the first
                         ' hyphen is the edition code.

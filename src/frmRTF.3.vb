@@ -436,7 +436,7 @@ Partial Public Class frmRTF
                 Dim abrevclassique As String = ""
                 ' This throws when no MDI child is active. That happens before line is changed, so
                 ' line is left as it was passed.
-                Dim lefenetretitle As String = frmMain.ActiveMdiChild.Text.ToString
+                Dim lefenetretitle As String = frmMain.ActiveMdiChild.Text
 
                 ' InStr is 1-based, so the length includes the tab itself, which the next line
                 ' strips. If there is no tab, InStr gives 0 and the abbreviation is empty.

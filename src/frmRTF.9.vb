@@ -296,7 +296,7 @@ Partial Public Class frmRTF
         End If
 
 
-        _file = frmMain.ActiveMdiChild.Text.ToString
+        _file = frmMain.ActiveMdiChild.Text
 
         ' Juste avant traitement fenetre "reference"
         If InStr(_file, "-") <> 0 Then
