@@ -27,7 +27,7 @@ Public Class frmOuvrirRequest
                 lst_Requete.Items.Add(strLine)
             Loop
         Catch ex As Exception
-            BP_Log("frmOuvrirRequest.Load : " & ex.Message.ToString)
+            BP_Log("frmOuvrirRequest.Load : " & ex.Message)
         End Try
         objFiches.Close()
         Me.Focus()

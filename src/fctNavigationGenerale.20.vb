@@ -333,7 +333,7 @@ Partial Module fctNavigationGenerale
                 End If
             Loop
         Catch ex As Exception
-            BP_Log("fctNavigationGenerale_Definition_GrecPerseus : " & ex.Message.ToString & vbNewLine & ex.ToString)
+            BP_Log("fctNavigationGenerale_Definition_GrecPerseus : " & ex.Message & vbNewLine & ex.ToString)
         Finally
             objReader.Close()
         End Try
@@ -376,7 +376,7 @@ Partial Module fctNavigationGenerale
                 End If
             Loop
         Catch ex As Exception
-            BP_Log("fctNavigationGenerale_Definition_LSJ_DepuisUnicode : " & ex.Message.ToString & vbNewLine & ex.ToString)
+            BP_Log("fctNavigationGenerale_Definition_LSJ_DepuisUnicode : " & ex.Message & vbNewLine & ex.ToString)
         Finally
             ' Runs whether the loop ended on a match, at end of file or on an error.
             objReader.Close()

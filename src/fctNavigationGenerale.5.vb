@@ -56,7 +56,7 @@ Partial Module fctNavigationGenerale
                     End If
                 Loop
             Catch ex As Exception
-                fctGestionDesErreurs.BP_Log("fctNavigationGenerale_EmplacementDuFichier : " & ex.Message.ToString & vbCrLf & ex.ToString)
+                fctGestionDesErreurs.BP_Log("fctNavigationGenerale_EmplacementDuFichier : " & ex.Message & vbCrLf & ex.ToString)
             Finally
                 lect_lst.Close()
                 ' Runs in Finally, so the application directory is prefixed even after an

@@ -397,7 +397,7 @@ Partial Public Class frmDonnees
 
         Catch ex As Exception
 
-            fctGestionDesErreurs.BP_Log("frmDonnes.TrouverToutesLesFormes_Depuis_MotBetaFormeNominale : " & ex.Message.ToString)
+            fctGestionDesErreurs.BP_Log("frmDonnes.TrouverToutesLesFormes_Depuis_MotBetaFormeNominale : " & ex.Message)
 
         End Try
 

@@ -253,7 +253,7 @@ Partial Public Class frmMain
                 End If
             End While
         Catch ex As Exception
-            fctGestionDesErreurs.BP_Log("TrouverNomLivreAPartirDuNumero:" & ex.Message.ToString)
+            fctGestionDesErreurs.BP_Log("TrouverNomLivreAPartirDuNumero:" & ex.Message)
         End Try
 
         sr.Close()

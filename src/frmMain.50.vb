@@ -83,7 +83,7 @@ Partial Public Class frmMain
             Next
 
         Catch ex As Exception
-            fctGestionDesErreurs.BP_Log("frmMain.Bullinger_FOS : " & ex.Message.ToString)
+            fctGestionDesErreurs.BP_Log("frmMain.Bullinger_FOS : " & ex.Message)
         End Try
         If compteur > 1 Then
             fos = Replace(fos, ":", ":" & ControlChars.CrLf)
@@ -228,7 +228,7 @@ Partial Public Class frmMain
                 fctNavigationGenerale.EnregistreCeDocument(ligne_fos, FichierFos)
 
             Catch ex As Exception
-                fctGestionDesErreurs.BP_Log("frmMain.AjouterFOS : " & ex.Message.ToString)
+                fctGestionDesErreurs.BP_Log("frmMain.AjouterFOS : " & ex.Message)
             End Try
         End If
     End Sub

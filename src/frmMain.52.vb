@@ -140,7 +140,7 @@ Partial Public Class frmMain
             fctNavigationGenerale.EnregistreCeDocument(txtAcomposer_titre, compteur)
 
         Catch ex As Exception
-            fctGestionDesErreurs.BP_Log("frmMain.DanielRops_VieQuotdienne: " & ex.Message.ToString)
+            fctGestionDesErreurs.BP_Log("frmMain.DanielRops_VieQuotdienne: " & ex.Message)
         End Try
     End Sub
 

@@ -342,7 +342,7 @@ Partial Public Class frmMain
             If MessageBox.Show("Voulez-vous consulter la page de dépannage du site de Bible Parser ?", "Connexion impossible / Moteur de base de données", MessageBoxButtons.YesNo, MessageBoxIcon.Question) = Windows.Forms.DialogResult.Yes Then
                 System.Diagnostics.Process.Start("http://www.depannage.example/bdd.html")
             End If
-            BP_Log("frmMain.OuvertureOptimisee_DB_Versions : " & ex.Message.ToString)
+            BP_Log("frmMain.OuvertureOptimisee_DB_Versions : " & ex.Message)
         End Try
 
         ' Close on a connection that never opened does nothing, so it can sit outside the Try.

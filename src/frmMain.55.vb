@@ -90,7 +90,7 @@ Partial Public Class frmMain
         Catch ex As Exception
             ' A failed logo lookup or write is only logged, and trouve still reports the search
             ' result.
-            BP_Log("frmMain.SynopseAland : " & ex.Message.ToString)
+            BP_Log("frmMain.SynopseAland : " & ex.Message)
         End Try
 
     End Sub

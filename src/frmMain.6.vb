@@ -822,7 +822,7 @@ Relancer:
                 rt.Text &= vbCrLf & My.Computer.Clipboard.GetText
             End If
         Catch ex As Exception
-            BP_Log(ex.StackTrace + ex.Message.ToString)
+            BP_Log(ex.StackTrace + ex.Message)
         End Try
         Info.Text = "Le contenu du Presse-Papier a bien été collé."
 

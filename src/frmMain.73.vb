@@ -534,7 +534,7 @@ sautbhs:
                 End If
             End While
         Catch ex As Exception
-            Call fctGestionDesErreurs.BP_Log("Numero_Abrev_Vers_Num_AudioBHS:" & ex.Message.ToString & vbCrLf & ex.StackTrace)
+            Call fctGestionDesErreurs.BP_Log("Numero_Abrev_Vers_Num_AudioBHS:" & ex.Message & vbCrLf & ex.StackTrace)
         End Try
         listepaths.Close()
     End Sub

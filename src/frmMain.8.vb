@@ -324,7 +324,7 @@ Partial Public Class frmMain
             Loop
 
         Catch ex As Exception
-            MessageBox.Show("Erreur : " & ex.Message.ToString)
+            MessageBox.Show("Erreur : " & ex.Message)
         End Try
 
         ' Reached even when a read fails, because the Catch above swallows the error, so the

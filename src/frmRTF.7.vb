@@ -382,7 +382,7 @@ Partial Public Class frmRTF
                         frmMain.pctVersion.Load(fichier.Replace("\"c, IO.Path.DirectorySeparatorChar))
                         frmMain.txtVersion.Text = version
                     Catch ex As Exception
-                        BP_Log("frmRTF_MouseDown : " + ex.Message.ToString)
+                        BP_Log("frmRTF_MouseDown : " + ex.Message)
                     End Try
                 End If
             End If

@@ -175,7 +175,7 @@ Partial Public Class frmReferences
             End While
 
         Catch ex As Exception
-            BP_Log("Apparat_VonSoden : " & ex.Message.ToString)
+            BP_Log("Apparat_VonSoden : " & ex.Message)
         End Try
 1:
         br.Close()
@@ -566,7 +566,7 @@ Partial Public Class frmReferences
             End While
         Catch ex As Exception
 
-            BP_Log("Apparat_PapyriNT : " & ex.Message.ToString)
+            BP_Log("Apparat_PapyriNT : " & ex.Message)
         End Try
 
 

@@ -56,7 +56,7 @@ Partial Public Class frmReferences
                 End If
             Loop
         Catch ex As Exception
-            BP_Log("Apparat_Washingtonianus : " & ex.Message.ToString)
+            BP_Log("Apparat_Washingtonianus : " & ex.Message)
         End Try
         text_bible1.Close()
 
@@ -137,7 +137,7 @@ Partial Public Class frmReferences
                 End If
             Loop
         Catch ex As Exception
-            BP_Log("NumeroLivreBible:" & ex.Message.ToString)
+            BP_Log("NumeroLivreBible:" & ex.Message)
         Finally
             lecture.Close()
         End Try
@@ -270,7 +270,7 @@ Partial Public Class frmReferences
                         End If
                     Loop
                 Catch ex As Exception
-                    BP_Log("Apparat_Vaticanus : " & ex.Message.ToString)
+                    BP_Log("Apparat_Vaticanus : " & ex.Message)
                 End Try
                 text_bible1.Close()
 
@@ -415,7 +415,7 @@ Partial Public Class frmReferences
                         End If
                     Loop
                 Catch ex As Exception
-                    BP_Log("Apparat_Sinaiticus : " & ex.Message.ToString)
+                    BP_Log("Apparat_Sinaiticus : " & ex.Message)
                 End Try
                 text_bible1.Close()
 

@@ -74,7 +74,7 @@ Partial Public Class frmReferences
             Loop
 
         Catch ex As Exception
-            BP_Log("Apparat_Bezae : " & ex.Message.ToString)
+            BP_Log("Apparat_Bezae : " & ex.Message)
         End Try
 
         sr_bez.Close()
@@ -263,7 +263,7 @@ Partial Public Class frmReferences
             Loop
 
         Catch ex As Exception
-            BP_Log("Apparat_Alexandrinus : " & ex.Message.ToString)
+            BP_Log("Apparat_Alexandrinus : " & ex.Message)
         End Try
 
         sr_alex.Close()

@@ -654,7 +654,7 @@ BibliEnCours:
 
             End If
         Catch ex As Exception
-            BP_Log("frmReferences.RemplirSuggestionsEncy : " & ex.Message.ToString)
+            BP_Log("frmReferences.RemplirSuggestionsEncy : " & ex.Message)
         End Try
         frmMain.Info.Text = "Recherche de Références"
         frmMain.Refresh()

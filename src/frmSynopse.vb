@@ -887,7 +887,7 @@ Public Class frmSynopse
             Next
 
         Catch ex As Exception
-            fctGestionDesErreurs.BP_Log("frmSynopse.Generer_Paralleles_SamuelChroniquesRois : " & ex.Message.ToString)
+            fctGestionDesErreurs.BP_Log("frmSynopse.Generer_Paralleles_SamuelChroniquesRois : " & ex.Message)
         End Try
 
         Me.Focus()
