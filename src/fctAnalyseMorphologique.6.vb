@@ -324,7 +324,7 @@ Partial Module fctAnalyseMorphologique
                 End If
             End While
         Catch ex As Exception
-            BP_Log(ex.Message & ex.StackTrace.ToString)
+            BP_Log(ex.Message & ex.StackTrace)
         Finally
             sr.Close()
         End Try
@@ -334,7 +334,7 @@ Partial Module fctAnalyseMorphologique
             ' "a|b|" gives three elements.
             tabl_noms_domaines = noms_domaines.Split("|")
         Catch ex As Exception
-            BP_Log(ex.Message & ex.StackTrace.ToString)
+            BP_Log(ex.Message & ex.StackTrace)
         End Try
     End Sub
 

@@ -152,7 +152,7 @@ Partial Module fctAnalyseMorphologique
             Loop
         Catch ex As Exception
 
-            BP_Log(ex.Message & ex.StackTrace.ToString)
+            BP_Log(ex.Message & ex.StackTrace)
 
         Finally
 
@@ -199,7 +199,7 @@ Partial Module fctAnalyseMorphologique
             Loop
         Catch ex As Exception
 
-            BP_Log(ex.Message & ex.StackTrace.ToString)
+            BP_Log(ex.Message & ex.StackTrace)
 
         Finally
 
@@ -319,7 +319,7 @@ Partial Module fctAnalyseMorphologique
 
         Catch ex As Exception
 
-            BP_Log(ex.Message & ex.StackTrace.ToString)
+            BP_Log(ex.Message & ex.StackTrace)
 
         Finally
 
@@ -378,7 +378,7 @@ Partial Module fctAnalyseMorphologique
 
         Catch ex As Exception
 
-            BP_Log(ex.Message & ex.StackTrace.ToString & vbNewLine)
+            BP_Log(ex.Message & ex.StackTrace & vbNewLine)
 
         Finally
 
@@ -431,7 +431,7 @@ Partial Module fctAnalyseMorphologique
 
             Catch ex As Exception
 
-                BP_Log(ex.Message & ex.StackTrace.ToString)
+                BP_Log(ex.Message & ex.StackTrace)
 
             End Try
 

@@ -77,7 +77,7 @@ Partial Module fctAnalyseMorphologique
                 equiv_ref = db
             End If
         Catch ex As Exception
-            BP_Log(ex.Message & ex.StackTrace.ToString)
+            BP_Log(ex.Message & ex.StackTrace)
         Finally
             lire.Close()
         End Try
@@ -153,7 +153,7 @@ Partial Module fctAnalyseMorphologique
             End While
             lire.Close()
         Catch ex As Exception
-            BP_Log(ex.Message & ex.StackTrace.ToString)
+            BP_Log(ex.Message & ex.StackTrace)
         Finally
             lire.Close()
         End Try
@@ -217,7 +217,7 @@ Partial Module fctAnalyseMorphologique
             frmMain.btnStats.Enabled = True
             frmMain.btnStats.ToolTipText = "Afficher les différents emplois des équivalents hébreux"
         Catch ex As Exception
-            BP_Log(ex.Message & ex.StackTrace.ToString)
+            BP_Log(ex.Message & ex.StackTrace)
         End Try
     End Sub
     Public Sub LN_Domaines_Depuis_StrongNT(ByVal strong As String, ByRef lst_ln As String, ByRef lst_noms_dom As String, ByRef tabl_ln() As String, ByRef tabl_noms_dom() As String)

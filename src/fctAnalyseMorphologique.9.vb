@@ -474,7 +474,7 @@ Partial Module fctAnalyseMorphologique
 
             sr.Close()
         Catch ex As Exception
-            BP_Log(ex.Message & ex.StackTrace.ToString)
+            BP_Log(ex.Message & ex.StackTrace)
         Finally
 
             sr.Close()

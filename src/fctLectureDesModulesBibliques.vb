@@ -1102,7 +1102,7 @@ Module fctLectureDesModulesBibliques
             Loop
 
         Catch ex As Exception
-            BP_Log(ex.Message & ex.StackTrace.ToString)
+            BP_Log(ex.Message & ex.StackTrace)
         Finally
             s1.Close()
             s2.Close()

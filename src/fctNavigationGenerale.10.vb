@@ -189,7 +189,7 @@ Partial Module fctNavigationGenerale
             End While
 
         Catch ex As Exception
-            fctGestionDesErreurs.BP_Log(ex.Message & ex.StackTrace.ToString())
+            fctGestionDesErreurs.BP_Log(ex.Message & ex.StackTrace)
         End Try
 
         Coded_StreamIn.Close()
@@ -214,7 +214,7 @@ Partial Module fctNavigationGenerale
                 versetsynchronise = versetsynchronise
 
             Catch ex As Exception
-                fctGestionDesErreurs.BP_Log(ex.Message & ex.StackTrace.ToString())
+                fctGestionDesErreurs.BP_Log(ex.Message & ex.StackTrace)
             End Try
         Else
             ' When no line matches, the input chapter and verse are returned unchanged.

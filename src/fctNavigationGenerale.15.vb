@@ -140,7 +140,7 @@ Partial Module fctNavigationGenerale
 
             frmMsg.ShowDialog()
         Catch er As Exception
-            BP_Log(er.Message & er.StackTrace.ToString)
+            BP_Log(er.Message & er.StackTrace)
         End Try
 
         ' The result is read from frmMain.Info after the dialog closes. It is read even when

@@ -145,7 +145,7 @@ Partial Public Class frmMain
             Catch ex As Exception
                 Dim reponse As String = "Erreur lors de l'ouverture " & vbCrLf & ex.Message & vbCrLf & ex.ToString
                 MessageBox.Show(reponse, "Ouvrir", MessageBoxButtons.OK, MessageBoxIcon.Error)
-                fctGestionDesErreurs.BP_Log(ex.Message & ex.StackTrace.ToString & vbCrLf & ex.StackTrace.ToString)
+                fctGestionDesErreurs.BP_Log(ex.Message & ex.StackTrace & vbCrLf & ex.StackTrace)
             Finally
                 FileClose(monFichier)
             End Try

@@ -578,7 +578,7 @@ Partial Public Class frmMain
                 End If
             End While
         Catch ex As Exception
-            fctGestionDesErreurs.BP_Log(ex.Message & ex.StackTrace.ToString)
+            fctGestionDesErreurs.BP_Log(ex.Message & ex.StackTrace)
         End Try
         lecteur.Close()
 

@@ -86,7 +86,7 @@ Partial Public Class frmMain
                 End If
             End While
         Catch ex As Exception
-            fctGestionDesErreurs.BP_Log(ex.Message & ex.StackTrace.ToString)
+            fctGestionDesErreurs.BP_Log(ex.Message & ex.StackTrace)
         End Try
         SR.Close()
 
@@ -156,7 +156,7 @@ Partial Public Class frmMain
                 End If
             End While
         Catch ex As Exception
-            fctGestionDesErreurs.BP_Log(ex.Message & ex.StackTrace.ToString)
+            fctGestionDesErreurs.BP_Log(ex.Message & ex.StackTrace)
         End Try
         SR.Close()
 
@@ -190,7 +190,7 @@ Partial Public Class frmMain
                 End If
             End While
         Catch ex As Exception
-            fctGestionDesErreurs.BP_Log(ex.Message & ex.StackTrace.ToString)
+            fctGestionDesErreurs.BP_Log(ex.Message & ex.StackTrace)
         End Try
         SR.Close()
 
@@ -265,7 +265,7 @@ Partial Public Class frmMain
                     '###################################################
                 End While
             Catch ex As Exception
-                fctGestionDesErreurs.BP_Log(ex.Message & ex.StackTrace.ToString)
+                fctGestionDesErreurs.BP_Log(ex.Message & ex.StackTrace)
             End Try
             SR.Close()
 
@@ -368,7 +368,7 @@ Partial Public Class frmMain
                     End If
                 End While
             Catch ex As Exception
-                fctGestionDesErreurs.BP_Log(ex.Message & ex.StackTrace.ToString)
+                fctGestionDesErreurs.BP_Log(ex.Message & ex.StackTrace)
             End Try
             SR.Close()
 
@@ -406,7 +406,7 @@ Partial Public Class frmMain
                         End If
                     End While
                 Catch ex As Exception
-                    fctGestionDesErreurs.BP_Log(ex.Message & ex.StackTrace.ToString)
+                    fctGestionDesErreurs.BP_Log(ex.Message & ex.StackTrace)
                 End Try
                 SR.Close()
                 If bPresence = True Then

@@ -66,7 +66,7 @@ Partial Public Class frmMain
             Call EnregistreCeDocument(contenu, chemin_document)
         Catch ex As Exception
             ' Any failure while building the page is logged and the document 538 is not written.
-            fctGestionDesErreurs.BP_Log(ex.Message & ex.StackTrace.ToString)
+            fctGestionDesErreurs.BP_Log(ex.Message & ex.StackTrace)
         End Try
     End Sub
 
@@ -449,7 +449,7 @@ Partial Public Class frmMain
                 End If
             Next
         Catch ex As Exception
-            fctGestionDesErreurs.BP_Log(ex.Message & ex.StackTrace.ToString)
+            fctGestionDesErreurs.BP_Log(ex.Message & ex.StackTrace)
         End Try
         syn_cell_por = ""
         Try

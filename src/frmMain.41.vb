@@ -418,7 +418,7 @@ Partial Public Class frmMain
             fctNavigationGenerale.EmplacementDuFichier(471, Emplacement_Grammaires)
             fctNavigationGenerale.EnregistreCeDocument(Contenu_Grammaires, Emplacement_Grammaires)
         Catch ex As Exception
-            fctGestionDesErreurs.BP_Log(ex.Message & ex.StackTrace.ToString & vbNewLine & ex.Message & vbNewLine & ex.StackTrace)
+            fctGestionDesErreurs.BP_Log(ex.Message & ex.StackTrace & vbNewLine & ex.Message & vbNewLine & ex.StackTrace)
         End Try
     End Sub
 End Class

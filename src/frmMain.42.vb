@@ -133,7 +133,7 @@ PrendreJusquaFinDuFichier:
                             Info_Bibli = ""
 
                         Catch ex As Exception
-                            MessageBox.Show(ex.Message & ex.StackTrace.ToString)
+                            MessageBox.Show(ex.Message & ex.StackTrace)
                         End Try
 
                         frmWeb.EmplacementBibliotheque(Help_4, Info_Bibli)
@@ -172,7 +172,7 @@ PrendreJusquaFinDuFichier:
             Loop
 
         Catch ex As Exception
-            fctGestionDesErreurs.BP_Log(ex.Message & ex.StackTrace.ToString)
+            fctGestionDesErreurs.BP_Log(ex.Message & ex.StackTrace)
         End Try
 
 FinDeRechercheEncyclo:
@@ -376,7 +376,7 @@ FinLeTraitement:
                     End If
                 Loop
             Catch ex As Exception
-                fctGestionDesErreurs.BP_Log(ex.Message & ex.StackTrace.ToString)
+                fctGestionDesErreurs.BP_Log(ex.Message & ex.StackTrace)
             End Try
 
             SingulariteBibl_EN.Close()

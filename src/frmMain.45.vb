@@ -71,7 +71,7 @@ Partial Public Class frmMain
                 End If
             Loop
         Catch ex As Exception
-            fctGestionDesErreurs.BP_Log(ex.Message & ex.StackTrace.ToString)
+            fctGestionDesErreurs.BP_Log(ex.Message & ex.StackTrace)
         End Try
         ' Close runs after the Try because the Catch swallows read errors.
         SourceLue.Close()
@@ -151,7 +151,7 @@ Partial Public Class frmMain
                 End If
             Loop
         Catch ex As Exception
-            fctGestionDesErreurs.BP_Log(ex.Message & ex.StackTrace.ToString)
+            fctGestionDesErreurs.BP_Log(ex.Message & ex.StackTrace)
         End Try
         SourceLue.Close()
         If Parallele_Bibl_chapitre <> "" Then
@@ -180,7 +180,7 @@ Partial Public Class frmMain
                 End If
             Loop
         Catch ex As Exception
-            fctGestionDesErreurs.BP_Log(ex.Message & ex.StackTrace.ToString)
+            fctGestionDesErreurs.BP_Log(ex.Message & ex.StackTrace)
         End Try
         SourceLue.Close()
         If Parall_AT_NT <> "" Then
@@ -228,7 +228,7 @@ Partial Public Class frmMain
                     End If
                 Loop
             Catch ex As Exception
-                fctGestionDesErreurs.BP_Log(ex.Message & ex.StackTrace.ToString)
+                fctGestionDesErreurs.BP_Log(ex.Message & ex.StackTrace)
             End Try
             SourceLue.Close()
 
@@ -307,7 +307,7 @@ Partial Public Class frmMain
                     End If
                 Loop
             Catch ex As Exception
-                fctGestionDesErreurs.BP_Log(ex.Message & ex.StackTrace.ToString)
+                fctGestionDesErreurs.BP_Log(ex.Message & ex.StackTrace)
             End Try
             SourceLue.Close()
             If Parall_NT_AT <> "" Then
@@ -340,7 +340,7 @@ Partial Public Class frmMain
                         End If
                     Loop
                 Catch ex As Exception
-                    fctGestionDesErreurs.BP_Log(ex.Message & ex.StackTrace.ToString)
+                    fctGestionDesErreurs.BP_Log(ex.Message & ex.StackTrace)
                 End Try
                 SourceLue.Close()
                 If TrouvParall = True Then

@@ -80,7 +80,7 @@ Partial Public Class frmMain
                 End If
             Loop
         Catch ex As Exception
-            BP_Log(ex.Message & ex.StackTrace.ToString)
+            BP_Log(ex.Message & ex.StackTrace)
         End Try
         StrReader.Close()
         If TrouveBibliques = True Then
@@ -152,7 +152,7 @@ Partial Public Class frmMain
                 End If
             Loop
         Catch ex As Exception
-            BP_Log(ex.Message & ex.StackTrace.ToString)
+            BP_Log(ex.Message & ex.StackTrace)
         End Try
         StrReader.Close()
 
@@ -183,7 +183,7 @@ Partial Public Class frmMain
                 End If
             Loop
         Catch ex As Exception
-            BP_Log(ex.Message & ex.StackTrace.ToString)
+            BP_Log(ex.Message & ex.StackTrace)
         End Try
         StrReader.Close()
 
@@ -234,7 +234,7 @@ Partial Public Class frmMain
                     End If
                 Loop
             Catch ex As Exception
-                BP_Log(ex.Message & ex.StackTrace.ToString)
+                BP_Log(ex.Message & ex.StackTrace)
             End Try
             StrReader.Close()
 
@@ -309,7 +309,7 @@ Partial Public Class frmMain
                     End If
                 Loop
             Catch ex As Exception
-                BP_Log(ex.Message & ex.StackTrace.ToString)
+                BP_Log(ex.Message & ex.StackTrace)
             End Try
             StrReader.Close()
             If Jude_Bibli <> "" Then
@@ -342,7 +342,7 @@ Partial Public Class frmMain
                         End If
                     Loop
                 Catch ex As Exception
-                    BP_Log(ex.Message & ex.StackTrace.ToString)
+                    BP_Log(ex.Message & ex.StackTrace)
                 End Try
                 StrReader.Close()
 

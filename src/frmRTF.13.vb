@@ -101,7 +101,7 @@ Partial Public Class frmRTF
 
         Catch ex As Exception
             ' On any error the menu stays as far as it was built, and the error is only logged.
-            fctGestionDesErreurs.BP_Log(ex.Message & ex.StackTrace.ToString)
+            fctGestionDesErreurs.BP_Log(ex.Message & ex.StackTrace)
         End Try
 
     End Sub
@@ -219,7 +219,7 @@ Partial Public Class frmRTF
             End If
 
         Catch ex As Exception
-            fctGestionDesErreurs.BP_Log(ex.Message & ex.StackTrace.ToString)
+            fctGestionDesErreurs.BP_Log(ex.Message & ex.StackTrace)
         End Try
 
     End Sub

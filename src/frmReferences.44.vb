@@ -375,7 +375,7 @@ Partial Public Class frmReferences
 
         Catch ex As Exception
 
-            fctGestionDesErreurs.BP_Log(ex.Message & ex.StackTrace.ToString & vbCrLf & ex.Message & vbCrLf & ex.StackTrace)
+            fctGestionDesErreurs.BP_Log(ex.Message & ex.StackTrace & vbCrLf & ex.Message & vbCrLf & ex.StackTrace)
 
         End Try
 

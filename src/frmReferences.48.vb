@@ -164,7 +164,7 @@ Partial Public Class frmReferences
 
         Catch ex As Exception
 
-            BP_Log(ex.Message & ex.StackTrace.ToString)
+            BP_Log(ex.Message & ex.StackTrace)
 
         End Try
 

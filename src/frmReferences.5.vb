@@ -243,7 +243,7 @@ Partial Public Class frmReferences
                     End If
                 End While
             Catch ex As Exception
-                BP_Log(ex.Message & ex.StackTrace.ToString)
+                BP_Log(ex.Message & ex.StackTrace)
             End Try
             lecteur2.Close()
             If encyclopediesMonters Then
@@ -431,7 +431,7 @@ debut2:
             End While
 
         Catch ex As Exception
-            BP_Log(ex.Message & ex.StackTrace.ToString)
+            BP_Log(ex.Message & ex.StackTrace)
         End Try
 
         flux2_infos_Bible2.Close()

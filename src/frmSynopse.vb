@@ -1127,7 +1127,7 @@ Public Class frmSynopse
             Next
 
         Catch ex As Exception
-            fctGestionDesErreurs.BP_Log(ex.Message & ex.StackTrace.ToString)
+            fctGestionDesErreurs.BP_Log(ex.Message & ex.StackTrace)
         End Try
 
         'Enregistrer le document
