@@ -377,63 +377,63 @@ Partial Module fctNavigationGenerale 'Everything in this MODULE is *not* ready f
         fctPersonnages.Arranger_StrongDuVerset()
         EmplacementDuFichier(89, base)
         Dim iv As String = ""
-        Dim titi As String = ""
+        Dim strongsVerset As String = ""
         Dim sr As New System.IO.StreamReader(base)
-        titi = sr.ReadToEnd
+        strongsVerset = sr.ReadToEnd
         sr.Close()
-        Dim abc() As String = titi.Split(vbCrLf)
+        Dim lignesStrongs() As String = strongsVerset.Split(vbCrLf)
         Dim abc1() As String = iv.Split(vbCrLf)
-        Dim bcd As String = ""
+        Dim entreeCourante As String = ""
         Dim bcd1 As String = ""
         Dim def() As String = Nothing
         EmplacementDuFichier(140, base)
         sr = New System.IO.StreamReader(base)
         iv = sr.ReadToEnd
         sr.Close()
-        Dim xyz() As String = iv.Split(vbCrLf)
-        Dim zyx As String = ""
-        Dim zyc As String = ""
-        Dim zyx2 As String = ""
-        For i = LBound(xyz) To UBound(xyz)
-            iv = xyz(i)
+        Dim lignesExpressions() As String = iv.Split(vbCrLf)
+        Dim strong1 As String = ""
+        Dim strong2 As String = ""
+        Dim trouvees As String = ""
+        For i = LBound(lignesExpressions) To UBound(lignesExpressions)
+            iv = lignesExpressions(i)
             iv = Trim(iv)
             ' Stops at the first empty entry; later entries are not checked.
             If iv = "" Then Exit For
 
             'D'abord, on doit voir si les Strong isolés sont dans le .Text
-            zyx = Mid(iv, InStr(iv, "-") + 1, iv.Length)
-            zyx = Mid(zyx, 1, InStr(zyx, ";") - 1)
-            bcd = iv
-            zyc = Mid(iv, InStr(iv, ";") + 1, iv.Length)
-            zyc = Mid(zyc, 1, InStr(zyc, "@") - 1)
+            strong1 = Mid(iv, InStr(iv, "-") + 1, iv.Length)
+            strong1 = Mid(strong1, 1, InStr(strong1, ";") - 1)
+            entreeCourante = iv
+            strong2 = Mid(iv, InStr(iv, ";") + 1, iv.Length)
+            strong2 = Mid(strong2, 1, InStr(strong2, "@") - 1)
 
             ' The leading CRLF lets the first number of the file match the CRLF-delimited search.
-            titi = vbCrLf & titi
+            strongsVerset = vbCrLf & strongsVerset
 
-            If InStr(titi, vbCrLf & zyx & vbCrLf) <> 0 And InStr(titi, vbCrLf & zyc & vbCrLf) <> 0 Then
-                zyx2 &= "," & iv
+            If InStr(strongsVerset, vbCrLf & strong1 & vbCrLf) <> 0 And InStr(strongsVerset, vbCrLf & strong2 & vbCrLf) <> 0 Then
+                trouvees &= "," & iv
                 Exit For
             End If
 
         Next
-        ' Only whether zyx2 is non-empty is used. The tooltip is built from iv, zyx and zyc of
+        ' Only whether trouvees is non-empty is used. The tooltip is built from iv, strong1 and strong2 of
         ' the first matching entry, where the loop stopped.
-        If zyx2 <> "" Then
-            Dim zyx1 As String = ""
+        If trouvees <> "" Then
+            Dim infoBabut As String = ""
             Dim cf As String = ""
-            Dim zyc1 As String = ""
-            zyx1 = Mid(iv, 1, InStr(iv, "-") - 1)
-            Strong_To_Uni("hébreu", zyx, cf)
-            Strong_To_Uni("hébreu", zyc, zyc1)
+            Dim strong2Uni As String = ""
+            infoBabut = Mid(iv, 1, InStr(iv, "-") - 1)
+            Strong_To_Uni("hébreu", strong1, cf)
+            Strong_To_Uni("hébreu", strong2, strong2Uni)
             iv = Mid(iv, InStr(iv, "@") + 1, iv.Length)
-            zyx1 = "Babut §" & zyx1 & " = " & cf & " + " & zyc1 & " : " & iv
+            infoBabut = "Babut §" & infoBabut & " = " & cf & " + " & strong2Uni & " : " & iv
             frmMain.btnInfoContextuelles.Enabled = True
-            frmMain.btnInfoContextuelles.ToolTipText &= vbCrLf & zyx1
+            frmMain.btnInfoContextuelles.ToolTipText &= vbCrLf & infoBabut
         End If
 
         'Comment on voit la chose, en premier lieu ?
-        'abc() Texte Massorétique
-        'Si zyx est dans abc(), alors c'est une idiomatique, mais seulement si zyc est aussi dans le même verset. Sinon, c'est une analogie Sumer. Akkad.
+        'lignesStrongs() Texte Massorétique
+        'Si strong1 est dans lignesStrongs(), alors c'est une idiomatique, mais seulement si strong2 est aussi dans le même verset. Sinon, c'est une analogie Sumer. Akkad.
 
     End Sub
 
