@@ -25,96 +25,96 @@ Partial Public Class frmReferences
         Dim contenu5 As String = ""
         Dim ligne2 As String = ""
         Dim pat2 As String = ""
-        Dim qsdqsd As String = ""
-        Dim xvxv As String = ""
+        Dim cheminFormat As String = ""
+        Dim cheminImage As String = ""
         Dim titre As String = ""
-        Dim vbvb As String = ""
-        Dim asas As String = ""
+        Dim modeleImage As String = ""
+        Dim formatHtml As String = ""
         ' The Visuels_Format read runs before On Error Resume Next, so a missing or unreadable
         ' file raises out of this method.
-        EmplacementDuFichier(Visuels_Format, qsdqsd)
+        EmplacementDuFichier(Visuels_Format, cheminFormat)
         EmplacementDuFichier(Visuels_Definition_Format, pat2)
-        Dim ss22 As New StreamReader(qsdqsd)
-        asas = ss22.ReadToEnd
+        Dim ss22 As New StreamReader(cheminFormat)
+        formatHtml = ss22.ReadToEnd
         ss22.Close()
 
         Dim cpt As Integer = 0
-        EmplacementDuFichier(Visuels_Dossier, xvxv)
+        EmplacementDuFichier(Visuels_Dossier, cheminImage)
         ligne = Mid(ligne, InStr(ligne, ";") + 1, ligne.Length)
-        xvxv = xvxv & "\Visuels\" & mot & ".jpg"
-        If File.Exists(xvxv) Then
+        cheminImage = cheminImage & "\Visuels\" & mot & ".jpg"
+        If File.Exists(cheminImage) Then
             Dim LIG As New StreamReader(pat2)
-            vbvb = LIG.ReadToEnd
+            modeleImage = LIG.ReadToEnd
             LIG.Close()
             contenu_tot = contenu_tot & "|" & Trim(ligne)
-            vbvb = Replace(vbvb, "lien_image", xvxv)
-            vbvb = Replace(vbvb, "titre_image", titre)
-            contenu5 = vbvb
+            modeleImage = Replace(modeleImage, "lien_image", cheminImage)
+            modeleImage = Replace(modeleImage, "titre_image", titre)
+            contenu5 = modeleImage
             contenu5 = "<td width=''>" & contenu5 & "</td>"
             cpt = cpt + 1
             ligne2 = ligne2 & " " & contenu5
         Else
-            EmplacementDuFichier(Visuels_Dossier, xvxv)
+            EmplacementDuFichier(Visuels_Dossier, cheminImage)
             ligne = Mid(ligne, InStr(ligne, ";") + 1, ligne.Length)
             Dim mot_sans_accents As String = mot
             EnleveAccentsFrancais(mot_sans_accents)
-            xvxv = xvxv & "\Visuels\" & mot_sans_accents & ".jpg"
-            If File.Exists(xvxv) Then
+            cheminImage = cheminImage & "\Visuels\" & mot_sans_accents & ".jpg"
+            If File.Exists(cheminImage) Then
                 Dim LIG As New StreamReader(pat2)
-                vbvb = LIG.ReadToEnd
+                modeleImage = LIG.ReadToEnd
                 LIG.Close()
                 contenu_tot = contenu_tot & "|" & Trim(ligne)
-                vbvb = Replace(vbvb, "lien_image", xvxv)
-                vbvb = Replace(vbvb, "titre_image", titre)
-                contenu5 = vbvb
+                modeleImage = Replace(modeleImage, "lien_image", cheminImage)
+                modeleImage = Replace(modeleImage, "titre_image", titre)
+                contenu5 = modeleImage
                 contenu5 = "<td width=''>" & contenu5 & "</td>"
                 cpt = cpt + 1
                 ligne2 = ligne2 & " " & contenu5
             Else
-                EmplacementDuFichier(Visuels_Dossier, xvxv)
+                EmplacementDuFichier(Visuels_Dossier, cheminImage)
                 ligne = Mid(ligne, InStr(ligne, ";") + 1, ligne.Length)
                 EnleveAccentsFrancais(mot_sans_accents)
-                xvxv = xvxv & "\Visuels\" & mot_sans_accents & " (1).jpg"
-                If File.Exists(xvxv) Then
+                cheminImage = cheminImage & "\Visuels\" & mot_sans_accents & " (1).jpg"
+                If File.Exists(cheminImage) Then
                     Dim LIG As New StreamReader(pat2)
-                    vbvb = LIG.ReadToEnd
+                    modeleImage = LIG.ReadToEnd
                     LIG.Close()
                     contenu_tot = contenu_tot & "|" & Trim(ligne)
-                    vbvb = Replace(vbvb, "lien_image", xvxv)
-                    vbvb = Replace(vbvb, "titre_image", titre)
-                    contenu5 = vbvb
+                    modeleImage = Replace(modeleImage, "lien_image", cheminImage)
+                    modeleImage = Replace(modeleImage, "titre_image", titre)
+                    contenu5 = modeleImage
                     contenu5 = "<td width=''>" & contenu5 & "</td>"
                     cpt = cpt + 1
                     ligne2 = ligne2 & " " & contenu5
                 Else
-                    EmplacementDuFichier(Visuels_Dossier, xvxv)
+                    EmplacementDuFichier(Visuels_Dossier, cheminImage)
                     ligne = Mid(ligne, InStr(ligne, ";") + 1, ligne.Length)
                     EnleveAccentsFrancais(mot_sans_accents)
-                    xvxv = xvxv & "\Visuels\" & mot_sans_accents & " (2).jpg"
-                    If File.Exists(xvxv) Then
+                    cheminImage = cheminImage & "\Visuels\" & mot_sans_accents & " (2).jpg"
+                    If File.Exists(cheminImage) Then
                         Dim LIG As New StreamReader(pat2)
-                        vbvb = LIG.ReadToEnd
+                        modeleImage = LIG.ReadToEnd
                         LIG.Close()
                         contenu_tot = contenu_tot & "|" & Trim(ligne)
-                        vbvb = Replace(vbvb, "lien_image", xvxv)
-                        vbvb = Replace(vbvb, "titre_image", titre)
-                        contenu5 = vbvb
+                        modeleImage = Replace(modeleImage, "lien_image", cheminImage)
+                        modeleImage = Replace(modeleImage, "titre_image", titre)
+                        contenu5 = modeleImage
                         contenu5 = "<td width=''>" & contenu5 & "</td>"
                         cpt = cpt + 1
                         ligne2 = ligne2 & " " & contenu5
                     Else
-                        EmplacementDuFichier(Visuels_Dossier, xvxv)
+                        EmplacementDuFichier(Visuels_Dossier, cheminImage)
                         ligne = Mid(ligne, InStr(ligne, ";") + 1, ligne.Length)
                         EnleveAccentsFrancais(mot_sans_accents)
-                        xvxv = xvxv & "\Visuels\" & mot_sans_accents & " (3).jpg"
-                        If File.Exists(xvxv) Then
+                        cheminImage = cheminImage & "\Visuels\" & mot_sans_accents & " (3).jpg"
+                        If File.Exists(cheminImage) Then
                             Dim LIG As New StreamReader(pat2)
-                            vbvb = LIG.ReadToEnd
+                            modeleImage = LIG.ReadToEnd
                             LIG.Close()
                             contenu_tot = contenu_tot & "|" & Trim(ligne)
-                            vbvb = Replace(vbvb, "lien_image", xvxv)
-                            vbvb = Replace(vbvb, "titre_image", titre)
-                            contenu5 = vbvb
+                            modeleImage = Replace(modeleImage, "lien_image", cheminImage)
+                            modeleImage = Replace(modeleImage, "titre_image", titre)
+                            contenu5 = modeleImage
                             contenu5 = "<td width=''>" & contenu5 & "</td>"
                             cpt = cpt + 1
                             ligne2 = ligne2 & " " & contenu5
@@ -145,20 +145,20 @@ Partial Public Class frmReferences
             ' by a comma. So "pain" also matches " pains;".
             If CetteLigneContientMaRecherche(s, mot_fr, code_source_html) Or CetteLigneContientMaRecherche(s, Mid(mot_fr, 1, mot_fr.Length - 1), code_source_html) Or InStr(s.ToLower, " " & mot2.ToLower & " ") <> 0 Or InStr(s.ToLower, " " & mot2.ToLower & ",") <> 0 Or InStr(s.ToLower, " " & mot2.ToLower & ";") <> 0 Or Strings.Left(s.ToLower, mot2.Length + 1) = mot2.ToLower & "," Or InStr(s.ToLower, " " & mot3.ToLower & " ") <> 0 Or InStr(s.ToLower, " " & mot3.ToLower & ",") <> 0 Or InStr(s.ToLower, " " & mot3.ToLower & ";") <> 0 Or Strings.Left(s.ToLower, mot3.Length + 1) = mot3.ToLower & "," Then
                 Dim LIG As New StreamReader(pat2)
-                vbvb = LIG.ReadToEnd
+                modeleImage = LIG.ReadToEnd
                 LIG.Close()
                 contenu_tot = contenu_tot & "|" & Trim(s)
-                EmplacementDuFichier(Visuels_Dossier, xvxv)
+                EmplacementDuFichier(Visuels_Dossier, cheminImage)
                 ' The image name is the text after the second ";" when there is one.
                 ' "Agneau;x;agneau1" and "Agneau;agneau1" both give "agneau1".
                 s = Mid(s, InStr(s, ";") + 1, s.Length)
                 If InStr(s, ";") <> 0 Then
                     s = Mid(s, InStr(s, ";") + 1)
                 End If
-                xvxv = xvxv & "\Visuels\" & s & ".jpg"
-                vbvb = Replace(vbvb, "lien_image", xvxv)
-                vbvb = Replace(vbvb, "titre_image", titre)
-                contenu5 = vbvb
+                cheminImage = cheminImage & "\Visuels\" & s & ".jpg"
+                modeleImage = Replace(modeleImage, "lien_image", cheminImage)
+                modeleImage = Replace(modeleImage, "titre_image", titre)
+                contenu5 = modeleImage
                 ' Every fifteenth picture cell (the 15th, 30th and so on, up to the 150th)
                 ' gets a row tag appended. The counter includes the picture added by the
                 ' file-name chain above. Past 150 cells no further row breaks are inserted.
@@ -176,17 +176,17 @@ Partial Public Class frmReferences
         Linguistique_stm.Close()
 
         ligne2 = "<table width='' border='0'>" & ligne2 & " </tr></table>"
-        Dim ddd As String = ""
-        EmplacementDuFichier(Visuels_Entete_Definition, ddd)
+        Dim cheminEntete As String = ""
+        EmplacementDuFichier(Visuels_Entete_Definition, cheminEntete)
         Dim entree As String = "<font face = 'Gentium' size = '3'></b> "
         ' contenu_tot stays empty only when no picture was added, and then the table is
         ' replaced by the no-entry message.
         If contenu_tot = "" Then ligne2 = "<br>Aucune entrée."
-        ligne2 = asas & entree & ligne2
-        Dim hhh As String = ""
-        EmplacementDuFichier(Visuels_Definition, hhh)
+        ligne2 = formatHtml & entree & ligne2
+        Dim cheminDefinition As String = ""
+        EmplacementDuFichier(Visuels_Definition, cheminDefinition)
 
-        EnregistreCeDocument(ligne2, hhh)
+        EnregistreCeDocument(ligne2, cheminDefinition)
     End Sub
 
     ''' <summary>
@@ -209,10 +209,10 @@ Partial Public Class frmReferences
                 ' The chapter prefix keeps the colon, so "Jn 3:16" gives "Jn 3:".
                 spepartie = Mid(rech, 1, InStr(rech, ":"))
 
-                Dim xxyy As String = StrReverse(rech)
+                Dim rechInverse As String = StrReverse(rech)
                 ' The book is everything before the last space, found by reversing: "Jn 3:16"
                 ' gives "Jn" and "1 Jn 3:16" gives "1 Jn".
-                livresource = StrReverse(Mid(xxyy, InStr(xxyy, " ") + 1))
+                livresource = StrReverse(Mid(rechInverse, InStr(rechInverse, " ") + 1))
 
                 DecodeAbrev(livresource, livresource2)
             End If
@@ -283,8 +283,8 @@ Partial Public Class frmReferences
         Dim s3 As String = ""
         Dim s4 As String = ""
         Dim s6 As String = ""
-        Dim sss As String = ""
-        Dim xxx As String = ""
+        Dim libelle As String = ""
+        Dim langue As String = ""
         Dim css As String = ""
         css = "<style>A:link {text-decoration:none; color:black } A:visited {text-decoration:none; color:black " & _
         "} A:hover {text-decoration:none; color:red}</style>"
@@ -310,33 +310,33 @@ Partial Public Class frmReferences
                     s6 = Replace(s6, "|", "")
 
                     ' Any first letter other than "H" is treated as Greek.
-                    xxx = Mid(s2, 1, 1)
-                    If xxx = "H" Then
-                        xxx = "hébreu"
+                    langue = Mid(s2, 1, 1)
+                    If langue = "H" Then
+                        langue = "hébreu"
                     Else
-                        xxx = "grec"
+                        langue = "grec"
                     End If
 
-                    Definition_Strong_Simplifiee(xxx, s6, s3, s4, False)
+                    Definition_Strong_Simplifiee(langue, s6, s3, s4, False)
 
 
-                    If xxx = "grec" Then
+                    If langue = "grec" Then
 
                         If s6 <> "" Then
-                            sss = "<font face = 'SBL Greek' size = '4'>" & s3 & "</font>" & "	(" & Trim(s4) & ", " & s6 & ")"
+                            libelle = "<font face = 'SBL Greek' size = '4'>" & s3 & "</font>" & "	(" & Trim(s4) & ", " & s6 & ")"
                         End If
 
                     Else
 
                         If s6 <> "" Then
-                            sss = "<font face = 'SBL Hebrew' size = '5'>" & s3 & "</font>" & "	(" & Trim(s4) & ", " & s6 & ")"
+                            libelle = "<font face = 'SBL Hebrew' size = '5'>" & s3 & "</font>" & "	(" & Trim(s4) & ", " & s6 & ")"
                         End If
 
                     End If
 
                     ' The link target has the form "#*STR_G427", which
                     ' Lancer_Definition_Linguistique_frmReferences takes apart.
-                    s = s & "<br><br><img src='..\pics\icopng\ferme.jpg' border='0' /> " & " <a href = #*STR_" & Mid(s2, 1, 1) & s6 & ">" & sss & "</a>"
+                    s = s & "<br><br><img src='..\pics\icopng\ferme.jpg' border='0' /> " & " <a href = #*STR_" & Mid(s2, 1, 1) & s6 & ">" & libelle & "</a>"
 
                 End If
             Loop
@@ -355,10 +355,10 @@ Partial Public Class frmReferences
         End If
 
 
-        Dim hhh As String = ""
-        EmplacementDuFichier(Script_JavaScript, hhh)
+        Dim cheminScript As String = ""
+        EmplacementDuFichier(Script_JavaScript, cheminScript)
         ' The page is saved to the Script_JavaScript location and also handed back through wb.
-        EnregistreCeDocument(s, hhh)
+        EnregistreCeDocument(s, cheminScript)
 
         wb = s
 
@@ -410,13 +410,13 @@ Partial Public Class frmReferences
                     Definition_Strong_Simplifiee("grec", s6, s3, s4, False)
 
                     'transliteration du mot grec
-                    Dim ptaag As String = ""
-                    Dim ptaa4 As String = ""
-                    Dim baa5 As String = ""
-                    Dim baa6 As String = ""
-                    Dim baa7 As String = ""
+                    Dim motBeta As String = ""
+                    Dim motUniSansAccents As String = ""
+                    Dim lemmeBeta As String = ""
+                    Dim lemmeUniSansAccents As String = ""
+                    Dim definitionLemme As String = ""
 
-                    AnalyseMotGrec_Strong_New(str2, ptaag, ptaa4, s6, baa5, baa6, baa7, str1)
+                    AnalyseMotGrec_Strong_New(str2, motBeta, motUniSansAccents, s6, lemmeBeta, lemmeUniSansAccents, definitionLemme, str1)
 
                     '●'la racine du mot grec, entre parentheses, sera proposee ensuite pour la recherche
                     If s6 <> "" Then
@@ -447,9 +447,9 @@ Partial Public Class frmReferences
             s5 = "<b> Pas de résultat.</b>"
         End If
 
-        Dim hhh As String = ""
-        EmplacementDuFichier(Script_JavaScript, hhh)
-        EnregistreCeDocument(s5, hhh)
+        Dim cheminScript As String = ""
+        EmplacementDuFichier(Script_JavaScript, cheminScript)
+        EnregistreCeDocument(s5, cheminScript)
         wb = s5
 
     End Sub
@@ -530,9 +530,9 @@ Partial Public Class frmReferences
             s5 = "<b> Pas de résultat.</b>"
         End If
 
-        Dim hhh As String = ""
-        EmplacementDuFichier(Script_JavaScript, hhh)
-        EnregistreCeDocument(s5, hhh)
+        Dim cheminScript As String = ""
+        EmplacementDuFichier(Script_JavaScript, cheminScript)
+        EnregistreCeDocument(s5, cheminScript)
         wb = s5
 
     End Sub
