@@ -169,7 +169,7 @@ Partial Public Class frmReferences
         Dim mot_trouve As String = ""
         Dim definition_lue As String = ""
         Dim definition_affichee As String = ""
-        Dim zzzz As String = ""
+        Dim motVedette As String = ""
 
         Try
             While (Sr_Dictionnaire.Peek() <> -1)
@@ -177,8 +177,8 @@ Partial Public Class frmReferences
                 Do While InStr(ligne, chaine_recherchee) <> 0
                     ' Takes the text between the first ":" and the first "]". For example,
                     ' "[[@Headword:ABEL]]" gives "ABEL]]" here and "ABEL" on the next line.
-                    zzzz = Mid(ligne, InStr(ligne, ":") + 1, ligne.Length)
-                    zzzz = Mid(zzzz, 1, InStr(zzzz, "]") - 1)
+                    motVedette = Mid(ligne, InStr(ligne, ":") + 1, ligne.Length)
+                    motVedette = Mid(motVedette, 1, InStr(motVedette, "]") - 1)
                     While (1)
                         ligne = Sr_Dictionnaire.ReadLine()
                         ' Exit While rather than Exit Try lets the outer scan go on, so every
@@ -190,7 +190,7 @@ Partial Public Class frmReferences
                         ' Unlike the Definition methods, blank lines are kept here.
                         definition_lue = definition_lue & vbNewLine & ligne
                     End While
-                    definition_affichee = definition_affichee & vbNewLine & "<b>" & zzzz & "</b><br>" & definition_lue
+                    definition_affichee = definition_affichee & vbNewLine & "<b>" & motVedette & "</b><br>" & definition_lue
                     definition_lue = ""
 
                 Loop
@@ -311,14 +311,14 @@ Partial Public Class frmReferences
         Dim mot_trouve As String = ""
         Dim definition_lue As String = ""
         Dim definition_affichee As String = ""
-        Dim zzzz As String = ""
+        Dim motVedette As String = ""
 
         Try
             While (Sr_Dictionnaire.Peek() <> -1)
                 ligne = Sr_Dictionnaire.ReadLine()
                 Do While InStr(ligne, chaine_recherchee) <> 0
-                    zzzz = Mid(ligne, InStr(ligne, ":") + 1, ligne.Length)
-                    zzzz = Mid(zzzz, 1, InStr(zzzz, "]") - 1)
+                    motVedette = Mid(ligne, InStr(ligne, ":") + 1, ligne.Length)
+                    motVedette = Mid(motVedette, 1, InStr(motVedette, "]") - 1)
                     While (1)
                         ligne = Sr_Dictionnaire.ReadLine()
                         If ligne Is Nothing Then Exit While
@@ -327,7 +327,7 @@ Partial Public Class frmReferences
                         If InStr(ligne, "@") <> 0 Then Exit While
                         definition_lue = definition_lue & vbNewLine & ligne
                     End While
-                    definition_affichee = definition_affichee & vbNewLine & "<b>" & zzzz & "</b><br>" & definition_lue
+                    definition_affichee = definition_affichee & vbNewLine & "<b>" & motVedette & "</b><br>" & definition_lue
                     definition_lue = ""
 
                 Loop
@@ -381,14 +381,14 @@ Partial Public Class frmReferences
         Dim ligne As String = ""
         Dim chaine_recherchee As String = "[[@Headword:" & Mid(mot, 1, 1).ToUpper & Mid(mot, 2, mot.Length).ToLower
         Dim mot_trouve As String = ""
-        Dim zzzz As String = ""
+        Dim motVedette As String = ""
 
         Try
             While (Sr_Dictionnaire.Peek() <> -1)
                 ligne = Sr_Dictionnaire.ReadLine()
                 If InStr(ligne, chaine_recherchee) <> 0 Then
-                    zzzz = Mid(ligne, InStr(ligne, ":") + 1, ligne.Length)
-                    zzzz = Mid(zzzz, 1, InStr(zzzz, "]") - 1)
+                    motVedette = Mid(ligne, InStr(ligne, ":") + 1, ligne.Length)
+                    motVedette = Mid(motVedette, 1, InStr(motVedette, "]") - 1)
                     While (1)
                         ligne = Sr_Dictionnaire.ReadLine()
                         If ligne Is Nothing Then Exit Try
@@ -428,14 +428,14 @@ Partial Public Class frmReferences
         Dim mot_trouve As String = ""
         Dim definition_lue As String = ""
         Dim definition_affichee As String = ""
-        Dim zzzz As String = ""
+        Dim motVedette As String = ""
 
         Try
             While (Sr_Dictionnaire.Peek() <> -1)
                 ligne = Sr_Dictionnaire.ReadLine()
                 Do While InStr(ligne, chaine_recherchee) <> 0
-                    zzzz = Mid(ligne, InStr(ligne, ":") + 1, ligne.Length)
-                    zzzz = Mid(zzzz, 1, InStr(zzzz, "]") - 1)
+                    motVedette = Mid(ligne, InStr(ligne, ":") + 1, ligne.Length)
+                    motVedette = Mid(motVedette, 1, InStr(motVedette, "]") - 1)
                     While (1)
                         ligne = Sr_Dictionnaire.ReadLine()
                         If ligne Is Nothing Then Exit While
@@ -444,7 +444,7 @@ Partial Public Class frmReferences
                         If InStr(ligne, "@") <> 0 Then Exit While
                         definition_lue = definition_lue & vbNewLine & ligne
                     End While
-                    definition_affichee = definition_affichee & vbNewLine & "<b>" & zzzz & "</b><br>" & definition_lue
+                    definition_affichee = definition_affichee & vbNewLine & "<b>" & motVedette & "</b><br>" & definition_lue
                     definition_lue = ""
 
                 Loop
