@@ -605,7 +605,7 @@ Module fctLectureDesModulesBibliques
         Dim ligne_s As String = ""
         Dim v As Boolean = False
         Dim vers_s As Integer = 0
-        Dim truc As String = ""
+        Dim champ As String = ""
         Try
             Do While s.Peek <> -1
                 ligne_s = s.ReadLine()
@@ -621,14 +621,14 @@ Module fctLectureDesModulesBibliques
                     ' "livre 12:7.4;mot" gives pos_verse 7 and pos_mot 4. A line with no "." after
                     ' its ":" makes Mid receive a length of -1 and throw; the Catch logs it and
                     ' the search ends.
-                    truc = Mid(ligne_s, InStr(ligne_s, ":") + 1, ligne_s.Length)
-                    truc = Mid(truc, 1, (InStr(truc, ".") - 1))
-                    truc = truc
-                    vers_s = CInt(Val(truc))
+                    champ = Mid(ligne_s, InStr(ligne_s, ":") + 1, ligne_s.Length)
+                    champ = Mid(champ, 1, (InStr(champ, ".") - 1))
+                    champ = champ
+                    vers_s = CInt(Val(champ))
                     pos_verse = vers_s
-                    truc = Mid(ligne_s, InStr(ligne_s, ".") + 1, Len(ligne_s))
-                    truc = Mid(truc, 1, (InStr(truc, ";") - 1))
-                    pos_mot = CInt(Val(truc))
+                    champ = Mid(ligne_s, InStr(ligne_s, ".") + 1, Len(ligne_s))
+                    champ = Mid(champ, 1, (InStr(champ, ";") - 1))
+                    pos_mot = CInt(Val(champ))
                     Exit Do
                 End If
 
@@ -650,14 +650,14 @@ Module fctLectureDesModulesBibliques
                     ligne_s = Replace(ligne_s, "/", "")
                     If InStr(ligne_s, mot) Then
                         v = True
-                        truc = Mid(ligne_s, InStr(ligne_s, ":") + 1, ligne_s.Length)
-                        truc = Mid(truc, 1, (InStr(truc, ".") - 1))
-                        truc = truc
-                        vers_s = CInt(Val(truc))
+                        champ = Mid(ligne_s, InStr(ligne_s, ":") + 1, ligne_s.Length)
+                        champ = Mid(champ, 1, (InStr(champ, ".") - 1))
+                        champ = champ
+                        vers_s = CInt(Val(champ))
                         pos_verse = vers_s
-                        truc = Mid(ligne_s, InStr(ligne_s, ".") + 1, Len(ligne_s))
-                        truc = Mid(truc, 1, (InStr(truc, ";") - 1))
-                        pos_mot = CInt(Val(truc))
+                        champ = Mid(ligne_s, InStr(ligne_s, ".") + 1, Len(ligne_s))
+                        champ = Mid(champ, 1, (InStr(champ, ";") - 1))
+                        pos_mot = CInt(Val(champ))
                         Exit Do
                     End If
                 Loop
