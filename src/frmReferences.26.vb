@@ -36,16 +36,16 @@ Partial Public Class frmReferences
         Dim LecteurVersets As New StreamReader(VersePath)
         Dim VerseContent As String = LecteurVersets.ReadToEnd
         LecteurVersets.Close()
-        Dim truc As New StreamReader(CheminCommentaire)
+        Dim srCommentaire As New StreamReader(CheminCommentaire)
         Dim isVerseInRange As Boolean = False
         Dim VerseInNote As String = ""
         Try
-            While truc.Peek <> -1
-                Verset = truc.ReadLine
+            While srCommentaire.Peek <> -1
+                Verset = srCommentaire.ReadLine
                 Verset = Trim(Verset)
                 If Verset = MonNotesBook Then
                     Do
-                        Verset = truc.ReadLine
+                        Verset = srCommentaire.ReadLine
                         ' Any line containing "@" starts another entry and ends the whole scan. If
                         ' this block ends that way, a range entry later in the file is never read.
                         If Verset Is Nothing OrElse InStr(Verset, "@") <> 0 Then Exit While
@@ -84,7 +84,7 @@ Partial Public Class frmReferences
                     If isVerseInRange = False Then
                     Else
                         Do
-                            Verset = truc.ReadLine
+                            Verset = srCommentaire.ReadLine
                             If Verset Is Nothing OrElse InStr(Verset, "@") <> 0 Then Exit While
                             Verset = Trim(Verset)
                             If Verset = "" Then
@@ -100,7 +100,7 @@ Partial Public Class frmReferences
             ' saved.
             BP_Log(ex.Message & ex.StackTrace)
         End Try
-        truc.Close()
+        srCommentaire.Close()
         If MonNotes <> "" Then
             VerseText = "x"
             Try
@@ -176,16 +176,16 @@ Partial Public Class frmReferences
         Dim LecteurVersets As New StreamReader(VersePath)
         Dim VerseContent As String = LecteurVersets.ReadToEnd
         LecteurVersets.Close()
-        Dim truc As New StreamReader(CheminCommentaire)
+        Dim srCommentaire As New StreamReader(CheminCommentaire)
         Dim isVerseInRange As Boolean = False
         Dim VerseInNote As String = ""
         Try
-            While truc.Peek <> -1
-                Verset = truc.ReadLine
+            While srCommentaire.Peek <> -1
+                Verset = srCommentaire.ReadLine
                 Verset = Trim(Verset)
                 If Verset = MonNotesBook Then
                     Do
-                        Verset = truc.ReadLine
+                        Verset = srCommentaire.ReadLine
                         If Verset Is Nothing OrElse InStr(Verset, "@") <> 0 Then Exit While
                         If IsNumeric(Microsoft.VisualBasic.Right(Verset, 1)) = True _
                             And InStr(Verset, ":") <> 0 _
@@ -211,7 +211,7 @@ Partial Public Class frmReferences
                     If isVerseInRange = False Then
                     Else
                         Do
-                            Verset = truc.ReadLine
+                            Verset = srCommentaire.ReadLine
                             If Verset Is Nothing OrElse InStr(Verset, "@") <> 0 Then Exit While
                             Verset = Trim(Verset)
                             If Verset = "" Then
@@ -225,7 +225,7 @@ Partial Public Class frmReferences
         Catch ex As Exception
             BP_Log(ex.Message & ex.StackTrace)
         End Try
-        truc.Close()
+        srCommentaire.Close()
         If MonNotes <> "" Then
             VerseText = "x"
             Try
@@ -288,16 +288,16 @@ Partial Public Class frmReferences
         Dim LecteurVersets As New StreamReader(VersePath)
         Dim VerseContent As String = LecteurVersets.ReadToEnd
         LecteurVersets.Close()
-        Dim truc As New StreamReader(CheminCommentaire)
+        Dim srCommentaire As New StreamReader(CheminCommentaire)
         Dim isVerseInRange As Boolean = False
         Dim VerseInNote As String = ""
         Try
-            While truc.Peek <> -1
-                Verset = truc.ReadLine
+            While srCommentaire.Peek <> -1
+                Verset = srCommentaire.ReadLine
                 Verset = Trim(Verset)
                 If Verset = MonNotesBook Then
                     Do
-                        Verset = truc.ReadLine
+                        Verset = srCommentaire.ReadLine
                         If Verset Is Nothing OrElse InStr(Verset, "@") <> 0 Then Exit While
                         If IsNumeric(Microsoft.VisualBasic.Right(Verset, 1)) = True _
                             And InStr(Verset, ":") <> 0 _
@@ -331,7 +331,7 @@ Partial Public Class frmReferences
                     If isVerseInRange = False Then
                     Else
                         Do
-                            Verset = truc.ReadLine
+                            Verset = srCommentaire.ReadLine
                             If Verset Is Nothing OrElse InStr(Verset, "@") <> 0 Then Exit While
                             Verset = Trim(Verset)
                             If Verset = "" Then
@@ -349,7 +349,7 @@ Partial Public Class frmReferences
         Catch ex As Exception
             BP_Log(ex.Message & ex.StackTrace)
         End Try
-        truc.Close()
+        srCommentaire.Close()
         If MonNotes <> "" Then
             VerseText = "x"
             Try
