@@ -439,7 +439,7 @@ Sortir:
     ''' </summary>
     Sub Grammaire_JouonMuraoka(ByVal livre As String, ByVal chapitre As String, ByVal verset As String, ByRef jm As String)
 
-        Dim Bekuibibli As String = ""
+        Dim ligneLue As String = ""
         Dim Branchlocator As String = ""
         Dim pirotte As Boolean = False
         Dim chapliz As String = ""
@@ -449,9 +449,9 @@ Sortir:
         chapliz = "@" & chapitre & ";"
         verstete = ";" & verset & ";"
 
-        fctNavigationGenerale.LivresFRtoEN(livre, Bekuibibli)
+        fctNavigationGenerale.LivresFRtoEN(livre, ligneLue)
 
-        Bekuibibli = "#" & Bekuibibli & ";"
+        ligneLue = "#" & ligneLue & ";"
 
         Dim emplacement As String = ""
         fctNavigationGenerale.EmplacementDuFichier(Locator.GrammaireJouonMuraoka, emplacement)
@@ -461,7 +461,7 @@ Sortir:
             Do While objReader.Peek() <> -1
                 Branchlocator = objReader.ReadLine()
                 Branchlocator = Trim(Branchlocator)
-                If Branchlocator = Bekuibibli Then
+                If Branchlocator = ligneLue Then
 
                     Do
                         Branchlocator = objReader.ReadLine()
@@ -533,7 +533,7 @@ ESSEULER:
 
     Sub Grammaire_Waltke(ByVal livre As String, ByVal chapitre As String, ByVal verset As String, ByRef ibhs As String)
 
-        Dim Bekuibibli As String = ""
+        Dim ligneLue As String = ""
         Dim Branchlocator As String = ""
         Dim pirotte As Boolean = False
 
@@ -542,7 +542,7 @@ ESSEULER:
         fctNavigationGenerale.LivresFRtoEN(livre, livre)
 
         ' This is a prefix key: "1:3;" matches a line starting "1:3;" but not "1:30;" or "11:3;".
-        Bekuibibli = chapitre & ":" & verset & ";"
+        ligneLue = chapitre & ":" & verset & ";"
 
         Dim emplacement As String = ""
         fctNavigationGenerale.EmplacementDuFichier(Locator.GrammaireWaltke, emplacement)
@@ -570,7 +570,7 @@ ESSEULER:
 
                         End If
 
-                    Loop Until Microsoft.VisualBasic.Left(Branchlocator, Bekuibibli.Length) = Bekuibibli
+                    Loop Until Microsoft.VisualBasic.Left(Branchlocator, ligneLue.Length) = ligneLue
 
                     pirotte = True
                     GoTo ESSEULER
@@ -602,13 +602,13 @@ ESSEULER:
 
     Sub Grammaire_BDF(ByVal livre As String, ByVal chapitre As String, ByVal verset As String, ByRef bdf As String)
 
-        Dim Bekuibibli As String = ""
+        Dim ligneLue As String = ""
         Dim Branchlocator As String = ""
         Dim pirotte As Boolean = False
 
         fctNavigationGenerale.LivresFRtoEN(livre, livre)
 
-        Bekuibibli = chapitre & ":" & verset & ";"
+        ligneLue = chapitre & ":" & verset & ";"
 
         Dim emplacement As String = ""
         fctNavigationGenerale.EmplacementDuFichier(Locator.ModeleTextes, emplacement)
@@ -638,7 +638,7 @@ ESSEULER:
 
                         End If
 
-                    Loop Until Microsoft.VisualBasic.Left(Branchlocator, Bekuibibli.Length) = Bekuibibli
+                    Loop Until Microsoft.VisualBasic.Left(Branchlocator, ligneLue.Length) = ligneLue
 
                     pirotte = True
                     GoTo ESSEULER
@@ -677,7 +677,7 @@ ESSEULER:
         fctNavigationGenerale.EmplacementDuFichier(Locator.Commentaire_KAD, check)
 
         Dim objReader As New System.IO.StreamReader(check)
-        Dim Bekuibibli As String = ""
+        Dim ligneLue As String = ""
         Dim verstete As String = ""
         Dim verstete2, verstete3, verstete4 As String
         verstete4 = Mid(mot, 1, 3)
@@ -695,12 +695,12 @@ ESSEULER:
         Dim codeintro As String = ""
 
         Try
-            Dim titi As Integer
+            Dim versetSuivant As Integer
             ' codeintro is the marker of the following verse. For "Gen 1:3", Val reads 3 and the
             ' marker is "#004"; for verse 12 it is "#0013", because "00" is not padded to a fixed
             ' width. If the conversion throws, codeintro stays empty.
-            titi = CInt(Val(Mid(mot, InStr(mot, ":") + 1, mot.Length)) + 1)
-            codeintro = "#00" & titi.ToString
+            versetSuivant = CInt(Val(Mid(mot, InStr(mot, ":") + 1, mot.Length)) + 1)
+            codeintro = "#00" & versetSuivant.ToString
         Catch ex As Exception
 
         End Try
@@ -712,24 +712,24 @@ ESSEULER:
 
         Try
             Do While objReader.Peek() <> -1
-                Bekuibibli = objReader.ReadLine()
+                ligneLue = objReader.ReadLine()
                 ' The heading line must contain both "@@" and the key; the second test compares
                 ' them case-insensitively. The trailing "</A>" in the key keeps "1:3" from
                 ' matching "1:30".
-                If (InStr(Bekuibibli, verstete2) <> 0 And InStr(Bekuibibli, "@@") <> 0) Or (InStr(Bekuibibli.ToLower, verstete2.ToLower) <> 0 And InStr(Bekuibibli, "@@") <> 0) Then
+                If (InStr(ligneLue, verstete2) <> 0 And InStr(ligneLue, "@@") <> 0) Or (InStr(ligneLue.ToLower, verstete2.ToLower) <> 0 And InStr(ligneLue, "@@") <> 0) Then
 
                     Do
-                        Bekuibibli = objReader.ReadLine()
+                        ligneLue = objReader.ReadLine()
                         ' The passage ends at the next "@@" heading or at the next verse marker.
                         ' An empty codeintro matches any non-empty line, so nothing would be
                         ' collected.
-                        If Bekuibibli Is Nothing Then
+                        If ligneLue Is Nothing Then
                             GoTo mm
                         End If
-                        If InStr(Bekuibibli, "@@") <> 0 Or InStr(Bekuibibli, codeintro) <> 0 Then
+                        If InStr(ligneLue, "@@") <> 0 Or InStr(ligneLue, codeintro) <> 0 Then
                             GoTo mm
                         End If
-                        verstete3 = verstete3 & vbCrLf & Bekuibibli
+                        verstete3 = verstete3 & vbCrLf & ligneLue
 
                     Loop
 
