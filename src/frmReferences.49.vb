@@ -111,7 +111,7 @@ sortie:
         Dim ln_heb_Strong As String = ""
         Dim TexteStrong As String = ""
 
-        Dim xxx As String = ""
+        Dim motUni As String = ""
         Dim compteur As Integer = 0
         Try
             Do While objReader.Peek <> -1
@@ -123,8 +123,8 @@ sortie:
                 ' and up to the first "-" is tested against both bounds, inclusive.
                 If LN_Cle(valeurB) >= LN_Cle(valeur) And LN_Cle(valeurB) <= LN_Cle(resultat) Then
                     chaineStrong = Mid(chaine, 1, InStr(chaine, ";") - 1)
-                    fctAnalyseMorphologique.Definition_Strong_Simplifiee("hébreu", chaineStrong, xxx, TexteStrong, False)
-                    ln_heb_Strong = ", <font face = 'SBL Hebrew' size = '4'><a title = '" & Replace(TexteStrong, "'", "&#39;") & "' href = '#*STR_H" & chaineStrong & "'>" & xxx & "</a></font>"
+                    fctAnalyseMorphologique.Definition_Strong_Simplifiee("hébreu", chaineStrong, motUni, TexteStrong, False)
+                    ln_heb_Strong = ", <font face = 'SBL Hebrew' size = '4'><a title = '" & Replace(TexteStrong, "'", "&#39;") & "' href = '#*STR_H" & chaineStrong & "'>" & motUni & "</a></font>"
                     ' An identical fragment (same Strong's number, title and word) is appended
                     ' only once.
                     If InStr(resultat_source, ln_heb_Strong) = 0 Then resultat_source = resultat_source & ln_heb_Strong
@@ -140,8 +140,8 @@ sortie:
         objReader.Close()
 
 
-        Dim bbb As String = ""
-        fctAnalyseMorphologique.LN_Nombre_Domaine(chiffre, bbb)
+        Dim nomDomaine As String = ""
+        fctAnalyseMorphologique.LN_Nombre_Domaine(chiffre, nomDomaine)
         ' When nothing is in range, ln_heb keeps its earlier value. The Greek version instead
         ' returns an empty page.
         If resultat_source = "" Then
@@ -150,7 +150,7 @@ sortie:
         End If
         ' Drops the comma that leads the first ", " fragment.
         resultat_source = Mid(resultat_source, 2, resultat_source.Length)
-        resultat_source = "<font face = 'Gentium' size = '1'><font color = 'gray'> " & ChrW(8594) & " " & bbb & "<font color = 'black'><br>" & resultat_source
+        resultat_source = "<font face = 'Gentium' size = '1'><font color = 'gray'> " & ChrW(8594) & " " & nomDomaine & "<font color = 'black'><br>" & resultat_source
         fctNavigationGenerale.EmplacementDuFichier(3, emplacement)
         Dim stylesheet As String = "<style>A:link {text-decoration:none; color:black } A:visited {text-decoration:none; color:black } A:hover {text-decoration:none; color:red}</style>"
 
@@ -187,7 +187,7 @@ sortie:
         Dim ln_heb_Strong As String = ""
         Dim TexteStrong As String = ""
 
-        Dim xxx As String = ""
+        Dim motUni As String = ""
         Dim compteur As Integer = 0
         Try
             Do While objReader.Peek <> -1
@@ -197,8 +197,8 @@ sortie:
 
                 If LN_Cle(valeurB) >= LN_Cle(valeur) And LN_Cle(valeurB) <= LN_Cle(resultat) Then
                     chaineStrong = Mid(chaine, 1, InStr(chaine, ";") - 1)
-                    fctAnalyseMorphologique.Definition_Strong_Simplifiee("grec", chaineStrong, xxx, TexteStrong, False)
-                    ln_heb_Strong = ", <font face = 'Gentium' size = '3'><a title = '" & Replace(TexteStrong, "'", "&#39;") & "' href = '#*STR_G" & chaineStrong & "'>" & xxx & "</a></font>"
+                    fctAnalyseMorphologique.Definition_Strong_Simplifiee("grec", chaineStrong, motUni, TexteStrong, False)
+                    ln_heb_Strong = ", <font face = 'Gentium' size = '3'><a title = '" & Replace(TexteStrong, "'", "&#39;") & "' href = '#*STR_G" & chaineStrong & "'>" & motUni & "</a></font>"
                     If InStr(resultat_source, ln_heb_Strong) = 0 Then resultat_source = resultat_source & ln_heb_Strong
                     compteur = compteur + 1
                 End If
@@ -210,13 +210,13 @@ sortie:
         objReader.Close()
 
 
-        Dim bbb As String = ""
-        fctAnalyseMorphologique.LN_Nombre_Domaine(chiffre, bbb)
+        Dim nomDomaine As String = ""
+        fctAnalyseMorphologique.LN_Nombre_Domaine(chiffre, nomDomaine)
         If resultat_source = "" Then
             resultat_source = ""
         Else
             resultat_source = Mid(resultat_source, 2, resultat_source.Length)
-            resultat_source = "<font face = 'Gentium' size = '1'><font color = 'gray'> " & ChrW(8594) & " " & bbb & "<font color = 'black'><br>" & resultat_source
+            resultat_source = "<font face = 'Gentium' size = '1'><font color = 'gray'> " & ChrW(8594) & " " & nomDomaine & "<font color = 'black'><br>" & resultat_source
         End If
 
         fctNavigationGenerale.EmplacementDuFichier(3, emplacement)
