@@ -197,12 +197,12 @@ Partial Public Class frmReferences
 
 
             ' Anchor 'HGS' is this section's target, and the image links back to '#menu'.
-            Dim crJFB As String = "<a name = 'HGS'><a href = '#menu'><img alt = 'Hengstenberg, Commentary on John, Revelation, Ecc., Ezekiel, Psalms' src='" & EmplacementDeLImage & "' " _
+            Dim enteteCommentaire As String = "<a name = 'HGS'><a href = '#menu'><img alt = 'Hengstenberg, Commentary on John, Revelation, Ecc., Ezekiel, Psalms' src='" & EmplacementDeLImage & "' " _
                 & "width='38' height='57' border = '0' /></a><b><font size = '4'>  Hengstenberg, Commentary on John, Revelation, Ecc., Ezekiel, Psalms</font>" _
                  & "<font face = 'Gentium' size = '3'></b> "
             ' With no entry found, the section still gets its header and a one-line notice.
             If strHGS = "" Then Commentaire = "<br>Aucune entrée."
-            Commentaire = crJFB & "<br><font face= 'Gentium' size = '3'>" & Commentaire & "</b><font color = 'black'>"
+            Commentaire = enteteCommentaire & "<br><font face= 'Gentium' size = '3'>" & Commentaire & "</b><font color = 'black'>"
             Dim EmplacementDuFichier As String = ""
             Try
                 ' A failure in Scripturize is ignored and the section is still saved with
@@ -368,11 +368,11 @@ Partial Public Class frmReferences
         Try
             fctNavigationGenerale.EmplacementDuFichier(704, EmplacementDeLImage)
 
-            Dim crJFB As String = "<a name = 'GDB'><a href = '#menu'><img alt = 'Godbey, Commentary on the New Testament' src='" & EmplacementDeLImage & "' " _
+            Dim enteteCommentaire As String = "<a name = 'GDB'><a href = '#menu'><img alt = 'Godbey, Commentary on the New Testament' src='" & EmplacementDeLImage & "' " _
                 & "width='38' height='57' border = '0' /></a><b><font size = '4'>  Godbey, Commentary on the New Testament</font>" _
                 & "<font face = 'Gentium' size = '3'></b> "
             If strGodbey = "" Then Commentaire = "<br>Aucune entrée."
-            Commentaire = crJFB & "<br><font face= 'Gentium' size = '3'>" & Commentaire & "</b><font color = 'black'>"
+            Commentaire = enteteCommentaire & "<br><font face= 'Gentium' size = '3'>" & Commentaire & "</b><font color = 'black'>"
             Dim EmplacementDuFichier As String = ""
             Try
                 Scripturize(Commentaire)
@@ -493,11 +493,11 @@ Partial Public Class frmReferences
             fctNavigationGenerale.EmplacementDuFichier(713, EmplacementDeLImage)
 
 
-            Dim crJFB As String = "<a name = 'BCM'><a href = '#menu'><img alt = 'Broadus, Commentary on the Gospel of Matthew' src='" & EmplacementDeLImage & "' " _
+            Dim enteteCommentaire As String = "<a name = 'BCM'><a href = '#menu'><img alt = 'Broadus, Commentary on the Gospel of Matthew' src='" & EmplacementDeLImage & "' " _
                & "width='38' height='57' border = '0' /></a><b><font size = '4'>  Broadus, Commentary on the Gospel of Matthew</font>" _
                & "<font face = 'Gentium' size = '3'></b> "
             If Broadus = "" Then Commentaire = "<br>Aucune entrée."
-            Commentaire = crJFB & "<br><font face= 'Gentium' size = '3'>" & Commentaire & "</b><font color = 'black'>"
+            Commentaire = enteteCommentaire & "<br><font face= 'Gentium' size = '3'>" & Commentaire & "</b><font color = 'black'>"
             Dim EmplacementDuFichier As String = ""
             Try
                 Scripturize(Commentaire)
@@ -627,11 +627,11 @@ Partial Public Class frmReferences
         Try
             fctNavigationGenerale.EmplacementDuFichier(710, EmplacementDeLImage)
 
-            Dim crJFB As String = "<a name = 'MGA'><a href = '#menu'><img alt = 'McGarvey, Commentary on Acts of the Apostles' src='" & EmplacementDeLImage & "' " _
+            Dim enteteCommentaire As String = "<a name = 'MGA'><a href = '#menu'><img alt = 'McGarvey, Commentary on Acts of the Apostles' src='" & EmplacementDeLImage & "' " _
                 & "width='38' height='57' border = '0' /></a><b><font size = '4'>  McGarvey, Commentary on Acts of the Apostles</font>" _
                 & "<font face = 'Gentium' size = '3'></b> "
             If McGarvey = "" Then Commentaire = "<br>Aucune entrée."
-            Commentaire = crJFB & "<br><font face= 'Gentium' size = '3'>" & Commentaire & "</b><font color = 'black'>"
+            Commentaire = enteteCommentaire & "<br><font face= 'Gentium' size = '3'>" & Commentaire & "</b><font color = 'black'>"
 
             Dim EmplacementDuFichier As String = ""
 
