@@ -37,8 +37,8 @@ Partial Public Class frmMain
         '----------------------------------------------------
         Dim MyStreamMySabreDB As StreamReader
         MyStreamMySabreDB = New StreamReader(emplacement)
-        Dim bbb As String
-        bbb = ""
+        Dim ligneLue As String
+        ligneLue = ""
         Dim Search_MotEnMinuscule As String
         Search_MotEnMinuscule = mot.ToLower
 
@@ -101,19 +101,19 @@ Recherche_Encyclo:
                 ' Overture du fichier de recherche
                 '---------------------------------
 
-                bbb = MyStreamMySabreDB_Encyclo.ReadLine
+                ligneLue = MyStreamMySabreDB_Encyclo.ReadLine
 
                 ' A heading line contains the section name and no "http". The lines after it, up
                 ' to the next "#" line or end of file, are "Title;location" entries.
-                If bbb.Contains(RechEncyclo) And InStr(bbb, "http") = False Then
+                If ligneLue.Contains(RechEncyclo) And InStr(ligneLue, "http") = False Then
 
 PrendreJusquaFinDuFichier:
-                    bbb = MyStreamMySabreDB_Encyclo.ReadLine
+                    ligneLue = MyStreamMySabreDB_Encyclo.ReadLine
 
                     ' A String compared with "=" to Nothing is also True for "", so a blank line
                     ' ends the section just as end of file does, and the test at 112 never sees an
                     ' empty line.
-                    If bbb = Nothing Then
+                    If ligneLue = Nothing Then
                         '------------------------------------------------------
                         ' Plus rien à VOIR ....passer à la recherche suivante'
                         '------------------------------------------------------
@@ -122,14 +122,14 @@ PrendreJusquaFinDuFichier:
 
 
                     ' A line starting with "#" is the next section heading and closes this one.
-                    If Mid(bbb, 1, 1) = "#" Then GoTo FinDeRechercheEncyclo
-                    If bbb <> "" Then
+                    If Mid(ligneLue, 1, 1) = "#" Then GoTo FinDeRechercheEncyclo
+                    If ligneLue <> "" Then
                         Try
-                            Help_4 = Mid(bbb, InStr(bbb, ";") + 1, bbb.Length)
+                            Help_4 = Mid(ligneLue, InStr(ligneLue, ";") + 1, ligneLue.Length)
                             ' For "Dict;x.pdf", InStr gives 5, so Help_4 = "x.pdf" and Helper2 =
                             ' "Dict". With no ";", the length becomes -1 and Mid throws, and
                             ' Helper2 keeps the previous entry's title.
-                            Helper2 = Mid(bbb, 1, InStr(bbb, ";") - 1)
+                            Helper2 = Mid(ligneLue, 1, InStr(ligneLue, ";") - 1)
                             Info_Bibli = ""
 
                         Catch ex As Exception
@@ -205,27 +205,27 @@ FinDeRechercheEncyclo:
                     ' Overture du fichier de recherche
                     '---------------------------------
 
-                    bbb = MyStreamMySabreDB.ReadLine
+                    ligneLue = MyStreamMySabreDB.ReadLine
 
-                    Rech_Encyclos = bbb.ToLower
+                    Rech_Encyclos = ligneLue.ToLower
 
 
                     ' The match is case-insensitive. Lines with "\" or "http" are location lines,
                     ' not titles, so they are never taken as a match.
-                    If InStr(Rech_Encyclos, Search_MotEnMinuscule.ToLower) <> 0 And InStr(Rech_Encyclos, "\") = 0 And InStr(bbb, "http") = 0 Then
+                    If InStr(Rech_Encyclos, Search_MotEnMinuscule.ToLower) <> 0 And InStr(Rech_Encyclos, "\") = 0 And InStr(ligneLue, "http") = 0 Then
 
-                        Helper2 = bbb
+                        Helper2 = ligneLue
 
                         '----------------------------------------------------
                         ' Mettre en gras le mot recherché dans le titre 
                         '----------------------------------------------------
 
-                        bbb = Replace(bbb, mot, "<b>" & mot & "</b>")
+                        ligneLue = Replace(ligneLue, mot, "<b>" & mot & "</b>")
                         ' This bolds the capitalised form. For example, mot "moïse" also bolds
                         ' "Moïse".
-                        bbb = Replace(bbb, Mid(mot, 1, 1).ToUpper & Mid(mot, 2, mot.Length), "<b>" & Mid(mot, 1, 1).ToUpper & Mid(mot, 2, mot.Length) & "</b>")
-                        bbb = Replace(bbb, mot.ToUpper, "<b>" & mot.ToUpper & "</b>")
-                        bbb = Replace(bbb, mot.ToLower, "<b>" & mot.ToLower & "</b>")
+                        ligneLue = Replace(ligneLue, Mid(mot, 1, 1).ToUpper & Mid(mot, 2, mot.Length), "<b>" & Mid(mot, 1, 1).ToUpper & Mid(mot, 2, mot.Length) & "</b>")
+                        ligneLue = Replace(ligneLue, mot.ToUpper, "<b>" & mot.ToUpper & "</b>")
+                        ligneLue = Replace(ligneLue, mot.ToLower, "<b>" & mot.ToLower & "</b>")
 
                         ' The location is on the line after the title, and at most one blank line
                         ' between them is skipped.
@@ -307,9 +307,9 @@ ElementSuivant:
                         Else
                             frmWeb.EmplacementBibliotheque(Info_Bibli, Help_4)
                             If System.IO.File.Exists(Help_4) Then
-                                Helper3 = "<a title = '" & Info_Requete & "' href = '#*BIBLI_" & Info_Bibli & "'>" & Trim(bbb) & "</a>"
+                                Helper3 = "<a title = '" & Info_Requete & "' href = '#*BIBLI_" & Info_Bibli & "'>" & Trim(ligneLue) & "</a>"
                             Else
-                                Helper3 = "<img src='" & imagette & "' width='16' height='16' /> <a title = '" & Info_Requete & "' href = '#*BIBLI_" & Info_Bibli & "'>" & Trim(bbb) & "</a>"
+                                Helper3 = "<img src='" & imagette & "' width='16' height='16' /> <a title = '" & Info_Requete & "' href = '#*BIBLI_" & Info_Bibli & "'>" & Trim(ligneLue) & "</a>"
                             End If
                             '----------------------------------------------------
                         End If
@@ -323,7 +323,7 @@ FinLeTraitement:
                         '----------------------------------------------------
 
                         If ModeMultiRequete = True Then
-                            Helper3 = "<a title = '" & Info_Requete & "' href = '#*HTTP_" & Info_Bibli & "'>" & Trim(bbb) & "</a>"
+                            Helper3 = "<a title = '" & Info_Requete & "' href = '#*HTTP_" & Info_Bibli & "'>" & Trim(ligneLue) & "</a>"
                             Helper5 = Helper5 & " " & Helper3
                             ModeMultiRequete = False
                         End If
@@ -333,7 +333,7 @@ FinLeTraitement:
                 Loop
 
             Catch ex As Exception
-                bbb = bbb
+                ligneLue = ligneLue
             End Try
 
             MyStreamMySabreDB.Close()
@@ -349,12 +349,12 @@ FinLeTraitement:
             Try
 
                 Do While SingulariteBibl_EN.Peek <> -1
-                    bbb = SingulariteBibl_EN.ReadLine
+                    ligneLue = SingulariteBibl_EN.ReadLine
 
                     ' The file from slot 923 is searched with the same title rule. Each hit sets
                     ' Helper5 to "x" so that "Aucune entrée." is not shown.
-                    If bbb.ToLower.Contains(mot.ToLower) And Not bbb.Contains("\") And Not bbb.Contains("http") Then
-                        Helper2 = bbb
+                    If ligneLue.ToLower.Contains(mot.ToLower) And Not ligneLue.Contains("\") And Not ligneLue.Contains("http") Then
+                        Helper2 = ligneLue
 
                         Help_4 = SingulariteBibl_EN.ReadLine
 
