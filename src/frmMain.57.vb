@@ -96,7 +96,7 @@ Partial Public Class frmMain
         Dim ligne As String = ""
         Dim compteur As Integer = 0
         ' The reader is opened outside the Try, so a missing file raises an error to the caller.
-        Dim xord As New System.IO.StreamReader(My.Application.Info.DirectoryPath & "\modules\[TOV] Parallel BHS LXX\LXXP.txt")
+        Dim srParallele As New System.IO.StreamReader(My.Application.Info.DirectoryPath & "\modules\[TOV] Parallel BHS LXX\LXXP.txt")
         Dim strong_te As String = ""
 
         GrecUni_BetaSansAccents(mot)
@@ -104,10 +104,10 @@ Partial Public Class frmMain
         Dim re As String = ""
         Dim strong As String = ""
         Try
-            While xord.Peek <> -1
+            While srParallele.Peek <> -1
 
                 'On avance de ligne en ligne
-                ligne = xord.ReadLine & " "
+                ligne = srParallele.ReadLine & " "
                 re = ligne
 
                 ligne = ligne & " "
@@ -149,7 +149,7 @@ Partial Public Class frmMain
         Catch ex2 As Exception
 
         End Try
-        xord.Close()
+        srParallele.Close()
     End Sub
 #End Region
 
@@ -158,11 +158,11 @@ Partial Public Class frmMain
         'Ici, trench n'utilise que la TOV donc, le lemme va de soit.
         Dim ligne As String = ""
 
-        Dim xdfd As New System.IO.StreamReader(My.Application.Info.DirectoryPath & "\lex\nt_lxx\lst_base_lemmes_BGR.bpf")
+        Dim srLemmes As New System.IO.StreamReader(My.Application.Info.DirectoryPath & "\lex\nt_lxx\lst_base_lemmes_BGR.bpf")
         Try
-            While xdfd.Peek <> -1
+            While srLemmes.Peek <> -1
                 'On avance de ligne en ligne
-                ligne = xdfd.ReadLine
+                ligne = srLemmes.ReadLine
                 If InStr(ligne.ToLower, ";" & mot.ToLower & ";") <> 0 Then
                     'Pour recup l'entrée grecque
                     ligne = StrReverse(ligne)
@@ -176,7 +176,7 @@ Partial Public Class frmMain
         Catch ex2 As Exception
 
         End Try
-        xdfd.Close()
+        srLemmes.Close()
     End Sub
 #End Region
 
@@ -186,13 +186,13 @@ Partial Public Class frmMain
         'et aussi en comparant par rapport à la recherche du bhs bibcore (ignore le tétragramme par exemple.
         Dim ligne As String = ""
         Dim compteur As Integer = 0
-        Dim xorviiikg As New System.IO.StreamReader(My.Application.Info.DirectoryPath & "\lex\at_morph\base_lemme_AT.bpf")
+        Dim srLemmes As New System.IO.StreamReader(My.Application.Info.DirectoryPath & "\lex\at_morph\base_lemme_AT.bpf")
         Dim strong_te As String = ""
 
         Try
-            While xorviiikg.Peek <> -1
+            While srLemmes.Peek <> -1
                 'On avance de ligne en ligne
-                ligne = xorviiikg.ReadLine
+                ligne = srLemmes.ReadLine
 
                 If InStr(ligne.ToLower, ";" & mot & ";") <> 0 Then
                     ' At most five matching lexicon lines are taken.
@@ -211,7 +211,7 @@ Partial Public Class frmMain
         Catch ex3 As Exception
 
         End Try
-        xorviiikg.Close()
+        srLemmes.Close()
     End Sub
 #End Region
 
@@ -242,41 +242,41 @@ Partial Public Class frmMain
     Private Sub MyTempD()
         Dim chemin_ As String = ""
         chemin_ = (My.Application.Info.DirectoryPath & "\lex\dict\LSJ\essaigad.txt")
-        Dim xdfd As String = ""
+        Dim ligne As String = ""
         Dim ListeDesLemmes As String = ""
-        Dim xorvi As New System.IO.StreamReader(chemin_)
+        Dim srFichier As New System.IO.StreamReader(chemin_)
         Dim temp As String = ""
         Dim ry As String = ""
         Dim tf As Integer = 0
         Dim ry2 As Integer = 0
-        While xorvi.Peek <> -1
-            xdfd = xorvi.ReadLine
-            SuppressionChiffres(xdfd)
+        While srFichier.Peek <> -1
+            ligne = srFichier.ReadLine
+            SuppressionChiffres(ligne)
             ' Without '{', InStr returns 0 and the whole line is kept.
-            xdfd = Mid(xdfd, InStr(xdfd, "{") + 1, xdfd.Length)
-            xdfd = Trim(xdfd)
+            ligne = Mid(ligne, InStr(ligne, "{") + 1, ligne.Length)
+            ligne = Trim(ligne)
 
-            ry = Trim(Mid(xdfd, 1, InStr(xdfd, vbTab)))
+            ry = Trim(Mid(ligne, 1, InStr(ligne, vbTab)))
 
-            xdfd = Mid(xdfd, InStr(xdfd, vbTab) + 1, xdfd.Length)
+            ligne = Mid(ligne, InStr(ligne, vbTab) + 1, ligne.Length)
             ' The text is cut at the second tab after '{'. Without it, the whole remainder is kept.
-            If InStr(xdfd, vbTab) <> 0 Then xdfd = Mid(xdfd, 1, InStr(xdfd, vbTab) - 1)
-            xdfd = Trim(xdfd)
+            If InStr(ligne, vbTab) <> 0 Then ligne = Mid(ligne, 1, InStr(ligne, vbTab) - 1)
+            ligne = Trim(ligne)
 
             ry = Replace(ry, "_-", "")
             ry = Replace(ry, "_", "")
             ry = Replace(ry, vbTab, "")
 
 
-            ' The stored entry is ";temp;ry;xdfd", so ";ry;" matches the second field of an
+            ' The stored entry is ";temp;ry;ligne", so ";ry;" matches the second field of an
             ' earlier entry and drops repeated headwords.
             If InStr(ListeDesLemmes, ";" & ry & ";") = 0 Then
-                xdfd = Trim(xdfd)
-                If xdfd <> "" Then
+                ligne = Trim(ligne)
+                If ligne <> "" Then
                     UniHTMLtoUniRTF(ry, temp)
                     ' The list starts with a line break, since each entry is prefixed by
                     ' vbNewLine.
-                    ListeDesLemmes = ListeDesLemmes & vbNewLine & ";" & temp & ";" & Trim(ry) & ";" & xdfd
+                    ListeDesLemmes = ListeDesLemmes & vbNewLine & ";" & temp & ";" & Trim(ry) & ";" & ligne
                 End If
             End If
 
@@ -293,7 +293,7 @@ Partial Public Class frmMain
             ry = ""
             temp = ""
         End While
-        xorvi.Close()
+        srFichier.Close()
         Clipboard.Clear() : Clipboard.SetText(ListeDesLemmes)
         MsgBox("Fini : " & tf.ToString & " résultats", MsgBoxStyle.OkOnly)
         EmplacementDuFichier(23, chemin_)
@@ -305,18 +305,18 @@ Partial Public Class frmMain
     Private Sub MyTempU()
         Dim chemin_ As String = ""
         EmplacementDuFichier(787, chemin_)
-        Dim xdfd As String = ""
+        Dim ligne As String = ""
         Dim ListeDesLettres As String = ""
         Dim tf As Integer = 0
-        Dim xorvi As New System.IO.StreamReader(chemin_)
-        While xorvi.Peek <> -1
-            xdfd = xorvi.ReadLine
+        Dim srFichier As New System.IO.StreamReader(chemin_)
+        While srFichier.Peek <> -1
+            ligne = srFichier.ReadLine
             ' A line break is put before each "<br>". tf counts input lines, not output lines.
-            xdfd = Replace(xdfd, "<br>", vbNewLine & "<br>")
-            ListeDesLettres = ListeDesLettres & vbNewLine & xdfd
+            ligne = Replace(ligne, "<br>", vbNewLine & "<br>")
+            ListeDesLettres = ListeDesLettres & vbNewLine & ligne
             tf = tf + 1
         End While
-        xorvi.Close()
+        srFichier.Close()
         Clipboard.Clear() : Clipboard.SetText(ListeDesLettres)
         MsgBox("Fini : " & tf.ToString & " résultats", MsgBoxStyle.OkOnly)
         EmplacementDuFichier(23, chemin_)
@@ -330,11 +330,11 @@ Partial Public Class frmMain
         EmplacementDuFichier(802, chemin_)
         Dim ListeDesForme As String = ""
         Dim tf As Integer = 0
-        Dim xorvi As New System.IO.StreamReader(chemin_)
+        Dim srFichier As New System.IO.StreamReader(chemin_)
         Dim betacode As String = ""
         Dim unicode As String = ""
-        While xorvi.Peek <> -1
-            unicode = Trim(xorvi.ReadLine)
+        While srFichier.Peek <> -1
+            unicode = Trim(srFichier.ReadLine)
             betacode = unicode
             GrecUni_BetaSansAccents(betacode)
 
@@ -343,7 +343,7 @@ Partial Public Class frmMain
             tf = tf + 1
             betacode = "" : unicode = ""
         End While
-        xorvi.Close()
+        srFichier.Close()
         Clipboard.Clear() : Clipboard.SetText(ListeDesForme)
         MsgBox("Fini : " & tf.ToString & " résultats", MsgBoxStyle.OkOnly)
     End Sub
