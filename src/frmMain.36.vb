@@ -343,7 +343,7 @@ Partial Public Class frmMain
         Dim sPath As String = ""
         EmplacementDuFichier(143, sPath)
 
-        Dim testo As String = ""
+        Dim ligne As String = ""
         Dim chabib As String = ""
         Dim premiervertprecedent As String = ""
 
@@ -361,7 +361,7 @@ Partial Public Class frmMain
         Dim motpericope As String = livre2 & " " & chapitre & ":" & verset & " "
 
         ' pour test mini
-        Dim bosse As Integer = 0
+        Dim posEspace As Integer = 0
         Dim recupfirstverset As Boolean = True
 
         ' début 20130420
@@ -375,10 +375,10 @@ Partial Public Class frmMain
 
         ' Récuperaration du 1er verset sur caractère d'identification Chapitre et verset           
         Dim Tempo_ver As String = ""
-        Dim azdp As String = ""
-        Dim zapp As String = ""
+        Dim indexAvant As String = ""
+        Dim refSuivante As String = ""
         Dim zapa As String = ""
-        Dim testazdp As Boolean = True
+        Dim testIndexAvant As Boolean = True
         Dim retour As String = ""
         Dim cTmpBox As String = ""
 
@@ -399,21 +399,21 @@ Partial Public Class frmMain
 
             While lecteur2.Peek() <> -1
 
-                testo = lecteur2.ReadLine()
+                ligne = lecteur2.ReadLine()
 
-                If premiervertprecedent = "" Then premiervertprecedent = testo
+                If premiervertprecedent = "" Then premiervertprecedent = ligne
 
                 ' Only lines whose first three characters equal livre2 start the scan, so this
                 ' relies on DecodeAbrev giving a three-character book code.
-                If InStr(testo, livre2 & " ") <> 0 And Mid(testo, 1, 3) = livre2 Then
+                If InStr(ligne, livre2 & " ") <> 0 And Mid(ligne, 1, 3) = livre2 Then
 
                     While True
 
                         ' nouvelle récupération   
-                        If InStr(testo, motpericope) <> 0 Then
+                        If InStr(ligne, motpericope) <> 0 Then
 
                             ' i.e. Gen 5:1 CHAPITRE 5 | DES GÉNÉRATIONS D'ADAM. (Voici) le livre des générations d'Adam.
-                            pericope = Mid(testo, InStr(testo, ":") + 1, testo.Length)
+                            pericope = Mid(ligne, InStr(ligne, ":") + 1, ligne.Length)
                             ' For "Gen 5:1 CHAPITRE 5 | DES GÉNÉRATIONS D'ADAM..." the text after
                             ' the first colon is "1 CHAPITRE 5 | ...", and after its first space
                             ' "CHAPITRE 5 | DES GÉNÉRATIONS D'ADAM...", which is kept as the
@@ -424,47 +424,47 @@ Partial Public Class frmMain
                             Exit Try ' ici on a le début de la péricope > verset
                         Else
 
-                            premiervertprecedent = testo
-                            testo = lecteur2.ReadLine()
-                            ' Position of the first space after the first colon, so zapp becomes
+                            premiervertprecedent = ligne
+                            ligne = lecteur2.ReadLine()
+                            ' Position of the first space after the first colon, so refSuivante becomes
                             ' the reference of the next heading line, e.g. "Gen 5:6 ..." gives
-                            ' "Gen 5:6". At end of file testo is Nothing, InStr is then called
+                            ' "Gen 5:6". At end of file ligne is Nothing, InStr is then called
                             ' with start 0 and raises, and the Catch ends the search with pericope
                             ' left empty.
-                            bosse = InStr(InStr(testo, ":"), testo, " ")
-                            zapp = Mid(testo, 1, bosse)
-                            zapp = Trim(zapp)
+                            posEspace = InStr(InStr(ligne, ":"), ligne, " ")
+                            refSuivante = Mid(ligne, 1, posEspace)
+                            refSuivante = Trim(refSuivante)
                             ' Everything in the verse index before the next heading's reference.
                             ' If the searched verse appears there, it lies before that heading, so
                             ' it belongs to the heading just passed. This needs both index files
                             ' in the same verse order. A reference missing from the verse index
                             ' gives Mid a length of -1, which raises and ends the search.
-                            azdp = Mid(cTmpBox, 1, InStr(cTmpBox, zapp) - 1)
+                            indexAvant = Mid(cTmpBox, 1, InStr(cTmpBox, refSuivante) - 1)
                             ' en dessous on cherche le premier verset de la péricope.
 
-                            If InStr(azdp, versback) <> 0 Then
-                                testazdp = False
+                            If InStr(indexAvant, versback) <> 0 Then
+                                testIndexAvant = False
                             End If
 
-                            If testazdp = False Then
+                            If testIndexAvant = False Then
                                 ici = True
                                 ' The earlier line is the start of the section holding the verse.
-                                ' testo is used only when that line belongs to another book.
+                                ' ligne is used only when that line belongs to another book.
                                 If InStr(premiervertprecedent, livre2 & " ") <> 0 Then
                                     pericope = premiervertprecedent
                                 Else
-                                    pericope = testo
+                                    pericope = ligne
                                 End If
                                 pericope = Mid(pericope, InStr(pericope, ":") + 1, pericope.Length)
                                 pericope = Mid(pericope, InStr(pericope, " ") + 1, pericope.Length)
                                 Exit Try
 
                             End If
-                            premiervertprecedent = testo
+                            premiervertprecedent = ligne
                         End If
                     End While
                 End If
-                premiervertprecedent = testo
+                premiervertprecedent = ligne
             End While
 
         Catch ex As Exception
@@ -493,7 +493,7 @@ Partial Public Class frmMain
         Dim lecteur2 As System.IO.StreamReader = Nothing
         Dim col As New System.Windows.Forms.AutoCompleteStringCollection ' collection de chaînes utilisée pour le controle
         Dim tempo_dicos As String = ""
-        Dim testo As String = ""
+        Dim ligne As String = ""
 
         ' parcourt le fichier bible_index_pericopes.txt 
         ' relève les débuts de péricopes contenant le mot cherché
@@ -508,12 +508,12 @@ Partial Public Class frmMain
             lecteur2 = System.IO.File.OpenText(tempo_dicos)
             While Not lecteur2.EndOfStream
 
-                testo = lecteur2.ReadLine()
+                ligne = lecteur2.ReadLine()
                 ' Matching ignores case and finds the word anywhere in the line, heading reference
                 ' included. An empty mot matches every line.
-                If testo.ToLower.Contains(mot.ToLower) Then
-                    frmPericopes.lstPericopes.Items.Add(testo)
-                    col.Add(testo)
+                If ligne.ToLower.Contains(mot.ToLower) Then
+                    frmPericopes.lstPericopes.Items.Add(ligne)
+                    col.Add(ligne)
                     ' i is not reset, so the number of matches is added to the caller's count.
                     i = i + 1
                 End If
