@@ -279,7 +279,7 @@ Partial Public Class frmMain
         fctNavigationGenerale.DecodeAbrev(livre, lproprecourt)
         Dim strabrev As String = "@" + lproprecourt
         Dim livrechapitre As String = chapitre + ":" + verset + ";"
-        Dim zz As String = ""
+        Dim entreeTrouvee As String = ""
         Dim varmicur As String = ""
 
         Try
@@ -379,31 +379,31 @@ Partial Public Class frmMain
 0:      mir.Close()
 
         If varmicur <> "" Then
-            ' zz only records whether an entry was found. Its value selects the "Aucune entrée."
+            ' entreeTrouvee only records whether an entry was found. Its value selects the "Aucune entrée."
             ' text below.
-            zz = "x"
+            entreeTrouvee = "x"
 
             Dim listvarmicur() As String
             Dim ct As String = ""
-            Dim vv As String = ""
+            Dim segment As String = ""
             Dim txtdif As String = ""
 
             listvarmicur = varmicur.Split(";")
 
             Try
                 For Each var As String In listvarmicur
-                    vv = var
+                    segment = var
 
                     ' Segments containing ":" are references. Among the remaining segments, the
                     ' first is taken as the BHS reading (ct) and the first one that differs from
                     ' it as the variant.
-                    If vv <> "" And InStr(vv, ":") = 0 Then
+                    If segment <> "" And InStr(segment, ":") = 0 Then
                         If ct = "" Then
-                            ct = vv
+                            ct = segment
                         End If
                         If txtdif = "" Then
-                            If vv <> ct Then
-                                txtdif = vv
+                            If segment <> ct Then
+                                txtdif = segment
                             End If
                         End If
                     End If
@@ -421,7 +421,7 @@ Partial Public Class frmMain
                 fctGestionDesErreurs.BP_Log("frmReferences.Apparat_Mirecurensia : " + ex.Message + vbNewLine + ex.StackTrace)
             End Try
         Else
-            zz = ""
+            entreeTrouvee = ""
         End If
 
 
@@ -432,7 +432,7 @@ Partial Public Class frmMain
 
             Dim repertoiremirecur1 As String = "<a name = 'MIR'><a href = '#menu'><img alt = 'Biblia Mirecurensia' src='" + nomimg + "' width='38' height='57' border = '0' /></a><b><font size = '4'>  Biblia Mirecurensia</font><font face = 'Gentium' size = '3'></b> "
 
-            If zz = "" Then
+            If entreeTrouvee = "" Then
                 varmicur = "<br>Aucune entrée."
             End If
 
