@@ -135,20 +135,20 @@ Partial Public Class frmMain
             vmvmfont = ""
 
             Dim rivFont As StreamReader
-            Dim vbnm As String
+            Dim infosContexte As String
 
             '5.1.XX.pngf
             EmplacementDuFichier(746, vmvmfont)
             rivFont = New StreamReader(vmvmfont)
-            vbnm = rivFont.ReadToEnd
+            infosContexte = rivFont.ReadToEnd
             rivFont.Close()
 
             ' The whole file is searched for "@Book chapter:verse@". On a match the tooltip gets
             ' all text after the first CR with every LF removed, e.g. "A\r\nB\r\nC" gives "B\rC".
-            If InStr(vbnm, "@" & cboLivres.Text & " " & txtChapitre.Text & ":" & txtVerset.Text & "@") <> 0 Then
-                vbnm = Mid(vbnm, InStr(vbnm, vbCrLf) + 1, vbnm.Length)
-                vbnm = Replace(vbnm, vbLf, "")
-                btnInfoContextuelles.ToolTipText = vbnm.ToString
+            If InStr(infosContexte, "@" & cboLivres.Text & " " & txtChapitre.Text & ":" & txtVerset.Text & "@") <> 0 Then
+                infosContexte = Mid(infosContexte, InStr(infosContexte, vbCrLf) + 1, infosContexte.Length)
+                infosContexte = Replace(infosContexte, vbLf, "")
+                btnInfoContextuelles.ToolTipText = infosContexte.ToString
                 ' Leaving here skips the restore of txtVersion below.
                 Exit Sub
             End If
