@@ -136,10 +136,10 @@ nePasLireLeTexte:
         Dim roger As String = ""
         Try
             EmplacementDuFichier(741, roger)
-            Dim baba As String = "<a name = 'WCA'><a href = '#menu'><img alt = 'Geisler & Howe, When Critics Ask' src='" & roger & "' width='38' height='57' border = '0' /></a><b><font size = '4'>  Geisler & Howe, When Critics Ask</font><font face = 'Gentium' size = '3'></b> "
+            Dim enteteCommentaire As String = "<a name = 'WCA'><a href = '#menu'><img alt = 'Geisler & Howe, When Critics Ask' src='" & roger & "' width='38' height='57' border = '0' /></a><b><font size = '4'>  Geisler & Howe, When Critics Ask</font><font face = 'Gentium' size = '3'></b> "
             ' A page is still written when nothing matched, carrying this notice instead.
             If dansLeFichier = "" Then partsSelec = "<br>Aucune entrée."
-            partsSelec = baba & "<br><font face= 'Gentium' size = '3'>" & partsSelec & "</b><font color = 'black'>"
+            partsSelec = enteteCommentaire & "<br><font face= 'Gentium' size = '3'>" & partsSelec & "</b><font color = 'black'>"
             Dim page As String = ""
             Try
                 ' A failure in Scripturize_Threading is swallowed so the page is still saved.
@@ -258,9 +258,9 @@ nePasLireLeTexte:
         Dim roger As String = ""
         Try
             EmplacementDuFichier(744, roger)
-            Dim baba As String = "<a name = 'MCL'><a href = '#menu'><img alt = 'Alexander MacLaren, Expositions Of Holy Scripture' src='" & roger & "' width='38' height='57' border = '0' /></a><b><font size = '4'>  Alexander MacLaren, Expositions Of Holy Scripture</font><font face = 'Gentium' size = '3'></b> "
+            Dim enteteCommentaire As String = "<a name = 'MCL'><a href = '#menu'><img alt = 'Alexander MacLaren, Expositions Of Holy Scripture' src='" & roger & "' width='38' height='57' border = '0' /></a><b><font size = '4'>  Alexander MacLaren, Expositions Of Holy Scripture</font><font face = 'Gentium' size = '3'></b> "
             If dansLeFichier = "" Then partsSelec = "<br>Aucune entrée."
-            partsSelec = baba & "<br><font face= 'Gentium' size = '3'>" & partsSelec & "</b><font color = 'black'>"
+            partsSelec = enteteCommentaire & "<br><font face= 'Gentium' size = '3'>" & partsSelec & "</b><font color = 'black'>"
             Dim page As String = ""
             Try
                 Scripturize_Threading(partsSelec)
@@ -379,9 +379,9 @@ nePasLireLeTexte:
         Dim roger As String = ""
         Try
             EmplacementDuFichier(752, roger)
-            Dim baba As String = "<a name = 'FAC'><a href = '#menu'><img alt = 'Fairbairn, Commentary on Ezekiel, Jonah, Pastoral Epistles ' src='" & roger & "' width='38' height='57' border = '0' /></a><b><font size = '4'>  Fairbairn, Commentary on Ezekiel, Jonah, Pastoral Epistles </font><font face = 'Gentium' size = '3'></b> "
+            Dim enteteCommentaire As String = "<a name = 'FAC'><a href = '#menu'><img alt = 'Fairbairn, Commentary on Ezekiel, Jonah, Pastoral Epistles ' src='" & roger & "' width='38' height='57' border = '0' /></a><b><font size = '4'>  Fairbairn, Commentary on Ezekiel, Jonah, Pastoral Epistles </font><font face = 'Gentium' size = '3'></b> "
             If dansLeFichier = "" Then partsSelec = "<br>Aucune entrée."
-            partsSelec = baba & "<br><font face= 'Gentium' size = '3'>" & partsSelec & "</b><font color = 'black'>"
+            partsSelec = enteteCommentaire & "<br><font face= 'Gentium' size = '3'>" & partsSelec & "</b><font color = 'black'>"
             Dim page As String = ""
             Try
                 Scripturize_Threading(partsSelec)
