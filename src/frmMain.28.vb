@@ -231,7 +231,7 @@ Partial Public Class frmMain
         Dim ref_Will = ""
         Dim reference_Ver = ""
         Dim reference_Will = ""
-        Dim bb As Boolean = False
+        Dim trouve As Boolean = False
 
         ' The "Vv. n." and "Ver. n." markers inside a block are coloured green.
         ref_Will = "Vv. " + verset + "."
@@ -244,7 +244,7 @@ Partial Public Class frmMain
                 ' Matches the exact heading or a range that starts at this verse. "@Luc 1:1-" does
                 ' not occur in "@Luc 1:10-12", so verse 10 is not taken for verse 1.
                 Do While LigneDuFichier = reference_verset Or InStr(LigneDuFichier, reference_verset_suivant) <> 0
-                    bb = True
+                    trouve = True
                     Do
                         LigneDuFichier = SR_Godet.ReadLine
                         If LigneDuFichier Is Nothing OrElse InStr(LigneDuFichier, "@") <> 0 Then Exit Do
@@ -283,9 +283,9 @@ Partial Public Class frmMain
             EmplacementDuFichier(551, chemin_Image)
             Dim commentaire_general As String = "<a name = 'GCZ'><a href = '#menu'><img alt = 'Godet, Commentaires (Luc, Jean, Romains, 1 Corinthiens)' src='" & chemin_Image & "' width='38' height='57' border = '0' /></a><b><font size = '4'>  Godet, Commentaires (Luc, Jean, Romains, 1 Corinthiens)</font><font face = 'Gentium' size = '3'></b> "
             If presence_entree = "" Then Passage_complet = "<br>Aucune entrée."
-            ' bb stays False when no heading matched at all, and the placeholder replaces the
+            ' trouve stays False when no heading matched at all, and the placeholder replaces the
             ' text.
-            If bb = False Then Passage_complet = "<br>Aucune entrée."
+            If trouve = False Then Passage_complet = "<br>Aucune entrée."
             Passage_complet = commentaire_general + "<br><font face= 'Gentium' size = '3'>" & Passage_complet
             Dim fichier1 As String = ""
             Try : Scripturize_Threading(Passage_complet)
