@@ -201,11 +201,11 @@ Partial Public Class frmMain
 
         Dim EmpImage As String = ""
         fctNavigationGenerale.EmplacementDuFichier(194, EmpImage)
-        Dim sXX As String = "<a name = 'visuels'><a href = '#menu'><img alt = 'Péricopes' src='" & EmpImage & "' width='38' height='57' border = '0' /></a><b><font size = '4'>  Visuels</font><font face = 'Gentium' size = '3'></b> "
+        Dim enteteVisuels As String = "<a name = 'visuels'><a href = '#menu'><img alt = 'Péricopes' src='" & EmpImage & "' width='38' height='57' border = '0' /></a><b><font size = '4'>  Visuels</font><font face = 'Gentium' size = '3'></b> "
         ' This overwrites the whole table, so it must stay after the table is wrapped. An empty
         ' result still gets the header and the template.
         If Visuels_Seuls = "" Then EVole = "<br>Aucune entrée."
-        EVole = sXX & EVole
+        EVole = enteteVisuels & EVole
         ' The thumbnail template goes first, ahead of the section header.
         EVole = Contenu_Vignette & EVole
         Dim Emplacement_Visuels As String = ""
@@ -277,11 +277,11 @@ Partial Public Class frmMain
             Grammaire_Image = ""
         End If
         If Novo = "NT" Then
-            Dim GGGB As String = ""
-            fctNavigationGenerale.EmplacementDuFichier(490, GGGB)
+            Dim cheminWallace As String = ""
+            fctNavigationGenerale.EmplacementDuFichier(490, cheminWallace)
             ' Wallace is listed only when the file at location 490 exists. The other works are
             ' listed without any check.
-            If IO.File.Exists(GGGB) = True Then
+            If IO.File.Exists(cheminWallace) = True Then
                 fctNavigationGenerale.EmplacementDuFichier(468, Image)
                 Grammaire_Image = "<td width = ''><a href = '#*BIBLI_wallacegg.pdf' title = 'Wallace, Greek Grammar Beyond the Basics'><img src='" & Image & "' width='58' height='77' border = '0' /></a></td>"
                 Contenu_Grammaires = Contenu_Grammaires & Grammaire_Image
