@@ -415,7 +415,7 @@ Partial Public Class frmMain
         Dim mot As String = ""
         Dim numLemme As String = ""
         Dim LigneaEnregistrer As String = ""
-        Dim tody As String = ""
+        Dim texteAEnregistrer As String = ""
         ' The Try wraps the whole loop. The first line without the expected spaces throws and ends
         ' it, keeping only the words already collected.
         Try
@@ -434,7 +434,7 @@ Partial Public Class frmMain
 
                 LigneaEnregistrer = mot & ", " & numLemme
                 ' Each entry is preceded by CrLf, so the saved text starts with an empty line.
-                tody = tody & vbCrLf & LigneaEnregistrer
+                texteAEnregistrer = texteAEnregistrer & vbCrLf & LigneaEnregistrer
                 LigneaEnregistrer = ""
             End While
         Catch ex As Exception
@@ -442,7 +442,7 @@ Partial Public Class frmMain
         inStream2.Close()
 
         EmplacementDuFichier(924, FichierPath)
-        EnregistreCeDocument((tody), FichierPath)
+        EnregistreCeDocument((texteAEnregistrer), FichierPath)
 
     End Sub
 
@@ -458,7 +458,7 @@ Partial Public Class frmMain
         Dim morpho As String = ""
         ' The leading space and trailing "." keep "1:1." from matching "11:1." or "1:10.".
         Dim ChapitreVerset As String = " " & chapitre & ":" & verset & "."
-        Dim tody As String = ""
+        Dim texteAEnregistrer As String = ""
         Dim UnMot As String = ""
 
 
@@ -480,12 +480,12 @@ Partial Public Class frmMain
 
                     UnMot = morpho & ", " & numstrong
 
-                    ' tody restarts here, so if the verse matched again further down, only that
+                    ' texteAEnregistrer restarts here, so if the verse matched again further down, only that
                     ' last run would be saved.
-                    tody = UnMot
+                    texteAEnregistrer = UnMot
                     While (True)
                         ' At end of file ReadLine returns Nothing and Contains throws. The Catch
-                        ' then ends reading with what tody already holds.
+                        ' then ends reading with what texteAEnregistrer already holds.
                         Lecture = inStream2.ReadLine()
                         If Lecture.Contains(ChapitreVerset) = False Then
                             Exit While
@@ -504,7 +504,7 @@ Partial Public Class frmMain
                         ' After the first word, a word is kept only when its Strong number ends in
                         ' a digit. The first word is always kept.
                         If IsNumeric(Mid(UnMot, UnMot.Length, 1)) = True Then
-                            tody = tody & vbCrLf & UnMot
+                            texteAEnregistrer = texteAEnregistrer & vbCrLf & UnMot
                         End If
                     End While
                 End If
@@ -516,7 +516,7 @@ Partial Public Class frmMain
         inStream2.Close()
 
         EmplacementDuFichier(925, chemin)
-        EnregistreCeDocument((tody), chemin)
+        EnregistreCeDocument((texteAEnregistrer), chemin)
     End Sub
 
 End Class
