@@ -295,7 +295,7 @@ Partial Public Class frmMain
     '	BA
     Public Sub Introductions_BA(livre As String, ByRef intro_ba As String)
         Dim at_ou_nt As String = ""
-        Dim ulrB As String = ""
+        Dim sousDossier As String = ""
         Dim adresse_html As String = ""
         Dim pt_livre As Boolean = False
         Call ATouNT2(livre, at_ou_nt, pt_livre)
@@ -304,12 +304,12 @@ Partial Public Class frmMain
         ' "intro_1corinthiens.html", while Old Testament names keep their spaces.
         Dim _livre As String = Replace(livre, " ", "")
         If at_ou_nt = "AT" Then
-            ulrB = "\ba\intros_ba\"
+            sousDossier = "\ba\intros_ba\"
         Else
-            ulrB = "\nta\intros_nta\"
+            sousDossier = "\nta\intros_nta\"
         End If
         Call EmplacementDuFichier(373, adresse_html)
-        adresse_html = adresse_html & ulrB
+        adresse_html = adresse_html & sousDossier
         Dim livre2 As String = ""
         ' These books share one combined intro page.
         Select Case livre
