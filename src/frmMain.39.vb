@@ -494,14 +494,14 @@ Partial Public Class frmMain
         corpus = sr.ReadToEnd()
         sr.Close()
 
-        Dim natat2 As String = ""
+        Dim at_ou_nt As String = ""
         Dim refinterne As String = livre
 
         Dim reftrouveedans As Boolean = False
         ' Only Old Testament books are looked up. Other books leave parjos and parjos_html
         ' untouched.
-        ATouNT2(refinterne, natat2, reftrouveedans)
-        If natat2 = "AT" Then
+        ATouNT2(refinterne, at_ou_nt, reftrouveedans)
+        If at_ou_nt = "AT" Then
             Try
                 ' Skips to the first line of this book. If the book is absent, Mid throws and the
                 ' whole file is searched.
