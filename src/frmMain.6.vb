@@ -637,18 +637,18 @@ Relancer:
 
         Dim lvs As String = ""
 
-        Dim CarabistouilleRep As String = My.Application.Info.DirectoryPath & "\tools\GBT\GBT\"
-        Dim Carabistouille As String = ""
+        Dim dossierRacine As String = My.Application.Info.DirectoryPath & "\tools\GBT\GBT\"
+        Dim prefixe As String = ""
 
         Dim objReader As StreamReader = Nothing
 
-        For Each srep As String In IO.Directory.GetDirectories(CarabistouilleRep)
+        For Each srep As String In IO.Directory.GetDirectories(dossierRacine)
 
             ' Takes the last path segment through string reversal; for example, "...\GBT\GBT\Jean"
             ' gives the prefix "Jean_".
-            Carabistouille = StrReverse(srep.ToString)
-            Carabistouille = Mid(Carabistouille, 1, InStr(Carabistouille, "\") - 1)
-            Carabistouille = StrReverse(Carabistouille) & "_"
+            prefixe = StrReverse(srep.ToString)
+            prefixe = Mid(prefixe, 1, InStr(prefixe, "\") - 1)
+            prefixe = StrReverse(prefixe) & "_"
 
             For Each sfile As String In IO.Directory.GetFiles(srep)
                 ch = StrReverse(sfile.ToString)
@@ -690,7 +690,7 @@ Relancer:
                                 lvs = Mid(lvs, 1, InStr(lvs, "<") - 1)
                                 ligne = Mid(ligne, InStr(ligne, ">") + 1)
                             End If
-                            lig1 = Carabistouille & ch & ":" & lvs & " " & ligne
+                            lig1 = prefixe & ch & ":" & lvs & " " & ligne
 
                             lig1 = Replace(lig1, Chr(10), "")
                             lig1 = Replace(lig1, "</p>", "")
@@ -706,7 +706,7 @@ Relancer:
                             dic = dic & vbCrLf & "<br />" & lig1
 
                             If note <> "" Then
-                                notes = notes & vbCrLf & "<br />" & Carabistouille & ch & ":" & lvs & " " & note
+                                notes = notes & vbCrLf & "<br />" & prefixe & ch & ":" & lvs & " " & note
                                 note = ""
                             End If
 
