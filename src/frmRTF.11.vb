@@ -44,7 +44,7 @@ Partial Public Class frmRTF
         ' f1 receives the testament of the active passage and is tested against "AT" and "NT".
         ' hebreu keeps this value because the French branch overwrites f1.
         fctAnalyseMorphologique.ATouNT(ci, f1)
-        Dim cc() As Object
+        Dim tablNomsDomaines() As Object
         Dim Graph As String = ""
         Dim cm As System.Windows.Forms.ToolStripMenuItem = Nothing
         Dim Cwrd As String = ""
@@ -181,7 +181,7 @@ Etape_Grec:
 
                 MenuContextuel_RTF_AjouteDefinirGrec(Definir_Lemme_Hebreu, hebgrc, Gpolice8)
                 If InStr(action, "Ne pas") = 0 Then
-                    MenuContextuel_RTF_AjouteLN(ccn, Definir_Lemme_Hebreu, Mots, Grammaire, Sens, cc, cm, Graph, Cwrd, Definition)
+                    MenuContextuel_RTF_AjouteLN(ccn, Definir_Lemme_Hebreu, Mots, Grammaire, Sens, tablNomsDomaines, cm, Graph, Cwrd, Definition)
 
                     ' AjouteLN fills Mots only when semantic domains were found, so an empty Mots
                     ' leaves the entry unusable.
@@ -323,12 +323,12 @@ Etape_Hebreu:
 
                         End If
 
-                        Call fctAnalyseMorphologique.Domaine_Semantique_Depuis_Strong(hebreu, ccn, grc, Mots, cc)
+                        Call fctAnalyseMorphologique.Domaine_Semantique_Depuis_Strong(hebreu, ccn, grc, Mots, tablNomsDomaines)
                     End If
 
                     If hebreu = "AT" Then
-                        ' Each "|" field of Mots becomes the name of the matching entry in cc.
-                        ' Item wrd of cc needs field wrd here.
+                        ' Each "|" field of Mots becomes the name of the matching entry in tablNomsDomaines.
+                        ' Item wrd of tablNomsDomaines needs field wrd here.
                         Grammaire = Mots.Split(CChar("|")) '10/2011
                     End If
 
@@ -339,8 +339,8 @@ Etape_Hebreu:
                         LN.DropDownItems.Clear()
                         Definition = ""
                         Cwrd = ""
-                        For wrd As Integer = 0 To cc.Count - 1
-                            Graph = cc(wrd).ToString
+                        For wrd As Integer = 0 To tablNomsDomaines.Count - 1
+                            Graph = tablNomsDomaines(wrd).ToString
                             Graph = Trim(Graph)
                             ' Parentheses become spaces before the duplicate test, so the same
                             ' domain written with and without them compares alike.
@@ -466,7 +466,7 @@ Etape_Hebreu:
                             LN.Enabled = False
                             Exit Sub
                         End If
-                        Call fctAnalyseMorphologique.Domaine_Semantique_Depuis_Strong(hebreu, ccn, grc, Mots, cc)
+                        Call fctAnalyseMorphologique.Domaine_Semantique_Depuis_Strong(hebreu, ccn, grc, Mots, tablNomsDomaines)
                     End If
 
                     If hebreu = "AT" Then
@@ -474,7 +474,7 @@ Etape_Hebreu:
                     End If
 
                     If hebreu = "NT" Then
-                        Call fctAnalyseMorphologique.Domaine_Semantique_Depuis_Strong("NT", ccn, grc, Mots, cc)
+                        Call fctAnalyseMorphologique.Domaine_Semantique_Depuis_Strong("NT", ccn, grc, Mots, tablNomsDomaines)
                     End If
                     On Error Resume Next
                     If Mots <> "" Then
@@ -483,8 +483,8 @@ Etape_Hebreu:
                         LN.DropDownItems.Clear()
                         Definition = ""
                         Cwrd = ""
-                        For wrd As Integer = 0 To cc.Count - 1
-                            Graph = cc(wrd).ToString
+                        For wrd As Integer = 0 To tablNomsDomaines.Count - 1
+                            Graph = tablNomsDomaines(wrd).ToString
                             Graph = Trim(Graph)
                             Cwrd = Grammaire(wrd)
                             cm = New System.Windows.Forms.ToolStripMenuItem(Graph, My.Resources.LN, Nothing, Cwrd)
