@@ -808,7 +808,7 @@ Module fctEncyclopedies
         Dim ligne As String = ""
         Dim verifier As String
         Dim trouve As Boolean
-        Dim lattes As String
+        Dim translit As String
         Dim grec As String
         Dim anglais As String
         Dim ori_grec As String = ""
@@ -828,12 +828,12 @@ Module fctEncyclopedies
                     ligne = mcdnt.ReadLine()
                     ' The line after the heading reads English, then Greek, then transliteration.
                     ' It is parsed from the right by reversing, so the English part may contain
-                    ' spaces. Example: "brotherly love φιλαδελφία philadelphia" gives lattes
+                    ' spaces. Example: "brotherly love φιλαδελφία philadelphia" gives translit
                     ' "philadelphia", grec "φιλαδελφία" and anglais "brotherly love".
                     ligne = StrReverse(ligne)
                     ligne = Trim(ligne)
-                    lattes = Mid(ligne, 1, InStr(ligne, " ") - 1)
-                    lattes = StrReverse(lattes)
+                    translit = Mid(ligne, 1, InStr(ligne, " ") - 1)
+                    translit = StrReverse(translit)
                     ligne = Mid(ligne, InStr(ligne, " ") + 1, ligne.Length)
                     ligne = Trim(ligne)
                     grec = Mid(ligne, 1, InStr(ligne, " ") - 1)
@@ -843,7 +843,7 @@ Module fctEncyclopedies
                     ligne = StrReverse(ligne)
                     anglais = ligne
                     ' Shows the English, then the Greek in blue and the transliteration in green.
-                    def_mcdnt = ligne & " <font color = 'blue'>" & grec & "<font color = 'green'> " & lattes & "<font color = 'black'>"
+                    def_mcdnt = ligne & " <font color = 'blue'>" & grec & "<font color = 'green'> " & translit & "<font color = 'black'>"
                     Do
                         ligne = mcdnt.ReadLine()
                         ' Ends at the next line starting with "@", skipping blank lines.
@@ -2680,18 +2680,18 @@ Module fctEncyclopedies
         EmplacementDuFichier(268, fichier) 'Ouvrir le fichier de stock
         ' Example: "G26;" must start the line.
         index = "G" & strong & ";"
-        Dim fifi As New IO.StreamReader(fichier)
+        Dim srFichier As New IO.StreamReader(fichier)
 
 
         ' Chercher le numéro strong correspondant
         Try
-            Do While Not fifi.Peek() = -1
-                ligne = fifi.ReadLine()
+            Do While Not srFichier.Peek() = -1
+                ligne = srFichier.ReadLine()
                 If Left(ligne, index.Length) = index Then verif = True : Exit Do
             Loop
         Catch
         End Try
-        fifi.Close()
+        srFichier.Close()
 
         If verif = True Then
             racineune = ligne
@@ -2715,15 +2715,15 @@ Module fctEncyclopedies
                 ' filled.
                 lst_racines_decomposees = racineune : Exit Sub
             End If
-            fifi = New IO.StreamReader(fichier)
+            srFichier = New IO.StreamReader(fichier)
 
             Dim racineune_2 As String = ";" & racineune & ";"
             Dim racinedeux_2 As String = ";" & racinedeux & ";"
             Dim racineune_limite As String = ""
             Dim racinedeux_limite As String = ""
 
-            Do While Not fifi.Peek() = -1
-                ligne = fifi.ReadLine()
+            Do While Not srFichier.Peek() = -1
+                ligne = srFichier.ReadLine()
                 Dim ligne_complete As String = ligne
                 ' Every line containing ";25;" adds its second field to lst_racineune. Lines
                 ' containing the second root fill racinedeux_limite the same way.
@@ -2738,7 +2738,7 @@ Module fctEncyclopedies
                     racinedeux_limite = racinedeux_limite & "," & ligne
                 End If
             Loop
-            fifi.Close()
+            srFichier.Close()
 
             If Not lst_racineune = "" Then lst_racineune = Mid(lst_racineune, 2, lst_racineune.Length)
             If Not racinedeux_limite = "" Then racinedeux_limite = Mid(racinedeux_limite, 2, racinedeux_limite.Length)
