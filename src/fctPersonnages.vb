@@ -244,11 +244,11 @@ Module fctPersonnages
         If File.Exists(personnage_email) Then frmPersonnages.PictureBox1.Image = Image.FromFile(personnage_email.Replace("\"c, IO.Path.DirectorySeparatorChar))
         If Mid(stockpersonnages, 1, 1) = "," Then stockpersonnages = Mid(stockpersonnages, 2)
         If stockpersonnages <> "" Then
-            Dim aaa() As String = stockpersonnages.Split(",")
+            Dim tablPersonnages() As String = stockpersonnages.Split(",")
             If Not IsNothing(nvversets) Then
                 ' When the counts match, the names found through the Strong numbers replace the
                 ' names from the reference list in the tooltip.
-                If aaa.Length = nvversets.Length Then stockpersonnages = laliste
+                If tablPersonnages.Length = nvversets.Length Then stockpersonnages = laliste
             End If
             stockpersonnages = Trim(stockpersonnages)
             Dim count As Integer = stockpersonnages.Split(",").Count
