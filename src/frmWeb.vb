@@ -1508,27 +1508,27 @@ Public Class frmWeb
             frmWeb2.timer_Web2.Enabled = False
             frmCommentaires.timer_Commentaires.Enabled = False
             frmExegese.timer_Exegese.Enabled = False
-            Dim zzz As String = "@"
-            If InStr(adresse, zzz, CompareMethod.Text) <> 0 Then
-                zzz = Mid(adresse, InStr(adresse, zzz, CompareMethod.Text) + 1, adresse.Length)
-                adresse = Mid(adresse, 1, InStr(adresse, zzz, CompareMethod.Text) - 1)
+            Dim commande As String = "@"
+            If InStr(adresse, commande, CompareMethod.Text) <> 0 Then
+                commande = Mid(adresse, InStr(adresse, commande, CompareMethod.Text) + 1, adresse.Length)
+                adresse = Mid(adresse, 1, InStr(adresse, commande, CompareMethod.Text) - 1)
             End If
             adresse = Replace(adresse, "@", "", , , CompareMethod.Text)
             adresse = Mid(adresse, InStr(adresse, "#", CompareMethod.Text) + 1, adresse.Length)
             adresse = Mid(adresse, InStr(adresse, "_", CompareMethod.Text) + 1, adresse.Length)
             adresse = Trim(adresse)
             Dim equiv_split() As String = Nothing
-            If zzz = "stats_equiv" Then
+            If commande = "stats_equiv" Then
                 equiv_split = adresse.Split("|")
-                frmStats.AfficherStats_Personnalise(equiv_split, zzz, "", True)
+                frmStats.AfficherStats_Personnalise(equiv_split, commande, "", True)
                 frmStats.Visible = False
                 frmStats.ShowDialog()
                 Exit Sub
             End If
-            If zzz = "affiche_stats" Then
+            If commande = "affiche_stats" Then
                 frmStats.AfficherStats("stats")
                 equiv_split = adresse.Split(" ")
-                frmStats.AfficherStats_Personnalise(equiv_split, zzz, "", True)
+                frmStats.AfficherStats_Personnalise(equiv_split, commande, "", True)
                 If frmStats.Visible = False Then
                     frmMain.txtConcordance.Focus()
                     ctlWeb.Stop()
@@ -1536,13 +1536,13 @@ Public Class frmWeb
                     Exit Sub
                 End If
             Else
-                If zzz = "stats_emplois" Then
+                If commande = "stats_emplois" Then
                     adresse = Mid(adresse, 2, adresse.Length)
                     equiv_split = adresse.Split("|")
                 Else
                     equiv_split = adresse.Split(" ")
                 End If
-                frmStats.AfficherStats_Personnalise(equiv_split, zzz, "", True)
+                frmStats.AfficherStats_Personnalise(equiv_split, commande, "", True)
                 frmStats.Visible = False
                 frmStats.ShowDialog()
                 Exit Sub
