@@ -842,7 +842,7 @@ Public Class frmSaisieRequest
 
         End If
         ' 1. NOUVELLE TENTATIVE.
-        Dim yon As String = ""
+        Dim codeMorpho As String = ""
         Dim mot_saisi As String = txt
 
         Dim syr As String = ""
@@ -850,15 +850,15 @@ Public Class frmSaisieRequest
         Dim eur As String = ""
         Dim grec As String = ""
         ' A non-empty ma_forme_grecque from this call means a direct hit, and no file is scanned.
-        AnalyseMotGrec_Strong_New(txt, syr, afr, eur, ma_forme_grecque, grec, bw, yon)
+        AnalyseMotGrec_Strong_New(txt, syr, afr, eur, ma_forme_grecque, grec, bw, codeMorpho)
         If ma_forme_grecque <> "" Then
             UniHTMLtoUniRTF2(ma_forme_grecque, strong)
             If bw <> "" Then
                 ' sous_ligne is still empty here, so the link ends in "@G" with no number. The
                 ' MORPHOLOGIE branch only reads the part before "@".
-                Html_Sortie = "<a title = '" & yon & "' href = '#*MORPHOLOGIE_" & ma_forme_grecque & "@G" & sous_ligne & "'><b><font size = '5'>" & Trim(strong) & "<font size = '3'></b> :<i> " & Trim(bw) & "</i>"
+                Html_Sortie = "<a title = '" & codeMorpho & "' href = '#*MORPHOLOGIE_" & ma_forme_grecque & "@G" & sous_ligne & "'><b><font size = '5'>" & Trim(strong) & "<font size = '3'></b> :<i> " & Trim(bw) & "</i>"
             Else
-                Html_Sortie = "<a title = '" & yon & "' href = '#*MORPHOLOGIE_" & ma_forme_grecque & "@G" & sous_ligne & "'><b><font size = '5'>" & Trim(strong) & "<font size = '3'></b> :<i> " & Trim(bw) & "</i>"
+                Html_Sortie = "<a title = '" & codeMorpho & "' href = '#*MORPHOLOGIE_" & ma_forme_grecque & "@G" & sous_ligne & "'><b><font size = '5'>" & Trim(strong) & "<font size = '3'></b> :<i> " & Trim(bw) & "</i>"
             End If
         Else
             If ma_forme_grecque = "" Then
@@ -1640,7 +1640,7 @@ yancy:
         Dim sous_multi_domaines As String = ""
         Dim multi_domaines As String = ""
         Dim sous_betacode As String = ""
-        Dim hasard As Boolean = False
+        Dim dernierDomaineLu As Boolean = False
         Try
             Do Until strmReader.Peek = -1
                 '1. J'extrais les infos.
@@ -1683,14 +1683,14 @@ Nouvelle_poussee:
                     ma_ligne = strmReader.ReadLine()
                     ' The line that started the last domain has already been listed, so the line
                     ' just read is dropped.
-                    If hasard = True Then
+                    If dernierDomaineLu = True Then
                         ' le dernier domaine a déjà été lu
                         GoTo fin_du_domaine
                     End If
                     '
                     If Microsoft.VisualBasic.Left(ma_ligne, premier_domaine.Length + 1) = premier_domaine & ";" Then
                         ' Only the first line of the last domain is listed; the next pass stops.
-                        hasard = True
+                        dernierDomaineLu = True
                     End If
 
                     ma_ligne = Mid(ma_ligne, InStr(ma_ligne, ";") + 1, ma_ligne.Length)
@@ -1847,7 +1847,7 @@ fin_du_domaine:
         Dim strong_hebreu As String = ""
         Dim mythéstrong As String = ""
         Dim betacode As String = ""
-        Dim tati As String = ""
+        Dim codeDomaine As String = ""
         Dim cpt As Integer = 0
         EmplacementDuFichier(104, emplacement)
         Dim fichier_intégral_104 As New StreamReader(emplacement)
@@ -1866,11 +1866,11 @@ fin_du_domaine:
                 ' --- REQUEST BUILDER : 
                 If Mid(source_html, 1, InStr(source_html, ";") - 1) = txt Then
                     ma_ligne = Mid(source_html, InStr(source_html, ";") + 1, source_html.Length)
-                    ' tati keeps the domain code of the first matching line, and only that
+                    ' codeDomaine keeps the domain code of the first matching line, and only that
                     ' domain's words are listed below.
-                    If tati = "" Then
-                        tati = Mid(source_html, InStr(source_html, ";") + 1, source_html.Length)
-                        LN_Nombre_Domaine(tati, calcul_de_LN)
+                    If codeDomaine = "" Then
+                        codeDomaine = Mid(source_html, InStr(source_html, ";") + 1, source_html.Length)
+                        LN_Nombre_Domaine(codeDomaine, calcul_de_LN)
                         sous_sous_ligne = "<font color = '" & "blue" & "' face = 'Gentium' size = '3'>" & calcul_de_LN & "<font color = '" & "black" & "'><br></font>"
                     Else
                         LN_Nombre_Domaine(Mid(source_html, InStr(source_html, ";") + 1, source_html.Length), yancy)
@@ -1889,7 +1889,7 @@ fin_du_domaine:
         For Each source_html In lignes
             source_html = Replace(source_html, vbLf, "")
             ' Matches lines whose text ends with ";" followed by the first domain's code.
-            If Microsoft.VisualBasic.Right(source_html, tati.Length + 1) = ";" & tati Then
+            If Microsoft.VisualBasic.Right(source_html, codeDomaine.Length + 1) = ";" & codeDomaine Then
                 strong_hebreu = Mid(source_html, 1, InStr(source_html, ";") - 1)
                 strong_hebreu = strong_hebreu
                 betacode = ""
