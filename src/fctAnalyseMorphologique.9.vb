@@ -431,9 +431,9 @@ Partial Module fctAnalyseMorphologique
         Dim chiffre As String = ""
         Dim groupe_innombrable_sans_accent As String = ""
 
-        Dim year As String = "-" & strong & ";"
-        Dim shaba As String = ";" & strong & "@"
-        Dim alphonse As String = ""
+        Dim cleMembre1 As String = "-" & strong & ";"
+        Dim cleMembre2 As String = ";" & strong & "@"
+        Dim numParagraphe As String = ""
 
         Dim fermer As String = My.Application.Info.DirectoryPath & _
             "\tools\pics\icopng\ferme.jpg"
@@ -446,7 +446,7 @@ Partial Module fctAnalyseMorphologique
 
                 ' "-strong;" finds the word as the first member of an expression, and ";strong@"
                 ' finds it as the second. Line layout: ref-word1;word2@expression.
-                If aux.Contains(year) Or aux.Contains(shaba) Then
+                If aux.Contains(cleMembre1) Or aux.Contains(cleMembre2) Then
                     couper = True
                     mot1 = Mid(aux, InStr(aux, "-", CompareMethod.Text) + 1, aux.Length)
                     mot1 = Mid(mot1, 1, InStr(mot1, ";", CompareMethod.Text) - 1)
@@ -457,13 +457,13 @@ Partial Module fctAnalyseMorphologique
                     Definition_Strong_Simplifiee("hébreu", mot1strong, mot1strongabut, chiffre, False)
 
                     groupe_innombrable_sans_accent = Mid(aux, InStr(aux, "@", CompareMethod.Text) + 1, aux.Length)
-                    alphonse = Mid(aux, 1, InStr(aux, "-", CompareMethod.Text) - 1)
+                    numParagraphe = Mid(aux, 1, InStr(aux, "-", CompareMethod.Text) - 1)
 
                     ' An expression is skipped when its text already occurs anywhere in the HTML
                     ' built so far, compared case-insensitively.
                     If InStr(groupe_innombrable, groupe_innombrable_sans_accent, CompareMethod.Text) = 0 Then
                         groupe_innombrable = groupe_innombrable & "<br><img src='" & fermer & _
-                        "' border='0' /> <font color = 'blue'>§" & alphonse & "<font color = 'black'> " & _
+                        "' border='0' /> <font color = 'blue'>§" & numParagraphe & "<font color = 'black'> " & _
                           "<a href = '#*STR_H" & mot1 & "' title = 'Etude de mot'><font face = 'SBL Hebrew' size = '4'>" & _
                           mot1abut & "</a> + <a href = '#*STR_H" & mot1strong & "' title = 'Etude de mot'>" & mot1strongabut & _
                           "</a> = <font face = 'Gentium' size = '3'><i>" & groupe_innombrable_sans_accent & "</i>"
