@@ -96,14 +96,14 @@ Partial Module fctAnalyseMorphologique
         While sr.Peek <> -1
             doc = sr.ReadLine
             If InStr(1, doc, "(" & nombre3, CompareMethod.Text) <> 0 Then
-                Dim tartyfl As String = Mid(doc, InStr(1, doc, "(", CompareMethod.Text) + 1, Len(doc))
+                Dim plage As String = Mid(doc, InStr(1, doc, "(", CompareMethod.Text) + 1, Len(doc))
                 If InStr(1, doc, "-", CompareMethod.Text) <> 0 Then
-                    valmin = Mid(tartyfl, 1, InStr(1, tartyfl, "-", CompareMethod.Text) - 1)
-                    valmax = Mid(tartyfl, InStr(1, tartyfl, "-", CompareMethod.Text) + 1, Len(tartyfl) - 2)
+                    valmin = Mid(plage, 1, InStr(1, plage, "-", CompareMethod.Text) - 1)
+                    valmax = Mid(plage, InStr(1, plage, "-", CompareMethod.Text) + 1, Len(plage) - 2)
                     valmin = Replace(valmin, ".", "") : valmax = Replace(valmax, ".", "") : valmax = Replace(valmax, ")", "")
                 Else
                     ' A single number, such as "(12.3)", gives the same minimum and maximum.
-                    valmin = Mid(tartyfl, InStr(1, tartyfl, "(", CompareMethod.Text) + 1, Len(doc) - 1)
+                    valmin = Mid(plage, InStr(1, plage, "(", CompareMethod.Text) + 1, Len(doc) - 1)
                     valmin = Replace(valmin, ")", "") : valmin = Replace(valmin, ".", "")
                     valmax = valmin
                 End If
