@@ -52,24 +52,24 @@ Public Class frmConcepteurDB
 
 
     Private Sub lstSuggest_Click(sender As System.Object, e As System.EventArgs) Handles lstSuggest.Click
-        Dim squaif As Integer = lstSuggest.SelectedIndex
+        Dim indexChoisi As Integer = lstSuggest.SelectedIndex
         Dim lstN As String = ""
         ' The first pick opens a new '@' entry; later picks are appended to it.
         If rtfAjout.Text = "" Then
-            lstNormal.SelectedIndex = squaif
+            lstNormal.SelectedIndex = indexChoisi
             lstN = lstNormal.Text
             rtfAjout.Text = "@" & lstN & vbNewLine
         Else
-            squaif = lstSuggest.SelectedIndex
-            lstNormal.SelectedIndex = squaif
+            indexChoisi = lstSuggest.SelectedIndex
+            lstNormal.SelectedIndex = indexChoisi
             lstN = lstNormal.Text
             rtfAjout.Text &= vbNewLine & lstN
         End If
     End Sub
 
     Private Sub btnSave_Click(sender As System.Object, e As System.EventArgs) Handles btnSave.Click
-        Dim brousse As String = vbNewLine & rtfAjout.Text
-        rtfDB.Text &= brousse
+        Dim texteAjoute As String = vbNewLine & rtfAjout.Text
+        rtfDB.Text &= texteAjoute
         rtfAjout.Text = ""
     End Sub
 
@@ -79,20 +79,20 @@ Public Class frmConcepteurDB
 
         If Not frmMain.txtConcordance.Text = "" Then
 
-            Dim Mertex As List(Of String) = FileHelper.GetFilesRecursive(My.Application.Info.DirectoryPath & "\modules\[COMMENTAIRES] Commentaires\BIBLE ANNOTEE\ba\ba_" & frmMain.txtConcordance.Text)
+            Dim listeFichiers As List(Of String) = FileHelper.GetFilesRecursive(My.Application.Info.DirectoryPath & "\modules\[COMMENTAIRES] Commentaires\BIBLE ANNOTEE\ba\ba_" & frmMain.txtConcordance.Text)
 
             Dim lecteurFichier As IO.StreamReader = Nothing
             Dim contenuLigne As String = ""
 
-            Dim Anass As String = ""
+            Dim contenuTotal As String = ""
             Dim Doc As String = ""
-            For Each nomfich As String In Mertex
+            For Each nomfich As String In listeFichiers
                 ' Keeps any path containing ".htm", so ".html" too, but drops those containing
                 ' "_t.htm".
                 If InStr(nomfich, ".htm") <> 0 And InStr(nomfich, "_t.htm") = 0 Then
                     lecteurFichier = New IO.StreamReader(nomfich)
                     contenuLigne = lecteurFichier.ReadToEnd()
-                    Anass &= vbNewLine & "@" & nomfich & vbNewLine & contenuLigne
+                    contenuTotal &= vbNewLine & "@" & nomfich & vbNewLine & contenuLigne
                     contenuLigne = ""
                     lecteurFichier.Close()
                     ListBox1.Items.Add(nomfich)
@@ -100,10 +100,10 @@ Public Class frmConcepteurDB
             Next
             Try
                 Clipboard.Clear()
-                Clipboard.SetText(Anass)
+                Clipboard.SetText(contenuTotal)
 
                 EmplacementDuFichier(23, Doc)
-                EnregistreCeDocument(Anass, Doc)
+                EnregistreCeDocument(contenuTotal, Doc)
                 System.Diagnostics.Process.Start(Doc)
             Catch ex As Exception
                 BP_Log("frmConcepteurDB_Load : " & ex.Message)
