@@ -17,14 +17,14 @@ Public Class frmOptions
         fctNavigationGenerale.EmplacementDuFichier("22", FileToLoad)
         ' The reader is opened before the Try, so a missing or locked file raises out of Load.
         ' Only ReadToEnd errors are logged.
-        Dim largo As New StreamReader(FileToLoad)
+        Dim srFichier As New StreamReader(FileToLoad)
         Dim StringVo As String = ""
         Try
-            StringVo = largo.ReadToEnd()
+            StringVo = srFichier.ReadToEnd()
         Catch ex As Exception
             fctGestionDesErreurs.BP_Log(ex.Message & ex.StackTrace)
         Finally
-            largo.Close()
+            srFichier.Close()
         End Try
         ' InStr returns the 1-based position, or 0 if absent, and any nonzero result counts as
         ' True. Under the default binary compare the match is case-sensitive, so "Ne pas ouvrir la
@@ -92,14 +92,14 @@ Public Class frmOptions
     Private Sub EnregistreLesPreferences_Options(ByRef prefs As String, ByRef pasok As String)
         Dim new_fichier As String = ""
         fctNavigationGenerale.EmplacementDuFichier("22", new_fichier)
-        Dim largo As New StreamReader(new_fichier)
+        Dim srFichier As New StreamReader(new_fichier)
         Dim StringVo As String = ""
         Try
-            StringVo = largo.ReadToEnd()
+            StringVo = srFichier.ReadToEnd()
         Catch ex As Exception
             fctGestionDesErreurs.BP_Log(ex.Message & ex.StackTrace)
         Finally
-            largo.Close()
+            srFichier.Close()
         End Try
         ' Replace is case-sensitive by default, so a pasok of "Afficher TSKe" does not touch "Ne
         ' pas afficher TSKe".
@@ -330,18 +330,18 @@ Public Class frmOptions
     ''' </summary>
     Public Sub RemplaceMoiCaDansCeFichier(ByVal cequejeremplace As String, ByVal parquoijeleremplace As String, ByVal dansquelfichier As String)
         On Error Resume Next
-        Dim largo As New StreamReader(dansquelfichier)
+        Dim srFichier As New StreamReader(dansquelfichier)
         Dim OneLine As String = ""
         Dim AllText As String = ""
 
         ' ReadLine drops line endings; the join below restores them as CRLF, and WriteLine adds
         ' one after the last line. Example: lines "a" and "b" become "a" & vbCrLf & "b" & vbCrLf.
-        Do While largo.Peek <> -1
-            OneLine = largo.ReadLine()
+        Do While srFichier.Peek <> -1
+            OneLine = srFichier.ReadLine()
             If InStr(OneLine, cequejeremplace) Then OneLine = Replace(OneLine, cequejeremplace, parquoijeleremplace)
             If AllText = "" Then AllText = OneLine Else AllText = AllText & vbCrLf & OneLine
         Loop
-        largo.Close()
+        srFichier.Close()
 
         Dim writer As StreamWriter
         writer = My.Computer.FileSystem.OpenTextFileWriter(dansquelfichier, False)
@@ -401,9 +401,9 @@ Public Class frmOptions
         fctNavigationGenerale.EmplacementDuFichier("22", fichier_new)
         'Lire le fichier RNF
         Dim StringVo As String = ""
-        Dim largo As New StreamReader(fichier_new)
-        StringVo = largo.ReadToEnd()
-        largo.Close()
+        Dim srFichier As New StreamReader(fichier_new)
+        StringVo = srFichier.ReadToEnd()
+        srFichier.Close()
 
         Select Case cboVisuels.Text
             Case "Référence exacte"
