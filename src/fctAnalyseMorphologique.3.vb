@@ -161,8 +161,8 @@ NEM:
 
             Dim fen As New frmWeb()
             fen.MdiParent = frmMain
-            Dim fncio As New Icon(My.Application.Info.DirectoryPath & "\tools\pics\searchp.ico")
-            fen.Icon = fncio
+            Dim icone As New Icon(My.Application.Info.DirectoryPath & "\tools\pics\searchp.ico")
+            fen.Icon = icone
 
             Dim Css As String = "<style>" & "A:link {text-decoration:none; color:black} " & "A:visited {text-decoration:none; color:black } A:hover {text-decoration:none; color:red}" & "</style>" & vbCrLf
             Call EmplacementDuFichier(3, EmplacDuFichier)
@@ -310,8 +310,8 @@ NEM:
 
             Dim fen As New frmWeb()
             fen.MdiParent = frmMain
-            Dim fncio As New Icon(My.Application.Info.DirectoryPath & "\tools\pics\searchp.ico")
-            fen.Icon = fncio
+            Dim icone As New Icon(My.Application.Info.DirectoryPath & "\tools\pics\searchp.ico")
+            fen.Icon = icone
 
             Dim Css As String = "<style>" & "A:link {text-decoration:none; color:black} " & "A:visited {text-decoration:none; color:black } A:hover {text-decoration:none; color:red}" & "</style>" & vbCrLf
 
