@@ -177,15 +177,15 @@ Partial Public Class frmDonnees
         HistoriqueRécentToolStripMenuItem.DropDownItems.Clear()
 
         Dim ReadListW As System.IO.StreamReader
-        Dim PP As String = ""
+        Dim contenuTitres As String = ""
         ReadListW = New System.IO.StreamReader(fileName)
-        PP = ReadListW.ReadToEnd
+        contenuTitres = ReadListW.ReadToEnd
         ReadListW.Close()
 
         Dim item As String = ""
         ' Passing vbNewLine where Split expects a Char keeps only its first character, vbCr, so
         ' each entry except the first still starts with vbLf, which is stripped below.
-        Dim tableau_titres() As String = PP.Split(vbNewLine)
+        Dim tableau_titres() As String = contenuTitres.Split(vbNewLine)
         ' Entries are appended at the end of the file, so reversing puts the newest first.
         Array.Reverse(tableau_titres)
         Dim listeAjout_titre As String = ""
