@@ -198,25 +198,25 @@ Partial Public Class frmMain
     Public Sub CopyToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CopyToolStripMenuItem.Click
         Try
             Dim theForm As Form = Me.ActiveMdiChild
-            Dim SS As String = ""
+            Dim texteSelectionne As String = ""
             If Not theForm Is Nothing Then
                 Dim textBox As RichTextBox
-                ' Only a RichTextBox that has focus gives a selection; otherwise SS stays empty.
+                ' Only a RichTextBox that has focus gives a selection; otherwise texteSelectionne stays empty.
                 textBox = TryCast(theForm.ActiveControl, RichTextBox)
                 If Not textBox Is Nothing Then
 
-                    SS = textBox.SelectedText
+                    texteSelectionne = textBox.SelectedText
                 End If
             End If 'Form
-            If SS = "" Then
+            If texteSelectionne = "" Then
                 MessageBox.Show("Vous n'avez pas sélectionné de texte à copier.", "Copier", MessageBoxButtons.OK, MessageBoxIcon.Information)
                 Exit Sub
             End If
 
-            My.Computer.Clipboard.SetText(SS)
+            My.Computer.Clipboard.SetText(texteSelectionne)
             ' Str adds a leading space for positive numbers, e.g. Str(12) is " 12", which gives
             ' the gap after the colon.
-            Info.Text = "La sélection a été copiée dans le Presse-Papier : " & Str(SS.Length) & " caractères."
+            Info.Text = "La sélection a été copiée dans le Presse-Papier : " & Str(texteSelectionne.Length) & " caractères."
         Catch ex As Exception
             fctGestionDesErreurs.BP_Log(ex.Message & ex.StackTrace)
         End Try
