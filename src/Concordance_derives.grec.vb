@@ -10,9 +10,9 @@ Partial Module fctAnalyseMorphologique
         Dim phonetique As String = ""
         Dim lemme As String = ""
         Dim type_mot As String = ""
-        Dim rr As String = ""
-        fctNavigationGenerale.EmplacementDuFichier("92", rr)
-        Dim objReader As New System.IO.StreamReader(rr)
+        Dim cheminFichier As String = ""
+        fctNavigationGenerale.EmplacementDuFichier("92", cheminFichier)
+        Dim objReader As New System.IO.StreamReader(cheminFichier)
         Dim ligne As String = ""
 
         'COMPTEUR DU NBRE DE RESULTATS
@@ -163,10 +163,10 @@ Partial Module fctAnalyseMorphologique
             resultats = "<p align = 'justify'><font face = 'Gentium' size = '2'><b>" & trv_rv_i.ToString & "</b> formes : " & total_formes & "<br><hr><br><font face = 'Gentium' size = '4'>" & resultats
         End If
 
-        fctNavigationGenerale.EmplacementDuFichier(3, rr)
-        fctNavigationGenerale.EnregistreCeDocument("<font face = 'Gentium' size = '4'>" & resultats, rr)
-        ' rr now holds the path of the document just saved, which the browser window opens.
-        F_F2.ctlWeb.Navigate(rr)
+        fctNavigationGenerale.EmplacementDuFichier(3, cheminFichier)
+        fctNavigationGenerale.EnregistreCeDocument("<font face = 'Gentium' size = '4'>" & resultats, cheminFichier)
+        ' cheminFichier now holds the path of the document just saved, which the browser window opens.
+        F_F2.ctlWeb.Navigate(cheminFichier)
         F_F2.Show()
 
         fctNavigationGenerale.UniHTMLtoUniRTF(lemme, iii)
@@ -175,16 +175,16 @@ Partial Module fctAnalyseMorphologique
 
         frmMain.LayoutMdi(MdiLayout.TileVertical)
 
-        fctNavigationGenerale.EmplacementDuFichier("58", rr)
+        fctNavigationGenerale.EmplacementDuFichier("58", cheminFichier)
 
-        fctNavigationGenerale.EnregistreCeDocument(TEXTE_STATS & vbCrLf & "Toto,0", rr)
-        frmRTF.TraitementStats(rr)
+        fctNavigationGenerale.EnregistreCeDocument(TEXTE_STATS & vbCrLf & "Toto,0", cheminFichier)
+        frmRTF.TraitementStats(cheminFichier)
 
-        fctNavigationGenerale.EmplacementDuFichier("71", rr)
+        fctNavigationGenerale.EmplacementDuFichier("71", cheminFichier)
         ' Everything up to the first space is dropped; with no space InStr returns 0 and the whole
         ' string is kept.
         trouve = Mid(trouve, InStr(trouve, " ", CompareMethod.Text) + 1, trouve.Length)
-        fctNavigationGenerale.EnregistreCeDocument(trouve, rr)
+        fctNavigationGenerale.EnregistreCeDocument(trouve, cheminFichier)
         ' The clipboard is cleared and refilled only when some verses were found.
         If trouve <> "" Then
             frmMain.btnInfoContextuelles.Enabled = True
