@@ -1,4 +1,0 @@
-Partial Class frmChoixCorpus
-    Inherits System.Windows.Forms.Form
-
-End Class
