@@ -7,7 +7,7 @@ Option Explicit On
 ' numéros partent de 1101, au-dessus des clés numériques déjà employées (jusqu'à 1027).
 
 ''' <summary>
-''' Fichiers de lecture minimum, des onglets consultables et de Freeman (frmMain.11.vb).
+''' Fichiers de lecture minimum, des onglets consultables et de Freeman (frmMain.CommentairesThreads7a9Freeman.vb).
 ''' </summary>
 Public Enum PlacesDesFichiers
     LectureMinimum = 1101
@@ -18,7 +18,7 @@ Public Enum PlacesDesFichiers
 End Enum
 
 ''' <summary>
-''' Fichiers des dictionnaires en HTML et page HTML temporaire (frmDicoGR.10.vb).
+''' Fichiers des dictionnaires en HTML et page HTML temporaire (frmDicoGR.DictionnairesGrecsDodsonATDNT.vb).
 ''' </summary>
 Public Class Enumerations
     Public Enum CodeHTM
@@ -36,7 +36,7 @@ Public Class Enumerations
 End Class
 
 ''' <summary>
-''' Listes de parallèles, de péricopes et de vidéos (frmMain.39.vb).
+''' Listes de parallèles, de péricopes et de vidéos (frmMain.PericopesSynopseEtParallelesJosephe.vb).
 ''' </summary>
 Public Enum FichierRessourcesTextuels
     Bible_Parser = 1131
@@ -54,7 +54,7 @@ Public Enum FichierRessourcesTextuels
 End Enum
 
 ''' <summary>
-''' Dictionnaires : texte, logo et page temporaire de chacun (frmReferences.18.vb).
+''' Dictionnaires : texte, logo et page temporaire de chacun (frmReferences.DictionnairesTPDWATFOSBTDBBDATSTHO.vb).
 ''' </summary>
 Public Enum FichiersSP
     TPD = 1151
@@ -81,7 +81,7 @@ Public Enum FichiersSP
 End Enum
 
 ''' <summary>
-''' Fichiers des encyclopédies et de la bibliothèque (frmReferences.5.vb).
+''' Fichiers des encyclopédies et de la bibliothèque (frmReferences.MenuContextuelEtBibliotheque.vb).
 ''' </summary>
 Public Class EPS
     Public Enum BPE
@@ -102,7 +102,7 @@ Public Class EPS
 End Class
 
 ''' <summary>
-''' Grammaires, commentaires et voyants de la page des grammaires (frmReferences.44.vb).
+''' Grammaires, commentaires et voyants de la page des grammaires (frmReferences.GrammairesKeilDelitzsch.vb).
 ''' </summary>
 Public Enum Locator
     Abbott = 1201
@@ -139,7 +139,7 @@ Public Enum Locator
 End Enum
 
 ''' <summary>
-''' Apparats et matrices des manuscrits (frmReferences.47.vb).
+''' Apparats et matrices des manuscrits (frmReferences.CodexWashingtonianusVaticanusSinaiticus.vb).
 ''' </summary>
 Public Enum _Bibles_Types
     F_Bible_Parser_Apparat_Sinaiticus = 1241
@@ -154,7 +154,7 @@ Public Enum _Bibles_Types
 End Enum
 
 ''' <summary>
-''' Classeurs de conversion des références (frmMain.72.vb).
+''' Classeurs de conversion des références (frmMain.ScriptsPreparationLSEtIndexPhilon.vb).
 ''' </summary>
 Public Enum Nom_Classeurs
     Abrev_LS_LAT = 1251
@@ -167,7 +167,7 @@ Public Enum Nom_Classeurs
 End Enum
 
 ''' <summary>
-''' Journal et Figures de Bullinger (frmMain.50.vb).
+''' Journal et Figures de Bullinger (frmMain.FiguresDeStyleBullinger.vb).
 ''' </summary>
 Public Enum eFichier
     eBP_Log = 1261
@@ -178,7 +178,7 @@ Public Enum eFichier
 End Enum
 
 ''' <summary>
-''' Analyses, index des noms et statistiques des résultats (frmRTF.13.vb).
+''' Analyses, index des noms et statistiques des résultats (frmRTF.AjoutsMenuContextuelEtStatsEmplois.vb).
 ''' </summary>
 Public Enum mode_fichier
     emplacement_fichier_analyses_nt_commun = 1271
@@ -189,7 +189,7 @@ Public Enum mode_fichier
 End Enum
 
 ''' <summary>
-''' Répertoire du programme et dictionnaires grecs (fctNavigationGenerale.20.vb).
+''' Répertoire du programme et dictionnaires grecs (fctNavigationGenerale.LivresFRENBibleAnnoteeEtLexiquesGrecs.vb).
 ''' </summary>
 Public Enum EmplacementRepertoiresFichiers
     initRepertoireProgramme = 1281
@@ -198,7 +198,7 @@ Public Enum EmplacementRepertoiresFichiers
 End Enum
 
 ''' <summary>
-''' Textes rabbiniques et Bonsirven (frmMain.51.vb).
+''' Textes rabbiniques et Bonsirven (frmMain.RequetesEtTextesRabbiniquesBonsirven.vb).
 ''' </summary>
 Public Enum Fichiers_Donnees
     TextesRabbiniques = 1291
@@ -214,15 +214,15 @@ Public Enum Fenêtre
 End Enum
 
 ''' <summary>
-''' Clés appelées par leur seul nom (frmReferences.3.vb, .4.vb, .8.vb) et préfixes de clés.
+''' Clés appelées par leur seul nom (frmReferences.PericopesThemesFRDictionnairesPDBDEBGDB.vb, .4.vb, .8.vb) et préfixes de clés.
 ''' </summary>
 Module EmplacementsDesFichiers
 
-    ' Préfixes joints au nom du fichier : la clé est par exemple "Txt\Calvin.txt" (frmReferences.36.vb).
+    ' Préfixes joints au nom du fichier : la clé est par exemple "Txt\Calvin.txt" (frmReferences.CommentairesClarkeATrapp.vb).
     Public Const csTxt As String = "Txt\"
     Public Const csTitresImages As String = "TitresImages\"
 
-    ' Péricopes, thèmes bibliques, lexique et dictionnaires bibliques (frmReferences.3.vb).
+    ' Péricopes, thèmes bibliques, lexique et dictionnaires bibliques (frmReferences.PericopesThemesFRDictionnairesPDBDEBGDB.vb).
     Public Const cheminBase_Pericopes As Integer = 1301
     Public Const IcoPericopes As Integer = 1302
     Public Const FichierPericopes As Integer = 1303
@@ -241,7 +241,7 @@ Module EmplacementsDesFichiers
     Public Const IconePetitDic_ExcelsisGrDicBib As Integer = 1316
     Public Const OngletExcelsisGrandDictionnaireBible As Integer = 1317
 
-    ' Dictionnaires : texte, icône et page de navigation (frmReferences.4.vb).
+    ' Dictionnaires : texte, icône et page de navigation (frmReferences.DictionnairesNDBBPTCalmetBostDBCEP.vb).
     Public Const NDB_TXT As Integer = 1321
     Public Const NDB_ICONE_gif As Integer = 1322
     Public Const DEB_NAVIGATION_html As Integer = 1323
@@ -261,7 +261,7 @@ Module EmplacementsDesFichiers
     Public Const EP_IMG As Integer = 1337
     Public Const EP_html As Integer = 1338
 
-    ' Index des dictionnaires, visuels et script de la page (frmReferences.8.vb).
+    ' Index des dictionnaires, visuels et script de la page (frmReferences.VisuelsDefinitionEtSuggestionsDict.vb).
     Public Const Dictionnaires_Index As Integer = 1341
     Public Const Visuels_Format As Integer = 1342
     Public Const Visuels_Definition_Format As Integer = 1343
