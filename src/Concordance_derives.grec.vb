@@ -103,7 +103,7 @@ Partial Module fctAnalyseMorphologique
 
         If resultats = "" Then
 
-            fctNavigationGenerale.UniHTMLtoUniRTF(lemmes_saisis, lemmes_saisis)
+            fctNavigationGenerale.BetaVersUnicodeGrec(lemmes_saisis, lemmes_saisis)
 
             MessageBox.Show("Pas de résultats. " &
                             "Causes possibles : " &
@@ -169,7 +169,7 @@ Partial Module fctAnalyseMorphologique
         F_F2.ctlWeb.Navigate(cheminFichier)
         F_F2.Show()
 
-        fctNavigationGenerale.UniHTMLtoUniRTF(lemme, iii)
+        fctNavigationGenerale.BetaVersUnicodeGrec(lemme, iii)
         ' ChrW(8730) is the square root sign shown before the lemma.
         F_F2.Text = compteur.ToString & " résultats dans " & compteur_verset.ToString & " versets pour " & ChrW(8730) & iii & " dans " & frmMain.txtVersion.Text & " (" & trv_rv_i.ToString & " formes)"
 

@@ -322,7 +322,7 @@ Partial Module fctAnalyseMorphologique
         nouvFenetre.Icon = myicon
         nouvFenetre.Show()
 
-        UniHTMLtoUniRTF(StrongLw, l)
+        BetaVersUnicodeGrec(StrongLw, l)
         ' ChrW(8730) is the square root sign, placed before the Strong number.
         nouvFenetre.Text = compteur_resultat.ToString & " résultats dans " & counter.ToString & " versets pour " & ChrW(8730) & l & " dans " & ModificateurGrec.ToString & " (" & cpt_formes.ToString & " formes)"
 
@@ -420,7 +420,7 @@ Partial Module fctAnalyseMorphologique
             lemme_beta = Mid(ligne, InStr(ligne, ";") + 1, ligne.Length)
             lemme_beta = Mid(lemme_beta, 1, InStr(lemme_beta, "@") - 1)
 
-            UniHTMLtoUniRTF(lemme_beta, lemme_uni)
+            BetaVersUnicodeGrec(lemme_beta, lemme_uni)
 
             Strong_Depuis_BetaCode_BaseNT(lemme_beta, strong, definition)
 
@@ -437,7 +437,7 @@ Partial Module fctAnalyseMorphologique
             analyse = code
 
 
-            UniHTMLtoUniRTF(lemme_beta, lemme_uni)
+            BetaVersUnicodeGrec(lemme_beta, lemme_uni)
 
         End If
 

@@ -56,7 +56,7 @@ Partial Module fctAnalyseMorphologique
         mot_beta_sans_espace = Replace(mot_beta_sans_espace, vbLf, "")
         mot_beta_sans_espace = Replace(mot_beta_sans_espace, vbCrLf, "")
         mot_beta_sans_espace = Replace(mot_beta_sans_espace, vbCr, "")
-        UniHTMLtoUniRTF(mot_uni_sansaccents, mot_uni_sansaccents)
+        BetaVersUnicodeGrec(mot_uni_sansaccents, mot_uni_sansaccents)
 
         ' ------------------------------------------------------------------------
         ' *Définition: variante BETA comprise dans les fichiers d'analyse morph. *
@@ -107,11 +107,11 @@ Partial Module fctAnalyseMorphologique
             LireCodeMorph_BW(code_morph, NewLangue)
             ' This overwrites the caller's mot_accentue (ByRef) with the lemma's form, so the
             ' status text below uses the copy taken at the start.
-            UniHTMLtoUniRTF(lemme_beta, mot_accentue)
-            UniHTMLtoUniRTF(lemme_beta, lemme_accentue)
+            BetaVersUnicodeGrec(lemme_beta, mot_accentue)
+            BetaVersUnicodeGrec(lemme_beta, lemme_accentue)
             lemme_uni_sans_accents = lemme_accentue
             GrecUni_BetaSansAccents(lemme_uni_sans_accents)
-            UniHTMLtoUniRTF(lemme_uni_sans_accents, lemme_uni_sans_accents)
+            BetaVersUnicodeGrec(lemme_uni_sans_accents, lemme_uni_sans_accents)
             ' The status bar shows "word < lemma : code".
             frmMain.Info.Text = mot_accentue_sans_espace.ToString + " < " + lemme_accentue + " : " + code_morph
             Strong_Depuis_BetaCode_BaseNT(lemme_beta, strong, definition)
@@ -209,7 +209,7 @@ Partial Module fctAnalyseMorphologique
             lemme_beta = Mid(lemme_beta, 1, InStr(lemme_beta, ";") - 1)
             lemme_uni_sans_accents = lemme_beta
             EnleverAccentsGrec_BetaCode(lemme_uni_sans_accents)
-            UniHTMLtoUniRTF(lemme_uni_sans_accents, lemme_uni_sans_accents)
+            BetaVersUnicodeGrec(lemme_uni_sans_accents, lemme_uni_sans_accents)
         End If
         ' Whenever this branch runs, the caller gets no Strong number back, even if one was found
         ' above.
@@ -407,7 +407,7 @@ Partial Module fctAnalyseMorphologique
             For k As Integer = LBound(Words) To UBound(Words)
                 strIn = Words(k)
                 If InStr(strIn, "@") = 0 Then
-                    UniHTMLtoUniRTF(strIn, nformetexte)
+                    BetaVersUnicodeGrec(strIn, nformetexte)
                     nline = nline + " " + nformetexte
                 End If
                 ' With the Next step this advances k by two, so words are read in pairs: a surface

@@ -45,7 +45,7 @@ Partial Module fctAnalyseMorphologique
         mot_beta_sansblanc = Replace(mot_beta_sansblanc, vbLf, "")
         mot_beta_sansblanc = Replace(mot_beta_sansblanc, vbCrLf, "")
         mot_beta_sansblanc = Replace(mot_beta_sansblanc, vbCr, "")
-        fctNavigationGenerale.UniHTMLtoUniRTF(mot_uni_sansaccents, mot_uni_sansaccents)
+        fctNavigationGenerale.BetaVersUnicodeGrec(mot_uni_sansaccents, mot_uni_sansaccents)
 
         '1er essai datygrec
         If Not trouve Then
@@ -97,11 +97,11 @@ Partial Module fctAnalyseMorphologique
             'conversion du code morpho en texte lisible
             fctNavigationGenerale.LireCodeMorph_BW(CODE_MORPH, TEXTE_ANALYSE_MORPH)
 
-            fctNavigationGenerale.UniHTMLtoUniRTF(lemme_beta, mot_accentue)
-            fctNavigationGenerale.UniHTMLtoUniRTF(lemme_beta, MOT)
+            fctNavigationGenerale.BetaVersUnicodeGrec(lemme_beta, mot_accentue)
+            fctNavigationGenerale.BetaVersUnicodeGrec(lemme_beta, MOT)
             lemme_uni_sans_accents = MOT
             fctNavigationGenerale.GrecUni_BetaSansAccents(lemme_uni_sans_accents)
-            fctNavigationGenerale.UniHTMLtoUniRTF(lemme_uni_sans_accents, lemme_uni_sans_accents)
+            fctNavigationGenerale.BetaVersUnicodeGrec(lemme_uni_sans_accents, lemme_uni_sans_accents)
             ' mot_trim, the input with all blanks removed, serves only this status text.
             frmMain.Info.Text = mot_trim.ToString & " < " & MOT & " : " & CODE_MORPH
 
@@ -212,7 +212,7 @@ Partial Module fctAnalyseMorphologique
                 'lemme_uni
                 lemme_uni_sans_accents = lemme_beta
                 fctNavigationGenerale.EnleverAccentsGrec_BetaCode(lemme_uni_sans_accents)
-                fctNavigationGenerale.UniHTMLtoUniRTF(lemme_uni_sans_accents, lemme_uni_sans_accents)
+                fctNavigationGenerale.BetaVersUnicodeGrec(lemme_uni_sans_accents, lemme_uni_sans_accents)
             End If
 
             'recherche de la définition par vocalogie grec
@@ -397,7 +397,7 @@ Partial Module fctAnalyseMorphologique
             For k As Integer = LBound(str_split) To UBound(str_split)
                 str_tmp = str_split(k)
                 If InStr(str_tmp, "@") = 0 Then 'français
-                    fctNavigationGenerale.UniHTMLtoUniRTF(str_tmp, a_inserer)
+                    fctNavigationGenerale.BetaVersUnicodeGrec(str_tmp, a_inserer)
                     line_francais = line_francais & " " & a_inserer
                 End If
                 k = k + 1

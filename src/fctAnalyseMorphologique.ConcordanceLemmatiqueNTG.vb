@@ -151,7 +151,7 @@ NEM:
 
         If rep = "" Then
 
-            Call UniHTMLtoUniRTF(Lemmes_Corr2, Lemmes_Corr2)
+            Call BetaVersUnicodeGrec(Lemmes_Corr2, Lemmes_Corr2)
             MessageBox.Show("Pas de résultats. Causes possibles : " & vbCrLf & vbCrLf & "1) Saisie incorrecte. Vérifiez l'orthographe de votre saisie (saisir de préférence une forme fléchie), en vous aidant de la complétion automatique, " & vbCrLf & vbCrLf & "2) Aucun résultat pour cette recherche." & vbCrLf & vbCrLf & "Lemme(s) rechercherché(s) : " & Lemmes_Corr2 & " (" & Trim(Formes_Corr2.ToString) & ")", "", MessageBoxButtons.OK, MessageBoxIcon.Information)
         Else
 
@@ -172,7 +172,7 @@ NEM:
             fen.ctlWeb.Navigate(EmplacDuFichier)
             fen.Show()
 
-            Call UniHTMLtoUniRTF(motcorr1, i)
+            Call BetaVersUnicodeGrec(motcorr1, i)
             fen.Text = NombreOccurrences.ToString & " résultats dans " & CompteurDeVersets.ToString & " versets pour " & "√" & i & " dans " & temp
             frmMain.txtConcordance.Text = i
             frmMain.txtConcordance.Focus()
@@ -299,7 +299,7 @@ NEM:
 
         If rep = "" Then
 
-            Call UniHTMLtoUniRTF(Lemmes_Corr2, Lemmes_Corr2)
+            Call BetaVersUnicodeGrec(Lemmes_Corr2, Lemmes_Corr2)
             MessageBox.Show("Pas de résultats. Causes possibles : " & vbCrLf & vbCrLf & "1) Saisie incorrecte. Vérifiez l'orthographe de votre saisie (saisir de préférence une forme fléchie), en vous aidant de la complétion automatique, " & vbCrLf & vbCrLf & "2) Aucun résultat pour cette recherche." & vbCrLf & vbCrLf & "Lemme(s) rechercherché(s) : " & Lemmes_Corr2 & " (" & Trim(Formes_Corr2.ToString) & ")", "", MessageBoxButtons.OK, MessageBoxIcon.Information)
 
         Else
@@ -316,7 +316,7 @@ NEM:
             Dim Css As String = "<style>" & "A:link {text-decoration:none; color:black} " & "A:visited {text-decoration:none; color:black } A:hover {text-decoration:none; color:red}" & "</style>" & vbCrLf
 
             'nombre de lemmes
-            Call UniHTMLtoUniRTF2(Lemmes_Corr2, Lemmes_Corr2)
+            Call BetaVersUnicodeGrec2(Lemmes_Corr2, Lemmes_Corr2)
 
             Dim Nombre_Derives As Integer = 0
             Dim Liste_Lemmes As String() = Lemmes_Corr2.Split(" "c)
@@ -330,7 +330,7 @@ NEM:
                 End If
             Next
             liste_derives = Trim(liste_derives)
-            Call UniHTMLtoUniRTF2(liste_derives, liste_derives)
+            Call BetaVersUnicodeGrec2(liste_derives, liste_derives)
             ' The distinct-lemma count and list are placed above the verses in the page.
             rep = "<b>" & Nombre_Derives.ToString & " Dérivés</b> : " & liste_derives & "<br></b><hr>" & rep
             'fin du nombre de lemmes
@@ -340,7 +340,7 @@ NEM:
             fen.ctlWeb.Navigate(EmplacDuFichier)
             fen.Show()
 
-            Call UniHTMLtoUniRTF(motcorr, i)
+            Call BetaVersUnicodeGrec(motcorr, i)
             fen.Text = NombreOccurrences.ToString & " résultats dans " & CompteurDeVersets.ToString & " versets pour " & "√" & i & " dans " & frmMain.txtVersion.Text
 
             frmMain.LayoutMdi(MdiLayout.TileVertical)

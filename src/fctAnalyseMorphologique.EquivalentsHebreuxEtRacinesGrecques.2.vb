@@ -188,7 +188,7 @@ Partial Module fctAnalyseMorphologique
         '4/ Renvoit le mot_uni_sansaccents (sous la forme mot_beta) en mot_uni_sans_accents
 
 
-        Call fctNavigationGenerale.UniHTMLtoUniRTF(mot_uni_sansaccents, mot_uni_sansaccents)
+        Call fctNavigationGenerale.BetaVersUnicodeGrec(mot_uni_sansaccents, mot_uni_sansaccents)
 
         ' A trailing "s" is searched as "j", the reverse of the correction applied to the code
         ' once a line is found. A word ending in "omai" is searched in its "w" form, as
@@ -258,12 +258,12 @@ Partial Module fctAnalyseMorphologique
             Call fctNavigationGenerale.LireCodeMorph_BW(code, reponse)
             ' mot_accentue is overwritten with the accented lemma, so the caller gets the lemma
             ' back instead of its word.
-            Call fctNavigationGenerale.UniHTMLtoUniRTF(lemme_beta, mot_accentue)
-            Call fctNavigationGenerale.UniHTMLtoUniRTF(lemme_beta, lemme_uni_for_sans_accent)
+            Call fctNavigationGenerale.BetaVersUnicodeGrec(lemme_beta, mot_accentue)
+            Call fctNavigationGenerale.BetaVersUnicodeGrec(lemme_beta, lemme_uni_for_sans_accent)
             lemme_uni_sans_accents = lemme_uni_for_sans_accent
             Call fctNavigationGenerale.GrecUni_BetaSansAccents(lemme_uni_sans_accents)
             'Le lemme uni accentué est mis en retour dans mot acc
-            Call fctNavigationGenerale.UniHTMLtoUniRTF(lemme_beta, lemme_uni_sans_accents)
+            Call fctNavigationGenerale.BetaVersUnicodeGrec(lemme_beta, lemme_uni_sans_accents)
 
             'Now send to the parent textbox
             frmMain.Info.Text = code_candidat.ToString & " < " & lemme_uni_for_sans_accent & " : " & code
@@ -377,7 +377,7 @@ Partial Module fctAnalyseMorphologique
                 lemme_beta = Mid(lemme_beta, 1, InStr(lemme_beta, ";") - 1)
                 lemme_uni_sans_accents = lemme_beta
                 Call fctNavigationGenerale.EnleverAccentsGrec_BetaCode(lemme_uni_sans_accents)
-                Call fctNavigationGenerale.UniHTMLtoUniRTF(lemme_uni_sans_accents, lemme_uni_sans_accents)
+                Call fctNavigationGenerale.BetaVersUnicodeGrec(lemme_uni_sans_accents, lemme_uni_sans_accents)
 
             End If
 
@@ -434,7 +434,7 @@ Partial Module fctAnalyseMorphologique
                     ' For ";f1;form;lemma@code;" code_lu is "form".
                     code_lu = Mid(ligne_formeuni, 1, InStr(ligne_formeuni, ";") - 1)
 
-                    Call fctNavigationGenerale.UniHTMLtoUniRTF(code_lu, code_lu)
+                    Call fctNavigationGenerale.BetaVersUnicodeGrec(code_lu, code_lu)
 
                     code_morphologique = Mid(ligne_formeuni, InStr(ligne_formeuni, "@") + 1, ligne_formeuni.Length)
                     'remplacer ; par rien du tout car il a encore une erreur dans le fichier courant!!!!!
@@ -597,7 +597,7 @@ Partial Module fctAnalyseMorphologique
             ' Drops the leading CRLF, and the found expressions end up joined by ", ". When
             ' nothing matches, expressionsgrecques keeps the caller's value.
             expressionsgrecques = Mid(lignetrouve, 3, lignetrouve.Length)
-            Call fctNavigationGenerale.UniHTMLtoUniRTF(expressionsgrecques, expressionsgrecques)
+            Call fctNavigationGenerale.BetaVersUnicodeGrec(expressionsgrecques, expressionsgrecques)
 
             expressionsgrecques = Replace(expressionsgrecques, vbCrLf, ", ")
         End If

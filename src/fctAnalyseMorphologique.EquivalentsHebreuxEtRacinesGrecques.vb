@@ -284,7 +284,7 @@ Partial Module fctAnalyseMorphologique
         betacode = Strings.Replace(betacode, vbNewLine, "")
         betacode = Strings.Replace(betacode, Chr(13), "")
         '///
-        UniHTMLtoUniRTF(mot_uni_sansaccents, mot_uni_sansaccents)
+        BetaVersUnicodeGrec(mot_uni_sansaccents, mot_uni_sansaccents)
         '// TRAITER LES CAS DE FORMES « SPECIALES » 
         If Right(betacode, 1) = "s" Then
             betacode = Mid(betacode, 1, betacode.Length - 1) & "j"
@@ -341,11 +341,11 @@ Partial Module fctAnalyseMorphologique
             LireCodeMorph_BW(code, nouveau_doc)
             ' mot_accentue is ByRef and is overwritten here with the lemma's form, so the caller
             ' no longer sees the word it passed.
-            UniHTMLtoUniRTF(lemme_beta, mot_accentue)
-            UniHTMLtoUniRTF(lemme_beta, lemme_uni_accentue)
+            BetaVersUnicodeGrec(lemme_beta, mot_accentue)
+            BetaVersUnicodeGrec(lemme_beta, lemme_uni_accentue)
             lemme_uni_sans_accents = lemme_uni_accentue
             GrecUni_BetaSansAccents(lemme_uni_sans_accents)
-            UniHTMLtoUniRTF(lemme_beta, lemme_uni_sans_accents)
+            BetaVersUnicodeGrec(lemme_beta, lemme_uni_sans_accents)
             frmMain.Info.Text = ma_bw.ToString & " < " & lemme_uni_accentue & " : " & code
             ' -- Trouver le Strong
             Strong_Depuis_BetaCode_BaseNT(lemme_beta, strong, definition)
@@ -420,7 +420,7 @@ Suite2:
                 lemme_beta = Mid(lemme_beta, 1, InStr(lemme_beta, ";", CompareMethod.Text) - 1)
                 lemme_uni_sans_accents = lemme_beta
                 EnleverAccentsGrec_BetaCode(lemme_uni_sans_accents)
-                UniHTMLtoUniRTF(lemme_uni_sans_accents, lemme_uni_sans_accents)
+                BetaVersUnicodeGrec(lemme_uni_sans_accents, lemme_uni_sans_accents)
             End If
             ' Definition sources are tried in order: Greek vocabulary by lemma, the simplified
             ' Strong (only when a Strong exists), then the LXX.

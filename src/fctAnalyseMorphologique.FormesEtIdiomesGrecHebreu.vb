@@ -49,7 +49,7 @@ Partial Module fctAnalyseMorphologique
                     lignes = Mid(lignes, 2, lignes.Length)
                     lignes = Mid(lignes, InStr(lignes, ";", CompareMethod.Text) + 1, lignes.Length)
                     tb = Mid(lignes, 1, InStr(lignes, ";", CompareMethod.Text) - 1)
-                    UniHTMLtoUniRTF(tb, tb)
+                    BetaVersUnicodeGrec(tb, tb)
 
                     codemorph = Mid(lignes, InStr(lignes, "@", CompareMethod.Text) + 1, lignes.Length)
                     codemorph = Replace(codemorph, ";", "")
@@ -254,7 +254,7 @@ Partial Module fctAnalyseMorphologique
 
             ' Start 3 skips the leading vbNewLine, which is two characters.
             expressionsgrecques = Mid(stats_simplifie, 3, stats_simplifie.Length)
-            UniHTMLtoUniRTF(expressionsgrecques, expressionsgrecques)
+            BetaVersUnicodeGrec(expressionsgrecques, expressionsgrecques)
 
             ' Newlines become ", " only after the RTF conversion.
             expressionsgrecques = Replace(expressionsgrecques, vbNewLine, ", ")

@@ -546,7 +546,7 @@ Partial Module fctAnalyseMorphologique
             mot = Mid(mot, InStr(mot, ";", Microsoft.VisualBasic.CompareMethod.Text) + 1)
             mot_accentue_beta = Mid(mot, 1, InStr(mot, "@", Microsoft.VisualBasic.CompareMethod.Text) - 1)
             Dim mot_accentue_beta_copy As String = ""
-            UniHTMLtoUniRTF(mot_accentue_beta, mot_accentue_beta_copy) 'redirige le mot beta dans la variable.
+            BetaVersUnicodeGrec(mot_accentue_beta, mot_accentue_beta_copy) 'redirige le mot beta dans la variable.
             code = Mid(mot, InStr(mot, "@", Microsoft.VisualBasic.CompareMethod.Text) + 1)
 
             mot_copy = Replace(code, ";", "", , , Microsoft.VisualBasic.CompareMethod.Text)

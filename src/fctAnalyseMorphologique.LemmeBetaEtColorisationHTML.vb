@@ -402,7 +402,7 @@ Partial Module fctAnalyseMorphologique
             ligne = Mid(ligne, InStr(ligne, ";") + 1)
 
             mot_accentue_beta = Mid(ligne, 1, InStr(ligne, "@") - 1)
-            fctNavigationGenerale.UniHTMLtoUniRTF(mot_accentue_beta, texteuni)
+            fctNavigationGenerale.BetaVersUnicodeGrec(mot_accentue_beta, texteuni)
 
             code = Mid(ligne, InStr(ligne, "@") + 1)
             ligneretour = Replace(code, ";", "")

@@ -493,7 +493,7 @@ Partial Module fctAnalyseMorphologique
             ' it and the rest of the file is skipped for this lemma.
             strtrouve = Mid(lig, InStr(lig, ";") + 1)
             strtrouve = Mid(strtrouve, 1, InStr(strtrouve, ";") - 1)
-            Call UniHTMLtoUniRTF2(strtrouve, strtrouve)
+            Call BetaVersUnicodeGrec2(strtrouve, strtrouve)
             laliste = laliste & " " & strtrouve
             strtrouve = ""
           End If

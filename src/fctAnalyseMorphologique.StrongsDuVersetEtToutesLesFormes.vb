@@ -424,7 +424,7 @@ Partial Module fctAnalyseMorphologique
                         ligne = Mid(ligne, InStr(ligne, ";", CompareMethod.Text) + 1)
                         laline = Mid(ligne, InStr(ligne, ";", CompareMethod.Text) + 1)
                         laline = Mid(laline, 1, InStr(laline, ";", CompareMethod.Text) - 1)
-                        UniHTMLtoUniRTF2(laline, laline)
+                        BetaVersUnicodeGrec2(laline, laline)
                         laliste &= " " & laline
                         laline = ""
                     End If

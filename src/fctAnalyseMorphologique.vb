@@ -207,7 +207,7 @@ Partial Module fctAnalyseMorphologique
         explorer.Icon = Icone
         explorer.Show()
         ' lemme_uni is only filled here, so it is still "" before this call.
-        UniHTMLtoUniRTF(lemme_beta, lemme_uni)
+        BetaVersUnicodeGrec(lemme_beta, lemme_uni)
         explorer.Text = NbResultats.ToString & " résultats dans " & NbVersets.ToString & " versets pour √" & lemme_uni & " dans " & Preference.ToString & " (" & NbFormes.ToString & " formes)"
         frmMain.LayoutMdi(MdiLayout.TileVertical)
 
@@ -271,7 +271,7 @@ Partial Module fctAnalyseMorphologique
             ' "lem", and code below gets "V". A line without "@" after the ";" throws.
             lemme_beta = Mid(liredicoh, InStr(liredicoh, ";") + 1, liredicoh.Length)
             lemme_beta = Mid(lemme_beta, 1, InStr(lemme_beta, "@") - 1)
-            UniHTMLtoUniRTF(lemme_beta, lemme_uni)
+            BetaVersUnicodeGrec(lemme_beta, lemme_uni)
             'recupere la definition STRONG depuis la base STRONG NT
             Strong_Depuis_BetaCode_BaseNT(lemme_beta, strong, definition)
             ' The second field is kept, so "a;b;c" gives "b". With fewer than two ";" the cut
@@ -285,7 +285,7 @@ Partial Module fctAnalyseMorphologique
             code = Replace(code, "j", "s")
             LireCodeMorph_BW(code, analyse)
             analyse = code
-            UniHTMLtoUniRTF(lemme_beta, lemme_uni)
+            BetaVersUnicodeGrec(lemme_beta, lemme_uni)
         End If
     End Sub
 #End Region

@@ -135,7 +135,7 @@ Module fctConcordances
                     forme = paires(k)
                     lemme = paires(k + 1)
                     If InStr(lemme, "@") <> 0 Then lemme = Mid(lemme, 1, InStr(lemme, "@") - 1)
-                    fctNavigationGenerale.UniHTMLtoUniRTF(forme, forme_uni)
+                    fctNavigationGenerale.BetaVersUnicodeGrec(forme, forme_uni)
                     Dim lemme_trouve As Boolean = False
                     For Each mot As String In tabl_mots
                         If mot <> "" AndAlso InStr(lemme, mot) <> 0 Then lemme_trouve = True : Exit For

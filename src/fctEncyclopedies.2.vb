@@ -1933,7 +1933,7 @@ suivant:
             numero_gk = Mid(ligne_fichier, 1, InStr(ligne_fichier, ";") - 1)
             ligne_fichier = Mid(ligne_fichier, InStr(ligne_fichier, ";") + 1, ligne_fichier.Length)
             lemme_beta_dodson = Mid(ligne_fichier, 1, InStr(ligne_fichier, ";") - 1)
-            UniHTMLtoUniRTF(lemme_beta_dodson, lemme_uni_dodson)
+            BetaVersUnicodeGrec(lemme_beta_dodson, lemme_uni_dodson)
 
             def_dodson = Mid(ligne_fichier, InStr(ligne_fichier, ";") + 1, ligne_fichier.Length)
             If InStr(def_dodson, ";") <> 0 Then

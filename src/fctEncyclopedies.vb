@@ -2426,7 +2426,7 @@ Module fctEncyclopedies
             lemme_beta_dodson = Mid(ligne, 1, InStr(ligne, ";") - 1)
 
             'Conversions
-            UniHTMLtoUniRTF(lemme_beta_dodson, lemme_uni_dodson)
+            BetaVersUnicodeGrec(lemme_beta_dodson, lemme_uni_dodson)
             def_dodson = Mid(ligne, InStr(ligne, ";") + 1, ligne.Length)
             If InStr(def_dodson, ";") Then
                 eventuel_kjd = Mid(def_dodson, InStr(def_dodson, ";") + 1, def_dodson.Length)

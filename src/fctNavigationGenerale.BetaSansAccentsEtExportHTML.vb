@@ -330,7 +330,7 @@ Partial Friend Module fctNavigationGenerale
                     If Not module_bible_grec_beta Then
                         ligne = "<b>" & verset & "</b> " & ligne
                     Else
-                        UniHTMLtoUniRTF(ligne, ligne)
+                        BetaVersUnicodeGrec(ligne, ligne)
                         ' Replacement characters are turned into spaces.
                         ligne = Replace(ligne, "�", " ")
                         ligne = "<b>" & verset & "</b> " & ligne

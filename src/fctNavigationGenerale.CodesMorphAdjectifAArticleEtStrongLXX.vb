@@ -454,7 +454,7 @@ Partial Module fctNavigationGenerale
                 ' The lemma must be a complete inner field, delimited on both sides.
                 If InStr(ligneFichier, ";" & lemmeRecherche & ";") <> 0 Then
                     motuni = Mid(ligneFichier, 1, InStr(ligneFichier, ";") - 1)
-                    UniHTMLtoUniRTF(motuni, motuni)
+                    BetaVersUnicodeGrec(motuni, motuni)
                     ' Reversing, cutting at the first ";" and reversing back yields the last
                     ' field: "a;b;c" gives "c;b;a", then "c", then "c".
                     definition = StrReverse(ligneFichier)
@@ -492,7 +492,7 @@ Partial Module fctNavigationGenerale
         Dim anStreamReader As New StreamReader(adStrongDansFichier)
         Dim ligneFichier As String = ""
         Dim lemmeUniEntier As String = ""
-        UniHTMLtoUniRTF(lemme_beta, lemmeUniEntier)
+        BetaVersUnicodeGrec(lemme_beta, lemmeUniEntier)
         Dim lemmeUniVirgule As String = lemmeUniEntier & ","
 
         'recherche dans le streamreader

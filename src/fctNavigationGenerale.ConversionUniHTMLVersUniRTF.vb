@@ -4,7 +4,7 @@ Partial Module fctNavigationGenerale
     ''' Builds Unicode polytonic Greek from the ASCII transliteration in beta and returns it through
     ''' uni. The caller's beta is not changed, and empty or all-space input yields an empty uni.
     ''' </summary>
-    Public Sub UniHTMLtoUniRTF(beta As String, ByRef uni As String)
+    Public Sub BetaVersUnicodeGrec(beta As String, ByRef uni As String)
 
         Dim tempStr As String
         Dim tempString As String

@@ -16,7 +16,7 @@ Partial Module fctNavigationGenerale
     ''' acute, "\" grave, "=" circumflex, "|" iota subscript and "&lt;" macron. "+" is a breve on
     ''' its own and a diaeresis when followed by an accent.
     ''' </summary>
-    Public Sub UniHTMLtoUniRTF2(ByVal beta As String, ByRef uni As String)
+    Public Sub BetaVersUnicodeGrec2(ByVal beta As String, ByRef uni As String)
         Dim temp_beta As String
         temp_beta = beta
         PbAsterisqueMajuscule(temp_beta)

@@ -119,7 +119,7 @@ Partial Module fctNavigationGenerale
                     Supprimer_Note_TOV(grec)
 
 
-                    UniHTMLtoUniRTF(grec, grec)
+                    BetaVersUnicodeGrec(grec, grec)
 
                     '--------------GetLine Hébreu
                     If InStr(hebreu, "§") Then

@@ -270,7 +270,7 @@ Partial Module fctNavigationGenerale
                         ligne6 = Replace(ligne6, note7, "")
                         Supprimer_Note_TOV(ligne6)
 
-                        UniHTMLtoUniRTF(ligne6, ligne6)
+                        BetaVersUnicodeGrec(ligne6, ligne6)
                         If InStr(ligne5, "§") <> 0 Then
                             ligne3 = Mid(ligne5, 1, InStr(ligne5, "§") - 1)
                         Else

@@ -81,8 +81,8 @@ Public Class frmConcordanceGrec
                         lemme = Microsoft.VisualBasic.Mid(lemme, 1, lemme.Length - 1) & "j"
                     End If
 
-                    UniHTMLtoUniRTF(mot_uni_form, mot_uni_form) : mot_uni = mot_uni_form
-                    UniHTMLtoUniRTF(lemme, lemme)
+                    BetaVersUnicodeGrec(mot_uni_form, mot_uni_form) : mot_uni = mot_uni_form
+                    BetaVersUnicodeGrec(lemme, lemme)
 
                     str = str & vbCrLf & "<br><img src='" & imgFERME & "' border='0' width='10' height='10' /> " & mot_uni & " < " & lemme & "<br>"
 

@@ -195,10 +195,10 @@ Partial Public Class frmDicoGR
                     contenu_analyse = StrReverse(contenu_analyse)
                     contenu_analyse = Replace(contenu_analyse, "}", "")
 
-                    UniHTMLtoUniRTF2(lemme_beta, lemme_uni)
+                    BetaVersUnicodeGrec2(lemme_beta, lemme_uni)
 
                     analyse = contenu_analyse
-                    UniHTMLtoUniRTF2(beta, an)
+                    BetaVersUnicodeGrec2(beta, an)
                     an = an & " < " & lemme_uni & " : " & contenu_analyse
                     html = html & vbCrLf & "<br>" & an
                 End If

@@ -202,7 +202,7 @@ Partial Public Class frmDicoGR
 
                     ' "@" is shown as " < " between the two parts of the index entry.
                     FlLngGrecIndex_0_Avec_Accents = Replace(FlLngGrecIndex_0_Avec_Accents, "@", " < ", 1, -1, vbTextCompare)
-                    UniHTMLtoUniRTF(FlLngGrecIndex_0_Avec_Accents, FlLngGrecIndex_0_Avec_Accents) : FlLngGrecIndex_0_Avec_Accents_ToHTML = FlLngGrecIndex_0_Avec_Accents
+                    BetaVersUnicodeGrec(FlLngGrecIndex_0_Avec_Accents, FlLngGrecIndex_0_Avec_Accents) : FlLngGrecIndex_0_Avec_Accents_ToHTML = FlLngGrecIndex_0_Avec_Accents
 
                     ' The anchor uses the text after the first "@". With no "@", InStr gives 0 and
                     ' Mid keeps the whole line.

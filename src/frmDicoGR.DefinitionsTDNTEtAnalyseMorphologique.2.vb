@@ -373,13 +373,13 @@ Partial Public Class frmDicoGR
                     mot_trouve = Replace(mot_trouve, "}", "")
 
                     '---
-                    fctNavigationGenerale.UniHTMLtoUniRTF2(lemme_beta, lemme_uni)
+                    fctNavigationGenerale.BetaVersUnicodeGrec2(lemme_beta, lemme_uni)
 
                     analyse = mot_trouve
 
                     '---
                     Dim beta_uni As String = ""
-                    fctNavigationGenerale.UniHTMLtoUniRTF2(beta, beta_uni)
+                    fctNavigationGenerale.BetaVersUnicodeGrec2(beta, beta_uni)
                     ' Each match reads as "beta < lemma : analysis".
                     formateX = beta_uni & " < " & lemme_uni & " : " & mot_trouve
                     html = html & vbCrLf & "<br>" & formateX

@@ -464,7 +464,7 @@ affichageFinal:
 
                     'Mise en forme
                     prmItemCRB = Replace(prmItemCRB, "@", " < ")
-                    UniHTMLtoUniRTF(prmItemCRB, prmItemCRB)
+                    BetaVersUnicodeGrec(prmItemCRB, prmItemCRB)
 
                     'Extraire le ref
                     Resultat = prmItemCRB

@@ -79,7 +79,7 @@ Partial Public Class frmDicoGR
                 ' The word matched at least one ";", so InStr is never 0 here and the length
                 ' passed to Mid is never negative. The text before the first ";" is the headword.
                 strMot = Mid(strBuffer, 1, InStr(strBuffer, ";", CompareMethod.Text) - 1)
-                Call UniHTMLtoUniRTF(strMot, strMot)
+                Call BetaVersUnicodeGrec(strMot, strMot)
 
                 ' The two cuts skip the first two fields. Whatever follows the second ";" is kept
                 ' as the definition text.
@@ -121,7 +121,7 @@ Partial Public Class frmDicoGR
                     bTousLesMots = True
                     strMot = Mid(strBuffer, 1, InStr(strBuffer, ";", CompareMethod.Text) - 1)
 
-                    Call UniHTMLtoUniRTF(strMot, strMot)
+                    Call BetaVersUnicodeGrec(strMot, strMot)
 
                     strBuffer = Mid(strBuffer, InStr(strBuffer, ";", CompareMethod.Text) + 1, strBuffer.Length)
                     strBuffer = Mid(strBuffer, InStr(strBuffer, ";", CompareMethod.Text) + 1, strBuffer.Length)

@@ -353,7 +353,7 @@ Termine:
             If LigneLue.Contains(";" & mot & ";") Then
                 Found = True
                 MotGrec = Mid(LigneLue, 1, InStr(LigneLue, ";") - 1)
-                Call UniHTMLtoUniRTF(MotGrec, MotGrec)
+                Call BetaVersUnicodeGrec(MotGrec, MotGrec)
                 ' The two cuts drop the first two fields, and everything after the second
                 ' semicolon, further semicolons included, is the definition: "a;b;c;d" leaves
                 ' "c;d".
@@ -390,7 +390,7 @@ Termine:
                 If LigneLue.Contains(mot) Then
                     Found = True
                     MotGrec = Mid(LigneLue, 1, InStr(LigneLue, ";") - 1)
-                    Call UniHTMLtoUniRTF(MotGrec, MotGrec)
+                    Call BetaVersUnicodeGrec(MotGrec, MotGrec)
                     LigneLue = Mid(LigneLue, InStr(LigneLue, ";") + 1, LigneLue.Length)
                     LigneLue = Mid(LigneLue, InStr(LigneLue, ";") + 1, LigneLue.Length)
                     Definition = LigneLue

@@ -43,9 +43,9 @@ Partial Public Class frmDicoGR
             Dim forme As String = ""
             Dim ref_detaillee As String = ""
             AnalyseMotGrec_Strong_New(Acc, analyse, lemme, forme, RacinesDomUni, ref_detaillee, Ref, Strong)
-            UniHTMLtoUniRTF2(RacinesDomUni, RacinesDomBeta)
+            BetaVersUnicodeGrec2(RacinesDomUni, RacinesDomBeta)
 
-            UniHTMLtoUniRTF(MotAffiche, MotAffiche)
+            BetaVersUnicodeGrec(MotAffiche, MotAffiche)
             MotUniAccDicoGR = RacinesDomBeta
 
             ' An empty result means the analysis gave no lemma, so the form is reported as unknown

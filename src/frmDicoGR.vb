@@ -147,8 +147,8 @@ Partial Public Class frmDicoGR
             mot = Mid(mot, 1, mot.Length - 1)
             chMotEntre = mot
             AnalyseMotGrec_Strong_New(mot, "", "", "", strRacineMorphologiqueHTML, "", chAnalyse, chFlexion)
-            UniHTMLtoUniRTF2(strRacineMorphologiqueHTML, chMotUniHTML)
-            UniHTMLtoUniRTF(chMotEntre, chMotEntre)
+            BetaVersUnicodeGrec2(strRacineMorphologiqueHTML, chMotUniHTML)
+            BetaVersUnicodeGrec(chMotEntre, chMotEntre)
             Dim chMotBeta1 As String = chMotUniHTML
             GrecUni_BetaSansAccents(chMotBeta1) 'vérifications
             ' An empty unaccented beta form means no root was found; stopping here keeps a page

@@ -33,7 +33,7 @@ Public Class frmDictionnaireGrec
                         ' gives "abc". A line with fewer than two ';' makes Mid throw.
                         Ligne = Mid(Ligne, InStr(Ligne, ";", CompareMethod.Text) + 1, Ligne.Length)
                         Ligne = Mid(Ligne, 1, InStr(Ligne, ";", CompareMethod.Text) - 1)
-                        UniHTMLtoUniRTF(Ligne, Res)
+                        BetaVersUnicodeGrec(Ligne, Res)
                         lstSuggest.Items.Add(Res)
                     End If
                 Loop
@@ -151,7 +151,7 @@ Public Class frmDictionnaireGrec
             Dim maligne_strong As String = ""
             Dim sgrec As String = ""
             ' Typed BetaCode (shown in Greek by the font) is converted; Greek text passes unchanged.
-            UniHTMLtoUniRTF(txtMot.Text, sgrec)
+            BetaVersUnicodeGrec(txtMot.Text, sgrec)
             Dim sgrec_accentue As String = ""
             Dim sbeta As String = ""
             Dim sbeta_accentue As String = ""
@@ -188,7 +188,7 @@ Public Class frmDictionnaireGrec
         Try
             Do While objFichierGrec.Peek <> -1
                 objResultatwork = objFichierGrec.ReadLine
-                UniHTMLtoUniRTF(objResultatwork, Res)
+                BetaVersUnicodeGrec(objResultatwork, Res)
                 ' The converted line is searched because the suggestion list shows converted text.
                 If InStr(Res, sentreegrec, CompareMethod.Text) Then
                     strong = Mid(objResultatwork, 1, InStr(objResultatwork, ";", CompareMethod.Text) - 1)
@@ -196,7 +196,7 @@ Public Class frmDictionnaireGrec
                     beta_sans_accent = Mid(objResultatwork, 1, InStr(objResultatwork, ";", CompareMethod.Text) - 1)
                     objResultatwork = Mid(objResultatwork, InStr(objResultatwork, ";", CompareMethod.Text) + 1, objResultatwork.Length)
                     beta_accentue = Mid(objResultatwork, 1, InStr(objResultatwork, ";", CompareMethod.Text) - 1)
-                    UniHTMLtoUniRTF(beta_accentue, grec_accentue)
+                    BetaVersUnicodeGrec(beta_accentue, grec_accentue)
                     ' The first matching line wins.
                     Exit Do
                 End If

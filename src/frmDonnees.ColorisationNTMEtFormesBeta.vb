@@ -24,7 +24,7 @@ Partial Public Class frmDonnees
                 forme = Replace(forme, "[", "")
                 forme = Replace(forme, "]", "")
                 If forme <> "" Then
-                    fctNavigationGenerale.UniHTMLtoUniRTF(forme, forme)
+                    fctNavigationGenerale.BetaVersUnicodeGrec(forme, forme)
                     liste_formes &= " " & forme
                     forme = ""
                 End If
@@ -383,7 +383,7 @@ Partial Public Class frmDonnees
                     ligne = Mid(ligne, InStr(ligne, ";") + 1, ligne.Length)
                     ligne = Mid(ligne, InStr(ligne, ";") + 1, ligne.Length)
                     ligne = Mid(ligne, 1, InStr(ligne, ";") - 1)
-                    fctNavigationGenerale.UniHTMLtoUniRTF2(ligne, ligne)
+                    fctNavigationGenerale.BetaVersUnicodeGrec2(ligne, ligne)
                     ' Padding with spaces on both sides compares whole entries, so "ab" is not
                     ' found inside "abc". nbre_formes counts only new entries and adds to the
                     ' caller's value.

@@ -477,7 +477,7 @@ Partial Public Class frmDonnees
                         ' then "c;d", then "c".
                         une_forme = Mid(une_forme, InStr(une_forme, ";") + 1, une_forme.Length)
                         une_forme = Mid(une_forme, 1, InStr(une_forme, ";") - 1)
-                        fctNavigationGenerale.UniHTMLtoUniRTF(une_forme, une_forme)
+                        fctNavigationGenerale.BetaVersUnicodeGrec(une_forme, une_forme)
                         toutes_formes = toutes_formes & " " & une_forme
                         toutes_formes = Trim(toutes_formes)
                     End If

@@ -202,7 +202,7 @@ Partial Public Class frmMain
 
     ''' <summary>
     ''' Reads a text module with one verse per line and writes it out again with each verse passed
-    ''' through UniHTMLtoUniRTF.
+    ''' through BetaVersUnicodeGrec.
     ''' </summary>
     Private Sub ConvertirUnModuleBetaCodeEnUnicodeToolStripMenuItem_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles ConvertirUnModuleBetaCodeEnUnicodeToolStripMenuItem.Click
 
@@ -244,7 +244,7 @@ Partial Public Class frmMain
             Catch ex As Exception
 
             End Try
-            fctNavigationGenerale.UniHTMLtoUniRTF(Str, Str)
+            fctNavigationGenerale.BetaVersUnicodeGrec(Str, Str)
             ' Livre starts empty, so the saved text begins with a line break.
             Livre = Livre & vbNewLine & LivreAbrv & " " & Chap & ":" & Vers & " " & Str
 
@@ -388,7 +388,7 @@ Partial Public Class frmMain
 
             'Il ne reste plus que le grec
             fctNavigationGenerale.GrecUni_BetaSansAccents(Requete)
-            fctNavigationGenerale.UniHTMLtoUniRTF(Requete, Requete)
+            fctNavigationGenerale.BetaVersUnicodeGrec(Requete, Requete)
             fctAnalyseMorphologique.Concordance_Lemmatique_NTG(Requete)
         End If
     End Sub

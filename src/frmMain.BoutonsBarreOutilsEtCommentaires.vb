@@ -425,7 +425,7 @@ Partial Public Class frmMain
 
                     Call fctNavigationGenerale.GrecUni_BetaSansAccents(deuxchiffres)
 
-                    Call UniHTMLtoUniRTF(deuxchiffres, deuxchiffres)
+                    Call BetaVersUnicodeGrec(deuxchiffres, deuxchiffres)
                     Concordance_Lemmatique_NTG(deuxchiffres)
 
             End Select

@@ -195,13 +195,13 @@ Partial Public Class frmMain
                             '' **************Traduire les balises Html propres au RTB *****
                             If italiquesH And InStr(ligne, maref) <> 0 Then
                                 HTMLligne = ligne
-                                Call fctNavigationGenerale.UniHTMLtoUniRTF(HTMLligne, RTFligne)
+                                Call fctNavigationGenerale.BetaVersUnicodeGrec(HTMLligne, RTFligne)
                                 maligneverset = Mid(RTFligne, chvs.Length + 1, RTFligne.Length)
                             End If
 
                             If italiquesH And InStr(ligneMinuscule, versetsecourtmarche) <> 0 Then
                                 HTMLligne = ligne
-                                Call fctNavigationGenerale.UniHTMLtoUniRTF(HTMLligne, RTFligne)
+                                Call fctNavigationGenerale.BetaVersUnicodeGrec(HTMLligne, RTFligne)
                                 maligneverset = Mid(RTFligne, chvs.Length + 1, RTFligne.Length)
                             End If
 
@@ -211,14 +211,14 @@ Partial Public Class frmMain
 
                                 If italiquesH Then
                                     HTMLligne = Replace(HTMLligne, "Ò", "")
-                                    Call fctNavigationGenerale.UniHTMLtoUniRTF(HTMLligne, ligne) '' enlever la balise html
+                                    Call fctNavigationGenerale.BetaVersUnicodeGrec(HTMLligne, ligne) '' enlever la balise html
                                 End If
                                 txtpassage = txtpassage & vbCrLf & Mid(ligne, chvs.Length + 1, ligne.Length)
                             Else
 
                                 If italiquesH Then
                                     HTMLligne = ligne
-                                    Call fctNavigationGenerale.UniHTMLtoUniRTF(HTMLligne, ligne) '' enlever la balise html
+                                    Call fctNavigationGenerale.BetaVersUnicodeGrec(HTMLligne, ligne) '' enlever la balise html
                                 End If
                                 txtpassage = Mid(ligne, chvs.Length + 1, ligne.Length)
                             End If
@@ -245,7 +245,7 @@ lectureversetseparee:
                                 HTMLligne = ligne
                                 HTMLligne = Replace(HTMLligne, "Ò", "")
 
-                                Call fctNavigationGenerale.UniHTMLtoUniRTF(HTMLligne, RTFligne)
+                                Call fctNavigationGenerale.BetaVersUnicodeGrec(HTMLligne, RTFligne)
 
                                 maligneverset = Mid(RTFligne, chvs.Length + 1, RTFligne.Length)
 
@@ -262,7 +262,7 @@ lectureversetseparee:
                             Else   '' Requêter toutes les lignes du verset
 
                                 If italiquesH Then
-                                    Call fctNavigationGenerale.UniHTMLtoUniRTF(HTMLligne, ligne)
+                                    Call fctNavigationGenerale.BetaVersUnicodeGrec(HTMLligne, ligne)
                                 End If
 
                                 '' ****  Lecture du titre du verset cherché et texte du verset correspondant

@@ -188,7 +188,7 @@ Partial Public Class frmMain
                     ' For the "*" prefix, the transliterated word is mapped to a lemma and then to
                     ' a Strong number; when one is found, its Greek roots fill cit.
                     MotGrecSansAccent_NT_Vers_MotUni(txt_MotUni, lemme, codeFamille)
-                    UniHTMLtoUniRTF2(lemme, lemme)
+                    BetaVersUnicodeGrec2(lemme, lemme)
                     Strong_Depuis_MotUniGrec(flexion, lemme)
                     If flexion <> "" Then
                         Dim vbPasSource As Boolean = True

@@ -42,7 +42,7 @@ Partial Public Class frmMain
             Ligne = Mid(Ligne, Crochet.Length, Ligne.Length)
 
             EnleverAccentsGrec_BetaCode(Ligne)
-            UniHTMLtoUniRTF(Ligne, Ligne)
+            BetaVersUnicodeGrec(Ligne, Ligne)
 
             Ligne = Crochet & Ligne
             texteAAfficher = texteAAfficher & vbCrLf & Ligne

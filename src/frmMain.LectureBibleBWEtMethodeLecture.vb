@@ -133,16 +133,16 @@ Partial Public Class frmMain
                                     End If
                                     If InStr(lineburtf, leversetico2) <> 0 And hebreu = False Then maligneverset = Mid(linebuttexte, lechapitre.Length + 1, linebuttexte.Length)
 
-                                    ' Hebrew lines go through UniHTMLtoUniRTF before the prefix is
+                                    ' Hebrew lines go through BetaVersUnicodeGrec before the prefix is
                                     ' cut, so the offset applies to the converted text.
                                     If hebreu = True And InStr(linebuttexte, leversetico) <> 0 Then
                                         verset_plat = linebuttexte
-                                        UniHTMLtoUniRTF(verset_plat, linenverset)
+                                        BetaVersUnicodeGrec(verset_plat, linenverset)
                                         maligneverset = Mid(linenverset, lechapitre.Length + 1, linenverset.Length)
                                     End If
                                     If hebreu = True And InStr(lineburtf, leversetico2) <> 0 Then
                                         verset_plat = linebuttexte
-                                        UniHTMLtoUniRTF(verset_plat, linenverset)
+                                        BetaVersUnicodeGrec(verset_plat, linenverset)
                                         maligneverset = Mid(linenverset, lechapitre.Length + 1, linenverset.Length)
                                     End If
                                     ' A non-empty txtpassage passed in by the caller is kept, and
@@ -150,13 +150,13 @@ Partial Public Class frmMain
                                     If txtpassage <> "" Then
                                         If hebreu = True Then
                                             verset_plat = Replace(linebuttexte, ChrW(210), "")
-                                            UniHTMLtoUniRTF(verset_plat, linebuttexte)
+                                            BetaVersUnicodeGrec(verset_plat, linebuttexte)
                                         End If
                                         txtpassage = txtpassage & vbCrLf & Mid(linebuttexte, lechapitre.Length + 1, linebuttexte.Length)
                                     Else
                                         If hebreu = True Then
                                             verset_plat = linebuttexte
-                                            UniHTMLtoUniRTF(verset_plat, linebuttexte)
+                                            BetaVersUnicodeGrec(verset_plat, linebuttexte)
                                         End If
                                         txtpassage = Mid(linebuttexte, lechapitre.Length + 1, linebuttexte.Length)
                                     End If
@@ -169,7 +169,7 @@ Partial Public Class frmMain
                                         If (hebreu = True And InStr(linebuttexte, leversetico) <> 0) Or (hebreu = True And InStr(lineburtf, leversetico2) <> 0) Then
                                             verset_plat = linebuttexte
                                             verset_plat = Replace(verset_plat, ChrW(210), "")
-                                            UniHTMLtoUniRTF(verset_plat, linenverset)
+                                            BetaVersUnicodeGrec(verset_plat, linenverset)
                                             maligneverset = Mid(linenverset, lechapitre.Length + 1, linenverset.Length)
                                         End If
                                         verset_plat = linebuttexte
@@ -177,7 +177,7 @@ Partial Public Class frmMain
                                         If InStr(linebuttexte, lechapitre) = 0 And InStr(lineburtf, leversetico_lower) = 0 And InStr(livre, "de Barnabé") = 0 Then
                                             Exit Do
                                         Else
-                                            If hebreu = True Then UniHTMLtoUniRTF(verset_plat, linebuttexte)
+                                            If hebreu = True Then BetaVersUnicodeGrec(verset_plat, linebuttexte)
                                             If InStr(linebuttexte, leversetico) <> 0 And hebreu = False Then
                                                 maligneverset = Mid(linebuttexte, lechapitre.Length + 1, linebuttexte.Length)
                                             End If

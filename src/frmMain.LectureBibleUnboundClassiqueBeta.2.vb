@@ -285,7 +285,7 @@ Partial Public Class frmMain
 
     ''' <summary>
     ''' Reads the chapter from a file whose lines start with "book chapter:verse ". For the SBL and
-    ''' LXX version names, lines are converted with UniHTMLtoUniRTF. Shows the chapter in a tiled
+    ''' LXX version names, lines are converted with BetaVersUnicodeGrec. Shows the chapter in a tiled
     ''' MDI child and colours the found verse.
     ''' </summary>
     Public Sub LireBibleViaClassique()
@@ -380,7 +380,7 @@ Partial Public Class frmMain
 
                 'lecture interlinéaire à mettre en forme. Attention aux balises qui doivent être mises en forme pour la lecture.
                 If printInterlinear And InStr(bw_LineIn, bw_SearchString_RTF) Then
-                    UniHTMLtoUniRTF(bw_LineIn.Substring(Len(bw_SearchString_RTF)), txtUniRTF)
+                    BetaVersUnicodeGrec(bw_LineIn.Substring(Len(bw_SearchString_RTF)), txtUniRTF)
                 End If
 
                 'section de recherche du verset
@@ -394,7 +394,7 @@ Partial Public Class frmMain
                         bw_LineIn = bw_LineIn.Substring(Len(bw_SearchString_RTF))
 
                         If printInterlinear Then
-                            UniHTMLtoUniRTF(bw_LineIn, bw_TempResult)
+                            BetaVersUnicodeGrec(bw_LineIn, bw_TempResult)
                         End If
 
                         txtUniRTF = bw_TempResult
@@ -439,7 +439,7 @@ Partial Public Class frmMain
 
                         'lecture du texte interlinéaire
                         If InStr(bw_versionIn_RTF, bw_SearchString_RTF) And printInterlinear Then
-                            UniHTMLtoUniRTF(bw_LineIn, txtUniRTF)
+                            BetaVersUnicodeGrec(bw_LineIn, txtUniRTF)
                         End If
 
                         'section de recherche du verset
@@ -449,14 +449,14 @@ Partial Public Class frmMain
                             bw_LineIn = Mid(bw_LineIn, InStr(bw_LineIn, " ") + 1, bw_LineIn.Length)
 
                             If printInterlinear Then
-                                UniHTMLtoUniRTF(bw_LineIn, bw_TempResult)
+                                BetaVersUnicodeGrec(bw_LineIn, bw_TempResult)
                             End If
 
                             txtUniRTF = bw_TempResult
                             bw_TempResult = Trim(bw_TempResult)
 
                             'final.
-                            UniHTMLtoUniRTF(bw_versionIn_RTF, txtUniRTF)
+                            BetaVersUnicodeGrec(bw_versionIn_RTF, txtUniRTF)
 
                         End If
 
@@ -568,7 +568,7 @@ Partial Public Class frmMain
 
     ''' <summary>
     ''' Same file layout as LireBibleViaClassique, but always left-to-right in 16-point Gentium.
-    ''' Every line passes through UniHTMLtoUniRTF, and every occurrence of the verse text is
+    ''' Every line passes through BetaVersUnicodeGrec, and every occurrence of the verse text is
     ''' coloured.
     ''' </summary>
     Public Sub LireBibleViaBeta()
@@ -644,7 +644,7 @@ Partial Public Class frmMain
                 bw_LineIn = objReader.ReadLine()
 
                 'lecture du texte interlinéaire
-                UniHTMLtoUniRTF(bw_versionIn, txtUniRTF)
+                BetaVersUnicodeGrec(bw_versionIn, txtUniRTF)
 
                 ' section de recherche du verset
                 If InStr(bw_LineIn, bw_SearchString_RTF) Then
@@ -667,7 +667,7 @@ Partial Public Class frmMain
 
                         bw_TempResult = bw_LineIn 'Cette valeur sera réinitialisée pour chaque ligne.
 
-                        UniHTMLtoUniRTF(bw_LineIn, bw_TempResult)
+                        BetaVersUnicodeGrec(bw_LineIn, bw_TempResult)
 
                         txtUniRTF = bw_TempResult
 
@@ -694,7 +694,7 @@ Partial Public Class frmMain
 
                         If InStr(bw_versionIn_RTF, bw_SearchString_RTF) Then
                             bw_versionIn = bw_LineIn
-                            UniHTMLtoUniRTF(bw_versionIn, txtUniRTF)
+                            BetaVersUnicodeGrec(bw_versionIn, txtUniRTF)
                         End If
 
                         bw_SearchString = Replace(bw_SearchString, "  ", " ")
@@ -705,7 +705,7 @@ Partial Public Class frmMain
                             Dim LineLength = Len(bw_LineIn)
 
                             bw_TempResult = bw_LineIn
-                            UniHTMLtoUniRTF(bw_LineIn, bw_TempResult)
+                            BetaVersUnicodeGrec(bw_LineIn, bw_TempResult)
                             txtUniRTF = bw_TempResult
                         End If
 

@@ -441,7 +441,7 @@ Partial Public Class frmMain
 
                 If ModeHTML = True And InStr(LigneLue, ChercheChapitre) <> 0 Then
                     ' HTML to RTF
-                    UniHTMLtoUniRTF(LigneLue.Substring(Len(ChercheChapitre)), FichierRtfLu)
+                    BetaVersUnicodeGrec(LigneLue.Substring(Len(ChercheChapitre)), FichierRtfLu)
                 End If
 
                 If (InStr(LigneLue, ChercheChapitre) <> 0) Then
@@ -453,7 +453,7 @@ Partial Public Class frmMain
                         LigneLue = LigneLue.Substring(Len(ChercheChapitre))
 
                         If ModeHTML = True Then
-                            UniHTMLtoUniRTF(LigneLue, ReconstituerVerset)
+                            BetaVersUnicodeGrec(LigneLue, ReconstituerVerset)
                         End If
 
                         FichierRtfLu = ReconstituerVerset
@@ -495,7 +495,7 @@ Partial Public Class frmMain
                         LigneLue = LigneLue.Substring(Len(ChercheChapitre))
 
                         If ModeHTML = True And InStr(FichierHtmlLu, ChercheChapitre) <> 0 Then
-                            UniHTMLtoUniRTF(LigneLue, FichierRtfLu)
+                            BetaVersUnicodeGrec(LigneLue, FichierRtfLu)
                         End If
 
                         If InStr(FichierHtmlLu, ChercheVerset) <> 0 And ModeHTML = True Then
@@ -503,12 +503,12 @@ Partial Public Class frmMain
                             LigneLue = Mid(LigneLue, InStr(LigneLue, " ") + 1, LigneLue.Length)
 
                             If ModeHTML = True Then
-                                UniHTMLtoUniRTF(LigneLue, ReconstituerVerset)
+                                BetaVersUnicodeGrec(LigneLue, ReconstituerVerset)
                             End If
 
                             FichierRtfLu = ReconstituerVerset
                             ReconstituerVerset = Trim(ReconstituerVerset)
-                            UniHTMLtoUniRTF(FichierHtmlLu, FichierRtfLu)
+                            BetaVersUnicodeGrec(FichierHtmlLu, FichierRtfLu)
                         End If
 
 
@@ -716,7 +716,7 @@ Partial Public Class frmMain
 
                 ' Converts the text kept from the previous chapter line into reste on every pass.
                 ' It is empty until the first chapter line has been stored.
-                UniHTMLtoUniRTF(FichierHtmlLu, reste)
+                BetaVersUnicodeGrec(FichierHtmlLu, reste)
 
                 If (InStr(StreamLu, ChercheChapitre) <> 0) Then
 
@@ -737,7 +737,7 @@ Partial Public Class frmMain
                         pointeurLigneCible = Len(StreamLu)
                         ReconstituerVerseCible = StreamLu
 
-                        UniHTMLtoUniRTF(StreamLu, ReconstituerVerseCible)
+                        BetaVersUnicodeGrec(StreamLu, ReconstituerVerseCible)
 
                         ' resultat verset 001 en rtf
                         reste = ReconstituerVerseCible
@@ -770,7 +770,7 @@ NextLine1a:
                         If (InStr(ok, ChercheChapitre) <> 0) Then
 
                             FichierHtmlLu = StreamLu
-                            UniHTMLtoUniRTF(FichierHtmlLu, reste)
+                            BetaVersUnicodeGrec(FichierHtmlLu, reste)
 
                         End If
 
@@ -786,7 +786,7 @@ NextLine1a:
                             pointeurLigneCible = Len(StreamLu)
                             ReconstituerVerseCible = StreamLu
 
-                            UniHTMLtoUniRTF(StreamLu, ReconstituerVerseCible)
+                            BetaVersUnicodeGrec(StreamLu, ReconstituerVerseCible)
 
                             ' resultat verset 001 en rtf
                             reste = ReconstituerVerseCible

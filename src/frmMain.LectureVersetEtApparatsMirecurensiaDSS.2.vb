@@ -118,12 +118,12 @@ Partial Public Class frmMain
 
                                 If Hebreu = True And InStr(Ligne, Reference) <> 0 Then
                                     passage_uni = Ligne
-                                    UniHTMLtoUniRTF(passage_uni, LigneRTF)
+                                    BetaVersUnicodeGrec(passage_uni, LigneRTF)
                                     maligneverset = Mid(LigneRTF, passage.Length + 1, LigneRTF.Length)
                                 End If
                                 If Hebreu = True And InStr(LigneUni, Sttmt) <> 0 Then
                                     passage_uni = Ligne
-                                    UniHTMLtoUniRTF(passage_uni, LigneRTF)
+                                    BetaVersUnicodeGrec(passage_uni, LigneRTF)
                                     maligneverset = Mid(LigneRTF, passage.Length + 1, LigneRTF.Length)
                                 End If
 
@@ -134,7 +134,7 @@ Partial Public Class frmMain
 
                                         passage_uni = Replace(Ligne, "Ò", "") ' enlever la tjm du code unicod
 
-                                        UniHTMLtoUniRTF(passage_uni, Ligne)
+                                        BetaVersUnicodeGrec(passage_uni, Ligne)
                                     End If
 
                                     ' GoTo SuiteT jumps into the hand-made loop below. SuiteT
@@ -145,7 +145,7 @@ Partial Public Class frmMain
                                 Else
                                     If Hebreu = True Then
                                         passage_uni = Ligne
-                                        UniHTMLtoUniRTF(passage_uni, Ligne)
+                                        BetaVersUnicodeGrec(passage_uni, Ligne)
                                     End If
 
                                     txtpassage = Mid(Ligne, passage.Length + 1, Ligne.Length)
@@ -165,7 +165,7 @@ Suite:
                                 If Hebreu = True And InStr(Ligne, Reference) <> 0 Or Hebreu = True And InStr(LigneUni, Sttmt) <> 0 Then
                                     passage_uni = Ligne
                                     passage_uni = Replace(passage_uni, "Ò", "")
-                                    UniHTMLtoUniRTF(passage_uni, LigneRTF)
+                                    BetaVersUnicodeGrec(passage_uni, LigneRTF)
                                     maligneverset = Mid(LigneRTF, passage.Length + 1, LigneRTF.Length)
                                 End If
 
@@ -177,7 +177,7 @@ Suite:
                                 ' passage_2 is not tried here.
                                 If InStr(Ligne, passage) <> 0 Or InStr(LigneUni, ReferenceAffichUni) <> 0 Then
                                     If Hebreu = True Then
-                                        UniHTMLtoUniRTF(passage_uni, Ligne)
+                                        BetaVersUnicodeGrec(passage_uni, Ligne)
                                     End If
                                     If InStr(Ligne, Reference) <> 0 And Hebreu = False Then
                                         maligneverset = Mid(Ligne, passage.Length + 1, Ligne.Length)

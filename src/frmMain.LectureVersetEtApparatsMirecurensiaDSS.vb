@@ -132,7 +132,7 @@ Partial Public Class frmMain
         Dim patientez As String = ""
         Dim enregfichier As String = ""
         ' This fills nomfichier and bimt. bimt marks a version stored as Unicode HTML, whose lines
-        ' go through UniHTMLtoUniRTF before the prefix is cut.
+        ' go through BetaVersUnicodeGrec before the prefix is cut.
         fctNavigationGenerale.Infos_Versions(vversion, entcarac1, o, bimt, entcarac, patientez, enregfichier, nomfichier)
 
         Dim zrepertoire1ToLower As String = zrepertoire1.ToLower
@@ -172,12 +172,12 @@ Partial Public Class frmMain
                             End If
                             If bimt And InStr(ligne, recherche) <> 0 Then
                                 textehtml = ligne
-                                fctNavigationGenerale.UniHTMLtoUniRTF(textehtml, zstring)
+                                fctNavigationGenerale.BetaVersUnicodeGrec(textehtml, zstring)
                                 maligneverset = Mid(zstring, zrepertoire1.Length + 1, zstring.Length)
                             End If
                             If bimt And InStr(lignehtml, recherche1) <> 0 Then
                                 textehtml = ligne
-                                fctNavigationGenerale.UniHTMLtoUniRTF(textehtml, zstring)
+                                fctNavigationGenerale.BetaVersUnicodeGrec(textehtml, zstring)
                                 maligneverset = Mid(zstring, zrepertoire1.Length + 1, zstring.Length)
                             End If
 
@@ -186,7 +186,7 @@ Partial Public Class frmMain
                             If txtpassage <> "" Then
                                 If bimt Then
                                     textehtml = Replace(ligne, "Ò", "")
-                                    fctNavigationGenerale.UniHTMLtoUniRTF(textehtml, ligne)
+                                    fctNavigationGenerale.BetaVersUnicodeGrec(textehtml, ligne)
                                 End If
                                 ' Mid drops the "Book ch:" prefix and keeps "verse text". With
                                 ' zrepertoire1 = "Jn 3:" (5 characters), "Jn 3:16 Car Dieu..."
@@ -196,7 +196,7 @@ Partial Public Class frmMain
                             Else
                                 If bimt Then
                                     textehtml = ligne
-                                    fctNavigationGenerale.UniHTMLtoUniRTF(textehtml, ligne)
+                                    fctNavigationGenerale.BetaVersUnicodeGrec(textehtml, ligne)
                                 End If
                                 txtpassage = Mid(ligne, zrepertoire1.Length + 1, ligne.Length)
                                 GoTo 1
@@ -213,7 +213,7 @@ Partial Public Class frmMain
                             If bimt And InStr(ligne, recherche) <> 0 Or bimt And InStr(lignehtml, recherche1) <> 0 Then
                                 textehtml = ligne
                                 textehtml = Replace(textehtml, "Ò", "")
-                                fctNavigationGenerale.UniHTMLtoUniRTF(textehtml, zstring)
+                                fctNavigationGenerale.BetaVersUnicodeGrec(textehtml, zstring)
                                 maligneverset = Mid(zstring, zrepertoire1.Length + 1, zstring.Length)
                             End If
 
@@ -227,7 +227,7 @@ Partial Public Class frmMain
                             End If
 
                             If bimt Then
-                                fctNavigationGenerale.UniHTMLtoUniRTF(textehtml, ligne)
+                                fctNavigationGenerale.BetaVersUnicodeGrec(textehtml, ligne)
                             End If
                             If InStr(ligne, recherche) <> 0 And bimt = False Then
                                 maligneverset = Mid(ligne, zrepertoire1.Length + 1, ligne.Length)

@@ -427,7 +427,7 @@ Partial Public Class frmMain
                 temp = Mid(temp, InStr(temp, " ") + 1) 'le texte finit donc, ici, par recevoir uniquement le texte
             Catch ex As Exception
             End Try
-            UniHTMLtoUniRTF(temp, temp)
+            BetaVersUnicodeGrec(temp, temp)
             resultat = resultat & vbCrLf & nomLivreAndChapter & " " & versets_Stream_Texte & ":" & temp_read_Verset_end & " " & temp
         End While
         sr.Close()

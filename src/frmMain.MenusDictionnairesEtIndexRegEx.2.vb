@@ -207,10 +207,10 @@ Partial Public Class frmMain
                 strMotAComparer = strLigneSansAccent
 
                 ' Matching uses "@word@" so one word cannot match inside another. The list holds
-                ' the form before UniHTMLtoUniRTF2 converts it, so duplicates are caught on the
+                ' the form before BetaVersUnicodeGrec2 converts it, so duplicates are caught on the
                 ' raw form.
                 If InStr(strListeSuivanteMotsANeJamaisReTraiter, "@" & strLigneSansAccent & "@") = 0 Then
-                    UniHTMLtoUniRTF2(strLigneSansAccent, strLigneSansAccent)
+                    BetaVersUnicodeGrec2(strLigneSansAccent, strLigneSansAccent)
                     strA_Garder = strA_Garder & "@" & strLigneSansAccent & "@"
                     intIndex = intIndex + 1
                 End If

@@ -29,7 +29,7 @@ Partial Public Class frmMain
             Exit Sub
         End If
         Dim uni As String = ""
-        fctNavigationGenerale.UniHTMLtoUniRTF2(beta, uni)
+        fctNavigationGenerale.BetaVersUnicodeGrec2(beta, uni)
         txtConcordance.Font = New Font("SBL Greek", 14)
         txtConcordance.Text = uni
         If uni <> "" Then
@@ -268,7 +268,7 @@ Partial Public Class frmMain
                 strMot_Grec = Mid$(strTempo, 1, InStr(strTempo, "@") - 1)
                 strTempo2 = strMot_Grec
                 If InStr(sMots_Grecs_Verif, "@" + strMot_Grec + "@") = 0 Then
-                    UniHTMLtoUniRTF2(strMot_Grec, strMot_Grec)
+                    BetaVersUnicodeGrec2(strMot_Grec, strMot_Grec)
                     strListe_Mots_Grec$ += "@" + strMot_Grec + "@"
                     nLigne += 1
                 End If

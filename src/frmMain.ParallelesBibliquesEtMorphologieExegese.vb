@@ -801,7 +801,7 @@ Partial Public Class frmMain
 
 
 				Code_Grec = Code_Grec.ToLower
-				fctNavigationGenerale.UniHTMLtoUniRTF(Code_Grec, Code_Grec)
+				fctNavigationGenerale.BetaVersUnicodeGrec(Code_Grec, Code_Grec)
 
 
 				MotMorphologique = Code_Grec
@@ -810,7 +810,7 @@ Partial Public Class frmMain
 
 				' The normal word is all text after the first "!" in the rest of the record. With
 				' no "!", the whole rest is used.
-				fctNavigationGenerale.UniHTMLtoUniRTF(Trim(Mid(LigneFichier, InStr(LigneFichier, "!") + 1, LigneFichier.Length)).ToLower(), MotNormal)
+				fctNavigationGenerale.BetaVersUnicodeGrec(Trim(Mid(LigneFichier, InStr(LigneFichier, "!") + 1, LigneFichier.Length)).ToLower(), MotNormal)
 
 				fctNavigationGenerale.SuppressionPonctuationCaracteresSpeciauxLangues(MotNormal)
 

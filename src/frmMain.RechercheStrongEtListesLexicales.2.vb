@@ -9,7 +9,7 @@ Partial Public Class frmMain
         Dim lemme As String = ""
         ' The search uses mot after these two conversions, not the form the caller passed in.
         GrecUni_BetaSansAccents(mot)
-        UniHTMLtoUniRTF2(mot, mot)
+        BetaVersUnicodeGrec2(mot, mot)
         Dim lgn_grec As String = ""
 
         Dim strong As String = ""
@@ -181,7 +181,7 @@ Partial Public Class frmMain
             If InStr(tmpl, ";" & uni & ";") = 0 Then
                 lgn = Trim(lgn)
                 If lgn <> "" Then
-                    UniHTMLtoUniRTF(uni, tmp_rtf)
+                    BetaVersUnicodeGrec(uni, tmp_rtf)
                     ' Output rows are ";rtf;unicode;gloss", each preceded by a line break, so the
                     ' text starts with an empty line.
                     tmpl = tmpl & vbCrLf & ";" & tmp_rtf & ";" & Trim(uni) & ";" & lgn

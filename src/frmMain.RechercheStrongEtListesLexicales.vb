@@ -100,7 +100,7 @@ Partial Public Class frmMain
         Dim strong_te As String = ""
 
         GrecUni_BetaSansAccents(mot)
-        UniHTMLtoUniRTF2(mot, mot)
+        BetaVersUnicodeGrec2(mot, mot)
         Dim re As String = ""
         Dim strong As String = ""
         Try
@@ -273,7 +273,7 @@ Partial Public Class frmMain
             If InStr(ListeDesLemmes, ";" & ry & ";") = 0 Then
                 ligne = Trim(ligne)
                 If ligne <> "" Then
-                    UniHTMLtoUniRTF(ry, temp)
+                    BetaVersUnicodeGrec(ry, temp)
                     ' The list starts with a line break, since each entry is prefixed by
                     ' vbNewLine.
                     ListeDesLemmes = ListeDesLemmes & vbNewLine & ";" & temp & ";" & Trim(ry) & ";" & ligne

@@ -395,7 +395,7 @@ Partial Public Class frmMain
                 ' The first token is the word; three more tokens are skipped and the fifth is the
                 ' Strong number, e.g. "w a b c 1234 x" gives "w, 1234".
                 mot = Mid(str, 1, InStr(str, " ") - 1)
-                UniHTMLtoUniRTF(mot.ToLower, mot)
+                BetaVersUnicodeGrec(mot.ToLower, mot)
                 str = Mid(str, InStr(str, " ") + 1)
                 str = Mid(str, InStr(str, " ") + 1)
                 str = Mid(str, InStr(str, " ") + 1)

@@ -423,7 +423,7 @@ Partial Public Class frmMain
                 Lecture = inStream2.ReadLine
                 Lecture = Trim(Lecture)
                 mot = Mid(Lecture, 1, InStr(Lecture, " ") - 1) ' mot grec
-                UniHTMLtoUniRTF(mot.ToLower, mot)
+                BetaVersUnicodeGrec(mot.ToLower, mot)
 
                 Lecture = Mid(Lecture, InStr(Lecture, " ") + 1) 'On supprime le mot grec
                 Lecture = Mid(Lecture, InStr(Lecture, " ") + 1) 'On supprime le mot translitéré

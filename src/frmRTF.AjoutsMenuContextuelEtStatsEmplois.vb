@@ -113,7 +113,7 @@ Partial Public Class frmRTF
 
         ' The lemma is converted in place. Because it is ByRef, the caller receives the converted
         ' text.
-        fctNavigationGenerale.UniHTMLtoUniRTF(lemme_beta, lemme_beta)
+        fctNavigationGenerale.BetaVersUnicodeGrec(lemme_beta, lemme_beta)
 
         If lemme_beta <> "" Then
             LemmeToolStripMenuItem1.Text = "Lemme : " & lemme_beta
@@ -267,7 +267,7 @@ Partial Public Class frmRTF
 
         Try
 
-            fctNavigationGenerale.UniHTMLtoUniRTF(lemme_beta, lemme)
+            fctNavigationGenerale.BetaVersUnicodeGrec(lemme_beta, lemme)
 
             Definir.Text = "Définir " & lemme
             Definir.Font = policegrec

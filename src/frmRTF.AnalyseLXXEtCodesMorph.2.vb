@@ -44,7 +44,7 @@ Partial Public Class frmRTF
         RecupereCodeMorphMotGrecLXXUnicode(mot, lemme_beta, pos, livre, chapitre, verset_mot, code_morph,
                                            code_decode)
 
-        UniHTMLtoUniRTF(lemme_beta, lemmeRTF)
+        BetaVersUnicodeGrec(lemme_beta, lemmeRTF)
         Strong_Depuis_BetaCode_BaseNT(lemme_beta, strong, strong_decode)
         ' A Strong number of "-" means the NT base has no entry, so the per-book base is tried
         ' with the book abbreviation.

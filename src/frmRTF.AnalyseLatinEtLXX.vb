@@ -219,7 +219,7 @@ Partial Public Class frmRTF
         fctNavigationGenerale.DecodeAbrev(livre, abrev)
         DeterminePosition_MotSelectionne(mot, compteur, mot_beta)
         RecupereCodeMorphMotGrecLXXUnicode(mot, lemme_beta, compteur, abrev, chapitre, mot_beta, code_depart, code)
-        fctNavigationGenerale.UniHTMLtoUniRTF(lemme_beta, savoir_comment_est_ecrit_lemme)
+        fctNavigationGenerale.BetaVersUnicodeGrec(lemme_beta, savoir_comment_est_ecrit_lemme)
         fctNavigationGenerale.Strong_Depuis_BetaCode_BaseNT(lemme_beta, strong, definition_grec)
         ' "-" means the NT base had no Strong number, so the book-based base is tried.
         If strong = "-" Then fctNavigationGenerale.Strong_Depuis_Livre_BaseTauberBeta(lemme_beta, livre, strong, definition_grec)

@@ -70,7 +70,7 @@ Partial Public Class frmRTF
                 ' split all use the unconverted text.
                 lineStrongLinkiNO_RTF = line
                 If UniHTML Then
-                    fctNavigationGenerale.UniHTMLtoUniRTF(line, ligne_RTF)
+                    fctNavigationGenerale.BetaVersUnicodeGrec(line, ligne_RTF)
                     line = ligne_RTF
                 End If
 
@@ -95,7 +95,7 @@ Partial Public Class frmRTF
                         lineStrongCleaned = Replace(lineStrongCleaned, abrevStrong, "")
                         frmMain.DecodeAbrev_AbrevVersLivre(nomduBookStrong, abrevStrong)
                         lineStrongCleaned = Trim(nomduBookStrong) & lineStrongCleaned
-                        fctNavigationGenerale.UniHTMLtoUniRTF(lineStrongLinkiNO_RTF, ligne_RTF)
+                        fctNavigationGenerale.BetaVersUnicodeGrec(lineStrongLinkiNO_RTF, ligne_RTF)
                         line = Trim(lineStrongCleaned) & " " & ligne_RTF
                     End If
                     '********************************************************************************
@@ -176,7 +176,7 @@ Partial Public Class frmRTF
                     lineStrongLinkiNO_RTF = line
 
                     If UniHTML Then
-                        fctNavigationGenerale.UniHTMLtoUniRTF(line, ligne_RTF)
+                        fctNavigationGenerale.BetaVersUnicodeGrec(line, ligne_RTF)
                         line = ligne_RTF
                     End If
 
@@ -201,7 +201,7 @@ Partial Public Class frmRTF
                             lineStrongCleaned = Replace(lineStrongCleaned, abrevStrong, "")
                             frmMain.DecodeAbrev_AbrevVersLivre(nomduBookStrong, abrevStrong)
                             lineStrongCleaned = Trim(nomduBookStrong) & lineStrongCleaned
-                            fctNavigationGenerale.UniHTMLtoUniRTF(lineStrongLinkiNO_RTF, ligne_RTF)
+                            fctNavigationGenerale.BetaVersUnicodeGrec(lineStrongLinkiNO_RTF, ligne_RTF)
                             line = Trim(lineStrongCleaned) & " " & ligne_RTF
                         End If
 

@@ -84,7 +84,7 @@ Partial Public Class frmRTF
                 ' The conversion happens before the match test, so the search term must be written
                 ' as it appears after conversion.
                 If encodeUni = True Then
-                    UniHTMLtoUniRTF(LigneVersetCible, HTML_formated)
+                    BetaVersUnicodeGrec(LigneVersetCible, HTML_formated)
                     LigneVersetCible = HTML_formated
                 End If
                 If version = "TBA" Then frmMain.HTMLtoTXT(LigneVersetCible)
@@ -125,7 +125,7 @@ Partial Public Class frmRTF
                         dernierLivre = Replace(dernierLivre, TestOnTextID, "")
                         frmMain.DecodeAbrev_AbrevVersLivre(NomDuLivre, TestOnTextID)
                         dernierLivre = Trim(NomDuLivre) & dernierLivre
-                        UniHTMLtoUniRTF(LigneCible, HTML_formated)
+                        BetaVersUnicodeGrec(LigneCible, HTML_formated)
                         LigneVersetCible = Trim(dernierLivre) & " " & HTML_formated
                     End If
 
@@ -214,7 +214,7 @@ Partial Public Class frmRTF
                     ' encodeUni still holds the value for the first pass's version, not
                     ' UniVersion.
                     If encodeUni = True Then
-                        UniHTMLtoUniRTF(LigneVersetCible, HTML_formated)
+                        BetaVersUnicodeGrec(LigneVersetCible, HTML_formated)
                         LigneVersetCible = HTML_formated
                     End If
                     If version = "TBA" Then frmMain.HTMLtoTXT(LigneVersetCible)
@@ -244,7 +244,7 @@ Partial Public Class frmRTF
                             dernierLivre = Replace(dernierLivre, TestOnTextID, "")
                             frmMain.DecodeAbrev_AbrevVersLivre(NomDuLivre, TestOnTextID)
                             dernierLivre = Trim(NomDuLivre) & dernierLivre
-                            UniHTMLtoUniRTF(LigneCible, HTML_formated)
+                            BetaVersUnicodeGrec(LigneCible, HTML_formated)
                             LigneVersetCible = Trim(dernierLivre) & " " & HTML_formated
                         End If
 

@@ -392,7 +392,7 @@ Partial Public Class frmRTF
         '◊DOC! mise en place du sous menu "Lemme"
         '--------------------------------------------------------------------------
         '----- mise de la transliteration du lemme dans le sous-menu "Lemme"
-        UniHTMLtoUniRTF(lemme_beta, lemme_beta)
+        BetaVersUnicodeGrec(lemme_beta, lemme_beta)
         ' lemme_beta is passed ByRef and converted in place, so the caller receives the converted
         ' text.
         If lemme_beta <> "" Then
@@ -489,7 +489,7 @@ Partial Public Class frmRTF
         'met a jour la police du menu contextuel du RTF
         '----- Ajoute la definition transliteree 
         Try
-            UniHTMLtoUniRTF(lemme_beta, lemme)
+            BetaVersUnicodeGrec(lemme_beta, lemme)
             Definir.Text = "Définir " & lemme
             Definir.Font = policegrec
             Definir.Enabled = True

@@ -207,7 +207,7 @@ PEH:
 
         frmMain.LectureDesPreferences(11, Version)
         ' MotCherche is refilled from Lemme here; the window title relies on it.
-        fctNavigationGenerale.UniHTMLtoUniRTF(Lemme, MotCherche)
+        fctNavigationGenerale.BetaVersUnicodeGrec(Lemme, MotCherche)
         frmWeb.Text = "Recherche par Dérivés : *√" & MotCherche.ToString & " dans " & Version.ToString
         frmWeb.Show()
 

@@ -295,7 +295,7 @@ Partial Public Class frmRTF
                 If IsNothing(InfosMesuresAAfficher) Then Exit Sub
                 If InStr(InfosMesuresAAfficher, Chr(44)) > 0 AndAlso InStr(InfosMesuresAAfficher, ", -") = 0 Then InfosMesuresAAfficher = Mid$(InfosMesuresAAfficher, 1, InStr(InfosMesuresAAfficher, Chr(44)) - 1)
 
-                Call UniHTMLtoUniRTF(TranslitterationHTML, Translitteration)
+                Call BetaVersUnicodeGrec(TranslitterationHTML, Translitteration)
 
                 If InStr(InfosMesuresAAfficher, ", -") Then
                     frmMain.txtMotSurvole.Text = MotisoleReconnu

@@ -352,7 +352,7 @@ Partial Public Class frmReferences
                     strong = Microsoft.VisualBasic.Mid(ligne, InStr(ligne, ";") + 1, ligne.Length) : strong = Microsoft.VisualBasic.Mid(strong, 1, InStr(strong, ";") - 1)
                     UNI_mot = Microsoft.VisualBasic.Mid(ligne, InStr(ligne, ";") + 1, ligne.Length) : UNI_mot = Microsoft.VisualBasic.Mid(UNI_mot, InStr(UNI_mot, ";") + 1, UNI_mot.Length)
 
-                    Call fctNavigationGenerale.UniHTMLtoUniRTF(Microsoft.VisualBasic.Mid(ligne, 1, InStr(ligne, ";") - 1), affichage_en_grec)
+                    Call fctNavigationGenerale.BetaVersUnicodeGrec(Microsoft.VisualBasic.Mid(ligne, 1, InStr(ligne, ";") - 1), affichage_en_grec)
 
                     ' Keeps the form as it was before AnalyseMotGrec_Strong_New, which receives
                     ' affichage_en_grec as an argument. The entry shows it beside whatever that

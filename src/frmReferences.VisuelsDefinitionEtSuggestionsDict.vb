@@ -405,7 +405,7 @@ Partial Public Class frmReferences
                     'UNICODE
                     str1 = Mid(s2, InStr(s2, ";") + 1, s2.Length)
                     str1 = Mid(str1, InStr(str1, ";") + 1, str1.Length)
-                    UniHTMLtoUniRTF(Mid(s2, 1, InStr(s2, ";") - 1), str2)
+                    BetaVersUnicodeGrec(Mid(s2, 1, InStr(s2, ";") - 1), str2)
                     str3 = str2
                     Definition_Strong_Simplifiee("grec", s6, s3, s4, False)
 

@@ -133,7 +133,7 @@ Public Class frmRootFinder
                     'Gestion des cas où le strong est vide
                     If Strongs = "" Or Strongs = "-" Then
                         Strongs = ""
-                        UniHTMLtoUniRTF2(KeyGrec, formeActiveUnigrec)
+                        BetaVersUnicodeGrec2(KeyGrec, formeActiveUnigrec)
 
                         If InStr(roots, ", " & formeActiveUnigrec & " ") <> 0 Then
                             Continue While
@@ -262,7 +262,7 @@ Public Class frmRootFinder
 
                     If Strongs = "" Or Strongs = "-" Then
                         Strongs = ""
-                        UniHTMLtoUniRTF2(KeyGrec, formeActiveUnigrec)
+                        BetaVersUnicodeGrec2(KeyGrec, formeActiveUnigrec)
 
                         If InStr(roots, ", " & formeActiveUnigrec & " ") <> 0 Then
                             Continue While

@@ -123,7 +123,7 @@ Partial Public Class frmRootFinder
 
                         strongCode = ""
 
-                        UniHTMLtoUniRTF2(UniHTML, UniGrec)
+                        BetaVersUnicodeGrec2(UniHTML, UniGrec)
                         If InStr(roots, ", " & UniGrec & " ") = 0 Then
 
                             If definition = "" Or strongCode = "-" Or strongCode = "" Then Definition_Strong_LXX(UniHTML, definition)
@@ -231,7 +231,7 @@ Partial Public Class frmRootFinder
 
                         strongCode = ""
 
-                        UniHTMLtoUniRTF2(UniHTML, UniGrec)
+                        BetaVersUnicodeGrec2(UniHTML, UniGrec)
                         If InStr(roots, ", " & UniGrec & " ") = 0 Then
                             Definition_Strong_LXX(UniHTML, definition)
                             If definition = "" Then AnalyseMotGrec_Strong_New(UniGrec, UniHTML, "", strongCode, "", "", definition, "")

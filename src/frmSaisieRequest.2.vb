@@ -809,7 +809,7 @@ Public Class frmSaisieRequest
 
         Call fctAnalyseMorphologique.AnalyseMotGrec_Strong_New(txt, code_lemme, Ancre, Decomposition, traducUni_uniHTML, CodeMorphologique, BaseNT_java, Uni_translit)
         If traducUni_uniHTML <> "" Then
-            Call fctNavigationGenerale.UniHTMLtoUniRTF2(traducUni_uniHTML, traducUni_uniRTF)
+            Call fctNavigationGenerale.BetaVersUnicodeGrec2(traducUni_uniHTML, traducUni_uniRTF)
             If BaseNT_java <> "" Then
                 Output = "<a title = '" + Uni_translit + "' href = '#*MORPHOLOGIE_" + traducUni_uniHTML + "@G" + ForeignMots + "'><b><font size = '5'>" + Trim(traducUni_uniRTF) + "<font size = '3'></b> :<i> " + Trim(BaseNT_java) + "</i>"
             Else
@@ -842,7 +842,7 @@ Public Class frmSaisieRequest
 
             ' On a un mot distinct complet (pas de * ou #).
             If traducUni_uniHTML <> "" Then
-                Call fctNavigationGenerale.UniHTMLtoUniRTF2(traducUni_uniHTML, Strong)
+                Call fctNavigationGenerale.BetaVersUnicodeGrec2(traducUni_uniHTML, Strong)
                 ' "-" counts as no definition, and the italic part is then omitted.
                 If BaseNT_java <> "" And BaseNT_java <> "-" Then
                     Output = "<a href = '#*MORPHOLOGIE_" + traducUni_uniHTML + "@G" + ForeignMots + "'><b><font size = '5'>" + Trim(Strong) + "<font size = '3'></b> :<i> " + Trim(BaseNT_java) + "</i>"
@@ -921,7 +921,7 @@ Public Class frmSaisieRequest
                             ' C'est un mot inconnu même par les dictionnaires : NA27, LXX, etc...
                             Call fctNavigationGenerale.Definition_Strong_LXX(traducUni_uniHTML, BaseNT_java)
                         End If
-                        fctNavigationGenerale.UniHTMLtoUniRTF2(traducUni_uniHTML, Strong)
+                        fctNavigationGenerale.BetaVersUnicodeGrec2(traducUni_uniHTML, Strong)
                         Entry = "<br><br><a title = 'Strong " + ForeignMots + "' href = '#*MORPHOLOGIE_" + traducUni_uniHTML + "@G" + ForeignMots + "'><b><font size = '5'>" + Strong.ToString + "<font size = '3'></b> :<i> " + Trim(BaseNT_java) + "</i>"
                         ' On ajoute l'entrée au résultat
                         Output = Output + vbCrLf + Entry
@@ -1990,7 +1990,7 @@ fin:
                     Else
                         Call fctNavigationGenerale.Definition_Strong_LXX(ForeignMots, BaseNT_java)
                     End If
-                    Call fctNavigationGenerale.UniHTMLtoUniRTF2(ForeignMots, Strong)
+                    Call fctNavigationGenerale.BetaVersUnicodeGrec2(ForeignMots, Strong)
                     HTML_string = "<br><br><a title = 'Strong " + Numero_strong + "' href = '#*MORPHOLOGIE_" + ForeignMots + "@G" + Numero_strong + "'><b><font size = '4'>" + Strong + "<font size = '3'></b> :<i> " + Trim(BaseNT_java) + "</i>"
                     ' On ajoute le strong dans entry
                     If InStr(Entry, HTML_string, CompareMethod.Text) = 0 Then

@@ -852,7 +852,7 @@ Public Class frmSaisieRequest
         ' A non-empty ma_forme_grecque from this call means a direct hit, and no file is scanned.
         AnalyseMotGrec_Strong_New(txt, syr, afr, eur, ma_forme_grecque, grec, bw, codeMorpho)
         If ma_forme_grecque <> "" Then
-            UniHTMLtoUniRTF2(ma_forme_grecque, strong)
+            BetaVersUnicodeGrec2(ma_forme_grecque, strong)
             If bw <> "" Then
                 ' sous_ligne is still empty here, so the link ends in "@G" with no number. The
                 ' MORPHOLOGIE branch only reads the part before "@".
@@ -880,7 +880,7 @@ Public Class frmSaisieRequest
                 End If
 
                 If ma_forme_grecque <> "" Then
-                    UniHTMLtoUniRTF2(ma_forme_grecque, strong)
+                    BetaVersUnicodeGrec2(ma_forme_grecque, strong)
                     If bw <> "" And bw <> "-" Then
                         Html_Sortie = "<a href = '#*MORPHOLOGIE_" & ma_forme_grecque & "@G" & sous_ligne & "'><b><font size = '5'>" & Trim(strong) & "<font size = '3'></b> :<i> " & Trim(bw) & "</i>"
                     Else
@@ -976,7 +976,7 @@ Public Class frmSaisieRequest
                             Else
                                 Definition_Strong_LXX(ma_forme_grecque, bw)
                             End If
-                            UniHTMLtoUniRTF2(ma_forme_grecque, strong)
+                            BetaVersUnicodeGrec2(ma_forme_grecque, strong)
 
                             '*** 6. Créer la ligne de sortie en HTML...
                             horsligne = "<br><br><a title = 'Strong " & sous_ligne & "' href = '#*MORPHOLOGIE_" & ma_forme_grecque & "@G" & sous_ligne & "'><b><font size = '5'>" & strong & "<font size = '3'></b> :<i> " & Trim(bw) & "</i>"
@@ -2091,7 +2091,7 @@ yancy:
                     End If
 
                     ' --- REQUEST BUILDER : 
-                    UniHTMLtoUniRTF2(lemme_grec, mot_absent)
+                    BetaVersUnicodeGrec2(lemme_grec, mot_absent)
 
                     horsligne = "<br><br><a title = 'Strong " & theStrong & "' href = '#*MORPHOLOGIE_" & lemme_grec & "@G" & theStrong & "'><b><font size = '4'>" & mot_absent & "<font size = '3'></b> :<i> " & Trim(traductionHTML) & "</i>"
                     If InStr(Html_Sortie, horsligne) = 0 Then Html_Sortie = Html_Sortie & vbCrLf & horsligne
