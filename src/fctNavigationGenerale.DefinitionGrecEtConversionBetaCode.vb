@@ -74,7 +74,7 @@ Partial Module fctNavigationGenerale
     ''' Each listed Latin letter in beta becomes one Greek letter in uni. Any other character is
     ''' copied unchanged.
     ''' </summary>
-    Public Sub UniRTFtoBetaCode(ByVal beta As String, ByRef uni As String)
+    Public Sub BetaVersLettresGrecques(ByVal beta As String, ByRef uni As String)
         Dim Mot As String
         Dim lettre As String = ""
         Dim tampon As String = ""
