@@ -4,7 +4,7 @@ Imports System.IO
 
 Partial Module fctNavigationGenerale
 
-    Public Sub EnregistreCeDocument(ByVal fichier As String, ByVal path_url As String)
+    Public Sub EnregistreCeDocument(ByVal contenu As String, ByVal path_url As String)
         ' With no path, every call overwrites the same temp.txt.
         If path_url = "" Then path_url = My.Application.Info.DirectoryPath & "\tools\tmp\temp.txt" ' va sur la racine de l'application en tant que répertoire de travail temporaire
 
@@ -12,7 +12,7 @@ Partial Module fctNavigationGenerale
         End If
         Try
             Using sw As StreamWriter = New StreamWriter(path_url, False, System.Text.Encoding.UTF8)  ' False = remplace le contenu existant; encoding.UTF8 = avec accentuation
-                sw.Write(fichier)
+                sw.Write(contenu)
                 sw.Close()
             End Using
         Catch ex As Exception
