@@ -570,7 +570,7 @@ Partial Module fctAnalyseMorphologique
         Dim AL As System.IO.StreamReader = Nothing
         Dim isil As String = ""
 
-        frmMain.LireFichier_WHM(livre, isil)
+        frmMain.SymboleFichier_WHM(livre, isil)
 
         Dim andraia1 As String = ">" & isil & chapitre & ":" & verset
         Dim path As String = ""

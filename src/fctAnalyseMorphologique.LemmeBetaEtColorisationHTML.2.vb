@@ -184,7 +184,7 @@ Partial Module fctAnalyseMorphologique
         Dim sr As StreamReader = Nothing
 
         Dim fic_livre As String = ""
-        frmMain.LireFichier_WHM(livre, fic_livre)
+        frmMain.SymboleFichier_WHM(livre, fic_livre)
         Dim str_chap_verset As String = ">" & fic_livre & chapitre & ":" & verset
         Dim path As String = ""
 

@@ -391,7 +391,7 @@ Partial Public Class frmMain
     End Sub
 
     'choix du symbole du fichier
-    Public Sub LireFichier_WHM(livre As String, ByRef fichier As String)
+    Public Sub SymboleFichier_WHM(livre As String, ByRef fichier As String)
 
         ' Matching is exact, including case and accents. An unlisted name leaves fichier
         ' unchanged. Habakkuk and Nahum each accept two spellings.

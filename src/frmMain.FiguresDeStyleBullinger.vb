@@ -237,7 +237,7 @@ Partial Public Class frmMain
     ''' Only the books listed here are mapped. For any other name, fichier keeps the value it was
     ''' passed with. Two spellings are accepted for Habaquq and Nahum.
     ''' </summary>
-    Public Sub LireFichier_WHM(ByVal livre As String, ByRef fichier As String)
+    Public Sub SymboleFichier_WHM(ByVal livre As String, ByRef fichier As String)
         If livre = "Genèse" Then
             fichier = "gn"
         ElseIf livre = "Exode" Then
