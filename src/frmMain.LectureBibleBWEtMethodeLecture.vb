@@ -402,7 +402,7 @@ Partial Public Class frmMain
     Public vversit As String = "Gentium"
     Public TAILLE_DE_LA_POLICE As Integer = 18
     Public typeatnt As String = ""
-    Public auNT As Boolean = False
+    Public livre_dans_la_bible As Boolean = False
     Public tab_attributs_polidef() As String
     Public tab_valeurs_polidef() As String
 
@@ -453,7 +453,7 @@ Partial Public Class frmMain
         Dim tailleG As Integer = 0
         Dim param As Integer = 0
         Dim valeur As String = ""
-        ' Interface type 0 skips all font settings and ATouNT2, so auNT is not set here before L0.
+        ' Interface type 0 skips all font settings and ATouNT2, so livre_dans_la_bible is not set here before L0.
         If typeinterface = 0 Then GoTo L0
 
         vversit = "Gentium" : tailleS = 18 : tailleG = 14
@@ -496,16 +496,16 @@ Partial Public Class frmMain
             vversit = "SBL Hebrew" : droiteagauche = True
         End If
 
-        ATouNT2(cboLivres.Text, "", auNT)
+        ATouNT2(cboLivres.Text, "", livre_dans_la_bible)
 
         Select Case version
             Case "BHS", "WLC", "TBE", "TBA", "TYE", "TBY", "MIH", "MIE", "TOS", "TOE", "SKG"
 
                 typeatnt = "AT"
             Case "PAR", "PAR2"
-                ' PAR in the New Testament is read through viaunbound with Gentium, left to right;
-                ' otherwise it is read from the folder of location 954.
-                If auNT = True Then
+                ' PAR for any book ATouNT2 knows (either Testament) is read through viaunbound with
+                ' Gentium, left to right; otherwise it is read from the folder of location 954.
+                If livre_dans_la_bible = True Then
                     viaunbound = True
                     vversit = "Gentium" : droiteagauche = False
                 Else
@@ -517,7 +517,7 @@ Partial Public Class frmMain
 
         End Select
 L0:
-        If auNT = True Then
+        If livre_dans_la_bible = True Then
             Select Case version
                 Case "BGR", "APC", "CAG", "CAD", "CAM", "CTX"
                     EmplacementDuFichier(954, lechemin)
