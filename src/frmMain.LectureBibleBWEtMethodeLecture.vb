@@ -399,7 +399,7 @@ Partial Public Class frmMain
         End If
     End Sub
     ' Police, taille et testament retenus par DeterminerMethodeLecture pour la version lue.
-    Public vversit As String = "Gentium"
+    Public NOM_DE_LA_POLICE As String = "Gentium"
     Public TAILLE_DE_LA_POLICE As Integer = 18
     Public typeatnt As String = ""
     Public livre_dans_la_bible As Boolean = False
@@ -456,11 +456,11 @@ Partial Public Class frmMain
         ' Interface type 0 skips all font settings and ATouNT2, so livre_dans_la_bible is not set here before L0.
         If typeinterface = 0 Then GoTo L0
 
-        vversit = "Gentium" : tailleS = 18 : tailleG = 14
+        NOM_DE_LA_POLICE = "Gentium" : tailleS = 18 : tailleG = 14
         LectureDeXML("interface", "standard", interface_standard)
         If interface_standard <> "" Then
             tab_valeurs_polidef = interface_standard.Split(",")
-            vversit = tab_valeurs_polidef(0)
+            NOM_DE_LA_POLICE = tab_valeurs_polidef(0)
             valeur = tab_valeurs_polidef(1)
             ' A size starting with a digit gets +1 and anything else -1; results under 3 fall back
             ' to the raw value. "Gentium,16" gives tailleS 17 and tailleG CInt(12.75) = 13.
@@ -482,7 +482,7 @@ Partial Public Class frmMain
             LectureDeXML("interface", "supplementaire", interface_supplementaire)
             If interface_supplementaire <> "" Then
                 tab_valeurs_polidef = interface_supplementaire.Split(",")
-                vversit = tab_valeurs_polidef(0)
+                NOM_DE_LA_POLICE = tab_valeurs_polidef(0)
                 valeur = tab_valeurs_polidef(1)
                 If valeur Like "#*" Then param = 1 Else param = -1
                 tailleG = CInt(tab_valeurs_polidef(1)) + param
@@ -493,7 +493,7 @@ Partial Public Class frmMain
         If version = "BHS" Or version = "PES" Or version = "CAL" Or version = "PEV" _
             Or version = "WLC" Or version = "SHO" Or version = "HGM" Or version = "LEI" Or version = "TBA" _
             Or version = "TBY" Or version = "MIH" Or version = "TOS" Or version = "SKG" Or version = "DLZ" Then
-            vversit = "SBL Hebrew" : droiteagauche = True
+            NOM_DE_LA_POLICE = "SBL Hebrew" : droiteagauche = True
         End If
 
         ATouNT2(cboLivres.Text, "", livre_dans_la_bible)
@@ -507,7 +507,7 @@ Partial Public Class frmMain
                 ' Gentium, left to right; otherwise it is read from the folder of location 954.
                 If livre_dans_la_bible = True Then
                     viaunbound = True
-                    vversit = "Gentium" : droiteagauche = False
+                    NOM_DE_LA_POLICE = "Gentium" : droiteagauche = False
                 Else
                     EmplacementDuFichier(954, lechemin)
                     ' path_url is filled only when empty, so a value supplied by the caller wins.
@@ -526,7 +526,7 @@ L0:
                     EmplacementDuFichier(nomdefichier, lechemin)
                     typeatnt = "NT"
                     droiteagauche = False
-                    vversit = "SBL Greek"
+                    NOM_DE_LA_POLICE = "SBL Greek"
                 Case "GPE", "P72", "SIN", "ALX"
                     EmplacementDuFichier(954, lechemin)
                     If path_url = "" Then path_url = "file:///" & lechemin
@@ -534,7 +534,7 @@ L0:
                     EmplacementDuFichier(nomdefichier, lechemin)
                     typeatnt = "NT"
                     droiteagauche = False
-                    vversit = "SBL Greek"
+                    NOM_DE_LA_POLICE = "SBL Greek"
                 Case "TBY", "MIH", "MIE", "TOS", "TOE", "TYE", "TEV", "TBA", "SKG", "DLZ"
                     typeatnt = "AT"
                 Case "APG", "OTP", "APF", "PHI", "SHO", "WLC"
@@ -544,7 +544,7 @@ L0:
                     EmplacementDuFichier(nomdefichier, lechemin)
                     typeatnt = "OT"
                     droiteagauche = True
-                    vversit = "SBL Hebrew"
+                    NOM_DE_LA_POLICE = "SBL Hebrew"
                 Case Else
                     nomdefichier = version & "_Novum_Testamentum.html"
                     EmplacementDuFichier(nomdefichier, lechemin)
