@@ -110,10 +110,10 @@ Partial Public Class frmMain
             BP_Log("frmMain.bgw_IC_DoWork : " & ex.Message & vbCrLf & ex.StackTrace)
         End Try
     End Sub
-    Public Sub Paralleles_APF(ByVal livre As String, ByVal chapitre As String, ByVal verset As String, ByRef apf As String)
+    Public Sub Paralleles_APF(ByVal livre As String, ByVal chapitre As String, ByVal verset As String, ByRef apf_html As String)
         Dim ltivre As String = livre, lachapitre As String = chapitre, leversetc As String = verset, lefez As String = ""
         ' The fourth argument is always passed empty.
-        Paralleles_APF_New(ltivre, lachapitre, leversetc, lefez, apf) : Exit Sub
+        Paralleles_APF_New(ltivre, lachapitre, leversetc, lefez, apf_html) : Exit Sub
     End Sub
     Private Sub Paralleles_OTP(ByVal livre As String, ByVal chapitre As String, ByVal verset As String, ByRef otp_un As String, ByRef otp_deux As String)
         Dim strFichierNom As String = "" : EmplacementDuFichier(24, strFichierNom)
