@@ -523,10 +523,10 @@ Relancer:
     ''' <summary>
     ''' Finds in the Greek word list of file 37 (lines "betacode sans accents, mot unicode,
     ''' strong") the Unicode word of a Greek word typed without accents, in Greek letters or in
-    ''' BetaCode, and its Strong number (codeFamille). Both are left as passed when no line
+    ''' BetaCode, and its Strong number (numeroStrong). Both are left as passed when no line
     ''' matches.
     ''' </summary>
-    Private Sub MotGrecSansAccent_NT_Vers_MotUni(ByVal motsansaccent As String, ByRef motuni As String, ByRef codeFamille As String)
+    Private Sub MotGrecSansAccent_NT_Vers_MotUni(ByVal motsansaccent As String, ByRef motuni As String, ByRef numeroStrong As String)
         Dim prima As String = Trim(motsansaccent)
         If prima = "" Then Exit Sub
         ' Greek letters are first turned into BetaCode without accents, the form of the first field.
@@ -543,7 +543,7 @@ Relancer:
                 If Strings.Left(aux, prima.Length).ToLower = prima Then
                     Dim champs() As String = aux.Split(","c)
                     If champs.Length > 1 Then motuni = Trim(champs(1))
-                    If champs.Length > 2 Then codeFamille = Trim(champs(2))
+                    If champs.Length > 2 Then numeroStrong = Trim(champs(2))
                     Exit Do
                 End If
             Loop
