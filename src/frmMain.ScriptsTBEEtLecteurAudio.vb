@@ -222,9 +222,9 @@ Partial Public Class frmMain
     ''' Shortens English book names to three-letter forms in place; numbered books are written with
     ''' "|" between the number and the name.
     ''' </summary>
-    Sub MEF_Ver(ByRef verset As String)
+    Sub MEF_Ver(ByRef livre As String)
 
-        Dim w1 As String = verset
+        Dim w1 As String = livre
         w1 = Replace(w1, "Matthew", "Mat", 1, -1, CompareMethod.Binary)
         w1 = Replace(w1, "Mark", "Mar", 1, -1, CompareMethod.Binary)
         w1 = Replace(w1, "Luke", "Luk", 1, -1, CompareMethod.Binary)
@@ -254,7 +254,7 @@ Partial Public Class frmMain
         w1 = Replace(w1, "2|Peter", "2Pe", 1, -1, CompareMethod.Binary)
         w1 = Replace(w1, "Jude", "Jude", 1, -1, CompareMethod.Binary)
         w1 = Replace(w1, "Revelation", "Rev", 1, -1, CompareMethod.Binary)
-        verset = w1
+        livre = w1
 
     End Sub
 
