@@ -283,19 +283,19 @@ Partial Public Class frmReferences
         If occ = "0" Then occ = "1"
     End Sub
 
-    Private Sub Occ_LXXBHS_New_Hebreu(ByVal mot As String, ByVal strong_grec As String, ByRef occ As String, ByRef lst_pas As String)
+    Private Sub Occ_LXXBHS_New_Hebreu(ByVal strong_grec As String, ByVal strong_hebreu As String, ByRef occ As String, ByRef lst_pas As String)
         Dim compteur As Integer = 0
         Dim mot_strong As String
-        mot_strong = Trim(mot)
-        ' Here mot is the Greek number and strong_grec holds the Hebrew number that names the
+        mot_strong = Trim(strong_grec)
+        ' Here strong_grec is the Greek number and strong_hebreu the Hebrew number that names the
         ' file.
-        mot = "G" & Trim(mot)
+        strong_grec = "G" & Trim(strong_grec)
 
 
 
 
         Try
-            Using check_str As New StreamReader(My.Application.Info.DirectoryPath & "\modules\[TOV] Parallel BHS LXX\equiv_heb\H" & Trim(strong_grec) & ".bpf")
+            Using check_str As New StreamReader(My.Application.Info.DirectoryPath & "\modules\[TOV] Parallel BHS LXX\equiv_heb\H" & Trim(strong_hebreu) & ".bpf")
 
             Dim lineCheck As String = ""
 
@@ -304,7 +304,7 @@ Partial Public Class frmReferences
                 NettoieLigne(lineCheck)
                 lineCheck = lineCheck & " "
 
-                If (InStr(lineCheck, mot & " ") <> 0) Or (lineCheck.Contains(mot & " ") = True) Then
+                If (InStr(lineCheck, strong_grec & " ") <> 0) Or (lineCheck.Contains(strong_grec & " ") = True) Then
 
                     lst_pas &= "," & Trim(Mid(lineCheck, 1, InStr(lineCheck, "|") - 1))
                     compteur += 1
@@ -318,10 +318,10 @@ Partial Public Class frmReferences
 
         If compteur = 0 Then
             mot_strong = CInt(Val(mot_strong) + 1).ToString
-            mot = "G" & mot_strong
+            strong_grec = "G" & mot_strong
             Try
 
-                Using check_str As New StreamReader(My.Application.Info.DirectoryPath & "\modules\[TOV] Parallel BHS LXX\equiv_heb\H" & Trim(strong_grec) & ".bpf")
+                Using check_str As New StreamReader(My.Application.Info.DirectoryPath & "\modules\[TOV] Parallel BHS LXX\equiv_heb\H" & Trim(strong_hebreu) & ".bpf")
 
                 Dim lineCheck As String = ""
 
@@ -331,7 +331,7 @@ Partial Public Class frmReferences
                     lineCheck = lineCheck & " "
 
 
-                    If (InStr(lineCheck, mot & " ") <> 0) Or (lineCheck.Contains(mot & " ") = True) Then
+                    If (InStr(lineCheck, strong_grec & " ") <> 0) Or (lineCheck.Contains(strong_grec & " ") = True) Then
 
                         lst_pas &= "," & Trim(Mid(lineCheck, 1, InStr(lineCheck, "|") - 1))
                         compteur += 1

@@ -352,23 +352,23 @@ tartinoumetout:
     End Sub
 
     ''' <summary>
-    ''' Here mot carries the Greek number and strong_grec the Hebrew one. The file opened is always
-    ''' the one named by the Hebrew number.
+    ''' Unlike Occ_LXXBHS_New, the Greek number comes first here and the Hebrew one second. The
+    ''' file opened is always the one named by the Hebrew number.
     ''' </summary>
-    Private Sub Occ_LXXBHS_New_Hebreu(ByVal mot As String, _
-                           ByVal strong_grec As String, _
+    Private Sub Occ_LXXBHS_New_Hebreu(ByVal strong_grec As String, _
+                           ByVal strong_hebreu As String, _
                            ByRef occ As String, _
                            ByRef lst_pas As String)
 
         Dim nbre_ligne As Integer = 0
-        Dim mot_str As String = Trim(mot)
+        Dim mot_str As String = Trim(strong_grec)
 
         ' The caller passes digits only; the "G" prefix is added here.
-        mot = "G" & Trim(mot)
+        strong_grec = "G" & Trim(strong_grec)
 
         Try
             Dim lect As New StreamReader(My.Application.Info.DirectoryPath & _
-                                         "\modules\[TOV] Parallel BHS LXX\equiv_heb\H" & Trim(strong_grec) & _
+                                         "\modules\[TOV] Parallel BHS LXX\equiv_heb\H" & Trim(strong_hebreu) & _
                                         ".bpf")
 
             Dim ligne As String = ""
@@ -377,7 +377,7 @@ tartinoumetout:
                 NettoieLigne(ligne)
                 ligne = ligne & " "
                 'Cherche le passage
-                If InStr(ligne, mot & " ") <> 0 Or ligne.Contains(mot & " ") Then
+                If InStr(ligne, strong_grec & " ") <> 0 Or ligne.Contains(strong_grec & " ") Then
                     lst_pas = lst_pas & "," & Trim(Mid(ligne, 1, InStr(ligne, "|") - 1))
                     nbre_ligne = nbre_ligne + 1
                 End If
@@ -391,11 +391,11 @@ tartinoumetout:
         If nbre_ligne = 0 Then
             'Voir avec le nombre après
             mot_str = CInt(Val(mot_str) + 1).ToString
-            mot = "G" & mot_str
+            strong_grec = "G" & mot_str
 
             Try
                 Dim lect1 As New StreamReader(My.Application.Info.DirectoryPath & _
-                                        "\modules\[TOV] Parallel BHS LXX\equiv_heb\H" & Trim(strong_grec) & _
+                                        "\modules\[TOV] Parallel BHS LXX\equiv_heb\H" & Trim(strong_hebreu) & _
                                         ".bpf")
 
                 Dim ligne1 As String = ""
@@ -404,7 +404,7 @@ tartinoumetout:
                     NettoieLigne(ligne1)
                     ligne1 = ligne1 & " "
                     'Cherche le passage
-                    If InStr(ligne1, mot & " ") <> 0 Or ligne1.Contains(mot & " ") Then
+                    If InStr(ligne1, strong_grec & " ") <> 0 Or ligne1.Contains(strong_grec & " ") Then
                         lst_pas = lst_pas & "," & Trim(Mid(ligne1, 1, InStr(ligne1, "|") - 1))
                         nbre_ligne = nbre_ligne + 1
                     End If
