@@ -741,9 +741,9 @@ Partial Public Class frmReferences
     End Sub
 
     ''' <summary>
-    ''' Fills def_hbd from the first entry whose line contains the headword marker.
+    ''' Fills def_fbd from the first entry whose line contains the headword marker.
     ''' </summary>
-    Public Sub Definition_FDB(ByVal mot As String, ByRef def_hbd As String)
+    Public Sub Definition_FDB(ByVal mot As String, ByRef def_fbd As String)
 
         Dim fichier As String = ""
 
@@ -785,7 +785,7 @@ Partial Public Class frmReferences
             sous = Replace(sous, "(", "(<font color = 'blue'>")
             sous = Replace(sous, ")", "<font color = 'black'>)")
             sous = Trim(sous)
-            def_hbd = sous
+            def_fbd = sous
         End If
 
     End Sub

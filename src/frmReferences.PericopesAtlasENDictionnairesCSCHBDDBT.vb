@@ -547,7 +547,7 @@ Partial Public Class frmReferences
 
     End Sub
 
-    Public Sub Definition_FDB(ByVal mot As String, ByRef def_hbd As String)
+    Public Sub Definition_FDB(ByVal mot As String, ByRef def_fbd As String)
 
         Dim emplacementFichier As String = ""
         EmplacementDuFichier(CStr(294), emplacementFichier)
@@ -588,7 +588,7 @@ Partial Public Class frmReferences
             ensemble_extension_def = Replace(ensemble_extension_def, "(", "(<font color = 'blue'>")
             ensemble_extension_def = Replace(ensemble_extension_def, ")", "<font color = 'black'>)")
             ensemble_extension_def = Trim(ensemble_extension_def)
-            def_hbd = ensemble_extension_def
+            def_fbd = ensemble_extension_def
         End If
 
     End Sub
