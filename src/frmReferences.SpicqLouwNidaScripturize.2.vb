@@ -179,7 +179,7 @@ Partial Public Class frmReferences
         ln_heb = s_Detail
     End Sub
 
-    Public Sub LN_NomDomaine_Detail_Grec(ByVal mot As String, ByRef ln_heb As String)
+    Public Sub LN_NomDomaine_Detail_Grec(ByVal mot As String, ByRef ln_grec As String)
 
         Dim ligne As String = mot
         Dim ligne2 As String = ""
@@ -259,7 +259,7 @@ Partial Public Class frmReferences
         " A:hover {text-decoration:none; color:red}</style>"
 
         s_Detail = "<html><body>" & sstyle & vbCrLf & "<font face = 'Gentium' size = '3'>" & s_Detail & "</font></body></html>"
-        ln_heb = s_Detail
+        ln_grec = s_Detail
     End Sub
 
     Public Sub Scripturize_Deux(ByRef ligne As String)

@@ -162,9 +162,9 @@ sortie:
 
     ''' <summary>
     ''' Same range search as the Hebrew version, on the Greek file, with G links and the Gentium
-    ''' font. ln_heb is always assigned, even when no word matches.
+    ''' font. ln_grec is always assigned, even when no word matches.
     ''' </summary>
-    Sub LN_NomDomaine_Detail_Grec(ByVal mot As String, ByRef ln_heb As String)
+    Sub LN_NomDomaine_Detail_Grec(ByVal mot As String, ByRef ln_grec As String)
         Dim valeur As String = mot
         Dim resultat As String = ""
         Dim resultat_source As String = ""
@@ -223,7 +223,7 @@ sortie:
         Dim stylesheet As String = "<style>A:link {text-decoration:none; color:black } A:visited {text-decoration:none; color:black } A:hover {text-decoration:none; color:red}</style>"
 
         resultat_source = "<html><body>" & stylesheet & vbCrLf & "<font face = 'Gentium' size = '3'>" & resultat_source & "</font></body></html>"
-        ln_heb = resultat_source
+        ln_grec = resultat_source
 
     End Sub
 
