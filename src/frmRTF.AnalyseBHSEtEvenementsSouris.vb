@@ -31,7 +31,7 @@ Partial Public Class frmRTF
 
         ' The morphology code is picked by the word's position in the verse, computed above, so
         ' DeterminePosition_MotSelectionne must run first.
-        RecupereCodeMorphMotGrecBHSUnicode(mot, lemme_beta, posdumot, passage, chapitre, MotLu, Code_morph, Code)
+        RecupereCodeMorphMotHebreuBHSParPosition(mot, lemme_beta, posdumot, passage, chapitre, MotLu, Code_morph, Code)
 
         '========================================================
         '               Décoder le code_morph
@@ -123,7 +123,7 @@ Partial Public Class frmRTF
     ''' pos_du_mot, code becomes everything after the first "@". If no line matches, code keeps its
     ''' incoming value.
     ''' </summary>
-    Private Sub RecupereCodeMorphMotGrecBHSUnicode(ByVal mot As String, ByRef lemme_beta As String, ByVal pos_du_mot As Integer, ByVal abrev As String, ByVal chapitre As String, ByVal verset As String, ByRef code As String, ByRef code_decode As String)
+    Private Sub RecupereCodeMorphMotHebreuBHSParPosition(ByVal mot As String, ByRef lemme_beta As String, ByVal pos_du_mot As Integer, ByVal abrev As String, ByVal chapitre As String, ByVal verset As String, ByRef code As String, ByRef code_decode As String)
         Dim Fichier As String = ""
         Dim ligne As String = ""
         EmplacementDuFichier("50", Fichier) ' ROOT

@@ -279,7 +279,7 @@ Partial Public Class frmRTF
         DeterminePosition_MotSelectionne(mot, pos_du_mot, ch_concord)
 
         fctLectureDesModulesBibliques.AnalyseMorphologiqueHebreu_WTM(abrev, chapitre, ch_concord, 0, "", "")
-        RecupereCodeMorphMotGrecBHSUnicode(mot, lemmebeta, pos_du_mot, lelivre, chapitre, ch_concord, code, code_decode)
+        RecupereCodeMorphMotHebreuBHSParPosition(mot, lemmebeta, pos_du_mot, lelivre, chapitre, ch_concord, code, code_decode)
 
         ' analyse is replaced by the decoded morphology code, just as in the Greek path.
         fctLectureDesModulesBibliques.LireCodeMorph_WHM(code, analyse)
@@ -378,7 +378,7 @@ Partial Public Class frmRTF
 
     End Sub
 
-    Private Sub RecupereCodeMorphMotGrecBHSUnicode(ByVal mot As String, _
+    Private Sub RecupereCodeMorphMotHebreuBHSParPosition(ByVal mot As String, _
                                                    ByRef lemme_beta As String, _
                                                    ByVal pos_du_mot As Integer, _
                                                    ByVal abrev As String, _
