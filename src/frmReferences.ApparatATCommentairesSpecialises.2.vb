@@ -281,14 +281,14 @@ Partial Public Class frmReferences
 #Region "Notes de traduction"
 
     ''' <summary>
-    ''' Collects every block whose header is "@" &amp; mot, or contains "@" &amp; mot &amp; "-", and
+    ''' Collects every block whose header is "@" &amp; passage, or contains "@" &amp; passage &amp; "-", and
     ''' writes them to slot 550 under the title image from slot 551. A block runs to the next line
     ''' holding "@" or to end of file.
     ''' </summary>
-    Private Sub Ajouter_Godet_Commentaires(ByVal mot As String)
+    Private Sub Ajouter_Godet_Commentaires(ByVal passage As String)
 
         '*** Verset recherché
-        Dim strVerset_Fr_GCZ As String = Mid(mot, InStr(mot, ":") + 1, mot.Length)
+        Dim strVerset_Fr_GCZ As String = Mid(passage, InStr(passage, ":") + 1, passage.Length)
 
         '***** Déplacement du lien
         Dim strReference_TRE As String = ""
@@ -297,10 +297,10 @@ Partial Public Class frmReferences
         '*** Ouverture du fichier de reference
         Dim objLecteurDeFichier_TRE As New IO.StreamReader(strReference_TRE)
         Dim strReference_TRE_Ligne As String = ""
-        Dim strReference_TRE_Insert As String = "@" & mot
-        ' The exact match on "@" & mot stops a key "3:1" from picking up "@3:16". The "-" form
+        Dim strReference_TRE_Insert As String = "@" & passage
+        ' The exact match on "@" & passage stops a key "3:1" from picking up "@3:16". The "-" form
         ' accepts range headers that start at this key, such as "@3:1-5", but not "@3:16-18".
-        Dim strReference_TRE_TemporaryInsert As String = "@" & mot & "-"
+        Dim strReference_TRE_TemporaryInsert As String = "@" & passage & "-"
         Dim strSignalementDeContenuTREBasic As String = ""
         Dim strReference_TRE_Passage_Ajoute As String = ""
         Dim strReference_TRE_Passage_Texte_Temporaire As String = ""
@@ -309,8 +309,8 @@ Partial Public Class frmReferences
 
         Dim strSignalementDeContenuTRE As Boolean = False
 
-        ' The verse is the text after the first ":" of mot, so "3:16" gives "16"; with no colon
-        ' the whole of mot is used. Every "Vv. 16." and "Ver. 16." then turns green and back to
+        ' The verse is the text after the first ":" of passage, so "3:16" gives "16"; with no colon
+        ' the whole of passage is used. Every "Vv. 16." and "Ver. 16." then turns green and back to
         ' black.
         strReference_TRE_Passage_Ajoute = "Vv. " & strVerset_Fr_GCZ & "."
         strReference_TRE_Passage_complet_Temporaire = "Ver. " & strVerset_Fr_GCZ & "."
@@ -526,11 +526,11 @@ LabelExit_03:
     End Sub
 
     '***** Schaff, A Popular Commentary
-    Private Sub Ajouter_SchaffPopularCommentary(ByVal mot As String)
+    Private Sub Ajouter_SchaffPopularCommentary(ByVal passage As String)
 
         '***** Déplacement du lien
         Dim strReference_TRE As String = ""
-        ' Looks up the English book name built from mot and writes the matching blocks to slot 553
+        ' Looks up the English book name built from passage and writes the matching blocks to slot 553
         ' under the title image from slot 554.
         EmplacementDuFichier(552, strReference_TRE)   '*** Schaff, A Popular Commentary On The New Testament
 
@@ -541,16 +541,16 @@ LabelExit_03:
         Dim strLivreDuVersetFR As String = ""
         Dim strlivreDuVersetEN As String = ""
 
-        ' The book abbreviation is always the first three characters of mot. From the fourth
-        ' character on, mot is appended unchanged to the English book name to form the header key.
-        strAbréviationLivre = Mid(mot, 1, 3)
+        ' The book abbreviation is always the first three characters of passage. From the fourth
+        ' character on, passage is appended unchanged to the English book name to form the header key.
+        strAbréviationLivre = Mid(passage, 1, 3)
         DecodeAbrev(strLivreDuVersetFR, strAbréviationLivre)
         Call LivresFRtoEN(strLivreDuVersetFR, strlivreDuVersetEN)
 
-        Dim strReference_TRE_Insert As String = "@" & strlivreDuVersetEN & Mid(mot, 4, mot.Length)
+        Dim strReference_TRE_Insert As String = "@" & strlivreDuVersetEN & Mid(passage, 4, passage.Length)
         ' As in the Godet lookup, both an exact header and a range header starting at this key
         ' match.
-        Dim strReference_TRE_TemporaryInsert As String = "@" & strlivreDuVersetEN & Mid(mot, 4, mot.Length) & "-"
+        Dim strReference_TRE_TemporaryInsert As String = "@" & strlivreDuVersetEN & Mid(passage, 4, passage.Length) & "-"
 
         Dim strSignalementDeContenuTREBasic As String = ""
         Dim strReference_TRE_Passage_Texte_Temporaire As String = ""

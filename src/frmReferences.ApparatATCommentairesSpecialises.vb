@@ -331,20 +331,20 @@ Partial Public Class frmReferences
     End Sub
 
     ''' <summary>
-    ''' Collects Godet's comments for the reference in mot from location 549 and saves the section
+    ''' Collects Godet's comments for the reference in passage from location 549 and saves the section
     ''' to location 550.
     ''' </summary>
-    Private Sub Ajouter_Godet_Commentaires(ByVal mot As String)
+    Private Sub Ajouter_Godet_Commentaires(ByVal passage As String)
         Dim commentaire As String = ""
         Dim commentaire2 As String = ""
         ' chap3 is the text after the first ":", for example "16" for "X:16". With no ":" it is
-        ' all of mot. It builds the "Vv. 16." and "Ver. 16." markers that are highlighted in green
+        ' all of passage. It builds the "Vv. 16." and "Ver. 16." markers that are highlighted in green
         ' below.
-        Dim chap3 As String = Mid(mot, (InStr(mot, ":") + 1), mot.Length)
+        Dim chap3 As String = Mid(passage, (InStr(passage, ":") + 1), passage.Length)
         Dim MonChemin As String = ""
         fctNavigationGenerale.EmplacementDuFichier(549, MonChemin)
         Dim monFichier As New StreamReader(MonChemin) : Dim line As String = ""
-        Dim critere As String = "@" & mot : Dim critere2 As String = "@" & mot & "-" : Dim abrev As String = "" : Dim abrev1 As String = ""
+        Dim critere As String = "@" & passage : Dim critere2 As String = "@" & passage & "-" : Dim abrev As String = "" : Dim abrev1 As String = ""
         Dim vers As String = "" : Dim verset As String = "" : Dim vers2 As String = ""
         Dim vide As Boolean = False
         Dim versFR As String = ""
@@ -354,7 +354,7 @@ Partial Public Class frmReferences
         Try
             While monFichier.Peek <> -1
                 line = monFichier.ReadLine
-                ' An entry starts at a line equal to "@" & mot, or at a line containing "@" & mot
+                ' An entry starts at a line equal to "@" & passage, or at a line containing "@" & passage
                 ' & "-", which matches a range starting at this reference. Its lines run until the
                 ' next line holding "@".
                 Do While line = critere Or InStr(line, critere2) <> 0
@@ -487,22 +487,22 @@ Partial Public Class frmReferences
     End Sub
 
     ''' <summary>
-    ''' Collects Schaff's commentary for the reference in mot from location 552 and saves the
+    ''' Collects Schaff's commentary for the reference in passage from location 552 and saves the
     ''' section to location 553.
     ''' </summary>
-    Private Sub Ajouter_SchaffPopularCommentary(ByVal mot As String)
-        Dim chap3 As String = Mid(mot, (InStr(mot, ":") + 1), mot.Length)
+    Private Sub Ajouter_SchaffPopularCommentary(ByVal passage As String)
+        Dim chap3 As String = Mid(passage, (InStr(passage, ":") + 1), passage.Length)
         Dim MonChemin As String = ""
         fctNavigationGenerale.EmplacementDuFichier(552, MonChemin)
         Dim monFichier As New StreamReader(MonChemin) : Dim line As String = ""
-        ' The first three characters of mot are decoded as a book abbreviation and turned into the
+        ' The first three characters of passage are decoded as a book abbreviation and turned into the
         ' English book name. That name replaces them in the search key.
-        Dim val As String = Mid(mot, 1, 3)
+        Dim val As String = Mid(passage, 1, 3)
         Dim abrev As String = "" : Dim abrev1 As String = ""
         fctNavigationGenerale.DecodeAbrev(abrev, val)
         fctNavigationGenerale.LivresFRtoEN(abrev, abrev1)
-        Dim critere As String = "@" & abrev1 & Mid(mot, 4, mot.Length)
-        Dim critere2 As String = "@" & abrev1 & Mid(mot, 4, mot.Length) & "-"
+        Dim critere As String = "@" & abrev1 & Mid(passage, 4, passage.Length)
+        Dim critere2 As String = "@" & abrev1 & Mid(passage, 4, passage.Length) & "-"
         Dim commentaire As String = ""
         Dim commentaire2 As String = ""
         Dim vide As String = ""

@@ -89,7 +89,7 @@ Partial Public Class frmReferences
         End If
     End Sub
 
-    Private Sub Ajouter_BENGEL(ByVal mot As String)
+    Private Sub Ajouter_BENGEL(ByVal passage As String)
         ' Ajouter un Référence à la liste des entrées dans l'Atlas
 
         Dim chemin As String = ""
@@ -102,14 +102,14 @@ Partial Public Class frmReferences
         Dim texte As String = ""
         Dim mot2 As String = ""
 
-        Dim liv As String = Mid(mot, 1, 3)
+        Dim liv As String = Mid(passage, 1, 3)
 
         fctNavigationGenerale.DecodeAbrev(mot2, liv)
         fctNavigationGenerale.LivresFRtoEN(mot2, liv)
 
-        ' The key is "@" plus the English book plus mot from its fourth character on, so mot must
+        ' The key is "@" plus the English book plus passage from its fourth character on, so passage must
         ' start with a three-letter book abbreviation.
-        Dim livre As String = "@" & liv & Mid(mot, 4, mot.Length)
+        Dim livre As String = "@" & liv & Mid(passage, 4, passage.Length)
 
         Dim ok As String = ""
         Dim chaine As String = ""

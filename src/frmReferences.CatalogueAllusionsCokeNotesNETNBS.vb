@@ -6,19 +6,19 @@ Partial Public Class frmReferences
     ''' Copies the first entry of the allusion catalogue whose heading matches the verse and saves
     ''' it as HTML. If nothing matches, a page reading "Aucune entrée." is saved instead.
     ''' </summary>
-    Private Sub Ajouter_eCAT(ByVal mot As String)
+    Private Sub Ajouter_eCAT(ByVal passage As String)
         Dim psCheminDuFichier As String = ""
         'version unicode
         fctNavigationGenerale.EmplacementDuFichier(380, psCheminDuFichier)
         Dim prLivre As String = ""
-        Dim prCle As String = Mid(mot, 1, 3)
+        Dim prCle As String = Mid(passage, 1, 3)
         fctNavigationGenerale.DecodeAbrev(prLivre, prCle) 'livre en français dans prLivre
         fctNavigationGenerale.LivresFRtoEN(prLivre, prCle) 'prLivre is now English
         Dim srLectureFichier As New StreamReader(psCheminDuFichier) 'creer la class
         Dim psLigneEnCours As String = "" 'init ligne vide
-        ' The first three characters of mot are replaced by the book key left in prCle by the two
+        ' The first three characters of passage are replaced by the book key left in prCle by the two
         ' calls above. Everything from the fourth character on is appended unchanged after "@".
-        Dim psMotAChercher As String = "@" & prCle & Mid(mot, 4, Len(mot))
+        Dim psMotAChercher As String = "@" & prCle & Mid(passage, 4, Len(passage))
         Dim pbSortieBoucle As String = ""
         Dim prResultatTraitementBDB As String = ""
         Dim SlashN As String = ""
@@ -110,18 +110,18 @@ Sortie2:
     ''' Same lookup as Ajouter_eCAT but on the commentary file. Lines are joined with vbCrLf instead
     ''' of alternating styles.
     ''' </summary>
-    Private Sub Ajouter_COKE(ByVal mot As String)
+    Private Sub Ajouter_COKE(ByVal passage As String)
         Dim psCheminDuFichier As String = ""
         'version unicode
         fctNavigationGenerale.EmplacementDuFichier(384, psCheminDuFichier)
         Dim srLectureFichier As New StreamReader(psCheminDuFichier) 'creer la class
         Dim psLigneEnCours As String = "" 'init ligne vide
         Dim lrLivre As String = ""
-        Dim lrCle As String = Mid(mot, 1, 3)
+        Dim lrCle As String = Mid(passage, 1, 3)
         fctNavigationGenerale.DecodeAbrev(lrLivre, lrCle) 'livre en français dans lrLivre
         fctNavigationGenerale.LivresFRtoEN(lrLivre, lrCle) 'lrLivre is now English
 
-        Dim psMotAChercher As String = "@" & lrCle & Mid(mot, 4, Len(mot))
+        Dim psMotAChercher As String = "@" & lrCle & Mid(passage, 4, Len(passage))
         Dim pbSortieBoucle As String = ""
         Dim prResultatTraitementBDB As String = ""
         'boucle
@@ -201,7 +201,7 @@ Sortie2:
     End Sub
 #End Region
 #Region "classe d'itération : NET Bible Notes"
-    Private Sub Ajouter_NETNotes(ByVal mot As String)
+    Private Sub Ajouter_NETNotes(ByVal passage As String)
         Dim psCheminDuFichier As String = ""
         'version unicode
         fctNavigationGenerale.EmplacementDuFichier(387, psCheminDuFichier)
@@ -210,7 +210,7 @@ Sortie2:
         ' The trailing space stops the key from matching a longer reference that starts the same
         ' way. The line is not trimmed here, so leading blanks prevent a match. The whole entry
         ' lies on this one line.
-        Dim psMotAChercher As String = mot & " "
+        Dim psMotAChercher As String = passage & " "
         Dim pbSortieBoucle As String = ""
         Dim prResultatTraitementBDB As String = ""
         'boucle
@@ -302,11 +302,11 @@ Sortie2:
     End Sub
 #End Region
 #Region "classe d'itération : NBS Bible Notes"
-    Private Sub Ajouter_NBSNotes(ByVal mot As String)
+    Private Sub Ajouter_NBSNotes(ByVal passage As String)
         Dim psCheminDuFichier As String = ""
         fctNavigationGenerale.EmplacementDuFichier(391, psCheminDuFichier)
         Dim prLivre As String = ""
-        Dim prCle As String = Mid(mot, 1, 3)
+        Dim prCle As String = Mid(passage, 1, 3)
         fctNavigationGenerale.DecodeAbrev(prLivre, prCle) 'livre en français dans prLivre
         ' Notes come from one file per book, named with the French book name from DecodeAbrev. If
         ' that file does not exist, nothing is saved for this source.
@@ -314,9 +314,9 @@ Sortie2:
         If System.IO.File.Exists(psCheminDuFichier) Then
             Dim srLectureFichier As New StreamReader(psCheminDuFichier)
             Dim psLigneEnCours As String = ""
-            ' The key is the part of mot from the fourth character on, followed by " (NBS_Notes)".
+            ' The key is the part of passage from the fourth character on, followed by " (NBS_Notes)".
             ' It is found anywhere in the trimmed line, not only at its start.
-            Dim psMotAChercher As String = Mid(mot, 4, Len(mot)) & " (NBS_Notes)"
+            Dim psMotAChercher As String = Mid(passage, 4, Len(passage)) & " (NBS_Notes)"
             Dim pbSortieBoucle As String = ""
             Dim prResultatTraitementBDB As String = ""
 

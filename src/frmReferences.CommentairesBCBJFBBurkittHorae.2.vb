@@ -4,10 +4,10 @@ Partial Public Class frmReferences
     Inherits System.Windows.Forms.Form
 
     ''' <summary>
-    ''' Builds the Companion Bible page for mot. mot is a three-character book abbreviation followed
+    ''' Builds the Companion Bible page for passage. passage is a three-character book abbreviation followed
     ''' by the reference.
     ''' </summary>
-    Private Sub Ajouter_BCB(ByVal mot As String)
+    Private Sub Ajouter_BCB(ByVal passage As String)
         'AJOUTER COMPANION BIBLE
         'ENTREE
         Dim nomFic As String = ""
@@ -18,13 +18,13 @@ Partial Public Class frmReferences
         Dim Lecture As String = ""
         Dim lectureAvant As String = ""
         '
-        Dim leLivre As String = Mid$(mot, 1, 3)
+        Dim leLivre As String = Mid$(passage, 1, 3)
         '
         DecodeAbrev(lectureAvant, leLivre)
         LivresFRtoEN(lectureAvant, leLivre)
 
         'ecriture
-        Dim RechercheBCB As String = "@" & leLivre & Mid(mot, 4, mot.Length)
+        Dim RechercheBCB As String = "@" & leLivre & Mid(passage, 4, passage.Length)
         Dim presence As String = ""
         Dim entree As String = ""
         'boucle de lecture BCB
@@ -114,9 +114,9 @@ Partial Public Class frmReferences
     End Sub
 
     ''' <summary>
-    ''' Builds the Jamieson-Fausset-Brown page for mot in the same form as the Companion Bible page.
+    ''' Builds the Jamieson-Fausset-Brown page for passage in the same form as the Companion Bible page.
     ''' </summary>
-    Private Sub Ajouter_JFB(ByVal mot As String)
+    Private Sub Ajouter_JFB(ByVal passage As String)
         'AJOUTER Jamieson, Fausset et Brown
         'ENTREE
         Dim nomFic As String = ""
@@ -126,13 +126,13 @@ Partial Public Class frmReferences
         Dim Lecture As String = ""
         Dim lectureAvant As String = ""
         '
-        Dim leLivre As String = Mid$(mot, 1, 3)
+        Dim leLivre As String = Mid$(passage, 1, 3)
         '
         DecodeAbrev(lectureAvant, leLivre)
         LivresFRtoEN(lectureAvant, leLivre)
 
         'ecriture
-        Dim RechercheJFB As String = leLivre & Mid(mot, 4, mot.Length)
+        Dim RechercheJFB As String = leLivre & Mid(passage, 4, passage.Length)
         Dim presence As String = ""
         Dim entree As String = ""
         'boucle de lecture JFB
@@ -206,9 +206,9 @@ Partial Public Class frmReferences
         End Try
     End Sub
     ''' <summary>
-    ''' Builds the Burkitt page for mot. Entries end at the next "@" header.
+    ''' Builds the Burkitt page for passage. Entries end at the next "@" header.
     ''' </summary>
-    Private Sub Ajouter_Burkitt(ByVal mot As String)
+    Private Sub Ajouter_Burkitt(ByVal passage As String)
         'AJOUTER Notes de Burkitt
         'ENTREE
         Dim nomFic As String = ""
@@ -220,11 +220,11 @@ Partial Public Class frmReferences
 
         'ecriture des références bibliques
         'décodage des versets
-        Dim leLivre As String = Mid$(mot, 1, 3)
+        Dim leLivre As String = Mid$(passage, 1, 3)
         '
         DecodeAbrev(lectureAvant, leLivre)
         LivresFRtoEN(lectureAvant, leLivre)
-        Dim RechercheMOT As String = "@" & leLivre & Mid(mot, 4, mot.Length)
+        Dim RechercheMOT As String = "@" & leLivre & Mid(passage, 4, passage.Length)
         Dim presence As String = ""
         Dim entree As String = ""
         Try
@@ -292,10 +292,10 @@ Partial Public Class frmReferences
         End Try
     End Sub
     ''' <summary>
-    ''' Builds the Horae page for mot. An entry is an exact "@" header, or failing that a header
+    ''' Builds the Horae page for passage. An entry is an exact "@" header, or failing that a header
     ''' whose verse range contains the verse.
     ''' </summary>
-    Private Sub Ajouter_Horae(ByVal mot As String)
+    Private Sub Ajouter_Horae(ByVal passage As String)
         'METTRE A JOUR LA PAGE DES COMMENTAIRES
         Dim nomFic As String = ""
         EmplacementDuFichier("681", nomFic)
@@ -306,7 +306,7 @@ Partial Public Class frmReferences
 
         'ecriture des références bibliques
         'décodage des versets
-        Dim leLivre As String = Mid$(mot, 1, 3)
+        Dim leLivre As String = Mid$(passage, 1, 3)
         Dim lectureMot As String = ""
         '
         DecodeAbrev(lectureAvant, leLivre)
@@ -315,14 +315,14 @@ Partial Public Class frmReferences
         ' substitute in both references.
         lectureMot = leLivre
 
-        Dim RechercheHorae As String = "@" & leLivre & Mid(mot, 4, mot.Length) 'COMMENTAIRES
+        Dim RechercheHorae As String = "@" & leLivre & Mid(passage, 4, passage.Length) 'COMMENTAIRES
 
-        ' mot must have a space before the chapter and a ":" after it. For example, "Gen 3:2-3"
+        ' passage must have a space before the chapter and a ":" after it. For example, "Gen 3:2-3"
         ' gives "3:2-3" and then "3", so Recherche is "@" & book & " 3:". With no ":", Mid gets
         ' length -1 and throws outside the Try.
-        mot = Mid$(mot, InStr(mot, " ") + 1, mot.Length) '3:2-3
-        mot = Mid$(mot, 1, InStr(mot, ":") - 1)
-        Dim Recherche As String = "@" & leLivre & " " & mot & ":"
+        passage = Mid$(passage, InStr(passage, " ") + 1, passage.Length) '3:2-3
+        passage = Mid$(passage, 1, InStr(passage, ":") - 1)
+        Dim Recherche As String = "@" & leLivre & " " & passage & ":"
         Dim presence As String = ""
         Dim entree As String = ""
         Dim mapositionDuVerset As String = ""

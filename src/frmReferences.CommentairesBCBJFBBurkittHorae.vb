@@ -3,7 +3,7 @@ Imports System.IO
 Partial Public Class frmReferences
     Inherits System.Windows.Forms.Form
 
-    Private Sub Ajouter_BCB(ByVal mot As String)
+    Private Sub Ajouter_BCB(ByVal passage As String)
 
         Dim emplac As String = ""
 
@@ -14,10 +14,10 @@ Partial Public Class frmReferences
         Dim contenu As String = ""
 
         Dim abrev As String = ""
-        Dim noLivre As String = Mid(mot, 1, 3)
+        Dim noLivre As String = Mid(passage, 1, 3)
         Call fctNavigationGenerale.DecodeAbrev(abrev, noLivre)
         Call fctNavigationGenerale.LivresFRtoEN(abrev, noLivre)
-        Dim verset As String = "@" & noLivre & Mid(mot, 4, mot.Length)
+        Dim verset As String = "@" & noLivre & Mid(passage, 4, passage.Length)
 
         Dim XsomethingtoWrite As String = ""
         Dim somethingtoWrite As String = ""
@@ -126,7 +126,7 @@ Partial Public Class frmReferences
 
     End Sub
 
-    Private Sub Ajouter_JFB(ByVal mot As String)
+    Private Sub Ajouter_JFB(ByVal passage As String)
 
         Dim emplac As String = ""
 
@@ -135,12 +135,12 @@ Partial Public Class frmReferences
         Dim contenu As String = ""
 
         Dim abrev As String = ""
-        Dim noLivre As String = Mid(mot, 1, 3)
+        Dim noLivre As String = Mid(passage, 1, 3)
         Call fctNavigationGenerale.DecodeAbrev(abrev, noLivre)
         Call fctNavigationGenerale.LivresFRtoEN(abrev, noLivre)
         ' Unlike the other three files, JFB headings carry no "@" prefix, so the bare reference is
         ' matched. A line containing "@" still ends the read.
-        Dim verset As String = noLivre & Mid(mot, 4, mot.Length)
+        Dim verset As String = noLivre & Mid(passage, 4, passage.Length)
 
 
         Dim XsomethingtoWrite As String = ""
@@ -228,7 +228,7 @@ Partial Public Class frmReferences
 
     End Sub
 
-    Private Sub Ajouter_Burkitt(ByVal mot As String)
+    Private Sub Ajouter_Burkitt(ByVal passage As String)
 
         Dim emplac As String = ""
 
@@ -237,10 +237,10 @@ Partial Public Class frmReferences
         Dim contenu As String = ""
 
         Dim abrev As String = ""
-        Dim noLivre As String = Mid(mot, 1, 3)
+        Dim noLivre As String = Mid(passage, 1, 3)
         Call fctNavigationGenerale.DecodeAbrev(abrev, noLivre)
         Call fctNavigationGenerale.LivresFRtoEN(abrev, noLivre)
-        Dim verset As String = "@" & noLivre & Mid(mot, 4, mot.Length)
+        Dim verset As String = "@" & noLivre & Mid(passage, 4, passage.Length)
 
 
         Dim XsomethingtoWrite As String = ""
@@ -322,7 +322,7 @@ Partial Public Class frmReferences
 
     End Sub
 
-    Private Sub Ajouter_Horae(ByVal mot As String)
+    Private Sub Ajouter_Horae(ByVal passage As String)
 
         Dim emplac As String = ""
 
@@ -330,22 +330,22 @@ Partial Public Class frmReferences
         Dim contenu As String = ""
 
         Dim abrev As String = ""
-        Dim noLivre As String = Mid(mot, 1, 3)
+        Dim noLivre As String = Mid(passage, 1, 3)
         Call fctNavigationGenerale.DecodeAbrev(abrev, noLivre)
         Dim noLivreFR As String = ""
         Call fctNavigationGenerale.LivresFRtoEN(abrev, noLivre)
         noLivreFR = noLivre
-        Dim verset As String = "@" & noLivre & Mid(mot, 4, mot.Length)
+        Dim verset As String = "@" & noLivre & Mid(passage, 4, passage.Length)
 
         ' Keeps only the chapter: the text after the first space, up to the colon. So "… 12:4"
-        ' gives "12". mot must hold a colon after that space, or the negative length makes Mid
+        ' gives "12". passage must hold a colon after that space, or the negative length makes Mid
         ' throw.
-        mot = Mid(mot, InStr(mot, " ") + 1, mot.Length)
-        mot = Mid(mot, 1, InStr(mot, ":") - 1)
+        passage = Mid(passage, InStr(passage, " ") + 1, passage.Length)
+        passage = Mid(passage, 1, InStr(passage, ":") - 1)
 
         ' Matches any heading in the same chapter, including range headings that span several
         ' verses.
-        Dim ref_Cible As String = "@" & noLivre & " " & mot & ":"
+        Dim ref_Cible As String = "@" & noLivre & " " & passage & ":"
 
         Dim XsomethingtoWrite As String = ""
         Dim somethingtoWrite As String = ""

@@ -10,10 +10,10 @@ Partial Public Class frmReferences
     Inherits System.Windows.Forms.Form
 
     ''' <summary>
-    ''' Looks up mot, a reference like "Act 20:35", in the per-book file, formats the passage as
+    ''' Looks up passage, a reference like "Act 20:35", in the per-book file, formats the passage as
     ''' HTML and saves it to the path returned for 375.
     ''' </summary>
-    Private Sub Ajouter_BibleAnnotee(ByVal mot As String)
+    Private Sub Ajouter_BibleAnnotee(ByVal passage As String)
 
         Dim Base_De_Données As String = ""
         Dim NomFichier As String = "" 'sera Apo
@@ -34,13 +34,13 @@ Partial Public Class frmReferences
         UrlPerso = ""
 
         'données d'entrée
-        Abrev = Mid(mot, 1, 3) 'on connait le livre
+        Abrev = Mid(passage, 1, 3) 'on connait le livre
         Call DecodeAbrev(NomFichier, Abrev)
-        Book = Mid(mot, InStr(mot, " ") + 1, mot.Length)
-        ' InStr is taken on mot, not Book, so this length runs past the colon and the check below
+        Book = Mid(passage, InStr(passage, " ") + 1, passage.Length)
+        ' InStr is taken on passage, not Book, so this length runs past the colon and the check below
         ' does the real cut; for "Act 20:35", Book goes "20:35" to "20:35" to "20".
-        Book = Mid(Book, 1, InStr(mot, ":") - 1)
-        Dim reste As String = Mid(mot, InStr(mot, ":") + 1, mot.Length) 'e.g. 20:35 --> 35
+        Book = Mid(Book, 1, InStr(passage, ":") - 1)
+        Dim reste As String = Mid(passage, InStr(passage, ":") + 1, passage.Length) 'e.g. 20:35 --> 35
         If InStr(Book, ":") <> 0 Then
             Book = Mid(Book, 1, InStr(Book, ":") - 1)
         End If
@@ -227,14 +227,14 @@ Sortie:
     End Sub
 
     ''' <summary>
-    ''' Looks up mot in the Lange file for its testament and saves the formatted entry to the path
+    ''' Looks up passage in the Lange file for its testament and saves the formatted entry to the path
     ''' returned for 378.
     ''' </summary>
-    Private Sub Ajouter_LANGE(ByVal mot As String)
+    Private Sub Ajouter_LANGE(ByVal passage As String)
 
         Dim fichier As String = ""
         Dim NomFichier As String = "" 'sera Godet
-        Dim Abrev As String = Mid(mot, 1, 3)
+        Dim Abrev As String = Mid(passage, 1, 3)
         Call DecodeAbrev(NomFichier, Abrev)
         ' ATouNT overwrites Abrev with the testament marker, so Abrev no longer holds the book;
         ' "NT" picks file 377, anything else 376.
@@ -246,12 +246,12 @@ Sortie:
         End If
         ' Applied to the whole reference after the abbreviation was decoded, so only the lookup
         ' key uses "Php".
-        mot = Replace(mot, "Phi", "Php")
+        passage = Replace(passage, "Phi", "Php")
         Dim str As New StreamReader(fichier) 'instanciation du StreamReader
         Dim str2 As String = ""
         ' For "Rom 8:28" the key is "Rom_8:28. " and oldMot2 is "Rom_"; the trailing ". " stops
         ' "Rom_8:2" from matching verse 20.
-        Dim oldMot As String = mot + "."
+        Dim oldMot As String = passage + "."
         oldMot = Replace(oldMot, " ", "_")
         oldMot = oldMot + " "
         Dim oldMot2 As String = Mid(oldMot, 1, InStr(oldMot, "_"))
@@ -329,21 +329,21 @@ Sortie:
     End Sub
 
     ''' <summary>
-    ''' Lists the eCATENA entries for mot and saves them to the path returned for 381.
+    ''' Lists the eCATENA entries for passage and saves them to the path returned for 381.
     ''' </summary>
-    Private Sub Ajouter_eCAT(ByVal mot As String)
+    Private Sub Ajouter_eCAT(ByVal passage As String)
         Dim fichier As String = ""
         Call EmplacementDuFichier(380, fichier) 'adresse du fichier à traiter
         Dim NomFichier As String = "" 'sera Apo
-        Dim Abrev As String = Mid(mot, 1, 3)
+        Dim Abrev As String = Mid(passage, 1, 3)
         Call DecodeAbrev(NomFichier, Abrev)
         Call LivresFRtoEN(NomFichier, Abrev)
         Dim str As New StreamReader(fichier) 'instanciation du StreamReader
         Dim str2 As String = ""
-        ' The key is "@", the abbreviation as rewritten by LivresFRtoEN, then mot from its fourth
+        ' The key is "@", the abbreviation as rewritten by LivresFRtoEN, then passage from its fourth
         ' character. The match is on prefix, but a key ending "8:2" does not accept a line for
         ' verse 20; the first match wins.
-        Dim oldMot As String = "@" & Abrev & Mid(mot, 4, mot.Length)
+        Dim oldMot As String = "@" & Abrev & Mid(passage, 4, passage.Length)
         Dim containseCAT As String = ""
         Dim RésultatseCAT As String = ""
         Dim exists As String = ""
@@ -423,20 +423,20 @@ Sortie:
     End Sub
 
     ''' <summary>
-    ''' Gets Coke's notes for mot with the same "@" key as eCATENA and saves them to the path
+    ''' Gets Coke's notes for passage with the same "@" key as eCATENA and saves them to the path
     ''' returned for 385.
     ''' </summary>
-    Private Sub Ajouter_COKE(ByVal mot As String)
+    Private Sub Ajouter_COKE(ByVal passage As String)
 
         Dim fichier As String = ""
         Call EmplacementDuFichier(384, fichier) 'adresse du fichier à traiter
         Dim str As New StreamReader(fichier) 'instanciation du StreamReader
         Dim str2 As String = ""
         Dim NomFichier As String = "" 'sera Apo
-        Dim Abrev As String = Mid(mot, 1, 3)
+        Dim Abrev As String = Mid(passage, 1, 3)
         Call DecodeAbrev(NomFichier, Abrev)
         Call LivresFRtoEN(NomFichier, Abrev)
-        Dim oldMot As String = "@" & Abrev & Mid(mot, 4, mot.Length)
+        Dim oldMot As String = "@" & Abrev & Mid(passage, 4, passage.Length)
         Dim containsCOKE As String = ""
         Dim ResultatsCOKE As String = ""
         Dim exists As String = ""

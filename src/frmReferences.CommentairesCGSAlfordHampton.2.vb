@@ -2,35 +2,35 @@ Partial Public Class frmReferences
     Inherits System.Windows.Forms.Form
 
     ''' <summary>
-    ''' Builds the Cambridge Greek Testament page for the verse in mot. The page holds the verse
+    ''' Builds the Cambridge Greek Testament page for the verse in passage. The page holds the verse
     ''' notes first, then the chapter notes, then the notes of every range heading in the same
-    ''' chapter that contains the verse. mot is read as a three-character book abbreviation, a
+    ''' chapter that contains the verse. passage is read as a three-character book abbreviation, a
     ''' space, then chapter:verse. Without a ":" the Mid calls below get a negative length and
     ''' throw.
     ''' </summary>
-    Private Sub Ajouter_CGS2(ByVal mot As String)
+    Private Sub Ajouter_CGS2(ByVal passage As String)
         Dim pString As String = ""
         fctNavigationGenerale.EmplacementDuFichier(CStr(349), pString)
 
         ' The reader is opened outside the Try, so a missing source file throws to the caller
         ' instead of being logged.
         Dim sr1 As New System.IO.StreamReader(pString)
-        Dim V1$ = "", strHTML$ = "", B1$ = Mid(mot, 1, 3)
+        Dim V1$ = "", strHTML$ = "", B1$ = Mid(passage, 1, 3)
         fctNavigationGenerale.DecodeAbrev(strHTML, B1)
         Dim FRen$ = ""
         fctNavigationGenerale.LivresFRtoEN(strHTML, B1)
         ' FRen keeps the converted abbreviation so it can be swapped out of range headings later.
         FRen = B1
-        ' Worked example: with mot "Abc 3:16", Cu becomes "@" & B1 & " 3", CuG becomes "@" & B1 &
+        ' Worked example: with passage "Abc 3:16", Cu becomes "@" & B1 & " 3", CuG becomes "@" & B1 &
         ' " 3:16", and CUc becomes "@" & B1 & " 3:".
-        Dim Cu$ = "@" & B1 & Mid(mot, 4, mot.Length)
+        Dim Cu$ = "@" & B1 & Mid(passage, 4, passage.Length)
         Cu = Mid(Cu, 1, InStr(Cu, ":") - 1)
         Dim Citation$ = ""
-        Dim CuG$ = "@" & B1 & Mid(mot, 4, mot.Length)
+        Dim CuG$ = "@" & B1 & Mid(passage, 4, passage.Length)
         Dim Cub$ = CuG
-        mot = Mid(mot, InStr(mot, " ") + 1, mot.Length)
-        mot = Mid(mot, 1, InStr(mot, ":") - 1)
-        Dim CUc$ = "@" & B1 & " " & mot & ":"
+        passage = Mid(passage, InStr(passage, " ") + 1, passage.Length)
+        passage = Mid(passage, 1, InStr(passage, ":") - 1)
+        Dim CUc$ = "@" & B1 & " " & passage & ":"
         Dim singleEntry_IsTrue$ = ""
         Dim singleEntry$ = ""
         Dim pathBP_Text$ = ""
@@ -168,24 +168,24 @@ Partial Public Class frmReferences
     ''' Same parsing and formatting as Ajouter_CGS2. Only the source, image and output file indices,
     ''' the anchor name and the title differ. File index 24 is shared by all three methods.
     ''' </summary>
-    Private Sub Ajouter_Alford2(ByVal mot As String)
+    Private Sub Ajouter_Alford2(ByVal passage As String)
         Dim pString As String = ""
         fctNavigationGenerale.EmplacementDuFichier(CStr(723), pString)
 
         Dim sr1 As New System.IO.StreamReader(pString)
-        Dim V1$ = "", strHTML$ = "", B1$ = Mid(mot, 1, 3)
+        Dim V1$ = "", strHTML$ = "", B1$ = Mid(passage, 1, 3)
         fctNavigationGenerale.DecodeAbrev(strHTML, B1)
         Dim FRen$ = ""
         fctNavigationGenerale.LivresFRtoEN(strHTML, B1)
         FRen = B1
-        Dim Cu$ = "@" & B1 & Mid(mot, 4, mot.Length)
+        Dim Cu$ = "@" & B1 & Mid(passage, 4, passage.Length)
         Cu = Mid(Cu, 1, InStr(Cu, ":") - 1)
         Dim Citation$ = ""
-        Dim CuG$ = "@" & B1 & Mid(mot, 4, mot.Length)
+        Dim CuG$ = "@" & B1 & Mid(passage, 4, passage.Length)
         Dim Cub$ = CuG
-        mot = Mid(mot, InStr(mot, " ") + 1, mot.Length)
-        mot = Mid(mot, 1, InStr(mot, ":") - 1)
-        Dim CUc$ = "@" & B1 & " " & mot & ":"
+        passage = Mid(passage, InStr(passage, " ") + 1, passage.Length)
+        passage = Mid(passage, 1, InStr(passage, ":") - 1)
+        Dim CUc$ = "@" & B1 & " " & passage & ":"
         Dim singleEntry_IsTrue$ = ""
         Dim singleEntry$ = ""
         Dim pathBP_Text$ = ""
@@ -306,20 +306,20 @@ Partial Public Class frmReferences
     ''' Hampton variant. Cu is the full verse heading, no chapter notes are gathered, and lines
     ''' holding "]" are not turned green.
     ''' </summary>
-    Private Sub Ajouter_Hampton(ByVal mot As String)
+    Private Sub Ajouter_Hampton(ByVal passage As String)
         Dim pString As String = ""
         fctNavigationGenerale.EmplacementDuFichier(CStr(717), pString)
 
         Dim sr1 As New System.IO.StreamReader(pString)
-        Dim V1$ = "", strHTML$ = "", B1$ = Mid(mot, 1, 3)
+        Dim V1$ = "", strHTML$ = "", B1$ = Mid(passage, 1, 3)
         fctNavigationGenerale.DecodeAbrev(strHTML, B1)
         Dim FRen$ = ""
         fctNavigationGenerale.LivresFRtoEN(strHTML, B1)
         FRen = B1
-        Dim Cu$ = "@" & B1 & Mid(mot, 4, mot.Length)
-        mot = Mid(mot, InStr(mot, " ") + 1, mot.Length)
-        mot = Mid(mot, 1, InStr(mot, ":") - 1)
-        Dim CUc$ = "@" & B1 & " " & mot & ":"
+        Dim Cu$ = "@" & B1 & Mid(passage, 4, passage.Length)
+        passage = Mid(passage, InStr(passage, " ") + 1, passage.Length)
+        passage = Mid(passage, 1, InStr(passage, ":") - 1)
+        Dim CUc$ = "@" & B1 & " " & passage & ":"
         Dim singleEntry_IsTrue$ = ""
         Dim single_info$ = ""
         Dim pathBP_Text$ = ""

@@ -5,23 +5,23 @@ Partial Public Class frmReferences
   Inherits System.Windows.Forms.Form
 
   ''' <summary>
-  ''' Builds the Cambridge Greek Testament section for mot. It collects chapter notes, exact-verse
+  ''' Builds the Cambridge Greek Testament section for passage. It collects chapter notes, exact-verse
   ''' notes and the notes of ranges that hold the verse, formats them as HTML and saves the page.
   ''' Errors during the scan and the save are logged, not thrown.
   ''' </summary>
-  Private Sub Ajouter_CGS2(ByVal mot As String)
+  Private Sub Ajouter_CGS2(ByVal passage As String)
 
     Dim fichierCGS As String = ""
     fctNavigationGenerale.EmplacementDuFichier(349, fichierCGS)
 
     Dim ligne As String = ""
     Dim motAUtiliser As String = ""
-    Dim nomcourtdulivre As String = Mid(mot, 1, 3)
+    Dim nomcourtdulivre As String = Mid(passage, 1, 3)
     fctNavigationGenerale.DecodeAbrev(motAUtiliser, nomcourtdulivre) 'les lignes sont normalement en anglais dans ce fichier
     Dim nomlong As String = ""
     fctNavigationGenerale.LivresFRtoEN(motAUtiliser, nomcourtdulivre)
     nomlong = nomcourtdulivre
-    Dim motAUtiliser1 As String = "@" & nomcourtdulivre & Mid(mot, 4, mot.Length) 'este pour le but de la cause. il me faut ce texte-ci quand meme
+    Dim motAUtiliser1 As String = "@" & nomcourtdulivre & Mid(passage, 4, passage.Length) 'este pour le but de la cause. il me faut ce texte-ci quand meme
 
     'on obtient ici ce texte-ci a purifier
     motAUtiliser1 = Mid(motAUtiliser1, 1, InStr(motAUtiliser1, ":") - 1)
@@ -29,15 +29,15 @@ Partial Public Class frmReferences
     Dim Texte As String = ""
     ' This is the full verse header, "@", the name and " 3:16". A line equal to it starts the
     ' exact-verse block.
-    Dim texte2 As String = "@" & nomcourtdulivre & Mid(mot, 4, mot.Length) 'on cherche ce texte-ci
+    Dim texte2 As String = "@" & nomcourtdulivre & Mid(passage, 4, passage.Length) 'on cherche ce texte-ci
     Dim texte4 As String = texte2
 
-    mot = Mid(mot, InStr(mot, " ") + 1, mot.Length) 'il reste le mot avec la virgule per exemple 1:1
-    mot = Mid(mot, 1, InStr(mot, ":") - 1)
+    passage = Mid(passage, InStr(passage, " ") + 1, passage.Length) 'il reste le mot avec la virgule per exemple 1:1
+    passage = Mid(passage, 1, InStr(passage, ":") - 1)
 
     ' This prefix is shared by every header of the chapter. When the same line also holds a "-",
     ' it is treated as a verse range and checked against the verse.
-    Dim texte3 As String = "@" & nomcourtdulivre & " " & mot & ":" 'on cherche ce texte ci et on prend tout ce qui suit
+    Dim texte3 As String = "@" & nomcourtdulivre & " " & passage & ":" 'on cherche ce texte ci et on prend tout ce qui suit
     Dim ligneafficher As String = ""
     Dim textecomplet As String = ""
     Dim fichierverset As String = ""
@@ -233,31 +233,31 @@ VerifierEntete:
   ''' Same steps as Ajouter_CGS2 for Alford, with its own source, image and output codes. Keep the
   ''' two in step when changing either.
   ''' </summary>
-  Private Sub Ajouter_Alford2(ByVal mot As String)
+  Private Sub Ajouter_Alford2(ByVal passage As String)
 
     Dim fichierAlf As String = ""
     fctNavigationGenerale.EmplacementDuFichier(723, fichierAlf)
 
     Dim ligne As String = ""
     Dim motAUtiliser As String = ""
-    Dim nomcourtdulivre As String = Mid(mot, 1, 3)
+    Dim nomcourtdulivre As String = Mid(passage, 1, 3)
     fctNavigationGenerale.DecodeAbrev(motAUtiliser, nomcourtdulivre) 'les lignes sont normalement en anglais dans le fichier Alford
     Dim nomlong As String = ""
     fctNavigationGenerale.LivresFRtoEN(motAUtiliser, nomcourtdulivre)
     nomlong = nomcourtdulivre
-    Dim motAUtiliser1 As String = "@" & nomcourtdulivre & Mid(mot, 4, mot.Length) 'este pour le but de la cause. il me faut ce texte-ci quand meme
+    Dim motAUtiliser1 As String = "@" & nomcourtdulivre & Mid(passage, 4, passage.Length) 'este pour le but de la cause. il me faut ce texte-ci quand meme
 
     'on obtient ici ce texte-ci a purifier
     motAUtiliser1 = Mid(motAUtiliser1, 1, InStr(motAUtiliser1, ":") - 1)
 
     Dim Texte As String = ""
-    Dim texte2 As String = "@" & nomcourtdulivre & Mid(mot, 4, mot.Length) 'on cherche ce texte-ci
+    Dim texte2 As String = "@" & nomcourtdulivre & Mid(passage, 4, passage.Length) 'on cherche ce texte-ci
     Dim texte4 As String = texte2
 
-    mot = Mid(mot, InStr(mot, " ") + 1, mot.Length) 'il reste le mot avec la virgule per exemple 1:1
-    mot = Mid(mot, 1, InStr(mot, ":") - 1)
+    passage = Mid(passage, InStr(passage, " ") + 1, passage.Length) 'il reste le mot avec la virgule per exemple 1:1
+    passage = Mid(passage, 1, InStr(passage, ":") - 1)
 
-    Dim texte3 As String = "@" & nomcourtdulivre & " " & mot & ":" 'on cherche ce texte ci et on prend tout ce qui suit
+    Dim texte3 As String = "@" & nomcourtdulivre & " " & passage & ":" 'on cherche ce texte ci et on prend tout ce qui suit
     Dim ligneafficher As String = ""
     Dim textecomplet As String = ""
     Dim fichierverset As String = ""
@@ -438,26 +438,26 @@ VerifierEntete:
   ''' Hampton variant: verse and range notes go into one textecomplet, no separate chapter block is
   ''' read, and "]" gets no bold green opening.
   ''' </summary>
-  Private Sub Ajouter_Hampton(ByVal mot As String)
+  Private Sub Ajouter_Hampton(ByVal passage As String)
 
     Dim fichierHPT As String = ""
     fctNavigationGenerale.EmplacementDuFichier(717, fichierHPT)
 
     Dim ligne As String = ""
     Dim motAUtiliser As String = ""
-    Dim nomcourtdulivre As String = Mid(mot, 1, 3)
+    Dim nomcourtdulivre As String = Mid(passage, 1, 3)
     fctNavigationGenerale.DecodeAbrev(motAUtiliser, nomcourtdulivre) 'les lignes sont normalement en anglais dans ce fichier
     Dim nomlong As String = ""
     fctNavigationGenerale.LivresFRtoEN(motAUtiliser, nomcourtdulivre)
     nomlong = nomcourtdulivre
     ' Not cut at ":", so this is the full verse header, and it is also the target of the range
     ' test below.
-    Dim motAUtiliser1 As String = "@" & nomcourtdulivre & Mid(mot, 4, mot.Length) 'este pour le but de la cause. il me faut ce texte-ci quand meme
+    Dim motAUtiliser1 As String = "@" & nomcourtdulivre & Mid(passage, 4, passage.Length) 'este pour le but de la cause. il me faut ce texte-ci quand meme
 
-    mot = Mid(mot, InStr(mot, " ") + 1, mot.Length) 'il reste le mot avec la virgule per exemple 1:1
-    mot = Mid(mot, 1, InStr(mot, ":") - 1)
+    passage = Mid(passage, InStr(passage, " ") + 1, passage.Length) 'il reste le mot avec la virgule per exemple 1:1
+    passage = Mid(passage, 1, InStr(passage, ":") - 1)
 
-    Dim texte1 As String = "@" & nomcourtdulivre & " " & mot & ":" 'on cherche ce texte ci et on prend tout ce qui suit
+    Dim texte1 As String = "@" & nomcourtdulivre & " " & passage & ":" 'on cherche ce texte ci et on prend tout ce qui suit
     Dim ligneafficher As String = ""
     Dim textecomplet As String = ""
     Dim fichierverset As String = ""

@@ -90,12 +90,12 @@ t100:
         End Try
     End Sub
 
-    Private Sub Ajouter_MEYER(ByVal mot As String)
+    Private Sub Ajouter_MEYER(ByVal passage As String)
         Dim emplacement As String = ""
         fctNavigationGenerale.EmplacementDuFichier("352", emplacement)
         Dim lecteur1 As New System.IO.StreamReader(emplacement)
         Dim a As String = ""
-        Dim b As String = "@" & mot
+        Dim b As String = "@" & passage
         Dim c As String = ""
         Dim d As String = ""
         Try
@@ -167,16 +167,16 @@ t100:
         End Try
     End Sub
 
-    Private Sub Ajouter_NICOLL(ByVal mot As String)
+    Private Sub Ajouter_NICOLL(ByVal passage As String)
         Dim emplacement As String = ""
         fctNavigationGenerale.EmplacementDuFichier("355", emplacement)
         Dim lecteur1 As New System.IO.StreamReader(emplacement)
         Dim a As String = ""
         ' Headers in this file cover a whole chapter and are matched by containment, so "Jn 3:16"
-        ' searches for "@Jn 3:1-99". mot must contain ":". This runs outside the Try, so a missing
+        ' searches for "@Jn 3:1-99". passage must contain ":". This runs outside the Try, so a missing
         ' ":" throws to the caller.
-        Dim b As String = "@" & Mid(mot, 1, InStr(mot, ":") - 1) & ":1-99"
-        Dim c As String = Mid(mot, InStr(mot, ":") + 1, mot.Length)
+        Dim b As String = "@" & Mid(passage, 1, InStr(passage, ":") - 1) & ":1-99"
+        Dim c As String = Mid(passage, InStr(passage, ":") + 1, passage.Length)
         Dim d As String = "Ver. " & c & "."
         Dim e As String = "Vv. " & c & "-"
         Dim f As String = "Vv. " & c & ","
@@ -246,21 +246,21 @@ t100:
         End Try
     End Sub
 
-    Private Sub Ajouter_Rashi(ByVal mot As String)
+    Private Sub Ajouter_Rashi(ByVal passage As String)
         Dim emplacement As String = ""
-        Dim gvar As String = Mid(mot, InStr(mot, ":") + 1, mot.Length)
+        Dim gvar As String = Mid(passage, InStr(passage, ":") + 1, passage.Length)
         fctNavigationGenerale.EmplacementDuFichier("657", emplacement)
         Dim lecteur1 As New System.IO.StreamReader(emplacement)
         Dim a As String = ""
         Dim b As String = ""
         Dim c As String = ""
         Dim d As String = ""
-        b = Mid(mot, 1, 3)
+        b = Mid(passage, 1, 3)
         fctNavigationGenerale.DecodeAbrev(c, b)
         fctNavigationGenerale.LivresFRtoEN(c, d)
-        ' The first three characters of mot are taken as the book part and replaced by the output
+        ' The first three characters of passage are taken as the book part and replaced by the output
         ' of LivresFRtoEN. The rest, from the space on, is kept: "Gen 1:1" keeps " 1:1".
-        Dim e As String = "@" & d & Mid(mot, 4, mot.Length)
+        Dim e As String = "@" & d & Mid(passage, 4, passage.Length)
         Dim f As String = ""
         Dim g As String = ""
         Dim h As String = ""
@@ -338,9 +338,9 @@ t100:
 
     End Sub
 
-    Private Sub Ajouter_JNTC(ByVal mot As String)
+    Private Sub Ajouter_JNTC(ByVal passage As String)
         Dim emplacement As String = ""
-        Dim gvar As String = Mid(mot, InStr(mot, ":") + 1, mot.Length)
+        Dim gvar As String = Mid(passage, InStr(passage, ":") + 1, passage.Length)
         fctNavigationGenerale.EmplacementDuFichier("660", emplacement)
 
         Dim lecteur1 As New System.IO.StreamReader(emplacement)
@@ -348,13 +348,13 @@ t100:
         Dim b As String = ""
         Dim c As String = ""
         Dim d As String = ""
-        b = Mid(mot, 1, 3)
+        b = Mid(passage, 1, 3)
         fctNavigationGenerale.DecodeAbrev(c, b)
         fctNavigationGenerale.LivresFRtoEN(c, d)
-        b = Mid(mot, InStr(mot, " ") + 1, mot.Length)
+        b = Mid(passage, InStr(passage, " ") + 1, passage.Length)
         b = Mid(b, 1, InStr(b, ":") - 1)
         ' Containment on "@<book> <chapter>:" matches every verse header of that chapter. The
-        ' leading "@" keeps "@X 5:" from matching inside "@X 15:". mot needs a space before the
+        ' leading "@" keeps "@X 5:" from matching inside "@X 15:". passage needs a space before the
         ' chapter and a ":" after it.
         Dim e As String = "@" & d & " " & b & ":"
         Dim f As String = ""

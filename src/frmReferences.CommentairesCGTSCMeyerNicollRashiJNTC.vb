@@ -125,7 +125,7 @@ LBL_EXIT:
     ''' Uses the same lookup and formatting as Ajouter_CGTSC, for the file from key 352, and applies
     ''' Scripturize before saving to the path from key 353.
     ''' </summary>
-    Private Sub Ajouter_MEYER(ByVal mot As String)
+    Private Sub Ajouter_MEYER(ByVal passage As String)
 
         Dim tmp As String
         tmp = ""
@@ -135,7 +135,7 @@ LBL_EXIT:
         sLine = ""
         '
         Dim item As String
-        item = "@" + mot
+        item = "@" + passage
         Dim FlagExisteNotice As String
         FlagExisteNotice = ""
         '
@@ -228,10 +228,10 @@ LBL_EXIT:
 
 #Region "Ajouter_AT"
     ''' <summary>
-    ''' Builds the Nicoll section. mot is a chapter:verse reference; its chapter block is found in
+    ''' Builds the Nicoll section. passage is a chapter:verse reference; its chapter block is found in
     ''' the file from key 355 and one verse line is taken from it.
     ''' </summary>
-    Private Sub Ajouter_NICOLL(ByVal mot As String)
+    Private Sub Ajouter_NICOLL(ByVal passage As String)
 
         Dim tmp As String
         tmp = ""
@@ -241,17 +241,17 @@ LBL_EXIT:
         sLine = ""
         '
         Dim item As String
-        ' mot must contain ":". Without it InStr gives 0 and Mid gets length -1, which throws
+        ' passage must contain ":". Without it InStr gives 0 and Mid gets length -1, which throws
         ' outside the Try. Headers are chapter-wide: "Mat 5:3" looks for "@Mat 5:1-99" anywhere in
         ' a line.
-        item = "@" + Mid(mot, 1, InStr(mot, ":") - 1) + ":1-99"
+        item = "@" + Mid(passage, 1, InStr(passage, ":") - 1) + ":1-99"
         Dim VerseLike As String
-        VerseLike = Mid(mot, InStr(mot, ":") + 1, mot.Length)
+        VerseLike = Mid(passage, InStr(passage, ":") + 1, passage.Length)
         Dim VerseLike1 As String
         Dim VerseLike2 As String
         Dim VerseLike3 As String
         ' The trailing ".", "-" or "," keeps verse 1 from matching verse 16, because "Ver. 1." is
-        ' not found in "Ver. 16.". For mot "Mat 5:3" the patterns are "Ver. 3.", "Vv. 3-" and "Vv.
+        ' not found in "Ver. 16.". For passage "Mat 5:3" the patterns are "Ver. 3.", "Vv. 3-" and "Vv.
         ' 3,".
         VerseLike1 = "Ver. " + VerseLike + "."
         VerseLike2 = "Vv. " + VerseLike + "-"
@@ -348,11 +348,11 @@ LBL_EXIT:
     ''' <summary>
     ''' Builds the Rashi section from the file at key 657 and saves it to the path from key 658.
     ''' </summary>
-    Private Sub Ajouter_Rashi(ByVal mot As String)
+    Private Sub Ajouter_Rashi(ByVal passage As String)
 
         Dim tmp As String
         tmp = ""
-        Dim bk As String = Mid(mot, InStr(mot, ":") + 1, mot.Length)
+        Dim bk As String = Mid(passage, InStr(passage, ":") + 1, passage.Length)
         EmplacementDuFichier(CStr(657), tmp)
         Dim objReader As New System.IO.StreamReader(tmp)
         Dim sLine As String
@@ -364,13 +364,13 @@ LBL_EXIT:
         ancien = ""
         Dim livre As String
         livre = ""
-        cle = Mid(mot, 1, 3)
+        cle = Mid(passage, 1, 3)
         DecodeAbrev(ancien, cle)
         LivresFRtoEN(ancien, livre)
         Dim item As String
         ' The first three characters are a book key, decoded and turned into the English book
-        ' name. The rest of mot, from character 4, is kept as is, e.g. " 5:3".
-        item = "@" + livre + Mid(mot, 4, mot.Length)
+        ' name. The rest of passage, from character 4, is kept as is, e.g. " 5:3".
+        item = "@" + livre + Mid(passage, 4, passage.Length)
         Dim FlagExisteNotice As String
         FlagExisteNotice = ""
         '
@@ -467,14 +467,14 @@ LBL_EXIT:
 #Region "Ajouter_JNTC"
 
     ''' <summary>
-    ''' Builds the Jewish New Testament Commentary section from every block of mot's chapter in the
+    ''' Builds the Jewish New Testament Commentary section from every block of passage's chapter in the
     ''' file at key 660, and saves it to the path from key 661.
     ''' </summary>
-    Private Sub Ajouter_JNTC(ByVal mot As String)
+    Private Sub Ajouter_JNTC(ByVal passage As String)
 
         Dim tmp As String
         tmp = ""
-        Dim bk As String = Mid(mot, InStr(mot, ":") + 1, mot.Length)
+        Dim bk As String = Mid(passage, InStr(passage, ":") + 1, passage.Length)
         EmplacementDuFichier(CStr(660), tmp)
         Dim objReader As New System.IO.StreamReader(tmp)
         Dim sLine As String
@@ -486,11 +486,11 @@ LBL_EXIT:
         ancien = ""
         Dim livre As String
         livre = ""
-        cle = Mid(mot, 1, 3)
+        cle = Mid(passage, 1, 3)
         DecodeAbrev(ancien, cle)
         LivresFRtoEN(ancien, livre)
-        cle = Mid(mot, InStr(mot, " ") + 1, mot.Length)
-        ' This keeps only the chapter: "Mat 5:3" gives "5:3" after the first space, then "5". mot
+        cle = Mid(passage, InStr(passage, " ") + 1, passage.Length)
+        ' This keeps only the chapter: "Mat 5:3" gives "5:3" after the first space, then "5". passage
         ' must contain ":", since Mid with length -1 throws here outside any Try.
         cle = Mid(cle, 1, InStr(cle, ":") - 1)
         Dim item As String

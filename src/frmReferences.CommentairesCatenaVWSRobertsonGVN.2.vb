@@ -4,10 +4,10 @@ Partial Public Class frmReferences
 #Region "Adding Catena Aurea verses to References page"
 
     ''' <summary>
-    ''' Fills one references section for the verse in mot. The first three characters are taken as
+    ''' Fills one references section for the verse in passage. The first three characters are taken as
     ''' the book abbreviation and everything from the fourth on as chapter:verse.
     ''' </summary>
-    Private Sub Ajouter_Catena(ByVal mot As String)
+    Private Sub Ajouter_Catena(ByVal passage As String)
 
         Dim EmplacementCatena As String = ""
 
@@ -25,9 +25,9 @@ Partial Public Class frmReferences
         Dim objReaderCatenaIndexe As New System.IO.StreamReader(EmplacementCatenaIndexe)
         Dim ligneCatenaIndexe As String = ""
         Dim livreAIndexerCatena As String = ""
-        Dim livreAbrégéAIndexerCatena As String = Mid(mot, 1, 3)
+        Dim livreAbrégéAIndexerCatena As String = Mid(passage, 1, 3)
         fctNavigationGenerale.DecodeAbrev(livreAIndexerCatena, livreAbrégéAIndexerCatena)
-        Dim verset_A_IndexerCatena As String = livreAbrégéAIndexerCatena & Mid(mot, 4, mot.Length)
+        Dim verset_A_IndexerCatena As String = livreAbrégéAIndexerCatena & Mid(passage, 4, passage.Length)
         ' Keeps everything up to and including the first colon. For 'Mat5:3' the key is 'Mat5:',
         ' so '@Mat5:' does not hit '@Mat15:' or '@Mat55:'. With no colon the key is empty and
         ' every line containing '@' matches.
@@ -147,7 +147,7 @@ Partial Public Class frmReferences
 
 #Region "Adding Vincent verses to References page"
 
-    Private Sub Ajouter_VWS(ByVal mot As String)
+    Private Sub Ajouter_VWS(ByVal passage As String)
 
         Dim EmplacementDUCommentaire As String = ""
 
@@ -156,11 +156,11 @@ Partial Public Class frmReferences
         Dim ligne As String = ""
 
         Dim livreFR As String = ""
-        Dim Livre As String = Mid(mot, 1, 3)
+        Dim Livre As String = Mid(passage, 1, 3)
         fctNavigationGenerale.DecodeAbrev(livreFR, Livre)
         fctNavigationGenerale.LivresFRtoEN(livreFR, Livre)
         ' The key is '@' plus the book name after both conversions plus chapter:verse.
-        Dim recherche As String = "@" & Livre & Mid(mot, 4, mot.Length)
+        Dim recherche As String = "@" & Livre & Mid(passage, 4, passage.Length)
         Dim résultat As String = "" ' Crée une variable qui va contenir le ou les résultats
         Dim texteaffiche As String = ""
         Try
@@ -256,7 +256,7 @@ Partial Public Class frmReferences
 
 #Region "Adding Robertson verses to References page"
 
-    Private Sub Ajouter_RWP(ByVal mot As String)
+    Private Sub Ajouter_RWP(ByVal passage As String)
 
         Dim EmplacementDUCommentaire As String = ""
 
@@ -265,10 +265,10 @@ Partial Public Class frmReferences
         Dim ligne As String = ""
 
         Dim livreFR As String = ""
-        Dim Livre As String = Mid(mot, 1, 3)
+        Dim Livre As String = Mid(passage, 1, 3)
         fctNavigationGenerale.DecodeAbrev(livreFR, Livre)
         ' The ' (rwp)' suffix bounds the verse, so '5:3 (rwp)' does not match '5:31 (rwp)'.
-        Dim recherche As String = livreFR & Mid(mot, 4, mot.Length) & " (rwp)"
+        Dim recherche As String = livreFR & Mid(passage, 4, passage.Length) & " (rwp)"
         Dim résultat As String = "" ' Crée une variable qui va contenir le ou les résultats
         Dim texteaffiche As String = ""
         Try
@@ -355,7 +355,7 @@ Partial Public Class frmReferences
 
 #Region "Adding Glaire-Vigouroux notes to References page"
 
-    Private Sub Ajouter_GVN(ByVal mot As String)
+    Private Sub Ajouter_GVN(ByVal passage As String)
 
         Dim EmplacementDUCommentaire As String = ""
 
@@ -364,12 +364,12 @@ Partial Public Class frmReferences
         Dim ligne As String = ""
 
         Dim livreFR As String = ""
-        Dim Livre As String = Mid(mot, 1, 3)
+        Dim Livre As String = Mid(passage, 1, 3)
         fctNavigationGenerale.DecodeAbrev(livreFR, Livre)
         Dim recherchePartOne As String = "#" & livreFR
         ' Chapter:verse becomes the note prefix, e.g. '5:3' gives '5.3 '. The trailing space keeps
         ' '5.31' lines from matching.
-        Dim recherchePartTwo As String = Trim(Mid(mot, 4, mot.Length)) & " "
+        Dim recherchePartTwo As String = Trim(Mid(passage, 4, passage.Length)) & " "
         recherchePartTwo = Replace(recherchePartTwo, ":", ".")
 
         Dim résultat As String = "" ' Crée une variable qui va contenir le ou les résultats

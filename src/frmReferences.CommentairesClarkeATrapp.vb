@@ -7,7 +7,7 @@ Partial Public Class frmReferences
     ''' at a header line beginning with "@". It formats the entry as HTML and saves it under its
     ''' title image.
     ''' </summary>
-    Private Sub Ajouter_CLARKE(ByVal mot As String)
+    Private Sub Ajouter_CLARKE(ByVal passage As String)
         'Adam Clarke
 
         'Lecture du livre
@@ -21,14 +21,14 @@ Partial Public Class frmReferences
         Dim Reference As String = ""
 
         'Mise en forme de la recherche
-        Dim livre As String = Mid$(mot, 1, 3)
+        Dim livre As String = Mid$(passage, 1, 3)
         Dim abbr As String = ""
         Call DecodeAbrev(abbr, livre)
         Call LivresFRtoEN(abbr, livre)
 
-        ' The key is "@", then livre as left by DecodeAbrev and LivresFRtoEN, then mot from its
+        ' The key is "@", then livre as left by DecodeAbrev and LivresFRtoEN, then passage from its
         ' fourth character on. Mid$ with a length past the end just returns the rest.
-        strRecherche = "@" & livre & Mid$(mot, 4, mot.Length)
+        strRecherche = "@" & livre & Mid$(passage, 4, passage.Length)
 
         'Lecture et sélection de l'extrait
         Dim Etape As String = ""
@@ -163,7 +163,7 @@ Partial Public Class frmReferences
     ''' <summary>
     ''' Same steps as Ajouter_CLARKE, on Calvin.txt with its own title and anchor.
     ''' </summary>
-    Private Sub Ajouter_CALVIN(ByVal mot As String)
+    Private Sub Ajouter_CALVIN(ByVal passage As String)
         'Calvin
 
         'Lecture du livre
@@ -175,12 +175,12 @@ Partial Public Class frmReferences
         Dim Reference As String = ""
 
         'Mise en forme de la recherche
-        Dim livre As String = Mid$(mot, 1, 3)
+        Dim livre As String = Mid$(passage, 1, 3)
         Dim abbr As String = ""
         Call DecodeAbrev(abbr, livre)
         Call LivresFRtoEN(abbr, livre)
 
-        strRecherche = "@" & livre & Mid$(mot, 4, mot.Length)
+        strRecherche = "@" & livre & Mid$(passage, 4, passage.Length)
 
         'Lecture et sélection de l'extrait
         Dim Etape As String = ""
@@ -284,7 +284,7 @@ Partial Public Class frmReferences
     ''' Same steps on TPC_fr.txt, but headers have no "@": the key is matched exactly, and an entry
     ''' ends at the next line shaped like a reference. Braces and brackets get no formatting.
     ''' </summary>
-    Private Sub Ajouter_TPC(ByVal mot As String)
+    Private Sub Ajouter_TPC(ByVal passage As String)
         'The Pulpit Commentary
 
         'Lecture du livre
@@ -296,7 +296,7 @@ Partial Public Class frmReferences
         Dim Reference As String = ""
 
         'Mise en forme de la recherche
-        strRecherche = Mid$(mot, 1, 3) + "_" + Mid$(mot, 5, mot.Length)
+        strRecherche = Mid$(passage, 1, 3) + "_" + Mid$(passage, 5, passage.Length)
 
         'Lecture et sélection de l'extrait
         Dim Etape As String = ""
@@ -308,7 +308,7 @@ Partial Public Class frmReferences
                 Reference = objReader.ReadLine()
                 Reference = Trim$(Reference)
 
-                ' strRecherche here is the first three characters of mot, then "_", then mot from
+                ' strRecherche here is the first three characters of passage, then "_", then passage from
                 ' its fifth character on. It has no "@" and no book translation; for example
                 ' "abcdefg" gives "abc_efg". The trimmed line must equal it exactly.
                 If Reference = strRecherche Then
@@ -402,7 +402,7 @@ Partial Public Class frmReferences
     ''' Same as Ajouter_CLARKE on Constable.txt, except that the header must equal the key exactly,
     ''' braces are not formatted and underscores are removed.
     ''' </summary>
-    Private Sub Ajouter_CSN(ByVal mot As String)
+    Private Sub Ajouter_CSN(ByVal passage As String)
         'Dr Constable
 
         'Lecture du livre
@@ -414,12 +414,12 @@ Partial Public Class frmReferences
         Dim Reference As String = ""
 
         'Mise en forme de la recherche
-        Dim livre As String = Mid$(mot, 1, 3)
+        Dim livre As String = Mid$(passage, 1, 3)
         Dim abbr As String = ""
         Call DecodeAbrev(abbr, livre)
         Call LivresFRtoEN(abbr, livre)
 
-        strRecherche = "@" & livre & Mid$(mot, 4, mot.Length)
+        strRecherche = "@" & livre & Mid$(passage, 4, passage.Length)
 
         'Lecture et sélection de l'extrait
         Dim Etape As String = ""
@@ -518,7 +518,7 @@ Partial Public Class frmReferences
     ''' Like Ajouter_CSN on Alexander_esaie.txt, but the first line after the header is skipped and
     ''' underscores become spaces.
     ''' </summary>
-    Private Sub Ajouter_AlexanderEsaie(ByVal mot As String)
+    Private Sub Ajouter_AlexanderEsaie(ByVal passage As String)
         'Alexander Esaie
 
         'Lecture du livre
@@ -530,12 +530,12 @@ Partial Public Class frmReferences
         Dim Reference As String = ""
 
         'Mise en forme de la recherche
-        Dim livre As String = Mid$(mot, 1, 3)
+        Dim livre As String = Mid$(passage, 1, 3)
         Dim abbr As String = ""
         Call DecodeAbrev(abbr, livre)
         Call LivresFRtoEN(abbr, livre)
 
-        strRecherche = "@" & livre & Mid$(mot, 4, mot.Length)
+        strRecherche = "@" & livre & Mid$(passage, 4, passage.Length)
 
         'Lecture et sélection de l'extrait
         Dim Etape As String = ""
@@ -635,7 +635,7 @@ Partial Public Class frmReferences
     ''' <summary>
     ''' Like Ajouter_CSN on Trapp.txt, with underscores turned into spaces.
     ''' </summary>
-    Private Sub Ajouter_TRA(ByVal mot As String)
+    Private Sub Ajouter_TRA(ByVal passage As String)
         'Trapp
 
         'Lecture du livre
@@ -647,12 +647,12 @@ Partial Public Class frmReferences
         Dim Reference As String = ""
 
         'Mise en forme de la recherche
-        Dim livre As String = Mid$(mot, 1, 3)
+        Dim livre As String = Mid$(passage, 1, 3)
         Dim abbr As String = ""
         Call DecodeAbrev(abbr, livre)
         Call LivresFRtoEN(abbr, livre)
 
-        strRecherche = "@" & livre & Mid$(mot, 4, mot.Length)
+        strRecherche = "@" & livre & Mid$(passage, 4, passage.Length)
 
         'Lecture et sélection de l'extrait
         Dim Etape As String = ""

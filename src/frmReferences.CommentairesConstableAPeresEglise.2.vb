@@ -2,10 +2,10 @@ Partial Public Class frmReferences
     Inherits System.Windows.Forms.Form
 
     ''' <summary>
-    ''' Copies the entry for the verse in mot from the CSN file into an HTML section with a heading
-    ''' and saves it. mot must not be Nothing, because mot.Length is read outside any Try.
+    ''' Copies the entry for the verse in passage from the CSN file into an HTML section with a heading
+    ''' and saves it. passage must not be Nothing, because passage.Length is read outside any Try.
     ''' </summary>
-    Private Sub Ajouter_CSN(ByVal mot As String)
+    Private Sub Ajouter_CSN(ByVal passage As String)
 
         '------------------------
         'Parcourir la base CSN
@@ -24,17 +24,17 @@ Partial Public Class frmReferences
         Dim LivreSel As String = "" 'Livre sélectionné par l'utilisateur
         Dim AbrevFR As String = "" 'Abrev FRANCAIS du livre sélectionné par l'utilisateur
 
-        ' The first three characters of mot are taken as the French book abbreviation.
+        ' The first three characters of passage are taken as the French book abbreviation.
         ' ReferenceCherchee is built after the two calls below, so whatever they leave in AbrevFR
         ' is what gets searched for.
-        AbrevFR = Mid(mot, 1, 3)
+        AbrevFR = Mid(passage, 1, 3)
         DecodeAbrev(LivreSel, AbrevFR)
         LivresFRtoEN(LivreSel, AbrevFR)
 
         Dim ReferenceCherchee As String = ""
         ' Mid clips a length that runs past the end, so this takes character 4 to the end. For a
-        ' mot of 7 characters it gives "@", then the abbreviation, then characters 4 to 7.
-        ReferenceCherchee = "@" & AbrevFR & Mid(mot, 4, mot.Length)
+        ' passage of 7 characters it gives "@", then the abbreviation, then characters 4 to 7.
+        ReferenceCherchee = "@" & AbrevFR & Mid(passage, 4, passage.Length)
 
         Dim Trouve As String = ""
         Dim Contenu As String = "" 'contenu qui au final va être ajouté
@@ -158,7 +158,7 @@ Partial Public Class frmReferences
     ''' Same steps as Ajouter_CSN for the Alexander file, except that the line after the marker is
     ''' skipped and underscores become spaces.
     ''' </summary>
-    Private Sub Ajouter_AlexanderEsaie(ByVal mot As String)
+    Private Sub Ajouter_AlexanderEsaie(ByVal passage As String)
 
         '------------------------
         'Parcourir la base Alexander, Isaiah : https://www.ccel.org/ccel/alexander_j/isaiah Commentary
@@ -174,12 +174,12 @@ Partial Public Class frmReferences
         Dim LivreSel As String = "" 'Livre sélectionné par l'utilisateur
         Dim AbrevFR As String = "" 'Abrev FRANCAIS du livre sélectionné par l'utilisateur
 
-        AbrevFR = Mid(mot, 1, 3)
+        AbrevFR = Mid(passage, 1, 3)
         DecodeAbrev(LivreSel, AbrevFR)
         LivresFRtoEN(LivreSel, AbrevFR)
 
         Dim ReferenceCherchee As String = ""
-        ReferenceCherchee = "@" & AbrevFR & Mid(mot, 4, mot.Length)
+        ReferenceCherchee = "@" & AbrevFR & Mid(passage, 4, passage.Length)
 
         Dim Trouve As String = ""
         Dim Contenu As String = "" 'contenu qui au final va être ajouté
@@ -288,7 +288,7 @@ Partial Public Class frmReferences
     ''' <summary>
     ''' Same steps as Ajouter_CSN for the TRA file, except that underscores become spaces.
     ''' </summary>
-    Private Sub Ajouter_TRA(ByVal mot As String)
+    Private Sub Ajouter_TRA(ByVal passage As String)
 
         '------------------------
         'Parcourir la base TRA
@@ -305,12 +305,12 @@ Partial Public Class frmReferences
         Dim LivreSel As String = "" 'Livre sélectionné par l'utilisateur
         Dim AbrevFR As String = "" 'Abrev FRANCAIS du livre sélectionné par l'utilisateur
 
-        AbrevFR = Mid(mot, 1, 3)
+        AbrevFR = Mid(passage, 1, 3)
         DecodeAbrev(LivreSel, AbrevFR)
         LivresFRtoEN(LivreSel, AbrevFR)
 
         Dim ReferenceCherchee As String = ""
-        ReferenceCherchee = "@" & AbrevFR & Mid(mot, 4, mot.Length)
+        ReferenceCherchee = "@" & AbrevFR & Mid(passage, 4, passage.Length)
 
         Dim Trouve As String = ""
         Dim Contenu As String = "" 'contenu qui au final va être ajouté
@@ -412,7 +412,7 @@ Partial Public Class frmReferences
     ''' <summary>
     ''' Same steps as Ajouter_CSN for the EAD file, except that underscores become spaces.
     ''' </summary>
-    Private Sub Ajouter_EAD(ByVal mot As String)
+    Private Sub Ajouter_EAD(ByVal passage As String)
 
         '------------------------
         'Parcourir la base EAD
@@ -429,12 +429,12 @@ Partial Public Class frmReferences
         Dim LivreSel As String = "" 'Livre sélectionné par l'utilisateur
         Dim AbrevFR As String = "" 'Abrev FRANCAIS du livre sélectionné par l'utilisateur
 
-        AbrevFR = Mid(mot, 1, 3)
+        AbrevFR = Mid(passage, 1, 3)
         DecodeAbrev(LivreSel, AbrevFR)
         LivresFRtoEN(LivreSel, AbrevFR)
 
         Dim ReferenceCherchee As String = ""
-        ReferenceCherchee = "@" & AbrevFR & Mid(mot, 4, mot.Length)
+        ReferenceCherchee = "@" & AbrevFR & Mid(passage, 4, passage.Length)
 
         Dim Trouve As String = ""
         Dim Contenu As String = "" 'contenu qui au final va être ajouté
@@ -537,7 +537,7 @@ Partial Public Class frmReferences
     ''' Same steps as Ajouter_CSN for the MIL file, plus green bold text up to each "]" and
     ''' underscores turned into spaces.
     ''' </summary>
-    Private Sub Ajouter_MIL(ByVal mot As String)
+    Private Sub Ajouter_MIL(ByVal passage As String)
 
         '------------------------
         'Parcourir la base MIL
@@ -554,12 +554,12 @@ Partial Public Class frmReferences
         Dim LivreSel As String = "" 'Livre sélectionné par l'utilisateur
         Dim AbrevFR As String = "" 'Abrev FRANCAIS du livre sélectionné par l'utilisateur
 
-        AbrevFR = Mid(mot, 1, 3)
+        AbrevFR = Mid(passage, 1, 3)
         DecodeAbrev(LivreSel, AbrevFR)
         LivresFRtoEN(LivreSel, AbrevFR)
 
         Dim ReferenceCherchee As String = ""
-        ReferenceCherchee = "@" & AbrevFR & Mid(mot, 4, mot.Length)
+        ReferenceCherchee = "@" & AbrevFR & Mid(passage, 4, passage.Length)
 
         Dim Trouve As String = ""
         Dim Contenu As String = "" 'contenu qui au final va être ajouté
@@ -669,7 +669,7 @@ Partial Public Class frmReferences
     ''' Lists every line of the ECF file that cites the verse as a link, headed by a count, rather
     ''' than quoting commentary text.
     ''' </summary>
-    Private Sub Ajouter_ECF(ByVal mot As String)
+    Private Sub Ajouter_ECF(ByVal passage As String)
 
         '------------------------
         '------------------------
@@ -687,16 +687,16 @@ Partial Public Class frmReferences
         Dim ReferenceOrigineCherchee As String = ""
 
 
-        AbrevFR = Mid(mot, 1, 3)
+        AbrevFR = Mid(passage, 1, 3)
         DecodeAbrev(LivreSel, AbrevFR)
         LivresFRtoEN(LivreSel, AbrevFR)
 
         ' The closing ";" keeps a reference ending in "1" from matching one ending in "10". The
         ' leading ";" keeps it from matching the tail of a longer abbreviation.
-        ReferenceCherchee = ";" & AbrevFR & Mid(mot, 4, mot.Length) & ";"
+        ReferenceCherchee = ";" & AbrevFR & Mid(passage, 4, passage.Length) & ";"
         ' A reference at the very start of a line has no ";" before it, so it is tested separately
         ' as a line prefix.
-        ReferenceOrigineCherchee = AbrevFR & Mid(mot, 4, mot.Length) & ";"
+        ReferenceOrigineCherchee = AbrevFR & Mid(passage, 4, passage.Length) & ";"
 
 
 

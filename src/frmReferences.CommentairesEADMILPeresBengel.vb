@@ -14,7 +14,7 @@ Partial Public Class frmReferences
     ''' matches is used. A missing source file makes the reader constructor throw outside any Try,
     ''' so the error goes to the caller.
     ''' </summary>
-    Private Sub Ajouter_EAD(ByVal mot As String)
+    Private Sub Ajouter_EAD(ByVal passage As String)
         Dim emplacement As String = ""
 
         EmplacementDuFichier(404, emplacement)
@@ -24,13 +24,13 @@ Partial Public Class frmReferences
         Dim abr, occurence, test, tablo As String
 
 
-        abr = Mid(mot, 1, 3)
+        abr = Mid(passage, 1, 3)
         DecodeAbrev(VolumeEAD, abr)
         LivresFRtoEN(VolumeEAD, abr)
 
-        ' The heading searched for is "@", then abr, then mot from its fourth character on,
+        ' The heading searched for is "@", then abr, then passage from its fourth character on,
         ' compared against each trimmed line as a whole.
-        occurence = "@" & abr & Mid(mot, 4, mot.Length)
+        occurence = "@" & abr & Mid(passage, 4, passage.Length)
         test = ""
 
         tablo = ""
@@ -121,7 +121,7 @@ Partial Public Class frmReferences
 
     End Sub
 
-    Private Sub Ajouter_MIL(ByVal mot As String)
+    Private Sub Ajouter_MIL(ByVal passage As String)
         Dim emplacement As String = ""
 
         EmplacementDuFichier(407, emplacement)
@@ -131,11 +131,11 @@ Partial Public Class frmReferences
         Dim abr, occurence, test, tablo As String
 
 
-        abr = Mid(mot, 1, 3)
+        abr = Mid(passage, 1, 3)
         DecodeAbrev(VolumeMIL, abr)
         LivresFRtoEN(VolumeMIL, abr)
 
-        occurence = "@" & abr & Mid(mot, 4, mot.Length)
+        occurence = "@" & abr & Mid(passage, 4, passage.Length)
 
         test = ""
         tablo = ""
@@ -220,7 +220,7 @@ Partial Public Class frmReferences
     ''' Unlike the commentaries, every matching line in the file is kept, and each one becomes a
     ''' link rather than shown text.
     ''' </summary>
-    Private Sub Ajouter_ECF(ByVal mot As String)
+    Private Sub Ajouter_ECF(ByVal passage As String)
 
         Dim emplacement As String = ""
 
@@ -234,13 +234,13 @@ Partial Public Class frmReferences
         Dim abr, occurence, occurence2, test, tablo As String
 
 
-        abr = Mid(mot, 1, 3)
+        abr = Mid(passage, 1, 3)
         DecodeAbrev(volumeECF, abr)
         LivresFRtoEN(volumeECF, abr)
 
         ' A line matches if it holds ";key;" anywhere or starts with "key;".
-        occurence = ";" & abr & Mid(mot, 4, mot.Length) & ";"
-        occurence2 = abr & Mid(mot, 4, mot.Length) & ";"
+        occurence = ";" & abr & Mid(passage, 4, passage.Length) & ";"
+        occurence2 = abr & Mid(passage, 4, passage.Length) & ";"
 
         test = ""
 
@@ -285,24 +285,24 @@ Partial Public Class frmReferences
                 tabloMot = tablo.Split(vbNewLine)
 
                 For indice As Integer = LBound(tabloMot) To UBound(tabloMot)
-                    mot = tabloMot(indice)
+                    passage = tabloMot(indice)
                     ' Entries without "?s" point to a local file, and the others to an online
                     ' page.
-                    If InStr(mot, "?s") = 0 Then
+                    If InStr(passage, "?s") = 0 Then
 
                         ' fichier is the text after the first space up to the next ";". If ";" or
                         ' "#" is missing, Mid gets a negative length and throws, and the catch
                         ' then drops this entry and all later ones.
-                        fichier = Mid(mot, InStr(mot, " ") + 1, mot.Length)
+                        fichier = Mid(passage, InStr(passage, " ") + 1, passage.Length)
                         fichier = Mid(fichier, 1, InStr(fichier, ";") - 1)
 
-                        mot = Mid(mot, InStr(mot, ";") + 1, mot.Length)
+                        passage = Mid(passage, InStr(passage, ";") + 1, passage.Length)
                         ' Skipping past two ";" leaves the tag part, whose text before "#" is the
                         ' volume file name.
-                        mot = Mid(mot, InStr(mot, ";") + 1, mot.Length)
-                        balisefichier = mot
+                        passage = Mid(passage, InStr(passage, ";") + 1, passage.Length)
+                        balisefichier = passage
 
-                        Vol = Mid(mot, 1, InStr(mot, "#") - 1)
+                        Vol = Mid(passage, 1, InStr(passage, "#") - 1)
 
                         ' Argument order is crossed on purpose: Vol goes in as the file name and
                         ' fichier as the series folder.
@@ -318,12 +318,12 @@ Partial Public Class frmReferences
 
                     Else
 
-                        fichier = Mid(mot, InStr(mot, ";") + 1, mot.Length)
+                        fichier = Mid(passage, InStr(passage, ";") + 1, passage.Length)
                         ' The volume code is the text after the first ";" up to the first ".", in
                         ' upper case.
                         fichier = Mid(fichier, 1, InStr(fichier, ".") - 1).ToUpper
-                        mot = Mid(mot, InStr(mot, ";") + 1, mot.Length)
-                        balisefichier = "#*HTTP_" & "http://www.ccel.org/ccel/schaff/" & mot
+                        passage = Mid(passage, InStr(passage, ";") + 1, passage.Length)
+                        balisefichier = "#*HTTP_" & "http://www.ccel.org/ccel/schaff/" & passage
 
 
                         ' Only ANF04 to ANF06 get a title here. For any other code, titrevolume
@@ -454,7 +454,7 @@ Partial Public Class frmReferences
 
     End Sub
 
-    Private Sub Ajouter_BENGEL(ByVal mot As String)
+    Private Sub Ajouter_BENGEL(ByVal passage As String)
 
         Dim emplacement As String = ""
 
@@ -465,11 +465,11 @@ Partial Public Class frmReferences
         Dim abr, occurence, test, tablo As String
 
 
-        abr = Mid(mot, 1, 3)
+        abr = Mid(passage, 1, 3)
         DecodeAbrev(VolumeBENGEL, abr)
         LivresFRtoEN(VolumeBENGEL, abr)
 
-        occurence = "@" & abr & Mid(mot, 4, mot.Length)
+        occurence = "@" & abr & Mid(passage, 4, passage.Length)
         test = ""
 
         tablo = ""

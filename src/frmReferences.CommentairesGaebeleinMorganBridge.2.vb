@@ -4,11 +4,11 @@ Partial Public Class frmReferences
     Inherits Form
 
     ''' <summary>
-    ''' Builds the Gaebelein HTML page for the verse in mot. mot must hold a space and a colon, with
+    ''' Builds the Gaebelein HTML page for the verse in passage. passage must hold a space and a colon, with
     ''' the book abbreviation in its first three characters. A missing colon makes Mid get a length
     ''' of -1, which throws before any Try.
     ''' </summary>
-    Private Sub Ajouter_Gaebelein(ByVal mot As String)
+    Private Sub Ajouter_Gaebelein(ByVal passage As String)
 
         Dim ficGaebelein As String = ""
         Call EmplacementDuFichier(684, ficGaebelein)
@@ -18,18 +18,18 @@ Partial Public Class frmReferences
         Dim ligneTemp As String = ""
         Dim abrevEN As String
 
-        abrevEN = Mid(mot, 1, 3)
+        abrevEN = Mid(passage, 1, 3)
         DecodeAbrev(ligneTemp, abrevEN)
         Dim AbrevAvantPasssageEN As String = ""
         LivresFRtoEN(ligneTemp, abrevEN)
         AbrevAvantPasssageEN = abrevEN
-        ' Mid(mot, 4, ...) keeps the leading space, so the header reads "@" + abbreviation + "
-        ' 3:15". mot then shrinks to "3:15" and then "3", so debutCeVerset is "@" + abbreviation +
+        ' Mid(passage, 4, ...) keeps the leading space, so the header reads "@" + abbreviation + "
+        ' 3:15". passage then shrinks to "3:15" and then "3", so debutCeVerset is "@" + abbreviation +
         ' " 3:", which matches any range header in that chapter.
-        Dim debutService As String = "@" & abrevEN & Mid(mot, 4, mot.Length)
-        mot = Mid(mot, InStr(mot, " ") + 1, mot.Length)
-        mot = Mid(mot, 1, InStr(mot, ":") - 1)
-        Dim debutCeVerset As String = "@" & abrevEN & " " & mot & ":"
+        Dim debutService As String = "@" & abrevEN & Mid(passage, 4, passage.Length)
+        passage = Mid(passage, InStr(passage, " ") + 1, passage.Length)
+        passage = Mid(passage, 1, InStr(passage, ":") - 1)
+        Dim debutCeVerset As String = "@" & abrevEN & " " & passage & ":"
 
 
         'Rechercher s'il y a une entrée
@@ -164,7 +164,7 @@ Partial Public Class frmReferences
     ''' Same search and formatting as Ajouter_Gaebelein, but using the Morgan commentary files and
     ''' the 'CMC' anchor.
     ''' </summary>
-    Private Sub Ajouter_CMC(ByVal mot As String)
+    Private Sub Ajouter_CMC(ByVal passage As String)
 
         Dim ficCMC As String = ""
         Call EmplacementDuFichier(687, ficCMC)
@@ -174,15 +174,15 @@ Partial Public Class frmReferences
         Dim ligneTemp As String = ""
         Dim abrevEN As String
 
-        abrevEN = Mid(mot, 1, 3)
+        abrevEN = Mid(passage, 1, 3)
         DecodeAbrev(ligneTemp, abrevEN)
         Dim AbrevAvantPasssageEN As String = ""
         LivresFRtoEN(ligneTemp, abrevEN)
         AbrevAvantPasssageEN = abrevEN
-        Dim debutService As String = "@" & abrevEN & Mid(mot, 4, mot.Length)
-        mot = Mid(mot, InStr(mot, " ") + 1, mot.Length)
-        mot = Mid(mot, 1, InStr(mot, ":") - 1)
-        Dim debutCeVerset As String = "@" & abrevEN & " " & mot & ":"
+        Dim debutService As String = "@" & abrevEN & Mid(passage, 4, passage.Length)
+        passage = Mid(passage, InStr(passage, " ") + 1, passage.Length)
+        passage = Mid(passage, 1, InStr(passage, ":") - 1)
+        Dim debutCeVerset As String = "@" & abrevEN & " " & passage & ":"
 
 
         'Rechercher s'il y a une entrée
@@ -288,7 +288,7 @@ Partial Public Class frmReferences
     ''' Like Ajouter_Gaebelein, but an exact entry is collected until the next "@". Verse-reference
     ''' lines do not stop it, and no lines are coloured green.
     ''' </summary>
-    Private Sub Ajouter_BCP(ByVal mot As String)
+    Private Sub Ajouter_BCP(ByVal passage As String)
 
         Dim ficBCP As String = ""
         Call EmplacementDuFichier(678, ficBCP)
@@ -298,15 +298,15 @@ Partial Public Class frmReferences
         Dim ligneTemp As String = ""
         Dim abrevEN As String
 
-        abrevEN = Mid(mot, 1, 3)
+        abrevEN = Mid(passage, 1, 3)
         DecodeAbrev(ligneTemp, abrevEN)
         Dim AbrevAvantPasssageEN As String = ""
         LivresFRtoEN(ligneTemp, abrevEN)
         AbrevAvantPasssageEN = abrevEN
-        Dim debutService As String = "@" & abrevEN & Mid(mot, 4, mot.Length)
-        mot = Mid(mot, InStr(mot, " ") + 1, mot.Length)
-        mot = Mid(mot, 1, InStr(mot, ":") - 1)
-        Dim debutCeVerset As String = "@" & abrevEN & " " & mot & ":"
+        Dim debutService As String = "@" & abrevEN & Mid(passage, 4, passage.Length)
+        passage = Mid(passage, InStr(passage, " ") + 1, passage.Length)
+        passage = Mid(passage, 1, InStr(passage, ":") - 1)
+        Dim debutCeVerset As String = "@" & abrevEN & " " & passage & ":"
 
 
         'Rechercher s'il y a une entrée

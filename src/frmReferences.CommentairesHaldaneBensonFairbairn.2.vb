@@ -1,7 +1,7 @@
 Partial Class frmReferences
     Inherits System.Windows.Forms.Form
 
-    Private Sub Ajouter_Haldane(ByVal mot As String)
+    Private Sub Ajouter_Haldane(ByVal passage As String)
         Dim Source As String = ""
         EmplacementDuFichier(851, Source)
         ' The reader is opened outside the Try, so a missing commentary file throws out of the
@@ -9,7 +9,7 @@ Partial Class frmReferences
         Dim MonStreamReader As System.IO.StreamReader
         Dim MaLigne As String = ""
         Dim LeNomDuLivre As String = ""
-        Dim LeNomDuLivre2 As String = Mid(mot, 1, 3)
+        Dim LeNomDuLivre2 As String = Mid(passage, 1, 3)
         DecodeAbrev(LeNomDuLivre, LeNomDuLivre2)
         Dim LeNomDuLivre3 As String = ""
         LivresFRtoEN(LeNomDuLivre, LeNomDuLivre2)
@@ -17,14 +17,14 @@ Partial Class frmReferences
         ' The input is expected to be a three-letter abbreviation followed by " chapter:verse".
         ' For "Abc 1:3" this gives "@" plus the English book name plus " 1:3", which must equal a
         ' trimmed header line exactly.
-        Dim MonVerset As String = "@" & LeNomDuLivre2 & Mid(mot, 4, mot.Length)
-        mot = Mid(mot, InStr(mot, " ") + 1, mot.Length)
+        Dim MonVerset As String = "@" & LeNomDuLivre2 & Mid(passage, 4, passage.Length)
+        passage = Mid(passage, InStr(passage, " ") + 1, passage.Length)
         ' Keeps only the chapter ("Abc 1:3" becomes "1:3", then "1"). This runs outside any Try,
         ' so input without a space and a colon makes Mid throw out of the method.
-        mot = Mid(mot, 1, InStr(mot, ":") - 1)
+        passage = Mid(passage, 1, InStr(passage, ":") - 1)
         ' The prefix "@Book 1:" matches any header in the same chapter. Combined with "-", it
         ' picks out range headers such as "@Book 1:1-5".
-        Dim MonVersetSansDelaBible As String = "@" & LeNomDuLivre2 & " " & mot & ":"
+        Dim MonVersetSansDelaBible As String = "@" & LeNomDuLivre2 & " " & passage & ":"
         Dim MaCommentaireTrouve As String = ""
         Dim MonCommentaire As String = ""
         Dim LaBibleEnText As String = ""
@@ -157,21 +157,21 @@ RienATrouve:
 TraitementFin:
     End Sub
 
-    Private Sub Ajouter_Benson(ByVal mot As String)
+    Private Sub Ajouter_Benson(ByVal passage As String)
         Dim Source As String = ""
         EmplacementDuFichier(663, Source)
         Dim MonStreamReader As System.IO.StreamReader
         Dim MaLigne As String = ""
         Dim LeNomDuLivre As String = ""
-        Dim LeNomDuLivre2 As String = Mid(mot, 1, 3)
+        Dim LeNomDuLivre2 As String = Mid(passage, 1, 3)
         DecodeAbrev(LeNomDuLivre, LeNomDuLivre2)
         Dim LeNomDuLivre3 As String = ""
         LivresFRtoEN(LeNomDuLivre, LeNomDuLivre2)
         LeNomDuLivre3 = LeNomDuLivre2
-        Dim MonVerset As String = "@" & LeNomDuLivre2 & Mid(mot, 4, mot.Length)
-        mot = Mid(mot, InStr(mot, " ") + 1, mot.Length)
-        mot = Mid(mot, 1, InStr(mot, ":") - 1)
-        Dim MonVersetSansDelaBible As String = "@" & LeNomDuLivre2 & " " & mot & ":"
+        Dim MonVerset As String = "@" & LeNomDuLivre2 & Mid(passage, 4, passage.Length)
+        passage = Mid(passage, InStr(passage, " ") + 1, passage.Length)
+        passage = Mid(passage, 1, InStr(passage, ":") - 1)
+        Dim MonVersetSansDelaBible As String = "@" & LeNomDuLivre2 & " " & passage & ":"
         Dim MaCommentaireTrouve As String = ""
         Dim MonCommentaire As String = ""
         Dim LaBibleEnText As String = ""
@@ -287,21 +287,21 @@ TraitementFin:
     End Sub
 
 
-    Private Sub Ajouter_Fairbairn(ByVal mot As String)
+    Private Sub Ajouter_Fairbairn(ByVal passage As String)
         Dim Source As String = ""
         EmplacementDuFichier(750, Source)
         Dim MonStreamReader As System.IO.StreamReader
         Dim MaLigne As String = ""
         Dim LeNomDuLivre As String = ""
-        Dim LeNomDuLivre2 As String = Mid(mot, 1, 3)
+        Dim LeNomDuLivre2 As String = Mid(passage, 1, 3)
         DecodeAbrev(LeNomDuLivre, LeNomDuLivre2)
         Dim LeNomDuLivre3 As String = ""
         LivresFRtoEN(LeNomDuLivre, LeNomDuLivre2)
         LeNomDuLivre3 = LeNomDuLivre2
-        Dim MonVerset As String = "@" & LeNomDuLivre2 & Mid(mot, 4, mot.Length)
-        mot = Mid(mot, InStr(mot, " ") + 1, mot.Length)
-        mot = Mid(mot, 1, InStr(mot, ":") - 1)
-        Dim MonVersetSansDelaBible As String = "@" & LeNomDuLivre2 & " " & mot & ":"
+        Dim MonVerset As String = "@" & LeNomDuLivre2 & Mid(passage, 4, passage.Length)
+        passage = Mid(passage, InStr(passage, " ") + 1, passage.Length)
+        passage = Mid(passage, 1, InStr(passage, ":") - 1)
+        Dim MonVersetSansDelaBible As String = "@" & LeNomDuLivre2 & " " & passage & ":"
         Dim MaCommentaireTrouve As String = ""
         Dim MonCommentaire As String = ""
         Dim LaBibleEnText As String = ""

@@ -5,11 +5,11 @@ Partial Public Class frmReferences
 
 #Region " Ajouter Commentaire de Haldane 'Exposition of Hebrews' "
     ''' <summary>
-    ''' Builds the Haldane page for mot, a three-letter book code, a space and chapter:verse. The
+    ''' Builds the Haldane page for passage, a three-letter book code, a space and chapter:verse. The
     ''' text comes from the block under a header equal to the whole reference, or from the first
     ''' range header in that chapter that covers the verse. It always saves a page.
     ''' </summary>
-    Private Sub Ajouter_Haldane(ByVal mot As String)
+    Private Sub Ajouter_Haldane(ByVal passage As String)
         'Ok, il y a 4 étapes : 2) Repérer le mot choisi dans le fichier 3) Repérer chaque verset envoyé dde la boîte de réf 4) Envoyer le tout dans une chaîne conteneur et la scripturiser . 5) Repérer l'endroit où on doit inclure ça . 6) Construire la boîte déroulante
 
         ' --------------------------------------------------------------------------------------'
@@ -26,22 +26,22 @@ Partial Public Class frmReferences
         Dim s As String = ""
         Dim Livre As String = ""
         Dim CODAbrev As String = ""
-        CODAbrev = Mid(mot, 1, 3)
+        CODAbrev = Mid(passage, 1, 3)
         DecodeAbrev(Livre, CODAbrev) ' Ici, la variable "Livre" n'est plus le livre, mais bien le code abrégé du livre, comme 'JOH' ou '1TH'
         Dim abFR As String = ""
         LivresFRtoEN(Livre, CODAbrev)
         abFR = CODAbrev 'on mémorise ici le code pour le tronquage plus tard.
-        ' For mot = "JOH 3:16" with the code staying JOH, Chapitre is "@JOH 3:16". The header line
+        ' For passage = "JOH 3:16" with the code staying JOH, Chapitre is "@JOH 3:16". The header line
         ' must hold the whole reference.
-        Dim Chapitre As String = "@" & CODAbrev & Mid(mot, 4, mot.Length) 'Attention, ici ce sont des "ABBREVIATIONS STRING" de BP! À l'index 25 de astrLivresBible. ex. 1SA, 2TH, PSA, etc. Ils ne correspondent pas aux codes de la version ENG array.
+        Dim Chapitre As String = "@" & CODAbrev & Mid(passage, 4, passage.Length) 'Attention, ici ce sont des "ABBREVIATIONS STRING" de BP! À l'index 25 de astrLivresBible. ex. 1SA, 2TH, PSA, etc. Ils ne correspondent pas aux codes de la version ENG array.
         ' Coupons maintenant pour ne laisser que le verset
-        mot = Mid(mot, InStr(mot, " ") + 1, mot.Length)
-        ' With no ':' in mot, InStr gives 0, so the length is -1 and Mid throws ArgumentException,
+        passage = Mid(passage, InStr(passage, " ") + 1, passage.Length)
+        ' With no ':' in passage, InStr gives 0, so the length is -1 and Mid throws ArgumentException,
         ' also outside any Try.
-        mot = Mid(mot, 1, InStr(mot, ":") - 1)
-        ' For "JOH 3:16", mot is now "3" and Verset is "@JOH 3:", which is the chapter, not the
+        passage = Mid(passage, 1, InStr(passage, ":") - 1)
+        ' For "JOH 3:16", passage is now "3" and Verset is "@JOH 3:", which is the chapter, not the
         ' verse.
-        Dim Verset As String = "@" & CODAbrev & " " & mot & ":" ' Ici, la variable 'Verset' est seulement le verset du mot cliqué, comme 18. 
+        Dim Verset As String = "@" & CODAbrev & " " & passage & ":" ' Ici, la variable 'Verset' est seulement le verset du mot cliqué, comme 18. 
         Dim Texte As String = ""
         Dim CommentaireHaldane As String = ""
 
@@ -183,7 +183,7 @@ Terminus:
     ''' Same as Ajouter_Haldane, except that the whole-reference block also stops at a line that
     ''' looks like a verse reference, and the scan then goes on.
     ''' </summary>
-    Private Sub Ajouter_Benson(ByVal mot As String)
+    Private Sub Ajouter_Benson(ByVal passage As String)
         'Ok, il y a 4 étapes : 2) Repérer le mot choisi dans le fichier 3) Repérer chaque verset envoyé dde la boîte de réf 4) Envoyer le tout dans une chaîne conteneur et la scripturiser . 5) Repérer l'endroit où on doit inclure ça . 6) Construire la boîte déroulante
 
         ' --------------------------------------------------------------------------------------'
@@ -198,16 +198,16 @@ Terminus:
         Dim s As String = ""
         Dim Livre As String = ""
         Dim CODAbrev As String = ""
-        CODAbrev = Mid(mot, 1, 3)
+        CODAbrev = Mid(passage, 1, 3)
         DecodeAbrev(Livre, CODAbrev) ' Ici, la variable "Livre" n'est plus le livre, mais bien le code abrégé du livre, comme 'JOH' ou '1TH'
         Dim abFR As String = ""
         LivresFRtoEN(Livre, CODAbrev)
         abFR = CODAbrev 'on mémorise ici le code pour le tronquage plus tard.
-        Dim Chapitre As String = "@" & CODAbrev & Mid(mot, 4, mot.Length) 'Attention, ici ce sont des "ABBREVIATIONS STRING" de BP! À l'index 25 de astrLivresBible. ex. 1SA, 2TH, PSA, etc. Ils ne correspondent pas aux codes de la version ENG array.
+        Dim Chapitre As String = "@" & CODAbrev & Mid(passage, 4, passage.Length) 'Attention, ici ce sont des "ABBREVIATIONS STRING" de BP! À l'index 25 de astrLivresBible. ex. 1SA, 2TH, PSA, etc. Ils ne correspondent pas aux codes de la version ENG array.
         ' Coupons maintenant pour ne laisser que le verset
-        mot = Mid(mot, InStr(mot, " ") + 1, mot.Length)
-        mot = Mid(mot, 1, InStr(mot, ":") - 1)
-        Dim Verset As String = "@" & CODAbrev & " " & mot & ":" ' Ici, la variable 'Verset' est seulement le verset du mot cliqué, comme 18. 
+        passage = Mid(passage, InStr(passage, " ") + 1, passage.Length)
+        passage = Mid(passage, 1, InStr(passage, ":") - 1)
+        Dim Verset As String = "@" & CODAbrev & " " & passage & ":" ' Ici, la variable 'Verset' est seulement le verset du mot cliqué, comme 18. 
         Dim Texte As String = ""
         Dim CommentaireBenson As String = ""
 
@@ -328,7 +328,7 @@ Terminus:
     ''' Same steps as Ajouter_Haldane, but it gathers a chapter introduction into entete and
     ''' collects every matching range, not only the first.
     ''' </summary>
-    Private Sub Ajouter_Fairbairn(ByVal mot As String)
+    Private Sub Ajouter_Fairbairn(ByVal passage As String)
         'Ok, il y a 4 étapes : 2) Repérer le mot choisi dans le fichier 3) Repérer chaque verset envoyé dde la boîte de réf 4) Envoyer le tout dans une chaîne conteneur et la scripturiser . 5) Repérer l'endroit où on doit inclure ça . 6) Construire la boîte déroulante
 
         ' --------------------------------------------------------------------------------------'
@@ -343,16 +343,16 @@ Terminus:
         Dim s As String = ""
         Dim Livre As String = ""
         Dim CODAbrev As String = ""
-        CODAbrev = Mid(mot, 1, 3)
+        CODAbrev = Mid(passage, 1, 3)
         DecodeAbrev(Livre, CODAbrev) ' Ici, la variable "Livre" n'est plus le livre, mais bien le code abrégé du livre, comme 'JOH' ou '1TH'
         Dim abFR As String = ""
         LivresFRtoEN(Livre, CODAbrev)
         abFR = CODAbrev 'on mémorise ici le code pour le tronquage plus tard.
-        Dim Chapitre As String = "@" & CODAbrev & Mid(mot, 4, mot.Length) 'Attention, ici ce sont des "ABBREVIATIONS STRING" de BP! À l'index 25 de astrLivresBible. ex. 1SA, 2TH, PSA, etc. Ils ne correspondent pas aux codes de la version ENG array.
+        Dim Chapitre As String = "@" & CODAbrev & Mid(passage, 4, passage.Length) 'Attention, ici ce sont des "ABBREVIATIONS STRING" de BP! À l'index 25 de astrLivresBible. ex. 1SA, 2TH, PSA, etc. Ils ne correspondent pas aux codes de la version ENG array.
         ' Coupons maintenant pour ne laisser que le verset
-        mot = Mid(mot, InStr(mot, " ") + 1, mot.Length)
-        mot = Mid(mot, 1, InStr(mot, ":") - 1)
-        Dim Verset As String = "@" & CODAbrev & " " & mot & ":" ' Ici, la variable 'Verset' est seulement le verset du mot cliqué, comme 18. 
+        passage = Mid(passage, InStr(passage, " ") + 1, passage.Length)
+        passage = Mid(passage, 1, InStr(passage, ":") - 1)
+        Dim Verset As String = "@" & CODAbrev & " " & passage & ":" ' Ici, la variable 'Verset' est seulement le verset du mot cliqué, comme 18. 
         Dim Texte As String = ""
         Dim CommentaireFairbairn As String = ""
 

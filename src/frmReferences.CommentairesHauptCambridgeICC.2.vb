@@ -6,11 +6,11 @@ Partial Public Class frmReferences
 
 
     ''' <summary>
-    ''' Builds the Haupt page for the verse in mot. The first three characters are the book and the
+    ''' Builds the Haupt page for the verse in passage. The first three characters are the book and the
     ''' rest is " chapter:verse". Only the entry whose header matches the verse exactly is used;
     ''' chapters and ranges are not gathered.
     ''' </summary>
-    Private Sub Ajouter_HJO(ByVal mot As String)
+    Private Sub Ajouter_HJO(ByVal passage As String)
 
         'Pour le commentaire Haupt-Joh
 
@@ -21,15 +21,15 @@ Partial Public Class frmReferences
         Dim mySr As New StreamReader(Adresse)
         Dim Lecture As String = ""
         Dim LivreEng As String = ""
-        Dim LivreFRCapital As String = Mid(mot, 1, 3)
+        Dim LivreFRCapital As String = Mid(passage, 1, 3)
         DecodeAbrev(LivreEng, LivreFRCapital)
         LivresFRtoEN(LivreEng, LivreFRCapital)
-        ' Headers have the form "@", book, " 3:16", so mot must keep the space and the colon after
+        ' Headers have the form "@", book, " 3:16", so passage must keep the space and the colon after
         ' the book for a match.
-        Dim VersetSuivant As String = "@" & LivreFRCapital & Mid(mot, 4, mot.Length)
-        mot = Mid(mot, InStr(mot, " ") + 1, mot.Length)
-        mot = Mid(mot, 1, InStr(mot, ":") - 1)
-        Dim chap As String = "@" & LivreFRCapital & " " & mot & ":"
+        Dim VersetSuivant As String = "@" & LivreFRCapital & Mid(passage, 4, passage.Length)
+        passage = Mid(passage, InStr(passage, " ") + 1, passage.Length)
+        passage = Mid(passage, 1, InStr(passage, ":") - 1)
+        Dim chap As String = "@" & LivreFRCapital & " " & passage & ":"
 
         Dim Anglais As String = ""
         Dim Ligne As String = ""
@@ -161,7 +161,7 @@ Partial Public Class frmReferences
 
     End Sub
 
-    Private Sub Ajouter_CBS(ByVal mot As String)
+    Private Sub Ajouter_CBS(ByVal passage As String)
 
         'Pour le commentaire CBS
 
@@ -171,21 +171,21 @@ Partial Public Class frmReferences
         Dim mySr As New StreamReader(Adresse)
         Dim Lecture As String = ""
         Dim LivreEng As String = ""
-        Dim LivreFRCapital As String = Mid(mot, 1, 3)
+        Dim LivreFRCapital As String = Mid(passage, 1, 3)
         DecodeAbrev(LivreEng, LivreFRCapital)
         Dim LivreFutur As String = ""
         LivresFRtoEN(LivreEng, LivreFRCapital)
         LivreFutur = LivreFRCapital
-        Dim VersetSuivant As String = "@" & LivreFRCapital & Mid(mot, 4, mot.Length)
+        Dim VersetSuivant As String = "@" & LivreFRCapital & Mid(passage, 4, passage.Length)
         ' Cutting at the colon turns the verse header into the chapter header, so "@XXX 3:16"
         ' becomes "@XXX 3".
         VersetSuivant = Mid(VersetSuivant, 1, InStr(VersetSuivant, ":") - 1)
-        Dim VersetSuivantChap As String = "@" & LivreFRCapital & Mid(mot, 4, mot.Length)
+        Dim VersetSuivantChap As String = "@" & LivreFRCapital & Mid(passage, 4, passage.Length)
         Dim VersetSuivantVers As String = VersetSuivantChap
-        mot = Mid(mot, InStr(mot, " ") + 1, mot.Length)
-        mot = Mid(mot, 1, InStr(mot, ":") - 1)
+        passage = Mid(passage, InStr(passage, " ") + 1, passage.Length)
+        passage = Mid(passage, 1, InStr(passage, ":") - 1)
         ' The colon is kept so that "@XXX 3:" matches ranges of chapter 3 but not of chapter 30.
-        Dim chap As String = "@" & LivreFRCapital & " " & mot & ":"
+        Dim chap As String = "@" & LivreFRCapital & " " & passage & ":"
 
         Dim Anglais As String = ""
         Dim AnglaisChap As String = ""
@@ -396,7 +396,7 @@ Partial Public Class frmReferences
     ''' Same steps as Ajouter_CBS for the ICCNT file. Only the source, cover and output paths, the
     ''' 'ICCNT' anchor and the title differ.
     ''' </summary>
-    Private Sub Ajouter_ICCNT2(ByVal mot As String)
+    Private Sub Ajouter_ICCNT2(ByVal passage As String)
 
         'Pour le commentaire ICCNT
 
@@ -406,18 +406,18 @@ Partial Public Class frmReferences
         Dim mySr As New StreamReader(Adresse)
         Dim Lecture As String = ""
         Dim LivreEng As String = ""
-        Dim LivreFRCapital As String = Mid(mot, 1, 3)
+        Dim LivreFRCapital As String = Mid(passage, 1, 3)
         DecodeAbrev(LivreEng, LivreFRCapital)
         Dim LivreFutur As String = ""
         LivresFRtoEN(LivreEng, LivreFRCapital)
         LivreFutur = LivreFRCapital
-        Dim VersetSuivant As String = "@" & LivreFRCapital & Mid(mot, 4, mot.Length)
+        Dim VersetSuivant As String = "@" & LivreFRCapital & Mid(passage, 4, passage.Length)
         VersetSuivant = Mid(VersetSuivant, 1, InStr(VersetSuivant, ":") - 1)
-        Dim VersetSuivantChap As String = "@" & LivreFRCapital & Mid(mot, 4, mot.Length)
+        Dim VersetSuivantChap As String = "@" & LivreFRCapital & Mid(passage, 4, passage.Length)
         Dim VersetSuivantVers As String = VersetSuivantChap
-        mot = Mid(mot, InStr(mot, " ") + 1, mot.Length)
-        mot = Mid(mot, 1, InStr(mot, ":") - 1)
-        Dim chap As String = "@" & LivreFRCapital & " " & mot & ":"
+        passage = Mid(passage, InStr(passage, " ") + 1, passage.Length)
+        passage = Mid(passage, 1, InStr(passage, ":") - 1)
+        Dim chap As String = "@" & LivreFRCapital & " " & passage & ":"
 
         Dim Anglais As String = ""
         Dim AnglaisChap As String = ""

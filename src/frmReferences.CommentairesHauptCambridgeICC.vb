@@ -2,26 +2,26 @@ Partial Public Class frmReferences
     Inherits System.Windows.Forms.Form
 
     ''' <summary>
-    ''' Builds the Haupt page for one verse. The first three characters of mot are taken as the book
+    ''' Builds the Haupt page for one verse. The first three characters of passage are taken as the book
     ''' abbreviation and the rest as " chapter:verse". Only the first block whose header equals the
     ''' verse is collected.
     ''' </summary>
-    Private Sub Ajouter_HJO(ByVal mot As String)
+    Private Sub Ajouter_HJO(ByVal passage As String)
         'Haupt, The First Epistle of St. John: A Contribution to Biblical Theology
 
         Dim emplacementDuFichier_Entree As String = ""
         EmplacementDuFichier(918, emplacementDuFichier_Entree)
         Dim ligne_EN_COURS As String = ""
         Dim abrev_fr As String = ""
-        Dim abrev_en As String = Mid(mot, 1, 3)
+        Dim abrev_en As String = Mid(passage, 1, 3)
         DecodeAbrev(abrev_fr, abrev_en)
         LivresFRtoEN(abrev_fr, abrev_en)
         ' Exact header searched for. For "Gen 3:15" this is "@", then abrev_en as it stands after
         ' the two calls, then " 3:15".
-        Dim monmot As String = "@" & abrev_en & Mid(mot, 4, mot.Length)
-        mot = Mid(mot, InStr(mot, " ") + 1, mot.Length)
-        mot = Mid(mot, 1, InStr(mot, ":") - 1)
-        Dim mot2 As String = "@" & abrev_en & " " & mot & ":"
+        Dim monmot As String = "@" & abrev_en & Mid(passage, 4, passage.Length)
+        passage = Mid(passage, InStr(passage, " ") + 1, passage.Length)
+        passage = Mid(passage, 1, InStr(passage, ":") - 1)
+        Dim mot2 As String = "@" & abrev_en & " " & passage & ":"
         Dim IL_Y_A_AU_MOINS_UN_TEXTE As String = ""
         Dim ENTREE As String = ""
         Dim MODULEPROGRAMME As String = ""
@@ -137,27 +137,27 @@ CI_DESSOUS:
     ''' (monmot), the exact verse header (VERSETCOMPLET), and a range header in the same chapter
     ''' that contains "-".
     ''' </summary>
-    Private Sub Ajouter_CBS(ByVal mot As String)
+    Private Sub Ajouter_CBS(ByVal passage As String)
         'The Cambridge Bible for Schools and Colleges (54 vols) 
         Dim emplacementDuFichier_Entree As String = ""
         EmplacementDuFichier(724, emplacementDuFichier_Entree)
         Dim ligne_EN_COURS As String = "", abrev As String = ""
-        Dim abrev_fr As String = Mid(mot, 1, 3)
+        Dim abrev_fr As String = Mid(passage, 1, 3)
         DecodeAbrev(abrev, abrev_fr)
         Dim SOUSMODULE_debut As String = ""
         LivresFRtoEN(abrev, abrev_fr)
         SOUSMODULE_debut = abrev_fr
 
-        Dim monmot As String = "@" & abrev_fr & Mid(mot, 4, mot.Length)
+        Dim monmot As String = "@" & abrev_fr & Mid(passage, 4, passage.Length)
         ' Cuts at ":" to get the chapter header. For "Gen 3:15" monmot ends in " 3", VERSETCOMPLET
         ' ends in " 3:15", and mot2 ends in " 3:".
         monmot = Mid(monmot, 1, InStr(monmot, ":") - 1)
 
-        Dim ORIGINAL As String = "", VERSETCOMPLET As String = "@" & abrev_fr & Mid(mot, 4, mot.Length)
+        Dim ORIGINAL As String = "", VERSETCOMPLET As String = "@" & abrev_fr & Mid(passage, 4, passage.Length)
         Dim MONMOTfirst As String = VERSETCOMPLET
-        mot = Mid(mot, InStr(mot, " ") + 1, mot.Length)
-        mot = Mid(mot, 1, InStr(mot, ":") - 1)
-        Dim mot2 As String = "@" & abrev_fr & " " & mot & ":"
+        passage = Mid(passage, InStr(passage, " ") + 1, passage.Length)
+        passage = Mid(passage, 1, InStr(passage, ":") - 1)
+        Dim mot2 As String = "@" & abrev_fr & " " & passage & ":"
         Dim IL_Y_A_AU_MOINS_UN_TEXTE As String = ""
         Dim VERSET_COMPLET_CBS As String = ""
         Dim ENTREE As String = ""
@@ -341,26 +341,26 @@ CI_DESSOUS:
     ''' <summary>
     ''' Same search as Ajouter_CBS, run on the International Critical Commentary file.
     ''' </summary>
-    Private Sub Ajouter_ICCNT2(ByVal mot As String)
+    Private Sub Ajouter_ICCNT2(ByVal passage As String)
         'International Critical Commentary / New Testament
         Dim emplacementDuFichier_Entree As String = ""
         EmplacementDuFichier(722, emplacementDuFichier_Entree)
         Dim ligne_EN_COURS As String = "", abrev As String = ""
-        Dim abrev_fr As String = Mid(mot, 1, 3)
+        Dim abrev_fr As String = Mid(passage, 1, 3)
         DecodeAbrev(abrev, abrev_fr)
         Dim SOUSMODULE_debut As String = ""
         LivresFRtoEN(abrev, abrev_fr)
         SOUSMODULE_debut = abrev_fr
 
-        Dim monmot As String = "@" & abrev_fr & Mid(mot, 4, mot.Length)
+        Dim monmot As String = "@" & abrev_fr & Mid(passage, 4, passage.Length)
         ' For "Rom 8:28" the chapter header ends in " 8" and the verse header ends in " 8:28".
         monmot = Mid(monmot, 1, InStr(monmot, ":") - 1)
 
-        Dim ORIGINAL As String = "", VERSETCOMPLET As String = "@" & abrev_fr & Mid(mot, 4, mot.Length)
+        Dim ORIGINAL As String = "", VERSETCOMPLET As String = "@" & abrev_fr & Mid(passage, 4, passage.Length)
         Dim MONMOTfirst As String = VERSETCOMPLET
-        mot = Mid(mot, InStr(mot, " ") + 1, mot.Length)
-        mot = Mid(mot, 1, InStr(mot, ":") - 1)
-        Dim mot2 As String = "@" & abrev_fr & " " & mot & ":"
+        passage = Mid(passage, InStr(passage, " ") + 1, passage.Length)
+        passage = Mid(passage, 1, InStr(passage, ":") - 1)
+        Dim mot2 As String = "@" & abrev_fr & " " & passage & ":"
         Dim IL_Y_A_AU_MOINS_UN_TEXTE As String = ""
         Dim VERSET_COMPLET_CBS As String = ""
         Dim ENTREE As String = ""

@@ -5,11 +5,11 @@ Partial Public Class frmReferences
     Inherits System.Windows.Forms.Form
 
     ''' <summary>
-    ''' Collects the Hengstenberg entry for mot (first three characters a book code, then "
+    ''' Collects the Hengstenberg entry for passage (first three characters a book code, then "
     ''' chapter:verse") from its exact heading or from a range heading covering it, and saves it as
     ''' an HTML page.
     ''' </summary>
-    Private Sub Ajouter_HGS(ByVal mot As String)
+    Private Sub Ajouter_HGS(ByVal passage As String)
         Dim repEXE As String = "", repertoire As String = ""
         Dim fichier As String = ""
 
@@ -22,22 +22,22 @@ Partial Public Class frmReferences
 
 
         Dim b0 As String = ""
-        Dim Livre As String = Mid(mot, 1, 3)
+        Dim Livre As String = Mid(passage, 1, 3)
         fctNavigationGenerale.DecodeAbrev(b0, Livre)
 
         Dim BookEN As String = ""
         fctNavigationGenerale.LivresFRtoEN(b0, Livre)
         BookEN = Livre
 
-        ' With mot "Mat 5:3", recherche is "@" & Livre & " 5:3" for the exact verse heading, and
+        ' With passage "Mat 5:3", recherche is "@" & Livre & " 5:3" for the exact verse heading, and
         ' recherche2 below is "@" & Livre & " 5:" for any heading in chapter 5.
-        Dim recherche As String = "@" & Livre & Mid(mot, 4, mot.Length)
+        Dim recherche As String = "@" & Livre & Mid(passage, 4, passage.Length)
 
-        mot = Mid(mot, InStr(mot, " ") + 1, mot.Length)
-        ' mot must hold a ":" after the space. Without one, InStr gives 0, Mid gets a length of -1
+        passage = Mid(passage, InStr(passage, " ") + 1, passage.Length)
+        ' passage must hold a ":" after the space. Without one, InStr gives 0, Mid gets a length of -1
         ' and throws outside the Try, so the exception reaches the caller.
-        mot = Mid(mot, 1, InStr(mot, ":") - 1)
-        Dim recherche2 As String = "@" & Livre & " " & mot & ":"
+        passage = Mid(passage, 1, InStr(passage, ":") - 1)
+        Dim recherche2 As String = "@" & Livre & " " & passage & ":"
 
         Dim Godbey As String = "", Texte As String = ""
 
@@ -201,7 +201,7 @@ Partial Public Class frmReferences
     ''' <summary>
     ''' Same lookup as Ajouter_HGS, but on the Godbey file.
     ''' </summary>
-    Private Sub Ajouter_Godbey(ByVal mot As String)
+    Private Sub Ajouter_Godbey(ByVal passage As String)
         Dim repEXE As String = "", repertoire As String = ""
         Dim fichier As String = ""
 
@@ -214,7 +214,7 @@ Partial Public Class frmReferences
 
 
         Dim b0 As String = ""
-        Dim Livre As String = Mid(mot, 1, 3)
+        Dim Livre As String = Mid(passage, 1, 3)
         fctNavigationGenerale.DecodeAbrev(b0, Livre)
 
         Dim BookEN As String = ""
@@ -222,12 +222,12 @@ Partial Public Class frmReferences
         BookEN = Livre
 
 
-        Dim recherche As String = "@" & Livre & Mid(mot, 4, mot.Length)
+        Dim recherche As String = "@" & Livre & Mid(passage, 4, passage.Length)
 
 
-        mot = Mid(mot, InStr(mot, " ") + 1, mot.Length)
-        mot = Mid(mot, 1, InStr(mot, ":") - 1)
-        Dim recherche2 As String = "@" & Livre & " " & mot & ":"
+        passage = Mid(passage, InStr(passage, " ") + 1, passage.Length)
+        passage = Mid(passage, 1, InStr(passage, ":") - 1)
+        Dim recherche2 As String = "@" & Livre & " " & passage & ":"
 
         Dim Godbey As String = "", Texte As String = ""
 
@@ -361,7 +361,7 @@ Partial Public Class frmReferences
     ''' Broadus entries are matched on a "Book_chapter:verse." line prefix, with no book-name
     ''' conversion and no range headings.
     ''' </summary>
-    Private Sub Ajouter_Broadus(ByVal mot As String)
+    Private Sub Ajouter_Broadus(ByVal passage As String)
 
         Dim repEXE As String = "", repertoire As String = ""
         Dim fichier As String = ""
@@ -373,15 +373,15 @@ Partial Public Class frmReferences
         Dim MonStreamReader As New System.IO.StreamReader(repEXE)
         Dim strLine As String = ""
 
-        Dim Livre As String = Mid(mot, 1, 3)
-        Dim recherche As String = "@" & Livre & Mid(mot, 4, mot.Length)
+        Dim Livre As String = Mid(passage, 1, 3)
+        Dim recherche As String = "@" & Livre & Mid(passage, 4, passage.Length)
 
         ' No ":" is needed here. Without a space InStr gives 0 and the whole string is kept.
-        mot = Mid(mot, InStr(mot, " ") + 1, mot.Length)
+        passage = Mid(passage, InStr(passage, " ") + 1, passage.Length)
 
-        ' With mot "Mat 5:3", recherche2 is "Mat_5:3.". The trailing "." keeps 5:3 from matching a
+        ' With passage "Mat 5:3", recherche2 is "Mat_5:3.". The trailing "." keeps 5:3 from matching a
         ' heading such as "Mat_5:30.".
-        Dim recherche2 As String = Livre & "_" & mot & "."
+        Dim recherche2 As String = Livre & "_" & passage & "."
 
         Dim Texte As String = ""
 

@@ -2,7 +2,7 @@ Imports System.IO
 Partial Public Class frmReferences
     Inherits System.Windows.Forms.Form
 
-    Private Sub Ajouter_HGS(ByVal mot As String)
+    Private Sub Ajouter_HGS(ByVal passage As String)
         'Va ajouter au document les commentaire de Hengstenberg
 
         Dim EmplacementDuDocument As String = ""
@@ -10,7 +10,7 @@ Partial Public Class frmReferences
 
         Dim strLigneAnalyse As String = ""
         Dim strLivreNomLong As String = ""
-        Dim strLivreNomAbbrege As String = Mid(mot, 1, 3)
+        Dim strLivreNomAbbrege As String = Mid(passage, 1, 3)
         fctNavigationGenerale.DecodeAbrev(strLivreNomLong, strLivreNomAbbrege)
 
         Dim strLivreCOMPARAISON As String = ""
@@ -18,15 +18,15 @@ Partial Public Class frmReferences
         strLivreCOMPARAISON = strLivreNomAbbrege
 
 
-        ' For mot 'Abc 3:16', Mid from 4 gives ' 3:16', so the exact verse header is '@' plus the
+        ' For passage 'Abc 3:16', Mid from 4 gives ' 3:16', so the exact verse header is '@' plus the
         ' converted abbreviation plus ' 3:16'.
-        Dim strRefVerser As String = "@" & strLivreNomAbbrege & Mid(mot, 4, mot.Length)
-        mot = Mid(mot, InStr(mot, " ") + 1, mot.Length)
-        ' mot is now the chapter, '3' in the example. Without a ':' the length is -1 and Mid
+        Dim strRefVerser As String = "@" & strLivreNomAbbrege & Mid(passage, 4, passage.Length)
+        passage = Mid(passage, InStr(passage, " ") + 1, passage.Length)
+        ' passage is now the chapter, '3' in the example. Without a ':' the length is -1 and Mid
         ' throws before any Try, so the caller gets the exception.
-        mot = Mid(mot, 1, InStr(mot, ":") - 1)
+        passage = Mid(passage, 1, InStr(passage, ":") - 1)
 
-        Dim strRefMontant As String = "@" & strLivreNomAbbrege & " " & mot & ":"
+        Dim strRefMontant As String = "@" & strLivreNomAbbrege & " " & passage & ":"
 
 
 
@@ -224,7 +224,7 @@ Partial Public Class frmReferences
 
     End Sub
 
-    Private Sub Ajouter_Godbey(ByVal mot As String)
+    Private Sub Ajouter_Godbey(ByVal passage As String)
         'Va ajouter au document les commentaire de Godbey
 
         Dim EmplacementDuDocument As String = ""
@@ -232,7 +232,7 @@ Partial Public Class frmReferences
 
         Dim strLigneAnalyse As String = ""
         Dim strLivreNomLong As String = ""
-        Dim strLivreNomAbbrege As String = Mid(mot, 1, 3)
+        Dim strLivreNomAbbrege As String = Mid(passage, 1, 3)
         fctNavigationGenerale.DecodeAbrev(strLivreNomLong, strLivreNomAbbrege)
 
         Dim strLivreCOMPARAISON As String = ""
@@ -240,11 +240,11 @@ Partial Public Class frmReferences
         strLivreCOMPARAISON = strLivreNomAbbrege
 
 
-        Dim strRefVerser As String = "@" & strLivreNomAbbrege & Mid(mot, 4, mot.Length)
-        mot = Mid(mot, InStr(mot, " ") + 1, mot.Length)
-        mot = Mid(mot, 1, InStr(mot, ":") - 1)
+        Dim strRefVerser As String = "@" & strLivreNomAbbrege & Mid(passage, 4, passage.Length)
+        passage = Mid(passage, InStr(passage, " ") + 1, passage.Length)
+        passage = Mid(passage, 1, InStr(passage, ":") - 1)
 
-        Dim strRefMontant As String = "@" & strLivreNomAbbrege & " " & mot & ":"
+        Dim strRefMontant As String = "@" & strLivreNomAbbrege & " " & passage & ":"
 
 
 
@@ -387,21 +387,21 @@ Partial Public Class frmReferences
 
     End Sub
 
-    Private Sub Ajouter_Broadus(ByVal mot As String)
+    Private Sub Ajouter_Broadus(ByVal passage As String)
         'Va ajouter au document les commentaire de J.A. Broadus
 
         Dim EmplacementDuDocument As String = ""
         fctNavigationGenerale.EmplacementDuFichier(711, EmplacementDuDocument)
 
         Dim strLigneAnalyse As String = ""
-        Dim strLivreAbbrege As String = Mid(mot, 1, 3)
-        Dim strRefVerser As String = "@" & strLivreAbbrege & Mid(mot, 4, mot.Length)
+        Dim strLivreAbbrege As String = Mid(passage, 1, 3)
+        Dim strRefVerser As String = "@" & strLivreAbbrege & Mid(passage, 4, passage.Length)
 
-        mot = Mid(mot, InStr(mot, " ") + 1, mot.Length)
+        passage = Mid(passage, InStr(passage, " ") + 1, passage.Length)
 
         ' For 'Abc 5:3' the prefix is '<abbr>_5:3.'; the trailing '.' keeps 5:3 from matching
         ' 5:30. Only single-verse headers at line start are looked for, with no ranges.
-        Dim strRefMontant As String = strLivreAbbrege & "_" & mot & "."
+        Dim strRefMontant As String = strLivreAbbrege & "_" & passage & "."
 
 
         Dim Broadus As String = ""
@@ -512,7 +512,7 @@ Partial Public Class frmReferences
 
     End Sub
 
-    Private Sub Ajouter_McGarvey(ByVal mot As String)
+    Private Sub Ajouter_McGarvey(ByVal passage As String)
         'Va ajouter au document les commentaire de McGarvey
 
         Dim EmplacementDuDocument As String = ""
@@ -520,21 +520,21 @@ Partial Public Class frmReferences
 
         Dim strLigneAnalyse As String = ""
         Dim strLivreNomLong As String = ""
-        Dim strLivreNomAbbrege As String = Mid(mot, 1, 3)
+        Dim strLivreNomAbbrege As String = Mid(passage, 1, 3)
         fctNavigationGenerale.DecodeAbrev(strLivreNomLong, strLivreNomAbbrege)
 
         fctNavigationGenerale.LivresFRtoEN(strLivreNomLong, strLivreNomAbbrege)
 
-        Dim strRefVerser As String = "@" & strLivreNomAbbrege & Mid(mot, 4, mot.Length)
+        Dim strRefVerser As String = "@" & strLivreNomAbbrege & Mid(passage, 4, passage.Length)
         ' For 'Abc 3:16' this gives '@<abbr> 3"', so entries are looked up per chapter and the
         ' closing quote keeps chapter 3 from matching chapter 30. Without a ':' the length is -1
         ' and Mid throws; this is outside any Try, so the caller gets the exception.
         strRefVerser = Mid(strRefVerser, 1, InStr(strRefVerser, ":") - 1) & Chr(34)
 
-        mot = Mid(mot, InStr(mot, " ") + 1, mot.Length)
-        mot = Mid(mot, 1, InStr(mot, ":") - 1)
+        passage = Mid(passage, InStr(passage, " ") + 1, passage.Length)
+        passage = Mid(passage, 1, InStr(passage, ":") - 1)
 
-        Dim strRefMontant As String = "@" & strLivreNomAbbrege & " " & mot & ":"
+        Dim strRefMontant As String = "@" & strLivreNomAbbrege & " " & passage & ":"
 
 
 

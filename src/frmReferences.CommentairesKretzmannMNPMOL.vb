@@ -3,12 +3,12 @@ Imports System.IO
 Partial Public Class frmReferences
     Inherits System.Windows.Forms.Form
 
-    Private Sub Ajouter_Kretzmann(ByVal mot As String)
+    Private Sub Ajouter_Kretzmann(ByVal passage As String)
         Dim cheminFichier = ""
         EmplacementDuFichier(705, cheminFichier)
         Dim ligne As String = ""
         Dim abrev As String = ""
-        Dim livre As String = Mid(mot, 1, 3)
+        Dim livre As String = Mid(passage, 1, 3)
         DecodeAbrev(abrev, livre)
         Dim livreEN As String = ""
         LivresFRtoEN(abrev, livre)
@@ -16,15 +16,15 @@ Partial Public Class frmReferences
         ' The first three characters are the book code, and everything from the fourth character
         ' on, space included, is appended unchanged. For "XXX 3:16" this gives "@" & livre & "
         ' 3:16", which must equal the trimmed header line exactly.
-        Dim ref As String = "@" & livre & Mid(mot, 4, mot.Length)
-        mot = Mid(mot, InStr(mot, " ") + 1, mot.Length) 'par exemple, Jean 3:16
+        Dim ref As String = "@" & livre & Mid(passage, 4, passage.Length)
+        passage = Mid(passage, InStr(passage, " ") + 1, passage.Length) 'par exemple, Jean 3:16
         ' The reference must contain ":". Without it InStr gives 0, Mid gets length -1 and throws
         ' outside any Try, so the exception leaves the method. Example: "3:16" becomes chapter
         ' "3".
-        mot = Mid(mot, 1, InStr(mot, ":") - 1)
+        passage = Mid(passage, 1, InStr(passage, ":") - 1)
         ' Prefix such as "@" & livre & " 3:" that marks every header of the same chapter. Together
         ' with the "-" test below it selects range headers like "... 3:14-21".
-        Dim refEnCours As String = "@" & livre & " " & mot & ":"
+        Dim refEnCours As String = "@" & livre & " " & passage & ":"
         Dim existeEnKretzmann As String = ""
         Dim resultatKretzmann As String = ""
         Dim fichierTraductionDesVersets As String = ""
@@ -150,20 +150,20 @@ Partial Public Class frmReferences
         End Try
     End Sub
 
-    Private Sub Ajouter_MNP(ByVal mot As String)
+    Private Sub Ajouter_MNP(ByVal passage As String)
         Dim cheminFichier = ""
         EmplacementDuFichier(696, cheminFichier)
         Dim ligne As String = ""
         Dim abrev As String = ""
-        Dim livre As String = Mid(mot, 1, 3)
+        Dim livre As String = Mid(passage, 1, 3)
         DecodeAbrev(abrev, livre)
         Dim livreEN As String = ""
         LivresFRtoEN(abrev, livre)
         livreEN = livre
-        Dim ref As String = "@" & livre & Mid(mot, 4, mot.Length)
-        mot = Mid(mot, InStr(mot, " ") + 1, mot.Length) 'par exemple, Jean 3:16
-        mot = Mid(mot, 1, InStr(mot, ":") - 1)
-        Dim refEnCours As String = "@" & livre & " " & mot & ":"
+        Dim ref As String = "@" & livre & Mid(passage, 4, passage.Length)
+        passage = Mid(passage, InStr(passage, " ") + 1, passage.Length) 'par exemple, Jean 3:16
+        passage = Mid(passage, 1, InStr(passage, ":") - 1)
+        Dim refEnCours As String = "@" & livre & " " & passage & ":"
         Dim existeEnMNP As String = ""
         Dim resultatMNP As String = ""
         Dim fichierTraductionDesVersets As String = ""
@@ -257,20 +257,20 @@ Partial Public Class frmReferences
         End Try
     End Sub
 
-    Private Sub Ajouter_MOL(ByVal mot As String)
+    Private Sub Ajouter_MOL(ByVal passage As String)
         Dim cheminFichier = ""
         EmplacementDuFichier(699, cheminFichier)
         Dim ligne As String = ""
         Dim abrev As String = ""
-        Dim livre As String = Mid(mot, 1, 3)
+        Dim livre As String = Mid(passage, 1, 3)
         DecodeAbrev(abrev, livre)
         Dim livreEN As String = ""
         LivresFRtoEN(abrev, livre)
         livreEN = livre
-        Dim ref As String = "@" & livre & Mid(mot, 4, mot.Length)
-        mot = Mid(mot, InStr(mot, " ") + 1, mot.Length) 'par exemple, Jean 3:16
-        mot = Mid(mot, 1, InStr(mot, ":") - 1)
-        Dim refEnCours As String = "@" & livre & " " & mot & ":"
+        Dim ref As String = "@" & livre & Mid(passage, 4, passage.Length)
+        passage = Mid(passage, InStr(passage, " ") + 1, passage.Length) 'par exemple, Jean 3:16
+        passage = Mid(passage, 1, InStr(passage, ":") - 1)
+        Dim refEnCours As String = "@" & livre & " " & passage & ":"
         Dim existeEnMOL As String = ""
         Dim resultatMOL As String = ""
         Dim fichierTraductionDesVersets As String = ""

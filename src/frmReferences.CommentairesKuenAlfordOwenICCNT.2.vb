@@ -3,7 +3,7 @@ Imports System.IO
 Partial Public Class frmReferences
     Inherits Form
 
-    Private Sub Ajouter_Kuen(ByVal mot As String)
+    Private Sub Ajouter_Kuen(ByVal passage As String)
         Dim sCheminDuFichier As String
         sCheminDuFichier = ""
         EmplacementDuFichier(340, sCheminDuFichier)
@@ -16,18 +16,18 @@ Partial Public Class frmReferences
         BLoc = ""
 
         ' The commentary file writes references with a period between chapter and verse.
-        mot = Replace(mot, ":", ".")
+        passage = Replace(passage, ":", ".")
         Dim ref1, ref2, recherche, chapitre As String
-        recherche = "[[@Bible:" + mot + "]]"
+        recherche = "[[@Bible:" + passage + "]]"
         ref1 = ""
         ref2 = ""
-        chapitre = Mid(mot, 4)
-        ' With mot "Gen 1.1", Mid from position 4 gives " 1.1" and this gives "1". This expects a
-        ' three-character book code, then a space. Without a colon in mot the length is -1 and Mid
+        chapitre = Mid(passage, 4)
+        ' With passage "Gen 1.1", Mid from position 4 gives " 1.1" and this gives "1". This expects a
+        ' three-character book code, then a space. Without a colon in passage the length is -1 and Mid
         ' throws, outside any Try.
         chapitre = Trim(Mid(chapitre, 1, (InStr(chapitre, ".") - 1)))
         Dim verse As String
-        verse = Replace(mot, ".", ":")
+        verse = Replace(passage, ".", ":")
         Dim sCheminBible As String
         sCheminBible = ""
         ' On lit le fichier de Bible
@@ -45,7 +45,7 @@ Partial Public Class frmReferences
         Dim verset2 As String
         ' This prefix matches every header in the chapter. Below it is combined with the en dash
         ' test so only range headers are checked.
-        verset2 = "[[@Bible:" + Mid(mot, 1, 3) + " " + chapitre + "."
+        verset2 = "[[@Bible:" + Mid(passage, 1, 3) + " " + chapitre + "."
 
         Try
             ' lecture de la ligne
@@ -289,11 +289,11 @@ Sepes:
         End Try
     End Sub
 
-    Private Sub Ajouter_OWEN(ByVal mot As String)
+    Private Sub Ajouter_OWEN(ByVal passage As String)
         Dim sCheminDuFichier As String
         sCheminDuFichier = ""
         Dim chapitre As String
-        chapitre = Mid(mot, InStr(mot, ":") + 1, mot.Length)
+        chapitre = Mid(passage, InStr(passage, ":") + 1, passage.Length)
         EmplacementDuFichier(640, sCheminDuFichier)
         Dim Prec_ As StreamReader
         Prec_ = New StreamReader(sCheminDuFichier)
@@ -301,7 +301,7 @@ Sepes:
         ' initialisation de nos variables
         Dim ligne1, motACHERCHER, ref1, ref2 As String
         ligne1 = ""
-        ' The key is built from the main form's chapter and verse boxes, not from mot, and always
+        ' The key is built from the main form's chapter and verse boxes, not from passage, and always
         ' names Hebrews.
         motACHERCHER = "@Hebrews " _
         + frmMain.txtChapitre.Text + ":" + frmMain.txtVerset.Text

@@ -5,7 +5,7 @@ Imports System.Data.SqlClient
 Partial Public Class frmReferences
     Inherits Form
 
-    Private Sub Ajouter_Kuen(ByVal mot As String)
+    Private Sub Ajouter_Kuen(ByVal passage As String)
         Dim chemin_des_references As String = ""
 
         '==================================================
@@ -20,19 +20,19 @@ Partial Public Class frmReferences
         'et voir si mon verset est dans une portée
         fctNavigationGenerale.EmplacementDuFichier(340, chemin_des_references)
         Dim Ligne As String = ""
-        ' Kuen writes verses with a dot, e.g. "5.3"; Mot3 turns mot back to colon form for the
+        ' Kuen writes verses with a dot, e.g. "5.3"; Mot3 turns passage back to colon form for the
         ' range check.
-        mot = Replace(mot, ":", ".")
-        Dim Mot2 As String = "[[@Bible:" & mot & "]]"
+        passage = Replace(passage, ":", ".")
+        Dim Mot2 As String = "[[@Bible:" & passage & "]]"
         Dim resultat As String = ""
         Dim Kue As String = ""
-        ' Worked example: mot "Xyz 5:3" becomes "Xyz 5.3", and livre is the text from the fourth
+        ' Worked example: passage "Xyz 5:3" becomes "Xyz 5.3", and livre is the text from the fourth
         ' character up to the first dot, trimmed, so "5". Mot2 is then "[[@Bible:Xyz 5.3]]", Mot3
         ' is "Xyz 5:3" and Autre_verset is "[[@Bible:Xyz 5.". Without a dot after the fourth
         ' character, Mid gets a negative length and throws outside any Try.
-        Dim livre As String = Mid$(mot, 4)
+        Dim livre As String = Mid$(passage, 4)
         livre = Trim(Mid$(livre, 1, InStr(livre, ".") - 1))
-        Dim Mot3 As String = Replace(mot, ".", ":")
+        Dim Mot3 As String = Replace(passage, ".", ":")
         'reoptimisation 7.3.0.0 = on ouvre et ferme ça avant la boucle
         Dim StreamDocument As String = ""
         ' This file is read once, before the loop, and handed to every range check below.
@@ -45,7 +45,7 @@ Partial Public Class frmReferences
         'fin reoptimisation
         Dim VersetCourant As String = ""
         Dim verifseculier As Boolean = False
-        Dim Autre_verset As String = "[[@Bible:" & Mid$(mot, 1, 3) & " " & livre & "."
+        Dim Autre_verset As String = "[[@Bible:" & Mid$(passage, 1, 3) & " " & livre & "."
         Try
             Do While FReferences.Peek <> -1
                 Ligne = FReferences.ReadLine
@@ -262,9 +262,9 @@ suivant:
         Catch ex As Exception
         End Try
     End Sub
-    Private Sub Ajouter_OWEN(ByVal mot As String)
+    Private Sub Ajouter_OWEN(ByVal passage As String)
         Dim chemin_des_references As String = ""
-        Dim verset As String = Mid$(mot, InStr(mot, ":") + 1, mot.Length)
+        Dim verset As String = Mid$(passage, InStr(passage, ":") + 1, passage.Length)
         fctNavigationGenerale.EmplacementDuFichier(640, chemin_des_references)
         Dim FReferences As New IO.StreamReader(chemin_des_references)
         Dim Ligne As String = ""
@@ -282,7 +282,7 @@ suivant:
         'Je commence par pointer la ligne avec ce mot dans la commentaire de Owen
         Dim Mot2 As String = "@Hebrews " & frmMain.txtChapitre.Text & ":" & _
             frmMain.txtVerset.Text
-        ' The header comes from the main form's chapter and verse boxes, not from mot. It is
+        ' The header comes from the main form's chapter and verse boxes, not from passage. It is
         ' compared with the whole line, so "@Hebrews 1:1" does not match "@Hebrews 1:10". Trim
         ' removes edge spaces so the equality can still hold.
         Mot2 = Trim(Mot2)

@@ -2,32 +2,32 @@ Partial Public Class frmReferences
     Inherits System.Windows.Forms.Form
 
     ''' <summary>
-    ''' Builds the Molles page for the reference in mot. The first three characters are the book
+    ''' Builds the Molles page for the reference in passage. The first three characters are the book
     ''' abbreviation, and the rest must contain a space and then a colon. Source, cover image and
     ''' output come from indices 699, 701 and 700. The page is always saved, even when no note
     ''' matches.
     ''' </summary>
-    Private Sub Ajouter_MOL(mot As String)
+    Private Sub Ajouter_MOL(passage As String)
         Dim fichierSource As String = ""
         EmplacementDuFichier(699, fichierSource)
         Dim objReader As New System.IO.StreamReader(fichierSource)
         Dim sLine As String = ""
         Dim livre As String = ""
-        Dim gg As String = Mid(mot, 1, 3)
+        Dim gg As String = Mid(passage, 1, 3)
         DecodeAbrev(livre, gg)
         Dim AuxLivre As String = ""
         ' AuxLivre keeps gg as it is after LivresFRtoEN, because gg is cleared and recomputed in
         ' the range check.
         LivresFRtoEN(livre, gg)
         AuxLivre = gg
-        ' A header must equal this exactly after Trim. For mot "Rev 1:1", Mid(mot, 4) is " 1:1",
+        ' A header must equal this exactly after Trim. For passage "Rev 1:1", Mid(passage, 4) is " 1:1",
         ' so AuxLivre2 is "@" & gg & " 1:1".
-        Dim AuxLivre2 As String = "@" & gg & Mid(mot, 4, mot.Length)
+        Dim AuxLivre2 As String = "@" & gg & Mid(passage, 4, passage.Length)
 
         '################ décoder le verset
-        mot = Mid(mot, InStr(mot, " ") + 1, mot.Length)
-        mot = Mid(mot, 1, InStr(mot, ":") - 1)
-        Dim verset As String = "@" & gg & " " & mot & ":"
+        passage = Mid(passage, InStr(passage, " ") + 1, passage.Length)
+        passage = Mid(passage, 1, InStr(passage, ":") - 1)
+        Dim verset As String = "@" & gg & " " & passage & ":"
         Dim description As String = ""
         Dim changerDimension As String = ""
         Dim chemin As String = ""
@@ -158,23 +158,23 @@ exitwhile:
     ''' <summary>
     ''' Same steps as Ajouter_MOL, using source 693, image 695 and output 694.
     ''' </summary>
-    Private Sub Ajouter_Whedon(mot As String)
+    Private Sub Ajouter_Whedon(passage As String)
         Dim fichierSource As String = ""
         EmplacementDuFichier(693, fichierSource)
         Dim objReader As New System.IO.StreamReader(fichierSource)
         Dim sLine As String = ""
         Dim livre As String = ""
-        Dim gg As String = Mid(mot, 1, 3)
+        Dim gg As String = Mid(passage, 1, 3)
         DecodeAbrev(livre, gg)
         Dim AuxLivre As String = ""
         LivresFRtoEN(livre, gg)
         AuxLivre = gg
-        Dim AuxLivre2 As String = "@" & gg & Mid(mot, 4, mot.Length)
+        Dim AuxLivre2 As String = "@" & gg & Mid(passage, 4, passage.Length)
 
         '################ décoder le verset
-        mot = Mid(mot, InStr(mot, " ") + 1, mot.Length)
-        mot = Mid(mot, 1, InStr(mot, ":") - 1)
-        Dim verset As String = "@" & gg & " " & mot & ":"
+        passage = Mid(passage, InStr(passage, " ") + 1, passage.Length)
+        passage = Mid(passage, 1, InStr(passage, ":") - 1)
+        Dim verset As String = "@" & gg & " " & passage & ":"
         Dim description As String = ""
         Dim changerDimension As String = ""
         Dim chemin As String = ""
@@ -286,23 +286,23 @@ exitwhile:
     ''' Same steps as Ajouter_MOL, using source 690, image 692 and output 691. The one difference is
     ''' that an exact-match block here has no stop on a verse-like line.
     ''' </summary>
-    Private Sub Ajouter_Scofield(mot As String)
+    Private Sub Ajouter_Scofield(passage As String)
         Dim fichierSource As String = ""
         EmplacementDuFichier(690, fichierSource)
         Dim objReader As New System.IO.StreamReader(fichierSource)
         Dim sLine As String = ""
         Dim livre As String = ""
-        Dim gg As String = Mid(mot, 1, 3)
+        Dim gg As String = Mid(passage, 1, 3)
         DecodeAbrev(livre, gg)
         Dim AuxLivre As String = ""
         LivresFRtoEN(livre, gg)
         AuxLivre = gg
-        Dim AuxLivre2 As String = "@" & gg & Mid(mot, 4, mot.Length)
+        Dim AuxLivre2 As String = "@" & gg & Mid(passage, 4, passage.Length)
 
         '################ décoder le verset
-        mot = Mid(mot, InStr(mot, " ") + 1, mot.Length)
-        mot = Mid(mot, 1, InStr(mot, ":") - 1)
-        Dim verset As String = "@" & gg & " " & mot & ":"
+        passage = Mid(passage, InStr(passage, " ") + 1, passage.Length)
+        passage = Mid(passage, 1, InStr(passage, ":") - 1)
+        Dim verset As String = "@" & gg & " " & passage & ":"
         Dim description As String = ""
         Dim changerDimension As String = ""
         Dim chemin As String = ""

@@ -6,9 +6,9 @@ Partial Public Class frmReferences
     ''' <summary>
     ''' Ajouter au fichier MCL
     ''' </summary>
-    Private Sub Ajouter_MCL(ByVal mot As String)
+    Private Sub Ajouter_MCL(ByVal passage As String)
 
-        ' Builds the MacLaren page for the reference in mot. The scan keeps the body of the first
+        ' Builds the MacLaren page for the reference in passage. The scan keeps the body of the first
         ' header that equals the reference or whose range holds it, then saves the page even when
         ' nothing is found.
         Dim strFile As String = ""
@@ -19,19 +19,19 @@ Partial Public Class frmReferences
         Dim LivreMot As String = ""
 
         'trouver la ligne qui correspond au mot
-        Dim livreMot2 = Mid(mot, 1, 3)
+        Dim livreMot2 = Mid(passage, 1, 3)
         fctNavigationGenerale.DecodeAbrev(LivreMot, livreMot2)
         Dim LivreMotEN As String = ""
         fctNavigationGenerale.LivresFRtoEN(LivreMot, livreMot2) 'pour remplacer MAC , WCA, etc
         LivreMotEN = livreMot2
-        Dim strLigneAlire As String = "@" & livreMot2 & Mid(mot, 4, mot.Length)
+        Dim strLigneAlire As String = "@" & livreMot2 & Mid(passage, 4, passage.Length)
 
-        mot = Mid(mot, InStr(mot, " ") + 1, mot.Length)
-        mot = Mid(mot, 1, InStr(mot, ":") - 1)
-        ' mot must be a three-character book code, a space, chapter, ":" and verse. For "ABC
+        passage = Mid(passage, InStr(passage, " ") + 1, passage.Length)
+        passage = Mid(passage, 1, InStr(passage, ":") - 1)
+        ' passage must be a three-character book code, a space, chapter, ":" and verse. For "ABC
         ' 12:4", strLigneAlire becomes "@" & livreMot2 & " 12:4" and strRecherche "@" & livreMot2
         ' & " 12:". Without a ":", the Mid length above is -1 and throws outside any Try.
-        Dim strRecherche As String = "@" & livreMot2 & " " & mot & ":"
+        Dim strRecherche As String = "@" & livreMot2 & " " & passage & ":"
 
         'trouver la ligne qui correspond au mot
         Dim temp As String = ""
@@ -181,7 +181,7 @@ Partial Public Class frmReferences
     ''' <summary>
     ''' Ajouter au fichier WCA
     ''' </summary>
-    Private Sub Ajouter_WCA(ByVal mot As String)
+    Private Sub Ajouter_WCA(ByVal passage As String)
 
         ' Builds the Geisler & Howe page. It uses the same scan as Ajouter_MCL, but headers carry
         ' no "@" and are matched by prefix.
@@ -193,7 +193,7 @@ Partial Public Class frmReferences
         Dim LivreMot As String = ""
 
         'trouver la ligne qui correspond au mot
-        Dim livreMot2 = Mid(mot, 1, 3)
+        Dim livreMot2 = Mid(passage, 1, 3)
         fctNavigationGenerale.DecodeAbrev(LivreMot, livreMot2)
         Dim LivreMotEN As String = ""
         fctNavigationGenerale.LivresFRtoEN(LivreMot, livreMot2) 'pour remplacer MAC , WCA, etc
@@ -201,12 +201,12 @@ Partial Public Class frmReferences
         ' The book part is upper-cased, so WCA headers must be in capitals to match. The trailing
         ' space makes the prefix test match whole verse numbers only: "ABC 1:3 " matches "ABC 1:3
         ' -- ..." but not "ABC 1:30 -- ...".
-        Dim strLigneAlire As String = livreMot2.ToUpper & Mid(mot, 4, mot.Length) & " "
+        Dim strLigneAlire As String = livreMot2.ToUpper & Mid(passage, 4, passage.Length) & " "
 
 
-        mot = Mid(mot, InStr(mot, " ") + 1, mot.Length)
-        mot = Mid(mot, 1, InStr(mot, ":") - 1)
-        Dim strRecherche As String = livreMot2.ToUpper & " " & mot & ":"
+        passage = Mid(passage, InStr(passage, " ") + 1, passage.Length)
+        passage = Mid(passage, 1, InStr(passage, ":") - 1)
+        Dim strRecherche As String = livreMot2.ToUpper & " " & passage & ":"
 
         'trouver la ligne qui correspond à mon mot
         Dim temp As String = ""
@@ -367,7 +367,7 @@ Partial Public Class frmReferences
     ''' <summary>
     ''' Ajouter au fichier EBI
     ''' </summary>
-    Private Sub Ajouter_EBI(ByVal mot As String)
+    Private Sub Ajouter_EBI(ByVal passage As String)
 
         ' Builds the Exell page with the same header and range scan as Ajouter_MCL.
         Dim strFile As String = ""
@@ -378,16 +378,16 @@ Partial Public Class frmReferences
         Dim LivreMot As String = ""
 
         'trouver la ligne qui correspond au mot
-        Dim livreMot2 = Mid(mot, 1, 3)
+        Dim livreMot2 = Mid(passage, 1, 3)
         fctNavigationGenerale.DecodeAbrev(LivreMot, livreMot2)
         Dim LivreMotEN As String = ""
         fctNavigationGenerale.LivresFRtoEN(LivreMot, livreMot2) 'pour remplacer MAC , WCA, etc
         LivreMotEN = livreMot2
-        Dim strLigneAlire As String = "@" & livreMot2 & Mid(mot, 4, mot.Length)
+        Dim strLigneAlire As String = "@" & livreMot2 & Mid(passage, 4, passage.Length)
 
-        mot = Mid(mot, InStr(mot, " ") + 1, mot.Length)
-        mot = Mid(mot, 1, InStr(mot, ":") - 1)
-        Dim strRecherche As String = "@" & livreMot2 & " " & mot & ":"
+        passage = Mid(passage, InStr(passage, " ") + 1, passage.Length)
+        passage = Mid(passage, 1, InStr(passage, ":") - 1)
+        Dim strRecherche As String = "@" & livreMot2 & " " & passage & ":"
 
         'trouver la ligne qui correspond au mot
         Dim temp As String = ""

@@ -4,32 +4,32 @@ Partial Public Class frmReferences
     Inherits System.Windows.Forms.Form
 
     ''' <summary>
-    ''' Gathers the MacLaren text for the verse in mot, formats it as HTML and saves it. When no
+    ''' Gathers the MacLaren text for the verse in passage, formats it as HTML and saves it. When no
     ''' entry is found, "Aucune entrée." is saved instead.
     ''' </summary>
-    Private Sub Ajouter_MCL(mot As String)
+    Private Sub Ajouter_MCL(passage As String)
         Dim EmplacementFichier As String = ""
 
         EmplacementDuFichier(742, EmplacementFichier)
         Dim LigneLue As String = ""
         Dim LivreEnFR As String = ""
         Dim LivreEnEN As String = ""
-        Dim LivreChiffre As String = Mid(mot, 1, 3)
+        Dim LivreChiffre As String = Mid(passage, 1, 3)
         DecodeAbrev(LivreEnFR, LivreChiffre)
 
         Dim LivreEnFR_Pourreplace As String = ""
         LivresFRtoEN(LivreEnFR, LivreChiffre)
         LivreEnFR_Pourreplace = LivreChiffre
-        ' With mot = "XYZ 3:16", this is "@" plus the book text from LivresFRtoEN plus " 3:16",
-        ' and the next two lines cut mot to the chapter "3". mot must hold a space and then a
+        ' With passage = "XYZ 3:16", this is "@" plus the book text from LivresFRtoEN plus " 3:16",
+        ' and the next two lines cut passage to the chapter "3". passage must hold a space and then a
         ' colon, or the length given to Mid is -1.
-        Dim OuLeLivreCommence As String = "@" & LivreChiffre & Mid(mot, 4, mot.Length)
-        mot = Mid(mot, InStr(mot, " ") + 1, mot.Length)
-        mot = Mid(mot, 1, InStr(mot, ":") - 1)
+        Dim OuLeLivreCommence As String = "@" & LivreChiffre & Mid(passage, 4, passage.Length)
+        passage = Mid(passage, InStr(passage, " ") + 1, passage.Length)
+        passage = Mid(passage, 1, InStr(passage, ":") - 1)
 
         ' The "@" and the space before the chapter keep chapter 3 from matching chapter 13: "@XYZ
         ' 3:" is not inside "@XYZ 13:5-9".
-        Dim or_marcverset As String = "@" & LivreChiffre & " " & mot & ":"
+        Dim or_marcverset As String = "@" & LivreChiffre & " " & passage & ":"
         Dim lEntreActive As String = ""
         Dim ContenuVerset As String = ""
         Dim EmplacementBibleCSV As String = ""
@@ -160,14 +160,14 @@ Partial Public Class frmReferences
     ''' Same steps as Ajouter_MCL, applied to an uppercase header format where entries are split by
     ''' " --".
     ''' </summary>
-    Private Sub Ajouter_WCA(mot As String)
+    Private Sub Ajouter_WCA(passage As String)
         Dim EmplacementFichier As String = ""
 
         EmplacementDuFichier(739, EmplacementFichier)
         Dim LigneLue As String = ""
         Dim LivreEnFR As String = ""
         Dim LivreEnEN As String = ""
-        Dim LivreChiffre As String = Mid(mot, 1, 3)
+        Dim LivreChiffre As String = Mid(passage, 1, 3)
         DecodeAbrev(LivreEnFR, LivreChiffre)
 
         Dim LivreEnFR_Pourreplace As String = ""
@@ -175,11 +175,11 @@ Partial Public Class frmReferences
         LivreEnFR_Pourreplace = LivreChiffre
         ' Headers in this file are upper case and are matched by prefix. The trailing space stops
         ' "XYZ 3:1 " from matching "XYZ 3:16 -- ...".
-        Dim OuLeLivreCommence As String = LivreChiffre.ToUpper & Mid(mot, 4, mot.Length) & " "
-        mot = Mid(mot, InStr(mot, " ") + 1, mot.Length)
-        mot = Mid(mot, 1, InStr(mot, ":") - 1)
+        Dim OuLeLivreCommence As String = LivreChiffre.ToUpper & Mid(passage, 4, passage.Length) & " "
+        passage = Mid(passage, InStr(passage, " ") + 1, passage.Length)
+        passage = Mid(passage, 1, InStr(passage, ":") - 1)
 
-        Dim or_marcverset As String = LivreChiffre.ToUpper & " " & mot & ":"
+        Dim or_marcverset As String = LivreChiffre.ToUpper & " " & passage & ":"
         Dim lEntreActive As String = ""
         Dim ContenuVerset As String = ""
         Dim EmplacementBibleCSV As String = ""
@@ -314,24 +314,24 @@ Partial Public Class frmReferences
     ''' <summary>
     ''' Same steps as Ajouter_MCL, but an exact entry ends only at "@" or at the end of the file.
     ''' </summary>
-    Private Sub Ajouter_EBI(mot As String)
+    Private Sub Ajouter_EBI(passage As String)
         Dim EmplacementFichier As String = ""
 
         EmplacementDuFichier(736, EmplacementFichier)
         Dim LigneLue As String = ""
         Dim LivreEnFR As String = ""
         Dim LivreEnEN As String = ""
-        Dim LivreChiffre As String = Mid(mot, 1, 3)
+        Dim LivreChiffre As String = Mid(passage, 1, 3)
         DecodeAbrev(LivreEnFR, LivreChiffre)
 
         Dim LivreEnFR_Pourreplace As String = ""
         LivresFRtoEN(LivreEnFR, LivreChiffre)
         LivreEnFR_Pourreplace = LivreChiffre
-        Dim OuLeLivreCommence As String = "@" & LivreChiffre & Mid(mot, 4, mot.Length)
-        mot = Mid(mot, InStr(mot, " ") + 1, mot.Length)
-        mot = Mid(mot, 1, InStr(mot, ":") - 1)
+        Dim OuLeLivreCommence As String = "@" & LivreChiffre & Mid(passage, 4, passage.Length)
+        passage = Mid(passage, InStr(passage, " ") + 1, passage.Length)
+        passage = Mid(passage, 1, InStr(passage, ":") - 1)
 
-        Dim or_marcverset As String = "@" & LivreChiffre & " " & mot & ":"
+        Dim or_marcverset As String = "@" & LivreChiffre & " " & passage & ":"
         Dim lEntreActive As String = ""
         Dim ContenuVerset As String = ""
         Dim EmplacementBibleCSV As String = ""

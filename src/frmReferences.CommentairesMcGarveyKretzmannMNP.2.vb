@@ -3,28 +3,28 @@ Imports System.IO.Compression
 Partial Public Class frmReferences
     Inherits System.Windows.Forms.Form
 
-    Private Sub Ajouter_McGarvey(ByVal mot As String)
+    Private Sub Ajouter_McGarvey(ByVal passage As String)
         Dim fichier As String = ""
         fctNavigationGenerale.EmplacementDuFichier(708, fichier)
         ' Opened outside any Try, so a failure to open throws to the caller.
         Dim SRFichier As StreamReader = New StreamReader(fichier)
         Dim ligneLue As String = ""
         Dim ligneLueOriginale As String = ""
-        Dim livreEN As String = Mid(mot, 1, 3)
+        Dim livreEN As String = Mid(passage, 1, 3)
         fctNavigationGenerale.DecodeAbrev(ligneLueOriginale, livreEN)
         fctNavigationGenerale.LivresFRtoEN(ligneLueOriginale, livreEN)
-        Dim arobasPlusCanonEN As String = "@" & livreEN & Mid(mot, 4, mot.Length)
+        Dim arobasPlusCanonEN As String = "@" & livreEN & Mid(passage, 4, passage.Length)
         ' Cuts the key to book and chapter and appends a double quote, e.g. "@Acts 2:38" gives
         ' "@Acts 2" & Chr(34). The file is matched per chapter with Contains, unlike the exact
-        ' verse match in the other two commentaries. mot must contain ":", or Mid gets length -1
+        ' verse match in the other two commentaries. passage must contain ":", or Mid gets length -1
         ' and throws outside any Try.
         arobasPlusCanonEN = Mid(arobasPlusCanonEN, 1, InStr(arobasPlusCanonEN, ":") - 1) & Chr(34)
-        ' mot is reduced to the chapter number, the text after the first space up to the colon,
+        ' passage is reduced to the chapter number, the text after the first space up to the colon,
         ' e.g. "Act 2:38" gives "2".
-        mot = Mid(mot, InStr(mot, " ") + 1, mot.Length)
-        mot = Mid(mot, 1, InStr(mot, ":") - 1)
+        passage = Mid(passage, InStr(passage, " ") + 1, passage.Length)
+        passage = Mid(passage, 1, InStr(passage, ":") - 1)
         '// 2010 10 29
-        Dim careACatcher As String = "@" & livreEN & " " & mot & ":"
+        Dim careACatcher As String = "@" & livreEN & " " & passage & ":"
 
         Dim arobasExiste As Boolean = False
         Dim finDuChapitre As Boolean = False
@@ -140,13 +140,13 @@ Partial Public Class frmReferences
 
     End Sub
 
-    Private Sub Ajouter_Kretzmann(ByVal mot As String)
+    Private Sub Ajouter_Kretzmann(ByVal passage As String)
         Dim fichier As String = ""
         fctNavigationGenerale.EmplacementDuFichier(705, fichier)
         Dim SRFichier As StreamReader = New StreamReader(fichier)
         Dim ligneLue As String = ""
         Dim ligneLueOriginale As String = ""
-        Dim livreEN As String = Mid(mot, 1, 3)
+        Dim livreEN As String = Mid(passage, 1, 3)
         fctNavigationGenerale.DecodeAbrev(ligneLueOriginale, livreEN)
         Dim livreEnPourRemplacementDuLivreParAutreChose As String = ""
         fctNavigationGenerale.LivresFRtoEN(ligneLueOriginale, livreEN)
@@ -154,12 +154,12 @@ Partial Public Class frmReferences
         ' replacements there need the original.
         livreEnPourRemplacementDuLivreParAutreChose = livreEN
         ' The full verse key, e.g. "@Acts 2:38", which a header line must equal after trimming.
-        Dim arobasPlusCanonEN As String = "@" & livreEN & Mid(mot, 4, mot.Length)
+        Dim arobasPlusCanonEN As String = "@" & livreEN & Mid(passage, 4, passage.Length)
 
-        mot = Mid(mot, InStr(mot, " ") + 1, mot.Length)
-        mot = Mid(mot, 1, InStr(mot, ":") - 1)
+        passage = Mid(passage, InStr(passage, " ") + 1, passage.Length)
+        passage = Mid(passage, 1, InStr(passage, ":") - 1)
         '// 2010 10 29
-        Dim careACatcher As String = "@" & livreEN & " " & mot & ":"
+        Dim careACatcher As String = "@" & livreEN & " " & passage & ":"
 
         Dim arobasExiste As Boolean = False
         Dim finDuChapitre As Boolean = False
@@ -289,23 +289,23 @@ Partial Public Class frmReferences
         End Try
 
     End Sub
-    Private Sub Ajouter_MNP(ByVal mot As String)
+    Private Sub Ajouter_MNP(ByVal passage As String)
         Dim fichier As String = ""
         fctNavigationGenerale.EmplacementDuFichier(696, fichier)
         Dim SRFichier As StreamReader = New StreamReader(fichier)
         Dim ligneLue As String = ""
         Dim ligneLueOriginale As String = ""
-        Dim livreEN As String = Mid(mot, 1, 3)
+        Dim livreEN As String = Mid(passage, 1, 3)
         fctNavigationGenerale.DecodeAbrev(ligneLueOriginale, livreEN)
         Dim livreEnPourRemplacementDuLivreParAutreChose As String = ""
         fctNavigationGenerale.LivresFRtoEN(ligneLueOriginale, livreEN)
         livreEnPourRemplacementDuLivreParAutreChose = livreEN
-        Dim arobasPlusCanonEN As String = "@" & livreEN & Mid(mot, 4, mot.Length)
+        Dim arobasPlusCanonEN As String = "@" & livreEN & Mid(passage, 4, passage.Length)
 
-        mot = Mid(mot, InStr(mot, " ") + 1, mot.Length)
-        mot = Mid(mot, 1, InStr(mot, ":") - 1)
+        passage = Mid(passage, InStr(passage, " ") + 1, passage.Length)
+        passage = Mid(passage, 1, InStr(passage, ":") - 1)
         '// 2010 10 29
-        Dim careACatcher As String = "@" & livreEN & " " & mot & ":"
+        Dim careACatcher As String = "@" & livreEN & " " & passage & ":"
 
         Dim arobasExiste As Boolean = False
         Dim finDuChapitre As Boolean = False

@@ -9,7 +9,7 @@ Partial Public Class frmReferences
     ''' Builds the Morgan page for reference mot. It gathers the entry whose heading is the exact
     ''' verse, or a range holding it, then turns it into HTML and saves it.
     ''' </summary>
-    Private Sub Ajouter_CMC(ByVal mot As String)
+    Private Sub Ajouter_CMC(ByVal passage As String)
         'C' est le commentaire Complete de la Morgan
 
         Dim sDocumentPath As String = ""
@@ -22,21 +22,21 @@ Partial Public Class frmReferences
         Dim strURL As String = ""
         ' The first three characters must be the book abbreviation. From the fourth on comes "
         ' chapter:verse".
-        Dim theAbrevLivre As String = Mid(mot, 1, 3)
+        Dim theAbrevLivre As String = Mid(passage, 1, 3)
         DecodeAbrev(strURL, theAbrevLivre)
         Dim theTrueAbrevLivre As String = ""
 
         LivresFRtoEN(strURL, theAbrevLivre)
         theTrueAbrevLivre = theAbrevLivre
 
-        ' For mot = "Mat 5:3" this gives "@<abrev> 5:3". The next two lines cut mot to "5", giving
+        ' For passage = "Mat 5:3" this gives "@<abrev> 5:3". The next two lines cut passage to "5", giving
         ' "@<abrev> 5:".
-        Dim theLivreAEnvoyer As String = "@" + theAbrevLivre + Mid(mot, 4, mot.Length)
-        mot = Mid(mot, InStr(mot, " ") + 1, mot.Length)  'enleve le texte
-        ' mot must contain ":". Without one, InStr gives 0, Mid gets length -1 and throws, and
+        Dim theLivreAEnvoyer As String = "@" + theAbrevLivre + Mid(passage, 4, passage.Length)
+        passage = Mid(passage, InStr(passage, " ") + 1, passage.Length)  'enleve le texte
+        ' passage must contain ":". Without one, InStr gives 0, Mid gets length -1 and throws, and
         ' this is outside the Try below.
-        mot = Mid(mot, 1, InStr(mot, ":") - 1)  'enleve le : backward.
-        Dim theVersetAEnvoyer As String = "@" + theAbrevLivre + " " + mot + ":"
+        passage = Mid(passage, 1, InStr(passage, ":") - 1)  'enleve le : backward.
+        Dim theVersetAEnvoyer As String = "@" + theAbrevLivre + " " + passage + ":"
         Dim theCommentaire As String = ""
         Dim theTotalChapitre As String = ""
 
@@ -180,7 +180,7 @@ Partial Public Class frmReferences
     ''' <summary>
     ''' Same steps as Ajouter_CMC, for the Bridge commentary.
     ''' </summary>
-    Private Sub Ajouter_BCP(ByVal mot As String)
+    Private Sub Ajouter_BCP(ByVal passage As String)
 
         Dim sDocumentPath As String = ""
         EmplacementDuFichier(678, sDocumentPath)
@@ -188,17 +188,17 @@ Partial Public Class frmReferences
         Dim sLine As String = ""
 
         Dim strURL As String = ""
-        Dim theAbrevLivre As String = Mid(mot, 1, 3)
+        Dim theAbrevLivre As String = Mid(passage, 1, 3)
         DecodeAbrev(strURL, theAbrevLivre)
         Dim theTrueAbrevLivre As String = ""
 
         LivresFRtoEN(strURL, theAbrevLivre)
         theTrueAbrevLivre = theAbrevLivre
 
-        Dim theLivreAEnvoyer As String = "@" + theAbrevLivre + Mid(mot, 4, mot.Length)
-        mot = Mid(mot, InStr(mot, " ") + 1, mot.Length)  'enleve le texte
-        mot = Mid(mot, 1, InStr(mot, ":") - 1)  'enleve le : backward.
-        Dim theVersetAEnvoyer As String = "@" + theAbrevLivre + " " + mot + ":"
+        Dim theLivreAEnvoyer As String = "@" + theAbrevLivre + Mid(passage, 4, passage.Length)
+        passage = Mid(passage, InStr(passage, " ") + 1, passage.Length)  'enleve le texte
+        passage = Mid(passage, 1, InStr(passage, ":") - 1)  'enleve le : backward.
+        Dim theVersetAEnvoyer As String = "@" + theAbrevLivre + " " + passage + ":"
         Dim theCommentaire As String = ""
         Dim theTotalChapitre As String = ""
 
@@ -316,7 +316,7 @@ Partial Public Class frmReferences
     ''' <summary>
     ''' Same steps as Ajouter_CMC, for the Sutcliffe commentary.
     ''' </summary>
-    Private Sub Ajouter_Sutcliffe(ByVal mot As String)
+    Private Sub Ajouter_Sutcliffe(ByVal passage As String)
 
         Dim sDocumentPath As String = ""
         EmplacementDuFichier(669, sDocumentPath)
@@ -324,17 +324,17 @@ Partial Public Class frmReferences
         Dim sLine As String = ""
 
         Dim strURL As String = ""
-        Dim theAbrevLivre As String = Mid(mot, 1, 3)
+        Dim theAbrevLivre As String = Mid(passage, 1, 3)
         DecodeAbrev(strURL, theAbrevLivre)
         Dim theTrueAbrevLivre As String = ""
 
         LivresFRtoEN(strURL, theAbrevLivre)
         theTrueAbrevLivre = theAbrevLivre
 
-        Dim theLivreAEnvoyer As String = "@" + theAbrevLivre + Mid(mot, 4, mot.Length)
-        mot = Mid(mot, InStr(mot, " ") + 1, mot.Length)  'enleve le texte
-        mot = Mid(mot, 1, InStr(mot, ":") - 1)  'enleve le : backward.
-        Dim theVersetAEnvoyer As String = "@" + theAbrevLivre + " " + mot + ":"
+        Dim theLivreAEnvoyer As String = "@" + theAbrevLivre + Mid(passage, 4, passage.Length)
+        passage = Mid(passage, InStr(passage, " ") + 1, passage.Length)  'enleve le texte
+        passage = Mid(passage, 1, InStr(passage, ":") - 1)  'enleve le : backward.
+        Dim theVersetAEnvoyer As String = "@" + theAbrevLivre + " " + passage + ":"
         Dim theCommentaire As String = ""
         Dim theTotalChapitre As String = ""
 

@@ -1,13 +1,13 @@
 Partial Public Class frmReferences
     Inherits System.Windows.Forms.Form
 
-    Private Sub Ajouter_PHC(ByVal mot As String) 'Ajout de l'onglet PHC
+    Private Sub Ajouter_PHC(ByVal passage As String) 'Ajout de l'onglet PHC
         Dim SonChemin As String = ""
         EmplacementDuFichier(733, SonChemin)
 
         Dim MaLigne As String = ""
         Dim Mot_En As String = ""
-        Dim Mot_Abrev As String = Mid(mot, 1, 3)
+        Dim Mot_Abrev As String = Mid(passage, 1, 3)
 
         DecodeAbrev(Mot_En, Mot_Abrev)
         Dim Mot_En_tmp As String = ""
@@ -18,16 +18,16 @@ Partial Public Class frmReferences
 
         ' Recherche is the exact header to match. For "Gen 1:3" it is "@" plus the abbreviation
         ' plus " 1:3".
-        Dim Recherche As String = "@" + Mot_Abrev + Mid(mot, 4, mot.Length)
-        ' Reduces mot to the chapter, the text between the first space and the first colon. "Gen
-        ' 1:3" gives "1". mot must hold a colon, or Mid gets a length of -1 and throws before any
+        Dim Recherche As String = "@" + Mot_Abrev + Mid(passage, 4, passage.Length)
+        ' Reduces passage to the chapter, the text between the first space and the first colon. "Gen
+        ' 1:3" gives "1". passage must hold a colon, or Mid gets a length of -1 and throws before any
         ' reading starts.
-        mot = Mid(mot, InStr(mot, " ") + 1, mot.Length)
-        mot = Mid(mot, 1, InStr(mot, ":") - 1)
+        passage = Mid(passage, InStr(passage, " ") + 1, passage.Length)
+        passage = Mid(passage, 1, InStr(passage, ":") - 1)
 
         ' Recherche2 is only a prefix, "@" plus the abbreviation plus " 1:", so it matches every
         ' header in that chapter.
-        Dim Recherche2 As String = "@" + Mot_Abrev + " " + mot + ":"
+        Dim Recherche2 As String = "@" + Mot_Abrev + " " + passage + ":"
         Dim Present As String = ""
         Dim Resultat As String = ""
 
@@ -172,13 +172,13 @@ Fin:
 
     End Sub
 
-    Private Sub Ajouter_Pett(ByVal mot As String) 'Ajout de l'onglet PET
+    Private Sub Ajouter_Pett(ByVal passage As String) 'Ajout de l'onglet PET
         Dim SonChemin As String = ""
         EmplacementDuFichier(730, SonChemin)
 
         Dim MaLigne As String = ""
         Dim Mot_En As String = ""
-        Dim Mot_Abrev As String = Mid(mot, 1, 3)
+        Dim Mot_Abrev As String = Mid(passage, 1, 3)
 
         DecodeAbrev(Mot_En, Mot_Abrev)
         Dim Mot_En_tmp As String = ""
@@ -187,11 +187,11 @@ Fin:
 
         Mot_En_tmp = Mot_Abrev
 
-        Dim Recherche As String = "@" + Mot_Abrev + Mid(mot, 4, mot.Length)
-        mot = Mid(mot, InStr(mot, " ") + 1, mot.Length)
-        mot = Mid(mot, 1, InStr(mot, ":") - 1)
+        Dim Recherche As String = "@" + Mot_Abrev + Mid(passage, 4, passage.Length)
+        passage = Mid(passage, InStr(passage, " ") + 1, passage.Length)
+        passage = Mid(passage, 1, InStr(passage, ":") - 1)
 
-        Dim Recherche2 As String = "@" + Mot_Abrev + " " + mot + ":"
+        Dim Recherche2 As String = "@" + Mot_Abrev + " " + passage + ":"
         Dim Present As String = ""
         Dim Resultat As String = ""
 
@@ -311,13 +311,13 @@ Fin:
 
     End Sub
 
-    Private Sub Ajouter_Barnes(ByVal mot As String) 'Ajout de l'onglet Barnes Notes on the Old and New Testaments
+    Private Sub Ajouter_Barnes(ByVal passage As String) 'Ajout de l'onglet Barnes Notes on the Old and New Testaments
         Dim SonChemin As String = ""
         EmplacementDuFichier(727, SonChemin)
 
         Dim MaLigne As String = ""
         Dim Mot_En As String = ""
-        Dim Mot_Abrev As String = Mid(mot, 1, 3)
+        Dim Mot_Abrev As String = Mid(passage, 1, 3)
 
         DecodeAbrev(Mot_En, Mot_Abrev)
         Dim Mot_En_tmp As String = ""
@@ -326,11 +326,11 @@ Fin:
 
         Mot_En_tmp = Mot_Abrev
 
-        Dim Recherche As String = "@" + Mot_Abrev + Mid(mot, 4, mot.Length)
-        mot = Mid(mot, InStr(mot, " ") + 1, mot.Length)
-        mot = Mid(mot, 1, InStr(mot, ":") - 1)
+        Dim Recherche As String = "@" + Mot_Abrev + Mid(passage, 4, passage.Length)
+        passage = Mid(passage, InStr(passage, " ") + 1, passage.Length)
+        passage = Mid(passage, 1, InStr(passage, ":") - 1)
 
-        Dim Recherche2 As String = "@" + Mot_Abrev + " " + mot + ":"
+        Dim Recherche2 As String = "@" + Mot_Abrev + " " + passage + ":"
         Dim Present As String = ""
         Dim Resultat As String = ""
 

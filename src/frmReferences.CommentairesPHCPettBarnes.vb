@@ -8,27 +8,27 @@ Partial Public Class frmReferences
     ''' then any range in the same chapter that covers it. It formats them as HTML under a title and
     ''' saves the page.
     ''' </summary>
-    Private Sub Ajouter_PHC(ByVal mot As String)
+    Private Sub Ajouter_PHC(ByVal passage As String)
 
         Dim CheminCommentaire As String = ""
         EmplacementDuFichier(733, CheminCommentaire)
         Dim Verset As String = ""
         Dim MonBook As String = ""
         ' The book abbreviation is taken as exactly the first three characters of the reference.
-        Dim LivreFR As String = Mid(mot, 1, 3)
+        Dim LivreFR As String = Mid(passage, 1, 3)
         DecodeAbrev(MonBook, LivreFR)
         Dim LivreEN As String = ""
         LivresFRtoEN(MonBook, LivreFR)
         LivreEN = LivreFR
         ' The first three characters are swapped for the converted book name and the rest of the
         ' reference is kept. This must equal a trimmed header line exactly.
-        Dim MonNotesBook As String = String.Concat("@", LivreFR, Mid(mot, 4, mot.Length))
+        Dim MonNotesBook As String = String.Concat("@", LivreFR, Mid(passage, 4, passage.Length))
         ' For a reference ending " 3:15", this keeps "3:15" and the next line keeps "3", so the
         ' prefix becomes "@", the book name, " 3:". The reference needs a space and a colon.
         ' Without a colon, Mid gets a length of -1 and throws outside any Try.
-        mot = Mid(mot, InStr(mot, " ") + 1, mot.Length)
-        mot = Mid(mot, 1, InStr(mot, ":") - 1)
-        Dim MonNotesLivres As String = String.Concat("@", LivreFR, " ", mot, ":")
+        passage = Mid(passage, InStr(passage, " ") + 1, passage.Length)
+        passage = Mid(passage, 1, InStr(passage, ":") - 1)
+        Dim MonNotesLivres As String = String.Concat("@", LivreFR, " ", passage, ":")
         Dim MonNotes As String = ""
         Dim VerseText As String = ""
         Dim VersePath As String = ""
@@ -154,21 +154,21 @@ Partial Public Class frmReferences
     ''' Same steps as Ajouter_PHC. Only the file locations read and written, the title and the
     ''' anchor name differ.
     ''' </summary>
-    Private Sub Ajouter_Pett(ByVal mot As String)
+    Private Sub Ajouter_Pett(ByVal passage As String)
 
         Dim CheminCommentaire As String = ""
         EmplacementDuFichier(730, CheminCommentaire)
         Dim Verset As String = ""
         Dim MonBook As String = ""
-        Dim LivreFR As String = Mid(mot, 1, 3)
+        Dim LivreFR As String = Mid(passage, 1, 3)
         DecodeAbrev(MonBook, LivreFR)
         Dim LivreEN As String = ""
         LivresFRtoEN(MonBook, LivreFR)
         LivreEN = LivreFR
-        Dim MonNotesBook As String = String.Concat("@", LivreFR, Mid(mot, 4, mot.Length))
-        mot = Mid(mot, InStr(mot, " ") + 1, mot.Length)
-        mot = Mid(mot, 1, InStr(mot, ":") - 1)
-        Dim MonNotesLivres As String = String.Concat("@", LivreFR, " ", mot, ":")
+        Dim MonNotesBook As String = String.Concat("@", LivreFR, Mid(passage, 4, passage.Length))
+        passage = Mid(passage, InStr(passage, " ") + 1, passage.Length)
+        passage = Mid(passage, 1, InStr(passage, ":") - 1)
+        Dim MonNotesLivres As String = String.Concat("@", LivreFR, " ", passage, ":")
         Dim MonNotes As String = ""
         Dim VerseText As String = ""
         Dim VersePath As String = ""
@@ -267,20 +267,20 @@ Partial Public Class frmReferences
     ''' Same steps as Ajouter_PHC with its own file locations and title. It also colours lines
     ''' containing a hyphen green and resets to black after each period.
     ''' </summary>
-    Private Sub Ajouter_Barnes(ByVal mot As String)
+    Private Sub Ajouter_Barnes(ByVal passage As String)
         Dim CheminCommentaire As String = ""
         EmplacementDuFichier(727, CheminCommentaire)
         Dim Verset As String = ""
         Dim MonBook As String = ""
-        Dim LivreFR As String = Mid(mot, 1, 3)
+        Dim LivreFR As String = Mid(passage, 1, 3)
         DecodeAbrev(MonBook, LivreFR)
         Dim LivreEN As String = ""
         LivresFRtoEN(MonBook, LivreFR)
         LivreEN = LivreFR
-        Dim MonNotesBook As String = String.Concat("@", LivreFR, Mid(mot, 4, mot.Length))
-        mot = Mid(mot, InStr(mot, " ") + 1, mot.Length)
-        mot = Mid(mot, 1, InStr(mot, ":") - 1)
-        Dim MonNotesLivres As String = String.Concat("@", LivreFR, " ", mot, ":")
+        Dim MonNotesBook As String = String.Concat("@", LivreFR, Mid(passage, 4, passage.Length))
+        passage = Mid(passage, InStr(passage, " ") + 1, passage.Length)
+        passage = Mid(passage, 1, InStr(passage, ":") - 1)
+        Dim MonNotesLivres As String = String.Concat("@", LivreFR, " ", passage, ":")
         Dim MonNotes As String = ""
         Dim VerseText As String = ""
         Dim VersePath As String = ""

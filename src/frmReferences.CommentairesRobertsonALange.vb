@@ -3,7 +3,7 @@ Partial Public Class frmReferences
     Inherits System.Windows.Forms.Form
 
     ' ajoute une nouvelle entrée Robertson, Word Pictures 
-    Private Sub Ajouter_RWP(ByVal mot As String)
+    Private Sub Ajouter_RWP(ByVal passage As String)
         Dim fich As String
         fich = ""
 
@@ -21,13 +21,13 @@ Partial Public Class frmReferences
         nouvelleentree = ""
 
         Dim Abrev As String
-        Abrev = Mid(mot, 1, 3)
+        Abrev = Mid(passage, 1, 3)
         DecodeAbrev(nouvelleentree, Abrev)
 
         Dim refatrouver As String
         ' The decoded book name, then everything after the three-letter abbreviation, then "
         ' (rwp)". The suffix anchors the end, so 5:3 cannot match 5:30.
-        refatrouver = nouvelleentree & Mid(mot, 4, mot.Length) & " (rwp)"
+        refatrouver = nouvelleentree & Mid(passage, 4, passage.Length) & " (rwp)"
         Dim entreeexiste As String
         entreeexiste = ""
         Dim doc As String
@@ -133,7 +133,7 @@ Partial Public Class frmReferences
     End Sub
 
     ' ajoute une nouvelle entrée Glaire-Vigouroux
-    Private Sub Ajouter_GVN(ByVal mot As String)
+    Private Sub Ajouter_GVN(ByVal passage As String)
         Dim fich As String
         fich = ""
 
@@ -148,14 +148,14 @@ Partial Public Class frmReferences
         Dim nouvelleentree As String
         nouvelleentree = ""
         Dim Abrev As String
-        Abrev = Mid(mot, 1, 3)
+        Abrev = Mid(passage, 1, 3)
         DecodeAbrev(nouvelleentree, Abrev)
 
         Dim refatrouver As String
         refatrouver = "#" & nouvelleentree
         Dim verset As String
         ' " 5:3" becomes "5.3 ". The trailing space keeps 5.3 from matching 5.30.
-        verset = Trim(Mid(mot, 4, mot.Length)) & " "
+        verset = Trim(Mid(passage, 4, passage.Length)) & " "
         verset = Replace(verset, ":", ".")
 
         Dim entreeexiste As String
@@ -249,7 +249,7 @@ Partial Public Class frmReferences
 
 
     ' ajoute une nouvelle entrée Godet
-    Private Sub Ajouter_BibleAnnotee(ByVal mot As String)
+    Private Sub Ajouter_BibleAnnotee(ByVal passage As String)
 
         Dim fich As String
         fich = ""
@@ -264,13 +264,13 @@ Partial Public Class frmReferences
         Dim entreeexiste As String
         entreeexiste = ""
 
-        Abrev = Mid(mot, 1, 3)
+        Abrev = Mid(passage, 1, 3)
         DecodeAbrev(Livre, Abrev)
-        Chapitre = Mid(mot, InStr(mot, " ") + 1, mot.Length)
-        Chapitre = Mid(Chapitre, 1, InStr(mot, ":") - 1)
+        Chapitre = Mid(passage, InStr(passage, " ") + 1, passage.Length)
+        Chapitre = Mid(Chapitre, 1, InStr(passage, ":") - 1)
 
         Dim chapverse As String
-        chapverse = Mid(mot, InStr(mot, ":") + 1, mot.Length)
+        chapverse = Mid(passage, InStr(passage, ":") + 1, passage.Length)
 
         ' Cuts Chapitre at its colon, "5:3" becomes "5".
         If InStr(Chapitre, ":") <> 0 Then Chapitre = Mid(Chapitre, 1, InStr(Chapitre, ":") - 1)
@@ -499,7 +499,7 @@ Partial Public Class frmReferences
     End Sub
 
     ' ajoute une nouvelle entrée LANGE
-    Private Sub Ajouter_LANGE(ByVal mot As String)
+    Private Sub Ajouter_LANGE(ByVal passage As String)
 
         Dim fich As String
         fich = ""
@@ -510,7 +510,7 @@ Partial Public Class frmReferences
         Dim NT As String
         ' NT first holds the abbreviation, then ATouNT overwrites it with the testament that picks
         ' the file.
-        NT = Mid(mot, 1, 3)
+        NT = Mid(passage, 1, 3)
         DecodeAbrev(Livre, NT)
         ATouNT(Livre, NT)
 
@@ -522,14 +522,14 @@ Partial Public Class frmReferences
 
 
         ' Chargement dans Document du contenu du fichier 
-        mot = Replace(mot, "Phi", "Php")
+        passage = Replace(passage, "Phi", "Php")
         lecteur = New StreamReader(fich) ' StreamReader permet de lire un fichier.
         Dim ligne As String
         ligne = ""
         Dim lignerecherche As String
         ' "Mat 5:3" gives "Mat_5:3. " and lignedepart "Mat_". The trailing ". " keeps 5:3 from
         ' matching 5:30.
-        lignerecherche = mot & "."
+        lignerecherche = passage & "."
         lignerecherche = Replace(lignerecherche, " ", "_")
         lignerecherche = lignerecherche & " "
         Dim lignedepart As String

@@ -4,17 +4,17 @@ Partial Public Class frmReferences
     Inherits System.Windows.Forms.Form
 
     ''' <summary>
-    ''' Builds the Sutcliffe section for the reference in mot and saves it as an HTML page. mot must
+    ''' Builds the Sutcliffe section for the reference in passage and saves it as an HTML page. passage must
     ''' hold a three-letter book, a space, then chapter:verse, because the chapter is cut between
     ''' the first space and the colon. Without a colon, Mid gets a length of -1 and throws before
     ''' the Try.
     ''' </summary>
-    Private Sub Ajouter_Sutcliffe(ByVal mot As String)
+    Private Sub Ajouter_Sutcliffe(ByVal passage As String)
         Dim chemin As String = ""
         FctNavigationGenerale.EmplacementDuFichier(CStr(669), chemin)
         Dim leFichSUTt As New IO.StreamReader(chemin)
         Dim s As String = ""
-        Dim Livre As String = Mid(mot, 1, 3)
+        Dim Livre As String = Mid(passage, 1, 3)
         Dim ch As String = ""
         Dim LivreFR As String
         FctNavigationGenerale.DecodeAbrev(ch, Livre)
@@ -24,12 +24,12 @@ Partial Public Class frmReferences
 
         ' Example: for "Gen 12:3", the exact header sought is "@" & Livre & " 12:3". ChercheV
         ' below becomes "@" & Livre & " 12:", which every header of chapter 12 contains.
-        Dim cherche As String = "@" & Livre & Mid(mot, 4, mot.Length)
-        mot = Mid(mot, InStr(mot, " ") + 1, mot.Length)
-        mot = Mid(mot, 1, InStr(mot, ":") - 1)
+        Dim cherche As String = "@" & Livre & Mid(passage, 4, passage.Length)
+        passage = Mid(passage, InStr(passage, " ") + 1, passage.Length)
+        passage = Mid(passage, 1, InStr(passage, ":") - 1)
 
 
-        Dim ChercheV As String = "@" & Livre & " " & mot & ":"
+        Dim ChercheV As String = "@" & Livre & " " & passage & ":"
         Dim Trouvecommentaire As String = ""
         Dim monTexte As String = ""
         Dim chemin2 = ""
@@ -160,15 +160,15 @@ Bye:
     End Sub
 
     ''' <summary>
-    ''' Same search, precondition on mot, and formatting as Ajouter_Sutcliffe, but using the Turner
+    ''' Same search, precondition on passage, and formatting as Ajouter_Sutcliffe, but using the Turner
     ''' file and the anchor 'TUR'.
     ''' </summary>
-    Private Sub Ajouter_TurnerEphesiens(ByVal mot As String)
+    Private Sub Ajouter_TurnerEphesiens(ByVal passage As String)
         Dim chemin As String = ""
         FctNavigationGenerale.EmplacementDuFichier(CStr(672), chemin)
         Dim leFichSUTt As New IO.StreamReader(chemin)
         Dim s As String = ""
-        Dim Livre As String = Mid(mot, 1, 3)
+        Dim Livre As String = Mid(passage, 1, 3)
         Dim ch As String = ""
         Dim LivreFR As String
         FctNavigationGenerale.DecodeAbrev(ch, Livre)
@@ -178,12 +178,12 @@ Bye:
 
         ' Example: for "Eph 2:8", the exact header is "@" & Livre & " 2:8" and ChercheV is "@" &
         ' Livre & " 2:".
-        Dim cherche As String = "@" & Livre & Mid(mot, 4, mot.Length)
-        mot = Mid(mot, InStr(mot, " ") + 1, mot.Length)
-        mot = Mid(mot, 1, InStr(mot, ":") - 1)
+        Dim cherche As String = "@" & Livre & Mid(passage, 4, passage.Length)
+        passage = Mid(passage, InStr(passage, " ") + 1, passage.Length)
+        passage = Mid(passage, 1, InStr(passage, ":") - 1)
 
 
-        Dim ChercheV As String = "@" & Livre & " " & mot & ":"
+        Dim ChercheV As String = "@" & Livre & " " & passage & ":"
         Dim Trouvecommentaire As String = ""
         Dim monTexte As String = ""
         Dim chemin2 = ""
@@ -302,12 +302,12 @@ Bye:
     ''' trouvecbc becomes True only for an exact header; text taken from a range entry leaves it
     ''' False.
     ''' </summary>
-    Private Sub Ajouter_CBC(ByVal mot As String, ByRef trouvecbc As Boolean)
+    Private Sub Ajouter_CBC(ByVal passage As String, ByRef trouvecbc As Boolean)
         Dim chemin As String = ""
         FctNavigationGenerale.EmplacementDuFichier(CStr(666), chemin)
         Dim leFichCBCt As New IO.StreamReader(chemin)
         Dim s As String = ""
-        Dim Livre As String = Mid(mot, 1, 3)
+        Dim Livre As String = Mid(passage, 1, 3)
         Dim ch As String = ""
         Dim LivreFR As String
         FctNavigationGenerale.DecodeAbrev(ch, Livre)
@@ -317,12 +317,12 @@ Bye:
 
         ' Example: for "Rom 8:28", the exact header is "@" & Livre & " 8:28" and ChercheV is "@" &
         ' Livre & " 8:".
-        Dim cherche As String = "@" & Livre & Mid(mot, 4, mot.Length)
-        mot = Mid(mot, InStr(mot, " ") + 1, mot.Length)
-        mot = Mid(mot, 1, InStr(mot, ":") - 1)
+        Dim cherche As String = "@" & Livre & Mid(passage, 4, passage.Length)
+        passage = Mid(passage, InStr(passage, " ") + 1, passage.Length)
+        passage = Mid(passage, 1, InStr(passage, ":") - 1)
 
 
-        Dim ChercheV As String = "@" & Livre & " " & mot & ":"
+        Dim ChercheV As String = "@" & Livre & " " & passage & ":"
         Dim Trouvecommentaire As String = ""
         Dim monTexte As String = ""
         Dim chemin2 = ""

@@ -2,7 +2,7 @@ Partial Public Class frmReferences
 
 #Region "Dictionnaries"
 
-    Private Sub Ajouter_TurnerEphesiens(ByVal mot As String)
+    Private Sub Ajouter_TurnerEphesiens(ByVal passage As String)
 
         Dim EmpDoc As String = ""
         EmplacementDuFichier(CStr(672), EmpDoc)
@@ -10,7 +10,7 @@ Partial Public Class frmReferences
         Dim ligne As String = ""
 
         Dim MaLangue As String = ""
-        Dim MonAbrev As String = Mid(mot, 1, 3)
+        Dim MonAbrev As String = Mid(passage, 1, 3)
         DecodeAbrev(MaLangue, MonAbrev)
 
         Dim LivreFR As String = ""
@@ -20,14 +20,14 @@ Partial Public Class frmReferences
         ' swapped for the Bible's form before the range check.
         LivreFR = MonAbrev
 
-        ' mot is expected as a three-letter abbreviation, a space, then chapter:verse. For "Eph
+        ' passage is expected as a three-letter abbreviation, a space, then chapter:verse. For "Eph
         ' 2:8" this key is "@" & MonAbrev & " 2:8" and is matched whole against a trimmed line.
         ' The key built below is "@" & MonAbrev & " 2:" and is matched anywhere in a line.
-        Dim MonAbrev_Et_Chapitre As String = "@" & MonAbrev & Mid(mot, 4, mot.Length)
-        mot = Mid(mot, InStr(mot, " ") + 1, mot.Length)
+        Dim MonAbrev_Et_Chapitre As String = "@" & MonAbrev & Mid(passage, 4, passage.Length)
+        passage = Mid(passage, InStr(passage, " ") + 1, passage.Length)
         ' If no ':' follows the space, Mid gets a length of -1 and throws here, outside the Try.
-        mot = Mid(mot, 1, InStr(mot, ":") - 1)
-        Dim MonAbrev_Et_Chapitre_Et_Verset As String = "@" & MonAbrev & " " & mot & ":"
+        passage = Mid(passage, 1, InStr(passage, ":") - 1)
+        Dim MonAbrev_Et_Chapitre_Et_Verset As String = "@" & MonAbrev & " " & passage & ":"
 
         Dim mot_resultat As String = ""
 
@@ -166,7 +166,7 @@ Partial Public Class frmReferences
 
     End Sub
 
-    Private Sub Ajouter_CBC(ByVal mot As String, ByRef trouvecbc As Boolean)
+    Private Sub Ajouter_CBC(ByVal passage As String, ByRef trouvecbc As Boolean)
 
         Dim EmpDoc As String = ""
         EmplacementDuFichier(CStr(666), EmpDoc)
@@ -174,7 +174,7 @@ Partial Public Class frmReferences
         Dim ligne As String = ""
 
         Dim MaLangue As String = ""
-        Dim MonAbrev As String = Mid(mot, 1, 3)
+        Dim MonAbrev As String = Mid(passage, 1, 3)
         DecodeAbrev(MaLangue, MonAbrev)
 
         Dim LivreFR As String = ""
@@ -182,10 +182,10 @@ Partial Public Class frmReferences
 
         LivreFR = MonAbrev
 
-        Dim MonAbrev_Et_Chapitre As String = "@" & MonAbrev & Mid(mot, 4, mot.Length)
-        mot = Mid(mot, InStr(mot, " ") + 1, mot.Length)
-        mot = Mid(mot, 1, InStr(mot, ":") - 1)
-        Dim MonAbrev_Et_Chapitre_Et_Verset As String = "@" & MonAbrev & " " & mot & ":"
+        Dim MonAbrev_Et_Chapitre As String = "@" & MonAbrev & Mid(passage, 4, passage.Length)
+        passage = Mid(passage, InStr(passage, " ") + 1, passage.Length)
+        passage = Mid(passage, 1, InStr(passage, ":") - 1)
+        Dim MonAbrev_Et_Chapitre_Et_Verset As String = "@" & MonAbrev & " " & passage & ":"
 
         Dim mot_resultat As String = ""
 
@@ -305,7 +305,7 @@ Partial Public Class frmReferences
 
     End Sub
 
-    Private Sub Ajouter_Catena(ByVal mot As String)
+    Private Sub Ajouter_Catena(ByVal passage As String)
 
         '' OUVRIR CATENADOC + BIBLEDOC
         Dim EmplacementFichierBibleSelectionne As String = ""
@@ -323,12 +323,12 @@ Partial Public Class frmReferences
 
         '' BOUCLE
         Dim LangueUtilisateur As String = ""
-        Dim monabrev As String = Mid(mot, 1, 3)
+        Dim monabrev As String = Mid(passage, 1, 3)
         DecodeAbrev(LangueUtilisateur, monabrev)
         ' Catena keys use the form DecodeAbrev returns, with no LivresFRtoEN step. For "Eph 2:8",
         ' mot_temp is MonAbrev & " 2:8" and MonabrevEtchiffres is MonAbrev & " 2:".
-        Dim mot_temp As String = monabrev & Mid(mot, 4, mot.Length)
-        ' If mot has no ':', this is empty and every line holding "@" matches.
+        Dim mot_temp As String = monabrev & Mid(passage, 4, passage.Length)
+        ' If passage has no ':', this is empty and every line holding "@" matches.
         Dim MonabrevEtchiffres As String = Mid(mot_temp, 1, InStr(mot_temp, ":"))
         Dim mot_resultat As String = ""
         Dim mot_commentaire As String = ""
@@ -435,7 +435,7 @@ Partial Public Class frmReferences
         End Try
     End Sub
 
-    Private Sub Ajouter_VWS(ByVal mot As String)
+    Private Sub Ajouter_VWS(ByVal passage As String)
 
         Dim EmpDoc As String = ""
         EmplacementDuFichier(CStr(364), EmpDoc)
@@ -444,12 +444,12 @@ Partial Public Class frmReferences
         Dim ligne As String = ""
 
         Dim MaLangue As String = ""
-        Dim MonAbrev As String = Mid(mot, 1, 3)
+        Dim MonAbrev As String = Mid(passage, 1, 3)
         DecodeAbrev(MaLangue, MonAbrev)
         LivresFRtoEN(MaLangue, MonAbrev)
 
         ' Only an exact single-verse header matches; range entries are never checked in this file.
-        Dim mot_temp As String = "@" & MonAbrev & Mid(mot, 4, mot.Length)
+        Dim mot_temp As String = "@" & MonAbrev & Mid(passage, 4, passage.Length)
 
         Dim mot_resultat As String = ""
         Dim mot_commentaire As String = ""

@@ -3,7 +3,7 @@ Imports System.IO
 Partial Public Class frmReferences
     Inherits System.Windows.Forms.Form
 
-    Private Sub Ajouter_Whedon(ByVal mot As String)
+    Private Sub Ajouter_Whedon(ByVal passage As String)
 
         Dim ficNotesversets As String = ""
         EmplacementDuFichier(693, ficNotesversets)
@@ -11,7 +11,7 @@ Partial Public Class frmReferences
         Dim texte As String = ""
 
         Dim code1 As String = ""
-        Dim abrev As String = Mid$(mot, 1, 3)
+        Dim abrev As String = Mid$(passage, 1, 3)
         DecodeAbrev(code1, abrev)
 
         Dim lgEN As String = ""
@@ -20,16 +20,16 @@ Partial Public Class frmReferences
         ' from this form.
         lgEN = abrev
 
-        ' Only the first three characters of mot are taken as the book, and the rest is kept as
-        ' is. For mot "Gen 3:15" and abbreviation A, the exact header is "@A 3:15" and compare2
+        ' Only the first three characters of passage are taken as the book, and the rest is kept as
+        ' is. For passage "Gen 3:15" and abbreviation A, the exact header is "@A 3:15" and compare2
         ' becomes "@A 3:", which matches any header in chapter 3.
-        Dim sVO1 As String = "@" & abrev & Mid$(mot, 4, mot.Length)
+        Dim sVO1 As String = "@" & abrev & Mid$(passage, 4, passage.Length)
 
-        mot = Mid$(mot, InStr(mot, " ") + 1, mot.Length)
-        ' mot must hold a space and then a colon. With no colon, InStr gives 0, so Mid gets a
+        passage = Mid$(passage, InStr(passage, " ") + 1, passage.Length)
+        ' passage must hold a space and then a colon. With no colon, InStr gives 0, so Mid gets a
         ' length of -1 and throws, and nothing here catches it.
-        mot = Mid$(mot, 1, InStr(mot, ":") - 1)
-        Dim compare2 As String = "@" & abrev & " " & mot & ":"
+        passage = Mid$(passage, 1, InStr(passage, ":") - 1)
+        Dim compare2 As String = "@" & abrev & " " & passage & ":"
 
         Dim RetVal As String = ""
         Dim entryText2 As String = ""
@@ -189,7 +189,7 @@ Partial Public Class frmReferences
 
     End Sub
 
-    Private Sub Ajouter_Scofield(ByVal mot As String)
+    Private Sub Ajouter_Scofield(ByVal passage As String)
 
         Dim ficNotesversets As String = ""
         EmplacementDuFichier(690, ficNotesversets)
@@ -197,18 +197,18 @@ Partial Public Class frmReferences
         Dim texte As String = ""
 
         Dim code1 As String = ""
-        Dim abrev As String = Mid$(mot, 1, 3)
+        Dim abrev As String = Mid$(passage, 1, 3)
         DecodeAbrev(code1, abrev)
         Dim lgEN As String = ""
         LivresFRtoEN(code1, abrev)
 
         lgEN = abrev
-        Dim sVO1 As String = "@" & abrev & Mid$(mot, 4, mot.Length)
+        Dim sVO1 As String = "@" & abrev & Mid$(passage, 4, passage.Length)
 
 
-        mot = Mid$(mot, InStr(mot, " ") + 1, mot.Length)
-        mot = Mid$(mot, 1, InStr(mot, ":") - 1)
-        Dim compare2 As String = "@" & abrev & " " & mot & ":"
+        passage = Mid$(passage, InStr(passage, " ") + 1, passage.Length)
+        passage = Mid$(passage, 1, InStr(passage, ":") - 1)
+        Dim compare2 As String = "@" & abrev & " " & passage & ":"
 
         Dim RetVal As String = ""
         Dim entryText2 As String = ""
@@ -339,7 +339,7 @@ Partial Public Class frmReferences
 
     End Sub
 
-    Private Sub Ajouter_Gaebelein(ByVal mot As String)
+    Private Sub Ajouter_Gaebelein(ByVal passage As String)
 
         Dim ficNotesversets As String = ""
         EmplacementDuFichier(684, ficNotesversets)
@@ -347,18 +347,18 @@ Partial Public Class frmReferences
         Dim texte As String = ""
 
         Dim code1 As String = ""
-        Dim abrev As String = Mid$(mot, 1, 3)
+        Dim abrev As String = Mid$(passage, 1, 3)
         DecodeAbrev(code1, abrev)
 
         Dim lgEN As String = ""
         LivresFRtoEN(code1, abrev)
 
         lgEN = abrev
-        Dim sVO1 As String = "@" & abrev & Mid$(mot, 4, mot.Length)
+        Dim sVO1 As String = "@" & abrev & Mid$(passage, 4, passage.Length)
 
-        mot = Mid$(mot, InStr(mot, " ") + 1, mot.Length)
-        mot = Mid$(mot, 1, InStr(mot, ":") - 1)
-        Dim compare2 As String = "@" & abrev & " " & mot & ":"
+        passage = Mid$(passage, InStr(passage, " ") + 1, passage.Length)
+        passage = Mid$(passage, 1, InStr(passage, ":") - 1)
+        Dim compare2 As String = "@" & abrev & " " & passage & ":"
 
         Dim entryText2 As String = ""
         Dim RetVal As String = ""

@@ -529,10 +529,10 @@ Partial Public Class frmReferences
     End Sub
 
     ''' <summary>
-    ''' Captures the Keil &amp; Delitzsch entry for mot up to the next verse, formats it, and saves
+    ''' Captures the Keil &amp; Delitzsch entry for passage up to the next verse, formats it, and saves
     ''' it to the document located by 494.
     ''' </summary>
-    Private Sub Ajouter_KAD(ByVal mot As String)
+    Private Sub Ajouter_KAD(ByVal passage As String)
         ' on ajoute une reference à keil et delitzsch.
 
         Dim emp As String = ""
@@ -541,9 +541,9 @@ Partial Public Class frmReferences
         Dim phr As String = ""
         Dim abrev As String = ""
 
-        Dim lbr As String = Mid(mot, 1, 3)
+        Dim lbr As String = Mid(passage, 1, 3)
         ' The arguments are passed as (abrev, lbr), with lbr holding the first three characters of
-        ' mot.
+        ' passage.
         Call DecodeAbrev(abrev, lbr)
 
         lbr = lbr.ToLower
@@ -560,16 +560,16 @@ Partial Public Class frmReferences
         ' get the right vers
         Dim ver As String = ""
         Try
-            ' The stop marker is the next verse. For mot "1sa 3:4", Val("4") + 1 = 5 gives "#005".
+            ' The stop marker is the next verse. For passage "1sa 3:4", Val("4") + 1 = 5 gives "#005".
             ' For verse 12 it gives "#0013".
-            Dim i As Integer = Val(Mid(mot, InStr(mot, ":") + 1, mot.Length)) + 1
+            Dim i As Integer = Val(Mid(passage, InStr(passage, ":") + 1, passage.Length)) + 1
             ver = "#00" & i.ToString
         Catch ex As Exception
         End Try
 
-        ' From character 5 on, mot holds chapter:verse. For "1sa 3:4" the search text is "sa1
+        ' From character 5 on, passage holds chapter:verse. For "1sa 3:4" the search text is "sa1
         ' 3:4</A>".
-        Dim ajout As String = LCase(Trim(lbr)) & " " & Mid(mot, 5, mot.Length) & "</A>"
+        Dim ajout As String = LCase(Trim(lbr)) & " " & Mid(passage, 5, passage.Length) & "</A>"
         Dim comparaison As String = ""
         Dim str_cap As String = ""
 

@@ -667,10 +667,10 @@ ESSEULER:
     End Sub
 
     ''' <summary>
-    ''' Extracts the Keil &amp; Delitzsch passage for mot, turns it into HTML and saves it to the
-    ''' KAD template. mot is read as a three-letter abbreviation, a separator, then chapter:verse.
+    ''' Extracts the Keil &amp; Delitzsch passage for passage, turns it into HTML and saves it to the
+    ''' KAD template. passage is read as a three-letter abbreviation, a separator, then chapter:verse.
     ''' </summary>
-    Private Sub Ajouter_KAD(ByVal mot As String)
+    Private Sub Ajouter_KAD(ByVal passage As String)
 
         Dim check As String = ""
 
@@ -680,7 +680,7 @@ ESSEULER:
         Dim ligneLue As String = ""
         Dim verstete As String = ""
         Dim verstete2, verstete3, verstete4 As String
-        verstete4 = Mid(mot, 1, 3)
+        verstete4 = Mid(passage, 1, 3)
         fctNavigationGenerale.DecodeAbrev(verstete, verstete4)
         ' Lowercasing must come first because the replacements below only match lowercase. They
         ' map the abbreviation to the spelling used in the commentary file.
@@ -699,7 +699,7 @@ ESSEULER:
             ' codeintro is the marker of the following verse. For "Gen 1:3", Val reads 3 and the
             ' marker is "#004"; for verse 12 it is "#0013", because "00" is not padded to a fixed
             ' width. If the conversion throws, codeintro stays empty.
-            versetSuivant = CInt(Val(Mid(mot, InStr(mot, ":") + 1, mot.Length)) + 1)
+            versetSuivant = CInt(Val(Mid(passage, InStr(passage, ":") + 1, passage.Length)) + 1)
             codeintro = "#00" & versetSuivant.ToString
         Catch ex As Exception
 
@@ -707,7 +707,7 @@ ESSEULER:
 
         ' Mid from position 5 takes everything after a three-letter abbreviation and one
         ' separator, for example "1:3" from "Gen 1:3".
-        verstete2 = Trim(verstete4).ToLower & " " & Mid(mot, 5, mot.Length) & "</A>"
+        verstete2 = Trim(verstete4).ToLower & " " & Mid(passage, 5, passage.Length) & "</A>"
         verstete3 = ""
 
         Try

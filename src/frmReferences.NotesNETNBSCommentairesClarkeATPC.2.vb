@@ -10,10 +10,10 @@ Partial Public Class frmReferences
 #Region "NET Notes"
 
     ''' <summary>
-    ''' Looks up the NET Bible note line for the verse key in mot, turns its markup into HTML and
+    ''' Looks up the NET Bible note line for the verse key in passage, turns its markup into HTML and
     ''' saves it as the page section under the NET Bible heading.
     ''' </summary>
-    Private Sub Ajouter_NETNotes(ByVal mot As String)
+    Private Sub Ajouter_NETNotes(ByVal passage As String)
 
         Dim origPath As String = ""
 
@@ -26,7 +26,7 @@ Partial Public Class frmReferences
         Dim Ligne As String = ""
         ' The trailing space stops a verse key from matching a longer one that starts the same
         ' way: "Gen 1:1 " does not match a line starting "Gen 1:10".
-        Dim mot_find As String = mot & " "
+        Dim mot_find As String = passage & " "
         Dim entrée_trouvée As String = ""
         Dim lien_vers_suivante As String = ""
         Dim texte As String
@@ -138,13 +138,13 @@ Partial Public Class frmReferences
     ''' Reads the NBS notes for the verse from the book's own file, inserts pictures and saves the
     ''' section; nothing is saved when the book file is missing.
     ''' </summary>
-    Private Sub Ajouter_NBSNotes(ByVal mot As String)
+    Private Sub Ajouter_NBSNotes(ByVal passage As String)
 
         Dim origPath As String = ""
         EmplacementDuFichier(391, origPath) '//\resources\NBS Notes\
 
         Dim livre_nbs As String = ""
-        DecodeAbrev(livre_nbs, Mid(mot, 1, 3))
+        DecodeAbrev(livre_nbs, Mid(passage, 1, 3))
         origPath = origPath & "\" & livre_nbs & ".txt"
 
         ' With no book file, nothing is written for this section.
@@ -154,7 +154,7 @@ Partial Public Class frmReferences
         Dim Ligne As String = ""
         ' Characters from the fourth on form the verse part; the first three only choose the book
         ' file.
-        Dim mot_recherche As String = Mid(mot, 4, mot.Length) & " (NBS_Notes)"
+        Dim mot_recherche As String = Mid(passage, 4, passage.Length) & " (NBS_Notes)"
         Dim mot_trouve As String = ""
         Dim résultats As String = ""
         Dim lien_vers_suivante As String = ""
@@ -295,7 +295,7 @@ Partial Public Class frmReferences
     ''' Reads the Clarke entry for the verse: the lines after the matching "@" header, up to the
     ''' next header.
     ''' </summary>
-    Private Sub Ajouter_CLARKE(ByVal mot As String)
+    Private Sub Ajouter_CLARKE(ByVal passage As String)
 
         Dim origPath As String = ""
 
@@ -305,12 +305,12 @@ Partial Public Class frmReferences
 
         Dim Ligne As String = ""
         Dim Abrev As String = ""
-        Dim Livre As String = Mid(mot, 1, 3)
+        Dim Livre As String = Mid(passage, 1, 3)
         DecodeAbrev(Abrev, Livre)
         LivresFRtoEN(Abrev, Livre)
         ' The search key is "@" followed by the book code as left by DecodeAbrev and LivresFRtoEN,
-        ' then the rest of mot from its fourth character.
-        Dim mot_find As String = "@" & Livre & Mid(mot, 4, mot.Length)
+        ' then the rest of passage from its fourth character.
+        Dim mot_find As String = "@" & Livre & Mid(passage, 4, passage.Length)
         Dim entrée_trouvée As String = ""
         Dim lien_vers_suivante As String = ""
         Dim texte As String
@@ -397,7 +397,7 @@ Partial Public Class frmReferences
 
 #Region "Calvin Commentaires"
 
-    Private Sub Ajouter_CALVIN(ByVal mot As String)
+    Private Sub Ajouter_CALVIN(ByVal passage As String)
 
         Dim origPath As String = ""
 
@@ -407,12 +407,12 @@ Partial Public Class frmReferences
 
         Dim Ligne As String = ""
         Dim Abrev As String = ""
-        Dim Livre As String = Mid(mot, 1, 3)
+        Dim Livre As String = Mid(passage, 1, 3)
         DecodeAbrev(Abrev, Livre)
         LivresFRtoEN(Abrev, Livre)
         ' Same key format as the Clarke file: "@", the book code left by DecodeAbrev and
-        ' LivresFRtoEN, then the verse part of mot.
-        Dim mot_find As String = "@" & Livre & Mid(mot, 4, mot.Length)
+        ' LivresFRtoEN, then the verse part of passage.
+        Dim mot_find As String = "@" & Livre & Mid(passage, 4, passage.Length)
         Dim entrée_trouvée As String = ""
         Dim lien_vers_suivante As String = ""
         Dim texte As String
@@ -497,7 +497,7 @@ Partial Public Class frmReferences
     ''' <summary>
     ''' Reads the Pulpit Commentary lines after the exact verse header, up to the next verse header.
     ''' </summary>
-    Private Sub Ajouter_TPC(ByVal mot As String)
+    Private Sub Ajouter_TPC(ByVal passage As String)
 
         Dim origPath As String = ""
 
@@ -506,9 +506,9 @@ Partial Public Class frmReferences
         Dim srContenu As StreamReader = New StreamReader(origPath)
 
         Dim Ligne As String = ""
-        ' The fourth character of mot is replaced by "_": "Gen 1:1" becomes "Gen_1:1". The file
+        ' The fourth character of passage is replaced by "_": "Gen 1:1" becomes "Gen_1:1". The file
         ' line must equal this key exactly once trimmed.
-        Dim mot_find As String = Mid(mot, 1, 3) & "_" & Mid(mot, 5, mot.Length)
+        Dim mot_find As String = Mid(passage, 1, 3) & "_" & Mid(passage, 5, passage.Length)
         Dim entrée_trouvée As String = ""
         Dim lien_vers_suivante As String = ""
         Dim texte As String

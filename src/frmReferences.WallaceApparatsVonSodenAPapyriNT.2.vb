@@ -7,17 +7,17 @@ Partial Public Class frmReferences
 #Region "Apparat critique"
 
     ''' <summary>
-    ''' Collects the block under the header "@" &amp; mot in file 555, colours it and saves it with
+    ''' Collects the block under the header "@" &amp; passage in file 555, colours it and saves it with
     ''' a title to the path given by 556.
     ''' </summary>
-    Private Sub Ajouter_WallaceRevelation(ByVal mot As String)
+    Private Sub Ajouter_WallaceRevelation(ByVal passage As String)
         Dim Emplacement_Fichier_Apparat_Verset As String = ""
-        Dim Verset As String = Mid(mot, InStr(mot, Chr(58)) + 1, mot.Length)
+        Dim Verset As String = Mid(passage, InStr(passage, Chr(58)) + 1, passage.Length)
 
         fctNavigationGenerale.EmplacementDuFichier(555, Emplacement_Fichier_Apparat_Verset)
         Dim MonStreamReader_BDD_AV = New System.IO.StreamReader(Emplacement_Fichier_Apparat_Verset)
         Dim MonEnregFichier_BDD_AV As String = ""
-        Dim mvs As String = "@" & mot
+        Dim mvs As String = "@" & passage
         Dim vsfinal As String = ""
         Dim morceau_verset As String = ""
         Dim referencevst As String = ""

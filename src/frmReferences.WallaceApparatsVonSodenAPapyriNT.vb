@@ -3,19 +3,19 @@ Imports System.IO
 Partial Public Class frmReferences
     Inherits System.Windows.Forms.Form
 
-    Private Sub Ajouter_WallaceRevelation(ByVal mot As String)
+    Private Sub Ajouter_WallaceRevelation(ByVal passage As String)
         Dim emp26 As String = ""
 
-        Dim num_mot = Mid(mot, InStr(mot, ":") + 1, mot.Length)
+        Dim num_mot = Mid(passage, InStr(passage, ":") + 1, passage.Length)
 
         'Lire le numéro dans le fichier de Wallace
         EmplacementDuFichier(555, emp26)
         Dim Wallace As New StreamReader(emp26)
 
         Dim lect_Wallace As String = ""
-        ' An entry starts with a header line equal to "@" plus mot. The match is exact, with no
+        ' An entry starts with a header line equal to "@" plus passage. The match is exact, with no
         ' trimming.
-        Dim mot_Wallace As String = "@" + mot
+        Dim mot_Wallace As String = "@" + passage
         Dim entree As String = ""
         Dim Resultat_Wallace As String = ""
 
