@@ -20,12 +20,12 @@ Partial Public Class frmMain
         Dim strTitreDeCetteRecherche As String = "VVF - Versions françaises : " & strLivre & " " & strChap & ":" & strVers
 
         ' If a window for this exact passage is already open, nothing is started again.
-        Dim ff As Form
-        For Each ff In MdiChildren
-            If ff.Text = strTitreDeCetteRecherche Then
+        Dim fenetre As Form
+        For Each fenetre In MdiChildren
+            If fenetre.Text = strTitreDeCetteRecherche Then
                 Exit Sub
             End If
-        Next ff
+        Next fenetre
 
         ' RunWorkerAsync throws while the worker is busy, so a click during a search is ignored.
         If bgw_VVF.IsBusy <> True Then
@@ -251,12 +251,12 @@ suite:
 
         Dim strTitreDeCetteRecherche As String = "VGH - Versions anciennes : " & strLivre & " " & strChap & ":" & strVers
 
-        Dim ff As Form
-        For Each ff In MdiChildren
-            If ff.Text = strTitreDeCetteRecherche Then
+        Dim fenetre As Form
+        For Each fenetre In MdiChildren
+            If fenetre.Text = strTitreDeCetteRecherche Then
                 Exit Sub
             End If
-        Next ff
+        Next fenetre
 
         If bgw_VA.IsBusy <> True Then
             Info.Text = "Recherche dans : Versions anciennes..."
