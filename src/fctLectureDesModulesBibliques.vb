@@ -1177,9 +1177,9 @@ Module fctLectureDesModulesBibliques
                 Exit Sub
             End If
             Dim appel As Boolean = False
-            Dim vv As String = ""
+            Dim corpusDefaut As String = ""
             Dim reference As String = ""
-            AppelDeFonction_BLR(mot, appel, reference, vv)
+            AppelDeFonction_BLR(mot, appel, reference, corpusDefaut)
             If appel Then Exit Sub
 
             Dim longueur As Integer = mot.Length
@@ -1208,7 +1208,7 @@ Module fctLectureDesModulesBibliques
     Sub RechercherVersetDepuisMain(ByVal mot As String)
 
         Dim devine_lenom As String = ""
-        Dim tva As String = ""
+        Dim numVerset As String = ""
         Dim verse As String = ""
         'Oter les espaces qui traînent.
         Try
@@ -1232,13 +1232,13 @@ Module fctLectureDesModulesBibliques
             mot = Replace(mot, "2 ", "2")
             mot = Replace(mot, "3 ", "3")
             mot = Replace(mot, "4 ", "4")
-            tva = Mid(mot, InStr(mot, ":") + 1, mot.Length)
-            tva = tva
+            numVerset = Mid(mot, InStr(mot, ":") + 1, mot.Length)
+            numVerset = numVerset
             verse = Mid(mot, InStr(mot, " ") + 1, Len(mot))
             verse = Trim(verse)
             verse = Mid(verse, 1, InStr(verse, ":") - 1)
             frmMain.txtChapitre.Text = verse
-            frmMain.txtVerset.Text = tva
+            frmMain.txtVerset.Text = numVerset
             'Affichage
             frmMain.txtConcordance.Text = ""
             frmMain.Info.Text = ""
@@ -1247,7 +1247,7 @@ Module fctLectureDesModulesBibliques
             fctGestionDesErreurs.BP_Log(ex.Message & ex.StackTrace)
         End Try
 
-        frmMain.Aller_Au_Verset_Indique(devine_lenom, verse, tva)
+        frmMain.Aller_Au_Verset_Indique(devine_lenom, verse, numVerset)
 
     End Sub
     ''' <summary>
@@ -1325,7 +1325,7 @@ Module fctLectureDesModulesBibliques
         'Déclaration
         Dim texte0 As String = ""
         Dim texte1 As String = ""
-        Dim varur As String = ""
+        Dim lecon_dss As String = ""
         Dim trouve As Boolean = False
         Dim texte2 As String = ""
         Dim txt_dss_affichage As String = ""
@@ -1355,24 +1355,24 @@ Module fctLectureDesModulesBibliques
                         ligne_s = Mid(ligne_s, InStr(ligne_s, ",") + 1, ligne_s.Length)
                         ' The scroll reading keeps its trailing comma. The commas are removed
                         ' after the line breaks become "<br>".
-                        varur = Mid(ligne_s, 1, InStr(ligne_s, ","))
-                        varur = varur
-                        If varur = "," Then varur = "-"
+                        lecon_dss = Mid(ligne_s, 1, InStr(ligne_s, ","))
+                        lecon_dss = lecon_dss
+                        If lecon_dss = "," Then lecon_dss = "-"
                         '1-Compter les variantes TMB/PS
                         If texte0 <> texte1 Then
                             nbre_variantes = nbre_variantes + 1
                             texte0 = "<font color = 'red'>" & texte0 & "</font>"
                         End If
 
-                        If varur <> "-" Then
+                        If lecon_dss <> "-" Then
                             variantes_dss = variantes_dss + 1
-                            varur = "<font color = 'red'>" & varur & "</font>"
+                            lecon_dss = "<font color = 'red'>" & lecon_dss & "</font>"
                         End If
                         rtfps = rtfps & " " & texte0
                         texte2 = texte2 & " " & texte1
                         txt_ps = txt_ps & vbNewLine & texte0 'Afficher uni dans frmPS
                         txt_tm = txt_tm & vbNewLine & texte1 'Txt html dans frmTM
-                        txt_dss_affichage = txt_dss_affichage & vbNewLine & varur 'Node filter.
+                        txt_dss_affichage = txt_dss_affichage & vbNewLine & lecon_dss 'Node filter.
 
                         'On parcourt les autres verses.
                         Do While True
@@ -1386,25 +1386,25 @@ Module fctLectureDesModulesBibliques
                             ligne_s = Mid(ligne_s, InStr(ligne_s, ",") + 1, ligne_s.Length)
                             texte1 = Mid(ligne_s, 1, InStr(ligne_s, ",") - 1)
                             ligne_s = Mid(ligne_s, InStr(ligne_s, ",") + 1, ligne_s.Length)
-                            varur = Mid(ligne_s, 1, InStr(ligne_s, ","))
-                            varur = varur
-                            If varur = "," Then varur = "-"
+                            lecon_dss = Mid(ligne_s, 1, InStr(ligne_s, ","))
+                            lecon_dss = lecon_dss
+                            If lecon_dss = "," Then lecon_dss = "-"
 
                             '1-Compter les variantes TMB/PS
                             If texte0 <> texte1 Then
                                 nbre_variantes = nbre_variantes + 1
                                 texte0 = "<font color = 'red'>" & texte0 & "</font>"
                             End If
-                            If varur <> "-" Then
+                            If lecon_dss <> "-" Then
                                 variantes_dss = variantes_dss + 1
-                                varur = "<font color = 'red'>" & varur & "</font>"
+                                lecon_dss = "<font color = 'red'>" & lecon_dss & "</font>"
                             End If
                             rtfps = rtfps & " " & texte0
                             texte2 = texte2 & " " & texte1
 
                             txt_ps = txt_ps & vbNewLine & texte0 'Afficher uni dans frmPS
                             txt_tm = txt_tm & vbNewLine & texte1 'Txt html dans frmTM
-                            txt_dss_affichage = txt_dss_affichage & vbNewLine & varur 'Node filter.
+                            txt_dss_affichage = txt_dss_affichage & vbNewLine & lecon_dss 'Node filter.
                         Loop
                     End If
                 Loop
@@ -1578,10 +1578,10 @@ Module fctLectureDesModulesBibliques
 
         'Ferme Panel de commentaire et Panel d'Exégèse si ouverts.
         'Vérifier si panel de commentaire ouvert
-        Dim ff As Form() = frmMain.MdiChildren
+        Dim fenetresFilles As Form() = frmMain.MdiChildren
         Dim f As Form
         Dim nom As String
-        For Each f In ff
+        For Each f In fenetresFilles
             nom = f.Text
             If InStr(nom, "Commentaire : " & reference) <> Nothing Then
                 panel_com = True
