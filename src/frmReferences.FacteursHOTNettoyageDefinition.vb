@@ -17,8 +17,8 @@ Partial Public Class frmReferences
         Dim tmp As String = ""
         ' The array is split before the loop, so reusing fac for each link does not disturb the
         ' numbers still to process.
-        For hh As Integer = LBound(facteurs) To UBound(facteurs) 'Boucle sur chacun des groupes obtenus
-            tmp = facteurs(hh)
+        For iFacteur As Integer = LBound(facteurs) To UBound(facteurs) 'Boucle sur chacun des groupes obtenus
+            tmp = facteurs(iFacteur)
             'renvoyer une info-bulle sur chaque facteur sélectionné à partir de la table xHOT
             Select Case tmp     'v. Table ci-dessous pour les facteurs avec leur texte donné
                 Case "1"
