@@ -12,13 +12,13 @@ Partial Public Class frmMain
         Dim cheminAlford As String = ""
         EmplacementDuFichier(723, cheminAlford)
         Dim LigneDuFichier As String = ""
-        Dim aa As String = ""
+        Dim livre As String = ""
         ' For "Rom 8:28" this is "Rom". After LivresFRtoEN the lookups are built from the
         ' converted form, shown here as XXX: "@XXX 8", "@XXX 8:28" and "@XXX 8:".
         Dim abrev2 As String = Mid(mot, 1, 3)
-        DecodeAbrev(aa, abrev2)
+        DecodeAbrev(livre, abrev2)
         Dim EN As String = ""
-        LivresFRtoEN(aa, abrev2)
+        LivresFRtoEN(livre, abrev2)
         ' EN keeps the converted abbreviation, because abrev2 is overwritten later when range
         ' headings are handled.
         EN = abrev2
@@ -98,11 +98,11 @@ Partial Public Class frmMain
                 ElseIf InStr(LigneDuFichier, reference_verset) <> 0 And InStr(LigneDuFichier, "-") <> 0 Then
                     LigneDuFichier = Replace(LigneDuFichier, "@", "")
                     Ligneencours = Replace(reference_chapitre, "@", "")
-                    ' abrev2 is cleared and refilled by DecodeAbrev from aa. The EN form is then
+                    ' abrev2 is cleared and refilled by DecodeAbrev from livre. The EN form is then
                     ' replaced in both strings, so the heading and the current reference reach the
                     ' range check with the same book form.
                     abrev2 = ""
-                    DecodeAbrev(aa, abrev2)
+                    DecodeAbrev(livre, abrev2)
                     LigneDuFichier = Replace(LigneDuFichier, EN, abrev2)
                     Ligneencours = Replace(Ligneencours, EN, abrev2)
 
