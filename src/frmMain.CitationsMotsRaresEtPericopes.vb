@@ -469,7 +469,7 @@ Partial Public Class frmMain
         Call DecodeAbrev(livre, abrev)
         ligne_clé = abrev & " " & chapitre & ":"
 
-        Dim viii As Integer
+        Dim iVers As Integer
         Dim v, p As String
         p = ""
         v = ""
@@ -482,9 +482,9 @@ Partial Public Class frmMain
         p = ""
         'p est la page ! vers est le tableau des versets !
 
-        For viii = LBound(vers) To UBound(vers)
+        For iVers = LBound(vers) To UBound(vers)
 
-            v = vers(viii)
+            v = vers(iVers)
             v = Replace(v, Chr(10), "")
             If InStr(v, " instances") <> 0 Then
                 nverset = Trim(Mid(v, 1, InStr(v, " ") - 1))
