@@ -9,53 +9,53 @@ Partial Public Class frmMain
         ' Codes are split on "," only, so "1, 4" yields " 4", which falls to Case Else and is
         ' dropped.
         listfac = fac.Split(",")
-        Dim facz As String = ""
-        For Each but As String In listfac
-            Select Case but
+        Dim liensFacteurs As String = ""
+        For Each codeFacteur As String In listfac
+            Select Case codeFacteur
                 Case "1"
-                    fac = "<a href = '#' title = '" + "Facteur 1 = Appréciation : Etroitesse de la base d`une variante textuelle (HOTTP 1 : xxiii)" + "'>" + but + "</a>"
+                    fac = "<a href = '#' title = '" + "Facteur 1 = Appréciation : Etroitesse de la base d`une variante textuelle (HOTTP 1 : xxiii)" + "'>" + codeFacteur + "</a>"
                 Case "2"
-                    fac = "<a href = '#' title = '" + "Facteur 2 = Appréciation : Largeur trompeuse de la base d`une variante textuelle (HOTTP 1 : xxiii)" + "'>" + but + "</a>"
+                    fac = "<a href = '#' title = '" + "Facteur 2 = Appréciation : Largeur trompeuse de la base d`une variante textuelle (HOTTP 1 : xxiii)" + "'>" + codeFacteur + "</a>"
                 Case "3"
-                    fac = "<a href = '#' title = '" + "Facteur 3 = Appréciation : Dépendance de diverses formes textuelles à l`égard d`une forme unique plus primitive (HOTTP 1 : xxiii)" + "'>" + but + "</a>"
+                    fac = "<a href = '#' title = '" + "Facteur 3 = Appréciation : Dépendance de diverses formes textuelles à l`égard d`une forme unique plus primitive (HOTTP 1 : xxiii)" + "'>" + codeFacteur + "</a>"
                 Case "4"
-                    fac = "<a href = '#' title = '" + "Facteur 4 = Modification : Simplification du texte (leçon plus facile) (HOTTP 1 : xxiv)" + "'>" + but + "</a>"
+                    fac = "<a href = '#' title = '" + "Facteur 4 = Modification : Simplification du texte (leçon plus facile) (HOTTP 1 : xxiv)" + "'>" + codeFacteur + "</a>"
                 Case "5"
-                    fac = "<a href = '#' title = '" + "Facteur 5 = Modification : Assimilation à des passages parallèles (HOTTP 1 : xxv)" + "'>" + but + "</a>"
+                    fac = "<a href = '#' title = '" + "Facteur 5 = Modification : Assimilation à des passages parallèles (HOTTP 1 : xxv)" + "'>" + codeFacteur + "</a>"
                 Case "6"
-                    fac = "<a href = '#' title = '" + "Facteur 6 = Modification : Altérations textuelles requises par la traduction (HOTTP 1 : xxv)" + "'>" + but + "</a>"
+                    fac = "<a href = '#' title = '" + "Facteur 6 = Modification : Altérations textuelles requises par la traduction (HOTTP 1 : xxv)" + "'>" + codeFacteur + "</a>"
                 Case "7"
-                    fac = "<a href = '#' title = '" + "Facteur 7 = Modification : Modifications du texte pour des motifs d`exégèse (HOTTP 1 : xxv)" + "'>" + but + "</a>"
+                    fac = "<a href = '#' title = '" + "Facteur 7 = Modification : Modifications du texte pour des motifs d`exégèse (HOTTP 1 : xxv)" + "'>" + codeFacteur + "</a>"
                 Case "8"
-                    fac = "<a href = '#' title = '" + "Facteur 8 = Modification : Mauvaise compréhension de certaines données linguistiques (HOTTP 1 : xxvi)" + "'>" + but + "</a>"
+                    fac = "<a href = '#' title = '" + "Facteur 8 = Modification : Mauvaise compréhension de certaines données linguistiques (HOTTP 1 : xxvi)" + "'>" + codeFacteur + "</a>"
                 Case "9"
-                    fac = "<a href = '#' title = '" + "Facteur 9 = Modification : Mauvaise compréhension de données historiques (HOTTP 1 : xxvi)" + "'>" + but + "</a>"
+                    fac = "<a href = '#' title = '" + "Facteur 9 = Modification : Mauvaise compréhension de données historiques (HOTTP 1 : xxvi)" + "'>" + codeFacteur + "</a>"
                 Case "10"
-                    fac = "<a href = '#' title = '" + "Facteur 10 = Modification : Omission accidentelle de lettres, syllabes ou paroles semblables (HOTTP 1 : xxvii)" + "'>" + but + "</a>"
+                    fac = "<a href = '#' title = '" + "Facteur 10 = Modification : Omission accidentelle de lettres, syllabes ou paroles semblables (HOTTP 1 : xxvii)" + "'>" + codeFacteur + "</a>"
                 Case "11"
-                    fac = "<a href = '#' title = '" + "Facteur 11 = Modification : Répétition accidentelle d`une séquence identique (HOTTP 1 : xxvii)" + "'>" + but + "</a>"
+                    fac = "<a href = '#' title = '" + "Facteur 11 = Modification : Répétition accidentelle d`une séquence identique (HOTTP 1 : xxvii)" + "'>" + codeFacteur + "</a>"
                 Case "12"
-                    fac = "<a href = '#' title = '" + "Facteur 12 = Modification : Autres erreurs de scribes (HOTTP 1 : xxvii)" + "'>" + but + "</a>"
+                    fac = "<a href = '#' title = '" + "Facteur 12 = Modification : Autres erreurs de scribes (HOTTP 1 : xxvii)" + "'>" + codeFacteur + "</a>"
                 Case "13"
-                    fac = "<a href = '#' title = '" + "Facteur 13 = Modification : Leçons gonflées et doublets (HOTTP 1 : xxviii)" + "'>" + but + "</a>"
+                    fac = "<a href = '#' title = '" + "Facteur 13 = Modification : Leçons gonflées et doublets (HOTTP 1 : xxviii)" + "'>" + codeFacteur + "</a>"
                 Case "14"
-                    fac = "<a href = '#' title = '" + "Facteur 14 = Facteurs supplémentaires : Conjectures (HOTTP 1 : xxix)" + "'>" + but + "</a>"
+                    fac = "<a href = '#' title = '" + "Facteur 14 = Facteurs supplémentaires : Conjectures (HOTTP 1 : xxix)" + "'>" + codeFacteur + "</a>"
                 Case "15"
-                    fac = "<a href = '#' title = '" + "Facteur 15 = Facteurs supplémentaires : textes inexplicables (HOTTP 1 : xxix)" + "'>" + but + "</a>"
+                    fac = "<a href = '#' title = '" + "Facteur 15 = Facteurs supplémentaires : textes inexplicables (HOTTP 1 : xxix)" + "'>" + codeFacteur + "</a>"
                 Case Else
                     ' Resetting fac matters because it doubles as the working variable. Without
                     ' this, an unknown code would repeat the previous code's link.
                     fac = ""
             End Select
-            If fac <> "" And but <> "" Then
-                facz = facz + ", " + fac
+            If fac <> "" And codeFacteur <> "" Then
+                liensFacteurs = liensFacteurs + ", " + fac
             End If
         Next
-        If facz <> "" Then
+        If liensFacteurs <> "" Then
             ' Every link is prefixed with ", ". Mid from 2 removes only the comma, so "1,4" gives
             ' " <a…>1</a>, <a…>4</a>" with a leading space.
-            facz = Mid(facz, 2)
-            fac = facz
+            liensFacteurs = Mid(liensFacteurs, 2)
+            fac = liensFacteurs
         End If
     End Sub
 
