@@ -290,20 +290,20 @@ Partial Public Class frmReferences
                     expression_originale_inutile = Mid(l, InStr(l, ";") + 1, l.Length)
                     expression_originale_inutile = Mid(expression_originale_inutile, InStr(expression_originale_inutile, ";") + 1, expression_originale_inutile.Length)
                     Dim calcul As Integer = 0
-                    Dim et As String = expression_originale_inutile
-                    et = Mid(et, InStr(et, "-") + 1, et.Length)
-                    et = Mid(et, 1, InStr(et, ".") - 1)
+                    Dim numPage As String = expression_originale_inutile
+                    numPage = Mid(numPage, InStr(numPage, "-") + 1, numPage.Length)
+                    numPage = Mid(numPage, 1, InStr(numPage, ".") - 1)
                     ' The transcription page number comes from l, the page after the verse,
                     ' between "-" and "." after its second ";". With "...-15.jpg", Val gives
                     ' 15, calcul becomes 14 here and 13 before padding, so the scan is
                     ' a0013.jpg. Text that is not a number gives Val 0.
-                    calcul = Val(et) - 1
+                    calcul = Val(numPage) - 1
                     l = Mid(l, InStr(l, ";") + 1, l.Length)
                     ' The scan file name is the second field of prevl, the page holding the
                     ' verse.
-                    Dim gio As String = Mid(prevl, InStr(prevl, ";") + 1, prevl.Length)
-                    gio = Mid(gio, 1, InStr(gio, ";") - 1) 'Mss
-                    mss_lien = My.Application.Info.DirectoryPath & "\ref\DVD_15\MSS\Vaticanus\" & gio
+                    Dim fichierScan As String = Mid(prevl, InStr(prevl, ";") + 1, prevl.Length)
+                    fichierScan = Mid(fichierScan, 1, InStr(fichierScan, ";") - 1) 'Mss
+                    mss_lien = My.Application.Info.DirectoryPath & "\ref\DVD_15\MSS\Vaticanus\" & fichierScan
                     If IO.File.Exists(mss_lien) = True Then
                         Dim text_bible_html As IO.StreamReader = New IO.StreamReader(fich_html)
                         expression_originale = text_bible_html.ReadToEnd
@@ -435,13 +435,13 @@ Partial Public Class frmReferences
                     expression_originale_inutile = Mid(prevl, InStr(prevl, ";") + 1, prevl.Length)
                     expression_originale_inutile = Mid(expression_originale_inutile, InStr(expression_originale_inutile, ";") + 1, expression_originale_inutile.Length)
                     Dim calcul As Integer = 0
-                    Dim et As String = expression_originale_inutile
-                    et = Mid(et, InStr(et, "-") + 1, et.Length)
-                    et = Mid(et, 1, InStr(et, ".") - 1)
+                    Dim numPage As String = expression_originale_inutile
+                    numPage = Mid(numPage, InStr(numPage, "-") + 1, numPage.Length)
+                    numPage = Mid(numPage, 1, InStr(numPage, ".") - 1)
                     ' Unlike Vaticanus, the number comes from prevl, the page holding the
                     ' verse, and is reduced only once. "...-15.jpg" gives 14, so the scan is
                     ' a0014.jpg. A zero result is raised to 1 below.
-                    calcul = Val(et) - 1
+                    calcul = Val(numPage) - 1
                     l = Mid(l, InStr(l, ";") + 1, l.Length)
                     expression_originale_inutile = Mid(prevl, InStr(prevl, ";") + 1, prevl.Length)
                     ' The scan file name is the second field of prevl.
