@@ -267,10 +267,10 @@ Partial Public Class frmMain
         Dim chapitre As String = ""
         Dim ChapLecture As StreamReader
         ChapLecture = New StreamReader(fichieraextraire)
-        Dim pe4 As String = ""
-        Dim gb As String = ""
-        Dim kj As String = ""
-        Dim gks As String = ""
+        Dim lignesBIB As String = ""
+        Dim lignesBGB As String = ""
+        Dim lignesBLB As String = ""
+        Dim lignesBSB As String = ""
         Dim livre As String = ""
 
         Try
@@ -288,7 +288,7 @@ Partial Public Class frmMain
                     ' the original line.
                     chapitre = Trim(Mid(chapitre, InStr(chapitre, "BGB") + 4))
 
-                    gb = gb & vbCrLf & livre & " " & chapitre
+                    lignesBGB = lignesBGB & vbCrLf & livre & " " & chapitre
                 End If
 
                 If InStr(chapitre, vbTab & "BIB") <> 0 Then
@@ -298,7 +298,7 @@ Partial Public Class frmMain
                     livre = Replace(livre, "|", " ", 1, -1, CompareMethod.Binary)
                     chapitre = Trim(Mid(chapitre, InStr(chapitre, "BIB") + 4))
 
-                    pe4 = pe4 & vbCrLf & livre & " " & chapitre
+                    lignesBIB = lignesBIB & vbCrLf & livre & " " & chapitre
 
                 End If
 
@@ -309,7 +309,7 @@ Partial Public Class frmMain
                     livre = Replace(livre, "|", " ", 1, -1, CompareMethod.Binary)
                     chapitre = Trim(Mid(chapitre, InStr(chapitre, "BLB") + 4))
 
-                    kj = kj & vbCrLf & livre & " " & chapitre
+                    lignesBLB = lignesBLB & vbCrLf & livre & " " & chapitre
                 End If
 
 
@@ -320,7 +320,7 @@ Partial Public Class frmMain
                     livre = Replace(livre, "|", " ", 1, -1, CompareMethod.Binary)
                     chapitre = Trim(Mid(chapitre, InStr(chapitre, "BSB") + 4))
 
-                    gks = gks & vbCrLf & livre & " " & chapitre
+                    lignesBSB = lignesBSB & vbCrLf & livre & " " & chapitre
                 End If
 
             End While
@@ -328,16 +328,16 @@ Partial Public Class frmMain
         End Try
 
         ChapLecture.Close()
-        ' Each SetText replaces the previous text, so only kj is left on the clipboard when this
+        ' Each SetText replaces the previous text, so only lignesBLB is left on the clipboard when this
         ' returns. SetText also throws on an empty string.
         Clipboard.Clear()
-        Clipboard.SetText(gb) 'copie du texte dans le presse papier
+        Clipboard.SetText(lignesBGB) 'copie du texte dans le presse papier
         Clipboard.Clear()
-        Clipboard.SetText(pe4) 'copie du texte dans le presse papier
+        Clipboard.SetText(lignesBIB) 'copie du texte dans le presse papier
         Clipboard.Clear()
-        Clipboard.SetText(gks) 'copie du texte dans le presse papier
+        Clipboard.SetText(lignesBSB) 'copie du texte dans le presse papier
         Clipboard.Clear()
-        Clipboard.SetText(kj) 'copie du texte dans le presse papier
+        Clipboard.SetText(lignesBLB) 'copie du texte dans le presse papier
 
     End Sub
 
