@@ -29,20 +29,20 @@ Partial Module fctAnalyseMorphologique
 
         EnleverAccentsGrec_BetaCode(lemmebetanoaccent)
 
-        Dim bnoa As String = ""
+        Dim lignebetanoaccent As String = ""
         Try
             Do While sr.Peek <> -1
                 lignes = sr.ReadLine()
                 lignes = Trim(lignes)
 
-                bnoa = lignes.ToLower
-                EnleverAccentsGrec_BetaCode(bnoa)
+                lignebetanoaccent = lignes.ToLower
+                EnleverAccentsGrec_BetaCode(lignebetanoaccent)
 
                 ' Contains is an ordinal comparison and ignores Option Compare Text. The
                 ' lowercased, accent-stripped copies of line and key are what give a case- and
                 ' accent-insensitive match. The ";" and "@" around the lemma keep it from matching
                 ' inside a longer lemma.
-                If lignes.Contains(motbeta) Or bnoa.Contains(lemmebetanoaccent) Then
+                If lignes.Contains(motbeta) Or lignebetanoaccent.Contains(lemmebetanoaccent) Then
                     ' Assumed line layout: one leading character, a field, ";", the form, ";", the
                     ' lemma, "@", the morphology code. Example: "0a;F;L@cj;" gives form "F" and
                     ' code "cs".
@@ -362,9 +362,9 @@ Partial Module fctAnalyseMorphologique
         Dim sr As New StreamReader(path)
         Dim aux As String = ""
         Dim stats_simplifie As String = ""
-        Dim year As String = strong & ";"
-        Dim frans As String = ""
-        Dim frans2 As String = ""
+        Dim cleStrong As String = strong & ";"
+        Dim forme As String = ""
+        Dim resteLigne As String = ""
         Dim strong_et_calcul As String = ""
 
         Do While sr.Peek <> -1
@@ -372,17 +372,17 @@ Partial Module fctAnalyseMorphologique
             ' Lines are "strong;form;rest". The form is the second field, and everything after the
             ' second ";" is kept with it as "form,rest". The ";" in the key keeps "12" from
             ' matching "123".
-            If Left(aux, year.Length) = year Then
-                frans2 = Mid(aux, InStr(aux, ";", CompareMethod.Text) + 1, aux.Length)
-                frans2 = Mid(frans2, 1, InStr(frans2, ";", CompareMethod.Text) - 1)
-                frans = Trim(frans2)
+            If Left(aux, cleStrong.Length) = cleStrong Then
+                resteLigne = Mid(aux, InStr(aux, ";", CompareMethod.Text) + 1, aux.Length)
+                resteLigne = Mid(resteLigne, 1, InStr(resteLigne, ";", CompareMethod.Text) - 1)
+                forme = Trim(resteLigne)
 
-                frans2 = Mid(aux, InStr(aux, ";", CompareMethod.Text) + 1, aux.Length)
-                frans2 = Mid(frans2, InStr(frans2, ";", CompareMethod.Text) + 1, frans2.Length)
-                HebreuUni_BetaSansAccents(frans)
+                resteLigne = Mid(aux, InStr(aux, ";", CompareMethod.Text) + 1, aux.Length)
+                resteLigne = Mid(resteLigne, InStr(resteLigne, ";", CompareMethod.Text) + 1, resteLigne.Length)
+                HebreuUni_BetaSansAccents(forme)
 
-                strong_et_calcul = strong_et_calcul & " " & Trim(frans)
-                stats_simplifie = stats_simplifie & " " & frans & "," & frans2
+                strong_et_calcul = strong_et_calcul & " " & Trim(forme)
+                stats_simplifie = stats_simplifie & " " & forme & "," & resteLigne
 
             End If
         Loop
@@ -567,19 +567,19 @@ Partial Module fctAnalyseMorphologique
     ''' Permet d'enregistrer l'analyse morphologique d'un verset au format WHM
     ''' </summary>
     Public Sub EnregistreLaMorphologieHebreuDuVerset(livre, chapitre, verset)
-        Dim AL As System.IO.StreamReader = Nothing
-        Dim isil As String = ""
+        Dim lecteur As System.IO.StreamReader = Nothing
+        Dim symboleLivre As String = ""
 
-        frmMain.SymboleFichier_WHM(livre, isil)
+        frmMain.SymboleFichier_WHM(livre, symboleLivre)
 
-        Dim andraia1 As String = ">" & isil & chapitre & ":" & verset
+        Dim andraia1 As String = ">" & symboleLivre & chapitre & ":" & verset
         Dim path As String = ""
         EmplacementDuFichier(614, path)
 
-        path = path & "\" & isil & ".whm"
-        AL = New IO.StreamReader(path)
-        Dim tous_les_versets As String = AL.ReadToEnd
-        AL.Close()
+        path = path & "\" & symboleLivre & ".whm"
+        lecteur = New IO.StreamReader(path)
+        Dim tous_les_versets As String = lecteur.ReadToEnd
+        lecteur.Close()
 
         ' If a step throws, the text from the last successful step is what gets saved. After the
         ' last verse no ">" follows, and the text is kept up to its end.
@@ -600,13 +600,13 @@ Partial Module fctAnalyseMorphologique
         EmplacementDuFichier(615, path)
         EnregistreCeDocument(tous_les_versets, path)
 
-        AL = New IO.StreamReader(path)
+        lecteur = New IO.StreamReader(path)
         andraia1 = ""
 
         Dim line As String = ""
-        Dim omega As String = ""
-        Do While AL.Peek <> -1
-            line = AL.ReadLine()
+        Dim texteConverti As String = ""
+        Do While lecteur.Peek <> -1
+            line = lecteur.ReadLine()
 
             ' Lines without a space are dropped. The rest are split at the first space: the label
             ' is kept as is, and the code is passed through ConvertirWHMtoBW.
@@ -616,15 +616,15 @@ Partial Module fctAnalyseMorphologique
 
                 ConvertirWHMtoBW(line)
 
-                omega = omega & vbNewLine & andraia1 & " " & line
+                texteConverti = texteConverti & vbNewLine & andraia1 & " " & line
             End If
         Loop
 
         ' This reader on path is closed before the converted text is written back to the same
         ' path.
-        AL.Close()
+        lecteur.Close()
 
-        EnregistreCeDocument(omega, path)
+        EnregistreCeDocument(texteConverti, path)
 
 
     End Sub
