@@ -1855,7 +1855,7 @@ fin_du_domaine:
         fichier_intégral_104.Close()
 
         ' J'ajoute toutes les définitions au ctlWeb, grâce au codage LN déjà existant.
-        Dim yancy As String = ""
+        Dim nomDomaine As String = ""
         Dim source_html As String = ""
         ' Split on CR, with each LF removed below, so both CRLF and lone-CR line ends give clean
         ' lines.
@@ -1873,10 +1873,10 @@ fin_du_domaine:
                         LN_Nombre_Domaine(codeDomaine, calcul_de_LN)
                         sous_sous_ligne = "<font color = '" & "blue" & "' face = 'Gentium' size = '3'>" & calcul_de_LN & "<font color = '" & "black" & "'><br></font>"
                     Else
-                        LN_Nombre_Domaine(Mid(source_html, InStr(source_html, ";") + 1, source_html.Length), yancy)
+                        LN_Nombre_Domaine(Mid(source_html, InStr(source_html, ";") + 1, source_html.Length), nomDomaine)
                         ' A heading already shown is not repeated.
-                        If InStr(sous_sous_ligne, yancy) = 0 Then
-                            sous_sous_ligne &= "<font color = '" & "blue" & "' face = 'Gentium' size = '3'>" & yancy & "<font color = '" & "black" & "'><br></font>"
+                        If InStr(sous_sous_ligne, nomDomaine) = 0 Then
+                            sous_sous_ligne &= "<font color = '" & "blue" & "' face = 'Gentium' size = '3'>" & nomDomaine & "<font color = '" & "black" & "'><br></font>"
                         End If
                     End If
 
