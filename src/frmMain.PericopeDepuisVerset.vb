@@ -36,7 +36,7 @@ Partial Public Class frmMain
         Dim pericopeissue As String = ""
         Dim pericopeissue_sndcondi As String = ""
         pericopeissue_sndcondi = livrecomple & " " & chapitre & ":" & verset
-        Dim bolok As Boolean = False
+        Dim pericopeTrouvee As Boolean = False
 
         Try
 
@@ -56,7 +56,7 @@ Partial Public Class frmMain
 
                     If IsOk = True Then
                         mon_peri = pericopeissue
-                        bolok = True
+                        pericopeTrouvee = True
 
                         ' This keeps the text after at most four colons, so "a:b:c:Title" becomes
                         ' "Title" after three cuts. Both branches below leave the loop.
@@ -89,7 +89,7 @@ Partial Public Class frmMain
 
         '#######################################################
         '# Deuxieme condition possible
-        If bolok = True Then
+        If pericopeTrouvee = True Then
             mon_peri = Trim(pericopeissue)
         Else
             mon_peri = ""
@@ -115,7 +115,7 @@ Partial Public Class frmMain
 
                         If IsOk = True Then
                             mon_peri = pericopeissue
-                            bolok = True
+                            pericopeTrouvee = True
 
                             If InStr(pericopeissue, ":") <> 0 Then
                                 pericopeissue = Mid(pericopeissue, InStr(pericopeissue, ":") + 1)
@@ -146,8 +146,8 @@ Partial Public Class frmMain
         '#######################################################
 
 
-        If bolok = True Then
-            ' bolok is set true only by a match, so an unmatched search always returns "".
+        If pericopeTrouvee = True Then
+            ' pericopeTrouvee is set true only by a match, so an unmatched search always returns "".
             mon_peri = Trim(pericopeissue)
         Else
             mon_peri = ""
@@ -160,7 +160,7 @@ Partial Public Class frmMain
         Dim lignes() As String = Nothing
         Dim selecline As String = ""
         Dim version As String = ""
-        Dim vrselc As String = ""
+        Dim refVerset As String = ""
 
         ToutLireFichier(1026, pathhtml)
         ' CChar keeps only the CR of vbCrLf, so lines are split on CR alone and the LF left at the
@@ -179,13 +179,13 @@ Partial Public Class frmMain
             Else
                 selecline = Replace(selecline, vbLf, "")
                 If (InStr(selecline, "(") <> 0 And InStr(selecline, ")") <> 0) Then
-                    vrselc = Mid(selecline, InStr(selecline, "(") + 1)
-                    vrselc = Replace(vrselc, ".", ":")
-                    vrselc = Replace(vrselc, ")", "")
+                    refVerset = Mid(selecline, InStr(selecline, "(") + 1)
+                    refVerset = Replace(refVerset, ".", ":")
+                    refVerset = Replace(refVerset, ")", "")
                     Call Mid(selecline, 1, InStr(selecline, "(") - 1)
                     selecline = Mid(selecline, 1, InStr(selecline, "(") - 1)
                     selecline = Replace(selecline, ";", "")
-                    dechvers = version & " " & vrselc & " : " & selecline
+                    dechvers = version & " " & refVerset & " : " & selecline
                     val = val + 1
                     ' The numbering counts only matched lines. stk starts with a line break before
                     ' entry 1.
