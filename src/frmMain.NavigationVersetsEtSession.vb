@@ -109,7 +109,7 @@ Partial Public Class frmMain
 
         Dim leversetAbrev As String = ""
         Dim levers As String = ""
-        Dim levereven As String = ""
+        Dim leVersetSuivant As String = ""
 
         Dim lelivre As String = cboLivres.Text
         Dim leVnAbrev As String = ""
@@ -140,7 +140,7 @@ Partial Public Class frmMain
             tblFenetre = listeDesFenetres.Split(New Char() {"|"c})
         End If
 
-        Call IncrementationVersets(leversetAbrev, levers, levereven)
+        Call IncrementationVersets(leversetAbrev, levers, leVersetSuivant)
 
         ' IncrementationVersets is expected to return "abc 12:7": a three-character abbreviation,
         ' a space, then chapter:verse. Here that gives chapter "12", verse "7" and abbreviation
@@ -279,7 +279,7 @@ Partial Public Class frmMain
 
         Dim leversetAbrev As String = ""
         Dim levers As String = ""
-        Dim levereven As String = ""
+        Dim leVersetSuivant As String = ""
 
         Dim lelivre As String = cboLivres.Text
         Dim leVnAbrev As String = ""
@@ -312,17 +312,17 @@ Partial Public Class frmMain
             tblFenetre = listeDesFenetres.Split(New Char() {"|"c})
         End If
 
-        Call IncrementationVersets(leversetAbrev, levers, levereven)
+        Call IncrementationVersets(leversetAbrev, levers, leVersetSuivant)
 
-        ' Same parsing as the previous-verse path, but it reads levereven (the following verse)
+        ' Same parsing as the previous-verse path, but it reads leVersetSuivant (the following verse)
         ' instead of levers.
-        leChap = Mid(levereven, InStr(levereven, " ") + 1, levereven.Length)
+        leChap = Mid(leVersetSuivant, InStr(leVersetSuivant, " ") + 1, leVersetSuivant.Length)
         leChap = Mid(leChap, 1, InStr(leChap, ":") - 1)
-        leVerset = Mid(levereven, InStr(levereven, ":") + 1, levereven.Length)
+        leVerset = Mid(leVersetSuivant, InStr(leVersetSuivant, ":") + 1, leVersetSuivant.Length)
 
         txtChapitre.Text = leChap
         txtVerset.Text = leVerset
-        leVnAbrev = Mid(levereven, 1, 3)
+        leVnAbrev = Mid(leVersetSuivant, 1, 3)
 
         lelivre = ""
         Call DecodeAbrev(lelivre, leVnAbrev)
