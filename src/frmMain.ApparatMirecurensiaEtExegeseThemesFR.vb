@@ -68,11 +68,11 @@ Partial Public Class frmMain
         Dim fichFR As New StreamReader(BMU)
         Dim enr As String = ""
         DecodeAbrev(config_livre, config_mot)
-        Dim lvrclclabrev As String = "@" + config_mot
-        Dim lvrclclverset As String = config_chapitre + ":" + config_verset + ";"
+        Dim enteteLivre As String = "@" + config_mot
+        Dim cleVerset As String = config_chapitre + ":" + config_verset + ";"
 
         Dim result As String = ""
-        Dim lvrclcl As String = ""
+        Dim entreeApparat As String = ""
 
         Try
             While fichFR.Peek <> -1
@@ -85,7 +85,7 @@ Partial Public Class frmMain
                 If Strings.Right(enr, 1) = "c" Then enr = Mid(enr, 1, enr.Length - 1)
                 If Strings.Right(enr, 1) = "d" Then enr = Mid(enr, 1, enr.Length - 1)
                 If Strings.Right(enr, 1) = "e" Then enr = Mid(enr, 1, enr.Length - 1)
-                If enr = lvrclclabrev Then
+                If enr = enteteLivre Then
                     ' Only lines up to the next "@" header belong to the book. Reaching one ends
                     ' the whole search.
                     Do While fichFR.Peek <> -1
@@ -96,10 +96,10 @@ Partial Public Class frmMain
                         If Strings.Right(enr, 1) = "c" Then enr = Mid(enr, 1, enr.Length - 1)
                         If Strings.Right(enr, 1) = "d" Then enr = Mid(enr, 1, enr.Length - 1)
                         If Strings.Right(enr, 1) = "e" Then enr = Mid(enr, 1, enr.Length - 1)
-                        ' The ";" in lvrclclverset keeps "1:3" from matching "1:30". A line that
+                        ' The ";" in cleVerset keeps "1:3" from matching "1:30". A line that
                         ' is exactly "1:3" once its letter suffix is gone also matches.
-                        If Strings.Left(enr, lvrclclverset.Length) = lvrclclverset Or enr = Mid(lvrclclverset, 1, lvrclclverset.Length - 1) Then
-                            lvrclcl &= enr
+                        If Strings.Left(enr, cleVerset.Length) = cleVerset Or enr = Mid(cleVerset, 1, cleVerset.Length - 1) Then
+                            entreeApparat &= enr
                             ' The following lines belong to the same entry while they contain ";".
                             ' The first line without one ends the search.
                             Do While fichFR.Peek <> -1
@@ -110,7 +110,7 @@ Partial Public Class frmMain
                                 If Strings.Right(enr, 1) = "d" Then enr = Mid(enr, 1, enr.Length - 1)
                                 If Strings.Right(enr, 1) = "e" Then enr = Mid(enr, 1, enr.Length - 1)
                                 If InStr(enr, ";") = 0 Then GoTo exit_try
-                                lvrclcl &= enr
+                                entreeApparat &= enr
                             Loop
                         End If
                     Loop
@@ -125,31 +125,31 @@ Partial Public Class frmMain
 exit_try:
         fichFR.Close()
 
-        If lvrclcl <> "" Then
+        If entreeApparat <> "" Then
             ' result only flags whether an apparatus entry was found. The text itself is in
-            ' lvrclcl.
+            ' entreeApparat.
             result = "x"
-            Dim lvrclcl1 As String = ""
-            Dim lvrclcl2 As String = ""
-            Dim lvrclcl3 As String = ""
+            Dim morceau As String = ""
+            Dim lemmeApparat As String = ""
+            Dim varianteApparat As String = ""
             ' Pieces holding ":" are references. The first other nonempty piece is the lemma, and
-            ' the next different one is the variant. Example: "1:3;X;Y;" gives lvrclcl2 "X" and
-            ' lvrclcl3 "Y". Pieces are not trimmed, so spaces count.
-            Dim totalfr() As String = lvrclcl.Split(";")
+            ' the next different one is the variant. Example: "1:3;X;Y;" gives lemmeApparat "X" and
+            ' varianteApparat "Y". Pieces are not trimmed, so spaces count.
+            Dim totalfr() As String = entreeApparat.Split(";")
             Try
-                For Each lvrclcl1 In totalfr
-                    lvrclcl1 = lvrclcl1
-                    If lvrclcl1 <> "" And InStr(lvrclcl1, ":") = 0 Then
-                        If lvrclcl2 = "" Then lvrclcl2 = lvrclcl1
-                        If lvrclcl3 = "" AndAlso lvrclcl1 <> lvrclcl2 Then lvrclcl3 = lvrclcl1
+                For Each morceau In totalfr
+                    morceau = morceau
+                    If morceau <> "" And InStr(morceau, ":") = 0 Then
+                        If lemmeApparat = "" Then lemmeApparat = morceau
+                        If varianteApparat = "" AndAlso morceau <> lemmeApparat Then varianteApparat = morceau
                     End If
                 Next
-                lvrclcl2 = Replace(lvrclcl2, "־", " ")
-                lvrclcl3 = Replace(lvrclcl3, "־", " ")
+                lemmeApparat = Replace(lemmeApparat, "־", " ")
+                varianteApparat = Replace(varianteApparat, "־", " ")
                 ' Every occurrence of the lemma in the verse turns red. If no lemma was found,
-                ' lvrclcl2 is empty and Replace returns the verse unchanged.
-                versetfr = Replace(versetfr, lvrclcl2, "<font color ='red'>" & lvrclcl2 + "<font color = 'black'>")
-                lvrclcl = "<font face = 'SBL Hebrew' size = '5'>" & versetfr & "<br> → <font color = 'blue'>" & lvrclcl3 & "<font color = 'black'>"
+                ' lemmeApparat is empty and Replace returns the verse unchanged.
+                versetfr = Replace(versetfr, lemmeApparat, "<font color ='red'>" & lemmeApparat + "<font color = 'black'>")
+                entreeApparat = "<font face = 'SBL Hebrew' size = '5'>" & versetfr & "<br> → <font color = 'blue'>" & varianteApparat & "<font color = 'black'>"
             Catch ex As Exception
                 BP_Log("Apparat_Mirecurensia_Threading2 : " & ex.StackTrace)
             End Try
@@ -163,12 +163,12 @@ exit_try:
             Dim entete As String = "<a name = 'MIR'><a href = '#menu'><img alt = 'Biblia Mirecurensia' src='" & mir_emplacement & "' width='38' height='57' border = '0' /></a><b><font size = '4'>  Biblia Mirecurensia</font><font face = 'Gentium' size = '3'></b> "
             ' The fragment is written even when nothing was found, with a fallback line in place
             ' of the entry.
-            If result = "" Then lvrclcl = "<br>Aucune entrée."
-            lvrclcl = entete & "<br><font face= 'Gentium' size = '3'>" & lvrclcl & "</b><font color = 'black'><font face = 'Gentium' size = '3'>"
+            If result = "" Then entreeApparat = "<br>Aucune entrée."
+            entreeApparat = entete & "<br><font face= 'Gentium' size = '3'>" & entreeApparat & "</b><font color = 'black'><font face = 'Gentium' size = '3'>"
 
             Dim Etude_verset_emplacement As String = ""
             EmplacementDuFichier(452, Etude_verset_emplacement)
-            EnregistreCeDocument(lvrclcl, Etude_verset_emplacement)
+            EnregistreCeDocument(entreeApparat, Etude_verset_emplacement)
 
         Catch ex As Exception
             BP_Log(ex.StackTrace)
