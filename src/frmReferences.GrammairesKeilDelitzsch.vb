@@ -441,7 +441,7 @@ Sortir:
 
         Dim ligneLue As String = ""
         Dim Branchlocator As String = ""
-        Dim pirotte As Boolean = False
+        Dim entreeTrouvee As Boolean = False
         Dim chapliz As String = ""
         Dim verstete As String = ""
 
@@ -482,7 +482,7 @@ Sortir:
                     If InStr(Branchlocator, verstete) > 0 Then
 
                         jm = (Mid(Branchlocator, InStr(Branchlocator, ";") + 1, Branchlocator.Length))
-                        pirotte = True
+                        entreeTrouvee = True
                         GoTo ESSEULER
 
                     Else
@@ -500,7 +500,7 @@ Sortir:
                             End If
                         Loop Until InStr(Branchlocator, verstete) > 0
 
-                        pirotte = True
+                        entreeTrouvee = True
                         GoTo ESSEULER
 
                     End If
@@ -515,7 +515,7 @@ ESSEULER:
         objReader.Close()
 
 
-        If pirotte = True Then
+        If entreeTrouvee = True Then
 
             ' This keeps the text after ";verse;": ";3;12a;45b;" becomes "12a;45b;"
             ' here and "12a,45b," after the Replace. It also overwrites any value set from a
@@ -535,7 +535,7 @@ ESSEULER:
 
         Dim ligneLue As String = ""
         Dim Branchlocator As String = ""
-        Dim pirotte As Boolean = False
+        Dim entreeTrouvee As Boolean = False
 
         ' livre is ByVal, so converting it to English in place leaves the caller's value
         ' unchanged.
@@ -572,7 +572,7 @@ ESSEULER:
 
                     Loop Until Microsoft.VisualBasic.Left(Branchlocator, ligneLue.Length) = ligneLue
 
-                    pirotte = True
+                    entreeTrouvee = True
                     GoTo ESSEULER
 
                 End If
@@ -585,7 +585,7 @@ ESSEULER:
         objReader.Close()
 
 
-        If pirotte = True Then
+        If entreeTrouvee = True Then
 
             ' The result is the text after the first ";" with every ";" removed, so "1:3;30.5a;"
             ' gives "30.5a".
@@ -604,7 +604,7 @@ ESSEULER:
 
         Dim ligneLue As String = ""
         Dim Branchlocator As String = ""
-        Dim pirotte As Boolean = False
+        Dim entreeTrouvee As Boolean = False
 
         fctNavigationGenerale.LivresFRtoEN(livre, livre)
 
@@ -640,7 +640,7 @@ ESSEULER:
 
                     Loop Until Microsoft.VisualBasic.Left(Branchlocator, ligneLue.Length) = ligneLue
 
-                    pirotte = True
+                    entreeTrouvee = True
                     GoTo ESSEULER
 
                 End If
@@ -653,7 +653,7 @@ ESSEULER:
         objReader.Close()
 
 
-        If pirotte = True Then
+        If entreeTrouvee = True Then
 
             bdf = (Mid(Branchlocator, InStr(Branchlocator, ";") + 1, Branchlocator.Length))
             bdf = Replace(bdf, ";", "")
@@ -780,12 +780,12 @@ mm:
 
         End If
 
-        Dim mymon As String = ""
+        Dim cheminLogo As String = ""
 
         Try
 
-            fctNavigationGenerale.EmplacementDuFichier(Locator.Komm, mymon)
-            Dim intromini As String = "<a name = 'KAD'><a href = '#menu'><img alt = 'Keil & Delitzsh, Commentary on the Old Testament' src='" & mymon & "' width='38' height='57' border = '0' /></a>" & _
+            fctNavigationGenerale.EmplacementDuFichier(Locator.Komm, cheminLogo)
+            Dim intromini As String = "<a name = 'KAD'><a href = '#menu'><img alt = 'Keil & Delitzsh, Commentary on the Old Testament' src='" & cheminLogo & "' width='38' height='57' border = '0' /></a>" & _
             "<b><font size = '4'>  Keil & Delitzsh, Commentary on the Old Testament</font>" & _
             "<font face = 'Gentium' size = '3'></b> "
 
