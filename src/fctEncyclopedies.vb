@@ -2132,7 +2132,7 @@ Module fctEncyclopedies
 
         Dim fichier As String = ""
         Dim ligne As String = ""
-        Dim oravnsho As String = ""
+        Dim cleRecherche As String = ""
         Dim nelsons As String = ""
         Dim zone_txt As String = ""
         Dim entree As String = ""
@@ -2148,11 +2148,11 @@ Module fctEncyclopedies
         Else
             EmplacementDuFichier(256, fichier)
             Dim nelsons_strong As New IO.StreamReader(fichier)
-            oravnsho = ";" & strong & ";"
+            cleRecherche = ";" & strong & ";"
             Try
                 Do While Not nelsons_strong.Peek() = -1
                     ligne = nelsons_strong.ReadLine()
-                    If Right(ligne, oravnsho.Length) = oravnsho Then
+                    If Right(ligne, cleRecherche.Length) = cleRecherche Then
                         nelsons = Mid(ligne, 1, InStr(ligne, ";") - 1)
                         Exit Do
                     End If
@@ -2167,7 +2167,7 @@ Module fctEncyclopedies
         Dim nelsons_seeker As New IO.StreamReader(fichier)
 
         If Not nelsons = "" Then
-            oravnsho = "@" & nelsons
+            cleRecherche = "@" & nelsons
             resultat_hbr = ""
             cv = ""
 
@@ -2179,7 +2179,7 @@ Module fctEncyclopedies
                     ligne = Trim(ligne)
 
                     ' The first line containing "@" and the key starts the entry.
-                    If InStr(ligne, oravnsho) Then
+                    If InStr(ligne, cleRecherche) Then
 
                         Do
                             ligne = nelsons_seeker.ReadLine()
@@ -2256,7 +2256,7 @@ Module fctEncyclopedies
 
         Dim fichier As String = ""
         Dim ligne As String = ""
-        Dim oravnsho As String = ""
+        Dim cleRecherche As String = ""
         Dim nelsons As String = ""
         Dim zone_txt As String = ""
         Dim resultat_hbr As String = ""
@@ -2265,7 +2265,7 @@ Module fctEncyclopedies
         'Faire la recherche
         EmplacementDuFichier(257, fichier)
         Dim nelsons_seeker As New IO.StreamReader(fichier)
-        oravnsho = "@" & entree
+        cleRecherche = "@" & entree
         Dim liste_strong_nelson As String = ""
         Dim chemin_image_nelson As String = ""
 
@@ -2276,10 +2276,10 @@ Module fctEncyclopedies
                 ligne = nelsons_seeker.ReadLine()
                 ligne = Trim(ligne)
 
-                If InStr(ligne.ToLower, oravnsho.ToLower) Then
+                If InStr(ligne.ToLower, cleRecherche.ToLower) Then
                     ' The "@" is dropped so the heading shows the key in capitals.
-                    oravnsho = Mid(oravnsho, 2)
-                    zone_txt = "<b><font color = 'blue'>" & oravnsho.ToUpper & "<font color = 'black'></b>" & vbCrLf
+                    cleRecherche = Mid(cleRecherche, 2)
+                    zone_txt = "<b><font color = 'blue'>" & cleRecherche.ToUpper & "<font color = 'black'></b>" & vbCrLf
 
                     Do
                         ligne = nelsons_seeker.ReadLine()
@@ -2454,7 +2454,7 @@ Module fctEncyclopedies
         '1.Intro.
         Dim fichier As String = ""
         Dim ligne As String = ""
-        Dim iacobi As String = ""
+        Dim cleStrong As String = ""
         Dim verif As Boolean = False
         Dim premiere_partie As String = ""
         Dim rak As String = ""
@@ -2462,13 +2462,13 @@ Module fctEncyclopedies
         EmplacementDuFichier(261, fichier)
         Dim dblg As New IO.StreamReader(fichier)
         ' The semicolon keeps "= Str 26;" from matching "= Str 260;".
-        iacobi = "= Str " & strong & ";"
+        cleStrong = "= Str " & strong & ";"
 
         Try
             Do While Not dblg.Peek() = -1
                 ligne = dblg.ReadLine()
                 ligne = Trim(ligne)
-                If InStr(ligne, iacobi) Then
+                If InStr(ligne, cleStrong) Then
                     verif = True
                     premiere_partie = ligne
                     Do
