@@ -20,17 +20,17 @@ Partial Public Class frmMain
             Dim lst_pericopes As String = ""
             Dim CheminFichier As String = ""
             Dim livre = ""
-            Dim persineo = ""
+            Dim abrevLivre = ""
             Dim NomChapitre As String = ""
 
             If InStr(rech_exacte, "_") <> 0 Then
                 livre = Mid(rech_exacte, 1, InStr(rech_exacte, "_") - 1)
-                fctNavigationGenerale.DecodeAbrev(livre, persineo)
+                fctNavigationGenerale.DecodeAbrev(livre, abrevLivre)
                 If livre = "Cantique des cantiques" Then
                     livre = "Cantique"
                     rech_exacte = Replace(rech_exacte, "Cantique des cantiques", "Cantique")
                 End If
-                rech_exacte = Replace(rech_exacte, livre & "_", persineo & " ")
+                rech_exacte = Replace(rech_exacte, livre & "_", abrevLivre & " ")
             End If
             Try
                 ListePericopes_Kuen_EDB(rech_exacte, lst_pericopes)
@@ -240,17 +240,17 @@ Fin:
         rech_exacte = Trim(rech_exacte)
         Verset = Mid(rech_exacte, 1, InStr(rech_exacte, ":") - 1)
         ChapDeb = Mid(rech_exacte, InStr(rech_exacte, ":") + 1)
-        Dim persineo = ""
-        Call fctNavigationGenerale.DecodeAbrev(persineo, LlgLivre)
-        If persineo = "Révélation" Then
-            persineo = "Apocalypse"
+        Dim nomLivre = ""
+        Call fctNavigationGenerale.DecodeAbrev(nomLivre, LlgLivre)
+        If nomLivre = "Révélation" Then
+            nomLivre = "Apocalypse"
         End If
-        If persineo = "Cantique des cantiques" Then
-            persineo = "Cantique"
+        If nomLivre = "Cantique des cantiques" Then
+            nomLivre = "Cantique"
         End If
 
         Dim referencecomplete As String = LlgLivre & " " & Verset & "." & ChapDeb
-        Dim recherchelivrecomplet As String = persineo & " " & Verset
+        Dim recherchelivrecomplet As String = nomLivre & " " & Verset
 
         Dim EmplacementDuFichier As String = ""
         Call fctNavigationGenerale.EmplacementDuFichier(957, EmplacementDuFichier)
@@ -266,7 +266,7 @@ Fin:
             LigneOriginale = LigneCourante
 
 
-            If InStr(LigneCourante, persineo) <> 0 Then
+            If InStr(LigneCourante, nomLivre) <> 0 Then
                 Transformer_RefLongue_RefCourte(LigneCourante)
 
                 Call EffacerRefABCVerse(LigneCourante)
@@ -316,7 +316,7 @@ gfin:
     End Sub
 
     Private Sub Transformer_RefLongue_RefCourte(ByRef ligne As String)
-        Dim persineo As String = ""
+        Dim abrevLivre As String = ""
         ligne = StrReverse(ligne)
         Dim LlgLivre As String = ""
         ' The book is everything before the last space, so multi-word names are kept. For "1 Rois
@@ -324,12 +324,12 @@ gfin:
         ' line with no space is taken whole.
         LlgLivre = Mid(ligne, InStr(ligne, " ") + 1)
         LlgLivre = StrReverse(LlgLivre)
-        Call fctNavigationGenerale.DecodeAbrev(LlgLivre, persineo)
+        Call fctNavigationGenerale.DecodeAbrev(LlgLivre, abrevLivre)
         If LlgLivre = "Apocalypse" Then
-            persineo = "Rev"
+            abrevLivre = "Rev"
         End If
         ligne = StrReverse(ligne)
-        ligne = Replace(ligne, LlgLivre, persineo)
+        ligne = Replace(ligne, LlgLivre, abrevLivre)
         ' At most one trailing a, b and c are removed, in that order. After them come a trailing
         ' ":" and up to two "s", so the ":" must go before the colon tests below.
         If Strings.Right(ligne, 1) = "a" Then
