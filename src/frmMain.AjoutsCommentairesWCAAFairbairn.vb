@@ -133,10 +133,10 @@ nePasLireLeTexte:
             dansLeFichier = ""
         End If
 
-        Dim roger As String = ""
+        Dim cheminLogo As String = ""
         Try
-            EmplacementDuFichier(741, roger)
-            Dim enteteCommentaire As String = "<a name = 'WCA'><a href = '#menu'><img alt = 'Geisler & Howe, When Critics Ask' src='" & roger & "' width='38' height='57' border = '0' /></a><b><font size = '4'>  Geisler & Howe, When Critics Ask</font><font face = 'Gentium' size = '3'></b> "
+            EmplacementDuFichier(741, cheminLogo)
+            Dim enteteCommentaire As String = "<a name = 'WCA'><a href = '#menu'><img alt = 'Geisler & Howe, When Critics Ask' src='" & cheminLogo & "' width='38' height='57' border = '0' /></a><b><font size = '4'>  Geisler & Howe, When Critics Ask</font><font face = 'Gentium' size = '3'></b> "
             ' A page is still written when nothing matched, carrying this notice instead.
             If dansLeFichier = "" Then partsSelec = "<br>Aucune entrée."
             partsSelec = enteteCommentaire & "<br><font face= 'Gentium' size = '3'>" & partsSelec & "</b><font color = 'black'>"
@@ -255,10 +255,10 @@ nePasLireLeTexte:
             dansLeFichier = ""
         End If
 
-        Dim roger As String = ""
+        Dim cheminLogo As String = ""
         Try
-            EmplacementDuFichier(744, roger)
-            Dim enteteCommentaire As String = "<a name = 'MCL'><a href = '#menu'><img alt = 'Alexander MacLaren, Expositions Of Holy Scripture' src='" & roger & "' width='38' height='57' border = '0' /></a><b><font size = '4'>  Alexander MacLaren, Expositions Of Holy Scripture</font><font face = 'Gentium' size = '3'></b> "
+            EmplacementDuFichier(744, cheminLogo)
+            Dim enteteCommentaire As String = "<a name = 'MCL'><a href = '#menu'><img alt = 'Alexander MacLaren, Expositions Of Holy Scripture' src='" & cheminLogo & "' width='38' height='57' border = '0' /></a><b><font size = '4'>  Alexander MacLaren, Expositions Of Holy Scripture</font><font face = 'Gentium' size = '3'></b> "
             If dansLeFichier = "" Then partsSelec = "<br>Aucune entrée."
             partsSelec = enteteCommentaire & "<br><font face= 'Gentium' size = '3'>" & partsSelec & "</b><font color = 'black'>"
             Dim page As String = ""
@@ -376,10 +376,10 @@ nePasLireLeTexte:
             dansLeFichier = ""
         End If
 
-        Dim roger As String = ""
+        Dim cheminLogo As String = ""
         Try
-            EmplacementDuFichier(752, roger)
-            Dim enteteCommentaire As String = "<a name = 'FAC'><a href = '#menu'><img alt = 'Fairbairn, Commentary on Ezekiel, Jonah, Pastoral Epistles ' src='" & roger & "' width='38' height='57' border = '0' /></a><b><font size = '4'>  Fairbairn, Commentary on Ezekiel, Jonah, Pastoral Epistles </font><font face = 'Gentium' size = '3'></b> "
+            EmplacementDuFichier(752, cheminLogo)
+            Dim enteteCommentaire As String = "<a name = 'FAC'><a href = '#menu'><img alt = 'Fairbairn, Commentary on Ezekiel, Jonah, Pastoral Epistles ' src='" & cheminLogo & "' width='38' height='57' border = '0' /></a><b><font size = '4'>  Fairbairn, Commentary on Ezekiel, Jonah, Pastoral Epistles </font><font face = 'Gentium' size = '3'></b> "
             If dansLeFichier = "" Then partsSelec = "<br>Aucune entrée."
             partsSelec = enteteCommentaire & "<br><font face= 'Gentium' size = '3'>" & partsSelec & "</b><font color = 'black'>"
             Dim page As String = ""
