@@ -77,18 +77,18 @@ Partial Public Class frmMain
 
     Private Sub btnInfoContextuelles_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnInfoContextuelles.Click
 
-        Dim mavar01 As String
-        Dim mavar02 As String
-        Dim mavar03 As String
+        Dim codeVersion As String
+        Dim titreExegese As String
+        Dim entreeHistorique As String
         ' Chapter and verse are trimmed here, e.g. " 3 " and "16" give "Book_3:16". The titles
         ' below use the raw text.
         leversetencours = cboLivres.Text & "_" & Trim(txtChapitre.Text) & ":" & Trim(txtVerset.Text)
-        mavar02 = "Exégèse : " & cboLivres.Text & " " & txtChapitre.Text & ":" & txtVerset.Text
+        titreExegese = "Exégèse : " & cboLivres.Text & " " & txtChapitre.Text & ":" & txtVerset.Text
         btnInfoContextuelles.ToolTipText = "Informations contextuelles disponibles."
-        mavar01 = txtVersion.Text
+        codeVersion = txtVersion.Text
 
         ' Vérifier qu'il ne s'agit pas d'une version NON biblique
-        Select Case mavar01
+        Select Case codeVersion
             ' For these versions nothing is recorded or opened.
             Case "APO", "APF", "AFP", "JOS", "QSM", "DSS", "PHI", "APE", "APFE", "CAG", "OTP", "JOE", "OPE", "PHIE", "JOSF"
                 MessageBox.Show("Version non biblique : Exégèse non disponible.", "Exégèse", MessageBoxButtons.OK, MessageBoxIcon.Information)
@@ -96,20 +96,20 @@ Partial Public Class frmMain
         End Select
 
         ' Vérifier qu'il n'est pas déjà ouvert :
-        Dim mavar06 As Form
+        Dim fenetre As Form
         ' Any child whose title contains "Exégèse : Book c:v ~ " stops the handler, so no second
         ' notes window opens for the same verse.
-        For Each mavar06 In MdiChildren
-            If InStr(mavar06.Text, mavar02 & " ~ ") <> 0 Then
+        For Each fenetre In MdiChildren
+            If InStr(fenetre.Text, titreExegese & " ~ ") <> 0 Then
                 Exit Sub
             End If
         Next
 
         Try
-            mavar03 = vbCrLf & "EXE - " & cboLivres.Text & " " & txtChapitre.Text & ":" & txtVerset.Text
+            entreeHistorique = vbCrLf & "EXE - " & cboLivres.Text & " " & txtChapitre.Text & ":" & txtVerset.Text
             ' Inserting at index 0 keeps the newest entry on top. Each entry starts with a line
             ' break.
-            frmPericopes.lstPericopes.Items.Insert(0, mavar03)
+            frmPericopes.lstPericopes.Items.Insert(0, entreeHistorique)
             frmPericopes.lstPericopes.Focus()
 
             ' Protection du contenu du fichier :
@@ -131,15 +131,15 @@ Partial Public Class frmMain
                 BP_Log(ex.StackTrace & ex.Message & vbCrLf & ex.StackTrace)
             End Try
 
-            Dim vmvmfont As String
-            vmvmfont = ""
+            Dim cheminInfosContexte As String
+            cheminInfosContexte = ""
 
             Dim rivFont As StreamReader
             Dim infosContexte As String
 
             '5.1.XX.pngf
-            EmplacementDuFichier(746, vmvmfont)
-            rivFont = New StreamReader(vmvmfont)
+            EmplacementDuFichier(746, cheminInfosContexte)
+            rivFont = New StreamReader(cheminInfosContexte)
             infosContexte = rivFont.ReadToEnd
             rivFont.Close()
 
@@ -157,7 +157,7 @@ Partial Public Class frmMain
             BP_Log(ex.StackTrace & ex.Message & vbCrLf & ex.StackTrace)
         End Try
         ' Puts back the version code read on entry.
-        txtVersion.Text = mavar01
+        txtVersion.Text = codeVersion
     End Sub
 
 
@@ -178,16 +178,16 @@ Partial Public Class frmMain
         Dim laligneConcordance As String = txtConcordance.Text
         Dim depart As String = ""
         Dim betacode As String = ""
-        Dim p2 As String = ""
-        Dim p1 As String = ""
-        Dim p3 As String = ""
+        Dim langueVersion As String = ""
+        Dim testament As String = ""
+        Dim police As String = ""
         Dim vtestament As Boolean = False
 
 
         ' ================================================================================================
         ' ========== Détermination du mode d'affichage en fonction de la langue / du lemme.
         ' ================================================================================================
-        ATouNT2(depart, p1, vtestament)
+        ATouNT2(depart, testament, vtestament)
         Dim var01 As String = ""
         Dim vlivr As String = ""
         DeterminerPassage_FeuilleActive(depart, var01, vlivr, betacode)
@@ -198,7 +198,7 @@ Partial Public Class frmMain
         Dim voption As Boolean = False
         Dim var06 As String = ""
         Dim var05 As String = ""
-        Infos_Versions(var02, vers1, vlstl, voption, var06, p3, p2, var05)
+        Infos_Versions(var02, vers1, vlstl, voption, var06, police, langueVersion, var05)
 
         ' Concordance normale (ie. pas de concordance lemmatique)
 
@@ -216,16 +216,16 @@ Partial Public Class frmMain
             ' The mode comes from an exact match on the button's tooltip text.
             If var05 = "Concordance lemmatique" Then GoTo Concordancelemmatique
 
-            If p2 = "hébreu" Then
+            If langueVersion = "hébreu" Then
                 txtConcordance.Font = New Font("OLBHeb", 16)
-            ElseIf p2 = "grec" Then
+            ElseIf langueVersion = "grec" Then
                 txtConcordance.Font = New Font("SPIonic", 14)
                 Exit Sub
-            ElseIf p2 = "hébreu/grec" Then
+            ElseIf langueVersion = "hébreu/grec" Then
                 GoTo HebreuGrec
-            ElseIf p2 = "copte" Then
+            ElseIf langueVersion = "copte" Then
                 GoTo CopteSyriaque
-            ElseIf p2 = "syriaque" Then
+            ElseIf langueVersion = "syriaque" Then
                 GoTo CopteSyriaque
             Else
                 ' Modif le 24/04/2011 12:22
@@ -240,7 +240,7 @@ Partial Public Class frmMain
 
             ' ========== Concordance lemmatique :
 Concordancelemmatique:
-            If p2 = "grec" Then
+            If langueVersion = "grec" Then
                 ' Modif le 24/04/2011 12:22
                 txtConcordance.Font = New Font("SPIonic", 14)
                 Exit Sub
@@ -251,7 +251,7 @@ Concordancelemmatique:
             End If
 
 HebreuGrec:
-            If p1 = "NT" Then
+            If testament = "NT" Then
                 txtConcordance.Font = New Font("SPIonic", 14)
             Else
                 txtConcordance.Font = New Font("OLBHeb", 16)
@@ -259,8 +259,8 @@ HebreuGrec:
             Exit Sub
 
 CopteSyriaque:
-            ' The font family name is the one Infos_Versions returns in p3.
-            txtConcordance.Font = New Font(p3, 16)
+            ' The font family name is the one Infos_Versions returns in police.
+            txtConcordance.Font = New Font(police, 16)
             Exit Sub
 
 
