@@ -584,7 +584,7 @@ Partial Public Class frmMain
         tt_lire = ""
         livre_2_lire = False
 
-        Dim akonintéres As Boolean
+        Dim premierTrouve As Boolean
         Dim quiVerset As String
 
         quiVerset = ""
@@ -632,13 +632,13 @@ Partial Public Class frmMain
                     End If
 
                     If Val(ligneComparee) >= Val(verset) Then
-                        ' akonintéres starts False, the default of a local Boolean, and marks the
+                        ' premierTrouve starts False, the default of a local Boolean, and marks the
                         ' first heading that reaches the verse.
-                        If Not akonintéres Then
+                        If Not premierTrouve Then
                             'On teste si on n'en a pas déjà un, exemple Gn 7:1 sans cette boucle donne 3 versets identiques
                             'C'est le premier et c'est le bon !!!!!
                             Plan_verset = "<b>&raquo; " & livre & " " & num_l & " : <a href='#*VERSION(LSG) " & abrev & " " & num_l & "'>" & ligne & "</a></b>"
-                            akonintéres = True
+                            premierTrouve = True
                             quiVerset = ligne
                         Else
                             Plan_verset = "<b>&raquo; " & livre & " " & num_l & " : <a href='#*VERSION(LSG) " & abrev & " " & num_l & "'>" & ligne & "</a></b>"
@@ -692,11 +692,11 @@ Partial Public Class frmMain
                             End If
 
                             If Val(ligneComparee) >= Val(verset) Then
-                                If Not akonintéres Then
+                                If Not premierTrouve Then
                                     'On teste si on n'en a pas déjà un, exemple Gn 7:1 sans cette boucle donne 3 versets identiques
                                     'C'est le premier et c'est le bon !!!!!
                                     Plan_verset = "<b>&raquo; " & livre & " " & num_l & " : <a href='#*VERSION(LSG) " & abrev & " " & num_l & "'>" & ligne & "</a></b>"
-                                    akonintéres = True
+                                    premierTrouve = True
                                     quiVerset = ligne
                                 Else
                                     Plan_verset = "&raquo; " & livre & " " & num_l & " : <a href='#*VERSION(LSG) " & abrev & " " & num_l & "'>" & ligne & "</a>"
