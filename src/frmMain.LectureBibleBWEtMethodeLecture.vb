@@ -342,7 +342,7 @@ Partial Public Class frmMain
         'ON ECRIT LA MORPHOLOGIE EN DISQUE DUR POUR AVOIR TOUT LE CHAPITRE 
         Dim cheminmorphobook As String = ""
         Dim leversetmorpho As String = ""
-        Dim tutlavaleur As String = ""
+        Dim contenuCache As String = ""
         ' Length < 2 also covers the empty string.
         If livre = "" Or livre.Length < 2 Then Exit Sub
         Dim livreTrouve As String = ""
@@ -354,14 +354,14 @@ Partial Public Class frmMain
         ' Nothing is cached unless ATouNT2 sets auNT.
         If auNT = True Then
             Dim le_verset_plat As String = ""
-            Dim alexioniensis As String = ""
+            Dim lignesChapitre As String = ""
             Try
                 EmplacementDuFichier(969, leversetmorpho)
-                LitToutCeDocument(leversetmorpho, tutlavaleur)
+                LitToutCeDocument(leversetmorpho, contenuCache)
                 ' The check uses only book and chapter, so any verse of a chapter already cached
                 ' skips the rebuild. A missing or unreadable cache is ignored and the chapter is
                 ' rebuilt.
-                If InStr(tutlavaleur, "@" & verset_cede) <> 0 Then Exit Sub
+                If InStr(contenuCache, "@" & verset_cede) <> 0 Then Exit Sub
             Catch ex As Exception
             End Try
 
@@ -376,13 +376,13 @@ Partial Public Class frmMain
                     ' Collects from the first "WTT" line of the chapter up to the next "WTT" line
                     ' of another chapter. Exit Try leaves both loops at once.
                     If InStr(le_verset_plat, "WTT " & verset_cede) <> 0 Then
-                        alexioniensis = alexioniensis & vbCrLf & le_verset_plat
+                        lignesChapitre = lignesChapitre & vbCrLf & le_verset_plat
                         letrouve = True
                         Do While sr.Peek <> -1
                             le_verset_plat = sr.ReadLine
                             If InStr(le_verset_plat, "WTT") <> 0 And InStr(le_verset_plat, verset_cede) = 0 Then Exit Try
                             'pb voir à la ligne suivante AH bon les lignes de grec trop longues : , doit se chercher avec InStr()<>0
-                            alexioniensis = alexioniensis & vbCrLf & le_verset_plat
+                            lignesChapitre = lignesChapitre & vbCrLf & le_verset_plat
                         Loop
                     End If
                 Loop
@@ -392,9 +392,9 @@ Partial Public Class frmMain
 
             sr.Close()
             If letrouve = True Then
-                alexioniensis = "@" & verset_cede & verset & "@" & alexioniensis
+                lignesChapitre = "@" & verset_cede & verset & "@" & lignesChapitre
                 EmplacementDuFichier(969, leversetmorpho)
-                EnregistreCeDocument(alexioniensis, leversetmorpho)
+                EnregistreCeDocument(lignesChapitre, leversetmorpho)
             End If
         End If
     End Sub
