@@ -34,9 +34,9 @@ Partial Public Class frmReferences
         ' file raises out of this method.
         EmplacementDuFichier(Visuels_Format, cheminFormat)
         EmplacementDuFichier(Visuels_Definition_Format, pat2)
-        Dim ss22 As New StreamReader(cheminFormat)
-        formatHtml = ss22.ReadToEnd
-        ss22.Close()
+        Dim lecteurFormat As New StreamReader(cheminFormat)
+        formatHtml = lecteurFormat.ReadToEnd
+        lecteurFormat.Close()
 
         Dim cpt As Integer = 0
         EmplacementDuFichier(Visuels_Dossier, cheminImage)
@@ -471,7 +471,7 @@ Partial Public Class frmReferences
         Dim Stream As New StreamReader(entree)
 
         Dim contien_translit As String = ""
-        Dim s55 As String = ""
+        Dim champRecherche As String = ""
 
         'va commencer tout de suite apres la fleche
 
@@ -480,7 +480,7 @@ Partial Public Class frmReferences
         ' The query is searched reversed, so "h:abc" looks for "cba".
         mot = StrReverse(mot)
         ' With the separators around it, this matches the query only as a whole field.
-        s55 = ";" & mot & ";"
+        champRecherche = ";" & mot & ";"
         'BOUCLE DE RECHERCHE
         Try
             Do While Stream.Peek <> -1
@@ -510,7 +510,7 @@ Partial Public Class frmReferences
 
                     End If
 
-                    If InStr(s2, s55) <> 0 And contien_translit = "" Then
+                    If InStr(s2, champRecherche) <> 0 And contien_translit = "" Then
                         contien_translit = "<br><br><b><img src='..\pics\icopng\ferme.jpg' border='0' /> " & " <a href = #*STR_H" & s6 & ">" & s & "</a></b>"
 
                     End If
