@@ -411,12 +411,12 @@ Partial Public Class frmDonnees
                 Alldonnees_tmp = Mid(Alldonnees_tmp, 3, Alldonnees_tmp.Length)
             End If
 
-            Dim Now2 As DateTime
+            Dim finCalcul As DateTime
 
-            Now2 = Now
+            finCalcul = Now
             Dim tempsCalcul As TimeSpan
 
-            tempsCalcul = Now2.Subtract(myTempsCalculStart)
+            tempsCalcul = finCalcul.Subtract(myTempsCalculStart)
 
             ' With zero results the label keeps its previous text.
             If nbre_resultats > 0 Then
