@@ -246,9 +246,9 @@ Partial Public Class frmMain
         Dim ListeDesLemmes As String = ""
         Dim srFichier As New System.IO.StreamReader(chemin_)
         Dim temp As String = ""
-        Dim ry As String = ""
+        Dim motVedette As String = ""
         Dim tf As Integer = 0
-        Dim ry2 As Integer = 0
+        Dim cptAffichage As Integer = 0
         While srFichier.Peek <> -1
             ligne = srFichier.ReadLine
             SuppressionChiffres(ligne)
@@ -256,41 +256,41 @@ Partial Public Class frmMain
             ligne = Mid(ligne, InStr(ligne, "{") + 1, ligne.Length)
             ligne = Trim(ligne)
 
-            ry = Trim(Mid(ligne, 1, InStr(ligne, vbTab)))
+            motVedette = Trim(Mid(ligne, 1, InStr(ligne, vbTab)))
 
             ligne = Mid(ligne, InStr(ligne, vbTab) + 1, ligne.Length)
             ' The text is cut at the second tab after '{'. Without it, the whole remainder is kept.
             If InStr(ligne, vbTab) <> 0 Then ligne = Mid(ligne, 1, InStr(ligne, vbTab) - 1)
             ligne = Trim(ligne)
 
-            ry = Replace(ry, "_-", "")
-            ry = Replace(ry, "_", "")
-            ry = Replace(ry, vbTab, "")
+            motVedette = Replace(motVedette, "_-", "")
+            motVedette = Replace(motVedette, "_", "")
+            motVedette = Replace(motVedette, vbTab, "")
 
 
-            ' The stored entry is ";temp;ry;ligne", so ";ry;" matches the second field of an
+            ' The stored entry is ";temp;motVedette;ligne", so ";motVedette;" matches the second field of an
             ' earlier entry and drops repeated headwords.
-            If InStr(ListeDesLemmes, ";" & ry & ";") = 0 Then
+            If InStr(ListeDesLemmes, ";" & motVedette & ";") = 0 Then
                 ligne = Trim(ligne)
                 If ligne <> "" Then
-                    BetaVersUnicodeGrec(ry, temp)
+                    BetaVersUnicodeGrec(motVedette, temp)
                     ' The list starts with a line break, since each entry is prefixed by
                     ' vbNewLine.
-                    ListeDesLemmes = ListeDesLemmes & vbNewLine & ";" & temp & ";" & Trim(ry) & ";" & ligne
+                    ListeDesLemmes = ListeDesLemmes & vbNewLine & ";" & temp & ";" & Trim(motVedette) & ";" & ligne
                 End If
             End If
 
             tf = tf + 1
-            ry2 = ry2 + 1
+            cptAffichage = cptAffichage + 1
             ' The status text is updated every 1000 lines, and Refresh repaints it because the
             ' loop runs on the UI thread.
-            If ry2 = 1000 Then
-                ry2 = 0
+            If cptAffichage = 1000 Then
+                cptAffichage = 0
                 Info.Text = "En cours : " & tf.ToString
                 Refresh()
             End If
 
-            ry = ""
+            motVedette = ""
             temp = ""
         End While
         srFichier.Close()
@@ -360,34 +360,34 @@ Partial Public Class frmMain
         Dim tf As Integer = 0
         Dim chemin As New System.IO.StreamReader(chemin_)
         Dim betacode As String = ""
-        Dim ry As String = ""
-        Dim ry2 As String = ""
+        Dim motVedette As String = ""
+        Dim premiereLettre As String = ""
         While chemin.Peek <> -1
             ligne = chemin.ReadLine
             ligne = Trim(ligne)
             If Mid(ligne, 1, 1) <> "*" Then
-                ry2 = Mid(ligne, 1, 1)
+                premiereLettre = Mid(ligne, 1, 1)
             Else
-                ry2 = Mid(ligne, 2, 1)
+                premiereLettre = Mid(ligne, 2, 1)
             End If
-            ' An empty line gives ry2 = "", and Contains("") is true, so empty lines are skipped.
+            ' An empty line gives premiereLettre = "", and Contains("") is true, so empty lines are skipped.
             ' Any line whose first letter, after an optional '*', occurs anywhere in ListeBeta_ is
             ' skipped too.
-            If Not ListeBeta_.Contains(ry2) Then
+            If Not ListeBeta_.Contains(premiereLettre) Then
                 If InStr(ligne, ",") <> 0 Then
                     ' The headword is cut at the first comma, then at '(', '=' and a space, so
                     ' "*word (x)=y, …" gives "word".
-                    ry = Mid(ligne, 1, InStr(ligne, ",") - 1)
-                    If InStr(ry, "(") <> 0 Then ry = Trim(Mid(ry, 1, InStr(ry, "(") - 1))
-                    If InStr(ry, "=") <> 0 Then ry = Trim(Mid(ry, 1, InStr(ry, "=") - 1))
-                    If InStr(ry, " ") <> 0 Then ry = Trim(Mid(ry, 1, InStr(ry, " ") - 1))
-                    ry = Replace(ry, "-", "")
-                    ry = Replace(ry, "*", "")
-                    ry = Replace(ry, ".", "")
-                    betacode = ry
+                    motVedette = Mid(ligne, 1, InStr(ligne, ",") - 1)
+                    If InStr(motVedette, "(") <> 0 Then motVedette = Trim(Mid(motVedette, 1, InStr(motVedette, "(") - 1))
+                    If InStr(motVedette, "=") <> 0 Then motVedette = Trim(Mid(motVedette, 1, InStr(motVedette, "=") - 1))
+                    If InStr(motVedette, " ") <> 0 Then motVedette = Trim(Mid(motVedette, 1, InStr(motVedette, " ") - 1))
+                    motVedette = Replace(motVedette, "-", "")
+                    motVedette = Replace(motVedette, "*", "")
+                    motVedette = Replace(motVedette, ".", "")
+                    betacode = motVedette
                     GrecUni_BetaSansAccents(betacode)
-                    dic = dic & vbNewLine & ";" & ry & ";" & betacode & ";"
-                    betacode = "" : ry = ""
+                    dic = dic & vbNewLine & ";" & motVedette & ";" & betacode & ";"
+                    betacode = "" : motVedette = ""
                     tf = tf + 1
                 End If
             End If
