@@ -19,7 +19,7 @@ Partial Public Class frmReferences
         EmplacementDuFichier(NDB_ICONE_gif, emp_icone)
         Dim LeMot As String = mot.ToLower
         Dim ListeMOTS As String = "", definition As String = ""
-        Dim MaChaine As String = "", eto As String = "", dw_ As String = ""
+        Dim MaChaine As String = "", nomEntree As String = "", texteDefinition As String = ""
         Try
             While TextFileReader.Peek <> -1
                 currentline = TextFileReader.ReadLine()
@@ -31,23 +31,23 @@ Partial Public Class frmReferences
                     ListeMOTS = ListeMOTS & "|" & currentline
                     ' The raw line is saved before the <b> tags are added, because the definition
                     ' lookup and the anchor target need the unmarked entry name.
-                    eto = currentline
+                    nomEntree = currentline
                     currentline = Replace(currentline, mot, "<b>" & mot & "</b>")
                     ' Mid with a length past the end returns the rest of the string, so for "abel"
                     ' this builds "Abel".
                     currentline = Replace(currentline, Mid(mot, 1, 1).ToUpper & Mid(mot, 2, mot.Length), "<b>" & Mid(mot, 1, 1).ToUpper & Mid(mot, 2, mot.Length) & "</b>")
                     currentline = Replace(currentline, mot.ToUpper, "<b>" & mot.ToUpper & "</b>")
-                    frmDicoGR.Definition_NDB(eto, dw_)
+                    frmDicoGR.Definition_NDB(nomEntree, texteDefinition)
                     ' A matched line with no definition still goes into the icon list but is left
                     ' out of the page.
-                    If dw_ <> "" Then
-                        definition = "<a title = 'Consulter cette entrée ' href = '#*THB/NDB_" & eto & "'>" & Trim(currentline) & "</a>"
-                        dw_ = "<p align = 'justify'><table width='' border='0'>  <tr>    <td width='10'>&nbsp;</td>    <td width=''>" & dw_ &
+                    If texteDefinition <> "" Then
+                        definition = "<a title = 'Consulter cette entrée ' href = '#*THB/NDB_" & nomEntree & "'>" & Trim(currentline) & "</a>"
+                        texteDefinition = "<p align = 'justify'><table width='' border='0'>  <tr>    <td width='10'>&nbsp;</td>    <td width=''>" & texteDefinition &
                                         "</td>  </tr></table></p>"
-                        MaChaine = MaChaine & "<br><img src='ferme.jpg' border='0' /> " & definition & "<br>" & dw_
+                        MaChaine = MaChaine & "<br><img src='ferme.jpg' border='0' /> " & definition & "<br>" & texteDefinition
                     End If
                     ' Cleared after each hit so every lookup starts from an empty definition.
-                    dw_ = ""
+                    texteDefinition = ""
                 End If
             End While
         Catch ex As Exception
@@ -117,24 +117,24 @@ Partial Public Class frmReferences
         EmplacementDuFichier(BPT_ICONE_gif, emp_icone)
         Dim LeMot As String = mot.ToLower
         Dim ListeMOTS As String = "", definition As String = ""
-        Dim MaChaine As String = "", eto As String = "", dw_ As String = ""
+        Dim MaChaine As String = "", nomEntree As String = "", texteDefinition As String = ""
         Try
             While TextFileReader.Peek <> -1
                 currentline = TextFileReader.ReadLine()
                 If currentline.ToLower.Contains(LeMot) = True Then
                     ListeMOTS = ListeMOTS & "|" & currentline
-                    eto = currentline
+                    nomEntree = currentline
                     currentline = Replace(currentline, mot, "<b>" & mot & "</b>")
                     currentline = Replace(currentline, Mid(mot, 1, 1).ToUpper & Mid(mot, 2, mot.Length), "<b>" & Mid(mot, 1, 1).ToUpper & Mid(mot, 2, mot.Length) & "</b>")
                     currentline = Replace(currentline, mot.ToUpper, "<b>" & mot.ToUpper & "</b>")
-                    frmDicoGR.Definition_BPT(eto, dw_)
-                    If dw_ <> "" Then
-                        definition = "<a title = 'Consulter cette entrée ' href = '#*THB/BPT_" & eto & "'>" & Trim(currentline) & "</a>"
-                        dw_ = "<p align = 'justify'><table width='' border='0'>  <tr>    <td width='10'>&nbsp;</td>    <td width=''>" & dw_ &
+                    frmDicoGR.Definition_BPT(nomEntree, texteDefinition)
+                    If texteDefinition <> "" Then
+                        definition = "<a title = 'Consulter cette entrée ' href = '#*THB/BPT_" & nomEntree & "'>" & Trim(currentline) & "</a>"
+                        texteDefinition = "<p align = 'justify'><table width='' border='0'>  <tr>    <td width='10'>&nbsp;</td>    <td width=''>" & texteDefinition &
                                         "</td>  </tr></table></p>"
-                        MaChaine = MaChaine & "<br><img src='ferme.jpg' border='0' /> " & definition & "<br>" & dw_
+                        MaChaine = MaChaine & "<br><img src='ferme.jpg' border='0' /> " & definition & "<br>" & texteDefinition
                     End If
-                    dw_ = ""
+                    texteDefinition = ""
                 End If
             End While
         Catch ex As Exception
@@ -205,7 +205,7 @@ Partial Public Class frmReferences
         EmplacementDuFichier(Calmet_IMG, emp_icone)
         Dim LeMot As String = mot.ToLower
         Dim ListeMOTS As String = ""
-        Dim MaChaine As String = "", eto As String = "", dw__ As String = "", Replace_String As String = ""
+        Dim MaChaine As String = "", lienEntree As String = "", texteDefinition As String = "", Replace_String As String = ""
         EnleveAccentsFrancais(LeMot) 'Il faut enlever les accents car le texte source de Calmet n'a pas d'accents
         Try
             While TextFileReader.Peek <> -1
@@ -219,14 +219,14 @@ Partial Public Class frmReferences
                     currentline = Replace(currentline, Mid(mot, 1, 1).ToUpper & Mid(mot, 2, mot.Length), "<b>" & Mid(mot, 1, 1).ToUpper & Mid(mot, 2, mot.Length) & "</b>")
                     currentline = Replace(currentline, mot.ToUpper, "<b>" & mot.ToUpper & "</b>")
                     ' The anchor target is the raw line saved before bolding.
-                    eto = "<a title = 'Consulter cette entrée ' href = '#*Calmet_" & Replace(Replace_String, "'", "&#39;") & "'>" & Trim(currentline) & "</a>"
-                    Definition_Calmet(Replace_String, dw__)
+                    lienEntree = "<a title = 'Consulter cette entrée ' href = '#*Calmet_" & Replace(Replace_String, "'", "&#39;") & "'>" & Trim(currentline) & "</a>"
+                    Definition_Calmet(Replace_String, texteDefinition)
                     ' Unlike NDB and BPT, an empty definition is still wrapped and written, which
                     ' leaves an empty table under the link.
-                    dw__ = "<p align = 'justify'><table width='' border='0'>  <tr>    <td width='10'>&nbsp;</td>    <td width=''>" & dw__ &
+                    texteDefinition = "<p align = 'justify'><table width='' border='0'>  <tr>    <td width='10'>&nbsp;</td>    <td width=''>" & texteDefinition &
                              "</td>  </tr></table></p>"
-                    MaChaine = MaChaine & "<br><img src='ferme.jpg' border='0' /> " & eto & "<br>" & dw__
-                    dw__ = ""
+                    MaChaine = MaChaine & "<br><img src='ferme.jpg' border='0' /> " & lienEntree & "<br>" & texteDefinition
+                    texteDefinition = ""
                 End If
             End While
         Catch ex As Exception
@@ -292,7 +292,7 @@ Partial Public Class frmReferences
         Dim LeMot As String = mot.ToLower
         Dim autre_debut As String = "<style>A:link {text-decoration:none; color:black } A:visited {text-decoration:none; color:black } A:hover {text-decoration:none; color:red}</style><font face = 'Gentium' size = '3'>"
         Dim ListeMOTS As String = ""
-        Dim MaChaine As String = "", eto As String = "", ModifMOTSii As String = "", dw__ As String = ""
+        Dim MaChaine As String = "", lienEntree As String = "", ModifMOTSii As String = "", texteDefinition As String = ""
         Try
             While TextFileReader.Peek <> -1
                 currentline = TextFileReader.ReadLine()
@@ -302,12 +302,12 @@ Partial Public Class frmReferences
                     currentline = Replace(currentline, mot, "<b>" & mot & "</b>")
                     currentline = Replace(currentline, Mid(mot, 1, 1).ToUpper & Mid(mot, 2, mot.Length), "<b>" & Mid(mot, 1, 1).ToUpper & Mid(mot, 2, mot.Length) & "</b>")
                     currentline = Replace(currentline, mot.ToUpper, "<b>" & mot.ToUpper & "</b>")
-                    eto = "<a title = 'Consulter cette entrée ' href = '#*Bost_" & Replace(ModifMOTSii, "'", "&#39;") & "'>" & Trim(currentline) & "</a>"
-                    Definition_Bost(ModifMOTSii, dw__)
-                    dw__ = "<p align = 'justify'><table width='' border='0'>  <tr>    <td width='10'>&nbsp;</td>    <td width=''>" & dw__ &
+                    lienEntree = "<a title = 'Consulter cette entrée ' href = '#*Bost_" & Replace(ModifMOTSii, "'", "&#39;") & "'>" & Trim(currentline) & "</a>"
+                    Definition_Bost(ModifMOTSii, texteDefinition)
+                    texteDefinition = "<p align = 'justify'><table width='' border='0'>  <tr>    <td width='10'>&nbsp;</td>    <td width=''>" & texteDefinition &
                              "</td>  </tr></table></p>"
-                    MaChaine = MaChaine & "<br><img src='ferme.jpg' border='0' /> " & eto & "<br>" & dw__
-                    dw__ = ""
+                    MaChaine = MaChaine & "<br><img src='ferme.jpg' border='0' /> " & lienEntree & "<br>" & texteDefinition
+                    texteDefinition = ""
                 End If
             End While
         Catch ex As Exception
@@ -367,21 +367,21 @@ Partial Public Class frmReferences
         EmplacementDuFichier(DBC_IMG, emp_icone)
         Dim LeMot As String = mot.ToLower
         Dim ListeMOTS As String = "", definition As String = ""
-        Dim MaChaine As String = "", eto As String = ""
-        Dim dw_ As String = ""
+        Dim MaChaine As String = "", nomEntree As String = ""
+        Dim texteDefinition As String = ""
         Try
             While TextFileReader.Peek <> -1
                 currentline = TextFileReader.ReadLine()
                 If currentline.ToLower.Contains(LeMot) = True Then
                     ListeMOTS = ListeMOTS & "|" & currentline
-                    eto = currentline
+                    nomEntree = currentline
                     currentline = Replace(currentline, mot, "<b>" & mot & "</b>")
                     currentline = Replace(currentline, Mid(mot, 1, 1).ToUpper & Mid(mot, 2, mot.Length), "<b>" & Mid(mot, 1, 1).ToUpper & Mid(mot, 2, mot.Length) & "</b>")
                     currentline = Replace(currentline, mot.ToUpper, "<b>" & mot.ToUpper & "</b>")
-                    definition = "<a title = 'Consulter cette entrée ' href = '#*DBC_" & Replace(eto, "'", "&#39;") & "'>" & Trim(currentline) & "</a>"
-                    Definition_DBC(eto, dw_)
-                    MaChaine = MaChaine & "<br><img src='ferme.jpg' border='0' /> " & definition & "<br>" & dw_
-                    dw_ = ""
+                    definition = "<a title = 'Consulter cette entrée ' href = '#*DBC_" & Replace(nomEntree, "'", "&#39;") & "'>" & Trim(currentline) & "</a>"
+                    Definition_DBC(nomEntree, texteDefinition)
+                    MaChaine = MaChaine & "<br><img src='ferme.jpg' border='0' /> " & definition & "<br>" & texteDefinition
+                    texteDefinition = ""
                 End If
             End While
         Catch ex As Exception
