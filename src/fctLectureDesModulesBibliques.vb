@@ -1209,7 +1209,7 @@ Module fctLectureDesModulesBibliques
 
         Dim devine_lenom As String = ""
         Dim numVerset As String = ""
-        Dim verse As String = ""
+        Dim numChapitre As String = ""
         'Oter les espaces qui traînent.
         Try
             ' Removes the space after 1 to 4 so a numbered book name becomes one token; "2 x"
@@ -1234,10 +1234,10 @@ Module fctLectureDesModulesBibliques
             mot = Replace(mot, "4 ", "4")
             numVerset = Mid(mot, InStr(mot, ":") + 1, mot.Length)
             numVerset = numVerset
-            verse = Mid(mot, InStr(mot, " ") + 1, Len(mot))
-            verse = Trim(verse)
-            verse = Mid(verse, 1, InStr(verse, ":") - 1)
-            frmMain.txtChapitre.Text = verse
+            numChapitre = Mid(mot, InStr(mot, " ") + 1, Len(mot))
+            numChapitre = Trim(numChapitre)
+            numChapitre = Mid(numChapitre, 1, InStr(numChapitre, ":") - 1)
+            frmMain.txtChapitre.Text = numChapitre
             frmMain.txtVerset.Text = numVerset
             'Affichage
             frmMain.txtConcordance.Text = ""
@@ -1247,7 +1247,7 @@ Module fctLectureDesModulesBibliques
             fctGestionDesErreurs.BP_Log(ex.Message & ex.StackTrace)
         End Try
 
-        frmMain.Aller_Au_Verset_Indique(devine_lenom, verse, numVerset)
+        frmMain.Aller_Au_Verset_Indique(devine_lenom, numChapitre, numVerset)
 
     End Sub
     ''' <summary>
