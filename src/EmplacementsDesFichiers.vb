@@ -214,7 +214,7 @@ Public Enum Fenêtre
 End Enum
 
 ''' <summary>
-''' Clés appelées par leur seul nom (frmReferences.PericopesThemesFRDictionnairesPDBDEBGDB.vb, .4.vb, .8.vb) et préfixes de clés.
+''' Clés appelées par leur seul nom (frmReferences.PericopesThemesFRDictionnairesPDBDEBGDB.vb, .DictionnairesNDBBPTCalmetBostDBCEP.vb, .VisuelsDefinitionEtSuggestionsDict.vb) et préfixes de clés.
 ''' </summary>
 Module EmplacementsDesFichiers
 
