@@ -22,6 +22,8 @@ Public Class frmWeb
         End If
     End Sub
 
+    ' Not visible to the page's script (window.external): it starts programs and files.
+    <System.Runtime.InteropServices.ComVisible(False)> _
     Public Sub MenuContextuel_frmWeb(ByVal adresse As String)
         Dim adresse_sauv As String = adresse
 
