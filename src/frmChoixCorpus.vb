@@ -302,7 +302,7 @@ Partial Public Class frmChoixCorpus
         If InStr(sFile, "[DLZ]", CompareMethod.Text) = 0 Then
             DLZ.Visible = False
         End If
-        If InStr(sFile, "[BIB]", CompareMethod.Text) = 0 Then
+        If InStr(sFile, "[PAR]", CompareMethod.Text) = 0 Then
             PAR.Visible = False
         End If
         If InStr(sFile, "[BGR]", CompareMethod.Text) = 0 Then

@@ -205,6 +205,23 @@ Public Class DemarrageTests
         Assert.NotNull(FenetreBible(f, "BHS - Genèse 2:1"))
     End Sub
 
+    ''' <summary>The PAR button shows when its module folder [PAR] is there, with no [BIB] folder.</summary>
+    <Fact>
+    Public Sub A4_ChoixDuCorpus_DossierPARSansBIB_BoutonPARVisible()
+        Principal()
+        Dim dossierPAR = Path.Combine(Dossier, "modules", "[PAR]")
+        Directory.CreateDirectory(dossierPAR)
+        Dim cc As New frmChoixCorpus
+        Try
+            cc.Show()
+            CType(cc.TabPage2.Parent, TabControl).SelectedTab = cc.TabPage2
+            Assert.True(cc.PAR.Visible)
+        Finally
+            cc.Close()
+            Directory.Delete(dossierPAR)
+        End Try
+    End Sub
+
     ''' <summary>"Changer de corpus" in the navigation dialog opens the chooser over it; a flag there
     ''' sets the version of the dialog's lists, and afterwards the windows take clicks again.</summary>
     <Fact>
