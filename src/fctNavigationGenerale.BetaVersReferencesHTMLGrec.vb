@@ -109,9 +109,9 @@ Partial Module fctNavigationGenerale
         ' A circonflexe ( \
         Grec = Replace(Grec, "(=A", "&#7951;")
 
-        ' The alpha rules in both orders run before any epsilon rule. Marks sitting between two
-        ' vowels therefore go to the vowel whose block comes first. Example: in "e)a" the ")a"
-        ' rule produces "e&#7936;", and "e)" is never tried.
+        ' The capital alpha rules in both orders run before any epsilon rule. Marks sitting between
+        ' a vowel and a capital alpha therefore go to the alpha. Example: in "e)A" the ")A" rule
+        ' produces "e&#7944;", and "e)" is never tried.
         Grec = Replace(Grec, "\A", "&#8122;")
         Grec = Replace(Grec, "/A", "&#902;")
         Grec = Replace(Grec, "+A", "&#8120;")
@@ -179,65 +179,6 @@ Partial Module fctNavigationGenerale
         ' A< &#8121;
         Grec = Replace(Grec, "A<", "&#8121;")
 
-        ' Inversé
-
-        ' a)/| &#8068;
-        Grec = Replace(Grec, ")/|a", "&#8068;")
-        ' a(/| &#8069;
-        Grec = Replace(Grec, "(/|a", "&#8069;")
-        ' a)\| &#8066;
-        Grec = Replace(Grec, ")\|a", "&#8066;")
-        ' a(\| &#8067;
-        Grec = Replace(Grec, "(\|a", "&#8067;")
-        ' a(=| &#8071;
-        Grec = Replace(Grec, "(=|a", "&#8071;")
-        ' a)=| &#8070;
-        Grec = Replace(Grec, ")=|a", "&#8070;")
-        ' a)\ &#7938;
-        Grec = Replace(Grec, ")\a", "&#7938;")
-        ' a\| &#8114;
-        Grec = Replace(Grec, "\|a", "&#8114;")
-        ' a=| &#8119;
-        Grec = Replace(Grec, "=|a", "&#8119;")
-        ' a/| &#8116;
-        Grec = Replace(Grec, "/|a", "&#8116;")
-        ' a)/ &#7940;
-        Grec = Replace(Grec, ")/a", "&#7940;")
-        ' a(/ &#7941;
-        Grec = Replace(Grec, "(/a", "&#7941;")
-        ' a)= &#7942;
-        Grec = Replace(Grec, ")=a", "&#7942;")
-        ' a(\ &#7939;
-        Grec = Replace(Grec, "(\a", "&#7939;")
-        ' a(= &#7943;
-        Grec = Replace(Grec, "(=a", "&#7943;")
-        ' a)| &#8064;
-        Grec = Replace(Grec, ")|a", "&#8064;")
-        ' a(| &#8065;
-        Grec = Replace(Grec, "(|a", "&#8065;")
-        ' a) &#7936;
-        Grec = Replace(Grec, ")a", "&#7936;")
-        ' a( &#7937;
-        Grec = Replace(Grec, "(a", "&#7937;")
-        ' a\ &#8048;
-        Grec = Replace(Grec, "\a", "&#8048;")
-        ' a= &#8118;
-        Grec = Replace(Grec, "=a", "&#8118;")
-        ' a/ &#8049;
-        Grec = Replace(Grec, "/a", "&#8049;")
-        ' a| &#8115;
-        Grec = Replace(Grec, "|a", "&#8115;")
-
-        ' a+ &#8112;
-        Grec = Replace(Grec, "+a", "&#8112;")
-        ' a< &#8113;
-        Grec = Replace(Grec, "<a", "&#8113;")
-
-        ' A+ &#8120;
-        Grec = Replace(Grec, "+a", "&#8120;")
-        ' A< &#8121;
-        Grec = Replace(Grec, "<a", "&#8121;")
-
 #Region "E"
 
         ' Every replacement text is an entity made only of &, #, digits and ;. Later tables, the
@@ -281,18 +222,6 @@ Partial Module fctNavigationGenerale
         Grec = Replace(Grec, "e/", "&#8051;")
         ' e= 
         Grec = Replace(Grec, "e=", "&#57776;")
-
-
-        ' Inversé
-        Grec = Replace(Grec, ")\e", "&#7954;")
-        Grec = Replace(Grec, ")/e", "&#7956;")
-        Grec = Replace(Grec, "(\e", "&#7955;")
-        Grec = Replace(Grec, "(/e", "&#7957;")
-        Grec = Replace(Grec, ")e", "&#7952;")
-        Grec = Replace(Grec, "(e", "&#7953;")
-        Grec = Replace(Grec, "\e", "&#8050;")
-        Grec = Replace(Grec, "/e", "&#8051;")
-        Grec = Replace(Grec, "=e", "&#57776;")
 
 
 #End Region
@@ -408,35 +337,6 @@ Partial Module fctNavigationGenerale
         Grec = Replace(Grec, "h(", "&#7969;")
         ' h| &#8131;
         Grec = Replace(Grec, "h|", "&#8131;")
-
-        ' Inversé
-
-        Grec = Replace(Grec, ")\|h", "&#8082;")
-        ' Lowercase eta prefix forms run after all its suffix forms, longest first, matching the
-        ' alpha layout.
-        Grec = Replace(Grec, "(\|h", "&#8083;")
-        Grec = Replace(Grec, ")/|h", "&#8084;")
-        Grec = Replace(Grec, "(/|h", "&#8085;")
-        Grec = Replace(Grec, ")=|h", "&#8086;")
-        Grec = Replace(Grec, "(=|h", "&#8087;")
-        Grec = Replace(Grec, "\|h", "&#8130;")
-        Grec = Replace(Grec, "=|h", "&#8135;")
-        Grec = Replace(Grec, "/|h", "&#8132;")
-        Grec = Replace(Grec, ")|h", "&#8080;")
-        Grec = Replace(Grec, "(|h", "&#8081;")
-
-        Grec = Replace(Grec, ")\h", "&#7970;")
-        Grec = Replace(Grec, "(\h", "&#7971;")
-        Grec = Replace(Grec, ")/h", "&#7972;")
-        Grec = Replace(Grec, "(/h", "&#7973;")
-        Grec = Replace(Grec, ")=h", "&#7974;")
-        Grec = Replace(Grec, "(=h", "&#7975;")
-        Grec = Replace(Grec, "\h", "&#8052;")
-        Grec = Replace(Grec, "=h", "&#8134;")
-        Grec = Replace(Grec, "/h", "&#942;")
-        Grec = Replace(Grec, ")h", "&#7968;")
-        Grec = Replace(Grec, "(h", "&#7969;")
-        Grec = Replace(Grec, "|h", "&#8131;")
 
 
 #End Region
@@ -870,6 +770,108 @@ Partial Module fctNavigationGenerale
         Grec = Replace(Grec, "(w", "&#8033;")
 
 #End Region
+
+        ' Prefix forms of the lowercase alpha, epsilon and eta, after the suffix forms of every
+        ' lowercase vowel: marks written after a vowel stay on it when one of these letters follows
+        ' ("kardi/a", "i(ero/n", "ei)/h").
+        ' Inversé
+
+        ' a)/| &#8068;
+        Grec = Replace(Grec, ")/|a", "&#8068;")
+        ' a(/| &#8069;
+        Grec = Replace(Grec, "(/|a", "&#8069;")
+        ' a)\| &#8066;
+        Grec = Replace(Grec, ")\|a", "&#8066;")
+        ' a(\| &#8067;
+        Grec = Replace(Grec, "(\|a", "&#8067;")
+        ' a(=| &#8071;
+        Grec = Replace(Grec, "(=|a", "&#8071;")
+        ' a)=| &#8070;
+        Grec = Replace(Grec, ")=|a", "&#8070;")
+        ' a)\ &#7938;
+        Grec = Replace(Grec, ")\a", "&#7938;")
+        ' a\| &#8114;
+        Grec = Replace(Grec, "\|a", "&#8114;")
+        ' a=| &#8119;
+        Grec = Replace(Grec, "=|a", "&#8119;")
+        ' a/| &#8116;
+        Grec = Replace(Grec, "/|a", "&#8116;")
+        ' a)/ &#7940;
+        Grec = Replace(Grec, ")/a", "&#7940;")
+        ' a(/ &#7941;
+        Grec = Replace(Grec, "(/a", "&#7941;")
+        ' a)= &#7942;
+        Grec = Replace(Grec, ")=a", "&#7942;")
+        ' a(\ &#7939;
+        Grec = Replace(Grec, "(\a", "&#7939;")
+        ' a(= &#7943;
+        Grec = Replace(Grec, "(=a", "&#7943;")
+        ' a)| &#8064;
+        Grec = Replace(Grec, ")|a", "&#8064;")
+        ' a(| &#8065;
+        Grec = Replace(Grec, "(|a", "&#8065;")
+        ' a) &#7936;
+        Grec = Replace(Grec, ")a", "&#7936;")
+        ' a( &#7937;
+        Grec = Replace(Grec, "(a", "&#7937;")
+        ' a\ &#8048;
+        Grec = Replace(Grec, "\a", "&#8048;")
+        ' a= &#8118;
+        Grec = Replace(Grec, "=a", "&#8118;")
+        ' a/ &#8049;
+        Grec = Replace(Grec, "/a", "&#8049;")
+        ' a| &#8115;
+        Grec = Replace(Grec, "|a", "&#8115;")
+
+        ' a+ &#8112;
+        Grec = Replace(Grec, "+a", "&#8112;")
+        ' a< &#8113;
+        Grec = Replace(Grec, "<a", "&#8113;")
+
+        ' A+ &#8120;
+        Grec = Replace(Grec, "+a", "&#8120;")
+        ' A< &#8121;
+        Grec = Replace(Grec, "<a", "&#8121;")
+
+        ' Inversé
+        Grec = Replace(Grec, ")\e", "&#7954;")
+        Grec = Replace(Grec, ")/e", "&#7956;")
+        Grec = Replace(Grec, "(\e", "&#7955;")
+        Grec = Replace(Grec, "(/e", "&#7957;")
+        Grec = Replace(Grec, ")e", "&#7952;")
+        Grec = Replace(Grec, "(e", "&#7953;")
+        Grec = Replace(Grec, "\e", "&#8050;")
+        Grec = Replace(Grec, "/e", "&#8051;")
+        Grec = Replace(Grec, "=e", "&#57776;")
+
+        ' Inversé
+
+        Grec = Replace(Grec, ")\|h", "&#8082;")
+        ' Lowercase eta prefix forms run after all its suffix forms, longest first, matching the
+        ' alpha layout.
+        Grec = Replace(Grec, "(\|h", "&#8083;")
+        Grec = Replace(Grec, ")/|h", "&#8084;")
+        Grec = Replace(Grec, "(/|h", "&#8085;")
+        Grec = Replace(Grec, ")=|h", "&#8086;")
+        Grec = Replace(Grec, "(=|h", "&#8087;")
+        Grec = Replace(Grec, "\|h", "&#8130;")
+        Grec = Replace(Grec, "=|h", "&#8135;")
+        Grec = Replace(Grec, "/|h", "&#8132;")
+        Grec = Replace(Grec, ")|h", "&#8080;")
+        Grec = Replace(Grec, "(|h", "&#8081;")
+
+        Grec = Replace(Grec, ")\h", "&#7970;")
+        Grec = Replace(Grec, "(\h", "&#7971;")
+        Grec = Replace(Grec, ")/h", "&#7972;")
+        Grec = Replace(Grec, "(/h", "&#7973;")
+        Grec = Replace(Grec, ")=h", "&#7974;")
+        Grec = Replace(Grec, "(=h", "&#7975;")
+        Grec = Replace(Grec, "\h", "&#8052;")
+        Grec = Replace(Grec, "=h", "&#8134;")
+        Grec = Replace(Grec, "/h", "&#942;")
+        Grec = Replace(Grec, ")h", "&#7968;")
+        Grec = Replace(Grec, "(h", "&#7969;")
+        Grec = Replace(Grec, "|h", "&#8131;")
 
         ' r) &#8164;
         Grec = Replace(Grec, "r)", "&#8164;")

@@ -189,6 +189,21 @@ Public Class ProgrammationTests
         Assert.Equal(vbCrLf & "Joh 1:1 en arxh hn o logos" & vbCrLf & "Joh 1:2 outos hn en arxh", File.ReadAllText(Cle("23")))
     End Sub
 
+    ''' <summary>BetaCode to HTML references and to Unicode: the marks written after a vowel stay
+    ''' on it when an alpha, an epsilon or an eta follows (καρδία, ἤα, ἱερόν, εἴη).</summary>
+    <Fact>
+    Public Sub H1_BetaCode_LesSignesRestentSurLaVoyelleQuIlsSuivent()
+        Dim uni As String = ""
+        Bible_Parser.fctNavigationGenerale.BetaToUni_Grec("kardi/a", uni)
+        Assert.Equal("&#954;&#945;&#961;&#948;&#943;&#945;", uni)
+        Bible_Parser.fctNavigationGenerale.BetaToUni_Grec("h)/a", uni)
+        Assert.Equal("&#7972;&#945;", uni)
+        Bible_Parser.fctNavigationGenerale.BetaToUni_Grec("i(ero/n ei)/h", uni)
+        Assert.Equal("&#7985;&#949;&#961;&#8057;&#957; &#949;&#7988;&#951;", uni)
+        Bible_Parser.fctNavigationGenerale.BetaVersUnicodeGrec("kardi/a h)/a i(ero/n ei)/h", uni)
+        Assert.Equal("καρδία ἤα ἱερόν εἴη", uni)
+    End Sub
+
     <Fact>
     Public Sub H1_TamponsDeReferences_TitresEtRefs()
         Dim f = OutilsProg()
