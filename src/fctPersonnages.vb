@@ -207,6 +207,7 @@ Module fctPersonnages
 1:
         Dim s_temp As String = ""
         emplacementDuFichierPris_origine = ""
+        EmplacementDuFichier(CStr(430), emplacementDuFichierPris_origine)
         Try
             ' If tabl_personnages is still Nothing, LBound throws and the Catch ends this pass.
             For now As Integer = LBound(tabl_personnages) To UBound(tabl_personnages)

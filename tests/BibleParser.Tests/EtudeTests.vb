@@ -635,6 +635,19 @@ Public Class EtudeTests
         Assert.False(f.btnAtlas.Enabled)
     End Sub
 
+    ''' <summary>A listed character with no portrait of its own gets the default one, and the
+    ''' characters after it still get theirs.</summary>
+    <Fact>
+    Public Sub Personnages_SansPortrait_LesSuivantsOntLeurVignette()
+        Dim f = Aller("Genèse", "1", "1")
+        ReinitialiserLesBoutonsContextuels()
+        AfficherPersonnagesBibliques("Genèse", "1", "1", {"Ruben", "Moïse", "Juda"}, "", True)
+        Dim vignettes As String() = Nothing
+        AvecDialogue(Sub() f.btnPersonnages.PerformClick(),
+                     Sub(d) vignettes = DirectCast(d, frmPersonnages).flow.Controls.Cast(Of Control).Select(Function(c) c.Name).ToArray())
+        Assert.Equal({"Ruben", "Moïse", "Juda"}, vignettes)
+    End Sub
+
     <Fact>
     Public Sub VersionsAnciennes_DuVerset()
         Dim f = Aller("Genèse", "1", "3")
