@@ -15,7 +15,7 @@ Module fctVisuels
     ''' <param name="chapitre"></param>
     ''' <param name="verset"></param>
     ''' <remarks></remarks>
-    Public Sub Visuels_ReferenceExacte(ByVal livre As String, ByVal chapitre As String, ByVal verset As String, ByVal tabl_visuels() As String, ByVal methode As String)
+    Public Sub Visuels_ReferenceExacte(ByVal livre As String, ByVal chapitre As String, ByVal verset As String, ByRef tabl_visuels() As String, ByVal methode As String)
 
         Arranger_StrongDuVerset()
 

@@ -648,6 +648,16 @@ Public Class EtudeTests
         Assert.Equal({"Ruben", "Moïse", "Juda"}, vignettes)
     End Sub
 
+    ''' <summary>The caller's array receives the names of the verse's pictures.</summary>
+    <Fact>
+    Public Sub Visuels_ReferenceExacte_RendLesNomsTrouves()
+        Aller("Genèse", "1", "2")
+        ReinitialiserLesBoutonsContextuels()
+        Dim noms As String() = Nothing
+        Visuels_ReferenceExacte("Genèse", "1", "2", noms, "#VRE#")
+        Assert.Equal({"esprit_eaux"}, noms)
+    End Sub
+
     <Fact>
     Public Sub VersionsAnciennes_DuVerset()
         Dim f = Aller("Genèse", "1", "3")
