@@ -346,6 +346,7 @@ Module fctPersonnages
                     If InStr(laliste_emplacement, emplacementDuFichierPris) = 0 Then laliste_emplacement &= "," & emplacementduvisuel1 & ";" & emplacementDuFichierPris
                     If InStr(emplacementDuFichierPris, "Inconnu") = 0 Then lecontenudufichier &= " " & emplacementDuFichierPris & " "
                     stockpersonnages &= ", " & emplacementduvisuel1
+                    laliste &= "," & emplacementduvisuel1
                     If personnage_email = "" Then personnage_email = emplacementDuFichierPris
                     Dim vignette As New System.Windows.Forms.PictureBox With {.Width = 100, .Height = 100, .Image = Image.FromFile(emplacementDuFichierPris.Replace("\"c, IO.Path.DirectorySeparatorChar))}
                     vignette.Visible = True

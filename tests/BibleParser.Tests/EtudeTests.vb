@@ -635,6 +635,16 @@ Public Class EtudeTests
         Assert.False(f.btnAtlas.Enabled)
     End Sub
 
+    ''' <summary>The single-pass search names the verse's characters in the button's tooltip.</summary>
+    <Fact>
+    Public Sub Personnages_New_Personnages_NommesDansLInfobulle()
+        Dim f = Aller("Exode", "1", "2")
+        ReinitialiserLesBoutonsContextuels()
+        New_Personnages("Exode", "1", "2", Nothing, "", True)
+        Assert.True(f.btnPersonnages.Enabled)
+        Assert.Equal("4 personnages : Ruben,Simeon,Levi,Juda", f.btnPersonnages.ToolTipText)
+    End Sub
+
     ''' <summary>A listed character with no portrait of its own gets the default one, and the
     ''' characters after it still get theirs.</summary>
     <Fact>
