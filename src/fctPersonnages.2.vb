@@ -262,6 +262,7 @@ Module fctPersonnages
                 End If
 
 
+                Dim Fichier_picture_suffixe As String = Fichier_picture
                 If System.IO.File.Exists(Fichier_picture) = False Then
                     Fichier_picture = monfichier
                 End If
@@ -300,7 +301,7 @@ Module fctPersonnages
                 Else 'on teste sans le suffixe
                     ' "_1" to "_9" are removed anywhere in the path. "Jean_1" becomes "Jean", and
                     ' "Jean_10" becomes "Jean0".
-                    Fichier_picture = Replace(Fichier_picture, "_1", "")
+                    Fichier_picture = Replace(Fichier_picture_suffixe, "_1", "")
                     Fichier_picture = Replace(Fichier_picture, "_2", "")
                     Fichier_picture = Replace(Fichier_picture, "_3", "")
                     Fichier_picture = Replace(Fichier_picture, "_4", "")
