@@ -274,9 +274,6 @@ Module fctPersonnages
                 If InStr(Fichier_picture, "Inconnu") = 0 Then
                     MotVersetPrecedent = MotVersetPrecedent & " " & Fichier_picture & " "
                 End If
-                ' Reset on every pass, so the portrait enlarged at the end comes from the last
-                ' entry only, and there is none if that entry has no image.
-                FirstPicturePerso = ""
                 If System.IO.File.Exists(Fichier_picture) = True And InStr(Fichier_picture, "Inconnu") = 0 Then
                     NomsPersonnages = NomsPersonnages & ", " & lepersonnage
                     If FirstPicturePerso = "" Then
