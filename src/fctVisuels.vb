@@ -30,7 +30,7 @@ Module fctVisuels
         Dim tmp2 As String = ""
         Dim pictureBox As PictureBox = Nothing
 
-        If methode = "Visuels : Par chapitre" Then
+        If methode = "Visuels : Par chapitre" Or methode = "#VPC#" Then
             ' Keeps the text up to and including ":", so "Jean 3:16," becomes "Jean 3:" and every
             ' verse of the chapter matches.
             contenu1 = Mid(contenu1, 1, InStr(contenu1, ":")) 'Garder uniquement jusqu'au :

@@ -668,6 +668,16 @@ Public Class EtudeTests
         Assert.Equal({"esprit_eaux"}, noms)
     End Sub
 
+    ''' <summary>The "Référence par chapitre" preference (#VPC#) gives the pictures of the whole chapter.</summary>
+    <Fact>
+    Public Sub Visuels_PreferenceParChapitre_ToutLeChapitre()
+        Aller("Genèse", "1", "2")
+        ReinitialiserLesBoutonsContextuels()
+        Dim noms As String() = Nothing
+        Visuels_ReferenceExacte("Genèse", "1", "2", noms, "#VPC#")
+        Assert.Equal({"creation", "lumiere", "esprit_eaux"}, noms)
+    End Sub
+
     <Fact>
     Public Sub VersionsAnciennes_DuVerset()
         Dim f = Aller("Genèse", "1", "3")
