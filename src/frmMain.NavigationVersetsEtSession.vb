@@ -44,7 +44,7 @@ Partial Public Class frmMain
                 Case "consulter"
                     LitToutCeDocument(fichier, valeur)
                 Case Else
-                    EnregistreCeDocument(fichier, valeur)
+                    EnregistreCeDocument(valeur, fichier)
             End Select
         Catch ex As Exception
             BP_Log("frmMain_MaSession : " & ex.Message & vbCrLf & ex.StackTrace)

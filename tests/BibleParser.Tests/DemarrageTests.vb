@@ -338,4 +338,19 @@ Public Class DemarrageTests
         End Try
     End Sub
 
+    ''' <summary>A session value stored by MaSession is read back by it.</summary>
+    <Fact>
+    Public Sub MaSession_ValeurEnregistreePuisRelue()
+        Dim f = Principal()
+        Dim fichier = Path.Combine(Dossier, "tools", "log", "essai_session.log")
+        Dim lue As String = ""
+        Try
+            f.MaSession("essai_session", "Exode 1:2", "enregistrer")
+            f.MaSession("essai_session", lue, "consulter")
+            Assert.Equal("Exode 1:2", lue)
+        Finally
+            File.Delete(fichier)
+        End Try
+    End Sub
+
 End Class
