@@ -567,11 +567,11 @@ Partial Public Class frmMain
             While lecteur.Peek() <> -1
                 ligne1 = lecteur.ReadLine()
 
-                ' The trailing space keeps "Gen 4:9" from matching "Gen 4:90". apres only reports
-                ' that the reference occurs somewhere in the index.
+                ' The trailing space keeps "Gen 4:9" from matching "Gen 4:90". apres reports
+                ' whether ref is the line that follows search in the index.
                 If InStr(ligne1, Trim(search) & " ") <> 0 Then
                     ligne1 = lecteur.ReadLine()
-                    apres = True
+                    apres = InStr(ligne1, Trim(ref) & " ") <> 0
                     '../Gen 4:9 | Où est Abel, ton frère?… Je ne sais. Suis-je le gardien de mon frère?
                     Exit While
 

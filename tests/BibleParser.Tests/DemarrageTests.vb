@@ -353,4 +353,22 @@ Public Class DemarrageTests
         End Try
     End Sub
 
+    ''' <summary>Of two verses of the verse index (#24), the one read before the other is not after it.</summary>
+    <Fact>
+    Public Sub CeVersetEstIlApresCeluiLa_SelonLOrdreDeLIndex()
+        Dim f = Principal()
+        Dim index As String = "" : EmplacementDuFichier(24, index)
+        Dim avant = File.ReadAllBytes(index)
+        File.WriteAllLines(index, {"Gen 1:1 | Au commencement", "Gen 1:2 | La terre", "Gen 1:3 | Dieu dit"})
+        Try
+            Dim apres As Boolean
+            f.CeVersetEstIlApresCeluiLa("Gen 1:3", "Gen 1:2", apres)
+            Assert.True(apres)
+            f.CeVersetEstIlApresCeluiLa("Gen 1:1", "Gen 1:2", apres)
+            Assert.False(apres)
+        Finally
+            File.WriteAllBytes(index, avant)
+        End Try
+    End Sub
+
 End Class
