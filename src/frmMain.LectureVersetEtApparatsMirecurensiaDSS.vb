@@ -4,7 +4,7 @@ Partial Public Class frmMain
 
 #Region "Apparat critique de la BHS"
 
-    Private Sub HOT_Facteur_T(ByVal fac As String)
+    Private Sub HOT_Facteur_T(ByRef fac As String)
         Dim listfac() As String
         ' Codes are split on "," only, so "1, 4" yields " 4", which falls to Case Else and is
         ' dropped.

@@ -879,4 +879,27 @@ Public Class EtudeTests
         End Try
     End Sub
 
+    ''' <summary>The HOTTP apparatus of the verse lists its factors as links with their meaning.</summary>
+    <Fact>
+    Public Sub InfosContextuelles_HOTTP_FacteursEnLiens()
+        Dim f = Principal()
+        Dim prefs As String = "", hottp As String = ""
+        EmplacementDuFichier(22, prefs)
+        EmplacementDuFichier(921, hottp)
+        Dim avant = File.ReadAllBytes(prefs), avantHottp = File.ReadAllBytes(hottp)
+        Dim lignes = File.ReadAllLines(prefs)
+        lignes(19) = "#ICO#"
+        File.WriteAllLines(prefs, lignes)
+        File.WriteAllLines(hottp, {"Gen 1:1;bara [A];4,5;Rem.: HOTTP 1 : 3", "Gen 1:2;tohu [B];12;Rem.: HOTTP 1 : 4"})
+        Try
+            InfosContextuelles(f, "Genèse 1:1")
+            Dim html = Page(919)
+            Assert.Contains("Facteurs : <font color = 'black'> <a href = '#' title = 'Facteur 4 = Modification : Simplification du texte (leçon plus facile) (HOTTP 1 : xxiv)'>4</a>, <a href = '#' title = 'Facteur 5 = ", html)
+            Assert.DoesNotContain("tohu", html)
+        Finally
+            File.WriteAllBytes(prefs, avant)
+            File.WriteAllBytes(hottp, avantHottp)
+        End Try
+    End Sub
+
 End Class
