@@ -444,9 +444,7 @@ Partial Public Class frmMain
             'on scripturize
             Dim cheminDu_MCL As String = ""
             Try
-                ' The extra parentheses make the argument an expression passed by value. Nothing
-                ' Scripturize_Threading assigns to its parameter reaches the text saved below.
-                Scripturize_Threading((lineCount))
+                Scripturize_Threading(lineCount)
             Catch ex As Exception
             End Try
 
