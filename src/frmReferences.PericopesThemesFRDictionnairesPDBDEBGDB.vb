@@ -643,7 +643,7 @@ Partial Public Class frmReferences
 
             objetDynamique.Tag = OngletExcelsisGrandDictionnaireBible
             AddHandler objetDynamique.Click, AddressOf DEB_Bible_Click
-            AddHandler objetDynamique.MouseHover, AddressOf DEB_Bible_SurvolSouris
+            AddHandler objetDynamique.MouseHover, AddressOf GDB_Bible_SurvolSouris
 
         End If
 
@@ -669,6 +669,10 @@ Partial Public Class frmReferences
 
         End Try
 
+    End Sub
+    Private Sub GDB_Bible_SurvolSouris(ByVal sender As Object, ByVal e As System.EventArgs)
+        Dim mot As String = sender.name.ToString
+        txtInfo.Text = "Grand Dictionnaire de la Bible : " & mot
     End Sub
 
 #End Region

@@ -110,6 +110,26 @@ Public Class ReferencesTests
         Assert.Contains("Aucune entrée", Page(Onglet_DEB))
     End Sub
 
+    ''' <summary>The Excelsis icon, hovered, names its own dictionary, not Westphal.</summary>
+    <Fact>
+    Public Sub Rapport_IconeExcelsis_SurvolNommeSonDictionnaire()
+        Dim icone = Path.Combine(Dossier, "tools", "pics", "icopng", "ExcelsisGDB.jpg")
+        File.Copy(Path.Combine(Dossier, "tools", "pics", "icopng", "DEB.jpg"), icone, True)
+        Try
+            AvecDonnees(New Dictionary(Of String, String()) From {{"#1315;\ref\dico\ExcelsisGDB.txt", {"Abel", "Caïn"}}},
+                Sub()
+                    Using r As New frmReferences
+                        GetType(frmReferences).GetMethod("Ajouter_GDB", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(r, {"abel"})
+                        Dim image = r.flow.Controls.Cast(Of Control).Single()
+                        GetType(Control).GetMethod("OnMouseHover", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(image, {EventArgs.Empty})
+                        Assert.Equal("Grand Dictionnaire de la Bible : Abel", r.txtInfo.Text)
+                    End Using
+                End Sub)
+        Finally
+            File.Delete(icone)
+        End Try
+    End Sub
+
     ''' <summary>Points the locations list's lines (keys of 'donnees', e.g. "#337;\ref\dico\FauneFlore.txt")
     ''' at files of tools\tmp holding their values, runs 'test', then puts the list back.</summary>
     Private Shared Sub AvecDonnees(donnees As Dictionary(Of String, String()), test As Action)
