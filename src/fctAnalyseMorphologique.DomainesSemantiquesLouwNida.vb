@@ -149,6 +149,7 @@ Partial Module fctAnalyseMorphologique
         ' The trailing space or hyphen keeps "LN 12.1" from matching "LN 12.15".
         Dim EmplacementDuFichier As String = "", ln As String = "LN " & domaine & " "
         Dim ln2 As String = "LN " & domaine & "-"
+        fctNavigationGenerale.EmplacementDuFichier(103, EmplacementDuFichier)
         Dim sr As New IO.StreamReader(EmplacementDuFichier)
         Dim doc As String = "", temp2 As String = "", temp3 As String = "", temp5 As String = "", temp4 As String = "", doute As String = "", cpte As Integer = 0, lst_definitions As String = ""
 

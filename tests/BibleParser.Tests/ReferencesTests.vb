@@ -353,6 +353,19 @@ Public Class ReferencesTests
             End Sub)
     End Sub
 
+    ''' <summary>The Hebrew words of a Louw-Nida domain are read from the DBH lines that name it.</summary>
+    <Fact>
+    Public Sub DomainesSemantiquesHebreu_LesMotsDuDomaine()
+        AvecDonnees(New Dictionary(Of String, String()) From {{"#103;\lex\dicos\DBH.bpf", {"אֱלֹהִים ≡ Str 430; Dieu, dieux. LN 12.1 Dieu", "אוֹר ≡ Str 216; lumière. LN 14.36 lumière"}}},
+            Sub()
+                Dim mots As Object = Nothing
+                Dim t As New Threading.Thread(Sub() mots = Domaines_Semantiques_Hebreu("(12.1-12.50)")) With {.IsBackground = True}
+                t.Start()
+                Assert.True(t.Join(10000))
+                Assert.Equal(" אֱלֹהִים", mots)
+            End Sub)
+    End Sub
+
     <Fact>
     Public Sub Lien_FichierAbsent_Message()
         Dim f = Principal()
