@@ -24,13 +24,14 @@ Partial Public Class frmMain
         Dim Line_Numero As String = "", Line_Texte As String = ""
         Dim compteur_nbr As Integer = 0
         ' Line_Numero is empty here, which forces the lookup by text within the current book, and
-        ' it receives the heading's number. If nothing matches it stays empty, and Case Else runs
-        ' with Val("") = 0.
+        ' it receives the heading's number. If nothing matches it stays empty, and no link is made.
         Call RecupererPericopesParNumero_EtInversement(Line_Numero, mon_peri, livre)
 
         ' The special cases trim the window. Number 1 reads only itself and the next two, and 3308
         ' reads only itself and the two before it.
         Select Case Line_Numero
+            Case ""
+                Exit Sub
             Case "1"
                 compteur_nbr = CInt(Val(Line_Numero))
 

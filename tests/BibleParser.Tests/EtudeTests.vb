@@ -195,6 +195,14 @@ Public Class EtudeTests
         Assert.Equal(avant, Journal())
     End Sub
 
+    ''' <summary>A book that has no heading in the pericope list (Matthieu here) gets no pericope links.</summary>
+    <Fact>
+    Public Sub InformationsChapitre_LivreSansPericope_AucunLien()
+        Dim pericopes As String = Nothing
+        Principal().MiseEnForme_Pericopes("1", "Matthieu", "", pericopes)
+        Assert.Equal("", pericopes)
+    End Sub
+
     ''' <summary>Each note comes from its own worker (NBS: thread 1, Sutcliffe: 7, Glaire-Vigouroux: 8,
     ''' Trapp: 9): a worker that throws leaves its note out, or the other verse's note in.</summary>
     <Fact>
