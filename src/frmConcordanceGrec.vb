@@ -373,6 +373,7 @@ Public Class frmConcordanceGrec
         Dim res As String = ""
         Dim strArg As String = ""
         Dim intR As Integer = 0
+        Dim dejaCroise As Boolean = False
         Dim strs As String = ""
         Dim ligne As String = ""
         Dim midVers As String = ""
@@ -397,11 +398,12 @@ Public Class frmConcordanceGrec
                 motLCXX = Replace(motLCXX, vbLf, "")
                 tabArg = motLCXX.Split(vbCr)
 
-                ' A reference is kept only if it is in both txtRef and txtDeux; while txtDeux is
-                ' empty nothing is added.
+                ' A reference is kept only if it is in both txtRef and txtDeux, and after the first
+                ' pair also among those kept so far; while txtDeux is empty nothing is added.
+                Dim garde As String = res : res = "" : intR = 0
                 For intArg = LBound(tabArg0) To UBound(tabArg0)
                     strArg = tabArg0(intArg)
-                    If tabArg.Contains(strArg) Then
+                    If tabArg.Contains(strArg) And (Not dejaCroise Or InStr(garde, ";" & strArg & ";") <> 0) Then
                         ' The ";" on both sides stop "ABC1:1" from counting as present when only
                         ' "ABC1:12" is in res.
                         If InStr(res, ";" & strArg & ";") = 0 Then
@@ -412,6 +414,7 @@ Public Class frmConcordanceGrec
                         intR = intR + 1
                     End If
                 Next
+                dejaCroise = True
 
             End If
 

@@ -48,6 +48,22 @@ Public Class ConcordanceGrecqueTests
         Assert.Equal(avant, Journal())
     End Sub
 
+    ''' <summary>Three words: a verse must hold all three; βίβλος is in no verse with the other two.</summary>
+    <Fact>
+    Public Sub C5_TroisLemmes_AucunVersetCommun()
+        Dim f = Principal()
+        Dim messages As List(Of String) = Nothing
+        AvecDialogue(Sub() f.ConcordanceLemmatiqueGrecToolStripMenuItem.PerformClick(),
+                     Sub(x)
+                         Dim d = CType(x, frmConcordanceGrec)
+                         d.lstMotsSelectionnes.Items.AddRange({"1080", "2455", "976"})
+                         messages = DemarrageTests.Repondre(Sub() d.btnGo.PerformClick(), "OK")
+                         ' The words stay chosen after "Pas de résultat"; a double click on the box clears them.
+                         DemarrageTests.Evenement(d.txtMot, "OnDoubleClick", EventArgs.Empty)
+                     End Sub)
+        Assert.Equal({"|Pas de résultat."}, messages)
+    End Sub
+
     <Fact>
     Public Sub C5_DepuisNouveauCorpusGrec_LaFenetrePrincipaleReprendLaMain()
         Dim f = Principal()
