@@ -328,16 +328,9 @@ Partial Public Class frmMain
         End Try
 
         ChapLecture.Close()
-        ' Each SetText replaces the previous text, so only lignesBLB is left on the clipboard when this
-        ' returns. SetText also throws on an empty string.
+        ' The four lists go to the clipboard together, a blank line between two lists.
         Clipboard.Clear()
-        Clipboard.SetText(lignesBGB) 'copie du texte dans le presse papier
-        Clipboard.Clear()
-        Clipboard.SetText(lignesBIB) 'copie du texte dans le presse papier
-        Clipboard.Clear()
-        Clipboard.SetText(lignesBSB) 'copie du texte dans le presse papier
-        Clipboard.Clear()
-        Clipboard.SetText(lignesBLB) 'copie du texte dans le presse papier
+        Clipboard.SetText(lignesBGB & vbCrLf & lignesBIB & vbCrLf & lignesBSB & vbCrLf & lignesBLB) 'copie du texte dans le presse papier
 
     End Sub
 

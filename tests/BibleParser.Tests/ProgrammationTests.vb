@@ -298,7 +298,9 @@ Public Class ProgrammationTests
         Assert.Equal(vbCrLf & "Genèse;" & vbCrLf & "Exode;", Clipboard.GetText())
 
         f.VersetsSimilairesToolStripMenuItem.PerformClick()
-        Assert.Equal(vbCrLf & "Rom 5:8 But God commendeth his love", Clipboard.GetText())
+        ' The four lists (BGB, BIB, BSB, BLB), one after another, a blank line between two lists.
+        Assert.Equal(vbCrLf & "Joh 3:16 Car Dieu a tant aimé le monde" & vbCrLf & "1Jo 4:8 Dieu est amour" & vbCrLf & vbCrLf & "Joh 3:16 For God so loved the world" &
+                     vbCrLf & vbCrLf & "1Jo 4:8 God is love" & vbCrLf & vbCrLf & "Rom 5:8 But God commendeth his love", Clipboard.GetText())
     End Sub
 
     <Fact>
