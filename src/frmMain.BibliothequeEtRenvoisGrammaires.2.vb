@@ -407,29 +407,30 @@ Partial Public Class frmMain
                             frmWeb.EmplacementBibliotheque(lien, monnom)
 
                             ' A missing local book is still linked, marked with the location 172
-                            ' icon and a tooltip saying it is not owned.
+                            ' icon and a tooltip saying it is not owned, unless preference 25 is
+                            ' "#BND#" (available books only).
                             If File.Exists(monnom) = False And InStr(lien, "http") = 0 Then
 
                                 '----- Pas de livre correspondant - donc barré et sans lien
-                                Dim emp As String = ""
-                                fctNavigationGenerale.EmplacementDuFichier(172, emp)
-                                monTitre2 = "<img src='" & emp & "' width='16' height='16' /> <a title = 'Vous ne possédez pas cet ouvrage : " & vbNewLine & lien & "' href = '#*BIBLI_" & lien & "'>" & Trim(monTitre1) & "</a>"
-                                contenubibli = contenubibli & "<p><img src='ferme.jpg' border='0' /> " & monTitre2
+                                If typeDeMotABibli <> "#BND#" Then
+                                    Dim emp As String = ""
+                                    fctNavigationGenerale.EmplacementDuFichier(172, emp)
+                                    monTitre2 = "<img src='" & emp & "' width='16' height='16' /> <a title = 'Vous ne possédez pas cet ouvrage : " & vbNewLine & lien & "' href = '#*BIBLI_" & lien & "'>" & Trim(monTitre1) & "</a>"
+                                    contenubibli = contenubibli & "<p><img src='ferme.jpg' border='0' /> " & monTitre2
+                                End If
 
                             Else
 
                                 ' In the section listing, a book that is present (or an http:
-                                ' link) is added only when preference 25 is "#BND#".
-                                If typeDeMotABibli = "#BND#" Then
+                                ' link) is always added.
 
-                                    '----- Si le livre est marqué --ajouter--  dans le fichier *ref*
+                                '----- Si le livre est marqué --ajouter--  dans le fichier *ref*
 
-                                    monTitre2 = "<a title = '" & monTitre1 & "' href = '#*BIBLI_" & lien & "'>" & Trim(monTitre1) & "</a>"
+                                monTitre2 = "<a title = '" & monTitre1 & "' href = '#*BIBLI_" & lien & "'>" & Trim(monTitre1) & "</a>"
 
 
-                                    monTitre21 = monTitre21 & " " & monTitre2
-                                    contenubibli = contenubibli & "<p><img src='ferme.jpg' border='0' /> " & monTitre2
-                                End If
+                                monTitre21 = monTitre21 & " " & monTitre2
+                                contenubibli = contenubibli & "<p><img src='ferme.jpg' border='0' /> " & monTitre2
 
                             End If
 
