@@ -27,9 +27,9 @@ Partial Public Class frmMain
         contenu_du_thème = Mid(contenu_du_thème, InStr(contenu_du_thème, " ") + 1, contenu_du_thème.Length)
         Dim livre As String
         livre = StrReverse(contenu_du_thème)
-        ' A book part exactly three characters long is discarded, so the readings below get an
-        ' empty livre unless leversetencours overrides it.
-        If livre.Length = 3 Then
+        ' A book part exactly three characters long, other than Job and Luc, is discarded, so the
+        ' readings below get an empty livre unless leversetencours overrides it.
+        If livre.Length = 3 And livre <> "Job" And livre <> "Luc" Then
             livre = ""
         End If
         ' leversetencours takes precedence and must have the form "livre_chap:nom_livre". For

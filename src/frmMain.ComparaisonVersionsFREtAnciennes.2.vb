@@ -330,7 +330,7 @@ Partial Public Class frmMain
         versetencours = Mid(versetencours, InStr(versetencours, " ") + 1, versetencours.Length)
         Dim Livre As String = StrReverse(versetencours)
 
-        If Livre.Length = 3 Then
+        If Livre.Length = 3 And Livre <> "Job" And Livre <> "Luc" Then
             Livre = ""
         End If
 
