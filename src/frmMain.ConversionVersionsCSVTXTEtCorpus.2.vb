@@ -68,6 +68,7 @@ Partial Public Class frmMain
                 Loop
                 lecture.Close()
             Catch e2 As Exception : fctGestionDesErreurs.BP_Log("frmMain.ConvertirUneVersionEnCSVToolStripMenuItem_Click : " & e2.Message & vbCrLf & e2.StackTrace)
+                MessageBox.Show("La conversion a échoué : " & e2.Message, "Conversion", MessageBoxButtons.OK, MessageBoxIcon.Error) : Exit Sub
             Finally
                 If lecture IsNot Nothing Then lecture.Close()
             End Try

@@ -141,9 +141,10 @@ Partial Public Class frmMain
             End While
             chaine_deCaracteres.Close()
         Catch ex As Exception
-            ' Errors are only logged. The file below is still written with the rows collected
-            ' before the error.
+            ' An error that stops the reading is logged and shown; no file is written.
             BP_Log("frmMain.ConvertirUneVersionEnCSVToolStripMenuItem_Click : " & ex.Message & vbCrLf & ex.StackTrace)
+            MessageBox.Show("La conversion a échoué : " & ex.Message, "Conversion", MessageBoxButtons.OK, MessageBoxIcon.Error)
+            Exit Sub
         Finally
             If chaine_deCaracteres IsNot Nothing Then chaine_deCaracteres.Close()
         End Try

@@ -130,6 +130,20 @@ Public Class ProgrammationTests
         End Try
     End Sub
 
+    ' A file that cannot be read (here held open by another program) gives no file and no success message.
+    <Fact>
+    Public Sub H1_VersionEnCSV_FichierIlliblePasDeReussite()
+        Dim f = OutilsProg()
+        Dim fichier = Entree("version.bpf")
+        Dim sortie = Path.Combine(Dossier, "tools", "sql", "bp_prog_version.csv")
+        File.Delete(sortie)
+        Using verrou As New FileStream(fichier, FileMode.Open, FileAccess.ReadWrite, FileShare.None)
+            Dim vus = Repondre(Sub() f.ConvertirUneVersionEnCSVToolStripMenuItem1.PerformClick(), fichier, "OK")
+            Assert.DoesNotContain(vus, Function(v) v.Contains("La conversion a réussi"))
+        End Using
+        Assert.False(File.Exists(sortie))
+    End Sub
+
     <Fact>
     Public Sub H1_ZefaniaMorphologie_MotsEtStrongParVerset()
         Dim f = OutilsProg()
