@@ -41,7 +41,7 @@ Partial Public Class frmReferences
                     ' A matched line with no definition still goes into the icon list but is left
                     ' out of the page.
                     If texteDefinition <> "" Then
-                        definition = "<a title = 'Consulter cette entrée ' href = '#*THB/NDB_" & nomEntree & "'>" & Trim(currentline) & "</a>"
+                        definition = "<a title = 'Consulter cette entrée ' href = '#*THB/NDB_" & Replace(nomEntree, "'", "&#39;") & "'>" & Trim(currentline) & "</a>"
                         texteDefinition = "<p align = 'justify'><table width='' border='0'>  <tr>    <td width='10'>&nbsp;</td>    <td width=''>" & texteDefinition &
                                         "</td>  </tr></table></p>"
                         MaChaine = MaChaine & "<br><img src='ferme.jpg' border='0' /> " & definition & "<br>" & texteDefinition
@@ -129,7 +129,7 @@ Partial Public Class frmReferences
                     currentline = Replace(currentline, mot.ToUpper, "<b>" & mot.ToUpper & "</b>")
                     frmDicoGR.Definition_BPT(nomEntree, texteDefinition)
                     If texteDefinition <> "" Then
-                        definition = "<a title = 'Consulter cette entrée ' href = '#*THB/BPT_" & nomEntree & "'>" & Trim(currentline) & "</a>"
+                        definition = "<a title = 'Consulter cette entrée ' href = '#*THB/BPT_" & Replace(nomEntree, "'", "&#39;") & "'>" & Trim(currentline) & "</a>"
                         texteDefinition = "<p align = 'justify'><table width='' border='0'>  <tr>    <td width='10'>&nbsp;</td>    <td width=''>" & texteDefinition &
                                         "</td>  </tr></table></p>"
                         MaChaine = MaChaine & "<br><img src='ferme.jpg' border='0' /> " & definition & "<br>" & texteDefinition

@@ -130,6 +130,30 @@ Public Class ReferencesTests
         End Try
     End Sub
 
+    ''' <summary>An NDB or BPT entry whose name holds an apostrophe links to its whole name.</summary>
+    <Fact>
+    Public Sub Rapport_EntreeNDBEtBPTAvecApostrophe_LienEntier()
+        Dim icones = {"NDB.gif", "BPT.gif"}.Select(Function(n) Path.Combine(Dossier, "tools", "pics", "icopng", n)).ToArray()
+        For Each i In icones : File.Copy(Path.Combine(Dossier, "tools", "pics", "icopng", "DEB.jpg"), i, True) : Next
+        Try
+            Dim definition = {"<data><h1>L'arche</h1>", "Coffre construit par Noé.", "</file>"}
+            AvecDonnees(New Dictionary(Of String, String()) From {{"#1321;\ref\dico\NDB.txt", {"L'arche", "Abel"}}, {"#1324;\ref\dico\BPT.txt", {"L'arche"}}, {"#964;\ref\themes\regex_themes_bibliques.htm", definition}},
+                Sub()
+                    File.AppendAllText(Path.Combine(Dossier, "tools", "lst", "lst_Locations.bpf"), vbCrLf & "#956;\tools\tmp\ndb_def.txt" & vbCrLf)
+                    File.WriteAllLines(Path.Combine(Dossier, "tools", "tmp", "ndb_def.txt"), definition)
+                    Using r As New frmReferences
+                        For Each s In {"Ajouter_NDB", "Ajouter_BPT"}
+                            GetType(frmReferences).GetMethod(s, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(r, {"arche"})
+                        Next
+                    End Using
+                    Assert.Contains("href = '#*THB/NDB_L&#39;arche'>", Page(DEB_NAVIGATION_html))
+                    Assert.Contains("href = '#*THB/BPT_L&#39;arche'>", Page(BPT_NAVIGATION_html))
+                End Sub)
+        Finally
+            For Each i In icones : File.Delete(i) : Next
+        End Try
+    End Sub
+
     ''' <summary>Points the locations list's lines (keys of 'donnees', e.g. "#337;\ref\dico\FauneFlore.txt")
     ''' at files of tools\tmp holding their values, runs 'test', then puts the list back.</summary>
     Private Shared Sub AvecDonnees(donnees As Dictionary(Of String, String()), test As Action)
