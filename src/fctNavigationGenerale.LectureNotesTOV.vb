@@ -236,7 +236,7 @@ Partial Module fctNavigationGenerale
 
             'AFFICHER DANS NAVIGATEUR
             '------------
-            EmplacementDuFichier(CStr(448), emplacement_psg_original)
+            EmplacementDuFichier(CStr(60), emplacement_psg_original)
             EnregistreCeDocument(texte_html, emplacement_psg_original)
             Dim Navigateur_Tov As New frmWeb
             Navigateur_Tov.ctlWeb.Navigate(emplacement_html)

@@ -154,6 +154,24 @@ Public Class ReferencesTests
         End Try
     End Sub
 
+    ''' <summary>A verse that Tov's parallel holds without a row: its info page (key 448) says so.</summary>
+    <Fact>
+    Public Sub Tov_VersetSansLigne_PageInfoAucuneEntree()
+        Dim tov = Path.Combine(Dossier, "modules", "[TOV] Parallel BHS LXX")
+        Directory.CreateDirectory(Path.Combine(tov, "parallel"))
+        File.WriteAllText(Path.Combine(tov, "parallel", "Genese"), "Gen 1:1" & vbCrLf & "    Gen 1:2" & vbCrLf)
+        Dim lst = Path.Combine(Dossier, "tools", "lst", "lst_Locations.bpf"), avant = File.ReadAllBytes(lst)
+        File.AppendAllText(lst, vbCrLf & "#448;\tools\tmp\tov_info.htm" & vbCrLf)
+        Try
+            Principal()
+            LireTov("Genèse", "1", "1", "", "", False, 0, 0, "")
+            Assert.Contains("<br>Aucune entrée", Page(448))
+        Finally
+            File.WriteAllBytes(lst, avant)
+            Directory.Delete(tov, True)
+        End Try
+    End Sub
+
     ''' <summary>Points the locations list's lines (keys of 'donnees', e.g. "#337;\ref\dico\FauneFlore.txt")
     ''' at files of tools\tmp holding their values, runs 'test', then puts the list back.</summary>
     Private Shared Sub AvecDonnees(donnees As Dictionary(Of String, String()), test As Action)
