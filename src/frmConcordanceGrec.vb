@@ -163,9 +163,8 @@ Public Class frmConcordanceGrec
 
         If InStr(url, "#*CCG_", CompareMethod.Text) Then
 
-            ' Takes everything after the first "_" in the whole URL, then drops one more
-            ' character.
-            motGrec = Mid(url, InStr(url, "_", CompareMethod.Text) + 1, url.Length)
+            ' Takes everything after "#*CCG_", then drops one more character.
+            motGrec = Mid(url, InStr(url, "#*CCG_", CompareMethod.Text) + 6, url.Length)
 
             motGrec = Mid(motGrec, 2, motGrec.Length)
 

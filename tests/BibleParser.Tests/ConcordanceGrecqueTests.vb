@@ -48,6 +48,22 @@ Public Class ConcordanceGrecqueTests
         Assert.Equal(avant, Journal())
     End Sub
 
+    ''' <summary>A suggested word followed from a page whose path holds "_" adds that word only.</summary>
+    <Fact>
+    Public Sub C5_MotSuggere_CheminAvecSouligne()
+        Dim f = Principal()
+        Dim liste As String = ""
+        AvecDialogue(Sub() f.ConcordanceLemmatiqueGrecToolStripMenuItem.PerformClick(),
+                     Sub(x)
+                         Dim d = CType(x, frmConcordanceGrec)
+                         GetType(WebBrowser).GetField("url", BindingFlags.NonPublic Or BindingFlags.Instance).SetValue(d.ctlWeb, "file:///opt/bible_parser/tools/tmp/page.htm#*CCG_G1080")
+                         GetType(frmConcordanceGrec).GetMethod("ctlWeb_Navigated", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(d, {d.ctlWeb, Nothing})
+                         liste = String.Join(" ", d.lstMotsSelectionnes.Items.Cast(Of String))
+                         d.lstMotsSelectionnes.Items.Clear()
+                     End Sub)
+        Assert.Equal("1080", liste)
+    End Sub
+
     ''' <summary>Three words: a verse must hold all three; βίβλος is in no verse with the other two.</summary>
     <Fact>
     Public Sub C5_TroisLemmes_AucunVersetCommun()
