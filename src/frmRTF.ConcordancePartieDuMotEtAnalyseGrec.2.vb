@@ -159,23 +159,22 @@ Partial Public Class frmRTF
 
                 End If
 
-                Fichiertotal = My.Application.Info.DirectoryPath & doc
-                reader = New IO.StreamReader(Fichiertotal)
                 Dim versionBACK As String = ""
                 Dim UNICODEtps As Boolean = False
                 Dim UniHTMLtps As Boolean = False
                 Dim Biblenametps As String = ""
                 Dim LangueDeLaVersiond As String = ""
                 Dim LanguageVersiontps As String = ""
-                ' The reader is already open, so the doc returned here does not change which file
-                ' this pass reads.
+                ' This pass reads the file found for the version as it now stands (TM).
                 Call Infos_DesVersions(version, versionBACK, UNICODEtps, UniHTMLtps, Biblenametps, LangueDeLaVersiond, LanguageVersiontps, doc)
+                Fichiertotal = My.Application.Info.DirectoryPath & doc
+                reader = New IO.StreamReader(Fichiertotal)
 
                 Do While reader.Peek() <> -1
                     line = reader.ReadLine
                     lineStrongLinkiNO_RTF = line
 
-                    If UniHTML Then
+                    If UniHTMLtps Then
                         fctNavigationGenerale.BetaVersUnicodeGrec(line, ligne_RTF)
                         line = ligne_RTF
                     End If
@@ -193,7 +192,7 @@ Partial Public Class frmRTF
                         '4) MISE EN FORME DES LIGNES TROUVEES
                         'Traitement des abréviations, du texte source (PesharimOuQumran, AntiquitesJudaiques,et Josephe) et des versets spéciaux
 
-                        If UniHTML Then
+                        If UniHTMLtps Then
                             positionStrong = InStr(InStr(lineStrongLinkiNO_RTF, ":") + 1, lineStrongLinkiNO_RTF, " ")
                             lineStrongCleaned = Mid(lineStrongLinkiNO_RTF, 1, positionStrong)
                             abrevStrong = Mid(lineStrongCleaned, 1, 3)

@@ -179,8 +179,6 @@ Partial Public Class frmRTF
                     ' BHS and WLC are searched under TM in this pass.
                     version = "TM"
                 End If
-                path3 = My.Application.Info.DirectoryPath & fichiercible
-                sr = New StreamReader(path3)
 
                 Dim DbVersion As String = ""
                 Dim HebreuVersion As Boolean = False
@@ -188,9 +186,10 @@ Partial Public Class frmRTF
                 Dim InfoVersion As String = ""
                 Dim PoliceVersion As String = ""
                 Dim LogicielVersion As String = ""
-                ' This is called after the reader is opened, so whatever it writes to fichiercible
-                ' does not change which file this pass reads.
+                ' The file of this pass is the one found for the version as it now stands (TM).
                 Infos_DesVersions(version, DbVersion, HebreuVersion, UniVersion, InfoVersion, PoliceVersion, LogicielVersion, fichiercible)
+                path3 = My.Application.Info.DirectoryPath & fichiercible
+                sr = New StreamReader(path3)
 
 
                 While sr.Peek() <> -1
@@ -211,9 +210,7 @@ Partial Public Class frmRTF
                     If version = "TOE" Then frmMain.HTMLtoTXT(LigneCible)
 
 
-                    ' encodeUni still holds the value for the first pass's version, not
-                    ' UniVersion.
-                    If encodeUni = True Then
+                    If UniVersion = True Then
                         BetaVersUnicodeGrec(LigneVersetCible, HTML_formated)
                         LigneVersetCible = HTML_formated
                     End If
@@ -236,7 +233,7 @@ Partial Public Class frmRTF
 
                         IncrementationStats(LigneCible, nomversion, TestOnTextID, CompteurStats, StatsResultDuVers)
                         ConstitutionListeVersetsTrouves(LigneCible, nomversion, TestOnTextID, ListeVersetsTrouvant)
-                        If encodeUni = True Then
+                        If UniVersion = True Then
                             i = InStr(InStr(LigneCible, ":") + 1, LigneCible, " ")
                             dernierLivre = Mid(LigneCible, 1, i)     '(déclare la variable si premier verset)
                             TestOnTextID = Mid(dernierLivre, 1, 3)

@@ -193,6 +193,28 @@ Public Class RechercheTests
         End Try
     End Sub
 
+    ''' <summary>A word without points, absent from BHS, is searched again in TM (the text without points).</summary>
+    <Fact>
+    Public Sub C4_RechercherDansBHS_UnMotSansPointsTrouveDansTM()
+        Dim f = Principal()
+        Dim fenetres = f.MdiChildren, version = f.txtVersion.Text
+        f.txtVersion.Text = "BHS" : f.cboLivres.Text = "Genèse" : f.txtChapitre.Text = "1" : f.txtVerset.Text = "1"
+        f.btnGo.PerformClick()
+        Attendre()
+        Try
+            f.btnSearchConcordance.ToolTipText = "Rechercher : ברא"
+            AvecDialogue(Sub() f.btnSearchConcordance.PerformClick(), Nothing)
+            Dim resultat = f.MdiChildren.Except(fenetres).OfType(Of frmRTF)().Single(Function(w) w.Text.Contains("résultats"))
+            Assert.Contains("2 résultats (hébreu) pour ברא dans TM", resultat.Text)
+            Assert.Contains("Gen 1:1 בראשית ברא", resultat.RTF.Text)
+        Finally
+            For Each c In f.MdiChildren.Except(fenetres)
+                c.Close()
+            Next
+            f.txtVersion.Text = version
+        End Try
+    End Sub
+
     ' With no window open, Rechercher searches the word in the toolbar's version.
     <Fact>
     Public Sub C4_RechercherSansFenetreOuverte()
