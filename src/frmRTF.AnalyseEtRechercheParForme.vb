@@ -47,7 +47,8 @@ Partial Public Class frmRTF
         Catch ex As Exception
 
         End Try
-        leStreamReader.Close()
+        ' A file that could not be opened leaves the reader Nothing.
+        If leStreamReader IsNot Nothing Then leStreamReader.Close()
 
         numeronouveaumot = ""
 
@@ -101,7 +102,7 @@ Partial Public Class frmRTF
 
         End If
 
-        leStreamReader.Close()
+        If leStreamReader IsNot Nothing Then leStreamReader.Close()
 
 
         Dim les_analyses() As String

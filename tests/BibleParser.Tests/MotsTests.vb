@@ -60,6 +60,25 @@ Public Class MotsTests
         Assert.Equal("Ἰησοῦ", Survol("NA27", "Matthieu", "Ἰησοῦ"))
     End Sub
 
+    ''' <summary>Without the chapter's morphology file (key 969) the Hebrew analysis of a hovered word comes back empty.</summary>
+    <Fact>
+    Public Sub G1_Hebreu_SansFichierDeMorphologie_AnalyseVide()
+        Principal()
+        Dim cache As String = ""
+        EmplacementDuFichier("969", cache)
+        Dim contenu = If(File.Exists(cache), File.ReadAllBytes(cache), Nothing)
+        File.Delete(cache)
+        Try
+            Dim args As Object() = {"בָּרָא", "1254", "", "bara"}
+            Using w As New frmRTF
+                GetType(frmRTF).GetMethod("AnalyseMorphologieHebreu_AuSurvol", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(w, args)
+            End Using
+            Assert.Equal("", args(2))
+        Finally
+            If contenu IsNot Nothing Then File.WriteAllBytes(cache, contenu)
+        End Try
+    End Sub
+
     <Fact>
     Public Sub G2_DoubleClic_AnalyseGrecqueEtHebraique()
         Assert.Equal("Βίβλος" & vbCrLf & "Lemme : βίβλος" & vbCrLf & "Strong : 976" & vbCrLf & "Analyse : nnsf" & vbCrLf & "Définition : livre",
