@@ -469,9 +469,9 @@ Partial Module fctAnalyseMorphologique
         Dim lst_stron_haute_crit As String = ""
         frmMain.ToutLireFichier(886, lst_stron_haute_crit)
 
-        ' This is a substring test, so "12" is found inside "123". personnagelieu is only ever set
-        ' True, so the caller supplies the False default.
-        If lst_stron_haute_crit.Contains(strong) Then
+        ' The number must stand whole, so "12" is not found inside "123". personnagelieu is only
+        ' ever set True, so the caller supplies the False default.
+        If System.Text.RegularExpressions.Regex.IsMatch(lst_stron_haute_crit, "(?<![0-9])" & System.Text.RegularExpressions.Regex.Escape(strong) & "(?![0-9])") Then
             personnagelieu = True
             Exit Sub
         End If

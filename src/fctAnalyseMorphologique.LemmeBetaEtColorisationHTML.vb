@@ -312,7 +312,8 @@ Partial Module fctAnalyseMorphologique
         Dim contenukmaatools As String = ""
         frmMain.ToutLireFichier(886, contenukmaatools)
 
-        If contenukmaatools.Contains(strong) = True Then
+        ' The number must stand whole: "12" is not found inside "123".
+        If System.Text.RegularExpressions.Regex.IsMatch(contenukmaatools, "(?<![0-9])" & System.Text.RegularExpressions.Regex.Escape(strong) & "(?![0-9])") Then
             personnagelieu = True
         End If
 

@@ -79,6 +79,28 @@ Public Class MotsTests
         End Try
     End Sub
 
+    ''' <summary>A Strong number is a person or place only when the list (key 886) holds that whole number.</summary>
+    <Fact>
+    Public Sub G1_PersonnageOuLieu_LeNumeroEntierSeulement()
+        Principal()
+        Dim lst = Path.Combine(Dossier, "tools", "lst", "lst_Locations.bpf")
+        Dim avant = File.ReadAllBytes(lst)
+        Dim liste = Path.Combine(Dossier, "tools", "tmp", "personnages_lieux.txt")
+        File.WriteAllText(liste, "1138" & vbCrLf & "2424" & vbCrLf)
+        File.AppendAllText(lst, vbCrLf & "#886;\tools\tmp\personnages_lieux.txt" & vbCrLf)
+        Try
+            Dim m = GetType(fctAnalyseMorphologique).GetMethod("Est_Ce_UnPersonnageUnLieu", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Static)
+            Dim entier As Object() = {"2424", False}, partie As Object() = {"242", False}
+            m.Invoke(Nothing, entier)
+            m.Invoke(Nothing, partie)
+            Assert.True(CBool(entier(1)))
+            Assert.False(CBool(partie(1)))
+        Finally
+            File.WriteAllBytes(lst, avant)
+            File.Delete(liste)
+        End Try
+    End Sub
+
     <Fact>
     Public Sub G2_DoubleClic_AnalyseGrecqueEtHebraique()
         Assert.Equal("Βίβλος" & vbCrLf & "Lemme : βίβλος" & vbCrLf & "Strong : 976" & vbCrLf & "Analyse : nnsf" & vbCrLf & "Définition : livre",
