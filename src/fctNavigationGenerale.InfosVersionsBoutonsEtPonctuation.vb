@@ -373,9 +373,9 @@ Partial Module fctNavigationGenerale
         With Rtf
             longueur = Len(.Text)
             Dim Text As String = .Text
-            motSauvePos = Rtf.GetCharIndexFromPosition(point)
+            ' The control's index is 0-based; the scans below use it as a 1-based Mid position.
+            motSauvePos = Rtf.GetCharIndexFromPosition(point) + 1
 
-            ' Index 0 returns Nothing. The scans below treat the index as a 1-based Mid position.
             If motSauvePos > 0 Then
                 Dim pmotDebut, pmotFin As Int32
                 Dim sch As String

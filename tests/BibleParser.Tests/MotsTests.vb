@@ -277,4 +277,18 @@ Public Class MotsTests
         Assert.DoesNotContain(">Lumière<", page)
     End Sub
 
+    ''' <summary>The word that both hover routines find with the pointer on character 'index' of the window's text.</summary>
+    Private Shared Function MotSous(w As frmRTF, index As Integer) As String()
+        Dim p = w.RTF.GetPositionFromCharIndex(index)
+        Return {Bible_Parser.fctNavigationGenerale.GetWordUnderMouse(w.RTF, p.X + 1, p.Y + 2), w.ObtenirMotSousLaSouris(w.RTF, p.X + 1, p.Y + 2)}
+    End Function
+
+    <Fact>
+    Public Sub H1_MotSousLaSouris_PremiereLettre()
+        Dim w = Ouvrir("BHS", "Genèse")
+        Dim mot = MotSous(w, w.RTF.Text.IndexOf("בְּרֵאשִׁית"))
+        w.Close()
+        Assert.Equal("בְּרֵאשִׁית", mot(0))
+    End Sub
+
 End Class
