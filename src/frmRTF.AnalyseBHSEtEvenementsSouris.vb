@@ -408,9 +408,9 @@ Partial Public Class frmRTF
         With Rtf
             TextLen = Len(.Text)
             szWrap = (.Text)
-            Curseur = .GetCharIndexFromPosition(Cpos)
+            ' The control's index is 0-based; Mid below takes a 1-based position.
+            Curseur = .GetCharIndexFromPosition(Cpos) + 1
 
-            ' Index 0 returns Nothing.
             If Curseur > 0 Then  ' #is-within-text?
                 For i = Curseur To 1 Step -1  ' #search up to beginning of line
                     Select Case Mid(szWrap, i, 1)
@@ -441,7 +441,7 @@ Partial Public Class frmRTF
                             Exit For
                         Case Else
                             If i = TextLen Then ' #last char in the whole RichTextBox.
-                                WordEnd = i
+                                WordEnd = i + 1
                             End If
                     End Select
                 Next i

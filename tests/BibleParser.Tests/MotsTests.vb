@@ -291,4 +291,14 @@ Public Class MotsTests
         Assert.Equal("בְּרֵאשִׁית", mot(0))
     End Sub
 
+    <Fact>
+    Public Sub H1_ObtenirMotSousLaSouris_PremiereEtDerniereLettre()
+        Dim w = Ouvrir("BHS", "Genèse")
+        Dim premiere = MotSous(w, w.RTF.Text.IndexOf("בְּרֵאשִׁית"))
+        Dim derniere = MotSous(w, w.RTF.TextLength - 1)
+        w.Close()
+        Assert.Equal("בְּרֵאשִׁית", premiere(1))
+        Assert.Equal("וַיְהִי־אוֹר׃", derniere(1))
+    End Sub
+
 End Class
