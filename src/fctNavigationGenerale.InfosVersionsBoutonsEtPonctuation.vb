@@ -381,11 +381,11 @@ Partial Module fctNavigationGenerale
                 Dim sch As String
                 For pmotDebut = motSauvePos To 1 Step -1
                     sch = Mid$(Text, pmotDebut, 1)
-                    If sch = " " Or sch = vbCr Or pmotDebut = 1 Then
-                        If sch = vbCr Then
-                            ' A CR is taken to be followed by LF, so the word starts two
-                            ' characters after it.
-                            indexmotini = pmotDebut + 2
+                    If sch = " " Or sch = vbLf Or pmotDebut = 1 Then
+                        If sch = vbLf Then
+                            ' The box ends its lines with LF (after a CR or alone), so the word
+                            ' starts one character after it.
+                            indexmotini = pmotDebut + 1
                         Else
                             indexmotini = pmotDebut
                         End If
@@ -393,7 +393,7 @@ Partial Module fctNavigationGenerale
                     End If
                 Next pmotDebut
                 For pmotFin = motSauvePos To longueur
-                    If Mid$(Text, pmotFin, 1) = " " Or Mid$(Text, pmotFin, 1) = vbCr Or pmotFin = longueur Then
+                    If Mid$(Text, pmotFin, 1) = " " Or Mid$(Text, pmotFin, 1) = vbCr Or Mid$(Text, pmotFin, 1) = vbLf Or pmotFin = longueur Then
                         ' The end is one past the delimiter, or one past the last character when
                         ' no delimiter is found.
                         indexmotfin = pmotFin + 1
@@ -401,10 +401,10 @@ Partial Module fctNavigationGenerale
                     End If
                 Next pmotFin
                 If indexmotfin >= indexmotini Then
-                    ' The slice keeps the delimiters and Trim drops the spaces. Example: in "le
+                    ' The slice keeps the delimiters and Trim drops them. Example: in "le
                     ' verbe dit" with the pointer in "verbe", the start is 3 (the space) and the
                     ' end is 10, so Mid(Text, 3, 7) = " verbe ", which becomes "verbe".
-                    hfinal = Trim(Mid(Text, indexmotini, indexmotfin - indexmotini))
+                    hfinal = Mid(Text, indexmotini, indexmotfin - indexmotini).Trim()
                     Call SuppressionChiffres(hfinal)
                     Dim _auto_corrige As String = ""
 

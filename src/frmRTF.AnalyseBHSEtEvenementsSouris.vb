@@ -414,11 +414,11 @@ Partial Public Class frmRTF
             If Curseur > 0 Then  ' #is-within-text?
                 For i = Curseur To 1 Step -1  ' #search up to beginning of line
                     Select Case Mid(szWrap, i, 1)
-                        Case Chr(32), Chr(13)  ' #space or ENTER
-                            If Mid(szWrap, i, 1) = Chr(13) Then ' s'il s’agit d’un Enter
-                                ' After a CR the word starts two characters further on, past the
-                                ' line break.
-                                WordStart = i + 2
+                        Case Chr(32), Chr(10)  ' #space or ENTER
+                            If Mid(szWrap, i, 1) = Chr(10) Then ' s'il s’agit d’un Enter
+                                ' The box ends its lines with LF (after a CR or alone), so the
+                                ' word starts one character after it.
+                                WordStart = i + 1
                             Else
                                 ' The space is included here and removed by the Trim below.
                                 WordStart = i ' #keep the space at start
@@ -434,9 +434,9 @@ Partial Public Class frmRTF
                 Dim WordEnd As Integer
                 For i = Curseur To TextLen  ' #search forward to end of line
                     Select Case Mid(szWrap, i, 1)
-                        Case Chr(32), Chr(13)  ' #space or ENTER
-                            ' The end is one past the space, so WordEnd - WordStart is the span
-                            ' length and includes that space.
+                        Case Chr(32), Chr(13), Chr(10)  ' #space or ENTER
+                            ' The end is one past the space or line break, so WordEnd - WordStart
+                            ' is the span length and includes it; Trim drops it below.
                             WordEnd = i + 1  ' #keep the space at end.
                             Exit For
                         Case Else
@@ -448,7 +448,7 @@ Partial Public Class frmRTF
 
                 ' #Make sure you have found a word (start < end), not a line of blank spaces.
                 If WordEnd >= WordStart Then
-                    ObtenirMotSousLaSouris = Trim(Mid(szWrap, WordStart, WordEnd - WordStart))
+                    ObtenirMotSousLaSouris = Mid(szWrap, WordStart, WordEnd - WordStart).Trim()
                 End If
             End If
         End With

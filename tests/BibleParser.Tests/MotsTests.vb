@@ -301,4 +301,18 @@ Public Class MotsTests
         Assert.Equal("וַיְהִי־אוֹר׃", derniere(1))
     End Sub
 
+    ''' <summary>Lines ended by LF alone, as the box gives its text under Windows: the words at
+    ''' either end of a line stop at the line break.</summary>
+    <Fact>
+    Public Sub H1_MotSousLaSouris_FinEtDebutDeLigne()
+        Dim w = Ouvrir("BHS", "Genèse")
+        w.RTF.Text = w.RTF.Text.Replace(vbCrLf, vbLf)
+        Dim t = w.RTF.Text
+        Dim fin = MotSous(w, t.IndexOf("הָאָרֶץ׃" & vbLf) + 2)
+        Dim debut = MotSous(w, t.IndexOf(vbLf & "2") + 1)
+        w.Close()
+        Assert.Equal({"הָאָרֶץ׃", "הָאָרֶץ׃"}, fin)
+        Assert.Equal({"", "2"}, debut)
+    End Sub
+
 End Class
