@@ -415,41 +415,6 @@ Partial Module fctNavigationGenerale
         Grec = Replace(Grec, ")I", "&#7992;")
         Grec = Replace(Grec, "(I", "&#7993;")
 
-        ' i)\ &#7986;
-        Grec = Replace(Grec, ")\i", "&#7986;")
-        Grec = Replace(Grec, "(\i", "&#7987;")
-        ' I)/ &#7988;
-        Grec = Replace(Grec, ")/i", "&#7988;")
-        ' I(/ &#7989;
-        Grec = Replace(Grec, "(/i", "&#7989;")
-        ' I)= &#7990;
-        Grec = Replace(Grec, ")=i", "&#7990;")
-        ' I(= &#7991;
-        Grec = Replace(Grec, "(=i", "&#7991;")
-        ' i+= &#8151;
-        Grec = Replace(Grec, "+=i", "&#8151;")
-        ' i+| &#8146;
-        Grec = Replace(Grec, "+\i", "&#8146;")
-        ' i+/ &#8147;
-        Grec = Replace(Grec, "+/i", "&#8147;")
-        ' i+ &#8144;
-        Grec = Replace(Grec, "+i", "&#8144;")
-        ' i< &#8145;
-        Grec = Replace(Grec, "<i", "&#8145;")
-
-        ' I< &#8153;
-        Grec = Replace(Grec, "<i", "&#8153;")
-
-        ' i| &#8054;
-        Grec = Replace(Grec, "\i", "&#8054;")
-        ' i= &#8150;
-        Grec = Replace(Grec, "=i", "&#8150;")
-        ' i) &#7984;
-        Grec = Replace(Grec, ")i", "&#7984;")
-        ' i( &#7985;
-        Grec = Replace(Grec, "(i", "&#7985;")
-        ' i/ &#943;
-        Grec = Replace(Grec, "/i", "&#943;")
 #End Region
 
         ' R)
@@ -508,15 +473,6 @@ Partial Module fctNavigationGenerale
         Grec = Replace(Grec, "(O", "&#8009;")
 
         ' Inversé
-        Grec = Replace(Grec, ")\o", "&#8002;")
-        Grec = Replace(Grec, ")/o", "&#8004;")
-        Grec = Replace(Grec, "(\o", "&#8003;")
-        Grec = Replace(Grec, "(/o", "&#8005;")
-        Grec = Replace(Grec, ")o", "&#8000;")
-        Grec = Replace(Grec, "(o", "&#8001;")
-        Grec = Replace(Grec, "\o", "&#8056;")
-        Grec = Replace(Grec, "/o", "&#8057;")
-        Grec = Replace(Grec, "=o", "&#57792;")
 
         Grec = Replace(Grec, "\O", "&#8184;")
         Grec = Replace(Grec, "/O", "&#908;")
@@ -581,44 +537,10 @@ Partial Module fctNavigationGenerale
 
 
         ' Inversé
-        Grec = Replace(Grec, ")\u", "&#8018;")
-        Grec = Replace(Grec, "(\u", "&#8019;")
-        ' U)/ &#8020;
-        Grec = Replace(Grec, ")/u", "&#8020;")
-        ' U(/ &#8021;
-        Grec = Replace(Grec, "(/u", "&#8021;")
-        ' U)= &#8022;
-        Grec = Replace(Grec, ")=u", "&#8022;")
-        ' U(= &#8023;
-        Grec = Replace(Grec, "(=u", "&#8023;")
-        ' u+= &#8167;
-        Grec = Replace(Grec, "+=u", "&#8167;")
-        ' u+| &#8162;
-        Grec = Replace(Grec, "+\u", "&#8162;")
-        ' u+/ &#8163;
-        Grec = Replace(Grec, "+/u", "&#8163;")
-        ' u\ &#8058;
-        Grec = Replace(Grec, "\u", "&#8058;")
-        ' u/ &#973;
-        Grec = Replace(Grec, "/u", "&#973;")
-        ' u= &#8166;
-        Grec = Replace(Grec, "=u", "&#8166;")
-        ' u) &#8016;
-        Grec = Replace(Grec, ")u", "&#8016;")
-        ' u( &#8017;
-        Grec = Replace(Grec, "(u", "&#8017;")
-        Grec = Replace(Grec, "(\u", "&#8027;")
-        Grec = Replace(Grec, "(/u", "&#8029;")
-        Grec = Replace(Grec, "(=u", "&#8031;")
-        Grec = Replace(Grec, "(u", "&#8025;")
-        Grec = Replace(Grec, "\u", "&#8170;")
-        Grec = Replace(Grec, "+u", "&#8168;")
-        Grec = Replace(Grec, "<u", "&#8169;")
-        Grec = Replace(Grec, "/u", "&#910;")
 
         Grec = Replace(Grec, "(\U", "&#8027;")
         Grec = Replace(Grec, "(/U", "&#8029;")
-        Grec = Replace(Grec, "(=u", "&#8031;")
+        Grec = Replace(Grec, "(=U", "&#8031;")
         Grec = Replace(Grec, "(U", "&#8025;")
         Grec = Replace(Grec, "\U", "&#8170;")
         Grec = Replace(Grec, "+U", "&#8168;")
@@ -771,9 +693,9 @@ Partial Module fctNavigationGenerale
 
 #End Region
 
-        ' Prefix forms of the lowercase alpha, epsilon and eta, after the suffix forms of every
-        ' lowercase vowel: marks written after a vowel stay on it when one of these letters follows
-        ' ("kardi/a", "i(ero/n", "ei)/h").
+        ' Prefix forms of the lowercase vowels, after the suffix forms of every lowercase vowel:
+        ' marks written after a vowel stay on it when another vowel follows ("kardi/a", "i(ero/n",
+        ' "ei)/h", "du/o").
         ' Inversé
 
         ' a)/| &#8068;
@@ -872,6 +794,87 @@ Partial Module fctNavigationGenerale
         Grec = Replace(Grec, ")h", "&#7968;")
         Grec = Replace(Grec, "(h", "&#7969;")
         Grec = Replace(Grec, "|h", "&#8131;")
+
+        ' i)\ &#7986;
+        Grec = Replace(Grec, ")\i", "&#7986;")
+        Grec = Replace(Grec, "(\i", "&#7987;")
+        ' I)/ &#7988;
+        Grec = Replace(Grec, ")/i", "&#7988;")
+        ' I(/ &#7989;
+        Grec = Replace(Grec, "(/i", "&#7989;")
+        ' I)= &#7990;
+        Grec = Replace(Grec, ")=i", "&#7990;")
+        ' I(= &#7991;
+        Grec = Replace(Grec, "(=i", "&#7991;")
+        ' i+= &#8151;
+        Grec = Replace(Grec, "+=i", "&#8151;")
+        ' i+| &#8146;
+        Grec = Replace(Grec, "+\i", "&#8146;")
+        ' i+/ &#8147;
+        Grec = Replace(Grec, "+/i", "&#8147;")
+        ' i+ &#8144;
+        Grec = Replace(Grec, "+i", "&#8144;")
+        ' i< &#8145;
+        Grec = Replace(Grec, "<i", "&#8145;")
+
+        ' I< &#8153;
+        Grec = Replace(Grec, "<i", "&#8153;")
+
+        ' i| &#8054;
+        Grec = Replace(Grec, "\i", "&#8054;")
+        ' i= &#8150;
+        Grec = Replace(Grec, "=i", "&#8150;")
+        ' i) &#7984;
+        Grec = Replace(Grec, ")i", "&#7984;")
+        ' i( &#7985;
+        Grec = Replace(Grec, "(i", "&#7985;")
+        ' i/ &#943;
+        Grec = Replace(Grec, "/i", "&#943;")
+
+        Grec = Replace(Grec, ")\o", "&#8002;")
+        Grec = Replace(Grec, ")/o", "&#8004;")
+        Grec = Replace(Grec, "(\o", "&#8003;")
+        Grec = Replace(Grec, "(/o", "&#8005;")
+        Grec = Replace(Grec, ")o", "&#8000;")
+        Grec = Replace(Grec, "(o", "&#8001;")
+        Grec = Replace(Grec, "\o", "&#8056;")
+        Grec = Replace(Grec, "/o", "&#8057;")
+        Grec = Replace(Grec, "=o", "&#57792;")
+
+        Grec = Replace(Grec, ")\u", "&#8018;")
+        Grec = Replace(Grec, "(\u", "&#8019;")
+        ' U)/ &#8020;
+        Grec = Replace(Grec, ")/u", "&#8020;")
+        ' U(/ &#8021;
+        Grec = Replace(Grec, "(/u", "&#8021;")
+        ' U)= &#8022;
+        Grec = Replace(Grec, ")=u", "&#8022;")
+        ' U(= &#8023;
+        Grec = Replace(Grec, "(=u", "&#8023;")
+        ' u+= &#8167;
+        Grec = Replace(Grec, "+=u", "&#8167;")
+        ' u+| &#8162;
+        Grec = Replace(Grec, "+\u", "&#8162;")
+        ' u+/ &#8163;
+        Grec = Replace(Grec, "+/u", "&#8163;")
+        ' u\ &#8058;
+        Grec = Replace(Grec, "\u", "&#8058;")
+        ' u/ &#973;
+        Grec = Replace(Grec, "/u", "&#973;")
+        ' u= &#8166;
+        Grec = Replace(Grec, "=u", "&#8166;")
+        ' u) &#8016;
+        Grec = Replace(Grec, ")u", "&#8016;")
+        ' u( &#8017;
+        Grec = Replace(Grec, "(u", "&#8017;")
+        Grec = Replace(Grec, "(\u", "&#8027;")
+        Grec = Replace(Grec, "(/u", "&#8029;")
+        Grec = Replace(Grec, "(=u", "&#8031;")
+        Grec = Replace(Grec, "(u", "&#8025;")
+        Grec = Replace(Grec, "\u", "&#8170;")
+        Grec = Replace(Grec, "+u", "&#8168;")
+        Grec = Replace(Grec, "<u", "&#8169;")
+        Grec = Replace(Grec, "/u", "&#910;")
 
         ' r) &#8164;
         Grec = Replace(Grec, "r)", "&#8164;")

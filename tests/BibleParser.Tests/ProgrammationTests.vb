@@ -204,7 +204,7 @@ Public Class ProgrammationTests
     End Sub
 
     ''' <summary>BetaCode to HTML references and to Unicode: the marks written after a vowel stay
-    ''' on it when an alpha, an epsilon or an eta follows (καρδία, ἤα, ἱερόν, εἴη).</summary>
+    ''' on it when another vowel follows (καρδία, ἤα, ἱερόν, εἴη, δύο, ἰχθύι).</summary>
     <Fact>
     Public Sub H1_BetaCode_LesSignesRestentSurLaVoyelleQuIlsSuivent()
         Dim uni As String = ""
@@ -216,6 +216,11 @@ Public Class ProgrammationTests
         Assert.Equal("&#7985;&#949;&#961;&#8057;&#957; &#949;&#7988;&#951;", uni)
         Bible_Parser.fctNavigationGenerale.BetaVersUnicodeGrec("kardi/a h)/a i(ero/n ei)/h", uni)
         Assert.Equal("καρδία ἤα ἱερόν εἴη", uni)
+        ' Before an iota, an omicron or an upsilon too (δύο, ἰχθύι).
+        Bible_Parser.fctNavigationGenerale.BetaToUni_Grec("du/o i)xqu/i", uni)
+        Assert.Equal("&#948;&#973;&#959; &#7984;&#967;&#952;&#973;&#953;", uni)
+        Bible_Parser.fctNavigationGenerale.BetaVersUnicodeGrec("du/o i)xqu/i", uni)
+        Assert.Equal("δύο ἰχθύι", uni)
     End Sub
 
     <Fact>
