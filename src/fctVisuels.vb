@@ -72,6 +72,7 @@ Module fctVisuels
             Catch ex As Exception
 
             End Try
+            _tmp_list.Close()
 
 
             If str <> "" Then
@@ -230,6 +231,7 @@ Module fctVisuels
         Catch ex As Exception
 
         End Try
+        tmp.Close()
 
         Dim listeDejaPresents As String = ""
 
@@ -289,8 +291,8 @@ Module fctVisuels
     End Sub
 
     ''' <summary>
-    ''' Returns the description of the first line ending in ";" plus the name. If no line matches,
-    ''' contenu is left unchanged.
+    ''' Returns the description of the first line whose comma-separated names after ";" include the
+    ''' name. If no line matches, contenu is left unchanged.
     ''' </summary>
     Public Sub Visuels_NomDuFichier_Vers_Contenu(ByRef nom_du_visuel As String, ByRef contenu As String)
         Dim emp As String = ""
@@ -303,9 +305,7 @@ Module fctVisuels
         Try
             While _tmp_list.Peek <> -1
                 contenu1 = _tmp_list.ReadLine
-                ' Only matches when the name is the last and only entry after ";"; a name inside a
-                ' comma list is not found.
-                If Microsoft.VisualBasic.Right(contenu1, nom_du_visuel.Length + 1) = ";" + nom_du_visuel Then
+                If InStr("," + Mid(contenu1, InStr(contenu1, ";") + 1) + ",", "," + nom_du_visuel + ",") <> 0 Then
                     contenu = Mid(contenu1, 1, InStr(contenu1, ";") - 1)
                     Exit While
                 End If

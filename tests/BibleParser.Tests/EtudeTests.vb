@@ -686,6 +686,41 @@ Public Class EtudeTests
         Assert.Equal({"creation", "lumiere", "esprit_eaux"}, noms)
     End Sub
 
+    ''' <summary>A keyword search and a verse's search leave the picture index free: it can be written again afterwards.</summary>
+    <Fact>
+    Public Sub Visuels_RechercheMot_IndexLibereApres()
+        Aller("Genèse", "1", "2")
+        ReinitialiserLesBoutonsContextuels()
+        Dim index = Path.Combine(Dossier, "ref", "visuels", "index_visuels.bpf")
+        Visuels_RechercheMot("motabsent")
+        Visuels_ReferenceExacte("Genèse", "1", "2", Nothing, "#VRE#")
+        Ecrire(index, File.ReadAllBytes(index))
+    End Sub
+
+    ''' <summary>Rewrites a file in place (under MONO_IOMAP, creating it could land in ref/Visuels).</summary>
+    Private Shared Sub Ecrire(chemin As String, octets As Byte())
+        Using fs As New FileStream(chemin, FileMode.Open, FileAccess.Write)
+            fs.SetLength(0)
+            fs.Write(octets, 0, octets.Length)
+        End Using
+    End Sub
+
+    ''' <summary>A picture named inside a comma list of the index gets that line's description.</summary>
+    <Fact>
+    Public Sub Visuels_DescriptionDUneImageDansUneListe()
+        Principal()
+        Dim index = Path.Combine(Dossier, "ref", "visuels", "index_visuels.bpf")
+        Dim avant = File.ReadAllBytes(index)
+        Ecrire(index, Text.Encoding.UTF8.GetBytes("Deux images, Genèse 1:1;creation,esprit_eaux" & vbCrLf & "La lumière, Genèse 1:3;lumiere" & vbCrLf))
+        Try
+            Dim contenu As String = ""
+            Visuels_NomDuFichier_Vers_Contenu("creation", contenu)
+            Assert.Equal("Deux images, Genèse 1:1", contenu)
+        Finally
+            Ecrire(index, avant)
+        End Try
+    End Sub
+
     <Fact>
     Public Sub VersionsAnciennes_DuVerset()
         Dim f = Aller("Genèse", "1", "3")
