@@ -219,9 +219,9 @@ Module fctPersonnages
 
                             monPictureBox.Visible = True
                             monPictureBox.SizeMode = PictureBoxSizeMode.StretchImage
-                            ' Name keeps the raw entry. Personnages_Click formats it again to find
-                            ' the image.
-                            monPictureBox.Name = MyStrongs_personnages(i).ToString
+                            ' Name is the name the image was found under; Personnages_Click formats
+                            ' it again, which leaves it unchanged.
+                            monPictureBox.Name = lepersonnage
                             frmPersonnages.flow.Controls.Add(monPictureBox)
                             AddHandler monPictureBox.Click, AddressOf Personnages_Click
                             AddHandler monPictureBox.MouseHover, AddressOf Personnages_Click
