@@ -32,6 +32,8 @@ Public Class frmWeb2
     End Sub
 
     Private Sub frmWeb2_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
+        ' With no active child window there is no document name to save.
+        If IsNothing(frmMain.ActiveMdiChild) Then GoTo SORTIE
         Dim NOM_DOCUMENT_ACTIF As String = frmMain.ActiveMdiChild.Text
         ' Only the text before the first space is kept as the document name. If that part is over
         ' 4 characters, nothing is saved. For example, "ABC 3:16" gives "ABC".

@@ -57,6 +57,21 @@ Public Class DictionnairesTests
                  End Sub)
     End Sub
 
+    ''' <summary>The Hebrew definition window closes when the main window has no active child (here it is hidden).</summary>
+    <Fact>
+    Public Sub D1_DefinitionHebraique_FermeeSansFenetreActive()
+        Dim f = Principal()
+        f.btnFermerFenetres.PerformClick()
+        Bible_Parser.My.MyProject.Forms.frmReferences.Lancer_Definition_Linguistique_Hebreu("922")
+        Attendre()
+        Dim w = f.MdiChildren.OfType(Of frmWeb2)().Single()
+        w.Hide()
+        Attendre()
+        Assert.Null(f.ActiveMdiChild)
+        w.Close()
+        Assert.True(w.IsDisposed)
+    End Sub
+
     ''' <summary>Each Greek headword of the list has its page (Dodson lemma, concordance); "f:" searches French.</summary>
     <Fact>
     Public Sub D1_Grec_MotsDeLaListeEtRechercheFrancaise()
