@@ -484,7 +484,9 @@ Public Class frmWeb
             pdf = Mid(pdf, InStr(pdf, "_", CompareMethod.Text) + 1)
             pdf = Mid(pdf, 1, InStr(pdf, "@", CompareMethod.Text) - 1)
             Dim page As String = Mid(adresse, InStr(adresse, "@", CompareMethod.Text) + 1)
-            EmplacementBibliotheque(pdf, pdf)
+            Dim chemin_pdf As String = ""
+            EmplacementBibliotheque(pdf, chemin_pdf)
+            pdf = chemin_pdf
             adresse = adresse
             Try
                 Dim Path As String = CStr(My.Computer.Registry.GetValue("HKEY_CLASSES_ROOT\Applications\AcroRD32.exe\shell\Read\command", "", 0)).Split(Chr(34))(1)
@@ -1710,7 +1712,7 @@ Public Class frmWeb
 
     Private Function DansDossierApplication(ByVal chemin As String) As Boolean
         Try
-            Dim base As String = System.IO.Path.GetFullPath(My.Application.Info.DirectoryPath).TrimEnd("\"c) & "\"
+            Dim base As String = System.IO.Path.GetFullPath(My.Application.Info.DirectoryPath).TrimEnd(System.IO.Path.DirectorySeparatorChar) & System.IO.Path.DirectorySeparatorChar
             Return System.IO.Path.GetFullPath(chemin).StartsWith(base, StringComparison.OrdinalIgnoreCase)
         Catch ex As Exception
             Return False

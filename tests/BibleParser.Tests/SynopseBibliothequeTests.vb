@@ -155,6 +155,35 @@ Public Class SynopseBibliothequeTests
         End Try
     End Sub
 
+    ''' <summary>A PDF link whose file only the folder list (key 457) names, in a subfolder: the
+    ''' reader (its command taken from the registry, here a script noting its arguments) gets that file.</summary>
+    <Fact>
+    Public Sub Bibliotheque_LienPDF_DossierDeLaListe()
+        Principal()
+        Dim dossiers = Path.Combine(Dossier, "ref", "bibli", "lst_Dossiers_Bibliotheque.bpf")
+        Dim avant = File.ReadAllBytes(dossiers)
+        Dim lecteur = Path.Combine(Path.GetTempPath(), "lecteur_pdf.sh"), notes = lecteur & ".txt"
+        Const cle As String = "HKEY_CLASSES_ROOT\Applications\AcroRD32.exe\shell\Read\command"
+        File.WriteAllText(lecteur, "#!/bin/sh" & vbLf & "printf '%s' ""$*"" > """ & notes & """" & vbLf)
+        Process.Start("chmod", "+x " & lecteur).WaitForExit()
+        File.Delete(notes)
+        Microsoft.Win32.Registry.SetValue(cle, "", """" & lecteur & """ ""%1""")
+        File.AppendAllText(dossiers, vbCrLf & "@ref\bibli\perso\" & vbCrLf & "Notes_Genese.pdf" & vbCrLf)
+        Try
+            Using w As New frmWeb
+                w.MenuContextuel_frmWeb("file:///tools/tmp/page.htm#*PDFOPEN_Notes_Genese.pdf@3")
+            End Using
+            Dim fin = Date.Now.AddSeconds(10)
+            Do While Not File.Exists(notes) AndAlso Date.Now < fin
+                Attendre(100)
+            Loop
+            Assert.Equal("/A page=3 " & Dossier & "\ref\bibli\perso\Notes_Genese.pdf", File.ReadAllText(notes).Trim())
+        Finally
+            File.WriteAllBytes(dossiers, avant)
+            Microsoft.Win32.Registry.ClassesRoot.DeleteSubKeyTree("Applications\AcroRD32.exe")
+        End Try
+    End Sub
+
     <Fact>
     Public Sub BibliAjout_AjouteUnTitreMaisPasSansTitre()
         Dim f = Principal()
