@@ -544,10 +544,11 @@ Public Class ReferencesTests
             Lien(w, l)
             Assert.Contains("frmWeb.MenuContextuel_frmWeb", File.ReadAllText(journal).Substring(avant))
         Next
+        ' A book that is nowhere: the folder list gives a path inside the library, with no file there.
         Dim message As String = ""
         AvecDialogue(Sub() Lien(w, "BIBLI_Absent_Livre.pdf"),
                      Sub(d) message = CStr(d.GetType().GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(d)))
-        Assert.StartsWith("Il semble que vous ne possédiez pas cet ouvrage", message)
+        Assert.StartsWith("Ce fichier n'existe pas", message)
         w.Close()
         Attendre()
     End Sub
