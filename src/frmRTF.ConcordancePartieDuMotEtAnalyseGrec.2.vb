@@ -409,10 +409,10 @@ Partial Public Class frmRTF
         Dim count = 0
         Dim indice = 0
         ' Counts spaces in calvin, which is the text without its first token, up to the word's
-        ' offset in the full text. For "Mt 1:1 Biblos geneseos" and "geneseos", the offset is 14
-        ' and "1:1 Biblos gen" holds two spaces, so the place is 3. A word that is not found gives
+        ' offset in calvin. For "Mt 1:1 Biblos geneseos" and "geneseos", the offset is 11 and
+        ' "1:1 Biblos " holds two spaces, so the place is 3. A word that is not found gives
         ' place 1.
-        Dim poscharform = RTF.Text.IndexOf(mot)
+        Dim poscharform = RTF.Text.IndexOf(mot) - RTF.Text.IndexOf(" ") - 1
         Dim calvin As String = RTF.Text
         calvin = calvin.Substring(calvin.IndexOf(" ") + 1)
         Dim Calvin2 As String = ""

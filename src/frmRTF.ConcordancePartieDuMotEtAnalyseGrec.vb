@@ -482,7 +482,7 @@ Partial Public Class frmRTF
         Dim i As Integer = 0, i1 As Integer = 0
         Dim lepassage As String = "", entempsquemot As String = ""
 
-        Dim poschapitre As Integer = RTF.Text.IndexOf(mot)
+        Dim poschapitre As Integer = RTF.Text.IndexOf(mot) - RTF.Text.IndexOf(" ") - 1
         Dim livre As String
         Dim chap As String
         Dim vers As String
@@ -495,9 +495,10 @@ Partial Public Class frmRTF
 
         lepassage = RTF.Text
         lepassage = lepassage.Substring(lepassage.IndexOf(" ") + 1)
-        ' This counts the spaces in the first poschapitre characters, and adding one gives a
-        ' 1-based word position. For example, two spaces before the word give 3. If mot is absent,
-        ' poschapitre is -1, the loop does not run and the position is 1.
+        ' poschapitre is the word's offset in lepassage, the text without its first token. This
+        ' counts the spaces in the first poschapitre characters, and adding one gives a 1-based
+        ' word position. For example, two spaces before the word give 3. If mot is absent,
+        ' poschapitre is negative, the loop does not run and the position is 1.
         For i = 1 To poschapitre
             entempsquemot = entempsquemot & Mid(lepassage, i, 1)
 
