@@ -305,6 +305,7 @@ Public Class frmWeb
                 frmWeb3.ctlWeb.Navigate(test)
             End If
             frmWeb3.MdiParent = frmMain
+            frmWeb3.Show()
             frmMain.LayoutMdi(MdiLayout.TileVertical)
             Exit Sub
         End If

@@ -312,6 +312,12 @@ Public Class ReferencesTests
                              points = String.Join(" ", serie.Points.Select(Function(p) p.AxisLabel & "=" & p.YValue))
                          End Sub)
             Assert.Equal("abel=3 caïn=2", points)
+            ' An HTT_ link opens the page in a new window that is shown.
+            Dim ouvertes = f.MdiChildren
+            Lien(w, "HTT_" & Path.Combine(Dossier, "tools", "html", "dico_accueil.htm"))
+            Dim page = f.MdiChildren.Except(ouvertes).Single()
+            Assert.True(page.Visible)
+            page.Close()
         Finally
             f.txtVersion.Text = version
             w.Close()
