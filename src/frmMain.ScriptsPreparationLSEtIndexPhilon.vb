@@ -18,7 +18,7 @@ Partial Public Class frmMain
 			Do While MonStreamReader.Peek <> -1
 				Contenu = MonStreamReader.ReadLine
 				' The tail keeps the "|" itself. A line with no "|" makes Mid raise an error,
-				' which ends the loop; only the lines read before it reach the clipboard.
+				' which ends the loop; the failure is shown and the clipboard is left as it was.
 				MonTexte = Mid(Contenu, InStr(Contenu, "|", CompareMethod.Binary))
 				' The book code is the three characters right after "|": "x|Gen 1:1" gives tail
 				' "|Gen 1:1" and code "Gen".
@@ -35,7 +35,9 @@ Partial Public Class frmMain
 				ContenuTemp = ContenuTemp & vbCrLf & Contenu
 			Loop
 		Catch ex As Exception
-
+			MonStreamReader.Close()
+			MsgBox("La conversion a échoué : " & ex.Message)
+			Exit Sub
 		End Try
 		MonStreamReader.Close()
 

@@ -322,6 +322,18 @@ Public Class ProgrammationTests
                      vbCrLf & vbCrLf & "1Jo 4:8 God is love" & vbCrLf & vbCrLf & "Rom 5:8 But God commendeth his love", Clipboard.GetText())
     End Sub
 
+    ' A line without "|" stops the LS -> BW script: it says so and leaves the clipboard as it was.
+    <Fact>
+    Public Sub H3_RefsLSVersBW_LigneSansBarrePasDeReussite()
+        Dim f = Principal()
+        File.WriteAllText(Cle("1253"), "Création|Gen 1:1" & vbCrLf & "sans barre" & vbCrLf & "Exode|Exo 3:14" & vbCrLf)
+        File.WriteAllText(Cle("1251"), "Gen;Gn" & vbCrLf & "Exo;Ex" & vbCrLf)
+        Clipboard.SetText("avant")
+        Dim vus = Repondre(Sub() GetType(frmMain).GetMethod("Remplacer_Refs_LS_BW", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(f, Nothing), "OK")
+        Assert.Contains("La conversion a échoué", Assert.Single(vus))
+        Assert.Equal("avant", Clipboard.GetText())
+    End Sub
+
     <Fact>
     Public Sub H3_ExporterUnModule_PageHTML()
         Dim f = Principal()
