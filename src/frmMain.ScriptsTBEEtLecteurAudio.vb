@@ -191,7 +191,8 @@ Partial Public Class frmMain
             While ChapLecture.Peek() <> -1
                 lireligne = ChapLecture.ReadLine()
                 ' Mapping lines are "key;replacement", and keys are upper-cased to match the
-                ' references in the notes.
+                ' references in the notes. A line without ";" (a blank line) is skipped.
+                If InStr(lireligne, ";") = 0 Then Continue While
                 y = Mid(lireligne, 1, InStr(lireligne, ";") - 1)
                 w = Mid(lireligne, InStr(lireligne, ";") + 1)
 

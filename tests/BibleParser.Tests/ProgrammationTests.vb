@@ -334,6 +334,17 @@ Public Class ProgrammationTests
         Assert.Equal("avant", Clipboard.GetText())
     End Sub
 
+    ' A blank line in the S21 notes table is skipped: the entries after it still apply.
+    <Fact>
+    Public Sub H3_NotesS21_LigneVideDansLaTable()
+        Dim f = Principal()
+        Dim notes = Path.Combine(Dossier, "modules", "[COMMENTAIRES] Commentaires", "NOTES")
+        File.WriteAllText(Path.Combine(notes, "S21_NOTES.bpf"), "Voir *GEN1V1 et r.php?v=S21&r=EXO3V14." & vbCrLf)
+        File.WriteAllText(Cle("959"), "gen1v1;Gn 1:1" & vbCrLf & vbCrLf & "exo3v14;Ex 3:14" & vbCrLf)
+        Repondre(Sub() GetType(frmMain).GetMethod("MyFoncGDB2", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(f, Nothing), "OK")
+        Assert.Equal("Voir *Gn 1:1  et #*VERSION(S21) Ex 3:14 ." & vbCrLf, File.ReadAllText(Path.Combine(notes, "S21_NOTES2.bpf")))
+    End Sub
+
     <Fact>
     Public Sub H3_ExporterUnModule_PageHTML()
         Dim f = Principal()
