@@ -21,18 +21,19 @@ Module fctVisuels
 
         Dim emp As String = ""
         ' The trailing "," or ";" stops a short reference matching a longer one: "Jean 3:1," is
-        ' not found inside "Jean 3:16,".
-        Dim contenu1 As String = livre + " " + chapitre.ToString + ":" + verset.ToString + ","
+        ' not found inside "Jean 3:16,". The leading ", " (also put before each line read) stops
+        ' "Jean 3:16" matching inside "1 Jean 3:16".
+        Dim contenu1 As String = ", " + livre + " " + chapitre.ToString + ":" + verset.ToString + ","
         Dim contenu11 As String = livre & " " & chapitre.ToString & ":" & verset.ToString
-        Dim contenu2 As String = livre + " " + chapitre.ToString + ":" + verset.ToString + ";"
+        Dim contenu2 As String = ", " + livre + " " + chapitre.ToString + ":" + verset.ToString + ";"
         Dim contenu1_2 As String = ""
         Dim tmp1 As String = ""
         Dim tmp2 As String = ""
         Dim pictureBox As PictureBox = Nothing
 
         If methode = "Visuels : Par chapitre" Or methode = "#VPC#" Then
-            ' Keeps the text up to and including ":", so "Jean 3:16," becomes "Jean 3:" and every
-            ' verse of the chapter matches.
+            ' Keeps the text up to and including ":", so ", Jean 3:16," becomes ", Jean 3:" and
+            ' every verse of the chapter matches.
             contenu1 = Mid(contenu1, 1, InStr(contenu1, ":")) 'Garder uniquement jusqu'au :
             contenu2 = Mid(contenu2, 1, InStr(contenu2, ":"))
             frmVisuels.Text = frmVisuels.Text + " - recherche par chapitre"
@@ -63,7 +64,7 @@ Module fctVisuels
                 ' Any read error ends the scan silently, keeping the names gathered so far.
                 While _tmp_list.Peek <> -1
                     fichierContenu = _tmp_list.ReadLine
-                    If fichierContenu.Contains(contenu1) Or fichierContenu.Contains(contenu2) Then
+                    If (", " + fichierContenu).Contains(contenu1) Or (", " + fichierContenu).Contains(contenu2) Then
                         ' Keeps everything after the first ";", the image-name list, with a
                         ' leading comma that is removed once the scan ends.
                         str = str + "," + Mid(fichierContenu, InStr(fichierContenu, ";") + 1, fichierContenu.Length)

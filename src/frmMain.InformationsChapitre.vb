@@ -173,12 +173,12 @@ lbl_exit:
         strm_read1.Close()
         Dim rep As String = My.Application.Info.DirectoryPath & "\modules\[VISUELS] Visuels"
         Dim titre_visuel As String = ""
-        ch_recherche = livre & " " & chapitre & ":"
+        ch_recherche = ", " & livre & " " & chapitre & ":"
         Dim i As Integer = 0
         For n As Integer = LBound(tableau) To UBound(tableau)
             ligne = tableau(n)
             ligne = Replace(ligne, vbLf, "")
-            If InStr(ligne, ch_recherche) <> 0 Then
+            If InStr(", " & ligne, ch_recherche) <> 0 Then
                 i = i + 1
                 image = buff
                 titre_visuel = ligne

@@ -686,6 +686,27 @@ Public Class EtudeTests
         Assert.Equal({"creation", "lumiere", "esprit_eaux"}, noms)
     End Sub
 
+    ''' <summary>A verse or chapter of "Jean" takes no picture of "1 Jean", nor does its chapter page.</summary>
+    <Fact>
+    Public Sub Visuels_ReferenceExacte_PasLeLivreNumerote()
+        Dim f = Aller("Genèse", "1", "2")
+        Dim index = Path.Combine(Dossier, "ref", "visuels", "index_visuels.bpf")
+        Dim avant = File.ReadAllBytes(index)
+        Ecrire(index, Text.Encoding.UTF8.GetBytes("Amour, 1 Jean 3:16;lumiere" & vbCrLf & "Nicodème, Jean 3:16;creation" & vbCrLf))
+        Try
+            Dim noms As String() = Nothing
+            Visuels_ReferenceExacte("Jean", "3", "16", noms, "#VRE#")
+            Assert.Equal({"creation"}, noms)
+            Visuels_ReferenceExacte("Jean", "3", "16", noms, "#VPC#")
+            Assert.Equal({"creation"}, noms)
+            Dim html As String = ""
+            f.Ajouter_Visuels_IC("Jean", "3", "", html)
+            Assert.DoesNotContain("lumiere", html)
+        Finally
+            Ecrire(index, avant)
+        End Try
+    End Sub
+
     ''' <summary>A keyword search and a verse's search leave the picture index free: it can be written again afterwards.</summary>
     <Fact>
     Public Sub Visuels_RechercheMot_IndexLibereApres()
