@@ -509,22 +509,23 @@ Partial Public Class frmMain
 
             ' Threads 1 to 4 run together and are all joined before threads 5 to 8 start.
             Dim thCommentaires1 As New Thread(AddressOf Commentaires_Thread1)
-            thCommentaires1.Start()
-            ' IsBackground may be set after Start; once set, these threads do not keep the process
+            ' IsBackground is set before Start: on a thread that has already ended it throws, and
+            ' the Catch below would skip every later thread. These threads do not keep the process
             ' alive at exit.
             thCommentaires1.IsBackground = True
+            thCommentaires1.Start()
 
             Dim thCommentaires2 As New Thread(AddressOf Commentaires_Thread2)
-            thCommentaires2.Start()
             thCommentaires2.IsBackground = True
+            thCommentaires2.Start()
 
             Dim thCommentaires3 As New Thread(AddressOf Commentaires_Thread3)
-            thCommentaires3.Start()
             thCommentaires3.IsBackground = True
+            thCommentaires3.Start()
 
             Dim thCommentaires4 As New Thread(AddressOf Commentaires_Thread4)
-            thCommentaires4.Start()
             thCommentaires4.IsBackground = True
+            thCommentaires4.Start()
 
             ' Join does not rethrow exceptions raised inside the thread bodies, so these catches
             ' only see failures of Join itself.
@@ -554,20 +555,20 @@ Partial Public Class frmMain
 
             ' The second group starts only after the first group's joins return.
             Dim thCommentaires5 As New Thread(AddressOf Commentaires_Thread5)
-            thCommentaires5.Start()
             thCommentaires5.IsBackground = True
+            thCommentaires5.Start()
 
             Dim thCommentaires6 As New Thread(AddressOf Commentaires_Thread6)
-            thCommentaires6.Start()
             thCommentaires6.IsBackground = True
+            thCommentaires6.Start()
 
             Dim thCommentaires7 As New Thread(AddressOf Commentaires_Thread7)
-            thCommentaires7.Start()
             thCommentaires7.IsBackground = True
+            thCommentaires7.Start()
 
             Dim thCommentaires8 As New Thread(AddressOf Commentaires_Thread8)
-            thCommentaires8.Start()
             thCommentaires8.IsBackground = True
+            thCommentaires8.Start()
 
             Try
                 thCommentaires5.Join()
@@ -595,12 +596,12 @@ Partial Public Class frmMain
 
             ' Threads 9 and 10 start last, after the second group's joins.
             Dim thCommentaires9 As New Thread(AddressOf Commentaires_Thread9)
-            thCommentaires9.Start()
             thCommentaires9.IsBackground = True
+            thCommentaires9.Start()
 
             Dim thCommentaires10 As New Thread(AddressOf Commentaires_Thread10)
-            thCommentaires10.Start()
             thCommentaires10.IsBackground = True
+            thCommentaires10.Start()
 
             Try
                 thCommentaires9.Join()
